@@ -1,0 +1,8 @@
+Namespace GBPlatform
+''' <summary>
+''' Each instance creates its own ClassSendMsgToTerminal.
+''' </summary>
+Public Class ClassDataManager
+    Private smtt As ClassSendMsgToTerminal = New ClassSendMsgToTerminal
+End Class
+End Namespace

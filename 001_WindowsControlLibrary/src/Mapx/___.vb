@@ -1,0 +1,4 @@
+Namespace Mapx
+
+
+End Namespace

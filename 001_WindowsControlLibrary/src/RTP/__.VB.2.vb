@@ -1,0 +1,4 @@
+Namespace RTP
+
+
+End Namespace

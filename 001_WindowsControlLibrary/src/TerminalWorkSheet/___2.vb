@@ -1,0 +1,4 @@
+Namespace TerminalWorkSheet
+
+
+End Namespace

@@ -1,0 +1,5 @@
+Namespace TordaTor
+
+
+
+End Namespace

@@ -1,0 +1,9 @@
+''' <summary>
+''' Stored in one byte, and 255 (否) is kept separate from 未知 = 2.
+''' </summary>
+Public Enum EnumIsPowerOn As Byte
+    熄火 = 0
+    点火 = 1
+    未知 = 2
+    否 = 255
+End Enum

@@ -1,0 +1,16 @@
+Namespace Mapx
+''' <summary>
+''' 2 marks Baidu although the type name mentions only Google.
+''' </summary>
+Public Enum EnumIsGoogleMap As Byte
+    notGoogleSate = 0
+    isGoogleSate = 1
+    isBaiduSate = 2
+    other = 3
+End Enum
+Public Enum EnumAddrResult As Byte
+    无 = 0
+    有 = 1
+End Enum
+
+End Namespace

@@ -1,0 +1,5 @@
+Partial Class FormRegVehicleInfo
+    Inherits WindowsControlLibrary.MyControls.YWinForm
+
+
+End Class

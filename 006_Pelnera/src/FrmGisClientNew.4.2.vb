@@ -1,0 +1,487 @@
+Imports CommonDll
+Imports WindowsControlLibrary
+Imports GMap.NET
+Imports GMap.NET.WindowsForms
+Imports GMap.NET.WindowsForms.Markers
+Imports GMap.NET.MapProviders
+Imports System.Web
+Imports System.Drawing
+Imports System.Threading
+Imports System.Drawing.Imaging
+Imports NetLibrary
+Imports WeifenLuo
+Imports System.Data.OleDb
+Imports GMap.NET.WindowsForms.ToolTips
+Imports System.Net.Sockets
+Imports NetLibrary.Mapx
+Imports NetLibrary.GpsUnit
+
+Partial Public Class FrmGisClientNew
+    Inherits WeifenLuo.WinFormsUI.Docking.DockContent
+
+
+    Public Sub CmdAlertInvoke(ByVal sendmsg As WindowsControlLibrary.ClassSendMsg)
+        Try
+            Dim v As ClassVehicleInfo = GetVehicleInfoByTId(sendmsg.MyTerminalID, vehiclelist)
+            If v Is Nothing Then Exit Sub
+            ' The alarm code is carried in MyRecBytesTotal. CUShort throws on values below 0 or
+            ' above 65535, and the outer Catch logs that as "CmdAlert".
+            Dim curalert As EnumGBAlarm = CUShort(Convert.ToInt64(sendmsg.MyRecBytesTotal, provider))
+            Dim alertstr As String = GetAlertStr(curalert, sendmsg.MyRemoteHostIP) & sendmsg.MySendInfoSeq
+            ' Each display switch drops one alarm type before anything is recorded. Off means no
+            ' list entry, sound or marker for that type. Note the pairings: gateway gates
+            ' Security, power cut gates Emergency, and emergent gates Accident.
+            If Not appDisplayGateway Then
+                If curalert = EnumGBAlarm.Security Then Exit Sub
+            End If
+            If Not appDisplayOverspeed Then
+                If curalert = EnumGBAlarm.Speed_Over Then Exit Sub
+            End If
+            If Not appDisplayPowerCut Then
+                If curalert = EnumGBAlarm.Emergency Then Exit Sub
+            End If
+            If Not appDisplayEmergent Then
+                If curalert = EnumGBAlarm.Accident Then Exit Sub
+            End If
+            Try
+                ' A longitude shorter than 3 characters, such as "0", is replaced by the position
+                ' held in this terminal's grid row. This must run before CorrectLngLat so the
+                ' replacement is corrected too.
+                If sendmsg.MyRecLongtitude.ToString.Length < 3 Then
+                    Me.GetLngLatFromDataGridDisp(sendmsg.MyRecLongtitude, sendmsg.MyRecLatitude, sendmsg.MyTerminalID)
+                End If
+                ' The correction depends on the current map provider, and it runs before alertmsg
+                ' is built so the stored coordinates are already corrected.
+                CorrectLngLat(IsGoogleMap(GMapMain), sendmsg.MyRecLongtitude, sendmsg.MyRecLatitude)
+                Dim alertmsg As ClassAlertMsg = New ClassAlertMsg()
+                With alertmsg
+                    .AlertTime = sendmsg.MyRecDate
+                    .IsBatched = False
+                    .Latitude = sendmsg.MyRecLatitude
+                    .Longtitude = CSng(sendmsg.MyRecLongtitude)
+                    .MsgContent = alertstr
+                    .Vno = v.VehicleNO
+                    .Vsn = v.vehiclesn
+                    .AlertType = curalert
+                    .GroupName = v.groupName
+                    .Owner = v.Owner
+                    .Tid = sendmsg.MyTerminalID
+                End With
+                ' The alert is stored before the sound and marker steps, so a failure in the inner
+                ' Try below does not lose it.
+                alertMsgList.Add(alertmsg)
+                Try
+                    ' The cases compare against configured codes, and the first match wins. If two
+                    ' settings hold the same code, only the earlier branch plays. Any unmatched
+                    ' code gets the general sound.
+                    Select Case curalert
+                        Case CUShort(appEmergent)
+                            AlertPlaySound(EnumALertSoundType.Saos_Accident)
+                            ' The pop-up and map centering apply only to the emergent type.
+                            If appIsPopupEmergencyAlert Then
+                                Dim alertBox As FormAlertBox = New FormAlertBox(v.VehicleNO, v.TerminalID)
+                                alertBox.Show(FrmMain)
+                                Dim x As Decimal = alertmsg.Longtitude
+                                Dim y As Decimal = alertmsg.Latitude
+                                MapCenter(x, y, GMapMain, True)
+                            End If
+                        Case CUShort(appOverspeed)
+                            AlertPlaySound(CByte(appOverspeedWave))
+                        Case CUShort(appPowerCut)
+                            AlertPlaySound(CByte(appPowerCutWave))
+                        Case CUShort(appMoving)
+                            AlertPlaySound(CByte(appMovingWave))
+                        Case CUShort(appOnline)
+                            AlertPlaySound(CByte(appOnLineWave))
+                        Case CUShort(appOffline)
+                            AlertPlaySound(CByte(appOfflineWave))
+                        Case Else
+                            AlertPlaySound(EnumALertSoundType.Saos_General)
+                    End Select
+                    If vArray.ContainsKey(v.VehicleNO) Then
+                        Dim vhash As ClassMonitor = CType(vArray(v.VehicleNO), ClassMonitor)
+                        If vhash IsNot Nothing Then
+                            ' Only the flag updates are locked. The ContainsKey and index read
+                            ' above run outside the lock.
+                            SyncLock vArray.SyncRoot
+                                With vhash
+                                    .AlertBeginTime = Now
+                                    .IsAlert = True
+                                End With
+                            End SyncLock
+                            Dim gm As GMarkerGoogle = GetGMarkerIndex(v.VehicleNO, lyrMyLayer)
+                            ' Exit Sub here leaves the whole method, not just this block, so a
+                            ' vehicle with no marker on lyrMyLayer also gets no alert-list row,
+                            ' notification, status text, message box, saved image or
+                            ' auto-centering.
+                            If gm Is Nothing Then Exit Sub
+                            DrawCar(sendmsg, v.VehicleNO, lyrMyLayer, True, GMapMain, trAckVID, isVnoAlwaysDisplayed, v.VehicleType, curalert)
+                        End If
+                    End If
+                Catch ex As Exception
+                    SystemLogWrite(ex.Message & "alert")
+                End Try
+                ' AddAlertMsgByThread takes a list, so the single alert is wrapped in one.
+                Dim list As List(Of ClassAlertMsg) = New List(Of ClassAlertMsg)
+                list.Add(alertmsg)
+                AddAlertMsgByThread(list)
+                PopNotify(alertmsg.Vno & "报警：" & Chr(13) & Chr(10) & alertmsg.MsgContent)
+                With Me.ToolStripStatusLabelAlert
+                    .ForeColor = Color.Red
+                    .Text = "有新报警"
+                End With
+                If isShowAlertBox Then
+                    ShowAlertMsgBox(alertmsg.Vno & "报警：" & Chr(13) & Chr(10) & alertmsg.MsgContent, "车辆报警")
+                End If
+                If appAutoSaveAlertImage Then
+                    SubAutoSaveAlertImage(v.VehicleNO, curalert, alertmsg.MsgContent)
+                End If
+                If appAutoCenterWhenAlert Then
+                    ' Centering happens only when the fix is currently valid. Center takes
+                    ' latitude first, while MapCenter above takes longitude as x.
+                    If sendmsg.IsValideGpsInfo = EnumIsValideGps.Now Then
+                        Center(GMapMain, Convert.ToSingle(sendmsg.MyRecLatitude), Convert.ToSingle(sendmsg.MyRecLongtitude))
+                    End If
+                End If
+            Catch ex As Exception
+                Me.SystemLogWrite(ex.Message & "AddAlertMsgList")
+            End Try
+        Catch ex As Exception
+            Me.SystemLogWrite(ex.Message & "CmdAlert")
+        End Try
+    End Sub
+
+    Private Sub alertMsgList_terminalAlert(ByVal sender As Object, ByVal at As ClassAlertCounter) Handles alertMsgList.TerminalAlert
+        Try
+            Me.LabelCutOff.Text = preLabel & at.LabelCutOffCount
+            Me.LabelLongTimeStop.Text = preLabel & at.LabelLongTimeStopCount
+            Me.LabelLowSpeed.Text = preLabel & at.LabelLowSpeedCount
+            Me.LabelOverSpeed.Text = preLabel & at.LabelOverSpeedCount
+            Me.LabelPathAway.Text = preLabel & at.LabelPathAwayCount
+            Me.LabelPilaojiashi.Text = preLabel & at.LabelPilaojiashiCount
+            Me.LabelZoneIn.Text = preLabel & at.LabelZoneInCount
+            Me.LabelZoneOut.Text = preLabel & at.LabelZoneOutCount
+        Catch ex As Exception
+            ClassMyLog.WriteException(ex, Diagnostics.TraceEventType.Critical, "alertMsgList_terminalAlert")
+            Exit Sub
+        End Try
+    End Sub
+
+
+    Public Sub CmdRecMsg(ByVal sendMsg As ClassSendMsg)
+        Try
+            Dim vno As String = GetVNoByTid(sendMsg.MyTerminalID, vehiclelist)
+            ' Messages from terminals not in vehiclelist are not listed.
+            If vno.Length = 0 Then Exit Sub
+            Dim recdate As String = CStr(sendMsg.MyRecDate)
+            Me.AddMsgList(sendMsg.MyRemoteHostIP, vno, recdate)
+        Catch ex As Exception
+            ClassMyLog.WriteException(ex, Diagnostics.TraceEventType.Critical, "CmdRecMsg")
+            Exit Sub
+        End Try
+    End Sub
+
+    Public Sub CmdVehicleListAddDispDo(ByVal vl As Hashtable)
+        Try
+            If Me.InvokeRequired Then
+                ' BeginInvoke is asynchronous, so this returns before the grid has been rebuilt.
+                Me.BeginInvoke(New DelegateVehicleListAddDisp(AddressOf Me.CmdVehicleListAddDisp), vl)
+            Else
+                Me.CmdVehicleListAddDisp(vl)
+            End If
+        Catch ex As Exception
+            Me.SystemLogWrite(ex.Message & "CmdVehicleListAddDispDo")
+        End Try
+    End Sub
+
+    Public Sub CmdVehicleListAddDisp(ByVal vh As Hashtable)
+        Try
+            ' The row-index map and the rows are cleared together so indexes from the old grid are
+            ' never looked up.
+            Me.dataGridDispManager.Clear()
+            Me.DataGridViewDisp.Rows.Clear()
+            Dim vlist As List(Of ClassVehicleInfo) = ConvertHashtableToList(vh)
+            For Each v As ClassVehicleInfo In vlist
+                Me.AddVehicleToDisp(v)
+            Next
+            ' Fewer than 100 vehicles with appShowCheckAll off: every row is monitored and the
+            ' check column and check box are hidden. The count comes from vehiclelist, not from
+            ' the table passed in.
+            If Not My.Settings.appShowCheckAll And vehiclelist.Count < 100 Then
+                ' Changing Checked raises CheckedChanged, which reruns SetCheckState, but only
+                ' when the value actually changes.
+                Me.CheckBoxCheckAll.Checked = True
+                Me.CheckBoxCheckAll.Visible = False
+                Me.DataGridViewDisp.Columns("ColRecNow").Visible = False
+                Me.LabelViewSelect.Left = CheckBoxCheckAll.Left
+                Me.ComboBoxViewList.Left = CheckBoxCheckAll.Left + 10 + LabelViewSelect.Width
+            Else
+                Me.CheckBoxCheckAll.Checked = False
+                Me.LabelViewSelect.Left = CheckBoxCheckAll.Left + 50
+                ' Places the combo 130 pixels right of the check box: 10 gap + 50 offset + 70
+                ' label width.
+                Me.ComboBoxViewList.Left = CheckBoxCheckAll.Left + 10 + 50 + 70
+                ' Called explicitly because setting Checked to False raises no event when it was
+                ' already False.
+                Me.SetCheckState()
+            End If
+        Catch ex As Exception
+            Me.SystemLogWrite(ex.Message & "CmdVehicleListAddDispDo1")
+        End Try
+    End Sub
+
+    Public Sub RemoveRowFromDataGridViewDisp(ByVal tid As String)
+        Try
+            With Me.DataGridViewDisp
+                Dim r As Integer = Me.dataGridDispManager.GetRowNum(tid)
+                ' -1 means the terminal has no row in the grid.
+                If Not r = -1 Then
+                    .Rows.RemoveAt(r)
+                End If
+            End With
+        Catch ex As Exception
+            ClassMyLog.WriteException(ex, Diagnostics.TraceEventType.Critical, "RemoveRowFromDataGridViewDisp")
+            Exit Sub
+        End Try
+    End Sub
+
+    Public Sub AddVehicleToDisp(ByVal v As ClassVehicleInfo)
+        Try
+            If v Is Nothing Then Exit Sub
+            With Me.DataGridViewDisp
+                ' Days left until endSerVerTime, negative once it has passed. An end date 10 days
+                ' ahead gives 10.
+                Dim days As Integer = CInt(DateDiff(DateInterval.Day, Now, v.endSerVerTime))
+                Dim dandstr As String = String.Format("{0}", days)
+                ' Locks the lookup and the registration together so two calls cannot add a row for
+                ' the same terminal.
+                SyncLock dataGridDispManager
+                    Dim rownum As Integer = Me.dataGridDispManager.GetRowNum(v.TerminalID)
+                    If rownum = -1 Then
+                        Dim monitor As ClassMonitor = monitorManager.GetClassMonitor(v.TerminalID)
+                        If monitor Is Nothing Then
+                            rownum = .Rows.Add
+                            ' With no monitor data yet, the row gets placeholders: a 1970 date,
+                            ' "无效" validity and "离线". Double-clicking such a row is ignored.
+                            Me.SetRowValues(.Rows(rownum), False, v.groupName, v.VehicleNO, 0, 0, 0, 0, 0, 0, New DateTime(1970, 1, 1, 1, 1, 1), "无效", "离线", "否", "否", "", 0, v.TerminalID, "")
+                        Else
+                            rownum = .Rows.Add
+                            Me.SetRowValues(.Rows(rownum), False, v.groupName, v.VehicleNO, monitor.MyRecSpeed, _
+                                            Convert.ToDouble(monitor.MyRecLongtitude), _
+                                            Convert.ToDouble(monitor.MyRecLatitude), _
+                                            monitor.FangXiang, monitor.Addr, _
+                                            monitor.MyRecInterval, monitor.MyRecDate, _
+                                            monitor.IsValideStr, "离线", "否", "否", "", _
+                                            monitor.weight, v.TerminalID, "")
+                        End If
+                        ' Records the row index under this row so later lookups by terminal ID
+                        ' find it.
+                        dataGridDispManager.Add(Me.DataGridViewDisp.Rows(rownum), rownum)
+                    Else
+                        With Me.DataGridViewDisp.Rows(rownum)
+                            ' For an existing row, only the first three cells are rewritten. The
+                            ' check value in ColRecNow is kept.
+                            .SetValues(.Cells("ColRecNow").Value, v.groupName, v.VehicleNO)
+                        End With
+                        ChangeDatagridviewRowVehicleno(v.TerminalID, v.VehicleNO)
+                    End If
+                End SyncLock
+            End With
+        Catch ex As Exception
+            ClassMyLog.WriteException(ex, Diagnostics.TraceEventType.Critical, "AddVehicleToDisp")
+            Exit Sub
+        End Try
+    End Sub
+
+    Public Sub SetCheckState(ByVal v As ClassVehicleInfo)
+        Try
+            With Me.DataGridViewDisp
+                Dim rownum As Integer = Me.dataGridDispManager.GetRowNum(v.TerminalID)
+                ' SetValues with one value sets only the first cell, the check column.
+                If Not rownum = -1 Then .Rows(rownum).SetValues(1)
+            End With
+        Catch ex As Exception
+            ClassMyLog.WriteException(ex, Diagnostics.TraceEventType.Critical, "SetCheckState")
+            Exit Sub
+        End Try
+    End Sub
+
+    Private Sub 清空所有车ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemClearCar.Click
+        Try
+            Me.ClearAllVehicles()
+        Catch ex As Exception
+            Me.SystemLogWrite(ex.Message & "ClearAllVehicle")
+        End Try
+    End Sub
+
+    Public Sub SetTrAck(ByVal vno As String)
+        ' DrawCar receives trAckVID, and an empty string means no vehicle is tracked.
+        Me.trAckVID = vno
+        With Me.ToolStripStatusLabelTrAck
+            .Text = "跟踪：" & vno
+            .ForeColor = Color.Blue
+            Me.PopNotify(.Text)
+        End With
+    End Sub
+
+    Public Sub CancelTrAck()
+        Me.trAckVID = String.Empty
+        With Me.ToolStripStatusLabelTrAck
+            .Text = "跟踪："
+            .ForeColor = Color.Black
+            Me.PopNotify("取消跟踪")
+        End With
+    End Sub
+
+    Private Sub DataGridViewDisp_CellDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridViewDisp.CellDoubleClick
+        Try
+            ' -1 is the column header row.
+            If e.RowIndex = -1 Then Exit Sub
+            Dim vno As String = CStr((Me.DataGridViewDisp.Rows(e.RowIndex).Cells("colVehicleName").Value))
+            ' Placeholder rows have no real position to flash.
+            If Me.DataGridViewDisp.Rows(e.RowIndex).Cells("colIsValide").Value = "无效" Then Exit Sub
+            SetFlash(vno)
+        Catch ex As Exception
+            SystemLogWrite(ex.Message & "CellDoubleClick")
+            Exit Sub
+        End Try
+    End Sub
+
+    Private Sub ToolStripMenuItemFocusOne_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemFocusOne.Click
+        Dim vno As String = ToolStripMenuVehicleName
+        If vno Is Nothing Then Exit Sub
+        If vno.Length > 0 Then
+            Me.SetFocus(vno)
+        End If
+    End Sub
+
+    Public Sub SetFocus(ByVal vno As String)
+        Me.focusVid = vno
+        Me.ClassMyTabPageFocusOne.Text = "集中显示" & Me.focusVid
+        ' Cleared so rows from the previously focused vehicle do not mix with the new one.
+        Me.DataGridViewFocusOne.Rows.Clear()
+    End Sub
+
+    Private Sub LabelVehicle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LabelVehicle.Click
+        Try
+            With Me.LabelVehicle
+                GetComboxDisplayName(LabelVehicle)
+                ComboxVehicleRefresh(ConvertHashtableToList(Me.vehiclelist), Me.ComboBoxVehicleList, .Tag)
+            End With
+        Catch ex As Exception
+            ClassMyLog.WriteException(ex, Diagnostics.TraceEventType.Critical, "LabelVehicle_Click")
+            Exit Sub
+        End Try
+    End Sub
+
+    Private Sub ToolStripMenuItemMoreCmd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemMoreCmd.Click
+        With FrmVehicleCtrl
+            Me.CallSubFunction("ClassMyTabPageParaQuery", .RadioButtonParaQuery, .RadioButtonParaQuery)
+        End With
+    End Sub
+
+    Private Sub ToolStripMenuItemCmdMore_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemCmdMore.Click
+        FrmVehicleCtrl.Show(FrmMain)
+    End Sub
+
+    Private Sub ToolStripMenuItemClearContent_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemClearContent.Click
+        With Me.TabControlBottom.SelectedTab
+            ' Matched by tab Name. Any other selected tab is left untouched.
+            Select Case .Name
+                Case "ClassMyTabPageRecMsg"
+                    Me.DataGridViewMsgList.Rows.Clear()
+                Case "TabPageAlert"
+                    Me.DataGridViewAlertMsg.Rows.Clear()
+                Case "ClassMyTabPageCmdLogList"
+                    Me.DataGridViewCmdLogList.Rows.Clear()
+                Case "ClassMyTabPageSystemLog"
+                    Me.DataGridViewSystemLog.Rows.Clear()
+                Case "ClassMyTabPageOffLine"
+                    Me.DataGridViewOffline.Rows.Clear()
+                Case "ClassMyTabPageDriverWork"
+                    Me.DataGridViewDriverWorkLog.Rows.Clear()
+            End Select
+        End With
+    End Sub
+
+    Private Sub ToolStripMenuItemListen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemListen.Click
+    End Sub
+
+    Private Sub ToolStripMenuItemTrAck_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemTrAck.Click
+        Try
+            Dim vno As String = Me.ToolStripMenuVehicleName
+            If vno Is Nothing Then Exit Sub
+            If vno.Length = 0 Then Exit Sub
+            ' The playback form receives a one-vehicle table keyed by terminal ID.
+            Dim tracklist As Hashtable = Hashtable.Synchronized(New Hashtable)
+            Dim v As ClassVehicleInfo = WindowsControlLibrary.GetVehicleInfoByVno(vno, Me.vehiclelist)
+            tracklist.Add(v.TerminalID, v)
+            With FrmTrack
+                .InitVehicleList(tracklist)
+                .TabText = v.VehicleNO & "轨迹回放"
+                .Text = v.VehicleNO
+                ' The form is docked only the first time. Later calls reuse the open document and
+                ' just reload its list.
+                If Not .IsHandleCreated Then
+                    .ShowHint = WeifenLuo.WinFormsUI.Docking.DockState.Document
+                    .Show(FrmMain.DockPanelMain)
+                End If
+            End With
+            ' Selected after InitVehicleList so the combo already contains v.
+            FrmTrack.ComboBoxVehicleList.SelectedItem = v
+        Catch ex As Exception
+            CommonDll.ClassMyLog.WriteException(ex, Diagnostics.TraceEventType.Critical, "ToolStripMenuItemTrAck_Click")
+            Exit Sub
+        End Try
+    End Sub
+
+    Private Sub ToolStripMenuItemLastPosition_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemLastPosition.Click
+        Try
+            Dim vno As String = Me.ToolStripMenuVehicleName
+            If vno Is Nothing Then Exit Sub
+            If vno.Length = 0 Then Exit Sub
+            Dim v As ClassVehicleInfo = GetVehicleInfoByVno(vno, Me.vehiclelist)
+            If v Is Nothing Then Exit Sub
+            ' The request is addressed by vehiclesn, not by terminal ID.
+            FrmMain.SendMsgToComm("cmdlastpos", v.vehiclesn)
+        Catch ex As Exception
+            CommonDll.ClassMyLog.WriteException(ex, Diagnostics.TraceEventType.Critical, "ToolStripMenuItemLastPosition_Click")
+            Exit Sub
+        End Try
+    End Sub
+
+    Private Sub CheckBoxCheckAll_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxCheckAll.CheckedChanged
+        Me.SetCheckState()
+    End Sub
+
+    Public Sub SetCheckState()
+        Try
+            With Me.DataGridViewDisp
+                For Each r As DataGridViewRow In .Rows
+                    .Rows(r.Index).Cells("ColRecNow").Value = Me.CheckBoxCheckAll.Checked
+                Next
+            End With
+        Catch ex As Exception
+            ClassMyLog.WriteException(ex, Diagnostics.TraceEventType.Critical, "SetCheckState")
+            Exit Sub
+        End Try
+    End Sub
+    Public Sub IsCheckAll(ByVal isShow As Boolean)
+        Try
+            Dim i As Integer = 1
+            ' Header numbers run from 1 over all rows, hidden or not.
+            For Each row As DataGridViewRow In Me.DataGridViewDisp.Rows
+                row.Visible = isShow
+                row.Cells("ColRecNow").Value = isShow
+                row.HeaderCell.Value = CStr(i)
+                i += 1
+            Next
+            ' Queued messages are copied only when rows are being shown.
+            If isShow Then CopyMsgToQueue()
+        Catch ex As Exception
+            ClassMyLog.WriteException(ex, Diagnostics.TraceEventType.Critical, "IsCheckAll")
+            Exit Sub
+        End Try
+    End Sub
+
+End Class

@@ -1,0 +1,6 @@
+Imports WindowsControlLibrary
+
+Partial Class FrmGisClientNew
+    Inherits WeifenLuo.WinFormsUI.Docking.DockContent
+
+End Class

@@ -1,0 +1,53 @@
+Partial Class FrmGisClientNew
+    Inherits WeifenLuo.WinFormsUI.Docking.DockContent
+
+    Friend WithEvents SaveFileDialog As SaveFileDialog
+    Friend WithEvents ToolTipInfo As ToolTip
+    Friend WithEvents ContextMenuStripMain As ContextMenuStrip
+    Friend WithEvents ToolStripMenuItemZoomIn As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemZoomOut As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemPan As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As ToolStripSeparator
+    Friend WithEvents ToolStripMenuItemEntireMap As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator6 As ToolStripSeparator
+    Friend WithEvents ToolStripMenuItemSearchVehicle As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator7 As ToolStripSeparator
+    Friend WithEvents ToolStripMenuItemDelete As ToolStripMenuItem
+    Friend WithEvents ContextMenuStripPosition As ContextMenuStrip
+    Friend WithEvents ToolStripMenuItemPosition As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemVehicleNO As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemArrow As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemClearCar As ToolStripMenuItem
+    Friend WithEvents TimerFlash As Timer
+    Friend WithEvents ToolStripMenuItemFocusOne As ToolStripMenuItem
+    Friend WithEvents SplitContainer4 As WindowsControlLibrary.MyControls.YSplitContainer
+    Friend WithEvents ComboBoxViewList As ComboBox
+    Friend WithEvents LabelVehicle As WindowsControlLibrary.MyControls.YLabel
+    Friend WithEvents LabelVehicleGroup As WindowsControlLibrary.MyControls.YLabel
+    Friend WithEvents ComboBoxVehicleList As ComboBox
+    Friend WithEvents ComboBoxGroup As ComboBox
+    Friend WithEvents ColumnVehicleNo As DataGridViewTextBoxColumn
+    Friend WithEvents ColumnMsgContent As DataGridViewTextBoxColumn
+    Friend WithEvents ColumnRecTime As DataGridViewTextBoxColumn
+    Friend WithEvents ColumnLogTime As DataGridViewTextBoxColumn
+    Friend WithEvents ColumnLogContent As DataGridViewTextBoxColumn
+    Friend WithEvents ColumnTime As DataGridViewTextBoxColumn
+    Friend WithEvents ColumnOperateContent As DataGridViewTextBoxColumn
+    Friend WithEvents StatusStrip1 As StatusStrip
+    Friend WithEvents ToolStripStatusLabelLinkStatus As ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabelJingWei As ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabelDistance As ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabelOnline As ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabelBiLi As ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabelAlert As ToolStripStatusLabel
+    Friend WithEvents ToolStripSeparator8 As ToolStripSeparator
+    Friend WithEvents ToolStripMenuItemMoreCmd As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator9 As ToolStripSeparator
+    Friend WithEvents ToolStripMenuItemCmdMore As ToolStripMenuItem
+    Friend WithEvents ToolStripStatusLabelTrAck As ToolStripStatusLabel
+    Friend WithEvents ContextMenuStripCommon As ContextMenuStrip
+    Friend WithEvents ToolStripMenuItemClearContent As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator10 As ToolStripSeparator
+    Friend WithEvents ToolStripMenuItemListen As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemTrAck As ToolStripMenuItem
+End Class

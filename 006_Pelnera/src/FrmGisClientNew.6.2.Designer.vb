@@ -1,0 +1,5 @@
+Partial Class FrmGisClientNew
+    Inherits WeifenLuo.WinFormsUI.Docking.DockContent
+
+
+End Class

@@ -1,0 +1,4 @@
+Partial Class FrmGisClientNew
+    Inherits WeifenLuo.WinFormsUI.Docking.DockContent
+
+End Class

@@ -1,0 +1,54 @@
+Partial Class FrmGisClientNew
+    Inherits WeifenLuo.WinFormsUI.Docking.DockContent
+
+    Friend WithEvents ColumnDWLVehicleNo As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ColumnDWLDriver As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ColumnDWLDate As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ColumnDWLLogState As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ToolStripMenuItemSendMsg As ToolStripMenuItem
+    Friend WithEvents TableLayoutPanelMonitor As WindowsControlLibrary.MyControls.YTableLayoutPanel
+    Friend WithEvents GroupBoxMonitor As WindowsControlLibrary.MyControls.YGroupBox
+    Friend WithEvents GroupBox2 As WindowsControlLibrary.MyControls.YGroupBox
+    Friend WithEvents TableLayoutPanelMessage As WindowsControlLibrary.MyControls.YTableLayoutPanel
+    Friend WithEvents TableLayoutPanelAlert As WindowsControlLibrary.MyControls.YTableLayoutPanel
+    Friend WithEvents GroupBox3 As WindowsControlLibrary.MyControls.YGroupBox
+    Friend WithEvents LabelOverSpeed As WindowsControlLibrary.MyControls.YLabel
+    Friend WithEvents TableLayoutPanelCmdLog As WindowsControlLibrary.MyControls.YTableLayoutPanel
+    Friend WithEvents GroupBox4 As WindowsControlLibrary.MyControls.YGroupBox
+    Friend WithEvents TableLayoutPanel1 As WindowsControlLibrary.MyControls.YTableLayoutPanel
+    Friend WithEvents UserControlDateTimePickerOfflineReport As WindowsControlLibrary.UserControlDateTimePicker
+    Friend WithEvents ButtonOfflineReport As WindowsControlLibrary.MyControls.YNButton
+    Friend WithEvents CheckBoxShowPhotoDetails As System.Windows.Forms.CheckBox
+    Friend WithEvents 清除地图缓存ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LabelRetAddr As WindowsControlLibrary.MyControls.YLabel
+    Friend WithEvents TextBoxLat As TextBox
+    Friend WithEvents LabelLat As WindowsControlLibrary.MyControls.YLabel
+    Friend WithEvents TextBoxLng As TextBox
+    Friend WithEvents LabelLng As WindowsControlLibrary.MyControls.YLabel
+    Friend WithEvents DataGridViewDisp As WindowsControlLibrary.MyControls.YDataGridView
+    Friend WithEvents TabControlBottom As WindowsControlLibrary.MyControls.YTabControl
+    Friend WithEvents Panel9 As WindowsControlLibrary.MyControls.YPanel
+    Friend WithEvents ClassMyTabPageDriverWork As WindowsControlLibrary.MyControls.YTabPage
+    Friend WithEvents Panel8 As WindowsControlLibrary.MyControls.YPanel
+    Friend WithEvents ClassMyTabPageOffLine As WindowsControlLibrary.MyControls.YTabPage
+    Friend WithEvents Panel7 As WindowsControlLibrary.MyControls.YPanel
+    Friend WithEvents ClassMyTabPageBaoYang As WindowsControlLibrary.MyControls.YTabPage
+    Friend WithEvents Panel6 As WindowsControlLibrary.MyControls.YPanel
+    Friend WithEvents ClassMyTabPageFocusOne As WindowsControlLibrary.MyControls.YTabPage
+    Friend WithEvents Panel5 As WindowsControlLibrary.MyControls.YPanel
+    Friend WithEvents ClassMyTabPageSystemLog As WindowsControlLibrary.MyControls.YTabPage
+    Friend WithEvents Panel4 As WindowsControlLibrary.MyControls.YPanel
+    Friend WithEvents ClassMyTabPageCmdLogList As WindowsControlLibrary.MyControls.YTabPage
+    Friend WithEvents Panel3 As WindowsControlLibrary.MyControls.YPanel
+    Friend WithEvents TabPageAlert As WindowsControlLibrary.MyControls.YTabPage
+    Friend WithEvents Panel2 As WindowsControlLibrary.MyControls.YPanel
+    Friend WithEvents ClassMyTabPageRecMsg As WindowsControlLibrary.MyControls.YTabPage
+    Friend WithEvents Panel1 As WindowsControlLibrary.MyControls.YPanel
+    Friend WithEvents ClassMyTabPageMonitor As WindowsControlLibrary.MyControls.YTabPage
+    Friend WithEvents Panel10 As WindowsControlLibrary.MyControls.YPanel
+    Friend WithEvents ClassMyTabPageOfflineReport As WindowsControlLibrary.MyControls.YTabPage
+    Friend WithEvents Panel11 As WindowsControlLibrary.MyControls.YPanel
+    Friend WithEvents ClassMyTabPageManualPos As WindowsControlLibrary.MyControls.YTabPage
+    Friend WithEvents ButtonManualSearch As WindowsControlLibrary.MyControls.YNButton
+    Friend WithEvents DataGridViewMsgList As WindowsControlLibrary.MyControls.YDataGridView
+End Class

@@ -1,0 +1,4 @@
+Partial Class FrmMain
+    Inherits WeifenLuo.WinFormsUI.Docking.DockContent
+
+End Class

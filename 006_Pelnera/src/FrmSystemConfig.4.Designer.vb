@@ -1,0 +1,4 @@
+Partial Class FrmSystemConfig
+    Inherits WindowsControlLibrary.MyControls.YWinForm
+
+End Class

@@ -1,0 +1,4 @@
+Partial Class FrmTrack
+    Inherits WeifenLuo.WinFormsUI.Docking.DockContent
+
+End Class

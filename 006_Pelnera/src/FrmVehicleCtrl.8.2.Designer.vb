@@ -1,0 +1,4 @@
+Partial Class FrmVehicleCtrl
+    Inherits WindowsControlLibrary.MyControls.YWinForm
+
+End Class

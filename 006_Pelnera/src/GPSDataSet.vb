@@ -1,0 +1,2 @@
+Partial Class GPSDataSet
+End Class
