@@ -1,0 +1,22 @@
+#!/usr/bin/env bash
+# Builds every part with the .NET SDK, then runs each test project's tests under Mono with xunit's console runner.
+# Its last line is the totals: "N passed, N failed".
+set -u
+cd "$(dirname "$0")/.."
+export MONO_IOMAP=all
+dotnet build Pelnera.slnx -nologo -v q -clp:ErrorsOnly || { echo "0 passed, 1 failed"; exit 1; }
+runner=$(ls -d ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48)/xunit.console.exe
+rm -rf tests/results; mkdir -p tests/results
+for dll in tests/*.Tests/bin/Debug/*.Tests.dll; do
+  name=$(basename "$dll" .dll)
+  (cd "$(dirname "$dll")" && timeout 1200 xvfb-run -a mono "$runner" "$(basename "$dll")" -noshadow -parallel none -xml "../../../results/$name.xml")
+done
+python3 - <<'PY'
+import glob, sys, xml.etree.ElementTree as ET
+p = f = 0
+for x in glob.glob("tests/results/*.xml"):
+    for a in ET.parse(x).getroot().iter("assembly"):
+        p += int(a.get("passed", 0)); f += int(a.get("failed", 0)) + int(a.get("errors", 0))
+print(f"{p} passed, {f} failed")
+sys.exit(1 if f or p == 0 else 0)
+PY
