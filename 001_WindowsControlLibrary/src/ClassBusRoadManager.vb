@@ -75,7 +75,7 @@ fee ={4}, payDesc ='{5}', createDate ='{6}', creator ='{7}',
     ''' The argument is a station sn: this returns routes that pass that station, one entry per link
     ''' row, so a route linked twice to the station comes back twice.
     ''' </summary>
-    Public Function GetListByFlag(sqlCon As IDbConnection, stationSn As Integer) As List(Of ClassBusRoad)
+    Public Function GetListByFlag(sqlCon As IDbConnection, stationSn As Integer) As List(Of ClassBusRoad) Implements InterfaceSqlCommonNew(Of ClassBusRoad).GetListByFlag
         Dim cmdTxt As String = String.Format("SELECT   busRoad.* FROM      busRoad INNER JOIN
                 busRoadStation ON busRoad.sn = busRoadStation.roadSn
 where busRoadStation.stationSn={0}", stationSn)
@@ -114,7 +114,7 @@ where  busRoadVehicle.vehicleSn={0}", vehiclesn)
         Return GetClassById(sqlCon, id)
     End Function
 
-    Public Function GetLast(ByVal sqlCon As IDbConnection, ByVal centersn As Integer) As ClassBusRoad
+    Public Function GetLast(ByVal sqlCon As IDbConnection, ByVal centersn As Integer) As ClassBusRoad Implements InterfaceSqlCommonNew(Of ClassBusRoad).GetLast
         Try
             ' centersn is compared as text with creator. Because Insert and Update both reset
             ' createDate, this gives the route of that creator saved most recently; Nothing after

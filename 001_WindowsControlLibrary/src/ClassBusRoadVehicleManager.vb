@@ -4,13 +4,13 @@ Imports NetLibrary
 Public Class ClassBusRoadVehicleManager
     Implements InterfaceSqlCommonNew(Of ClassBusRoadVehicle)
 
-    Public Function GetListFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As List(Of ClassBusRoadVehicle)
+    Public Function GetListFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As List(Of ClassBusRoadVehicle) Implements InterfaceSqlCommonNew(Of ClassBusRoadVehicle).GetListFromReader
         Return GetListFromDataReader(Of ClassBusRoadVehicle)(sqlConn, cmdTxt, tag)
     End Function
-    Public Function GetClassFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As ClassBusRoadVehicle
+    Public Function GetClassFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As ClassBusRoadVehicle Implements InterfaceSqlCommonNew(Of ClassBusRoadVehicle).GetClassFromReader
         Return GetClassFromDataReader(Of ClassBusRoadVehicle)(sqlConn, cmdTxt, tag)
     End Function
-    Public Function GetClassFromReader(r As IDataReader) As ClassBusRoadVehicle
+    Public Function GetClassFromReader(r As IDataReader) As ClassBusRoadVehicle Implements InterfaceSqlCommonNew(Of ClassBusRoadVehicle).GetClassFromReader
         Return GetClassFromDataReader(Of ClassBusRoadVehicle)(r, "ClassBusRoadVehicleManager_ GetClassFromReader")
     End Function
     Public Function Insert(sqlCon As IDbConnection, t As ClassBusRoadVehicle) As Integer Implements InterfaceSqlCommonNew(Of ClassBusRoadVehicle).Insert
@@ -64,7 +64,7 @@ SET        vehicleSn ={0}, roadSn ={1}, createDate ='{2}' where sn={3}"
     ''' Deletes by primary key sn, the same as Delete but without needing a ClassBusRoadVehicle
     ''' instance.
     ''' </summary>
-    Public Function DeleteByFlag(sqlCon As IDbConnection, sn As Integer) As Integer
+    Public Function DeleteByFlag(sqlCon As IDbConnection, sn As Integer) As Integer Implements InterfaceSqlCommonNew(Of ClassBusRoadVehicle).DeleteByFlag
         Try
             Const SqlText = "delete from  BusRoadVehicle  where sn={0}"
             Dim cmdText = String.Format(SqlText, sn)

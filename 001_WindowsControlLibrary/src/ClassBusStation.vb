@@ -29,13 +29,13 @@ Public Class ClassBusStationManager
             Update(sqlConn, c)
         Next
     End Sub
-    Function GetListFromReader(ByVal sqlConn As IDbConnection, ByVal cmdTxt As String, ByVal tag As String) As List(Of ClassBusStation)
+    Function GetListFromReader(ByVal sqlConn As IDbConnection, ByVal cmdTxt As String, ByVal tag As String) As List(Of ClassBusStation) Implements InterfaceSqlCommonNew(Of ClassBusStation).GetListFromReader
         Return ModuleSql.GetListFromDataReader(Of ClassBusStation)(sqlConn, cmdTxt, tag)
     End Function
-    Public Function GetClassFromReader(ByVal sqlConn As IDbConnection, ByVal cmdTxt As String, ByVal tag As String) As ClassBusStation
+    Public Function GetClassFromReader(ByVal sqlConn As IDbConnection, ByVal cmdTxt As String, ByVal tag As String) As ClassBusStation Implements InterfaceSqlCommonNew(Of ClassBusStation).GetClassFromReader
         Return ModuleSql.GetClassFromDataReader(Of ClassBusStation)(sqlConn, cmdTxt, tag)
     End Function
-    Public Function GetClassFromReader(ByVal r As IDataReader) As ClassBusStation
+    Public Function GetClassFromReader(ByVal r As IDataReader) As ClassBusStation Implements InterfaceSqlCommonNew(Of ClassBusStation).GetClassFromReader
         Return ModuleSql.GetClassFromDataReader(Of ClassBusStation)(r, "ClassBusStationManager_ GetClassFromReader")
     End Function
     ''' <summary>
@@ -44,7 +44,7 @@ Public Class ClassBusStationManager
     ''' <param name="sqlCon"></param>
     ''' <param name="t"></param>
     ''' <returns></returns>
-    Public Function Insert(sqlCon As IDbConnection, ByVal t As ClassBusStation) As Integer
+    Public Function Insert(sqlCon As IDbConnection, ByVal t As ClassBusStation) As Integer Implements InterfaceSqlCommonNew(Of ClassBusStation).Insert
         ' Returns the result of SqlExecuteNonQuery, or -1 after logging when an exception is
         ' raised.
         Try
@@ -63,7 +63,7 @@ VALUES   ('{0}',{1},{2},'{3}','{4}',{5},{6})", Trim(.name).Replace("'", "''"), .
         Return -1
 
     End Function
-    Function Update(sqlCon As IDbConnection, ByVal t As ClassBusStation) As Integer
+    Function Update(sqlCon As IDbConnection, ByVal t As ClassBusStation) As Integer Implements InterfaceSqlCommonNew(Of ClassBusStation).Update
         Try
             With t
                 ' Every field is overwritten from t, and createDate is reset to the current time.
@@ -77,7 +77,7 @@ SET          name ='{0}', lng ={1}, lat ={2}, createDate ='{3}', creator ='{4}',
         Return -1
 
     End Function
-    Function Delete(sqlCon As IDbConnection, ByVal t As ClassBusStation) As Integer
+    Function Delete(sqlCon As IDbConnection, ByVal t As ClassBusStation) As Integer Implements InterfaceSqlCommonNew(Of ClassBusStation).Delete
         Try
             With t
                 Dim cmdTxt As String = String.Format("delete from  busStation  where sn={0}", .sn)
@@ -226,13 +226,13 @@ End Class
 ''' </summary>
 Public Class ClassBusStationGroupManager
     Implements InterfaceSqlCommonNew(Of ClassBusStationGroup)
-    Function GetListFromReader(ByVal sqlConn As IDbConnection, ByVal cmdTxt As String, ByVal tag As String) As List(Of ClassBusStationGroup)
+    Function GetListFromReader(ByVal sqlConn As IDbConnection, ByVal cmdTxt As String, ByVal tag As String) As List(Of ClassBusStationGroup) Implements InterfaceSqlCommonNew(Of ClassBusStationGroup).GetListFromReader
         Return ModuleSql.GetListFromDataReader(Of ClassBusStationGroup)(sqlConn, cmdTxt, tag)
     End Function
-    Public Function GetClassFromReader(ByVal sqlConn As IDbConnection, ByVal cmdTxt As String, ByVal tag As String) As ClassBusStationGroup
+    Public Function GetClassFromReader(ByVal sqlConn As IDbConnection, ByVal cmdTxt As String, ByVal tag As String) As ClassBusStationGroup Implements InterfaceSqlCommonNew(Of ClassBusStationGroup).GetClassFromReader
         Return ModuleSql.GetClassFromDataReader(Of ClassBusStationGroup)(sqlConn, cmdTxt, tag)
     End Function
-    Public Function GetClassFromReader(ByVal r As IDataReader) As ClassBusStationGroup
+    Public Function GetClassFromReader(ByVal r As IDataReader) As ClassBusStationGroup Implements InterfaceSqlCommonNew(Of ClassBusStationGroup).GetClassFromReader
         Return ModuleSql.GetClassFromDataReader(Of ClassBusStationGroup)(r, "ClassBusStationGroupManager_ GetClassFromReader")
     End Function
     ''' <summary>
@@ -241,7 +241,7 @@ Public Class ClassBusStationGroupManager
     ''' <param name="sqlCon"></param>
     ''' <param name="t"></param>
     ''' <returns></returns>
-    Public Function Insert(sqlCon As IDbConnection, ByVal t As ClassBusStationGroup) As Integer
+    Public Function Insert(sqlCon As IDbConnection, ByVal t As ClassBusStationGroup) As Integer Implements InterfaceSqlCommonNew(Of ClassBusStationGroup).Insert
         Try
             With t
                 ' No check is made for an existing stationSn and groupId pair, so the same link
@@ -257,7 +257,7 @@ VALUES   ({0},{1},'{2}')", .stationSn, .groupId, Now)
         Return -1
 
     End Function
-    Function Update(sqlCon As IDbConnection, ByVal t As ClassBusStationGroup) As Integer
+    Function Update(sqlCon As IDbConnection, ByVal t As ClassBusStationGroup) As Integer Implements InterfaceSqlCommonNew(Of ClassBusStationGroup).Update
         Try
             With t
                 Dim cmdTxt As String = String.Format("UPDATE  busStationGroup
@@ -270,7 +270,7 @@ SET        stationSn ={0}, groupId ={1}, createDate ='{2}' where sn={3}", .stati
         Return -1
 
     End Function
-    Function Delete(sqlCon As IDbConnection, ByVal t As ClassBusStationGroup) As Integer
+    Function Delete(sqlCon As IDbConnection, ByVal t As ClassBusStationGroup) As Integer Implements InterfaceSqlCommonNew(Of ClassBusStationGroup).Delete
         Try
             With t
                 Dim cmdTxt As String = String.Format("delete from  busStationGroup  where sn={0}", .sn)
@@ -324,13 +324,13 @@ Public Class ClassBusStationGroup
 End Class
 Public Class ClassBusStationVehicleManager
     Implements InterfaceSqlCommonNew(Of ClassBusStationVehicle)
-    Function GetListFromReader(ByVal sqlConn As IDbConnection, ByVal cmdTxt As String, ByVal tag As String) As List(Of ClassBusStationVehicle)
+    Function GetListFromReader(ByVal sqlConn As IDbConnection, ByVal cmdTxt As String, ByVal tag As String) As List(Of ClassBusStationVehicle) Implements InterfaceSqlCommonNew(Of ClassBusStationVehicle).GetListFromReader
         Return ModuleSql.GetListFromDataReader(Of ClassBusStationVehicle)(sqlConn, cmdTxt, tag)
     End Function
-    Public Function GetClassFromReader(ByVal sqlConn As IDbConnection, ByVal cmdTxt As String, ByVal tag As String) As ClassBusStationVehicle
+    Public Function GetClassFromReader(ByVal sqlConn As IDbConnection, ByVal cmdTxt As String, ByVal tag As String) As ClassBusStationVehicle Implements InterfaceSqlCommonNew(Of ClassBusStationVehicle).GetClassFromReader
         Return ModuleSql.GetClassFromDataReader(Of ClassBusStationVehicle)(sqlConn, cmdTxt, tag)
     End Function
-    Public Function GetClassFromReader(ByVal r As IDataReader) As ClassBusStationVehicle
+    Public Function GetClassFromReader(ByVal r As IDataReader) As ClassBusStationVehicle Implements InterfaceSqlCommonNew(Of ClassBusStationVehicle).GetClassFromReader
         Return ModuleSql.GetClassFromDataReader(Of ClassBusStationVehicle)(r, "ClassBusStationVehicleManager_ GetClassFromReader")
     End Function
     Public Function GetListByBusStation(sqlCon As IDbConnection, busStation As Integer) As List(Of ClassBusStationVehicle) Implements InterfaceSqlCommonNew(Of ClassBusStationVehicle).GetListByFlag

@@ -25,21 +25,21 @@ Public Class ClassCardId
     Public Property company As String = ""
 #Region "ICardId"
 
-    Public Property driverId As Integer = -1
-    Public Property memo As String = ""
-    Public Property sn As Integer
-    Public Property name As String = ""
+    Public Property driverId As Integer = -1 Implements WindowsControlLibrary.ICardId.driverId
+    Public Property memo As String = "" Implements WindowsControlLibrary.ICardId.memo
+    Public Property sn As Integer Implements WindowsControlLibrary.ICardId.sn
+    Public Property name As String = "" Implements WindowsControlLibrary.ICardId.name
     Public Property sex As NetLibrary.EnumSex Implements ICardId.sex
     Public Property ethnicGroups As String = "" Implements ICardId.ethnicGroups
     Public Property birthday As Date = Now Implements ICardId.birthday
-    Public Property addr As String = ""
+    Public Property addr As String = "" Implements WindowsControlLibrary.ICardId.addr
     Public Property cardId As String = "" Implements ICardId.cardId
-    Public Property createDate As Date = Now
-    Public Property creator As String = ""
-    Public Property valideDate As Date = Now
-    Public Property photo1 As String = ""
-    Public Property photo2 As String = ""
-    Public Property photo3 As String = ""
+    Public Property createDate As Date = Now Implements WindowsControlLibrary.ICardId.createDate
+    Public Property creator As String = "" Implements WindowsControlLibrary.ICardId.creator
+    Public Property valideDate As Date = Now Implements WindowsControlLibrary.ICardId.valideDate
+    Public Property photo1 As String = "" Implements WindowsControlLibrary.ICardId.photo1
+    Public Property photo2 As String = "" Implements WindowsControlLibrary.ICardId.photo2
+    Public Property photo3 As String = "" Implements WindowsControlLibrary.ICardId.photo3
 
 #End Region
 End Class

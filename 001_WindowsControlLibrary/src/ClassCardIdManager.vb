@@ -150,7 +150,7 @@ FROM      cardId INNER JOIN
 
         GetEndServiceList = GetListFromReader(sqlCon, cmdTxt, "ClassCardIdManager_ GetEndServiceList")
     End Function
-    Public Function GetLast(sqlCon As IDbConnection, centersn As Integer) As ClassCardId
+    Public Function GetLast(sqlCon As IDbConnection, centersn As Integer) As ClassCardId Implements InterfaceSqlCommonNew(Of ClassCardId).GetLast
         ' Matches creator as text against the centre sn and takes the row with the most recent
         ' createDate.
         Dim cmdTxt As String = $"select top 1 * from cardId where creator='{centersn}' order by createDate desc"

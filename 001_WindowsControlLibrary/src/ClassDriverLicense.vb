@@ -8,26 +8,26 @@ Public Class ClassDriverLicense
     ''' </summary>
     Public Property company As String = ""
 
-    Public Property driverId As Integer = -1
+    Public Property driverId As Integer = -1 Implements IDriverLicense.driverId
 
-    Public Property valideDate As Date = Now
+    Public Property valideDate As Date = Now Implements IDriverLicense.valideDate
 
     ''' <summary>
     ''' Stays -1 until read from the table; Update and Delete select the row by sn.
     ''' </summary>
-    Public Property sn As Integer = -1
+    Public Property sn As Integer = -1 Implements IDriverLicense.sn
 
-    Public Property name As String = ""
+    Public Property name As String = "" Implements IDriverLicense.name
 
-    Public Property cardNo As String = ""
+    Public Property cardNo As String = "" Implements IDriverLicense.cardNo
 
     Public Property docNo As String = "" Implements IDriverLicense.docNo
 
-    Public Property memo As String = ""
+    Public Property memo As String = "" Implements IDriverLicense.memo
 
-    Public Property creator As String = ""
+    Public Property creator As String = "" Implements IDriverLicense.creator
 
-    Public Property createDate As Date = Now
+    Public Property createDate As Date = Now Implements IDriverLicense.createDate
 
     Public Property photos1 As String = "" Implements IDriverLicense.photos1
 

@@ -7,14 +7,14 @@ Public Class ClassDriverManagerNew
     Implements InterfaceSqlCommonNew(Of ClassDriver)
 
 
-    Public Function GetListFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As List(Of ClassDriver)
+    Public Function GetListFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As List(Of ClassDriver) Implements InterfaceSqlCommonNew(Of ClassDriver).GetListFromReader
         Return GetListFromDataReader(Of ClassDriver)(sqlConn, cmdTxt, tag)
     End Function
-    Public Function GetClassFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As ClassDriver
+    Public Function GetClassFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As ClassDriver Implements InterfaceSqlCommonNew(Of ClassDriver).GetClassFromReader
         Return GetClassFromDataReader(Of ClassDriver)(sqlConn, cmdTxt, tag)
     End Function
 
-    Public Function GetClassFromReader(r As IDataReader) As ClassDriver
+    Public Function GetClassFromReader(r As IDataReader) As ClassDriver Implements InterfaceSqlCommonNew(Of ClassDriver).GetClassFromReader
         Return GetClassFromDataReader(Of ClassDriver)(r, "ClassdriverManager_ GetClassFromReader")
     End Function
 
@@ -371,7 +371,7 @@ FROM      Driver INNER JOIN
     End Function
 
 
-    Public Function GetLast(sqlCon As IDbConnection, centersn As Integer) As ClassDriver
+    Public Function GetLast(sqlCon As IDbConnection, centersn As Integer) As ClassDriver Implements InterfaceSqlCommonNew(Of ClassDriver).GetLast
         Dim strSql = String.Format("select top 1 * from driver where centersn='{0}' order by createDate desc", centersn)
         Return GetClassFromReader(sqlCon, strSql, "ClassdriverManager_ GetLast")
     End Function

@@ -20,7 +20,7 @@ Public Class ClassDriverRoadTransCardManager
     ''' <summary>
     ''' Reads the current row of an already open reader. It does not run a query.
     ''' </summary>
-    Public Function GetClassFromReader(ByVal r As System.Data.IDataReader) As ClassDriverRoadTransCard
+    Public Function GetClassFromReader(ByVal r As System.Data.IDataReader) As ClassDriverRoadTransCard Implements InterfaceSqlCommonNew(Of ClassDriverRoadTransCard).GetClassFromReader
         Return NetLibrary.ModuleSql.GetClassFromDataReader(Of ClassDriverRoadTransCard)(r, "ClassDriverRoadTransCardManager_ " & "GetClassFromReader")
     End Function
     ''' <summary>
@@ -196,7 +196,7 @@ Public Class ClassDriverRoadTransCardManager
     ''' <param name="cardNo"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function GetClassByFlag(ByVal sqlCon As System.Data.IDbConnection, ByVal cardNo As String) As ClassDriverRoadTransCard
+    Public Function GetClassByFlag(ByVal sqlCon As System.Data.IDbConnection, ByVal cardNo As String) As ClassDriverRoadTransCard Implements InterfaceSqlCommonNew(Of ClassDriverRoadTransCard).GetClassByFlag
         ' This overload takes a String and searches cardNo. The Integer interface overload
         ' searches sn.
         Dim cmd As String = _
@@ -312,7 +312,7 @@ Public Class ClassDriverRoadTransCardManager
     ''' <param name="centersn"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function GetLast(ByVal sqlCon As System.Data.IDbConnection, ByVal centersn As Integer) As ClassDriverRoadTransCard
+    Public Function GetLast(ByVal sqlCon As System.Data.IDbConnection, ByVal centersn As Integer) As ClassDriverRoadTransCard Implements InterfaceSqlCommonNew(Of ClassDriverRoadTransCard).GetLast
         Dim cmd As String = _
             String.Format("select top 1 * from driverRoadTransCard where creator='{0}' order by createDate desc", centersn)
         Return GetClassFromReader(sqlCon, cmd, "ClassDriverRoadTransCardManager_ " & "GetLast")

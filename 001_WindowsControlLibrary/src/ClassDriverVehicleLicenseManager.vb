@@ -19,20 +19,20 @@ Public Class ClassDriverVehicleLicenseManager
         Return "[" & If(name, String.Empty).Trim().Replace("]", "]]") & "]"
     End Function
 
-    Public Function GetListFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As List(Of ClassDriverVehicleLicense)
+    Public Function GetListFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As List(Of ClassDriverVehicleLicense) Implements InterfaceSqlCommonNew(Of ClassDriverVehicleLicense).GetListFromReader
         Return ModuleSql.GetListFromDataReader(Of ClassDriverVehicleLicense)(sqlConn, cmdTxt, tag)
     End Function
 
-    Public Function GetClassFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As ClassDriverVehicleLicense
+    Public Function GetClassFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As ClassDriverVehicleLicense Implements InterfaceSqlCommonNew(Of ClassDriverVehicleLicense).GetClassFromReader
         Return ModuleSql.GetClassFromDataReader(Of ClassDriverVehicleLicense)(sqlConn, cmdTxt, tag)
     End Function
 
-    Public Function GetClassFromReader(r As IDataReader) As ClassDriverVehicleLicense
+    Public Function GetClassFromReader(r As IDataReader) As ClassDriverVehicleLicense Implements InterfaceSqlCommonNew(Of ClassDriverVehicleLicense).GetClassFromReader
         Return ModuleSql.GetClassFromDataReader(Of ClassDriverVehicleLicense)(r, "ClassDriverVehicleLicenseManager_ GetClassFromReader")
     End Function
 
 
-    Public Function Insert(ByVal sqlCon As System.Data.IDbConnection, ByVal t As ClassDriverVehicleLicense) As Integer
+    Public Function Insert(ByVal sqlCon As System.Data.IDbConnection, ByVal t As ClassDriverVehicleLicense) As Integer Implements InterfaceSqlCommonNew(Of ClassDriverVehicleLicense).Insert
 
         Try
 
@@ -77,7 +77,7 @@ VALUES   ('{0}', '{1}', '{2}', '{3}', '{4}', '{5}', '{6}',
         Return -1
     End Function
 
-    Public Function Update(ByVal sqlCon As System.Data.IDbConnection, ByVal t As ClassDriverVehicleLicense) As Integer
+    Public Function Update(ByVal sqlCon As System.Data.IDbConnection, ByVal t As ClassDriverVehicleLicense) As Integer Implements InterfaceSqlCommonNew(Of ClassDriverVehicleLicense).Update
         Try
             Dim v = t
             ' createDate is overwritten with Now on every update as well as on insert. The stored
@@ -128,7 +128,7 @@ vehiclesn={19} where sn={20}",
         Return -1
     End Function
 
-    Public Function Delete(ByVal sqlCon As System.Data.IDbConnection, ByVal t As ClassDriverVehicleLicense) As Integer
+    Public Function Delete(ByVal sqlCon As System.Data.IDbConnection, ByVal t As ClassDriverVehicleLicense) As Integer Implements InterfaceSqlCommonNew(Of ClassDriverVehicleLicense).Delete
         Try
             ' Only t.sn is used; the other fields of t play no part in the delete.
             Dim txt As String = String.Format("delete from DriverVehicleLicense where sn={0}", t.sn)
@@ -166,7 +166,7 @@ where _Grouping.CenterSN={0}", centersn)
     ''' This overload takes a String and matches engineNo exactly. The Integer overload below serves
     ''' the interface and looks up by sn instead.
     ''' </summary>
-    Public Function GetClassByFlag(sqlCon As IDbConnection, engineNo As String) As ClassDriverVehicleLicense
+    Public Function GetClassByFlag(sqlCon As IDbConnection, engineNo As String) As ClassDriverVehicleLicense Implements InterfaceSqlCommonNew(Of ClassDriverVehicleLicense).GetClassByFlag
         Dim txt As String = String.Format("select * from DriverVehicleLicense where engineNo='{0}'", EscapeSql(engineNo))
         Return GetClassFromReader(sqlCon, txt, "ClassDriverVehicleLicenseManager_ GetClassByEngineNo")
     End Function
@@ -279,7 +279,7 @@ FROM      driverVehicleLicense INNER JOIN
         Return GetListFromReader(sqlCon, txt, "ClassDriverVehicleLicenseManager_ GetEndServiceList")
     End Function
 
-    Public Function GetLast(sqlCon As IDbConnection, centersn As Integer) As ClassDriverVehicleLicense
+    Public Function GetLast(sqlCon As IDbConnection, centersn As Integer) As ClassDriverVehicleLicense Implements InterfaceSqlCommonNew(Of ClassDriverVehicleLicense).GetLast
         ' The number is matched against the creator column as quoted text. Because Insert and
         ' Update both reset createDate to Now, the top row is the record this creator most
         ' recently inserted or updated, not necessarily the newest insert.

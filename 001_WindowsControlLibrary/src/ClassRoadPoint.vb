@@ -5,13 +5,13 @@
 Public Class ClassRoadPointManager
     Implements NetLibrary.InterfaceSqlCommonNew(Of WindowsControlLibrary.ClassRoadPoint)
 
-    Public Function GetListFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As List(Of ClassRoadPoint)
+    Public Function GetListFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As List(Of ClassRoadPoint) Implements NetLibrary.InterfaceSqlCommonNew(Of WindowsControlLibrary.ClassRoadPoint).GetListFromReader
         Return NetLibrary.ModuleSql.GetListFromDataReader(Of ClassRoadPoint)(sqlConn, cmdTxt, tag)
     End Function
-    Public Function GetClassFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As ClassRoadPoint
+    Public Function GetClassFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As ClassRoadPoint Implements NetLibrary.InterfaceSqlCommonNew(Of WindowsControlLibrary.ClassRoadPoint).GetClassFromReader
         Return NetLibrary.ModuleSql.GetClassFromDataReader(Of ClassRoadPoint)(sqlConn, cmdTxt, tag)
     End Function
-    Public Function GetClassFromReader(r As IDataReader) As ClassRoadPoint
+    Public Function GetClassFromReader(r As IDataReader) As ClassRoadPoint Implements NetLibrary.InterfaceSqlCommonNew(Of WindowsControlLibrary.ClassRoadPoint).GetClassFromReader
         Return NetLibrary.ModuleSql.GetClassFromDataReader(Of ClassRoadPoint)(r, "ClassRoadPointManager_ GetClassFromReader")
     End Function
 
@@ -39,7 +39,7 @@ SET         pointName ='{0}', roadSn ={1}, lng ={2}, lat ={3}, createDate ='{4}'
         Dim cmdStr As String = String.Format("delete from   roadPoint where sn={0}", t.sn)
         Return NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, cmdStr)
     End Function
-    Public Function DeleteByFlag(sqlCon As IDbConnection, roadSn As Integer) As Integer
+    Public Function DeleteByFlag(sqlCon As IDbConnection, roadSn As Integer) As Integer Implements NetLibrary.InterfaceSqlCommonNew(Of WindowsControlLibrary.ClassRoadPoint).DeleteByFlag
         ' Removes every point of the road whose sn is roadSn.
         Dim cmdStr As String = String.Format("delete from   roadPoint where roadSn={0}", roadSn)
         Return NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, cmdStr)
@@ -69,7 +69,7 @@ SET         pointName ='{0}', roadSn ={1}, lng ={2}, lat ={3}, createDate ='{4}'
     Private Function GetClassByFlag(sqlCon As IDbConnection, sn As Integer) As ClassRoadPoint Implements NetLibrary.InterfaceSqlCommonNew(Of ClassRoadPoint).GetClassByFlag
         Return GetClassBySn(sqlCon, sn)
     End Function
-    Public Function GetLast(sqlCon As IDbConnection, roadSn As Integer) As ClassRoadPoint
+    Public Function GetLast(sqlCon As IDbConnection, roadSn As Integer) As ClassRoadPoint Implements NetLibrary.InterfaceSqlCommonNew(Of WindowsControlLibrary.ClassRoadPoint).GetLast
         ' TOP 1 with descending createDate picks the newest point of the road.
         Dim cmdStr As String = String.Format("select top 1 * from   roadPoint where roadSn={0} order by createDate desc", roadSn)
         Return GetClassFromReader(sqlCon, cmdStr, "ClassRoadPointManager_ GetLast")

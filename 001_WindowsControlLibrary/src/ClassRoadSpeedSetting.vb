@@ -11,14 +11,14 @@ Public Class ClassRoadSpeedSettingManager
 
     Implements InterfaceSqlCommonNew(Of ClassRoadSpeedSetting)
     Private roadPointManager As New ClassRoadPointManager
-    Public Function GetListFromReader(ByVal sqlConn As IDbConnection, ByVal cmdTxt As String, tag As String) As List(Of ClassRoadSpeedSetting)
+    Public Function GetListFromReader(ByVal sqlConn As IDbConnection, ByVal cmdTxt As String, tag As String) As List(Of ClassRoadSpeedSetting) Implements InterfaceSqlCommonNew(Of ClassRoadSpeedSetting).GetListFromReader
         Return ModuleSql.GetListFromDataReader(Of ClassRoadSpeedSetting)(sqlConn, cmdTxt, tag)
     End Function
 
-    Public Function GetClassFromReader(ByVal sqlConn As IDbConnection, ByVal cmdTxt As String, tag As String) As ClassRoadSpeedSetting
+    Public Function GetClassFromReader(ByVal sqlConn As IDbConnection, ByVal cmdTxt As String, tag As String) As ClassRoadSpeedSetting Implements InterfaceSqlCommonNew(Of ClassRoadSpeedSetting).GetClassFromReader
         Return ModuleSql.GetClassFromDataReader(Of ClassRoadSpeedSetting)(sqlConn, cmdTxt, tag)
     End Function
-    Public Function GetClassFromReader(ByVal r As IDataReader) As ClassRoadSpeedSetting
+    Public Function GetClassFromReader(ByVal r As IDataReader) As ClassRoadSpeedSetting Implements InterfaceSqlCommonNew(Of ClassRoadSpeedSetting).GetClassFromReader
         Return ModuleSql.GetClassFromDataReader(Of ClassRoadSpeedSetting)(r, "ClassRoadSpeedSettingManager_ GetClassFromReader")
     End Function
     ''' <summary>
@@ -84,7 +84,7 @@ where roadPoint.roadSn={0}", roadSn)
     ''' Returns the row with the newest createDate. Insert and Update both stamp Now, so this is the
     ''' row written most recently. Rows with equal times have no defined order.
     ''' </summary>
-    Public Function GetLast(ByVal sqlCon As System.Data.IDbConnection, ByVal centersn As Integer) As ClassRoadSpeedSetting
+    Public Function GetLast(ByVal sqlCon As System.Data.IDbConnection, ByVal centersn As Integer) As ClassRoadSpeedSetting Implements InterfaceSqlCommonNew(Of ClassRoadSpeedSetting).GetLast
         Dim cmd As String = "select top 1 * from   roadspeedsetting order by createDate desc"
         Return Me.GetClassFromReader(sqlCon, cmd, "ClassRoadSpeedSettingManager_ GetLast")
     End Function

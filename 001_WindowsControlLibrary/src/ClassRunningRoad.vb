@@ -15,17 +15,17 @@ Public Class ClassRunningRoadManager
         Return Replace(value, "'", "''")
     End Function
 
-    Public Function GetListFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As List(Of ClassRunningRoad)
+    Public Function GetListFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As List(Of ClassRunningRoad) Implements InterfaceSqlCommonNew(Of ClassRunningRoad).GetListFromReader
         Return ModuleSql.GetListFromDataReader(Of ClassRunningRoad)(sqlConn, cmdTxt, tag)
     End Function
 
-    Public Function DeleteByFlag(sqlCon As IDbConnection, sn As Integer) As Integer
+    Public Function DeleteByFlag(sqlCon As IDbConnection, sn As Integer) As Integer Implements InterfaceSqlCommonNew(Of ClassRunningRoad).DeleteByFlag
         Dim sqlStr As String = String.Format("delete from runningRoad where sn={0}", sn)
         Return ModuleSql.SqlExecuteNonQuery(sqlCon, sqlStr)
     End Function
 
 
-    Public Function GetClassByFlag(sqlCon As IDbConnection, routeCode As String) As ClassRunningRoad
+    Public Function GetClassByFlag(sqlCon As IDbConnection, routeCode As String) As ClassRunningRoad Implements InterfaceSqlCommonNew(Of ClassRunningRoad).GetClassByFlag
         Dim sqlStr As String = String.Format("select * from runningRoad where routeCode='{0}'", SqlQuote(routeCode))
         Return ModuleSql.GetClassFromDataReader(Of ClassRunningRoad)(sqlCon, sqlStr, "ClassRunningRoadManager_ GetClassByRouteCode")
     End Function
@@ -63,18 +63,18 @@ where runningRoadTask.logisticsCode='{0}'", SqlQuote(logisticsCode))
         Return Me.GetClassBySn(sqlCon, sn)
     End Function
 
-    Public Function GetLast(sqlCon As IDbConnection, centersn As Integer) As ClassRunningRoad
+    Public Function GetLast(sqlCon As IDbConnection, centersn As Integer) As ClassRunningRoad Implements InterfaceSqlCommonNew(Of ClassRunningRoad).GetLast
         ' Ordered by createDate descending, so the newest row wins; Update rewrites createDate, so
         ' this is the last row written for the centre.
         Dim sqlStr As String = String.Format("select top 1 * from runningRoad where centersn={0} order by createDate desc", centersn)
         Return Me.GetClassFromReader(sqlCon, sqlStr, "ClassCardIdManager_ GetLast")
     End Function
 
-    Public Function GetClassFromReader(r As IDataReader) As ClassRunningRoad
+    Public Function GetClassFromReader(r As IDataReader) As ClassRunningRoad Implements InterfaceSqlCommonNew(Of ClassRunningRoad).GetClassFromReader
         Return ModuleSql.GetClassFromDataReader(Of ClassRunningRoad)(r, "ClassRunningRoadManager_ GetClassFromReader")
     End Function
 
-    Public Function Insert(sqlCon As IDbConnection, t As ClassRunningRoad) As Integer
+    Public Function Insert(sqlCon As IDbConnection, t As ClassRunningRoad) As Integer Implements InterfaceSqlCommonNew(Of ClassRunningRoad).Insert
         Try
             Dim isOverByte As Byte = ModuleConvert.ConvertBooleanToByte(t.isOver)
             With t
@@ -100,7 +100,7 @@ createDate, centersn,isOver,routeCode,workZoneList,attendanceZoneList)
         Return -1
     End Function
 
-    Public Function Update(sqlCon As IDbConnection, t As ClassRunningRoad) As Integer
+    Public Function Update(sqlCon As IDbConnection, t As ClassRunningRoad) As Integer Implements InterfaceSqlCommonNew(Of ClassRunningRoad).Update
         Try
             With t
                 Dim isOverByte As Byte = ModuleConvert.ConvertBooleanToByte(t.isOver)
@@ -124,7 +124,7 @@ attendanceZoneList='{14}' where sn={15}", SqlQuote(Trim(.roadName)), SqlQuote(Tr
         Return -1
     End Function
 
-    Public Function Delete(sqlCon As IDbConnection, t As ClassRunningRoad) As Integer
+    Public Function Delete(sqlCon As IDbConnection, t As ClassRunningRoad) As Integer Implements InterfaceSqlCommonNew(Of ClassRunningRoad).Delete
         With t
             Dim sqlStr As String = String.Format("delete from runningRoad where sn={0}", .sn)
             Return ModuleSql.SqlExecuteNonQuery(sqlCon, sqlStr)

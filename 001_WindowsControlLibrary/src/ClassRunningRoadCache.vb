@@ -387,7 +387,7 @@ FROM      runningRoadCache INNER JOIN
     End Function
 
 
-    Public Function GetLast(sqlCon As System.Data.IDbConnection, centersn As Integer) As WindowsControlLibrary.ClassRunningRoadCache
+    Public Function GetLast(sqlCon As System.Data.IDbConnection, centersn As Integer) As WindowsControlLibrary.ClassRunningRoadCache Implements NetLibrary.InterfaceSqlCommonNew(Of ClassRunningRoadCache).GetLast
         ' centersn is written as text into the creator comparison, e.g. 12 gives creator='12'. The
         ' newest such row by createDate is returned.
         Dim cmdtxt As String = String.Format("select top 1 * from RunningRoadCache where creator='{0}' order by createDate desc", centersn)

@@ -192,7 +192,7 @@ SET         cacheSn ={0}, receiver ={1}, subCacheSn ={2}  where sn={3}", tmpCach
         Return GetClassFromReader(sqlCon, cmdtxt, "ClassRunningRoadCacheLinkManager_ GetClassById")
     End Function
 
-    Public Function GetLast(sqlCon As System.Data.IDbConnection, centersn As Integer) As WindowsControlLibrary.ClassRunningRoadCacheLink
+    Public Function GetLast(sqlCon As System.Data.IDbConnection, centersn As Integer) As WindowsControlLibrary.ClassRunningRoadCacheLink Implements NetLibrary.InterfaceSqlCommonNew(Of ClassRunningRoadCacheLink).GetLast
         ' Only the row with the latest createDate is read.
         Dim cmtTxt As String = "select top 1 * from RunningRoadCacheLink  order by createDate desc"
         Return GetClassFromReader(sqlCon, cmtTxt, "ClassRunningRoadCacheLinkManager_ GetLast")

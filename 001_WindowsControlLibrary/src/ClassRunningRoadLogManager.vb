@@ -6,7 +6,7 @@ Public Class ClassRunningRoadLogManager
     Private Shared Function SqlText(ByVal value As String) As String
         Return Replace(value, "'", "''")
     End Function
-    Public Function DeleteByFlag(ByVal sqlCon As System.Data.IDbConnection, ByVal sn As Integer) As Integer
+    Public Function DeleteByFlag(ByVal sqlCon As System.Data.IDbConnection, ByVal sn As Integer) As Integer Implements InterfaceSqlCommonNew(Of ClassRunningRoadLog).DeleteByFlag
         Try
             Dim cmdText As String = String.Format("delete from RunningRoadLog where sn={0}", sn)
             Return ModuleSql.SqlExecuteNonQuery(sqlCon, cmdText)
@@ -15,7 +15,7 @@ Public Class ClassRunningRoadLogManager
         End Try
         Return -1
     End Function
-    Public Function GetListByFlag(ByVal sqlCon As System.Data.IDbConnection, ByVal roadSn As Integer) As System.Collections.Generic.List(Of ClassRunningRoadLog)
+    Public Function GetListByFlag(ByVal sqlCon As System.Data.IDbConnection, ByVal roadSn As Integer) As System.Collections.Generic.List(Of ClassRunningRoadLog) Implements InterfaceSqlCommonNew(Of ClassRunningRoadLog).GetListByFlag
         Dim cmdText As String = String.Format("select * from RunningRoadLog where roadSn={0}", roadSn)
         Return ModuleSql.GetListFromDataReader(Of ClassRunningRoadLog)(sqlCon, cmdText, "ClassRunningRoadLogManager_ GetListByRoadSn")
     End Function
@@ -26,7 +26,7 @@ Public Class ClassRunningRoadLogManager
     Private Function InterfaceSqlCommonNew_GetListByFlag(ByVal sqlCon As System.Data.IDbConnection, ByVal roadName As String) As System.Collections.Generic.List(Of ClassRunningRoadLog) Implements InterfaceSqlCommonNew(Of ClassRunningRoadLog).GetListByFlag
         Return GetListByRoadName(sqlCon, roadName)
     End Function
-    Public Function GetClassByFlag(ByVal sqlCon As System.Data.IDbConnection, ByVal taskNo As String) As ClassRunningRoadLog
+    Public Function GetClassByFlag(ByVal sqlCon As System.Data.IDbConnection, ByVal taskNo As String) As ClassRunningRoadLog Implements InterfaceSqlCommonNew(Of ClassRunningRoadLog).GetClassByFlag
         Dim cmdText As String = String.Format("select * from RunningRoadLog where taskNo='{0}'", SqlText(taskNo))
         Return ModuleSql.GetClassFromDataReader(Of ClassRunningRoadLog)(sqlCon, cmdText, "ClassRunningRoadLogManager_ GetClassByTaskNo")
     End Function
@@ -48,13 +48,13 @@ Public Class ClassRunningRoadLogManager
     Private Function InterfaceSqlCommonNew_GetClassByFlag(ByVal sqlCon As System.Data.IDbConnection, ByVal sn As Integer) As ClassRunningRoadLog Implements InterfaceSqlCommonNew(Of ClassRunningRoadLog).GetClassByFlag
         Return GetClassBySn(sqlCon, sn)
     End Function
-    Public Function GetListFromReader(ByVal sqlConn As System.Data.IDbConnection, ByVal cmdTxt As String, ByVal tag As String) As System.Collections.Generic.List(Of ClassRunningRoadLog)
+    Public Function GetListFromReader(ByVal sqlConn As System.Data.IDbConnection, ByVal cmdTxt As String, ByVal tag As String) As System.Collections.Generic.List(Of ClassRunningRoadLog) Implements InterfaceSqlCommonNew(Of ClassRunningRoadLog).GetListFromReader
         Return ModuleSql.GetListFromDataReader(Of ClassRunningRoadLog)(sqlConn, cmdTxt, tag)
     End Function
-    Public Function GetClassFromReader(ByVal sqlConn As System.Data.IDbConnection, ByVal cmdTxt As String, ByVal tag As String) As ClassRunningRoadLog
+    Public Function GetClassFromReader(ByVal sqlConn As System.Data.IDbConnection, ByVal cmdTxt As String, ByVal tag As String) As ClassRunningRoadLog Implements InterfaceSqlCommonNew(Of ClassRunningRoadLog).GetClassFromReader
         Return ModuleSql.GetClassFromDataReader(Of ClassRunningRoadLog)(sqlConn, cmdTxt, tag)
     End Function
-    Public Function GetClassFromReader(ByVal r As System.Data.IDataReader) As ClassRunningRoadLog
+    Public Function GetClassFromReader(ByVal r As System.Data.IDataReader) As ClassRunningRoadLog Implements InterfaceSqlCommonNew(Of ClassRunningRoadLog).GetClassFromReader
         Return ModuleSql.GetClassFromDataReader(Of ClassRunningRoadLog)(r, "ClassRunningRoadLog_ GetClassFromReader1")
     End Function
     Public Function Insert(ByVal dbstr As String, ByVal t As ClassRunningRoadLog) As Integer

@@ -595,7 +595,7 @@ SET         status={1} where logisticsCode='{0}'",
     ''' Has no handler of its own, so errors are not logged here and the call does not return
     ''' -1.
     ''' </summary>
-    Public Function DeleteByFlag(ByVal sqlCon As IDbConnection, sn As Integer) As Integer
+    Public Function DeleteByFlag(ByVal sqlCon As IDbConnection, sn As Integer) As Integer Implements InterfaceSqlCommonNew(Of ClassRunningRoadOrder).DeleteByFlag
         Dim cmdTxt = String.Format("delete from runningRoadOrder where sn={0}", sn)
         Return SqlExecuteNonQuery(sqlCon, cmdTxt)
     End Function
@@ -713,7 +713,7 @@ SET         status={1} where logisticsCode='{0}'",
                                   tag:="ClassCardIdManager GetLast")
     End Function
 
-    Function GetClassFromReader(ByVal r As IDataReader) As ClassRunningRoadOrder
+    Function GetClassFromReader(ByVal r As IDataReader) As ClassRunningRoadOrder Implements InterfaceSqlCommonNew(Of ClassRunningRoadOrder).GetClassFromReader
         Return GetClassFromDataReader(Of ClassRunningRoadOrder)(r, "ClassRunningRoadOrderManager GetClassFromReader")
     End Function
 

@@ -315,7 +315,7 @@ FROM      runningRoadSubCache INNER JOIN
     End Function
 
 
-    Public Function GetLast(sqlCon As IDbConnection, centersn As Integer) As ClassRunningRoadSubCache
+    Public Function GetLast(sqlCon As IDbConnection, centersn As Integer) As ClassRunningRoadSubCache Implements NetLibrary.InterfaceSqlCommonNew(Of ClassRunningRoadSubCache).GetLast
         ' creator is compared with the decimal text of centersn. Of the matches, the one with the
         ' latest createDate is returned.
         Dim sqlstr As String = String.Format("select top 1 * from RunningRoadSubCache where creator='{0}' order by createDate desc", centersn)

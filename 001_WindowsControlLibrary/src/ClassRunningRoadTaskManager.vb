@@ -356,7 +356,7 @@ Public Class ClassRunningRoadTaskManager
         Return ""
     End Function
 
-    Public Function GetClassFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As ClassRunningRoadTask
+    Public Function GetClassFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As ClassRunningRoadTask Implements InterfaceSqlCommonNew(Of ClassRunningRoadTask).GetClassFromReader
         Return ModuleSql.GetClassFromDataReader(Of ClassRunningRoadTask)(sqlConn, cmdTxt, tag)
     End Function
 
@@ -725,7 +725,7 @@ FROM runningRoadTask INNER JOIN
         Return GetListFromReader(sqlCon, cmdTxt, "ClassRunningRoadTaskManager_ GetListByTaskNoTopNLike")
     End Function
 
-    Public Function GetListFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As List(Of ClassRunningRoadTask)
+    Public Function GetListFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As List(Of ClassRunningRoadTask) Implements InterfaceSqlCommonNew(Of ClassRunningRoadTask).GetListFromReader
         Return ModuleSql.GetListFromDataReader(Of ClassRunningRoadTask)(sqlConn, cmdTxt, tag)
     End Function
 
@@ -733,7 +733,7 @@ FROM runningRoadTask INNER JOIN
     ''' <summary>
     ''' Exceptions are not caught in this overload; DeleteBySn catches them.
     ''' </summary>
-    Public Function DeleteByFlag(sqlCon As IDbConnection, sn As Integer) As Integer
+    Public Function DeleteByFlag(sqlCon As IDbConnection, sn As Integer) As Integer Implements InterfaceSqlCommonNew(Of ClassRunningRoadTask).DeleteByFlag
 
         Dim cmdtxt = String.Format("delete from runningRoadTask where sn={0}", sn)
 
@@ -758,7 +758,7 @@ FROM runningRoadTask INNER JOIN
     ''' linked to the same centre more than once in _Grouping yields its tasks once per link. The
     ''' aliases TerminalID and VehicleSN differ from the tid and vsn used by the other queries.
     ''' </summary>
-    Public Function GetListByFlag(sqlCon As IDbConnection, centersn As Integer) As List(Of ClassRunningRoadTask)
+    Public Function GetListByFlag(sqlCon As IDbConnection, centersn As Integer) As List(Of ClassRunningRoadTask) Implements InterfaceSqlCommonNew(Of ClassRunningRoadTask).GetListByFlag
         Dim cmdTxt = String.Format("SELECT runningRoadTask.*, Vehicle.TerminalID AS TerminalID, 
       Vehicle.VehicleSN AS VehicleSN, runningRoad.roadName
 FROM runningRoadTask INNER JOIN
@@ -849,7 +849,7 @@ where runningRoadTask.terminalId='{0}' and runningRoadTask.isOver='{1}'", SqlTex
     ''' Matches the whole task number, and ImportFromExcel relies on this to reject existing
     ''' numbers. The interface's GetClassByFlag maps to GetClassBySn instead.
     ''' </summary>
-    Public Function GetClassByFlag(sqlCon As IDbConnection, taskNo As String) As ClassRunningRoadTask
+    Public Function GetClassByFlag(sqlCon As IDbConnection, taskNo As String) As ClassRunningRoadTask Implements InterfaceSqlCommonNew(Of ClassRunningRoadTask).GetClassByFlag
         Dim cmdTxt = String.Format("SELECT runningRoadTask.*, Vehicle.VehicleSN AS vsn, 
       Vehicle.TerminalID AS tid, runningRoad.roadName 
 FROM runningRoadTask INNER JOIN 

@@ -94,7 +94,7 @@ where serviceEvalInfo.sn={0}", sn)
     ''' <summary>
     ''' Returns the row with the newest evalDate across all rows.
     ''' </summary>
-    Public Function GetLast(sqlCon As IDbConnection, centersn As Integer) As ClassServiceEvalInfo
+    Public Function GetLast(sqlCon As IDbConnection, centersn As Integer) As ClassServiceEvalInfo Implements InterfaceSqlCommonNew(Of ClassServiceEvalInfo).GetLast
         Dim cmdTxt As String =
         "SELECT   top 1  serviceEvalInfo.*, Vehicle.VehicleNO AS evalSiteName  FROM        
  serviceEvalInfo INNER JOIN  Vehicle ON serviceEvalInfo.evalSite = Vehicle.TerminalID
@@ -106,7 +106,7 @@ order by serviceEvalInfo.evalDate desc"
         Return GetClassFromDataReader(Of ClassServiceEvalInfo)(sqlConn, cmdTxt, tag)
     End Function
 
-    Public Function GetClassFromReader(r As IDataReader) As ClassServiceEvalInfo
+    Public Function GetClassFromReader(r As IDataReader) As ClassServiceEvalInfo Implements InterfaceSqlCommonNew(Of ClassServiceEvalInfo).GetClassFromReader
         Return GetClassFromDataReader(Of ClassServiceEvalInfo)(r, "ClassServiceEvalInfoManager_ GetListByEvalMan")
     End Function
 

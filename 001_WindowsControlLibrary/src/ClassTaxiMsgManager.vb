@@ -344,7 +344,7 @@ FROM {tableName} INNER JOIN Vehicle ON {tableName}.ackTid = Vehicle.TerminalID  
     ''' taxiMsgNo is an Integer, so it goes into the SQL without quote escaping. Returns the
     ''' latest row with that number across the searched days.
     ''' </summary>
-    Public Function GetLast(sqlCon As IDbConnection, taxiMsgNo As Integer) As ClassTaxiMsg
+    Public Function GetLast(sqlCon As IDbConnection, taxiMsgNo As Integer) As ClassTaxiMsg Implements NetLibrary.InterfaceSqlCommonNew(Of ClassTaxiMsg).GetLast
         Dim errTableNum = 0
         Dim sendDate As Date = DateAdd(DateInterval.Day, 0 - errTableNum, Now)
         While errTableNum <= _maxQueryDays

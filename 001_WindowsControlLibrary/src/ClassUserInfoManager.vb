@@ -1232,7 +1232,7 @@ FROM      UserInfo INNER JOIN
         Return ret
     End Function
 
-    Public Function GetClassFromReader(ByVal sqlConn As IDbConnection, ByVal cmdTxt As String, ByVal tag As String) As ClassUserInfo
+    Public Function GetClassFromReader(ByVal sqlConn As IDbConnection, ByVal cmdTxt As String, ByVal tag As String) As ClassUserInfo Implements InterfaceSqlCommonNew(Of ClassUserInfo).GetClassFromReader
         Dim ret = ModuleSql.GetClassFromDataReader(Of ClassUserInfo)(sqlConn, cmdTxt, tag)
 
         If ret IsNot Nothing Then

@@ -13,40 +13,40 @@ Public Class ClassUserInfoReport
     ''' 序号(由于导出考虑)
     ''' </summary>
     ''' <remarks></remarks>
-    Public Property sn As Integer
+    Public Property sn As Integer Implements ICompany.sn
     ''' <summary>
     ''' Kept apart from org_name; neither is filled from the other here.
     ''' </summary>
-    Public Property USCC As String
-    Public Property name As String
+    Public Property USCC As String Implements ICompany.USCC
+    Public Property name As String Implements ICompany.name
     ''' <summary>
     ''' 服务范围[网络预约出租汽车经营服务,网络货运]
     ''' </summary>
     ''' <remarks></remarks>
-    Public Property type As String
-    Public Property address As String
-    Public Property personInCharge As String
-    Public Property registeredCapital As String
-    Public Property DateOfSetUp As String
-    Public Property businessTerm As String
-    Public Property scope As String
-    Public Property contact As String
-    Public Property phone As String
-    Public Property bussinessLicensePhoto As String
-    Public Property personInChargePhoto As String
+    Public Property type As String Implements ICompany.type
+    Public Property address As String Implements ICompany.address
+    Public Property personInCharge As String Implements ICompany.personInCharge
+    Public Property registeredCapital As String Implements ICompany.registeredCapital
+    Public Property DateOfSetUp As String Implements ICompany.DateOfSetUp
+    Public Property businessTerm As String Implements ICompany.businessTerm
+    Public Property scope As String Implements ICompany.scope
+    Public Property contact As String Implements ICompany.contact
+    Public Property phone As String Implements ICompany.phone
+    Public Property bussinessLicensePhoto As String Implements ICompany.bussinessLicensePhoto
+    Public Property personInChargePhoto As String Implements ICompany.personInChargePhoto
 
 
-    Public Property businessPermitPhoto As String
-    Public Property businessPermitNo As String
+    Public Property businessPermitPhoto As String Implements ICompany.businessPermitPhoto
+    Public Property businessPermitNo As String Implements ICompany.businessPermitNo
     ''' <summary>
     ''' Unset licence and permit end dates hold Date.MinValue, not Nothing.
     ''' </summary>
-    Public Property BLEndDate As Date
-    Public Property BPEndDate As Date
+    Public Property BLEndDate As Date Implements ICompany.BLEndDate
+    Public Property BPEndDate As Date Implements ICompany.BPEndDate
 
-    Public Property memo As String
-    Public Property creator As String
-    Public Property createDate As Date
+    Public Property memo As String Implements ICompany.memo
+    Public Property creator As String Implements ICompany.creator
+    Public Property createDate As Date Implements ICompany.createDate
 
 #Region "ICompany"
     ''' <summary>

@@ -542,11 +542,11 @@ Public Class ClassUserRightManager
         Dim sqlStr = "delete from userRight where rightID=" & t.rightID
         Return SqlExecuteNonQuery(sqlCon, sqlStr)
     End Function
-    Public Function DeleteByFlag(sqlCon As IDbConnection, rightID As Integer) As Integer
+    Public Function DeleteByFlag(sqlCon As IDbConnection, rightID As Integer) As Integer Implements InterfaceSqlCommonNew(Of ClassUserRight).DeleteByFlag
         Dim sqlStr = "delete from userRight where rightID=" & rightID
         Return SqlExecuteNonQuery(sqlCon, sqlStr)
     End Function
-    Public Function GetListByFlag(sqlCon As IDbConnection, roleID As Integer) As List(Of ClassUserRight)
+    Public Function GetListByFlag(sqlCon As IDbConnection, roleID As Integer) As List(Of ClassUserRight) Implements InterfaceSqlCommonNew(Of ClassUserRight).GetListByFlag
         Dim cmdTxt = "SELECT     userRight.*  " _
                   & "FROM    userRoleRightRelate INNER JOIN  userRight ON userRoleRightRelate.rightID = userRight.rightID " _
                 & " where userRoleRightRelate.roleID=" & roleID
@@ -594,7 +594,7 @@ Public Class ClassUserRightManager
         Return GetListByRightNameCnLike(sqlCon, rightNameCn)
     End Function
 
-    Function GetClassByFlag(sqlCon As IDbConnection, RightNameEn As String) As ClassUserRight
+    Function GetClassByFlag(sqlCon As IDbConnection, RightNameEn As String) As ClassUserRight Implements InterfaceSqlCommonNew(Of ClassUserRight).GetClassByFlag
         Dim cmdTxt = "select * from userRight where RightNameEn='" & EscapeSql(Trim(RightNameEn)) & "'"
         Return GetClassFromReader(sqlCon, cmdTxt, "ClassUserRightManager_ GetClassByRightNameEn")
     End Function
@@ -612,7 +612,7 @@ Public Class ClassUserRightManager
         Return GetClassByrightID(sqlCon, rightID)
     End Function
 
-    Public Function GetLast(sqlCon As IDbConnection, centersn As Integer) As ClassUserRight
+    Public Function GetLast(sqlCon As IDbConnection, centersn As Integer) As ClassUserRight Implements InterfaceSqlCommonNew(Of ClassUserRight).GetLast
         Dim cmdTxt = "select top 1 * from userRight order by createDate desc"
         Return Me.GetClassFromReader(sqlCon, cmdTxt, "ClassUserRightManager_ GetLast")
     End Function

@@ -19,7 +19,7 @@ Public Class ClassVehicleBaoXian
     ''' 车辆sn
     ''' </summary>
     ''' <remarks></remarks>
-    Public Property vehiclesn As Integer
+    Public Property vehiclesn As Integer Implements IVehicleBaoXian.vehiclesn
     Public Property bBaoXianRen As String="" Implements IVehicleBaoXian.bBaoXianRen
 
     ''' <summary>
@@ -64,7 +64,7 @@ Public Class ClassVehicleBaoXian
     ''' 创建日期
     ''' </summary>
     ''' <remarks></remarks>
-    Public Property createDate As Date = Now
+    Public Property createDate As Date = Now Implements IVehicleBaoXian.createDate
 #End Region
 End Class
 Public Class ClassVehicleBaoXianManager
@@ -79,7 +79,7 @@ Public Class ClassVehicleBaoXianManager
         Return ModuleSql.GetClassFromDataReader(Of ClassVehicleBaoXian) _
             (sqlConn, cmdTxt, "ClassVehicleBaoXianManager_ GetClassFromReader")
     End Function
-    Public Function GetClassFromReader(r As IDataReader) As ClassVehicleBaoXian
+    Public Function GetClassFromReader(r As IDataReader) As ClassVehicleBaoXian Implements InterfaceSqlCommonNew(Of ClassVehicleBaoXian).GetClassFromReader
         Return ModuleSql.GetClassFromDataReader(Of ClassVehicleBaoXian)(r, "ClassVehicleBaoXianManager_ GetClassFromReader")
     End Function
 
@@ -147,7 +147,7 @@ jdcPhoto ='{8}', jqxPhoto ='{9}', createDate ='{10}' where sn={11}",
     ''' <summary>
     ''' Removes every insurance record of the vehicle, not just one.
     ''' </summary>
-    Public Function DeleteByFlag(sqlCon As IDbConnection, vehiclesn As Integer) As Integer
+    Public Function DeleteByFlag(sqlCon As IDbConnection, vehiclesn As Integer) As Integer Implements InterfaceSqlCommonNew(Of ClassVehicleBaoXian).DeleteByFlag
         Dim cmdTxt = _
             String.Format("delete from vehicleBaoXian where vehiclesn={0}", vehiclesn)
         Return ModuleSql.SqlExecuteNonQuery(sqlCon, cmdTxt)
@@ -182,7 +182,7 @@ jdcPhoto ='{8}', jqxPhoto ='{9}', createDate ='{10}' where sn={11}",
     ''' Despite the shared name, this String overload looks up by record sn. The Integer interface
     ''' version looks up by vehicle sn.
     ''' </summary>
-    Public Function GetClassByFlag(sqlCon As System.Data.IDbConnection, sn As String) As ClassVehicleBaoXian
+    Public Function GetClassByFlag(sqlCon As System.Data.IDbConnection, sn As String) As ClassVehicleBaoXian Implements InterfaceSqlCommonNew(Of ClassVehicleBaoXian).GetClassByFlag
         Dim cmdTxt = String.Format("select * from vehicleBaoXian where sn='{0}'", Replace(sn, "'", "''"))
         Return GetClassFromReader(sqlCon, cmdTxt, "ClassVehicleBaoXianManager_ GetClassBySn")
     End Function

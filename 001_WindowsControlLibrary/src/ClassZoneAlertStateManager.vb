@@ -1787,7 +1787,7 @@ Public Class ClassBatchTangCi
 End Class
 
 
-Public Class ClassZoneAlertStateManager
+Partial Public Class ClassZoneAlertStateManager
     <Serializable()> _
     Private Class ClassTid
         Dim terminalId As String

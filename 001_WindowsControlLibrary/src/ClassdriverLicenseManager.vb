@@ -145,7 +145,7 @@ FROM      driverLicense INNER JOIN
 
         GetEndServiceList = GetListFromReader(sqlCon, cmdTxt, "ClassdriverLicenseManager_ GetEndServiceList")
     End Function
-    Public Function GetLast(sqlCon As IDbConnection, centersn As Integer) As ClassDriverLicense
+    Public Function GetLast(sqlCon As IDbConnection, centersn As Integer) As ClassDriverLicense Implements InterfaceSqlCommonNew(Of ClassDriverLicense).GetLast
         ' creator holds the centre sn as text, so the number is quoted. The row with the newest
         ' createDate is returned.
         Dim cmdTxt As String = $"select top 1 * from driverLicense where creator='{centersn}' order by createDate desc"

@@ -48,14 +48,14 @@ Public Class ClassDriverQCCardManager
         Return "[" & Replace(Trim(value), "]", "]]") & "]"
     End Function
 
-    Public Overloads Function GetListFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As List(Of ClassDriverQCCard)
+    Public Overloads Function GetListFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As List(Of ClassDriverQCCard) Implements NetLibrary.InterfaceSqlCommonNew(Of ClassDriverQCCard).GetListFromReader
         Return NetLibrary.ModuleSql.GetListFromDataReader(Of ClassDriverQCCard)(sqlConn, cmdTxt, tag)
     End Function
-    Public Overloads Function GetClassFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As ClassDriverQCCard
+    Public Overloads Function GetClassFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As ClassDriverQCCard Implements NetLibrary.InterfaceSqlCommonNew(Of ClassDriverQCCard).GetClassFromReader
         Return NetLibrary.ModuleSql.GetClassFromDataReader(Of ClassDriverQCCard)(sqlConn, cmdTxt, tag)
     End Function
 
-    Public Overloads Function GetClassFromReader(r As IDataReader) As ClassDriverQCCard
+    Public Overloads Function GetClassFromReader(r As IDataReader) As ClassDriverQCCard Implements NetLibrary.InterfaceSqlCommonNew(Of ClassDriverQCCard).GetClassFromReader
         Return NetLibrary.ModuleSql.GetClassFromDataReader(Of ClassDriverQCCard)(r, "ClassDriverQCCardManager_ GetClassFromReader")
     End Function
 
@@ -131,7 +131,7 @@ photo2='{9}',driverId={10}  where sn={11}", _
     ''' <summary>
     ''' Looks up by card number, while the interface's GetClassByFlag below looks up by sn.
     ''' </summary>
-    Public Overloads Function GetClassByFlag(sqlCon As IDbConnection, cardNo As String) As ClassDriverQCCard
+    Public Overloads Function GetClassByFlag(sqlCon As IDbConnection, cardNo As String) As ClassDriverQCCard Implements NetLibrary.InterfaceSqlCommonNew(Of ClassDriverQCCard).GetClassByFlag
         Dim cmdTxt As String = String.Format("select * from driverQCCard where cardNo='{0}'", SqlText(cardNo))
         Return GetClassFromReader(sqlCon, cmdTxt, "ClassDriverQCCardManager_ GetClassByCardNo")
 
@@ -227,7 +227,7 @@ FROM      driverQCCard INNER JOIN
     ''' </summary>
     ''' <param name="sqlCon">SqlConnection</param>
     ''' <returns>ClassDriverQCCard</returns>
-    Public Function GetLast(sqlCon As IDbConnection, centersn As Integer) As ClassDriverQCCard
+    Public Function GetLast(sqlCon As IDbConnection, centersn As Integer) As ClassDriverQCCard Implements NetLibrary.InterfaceSqlCommonNew(Of ClassDriverQCCard).GetLast
         ' Picks the most recent card by createDate among those whose creator is this centre sn.
         Dim sql As String = String.Format("select top 1 * from driverQCCard where creator='{0}' order by createDate desc", centersn)
         Return GetClassFromReader(sqlCon, sql, "ClassDriverQCCardManager_ GetLast")

@@ -78,7 +78,7 @@ End Class
 ''' Two-level map from tid to zoneName to the last alert state, so each vehicle keeps one state per
 ''' zone and a repeated Add overwrites it.
 ''' </summary>
-Public Class ClassZoneAlertStateManager
+Partial Public Class ClassZoneAlertStateManager
     Private lastZoneStateHash As Hashtable = Hashtable.Synchronized(New Hashtable)
     ''' <summary>
     ''' 添加记录 

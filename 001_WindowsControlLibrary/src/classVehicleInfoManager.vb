@@ -2465,7 +2465,7 @@ srcCentersn=@p52,jgList=@p53 where VehicleSN=@p54"
     ''' <param name="vsn">车辆的vsn</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function DeleteByFlag(sqlCon As IDbConnection, vsn As Integer) As Integer
+    Public Function DeleteByFlag(sqlCon As IDbConnection, vsn As Integer) As Integer Implements InterfaceSqlCommonNew(Of ClassVehicleInfo).DeleteByFlag
         Dim cmdTxt As String = "DELETE FROM Vehicle WHERE     VehicleSN =  " & vsn
         Return ModuleSql.SqlExecuteNonQuery(sqlCon, cmdTxt)
 

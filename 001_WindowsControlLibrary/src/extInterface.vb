@@ -48,6 +48,18 @@ Public Interface IDriverLicense
     Property photos1 As String
     Property photos2 As String
     Property photos3 As String
+    Property driverId As Integer
+    Property sn As Integer
+    Property name As String
+    Property addr As String
+    Property cardNo As String
+    Property valideDate As Date
+    Property createDate As Date
+    Property creator As String
+    Property memo As String
+    Property photo1 As String
+    Property photo2 As String
+    Property photo3 As String
 End Interface
 ''' <summary>
 ''' 从业人员资格证
@@ -56,6 +68,18 @@ End Interface
 Public Interface IDriverQCCard
     Property cardType As String
     Property cardDepart As String
+    Property driverId As Integer
+    Property sn As Integer
+    Property name As String
+    Property addr As String
+    Property cardNo As String
+    Property valideDate As Date
+    Property createDate As Date
+    Property creator As String
+    Property memo As String
+    Property photo1 As String
+    Property photo2 As String
+    Property photo3 As String
 End Interface
 ''' <summary>
 ''' 从业资格证
@@ -76,6 +100,17 @@ Public Interface IDriverRoadTransCard
     ''' </summary>
     Property cardSignDate As Date
     Property cardNo As String
+    Property vehiclesn As Integer
+    Property sn As Integer
+    Property vehicleNo As String
+    Property vehicleType As String
+    Property valideDate As Date
+    Property createDate As Date
+    Property creator As String
+    Property memo As String
+    Property photo1 As String
+    Property photo2 As String
+    Property photo3 As String
 End Interface
 ''' <summary>
 ''' 驾驶员身份证信息
@@ -86,6 +121,17 @@ Public Interface ICardId
     Property ethnicGroups As String  '民族
     Property birthday As Date       '出生日期
     Property cardId As String       '身份证
+    Property driverId As Integer
+    Property sn As Integer
+    Property name As String
+    Property addr As String
+    Property valideDate As Date
+    Property createDate As Date
+    Property creator As String
+    Property memo As String
+    Property photo1 As String
+    Property photo2 As String
+    Property photo3 As String
 End Interface
 ''' <summary>
 ''' 车辆行驶证信息
@@ -102,6 +148,17 @@ Public Interface IDriverVehicleLicense
     Property registerDate As Date
     Property issueDate As Date
     Property photo4 As String '往来图片
+    Property vehiclesn As Integer
+    Property sn As Integer
+    Property vehicleType As String
+    Property owner As String
+    Property valideDate As Date
+    Property createDate As Date
+    Property creator As String
+    Property memo As String
+    Property photo1 As String
+    Property photo2 As String
+    Property photo3 As String
 End Interface
 ''' <summary>
 ''' 商业险 信息
@@ -117,6 +174,8 @@ Public Interface IVehicleBaoXian
     Property jqxBaoDan As String
     Property jdcPhoto As String
     Property jqxPhoto As String
+    Property vehiclesn As Integer
+    Property createDate As Date
 End Interface
 ''' <summary>
 ''' 无 is 0, so an unset value reads as 无.

@@ -210,7 +210,7 @@ FROM      runningRoadSubCacheReviewLog INNER JOIN
     ''' <summary>
     ''' Returns the log for this sub cache with the latest createDate.
     ''' </summary>
-    Public Function GetLast(sqlCon As IDbConnection, subCacheSn As Integer) As runningRoadSubCacheReviewLog
+    Public Function GetLast(sqlCon As IDbConnection, subCacheSn As Integer) As runningRoadSubCacheReviewLog Implements NetLibrary.InterfaceSqlCommonNew(Of runningRoadSubCacheReviewLog).GetLast
         Dim sqlstr As String = String.Format("select top 1 * from runningRoadSubCacheReviewLog where subCacheSn={0}  order by createDate desc", subCacheSn)
         Return GetClassFromReader(sqlCon, sqlstr, "runningRoadSubCacheReviewLogManager_ GetLast")
     End Function

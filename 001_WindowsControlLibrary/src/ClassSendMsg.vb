@@ -1,0 +1,2 @@
+Public Class ClassSendMsg
+End Class

@@ -1,0 +1,6 @@
+Namespace MyControls
+Public Class YGroupBox
+    Inherits GroupBox
+
+End Class
+End Namespace

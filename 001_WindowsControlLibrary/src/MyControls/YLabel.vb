@@ -1,0 +1,6 @@
+Namespace MyControls
+Public Class YLabel
+    Inherits Label
+
+End Class
+End Namespace

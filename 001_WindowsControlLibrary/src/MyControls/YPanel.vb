@@ -1,0 +1,6 @@
+Namespace MyControls
+Public Class YPanel
+    Inherits Panel
+
+End Class
+End Namespace

@@ -1,0 +1,6 @@
+Namespace MyControls
+Public Class YSplitContainer
+    Inherits SplitContainer
+
+End Class
+End Namespace

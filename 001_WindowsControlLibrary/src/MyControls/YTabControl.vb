@@ -1,0 +1,6 @@
+Namespace MyControls
+Public Class YTabControl
+    Inherits TabControl
+
+End Class
+End Namespace

@@ -1,0 +1,6 @@
+Namespace MyControls
+Public Class YTabPage
+    Inherits TabPage
+
+End Class
+End Namespace

@@ -1,0 +1,6 @@
+Namespace MyControls
+Public Class YTableLayoutPanel
+    Inherits TableLayoutPanel
+
+End Class
+End Namespace

@@ -1,0 +1,6 @@
+Namespace MyControls
+Public Class YWinForm
+    Inherits Form
+
+End Class
+End Namespace
