@@ -8,6 +8,11 @@ Public Class ClassDriverLicense
     ''' </summary>
     Public Property company As String = ""
 
+    Public Property addr As String = "" Implements IDriverLicense.addr
+    Public Property photo1 As String = "" Implements IDriverLicense.photo1
+    Public Property photo2 As String = "" Implements IDriverLicense.photo2
+    Public Property photo3 As String = "" Implements IDriverLicense.photo3
+
     Public Property driverId As Integer = -1 Implements IDriverLicense.driverId
 
     Public Property valideDate As Date = Now Implements IDriverLicense.valideDate

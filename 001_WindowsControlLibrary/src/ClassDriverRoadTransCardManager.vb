@@ -89,7 +89,7 @@ Public Class ClassDriverRoadTransCardManager
     ''' <param name="sn"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function UpdateByColumn(ByVal sqlCon As System.Data.IDbConnection, ByVal colName As String, ByVal colVal As String, ByVal sn As Integer) As Integer Implements InterfaceSqlCommonNew(Of ClassDriverRoadTransCard).UpdateByColumn
+    Public Function UpdateByColumn(ByVal sqlCon As System.Data.IDbConnection, ByVal colName As String, ByVal colVal As String, ByVal sn As Integer) As Integer
         Try
             ' The property name is matched case-insensitively against the public members of
             ' ClassDriverRoadTransCard. A name that matches no property throws, and the method

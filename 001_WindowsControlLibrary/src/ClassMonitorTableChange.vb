@@ -75,15 +75,15 @@ Public Class ClassMonitorTableChange
     Event OilOmTableChanged(ByVal sender As Object, ByVal e As SqlNotificationEventArgs, ByVal oilOmTmpList As List(Of ClassOilOm))
     Event ComOilTableChanged(ByVal sender As Object, ByVal e As SqlNotificationEventArgs, ByVal comOilList As List(Of ClassComOil))
     Event PointsTableChanged(ByVal sender As Object, ByVal e As SqlNotificationEventArgs, ByVal mmlList As List(Of MMLine))
-    Event PointsAlertSetTableChanged(ByVal sender As Object, ByVal e As SqlNotificationEventArgs, ByVal mmlAlertSetList As List(Of ClassMoveAlertProperty))
+    Event PointsAlertSetTableChanged(ByVal sender As Object, ByVal e As SqlNotificationEventArgs, ByVal mmlAlertSetList As List(Of ClassZoneAlertSet))
     Event roadTableChanged(ByVal sender As Object, ByVal e As SqlNotificationEventArgs, ByVal roadList As List(Of MMLine))
-    Event roadAlertSetTableChanged(ByVal sender As Object, ByVal e As SqlNotificationEventArgs, ByVal roadAlertSetList As List(Of ClassMoveAlertProperty))
+    Event roadAlertSetTableChanged(ByVal sender As Object, ByVal e As SqlNotificationEventArgs, ByVal roadAlertSetList As List(Of ClassZoneAlertSet))
     Event tangCiTableChanged(ByVal sender As Object, ByVal e As SqlNotificationEventArgs)
     Event userinfoTableChanged(ByVal sender As Object, ByVal e As SqlNotificationEventArgs)
     Event vehicleTableChanged(ByVal sender As Object, ByVal e As SqlNotificationEventArgs, ByVal vehicleList As List(Of ClassVehicleInfo))
     Event webCommandsTableChanged(ByVal sender As Object, ByVal e As SqlNotificationEventArgs, ByVal webCmdList As List(Of ClassWebCommands))
     Event zoneTableChanged(ByVal sender As Object, ByVal e As SqlNotificationEventArgs, ByVal zoneList As List(Of MMLine))
-    Event zoneAlertSetTableChanged(ByVal sender As Object, ByVal e As SqlNotificationEventArgs, ByVal zoneAlertSetList As List(Of ClassMoveAlertProperty))
+    Event zoneAlertSetTableChanged(ByVal sender As Object, ByVal e As SqlNotificationEventArgs, ByVal zoneAlertSetList As List(Of ClassZoneAlertSet))
     Event mailSettingsTableChanged(ByVal sender As Object, ByVal e As SqlNotificationEventArgs, ByVal mailSettingsList As List(Of ClassMailSetting))
 #End Region
 
@@ -225,7 +225,7 @@ Public Class ClassMonitorTableChange
     End Sub
     Private Sub infoPointsAlertSetTableChange_TableChanged(ByVal sender As Object, ByVal e As SqlNotificationEventArgs, ByVal sqlConn As SqlConnection) Handles PointsAlertSetTableChange.TableChanged
         Try
-            Dim mmlAlertSetList As List(Of ClassMoveAlertProperty) = mapxManager.CmdGetPointAlertSetTmpOld(sqlConn)
+            Dim mmlAlertSetList As List(Of ClassZoneAlertSet) = mapxManager.CmdGetPointAlertSetTmpOld(sqlConn)
             RaiseEvent PointsAlertSetTableChanged(sender, e, mmlAlertSetList)
 
             Dim i As Integer = mapxManager.DeletePointAlertSetTmp(sqlConn)
@@ -247,7 +247,7 @@ Public Class ClassMonitorTableChange
     End Sub
     Private Sub roadAlertSetTableChange_TableChanged(ByVal sender As Object, ByVal e As SqlNotificationEventArgs, ByVal sqlConn As SqlConnection) Handles roadAlertSetTableChange.TableChanged
         Try
-            Dim roadAlertSetList As List(Of ClassMoveAlertProperty) = mapxManager.GetRoadAlertSetTmpListOld(sqlConn)
+            Dim roadAlertSetList As List(Of ClassZoneAlertSet) = mapxManager.GetRoadAlertSetTmpListOld(sqlConn)
             RaiseEvent roadAlertSetTableChanged(sender, e, roadAlertSetList)
 
             Dim i As Integer = mapxManager.DeleteRoadAlertSetTmp(sqlConn)
@@ -281,7 +281,7 @@ Public Class ClassMonitorTableChange
     Private Sub zoneAlertSetTableChange_TableChanged(ByVal sender As Object, ByVal e As SqlNotificationEventArgs, ByVal sqlConn As SqlConnection) Handles zoneAlertSetTableChange.TableChanged
 
         Try
-            Dim zoneAlertSetList As List(Of ClassMoveAlertProperty) = mapxManager.GetZoneAlertSetListTmpOld(sqlConn)
+            Dim zoneAlertSetList As List(Of ClassZoneAlertSet) = mapxManager.GetZoneAlertSetListTmpOld(sqlConn)
             RaiseEvent zoneAlertSetTableChanged(sender, e, zoneAlertSetList)
 
 

@@ -111,7 +111,7 @@ createDate ='{4}', memo ='{5}',dstCentersnStr='{6}',dstUserNameStr='{7}'  where 
     ''' <param name="sn"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function UpdateByColumn(sqlCon As System.Data.IDbConnection, colName As String, colVal As String, sn As Integer) As Integer Implements NetLibrary.InterfaceSqlCommonNew(Of ClassRunningRoadCache).UpdateByColumn
+    Public Function UpdateByColumn(sqlCon As System.Data.IDbConnection, colName As String, colVal As String, sn As Integer) As Integer
         Try
             Dim commandTxt As String = String.Format("UPDATE  RunningRoadCache SET [{0}] ='{1}'  where sn={2}", colName.Replace("]", "]]"), Trim(colVal).Replace("'", "''"), sn)
             Dim cnt As Integer = NetLibrary.SqlExecuteNonQuery(sqlCon, commandTxt)

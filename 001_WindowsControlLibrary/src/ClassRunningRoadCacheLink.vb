@@ -100,7 +100,7 @@ SET         cacheSn ={0}, receiver ={1}, subCacheSn ={2}  where sn={3}", tmpCach
     ''' <param name="sn"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function UpdateByColumn(sqlCon As System.Data.IDbConnection, colName As String, colVal As String, sn As Integer) As Integer Implements NetLibrary.InterfaceSqlCommonNew(Of ClassRunningRoadCacheLink).UpdateByColumn
+    Public Function UpdateByColumn(sqlCon As System.Data.IDbConnection, colName As String, colVal As String, sn As Integer) As Integer
         Try
             ' Doubling "]" keeps colName a single bracketed identifier, and doubling "'" keeps the
             ' value inside one string literal. The value is trimmed and always sent as text, so

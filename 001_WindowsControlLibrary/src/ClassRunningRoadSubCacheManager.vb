@@ -18,7 +18,7 @@ Partial Public Class ClassRunningRoadSubCacheManager
     End Function
 
 
-    Public Function GetClassFromReader(r As System.Data.IDataReader) As ClassRunningRoadSubCache Implements NetLibrary.InterfaceSqlCommon(Of ClassRunningRoadSubCache).GetClassFromReader
+    Public Function GetClassFromReader(r As System.Data.IDataReader) As ClassRunningRoadSubCache Implements NetLibrary.InterfaceSqlCommonNew(Of ClassRunningRoadSubCache).GetClassFromReader
         Return NetLibrary.ModuleSql.GetClassFromDataReader(Of ClassRunningRoadSubCache)(r, "ClassRunningRoadSubCacheManager_ GetClassFromReader")
     End Function
 
@@ -26,7 +26,7 @@ Partial Public Class ClassRunningRoadSubCacheManager
     ''' Returns -1 when an exception was caught and logged. Otherwise it returns the result of
     ''' SqlExecuteNonQuery.
     ''' </summary>
-    Public Function Insert(sqlCon As IDbConnection, t As ClassRunningRoadSubCache) As Integer Implements NetLibrary.InterfaceSqlCommon(Of ClassRunningRoadSubCache).Insert
+    Public Function Insert(sqlCon As IDbConnection, t As ClassRunningRoadSubCache) As Integer Implements NetLibrary.InterfaceSqlCommonNew(Of ClassRunningRoadSubCache).Insert
         Try
             Dim obj As ClassRunningRoadSubCache = t
             Dim status As Integer = obj.reviewStatus
@@ -61,7 +61,7 @@ reviewStatus ={6},num={7},reviewPerson='{8}'  where sn={9}", Replace(Trim(obj.cr
         Return (-1)
     End Function
 
-    Public Function UpdateByColumn(sqlCon As IDbConnection, colName As String, colVal As String, sn As Integer) As Integer Implements NetLibrary.InterfaceSqlCommonNew(Of ClassRunningRoadSubCache).UpdateByColumn
+    Public Function UpdateByColumn(sqlCon As IDbConnection, colName As String, colVal As String, sn As Integer) As Integer
         Try
             Dim sqlstr As String = String.Format("UPDATE  RunningRoadSubCache SET {0} =@colVal  where sn=@sn", QuoteColumnName(colName))
             Return ExecuteColumnUpdate(sqlCon, sqlstr, Trim(colVal), sn)

@@ -554,7 +554,7 @@ Public Class ClassTaxiDriverAckInfoManager
         End Try
         Return Nothing
     End Function
-    Public Function GetListByAckVnos(ByVal dbStr As String, ByVal vnoList As String, ByVal startTime As Date, ByVal endTime As Date, ByVal payStatus As CommonDll.EnumPayStatus) As List(Of ClassTaxiDriverAckInfo)
+    Public Function GetListByAckVnos(ByVal dbStr As String, ByVal vnoList As String, ByVal startTime As Date, ByVal endTime As Date, ByVal payStatus As EnumPayStatus) As List(Of ClassTaxiDriverAckInfo)
         Try
             Using sqlCon As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
                 sqlCon.Open()
@@ -565,7 +565,7 @@ Public Class ClassTaxiDriverAckInfoManager
         End Try
         Return Nothing
     End Function
-    Public Function GetListByAckVnos(ByVal sqlCon As IDbConnection, ByVal vnoList As String, ByVal startTime As Date, ByVal endTime As Date, ByVal payStatus As CommonDll.EnumPayStatus) As List(Of ClassTaxiDriverAckInfo)
+    Public Function GetListByAckVnos(ByVal sqlCon As IDbConnection, ByVal vnoList As String, ByVal startTime As Date, ByVal endTime As Date, ByVal payStatus As EnumPayStatus) As List(Of ClassTaxiDriverAckInfo)
         Try
             ' The reply's createDate must equal the fee record's oprDate exactly. The two DATEDIFF
             ' checks then hold the call message to that same clock minute, as in
@@ -598,7 +598,7 @@ Public Class ClassTaxiDriverAckInfoManager
         End Try
         Return Nothing
     End Function
-    Public Function GetReportByVnosPayStatus(ByVal dbStr As String, ByVal vnoListStr As String, ByVal startTime As Date, ByVal endTime As Date, ByVal payStatus As CommonDll.EnumPayStatus) As List(Of ClassTaxiDriverAckInfoReport)
+    Public Function GetReportByVnosPayStatus(ByVal dbStr As String, ByVal vnoListStr As String, ByVal startTime As Date, ByVal endTime As Date, ByVal payStatus As EnumPayStatus) As List(Of ClassTaxiDriverAckInfoReport)
         Try
             Using sqlCon As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
                 sqlCon.Open()
@@ -609,7 +609,7 @@ Public Class ClassTaxiDriverAckInfoManager
         End Try
         Return Nothing
     End Function
-    Public Function GetReportByVnosPayStatus(ByVal sqlCon As IDbConnection, ByVal vnoListStr As String, ByVal startTime As Date, ByVal endTime As Date, ByVal payStatus As CommonDll.EnumPayStatus) As List(Of ClassTaxiDriverAckInfoReport)
+    Public Function GetReportByVnosPayStatus(ByVal sqlCon As IDbConnection, ByVal vnoListStr As String, ByVal startTime As Date, ByVal endTime As Date, ByVal payStatus As EnumPayStatus) As List(Of ClassTaxiDriverAckInfoReport)
         Try
             ' payStatus already filters rows in SQL, so every sub-report below sees only those
             ' rows. Example: with 已结款, notPay, tradeReviewed and tradeReviewing come out empty,
@@ -653,7 +653,7 @@ Public Class ClassTaxiDriverAckInfoManager
         End Try
         Return Nothing
     End Function
-    Private Function GetAckinfoReportSub(ByVal ackInfoListByVno As List(Of ClassTaxiDriverAckInfo), ByVal payStatus As CommonDll.EnumPayStatus) As ClassTaxiDriverAckInfoReportSub
+    Private Function GetAckinfoReportSub(ByVal ackInfoListByVno As List(Of ClassTaxiDriverAckInfo), ByVal payStatus As EnumPayStatus) As ClassTaxiDriverAckInfoReportSub
 
         Dim r As New ClassTaxiDriverAckInfoReportSub
         ' 所有状态 keeps the caller's list instance itself rather than a filtered copy.

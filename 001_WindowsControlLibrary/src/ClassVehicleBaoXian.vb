@@ -204,8 +204,7 @@ jdcPhoto ='{8}', jqxPhoto ='{9}', createDate ='{10}' where sn={11}",
     ''' A closing bracket in colName is doubled so the name stays one bracketed identifier. Any
     ''' exception is logged and -1 is returned instead.
     ''' </summary>
-    Public Function UpdateByColumn(sqlCon As System.Data.IDbConnection, colName As String, colVal As String, sn As Integer) As Integer _
-        Implements InterfaceSqlCommonNew(Of ClassVehicleBaoXian).UpdateByColumn
+    Public Function UpdateByColumn(sqlCon As System.Data.IDbConnection, colName As String, colVal As String, sn As Integer) As Integer
         Try
             Dim cmdTxt = String.Format("UPDATE  vehicleBaoXian SET [{0}] ='{1}'  where sn={2}", Replace(colName, "]", "]]"), Replace(Trim(colVal), "'", "''"),
                                        sn)

@@ -17,14 +17,14 @@ Partial Public Class runningRoadSubCacheReviewLogManager
         Return NetLibrary.ModuleSql.GetClassFromDataReader(Of runningRoadSubCacheReviewLog)(sqlConn, cmdTxt, tag)
     End Function
 
-    Public Function GetClassFromReader(r As System.Data.IDataReader) As runningRoadSubCacheReviewLog Implements NetLibrary.InterfaceSqlCommon(Of runningRoadSubCacheReviewLog).GetClassFromReader
+    Public Function GetClassFromReader(r As System.Data.IDataReader) As runningRoadSubCacheReviewLog Implements NetLibrary.InterfaceSqlCommonNew(Of runningRoadSubCacheReviewLog).GetClassFromReader
         Return NetLibrary.ModuleSql.GetClassFromDataReader(Of runningRoadSubCacheReviewLog)(r, "runningRoadSubCacheReviewLogManager_ GetClassFromReader")
     End Function
 
     ''' <summary>
     ''' Returns -1 after logging when an exception is caught.
     ''' </summary>
-    Public Function Insert(sqlCon As IDbConnection, t As runningRoadSubCacheReviewLog) As Integer Implements NetLibrary.InterfaceSqlCommon(Of runningRoadSubCacheReviewLog).Insert
+    Public Function Insert(sqlCon As IDbConnection, t As runningRoadSubCacheReviewLog) As Integer Implements NetLibrary.InterfaceSqlCommonNew(Of runningRoadSubCacheReviewLog).Insert
         Try
             Dim obj As runningRoadSubCacheReviewLog = t
             Dim reviewStatus As Integer = obj.reviewStatus
@@ -40,7 +40,7 @@ VALUES   ({0},'{1}','{2}','{3}','{4}','{5}','{6}',{7})", obj.subCacheSn, Replace
         Return (-1)
     End Function
 
-    Public Function Update(sqlCon As IDbConnection, t As runningRoadSubCacheReviewLog) As Integer Implements NetLibrary.InterfaceSqlCommon(Of runningRoadSubCacheReviewLog).Update
+    Public Function Update(sqlCon As IDbConnection, t As runningRoadSubCacheReviewLog) As Integer Implements NetLibrary.InterfaceSqlCommonNew(Of runningRoadSubCacheReviewLog).Update
         Try
             Dim obj As runningRoadSubCacheReviewLog = t
             Dim reviewStatus As Integer = obj.reviewStatus
@@ -55,7 +55,7 @@ reviewDate ='{4}', reviewPerson ='{5}', suggestion ='{6}',reviewStatus={7}  wher
         End Try
         Return (-1)
     End Function
-    Public Function UpdateByColumn(sqlCon As IDbConnection, colName As String, colVal As String, sn As Integer) As Integer Implements NetLibrary.InterfaceSqlCommon(Of runningRoadSubCacheReviewLog).UpdateByColumn
+    Public Function UpdateByColumn(sqlCon As IDbConnection, colName As String, colVal As String, sn As Integer) As Integer
         Try
             Dim sqlstr As String = String.Format("UPDATE  runningRoadSubCacheReviewLog SET {0} =@colVal  where sn=@sn", QuoteColumnName(colName))
             Return ExecuteColumnUpdate(sqlCon, sqlstr, Trim(colVal), sn)
@@ -100,7 +100,7 @@ reviewDate ='{4}', reviewPerson ='{5}', suggestion ='{6}',reviewStatus={7}  wher
         End Try
     End Function
 
-    Public Function Delete(sqlCon As IDbConnection, t As runningRoadSubCacheReviewLog) As Integer Implements NetLibrary.InterfaceSqlCommon(Of runningRoadSubCacheReviewLog).Delete
+    Public Function Delete(sqlCon As IDbConnection, t As runningRoadSubCacheReviewLog) As Integer Implements NetLibrary.InterfaceSqlCommonNew(Of runningRoadSubCacheReviewLog).Delete
         Try
             Dim sqlstr As String = String.Format("delete from runningRoadSubCacheReviewLog where sn={0}", t.sn)
             Return NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, sqlstr)
@@ -113,7 +113,7 @@ reviewDate ='{4}', reviewPerson ='{5}', suggestion ='{6}',reviewStatus={7}  wher
     ''' <summary>
     ''' There is no Try block, so exceptions propagate to the caller instead of returning -1.
     ''' </summary>
-    Public Function DeleteByFlag(sqlCon As IDbConnection, sn As Integer) As Integer Implements NetLibrary.InterfaceSqlCommon(Of runningRoadSubCacheReviewLog).DeleteByFlag
+    Public Function DeleteByFlag(sqlCon As IDbConnection, sn As Integer) As Integer Implements NetLibrary.InterfaceSqlCommonNew(Of runningRoadSubCacheReviewLog).DeleteByFlag
         Dim sqlstr As String = String.Format("delete from runningRoadSubCacheReviewLog where sn={0}", sn)
         Return NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, sqlstr)
     End Function
@@ -122,7 +122,7 @@ reviewDate ='{4}', reviewPerson ='{5}', suggestion ='{6}',reviewStatus={7}  wher
     ''' Implements InterfaceSqlCommon by subCacheSn. The String overload below implements
     ''' InterfaceSqlCommonNew by reviewPerson.
     ''' </summary>
-    Public Function GetListByFlag(sqlCon As IDbConnection, subCacheSn As Integer) As List(Of runningRoadSubCacheReviewLog) Implements NetLibrary.InterfaceSqlCommon(Of runningRoadSubCacheReviewLog).GetListByFlag
+    Public Function GetListByFlag(sqlCon As IDbConnection, subCacheSn As Integer) As List(Of runningRoadSubCacheReviewLog) Implements NetLibrary.InterfaceSqlCommonNew(Of runningRoadSubCacheReviewLog).GetListByFlag
         Dim sqlstr As String = String.Format("select * from runningRoadSubCacheReviewLog where subCacheSn={0}", subCacheSn)
         Return NetLibrary.ModuleSql.GetListFromDataReader(Of runningRoadSubCacheReviewLog)(sqlCon, sqlstr, "runningRoadSubCacheReviewLogManager_ GetListBySubCacheSn")
     End Function

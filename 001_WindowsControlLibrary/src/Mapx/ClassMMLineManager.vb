@@ -16,9 +16,9 @@ Public Class ClassMMLineManager
     ''' Returns the zero-based index of the first entry with this PtSn. Returns -1 when none matches
     ''' or the list is empty. A Nothing list makes For Each throw.
     ''' </summary>
-    Public Function IsMaplistContainsPtsn(ByVal mapList As List(Of ClassMoveAlertProperty), ByVal ptsn As Integer) As Integer
+    Public Function IsMaplistContainsPtsn(ByVal mapList As List(Of ClassZoneAlertSet), ByVal ptsn As Integer) As Integer
         Dim i As Integer = 0
-        For Each m As ClassMoveAlertProperty In mapList
+        For Each m As ClassZoneAlertSet In mapList
             If m.PtSn = ptsn Then Return i
             i += 1
         Next
@@ -279,7 +279,7 @@ Public Class ClassMMLineManager
 
 #End Region
 #Region "zone警报设置OldByCsn"
-    Function InsertZoneAlertSetOld(ByVal dbStr As String, ByVal m As ClassMoveAlertProperty) As Integer
+    Function InsertZoneAlertSetOld(ByVal dbStr As String, ByVal m As ClassZoneAlertSet) As Integer
         Try
             Using sqlconn As New SqlConnection(dbStr)
                 sqlconn.Open()
@@ -295,7 +295,7 @@ Public Class ClassMMLineManager
     ''' Booleans concatenated into the text become 'True' or 'False', which SQL Server converts to
     ''' bit 1 or 0. PtSn is stored as zonesn.
     ''' </summary>
-    Function InsertZoneAlertSetOld(ByVal sqlConn As SqlConnection, ByVal m As ClassMoveAlertProperty) As Integer
+    Function InsertZoneAlertSetOld(ByVal sqlConn As SqlConnection, ByVal m As ClassZoneAlertSet) As Integer
         Try
             Dim cmdTxt As String = "INSERT INTO zoneAlertSet " & _
                 " (alertTime, zonesn, vsn , overspeed,zonein,zoneout,zonetimeoutalert,zonesort,shiguqu,staytime,isBusStation,alertToPhone)" & _
@@ -310,7 +310,7 @@ Public Class ClassMMLineManager
         Return -1
     End Function
 
-    Function UpdateZoneAlertSetOld(ByVal dbStr As String, ByVal m As ClassMoveAlertProperty) As Integer
+    Function UpdateZoneAlertSetOld(ByVal dbStr As String, ByVal m As ClassZoneAlertSet) As Integer
         Try
             Using sqlconn As New SqlConnection(dbStr)
                 sqlconn.Open()
@@ -326,7 +326,7 @@ Public Class ClassMMLineManager
     ''' The row is chosen by alertSn and vsn together, so a vehicle that does not match updates
     ''' nothing. The zone serial is never changed by an update.
     ''' </summary>
-    Function UpdateZoneAlertSetOld(ByVal sqlConn As SqlConnection, ByVal m As ClassMoveAlertProperty) As Integer
+    Function UpdateZoneAlertSetOld(ByVal sqlConn As SqlConnection, ByVal m As ClassZoneAlertSet) As Integer
         Try
             Dim cmdTxt As String = "UPDATE zoneAlertSet SET " & _
                 " alertTime = '" & SqlText(m.AlertTimeStr) & "', overspeed=" & m.OverSpeed & _
@@ -346,9 +346,9 @@ Public Class ClassMMLineManager
     ''' Trim throw, because DBNull does not convert to String. The catch then returns Nothing and
     ''' the list readers drop the row. Only staytime and IsBusStation go through the DbNull helpers.
     ''' </summary>
-    Function GetZoneMoveAlertPropertyFromReaderOld(ByVal r As SqlDataReader) As ClassMoveAlertProperty
+    Function GetZoneMoveAlertPropertyFromReaderOld(ByVal r As SqlDataReader) As ClassZoneAlertSet
         Try
-            Dim m As New ClassMoveAlertProperty
+            Dim m As New ClassZoneAlertSet
             With m
                 .Vsn = r.Item("Vsn")
                 .Type = EnumMapxObjectType.Region
@@ -374,7 +374,7 @@ Public Class ClassMMLineManager
         Return Nothing
     End Function
 
-    Function GetZoneAlertSetListByCentersnOld(ByVal dbStr As String, ByVal csn As Integer) As List(Of ClassMoveAlertProperty)
+    Function GetZoneAlertSetListByCentersnOld(ByVal dbStr As String, ByVal csn As Integer) As List(Of ClassZoneAlertSet)
         Try
             Using sqlconn As New SqlConnection(dbStr)
                 sqlconn.Open()
@@ -386,7 +386,7 @@ Public Class ClassMMLineManager
         End Try
         Return Nothing
     End Function
-    Function GetZoneAlertSetListByCentersnOld(ByVal myConn As SqlConnection, ByVal csn As Integer) As List(Of ClassMoveAlertProperty)
+    Function GetZoneAlertSetListByCentersnOld(ByVal myConn As SqlConnection, ByVal csn As Integer) As List(Of ClassZoneAlertSet)
         Try
             ' csn filters on the zone's centre; alert rows are tied to a centre only through the
             ' join.
@@ -400,7 +400,7 @@ Public Class ClassMMLineManager
         Return Nothing
     End Function
 
-    Function GetZoneAlertSetListByVsnOld(ByVal dbStr As String, ByVal vsn As Integer) As List(Of ClassMoveAlertProperty)
+    Function GetZoneAlertSetListByVsnOld(ByVal dbStr As String, ByVal vsn As Integer) As List(Of ClassZoneAlertSet)
         Try
             Using sqlconn As New SqlConnection(dbStr)
                 sqlconn.Open()
@@ -412,7 +412,7 @@ Public Class ClassMMLineManager
         End Try
         Return Nothing
     End Function
-    Function GetZoneAlertSetListByVsnOld(ByVal myConn As SqlConnection, ByVal vsn As Integer) As List(Of ClassMoveAlertProperty)
+    Function GetZoneAlertSetListByVsnOld(ByVal myConn As SqlConnection, ByVal vsn As Integer) As List(Of ClassZoneAlertSet)
         Try
             ' Returns the vehicle's zone alerts in every centre.
             Dim cmdtxt As String = "SELECT ZoneAlertSet.*, Zone.ZoneName, Zone.csn, Zone.ZoneSN " & _
@@ -426,7 +426,7 @@ Public Class ClassMMLineManager
         Return Nothing
     End Function
 
-    Function GetZoneAlertSetListByCentersnVsnOld(ByVal dbStr As String, ByVal csn As Integer, ByVal vsn As Integer) As List(Of ClassMoveAlertProperty)
+    Function GetZoneAlertSetListByCentersnVsnOld(ByVal dbStr As String, ByVal csn As Integer, ByVal vsn As Integer) As List(Of ClassZoneAlertSet)
         Try
             Using sqlconn As New SqlConnection(dbStr)
                 sqlconn.Open()
@@ -438,7 +438,7 @@ Public Class ClassMMLineManager
         End Try
         Return Nothing
     End Function
-    Function GetZoneAlertSetListByCentersnVsnOld(ByVal myConn As SqlConnection, ByVal csn As Integer, ByVal vsn As Integer) As List(Of ClassMoveAlertProperty)
+    Function GetZoneAlertSetListByCentersnVsnOld(ByVal myConn As SqlConnection, ByVal csn As Integer, ByVal vsn As Integer) As List(Of ClassZoneAlertSet)
         Try
             Dim cmdtxt As String = "SELECT ZoneAlertSet.*, Zone.ZoneName, Zone.csn, Zone.ZoneSN " & _
                 " FROM  Zone INNER JOIN  " & _
@@ -457,13 +457,13 @@ Public Class ClassMMLineManager
     ''' or on an exception, and an empty list when no row matched. A row the mapper fails on is
     ''' dropped without notice.
     ''' </summary>
-    Function GetZoneAlertSetListBasic(ByVal myConn As SqlConnection, ByVal cmdTxt As String, ByVal isContainsOprState As Boolean) As List(Of ClassMoveAlertProperty)
+    Function GetZoneAlertSetListBasic(ByVal myConn As SqlConnection, ByVal cmdTxt As String, ByVal isContainsOprState As Boolean) As List(Of ClassZoneAlertSet)
         Try
             Using r As SqlDataReader = ModuleSql.SqlGetReader(myConn, cmdTxt, "GetZoneAlertSetListBasic")
                 If r Is Nothing Then Return Nothing
-                Dim mList As New List(Of ClassMoveAlertProperty)
+                Dim mList As New List(Of ClassZoneAlertSet)
                 While r.Read
-                    Dim m As ClassMoveAlertProperty = GetZoneMoveAlertPropertyFromReaderOld(r)
+                    Dim m As ClassZoneAlertSet = GetZoneMoveAlertPropertyFromReaderOld(r)
                     If Not m Is Nothing Then
                         ' Pass True only for queries on a Tmp table. The base alert tables have no
                         ' oprState column, so r.Item throws here and the catch turns the whole
@@ -479,7 +479,7 @@ Public Class ClassMMLineManager
         End Try
         Return Nothing
     End Function
-    Function GetZoneAlertSetListTmpOld(ByVal dbStr As String) As List(Of ClassMoveAlertProperty)
+    Function GetZoneAlertSetListTmpOld(ByVal dbStr As String) As List(Of ClassZoneAlertSet)
         Try
             Using sqlconn As New SqlConnection(dbStr)
                 sqlconn.Open()
@@ -490,7 +490,7 @@ Public Class ClassMMLineManager
         End Try
         Return Nothing
     End Function
-    Function GetZoneAlertSetListTmpOld(ByVal myConn As SqlConnection) As List(Of ClassMoveAlertProperty)
+    Function GetZoneAlertSetListTmpOld(ByVal myConn As SqlConnection) As List(Of ClassZoneAlertSet)
         Try
             ' Staged rows from every centre are read. The inner join leaves out staged rows whose
             ' zone is no longer in Zone.
@@ -504,7 +504,7 @@ Public Class ClassMMLineManager
         Return Nothing
     End Function
 
-    Function CmdGetZoneAlertSetByVsnPtSnOld(ByVal dbStr As String, ByVal vsn As Integer, ByVal ptSn As Integer) As List(Of ClassMoveAlertProperty)
+    Function CmdGetZoneAlertSetByVsnPtSnOld(ByVal dbStr As String, ByVal vsn As Integer, ByVal ptSn As Integer) As List(Of ClassZoneAlertSet)
         Try
             Using sqlconn As New SqlConnection(dbStr)
                 sqlconn.Open()
@@ -515,14 +515,14 @@ Public Class ClassMMLineManager
         End Try
         Return Nothing
     End Function
-    Function CmdGetZoneAlertSetByVsnPtSnOld(ByVal sqlConn As SqlConnection, ByVal vsn As Integer, ByVal ptSn As Integer) As List(Of ClassMoveAlertProperty)
+    Function CmdGetZoneAlertSetByVsnPtSnOld(ByVal sqlConn As SqlConnection, ByVal vsn As Integer, ByVal ptSn As Integer) As List(Of ClassZoneAlertSet)
         Dim cmdtxt As String = "Select * FROM  zoneAlertSet WHERE  vsn = " & vsn & " AND zonesn = " & ptSn
         Return GetZoneAlertSetListBasic(sqlConn, cmdtxt, False)
     End Function
 
 #End Region
 #Region "路线警报设置OldByCsn"
-    Function InsertRoadAlertSetOld(ByVal dbStr As String, ByVal m As ClassMoveAlertProperty) As Integer
+    Function InsertRoadAlertSetOld(ByVal dbStr As String, ByVal m As ClassZoneAlertSet) As Integer
         Try
             Using sqlconn As New SqlConnection(dbStr)
                 sqlconn.Open()
@@ -540,7 +540,7 @@ Public Class ClassMMLineManager
     ''' TimeOutAlert, and ZoneStayTime becomes staytime. GetRoadMoveAlertPropertyFromReaderOld maps
     ''' them back the same way.
     ''' </summary>
-    Function InsertRoadAlertSetOld(ByVal sqlConn As SqlConnection, ByVal m As ClassMoveAlertProperty) As Integer
+    Function InsertRoadAlertSetOld(ByVal sqlConn As SqlConnection, ByVal m As ClassZoneAlertSet) As Integer
         Try
             Dim cmdTxt As String = "INSERT INTO roadAlertSet " & _
                 " (alertTime, alertDistance, roadsn, vsn , overspeed, TimeOutAlert ,staytime,alertToPhone)" & _
@@ -553,7 +553,7 @@ Public Class ClassMMLineManager
         Return -1
     End Function
 
-    Function UpdateRoadAlertSetOld(ByVal dbStr As String, ByVal m As ClassMoveAlertProperty) As Integer
+    Function UpdateRoadAlertSetOld(ByVal dbStr As String, ByVal m As ClassZoneAlertSet) As Integer
         Try
             Using sqlconn As New SqlConnection(dbStr)
                 sqlconn.Open()
@@ -568,7 +568,7 @@ Public Class ClassMMLineManager
     ''' <summary>
     ''' Keyed by alertSn and vsn together; roadsn is not changed.
     ''' </summary>
-    Function UpdateRoadAlertSetOld(ByVal sqlConn As SqlConnection, ByVal m As ClassMoveAlertProperty) As Integer
+    Function UpdateRoadAlertSetOld(ByVal sqlConn As SqlConnection, ByVal m As ClassZoneAlertSet) As Integer
         Try
             Dim cmdTxt As String = "UPDATE roadAlertSet SET" & _
                 " alertDistance = " & m.Distance & ", alertTime = '" & SqlText(m.AlertTimeStr) & "', overspeed=" & m.OverSpeed & ",TimeOutAlert=" & m.ZoneTimeOutAlert & _
@@ -584,7 +584,7 @@ Public Class ClassMMLineManager
 #End Region
 #Region "点警报"
 
-    Function InsertPointAlertSetOld(ByVal dbStr As String, ByVal m As ClassMoveAlertProperty) As Integer
+    Function InsertPointAlertSetOld(ByVal dbStr As String, ByVal m As ClassZoneAlertSet) As Integer
         Try
 
             Using sqlconn As New SqlConnection(dbStr)
@@ -601,7 +601,7 @@ Public Class ClassMMLineManager
     ''' Point alerts store PtSn as ptsn, ZoneTimeOutAlert as TimeOutAlert and ZoneStayTime as
     ''' staytime. Boolean flags go in as 'True' or 'False'.
     ''' </summary>
-    Function InsertPointAlertSetOld(ByVal sqlConn As SqlConnection, ByVal m As ClassMoveAlertProperty) As Integer
+    Function InsertPointAlertSetOld(ByVal sqlConn As SqlConnection, ByVal m As ClassZoneAlertSet) As Integer
         Try
             Dim cmdTxt As String = "INSERT INTO pointsAlertSet " & _
                 " (alertTime, alertDistance, ptsn, vsn , overspeed , TimeOutAlert ,  staytime, alertToPhone ,zoneIn , zoneOut ,ZoneSort ,ShiGuQu ,isBusStation)" & _
@@ -615,7 +615,7 @@ Public Class ClassMMLineManager
         Return -1
     End Function
 
-    Function UpdatePointAlertSetOld(ByVal dbStr As String, ByVal m As ClassMoveAlertProperty) As Integer
+    Function UpdatePointAlertSetOld(ByVal dbStr As String, ByVal m As ClassZoneAlertSet) As Integer
         Try
             Using sqlconn As New SqlConnection(dbStr)
                 sqlconn.Open()
@@ -630,7 +630,7 @@ Public Class ClassMMLineManager
     ''' <summary>
     ''' Keyed by alertSn and vsn together; ptsn is not changed.
     ''' </summary>
-    Function UpdatePointAlertSetOld(ByVal sqlConn As SqlConnection, ByVal m As ClassMoveAlertProperty) As Integer
+    Function UpdatePointAlertSetOld(ByVal sqlConn As SqlConnection, ByVal m As ClassZoneAlertSet) As Integer
         Try
             Dim cmdTxt As String = "UPDATE pointsAlertSet SET" & _
               " alertDistance = " & m.Distance & ", alertTime = '" & SqlText(m.AlertTimeStr) & "', overspeed =" & m.OverSpeed & ",TimeOutAlert=" & m.ZoneTimeOutAlert & _
@@ -650,9 +650,9 @@ Public Class ClassMMLineManager
     ''' Expects RoadName from a join with ROAD. A DBNull in RoadName or alertTime makes Trim throw,
     ''' and the row is dropped. timeoutalert and staytime go through isIntDbNull.
     ''' </summary>
-    Function GetRoadMoveAlertPropertyFromReaderOld(ByVal r As SqlDataReader) As ClassMoveAlertProperty
+    Function GetRoadMoveAlertPropertyFromReaderOld(ByVal r As SqlDataReader) As ClassZoneAlertSet
         Try
-            Dim m As New ClassMoveAlertProperty
+            Dim m As New ClassZoneAlertSet
             With m
                 .Vsn = r.Item("Vsn")
                 .Type = EnumMapxObjectType.Line
@@ -672,13 +672,13 @@ Public Class ClassMMLineManager
         End Try
         Return Nothing
     End Function
-    Function GetRoadAlertSetListBasic(ByVal myConn As SqlConnection, ByVal cmdTxt As String, ByVal isContainsOprState As Boolean) As List(Of ClassMoveAlertProperty)
+    Function GetRoadAlertSetListBasic(ByVal myConn As SqlConnection, ByVal cmdTxt As String, ByVal isContainsOprState As Boolean) As List(Of ClassZoneAlertSet)
         Try
             Using r As SqlDataReader = ModuleSql.SqlGetReader(myConn, cmdTxt, "GetRoadAlertSetListBasic")
                 If r Is Nothing Then Return Nothing
-                Dim mList As New List(Of ClassMoveAlertProperty)
+                Dim mList As New List(Of ClassZoneAlertSet)
                 While r.Read
-                    Dim m As ClassMoveAlertProperty = GetRoadMoveAlertPropertyFromReaderOld(r)
+                    Dim m As ClassZoneAlertSet = GetRoadMoveAlertPropertyFromReaderOld(r)
                     If Not m Is Nothing Then
                         If isContainsOprState Then m.OprState = r.Item("oprState")
                         mList.Add(m)
@@ -692,7 +692,7 @@ Public Class ClassMMLineManager
         Return Nothing
     End Function
 
-    Function GetRoadAlertSetListByCentersnVsnOld(ByVal dbStr As String, ByVal csn As Integer, ByVal vsn As Integer) As List(Of ClassMoveAlertProperty)
+    Function GetRoadAlertSetListByCentersnVsnOld(ByVal dbStr As String, ByVal csn As Integer, ByVal vsn As Integer) As List(Of ClassZoneAlertSet)
         Try
             Using sqlconn As New SqlConnection(dbStr)
                 sqlconn.Open()
@@ -703,7 +703,7 @@ Public Class ClassMMLineManager
         End Try
         Return Nothing
     End Function
-    Function GetRoadAlertSetListByCentersnVsnOld(ByVal myConn As SqlConnection, ByVal csn As Integer, ByVal vsn As Integer) As List(Of ClassMoveAlertProperty)
+    Function GetRoadAlertSetListByCentersnVsnOld(ByVal myConn As SqlConnection, ByVal csn As Integer, ByVal vsn As Integer) As List(Of ClassZoneAlertSet)
         Try
             ' csn filters on the road's centre through the join.
             Dim cmdtxt As String = "SELECT RoadAlertSet.* , ROAD.RoadName " & _
@@ -716,7 +716,7 @@ Public Class ClassMMLineManager
         Return Nothing
     End Function
 
-    Function GetRoadAlertSetListByCentersnOld(ByVal dbStr As String, ByVal csn As Integer) As List(Of ClassMoveAlertProperty)
+    Function GetRoadAlertSetListByCentersnOld(ByVal dbStr As String, ByVal csn As Integer) As List(Of ClassZoneAlertSet)
         Try
             Using sqlconn As New SqlConnection(dbStr)
                 sqlconn.Open()
@@ -728,7 +728,7 @@ Public Class ClassMMLineManager
         Return Nothing
     End Function
 
-    Function GetRoadAlertSetListByCentersnOld(ByVal myConn As SqlConnection, ByVal csn As Integer) As List(Of ClassMoveAlertProperty)
+    Function GetRoadAlertSetListByCentersnOld(ByVal myConn As SqlConnection, ByVal csn As Integer) As List(Of ClassZoneAlertSet)
         Try
             Dim cmdtxt As String = "SELECT RoadAlertSet.* , ROAD.RoadName " & _
                 " FROM ROAD INNER JOIN RoadAlertSet ON ROAD.RoadSn = RoadAlertSet.RoadSn WHERE " & _
@@ -740,7 +740,7 @@ Public Class ClassMMLineManager
         Return Nothing
     End Function
 
-    Function GetRoadAlertSetTmpListOld(ByVal dbStr As String) As List(Of ClassMoveAlertProperty)
+    Function GetRoadAlertSetTmpListOld(ByVal dbStr As String) As List(Of ClassZoneAlertSet)
         Try
             Using sqlconn As New SqlConnection(dbStr)
                 sqlconn.Open()
@@ -752,7 +752,7 @@ Public Class ClassMMLineManager
         Return Nothing
     End Function
 
-    Function GetRoadAlertSetTmpListOld(ByVal myConn As SqlConnection) As List(Of ClassMoveAlertProperty)
+    Function GetRoadAlertSetTmpListOld(ByVal myConn As SqlConnection) As List(Of ClassZoneAlertSet)
         Try
             ' Staged rows from every centre are read. The inner join leaves out staged rows whose
             ' road is no longer in ROAD.
@@ -765,7 +765,7 @@ Public Class ClassMMLineManager
         Return Nothing
     End Function
 
-    Function CmdGetRoadAlertSetByVsnPtSnOld(ByVal dbStr As String, ByVal vsn As Integer, ByVal ptSn As Integer) As List(Of ClassMoveAlertProperty)
+    Function CmdGetRoadAlertSetByVsnPtSnOld(ByVal dbStr As String, ByVal vsn As Integer, ByVal ptSn As Integer) As List(Of ClassZoneAlertSet)
         Try
             Using sqlconn As New SqlConnection(dbStr)
                 sqlconn.Open()
@@ -776,7 +776,7 @@ Public Class ClassMMLineManager
         End Try
         Return Nothing
     End Function
-    Function CmdGetRoadAlertSetByVsnPtSnOld(ByVal sqlConn As SqlConnection, ByVal vsn As Integer, ByVal ptSn As Integer) As List(Of ClassMoveAlertProperty)
+    Function CmdGetRoadAlertSetByVsnPtSnOld(ByVal sqlConn As SqlConnection, ByVal vsn As Integer, ByVal ptSn As Integer) As List(Of ClassZoneAlertSet)
         Dim cmdtxt As String = "Select * FROM  roadAlertSet WHERE  vsn = " & vsn & " AND roadsn = " & ptSn
         Return GetRoadAlertSetListBasic(sqlConn, cmdtxt, False)
     End Function
@@ -788,9 +788,9 @@ Public Class ClassMMLineManager
     ''' Expects ptName from a join with points. A DBNull in ptName or alertTime makes Trim throw,
     ''' and the row is dropped.
     ''' </summary>
-    Function GetPointMoveAlertPropertyFromReaderOld(ByVal r As SqlDataReader) As ClassMoveAlertProperty
+    Function GetPointMoveAlertPropertyFromReaderOld(ByVal r As SqlDataReader) As ClassZoneAlertSet
         Try
-            Dim m As New ClassMoveAlertProperty
+            Dim m As New ClassZoneAlertSet
             With m
                 .Vsn = r.Item("vsn")
                 .Type = EnumMapxObjectType.Point
@@ -815,7 +815,7 @@ Public Class ClassMMLineManager
         End Try
         Return Nothing
     End Function
-    Function GetPointAlertSetListByCentersnVsnOld(ByVal dbStr As String, ByVal csn As Integer, ByVal vsn As Integer) As List(Of ClassMoveAlertProperty)
+    Function GetPointAlertSetListByCentersnVsnOld(ByVal dbStr As String, ByVal csn As Integer, ByVal vsn As Integer) As List(Of ClassZoneAlertSet)
         Try
             Using sqlconn As New SqlConnection(dbStr)
                 sqlconn.Open()
@@ -826,7 +826,7 @@ Public Class ClassMMLineManager
         End Try
         Return Nothing
     End Function
-    Function GetPointAlertSetListByCentersnVsnOld(ByVal myConn As SqlConnection, ByVal csn As Integer, ByVal vsn As Integer) As List(Of ClassMoveAlertProperty)
+    Function GetPointAlertSetListByCentersnVsnOld(ByVal myConn As SqlConnection, ByVal csn As Integer, ByVal vsn As Integer) As List(Of ClassZoneAlertSet)
         Try
             ' csn filters on the point's centre through the join.
             Dim cmdtxt As String = "SELECT pointsAlertSet.*, points.ptName " & _
@@ -840,7 +840,7 @@ Public Class ClassMMLineManager
         Return Nothing
     End Function
 
-    Function GetPointAlertSetListByCentersnOld(ByVal dbStr As String, ByVal csn As Integer) As List(Of ClassMoveAlertProperty)
+    Function GetPointAlertSetListByCentersnOld(ByVal dbStr As String, ByVal csn As Integer) As List(Of ClassZoneAlertSet)
         Try
             Using sqlconn As New SqlConnection(dbStr)
                 sqlconn.Open()
@@ -852,7 +852,7 @@ Public Class ClassMMLineManager
         Return Nothing
     End Function
 
-    Function GetPointAlertSetListByCentersnOld(ByVal myConn As SqlConnection, ByVal csn As Integer) As List(Of ClassMoveAlertProperty)
+    Function GetPointAlertSetListByCentersnOld(ByVal myConn As SqlConnection, ByVal csn As Integer) As List(Of ClassZoneAlertSet)
         Try
             Dim cmdtxt As String = "SELECT pointsAlertSet.*, points.ptName " & _
                 " FROM  pointsAlertSet INNER JOIN " & _
@@ -864,13 +864,13 @@ Public Class ClassMMLineManager
         End Try
         Return Nothing
     End Function
-    Function GetPointAlertSetListBasic(ByVal myConn As SqlConnection, ByVal cmdTxt As String, ByVal isContainsOprState As Boolean) As List(Of ClassMoveAlertProperty)
+    Function GetPointAlertSetListBasic(ByVal myConn As SqlConnection, ByVal cmdTxt As String, ByVal isContainsOprState As Boolean) As List(Of ClassZoneAlertSet)
         Try
             Using r As SqlDataReader = ModuleSql.SqlGetReader(myConn, cmdTxt, "GetPointAlertSetListBasic")
                 If r Is Nothing Then Return Nothing
-                Dim mList As New List(Of ClassMoveAlertProperty)
+                Dim mList As New List(Of ClassZoneAlertSet)
                 While r.Read
-                    Dim m As ClassMoveAlertProperty = GetPointMoveAlertPropertyFromReaderOld(r)
+                    Dim m As ClassZoneAlertSet = GetPointMoveAlertPropertyFromReaderOld(r)
                     If Not m Is Nothing Then
                         If isContainsOprState Then m.OprState = r.Item("oprState")
                         mList.Add(m)
@@ -884,7 +884,7 @@ Public Class ClassMMLineManager
         Return Nothing
     End Function
 
-    Function CmdGetPointAlertSetByVsnPtSnOld(ByVal dbStr As String, ByVal vsn As Integer, ByVal ptSn As Integer) As List(Of ClassMoveAlertProperty)
+    Function CmdGetPointAlertSetByVsnPtSnOld(ByVal dbStr As String, ByVal vsn As Integer, ByVal ptSn As Integer) As List(Of ClassZoneAlertSet)
         Try
             Using sqlconn As New SqlConnection(dbStr)
                 sqlconn.Open()
@@ -895,11 +895,11 @@ Public Class ClassMMLineManager
         End Try
         Return Nothing
     End Function
-    Function CmdGetPointAlertSetByVsnPtSnOld(ByVal sqlConn As SqlConnection, ByVal vsn As Integer, ByVal ptSn As Integer) As List(Of ClassMoveAlertProperty)
+    Function CmdGetPointAlertSetByVsnPtSnOld(ByVal sqlConn As SqlConnection, ByVal vsn As Integer, ByVal ptSn As Integer) As List(Of ClassZoneAlertSet)
         Dim cmdtxt As String = "Select * FROM  pointsAlertSet WHERE  vsn = " & vsn & " AND ptsn = " & ptSn
         Return GetPointAlertSetListBasic(sqlConn, cmdtxt, False)
     End Function
-    Function CmdGetPointAlertSetTmpOld(ByVal dbStr As String) As List(Of ClassMoveAlertProperty)
+    Function CmdGetPointAlertSetTmpOld(ByVal dbStr As String) As List(Of ClassZoneAlertSet)
         Try
             Using sqlconn As New SqlConnection(dbStr)
                 sqlconn.Open()
@@ -910,7 +910,7 @@ Public Class ClassMMLineManager
         End Try
         Return Nothing
     End Function
-    Function CmdGetPointAlertSetTmpOld(ByVal sqlConn As SqlConnection) As List(Of ClassMoveAlertProperty)
+    Function CmdGetPointAlertSetTmpOld(ByVal sqlConn As SqlConnection) As List(Of ClassZoneAlertSet)
         ' Staged rows from every centre are read. The inner join leaves out staged rows whose
         ' point is no longer in points.
         Dim cmdtxt As String = "SELECT pointsAlertSetTmp.*, points.ptName " & _
@@ -1012,13 +1012,13 @@ Public Class ClassMMLineManager
     ''' Returns the first mappable alert of a zone with this name, in any centre, or Nothing. It is
     ''' used as an existence check before the zone alert delete.
     ''' </summary>
-    Function CmdGetZoneAlertSetByZoneName(ByVal myConn As SqlConnection, ByVal zoneName As String) As ClassMoveAlertProperty
+    Function CmdGetZoneAlertSetByZoneName(ByVal myConn As SqlConnection, ByVal zoneName As String) As ClassZoneAlertSet
         Try
             Dim cmdTxt As String = "select * from zoneAlertSet " & _
                 " INNER JOIN  zone ON zone.zoneSn = zoneAlertSet.zoneSn WHERE     zone.zoneName =  '" & SqlText(zoneName) & "'"
             Using r As SqlDataReader = ModuleSql.SqlGetReader(myConn, cmdTxt, "")
                 While r.Read
-                    Dim m As ClassMoveAlertProperty = GetZoneMoveAlertPropertyFromReaderOld(r)
+                    Dim m As ClassZoneAlertSet = GetZoneMoveAlertPropertyFromReaderOld(r)
                     If Not m Is Nothing Then Return m
                 End While
             End Using
@@ -1039,7 +1039,7 @@ Public Class ClassMMLineManager
             Dim cmdTxt As String = String.Empty
             ' This lookup matches the name in every centre, while the delete below also filters by
             ' csn. When the lookup finds nothing, the alert delete is skipped.
-            Dim m As ClassMoveAlertProperty = CmdGetZoneAlertSetByZoneName(myconn, zoneName)
+            Dim m As ClassZoneAlertSet = CmdGetZoneAlertSetByZoneName(myconn, zoneName)
             If Not m Is Nothing Then
                 cmdTxt = "DELETE zoneAlertSet FROM zoneAlertSet" & _
                                " INNER JOIN  zone ON zone.zoneSn = zoneAlertSet.zoneSn" & _
