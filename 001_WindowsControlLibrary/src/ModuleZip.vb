@@ -4,7 +4,7 @@ Imports System.Text
 
 ''' <summary>
 ''' There are two incompatible layouts. The Ns functions write raw Deflate behind a 4-byte length
-''' from ModulePacket. Zip and UnZip write GZip behind a BitConverter length. Each output must go
+''' from CommonDll.ModulePublic. Zip and UnZip write GZip behind a BitConverter length. Each output must go
 ''' back through its own partner.
 ''' </summary>
 Public Module ModuleZip
@@ -33,7 +33,7 @@ Public Module ModuleZip
                     Buffer.BlockCopy(gzBuffer, 0, outData, 4, gzBuffer.Length)
                     ' The prefix is the uncompressed byte count, not the character count. The
                     ' reader sizes its output buffer from it.
-                    Buffer.BlockCopy(ModulePacket.ConvertInt32ToArray((CType(inBuffer.Length, UInt32))), 0, outData, 0, 4)
+                    Buffer.BlockCopy(CommonDll.ModulePublic.ConvertInt32ToArray((CType(inBuffer.Length, UInt32))), 0, outData, 0, 4)
                     Return Convert.ToBase64String(outData, b64o)
                 End Using
             End If
@@ -60,7 +60,7 @@ Public Module ModuleZip
                     memory.Read(gzBuffer, 0, gzBuffer.Length)
                     Dim outData(gzBuffer.Length + 4 - 1) As Byte
                     Buffer.BlockCopy(gzBuffer, 0, outData, 4, gzBuffer.Length)
-                    Buffer.BlockCopy(ModulePacket.ConvertInt32ToArray((CType(inBuffer.Length, UInt32))), 0, outData, 0, 4)
+                    Buffer.BlockCopy(CommonDll.ModulePublic.ConvertInt32ToArray((CType(inBuffer.Length, UInt32))), 0, outData, 0, 4)
                     Return Convert.ToBase64String(outData, b64o)
                 End Using
             End If
@@ -80,7 +80,7 @@ Public Module ModuleZip
                 Dim gzBuffer As Byte() = Convert.FromBase64String(s)
                 Using memory As New MemoryStream
                     ' Must use the same byte order that ConvertInt32ToArray wrote in ZipNs.
-                    Dim msgLength As Int32 = ModulePacket.GetInt32FromByteArray(gzBuffer, 0)
+                    Dim msgLength As Int32 = CommonDll.ModulePublic.GetInt32FromByteArray(gzBuffer, 0)
                     memory.Write(gzBuffer, 4, gzBuffer.Length - 4)
                     memory.Position = 0
                     ' Sized from the prefix, so a prefix of 0 yields an empty array and an empty
@@ -107,7 +107,7 @@ Public Module ModuleZip
             If Not String.IsNullOrEmpty(s) Then
                 Dim gzBuffer As Byte() = Convert.FromBase64String(s)
                 Using memory As New MemoryStream
-                    Dim msgLength As Int32 = ModulePacket.GetInt32FromByteArray(gzBuffer, 0)
+                    Dim msgLength As Int32 = CommonDll.ModulePublic.GetInt32FromByteArray(gzBuffer, 0)
                     memory.Write(gzBuffer, 4, gzBuffer.Length - 4)
                     memory.Position = 0
                     Dim buffer As Byte() = New Byte(msgLength - 1) {}

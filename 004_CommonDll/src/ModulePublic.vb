@@ -204,4 +204,42 @@ Public Module ModulePublic
         End If
     End Function
 
+    ''' <summary>
+    ''' True only for a dotted IPv4 address of four numbers 0 to 255, such as "127.0.0.1"; a host
+    ''' name gives False.
+    ''' </summary>
+    Public Function IsValideAddr(ip As String) As Boolean
+        If ip Is Nothing Then Return False
+        Dim parts As String() = ip.Trim.Split("."c)
+        If parts.Length <> 4 Then Return False
+        For Each p As String In parts
+            Dim n As Integer
+            If p.Length = 0 OrElse Not p.All(AddressOf Char.IsDigit) OrElse Not Integer.TryParse(p, n) OrElse n > 255 Then Return False
+        Next
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' The first IPv4 address that DNS gives for hostName; on failure it logs and returns "".
+    ''' </summary>
+    Public Function GetHostIPaddr(hostName As String) As String
+        Try
+            For Each addr As Net.IPAddress In Net.Dns.GetHostAddresses(hostName)
+                If addr.AddressFamily = Net.Sockets.AddressFamily.InterNetwork Then Return addr.ToString
+            Next
+        Catch ex As Exception
+            ClassMyLog.WriteException(ex, "GetHostIPaddr " & hostName)
+        End Try
+        Return ""
+    End Function
+
+    ''' <summary>
+    ''' MD5 of the UTF-8 text as 32 lowercase hex characters.
+    ''' </summary>
+    Public Function MD5_Calc(s As String) As String
+        Using md5 = Security.Cryptography.MD5.Create()
+            Return BitConverter.ToString(md5.ComputeHash(Text.Encoding.UTF8.GetBytes(s))).Replace("-", "").ToLower
+        End Using
+    End Function
+
 End Module

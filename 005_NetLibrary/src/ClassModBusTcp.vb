@@ -518,6 +518,7 @@ Public Module ArrayExtensions
     ''' Returns a copy of one row of a 2-D array. A rowIndex outside the first dimension throws
     ''' IndexOutOfRangeException.
     ''' </summary>
+    <Runtime.CompilerServices.Extension()>
     Public Function GetRow(Of T)(ByVal source As T(,), ByVal rowIndex As Integer) As T()
         Return Enumerable.Range(0, source.GetUpperBound(1) + 1).[Select](Function(i As Integer) source(rowIndex, i)).ToArray()
     End Function '获取指定行

@@ -37,7 +37,7 @@ Public Class ClassMqttInterfaceManager
         Try
             Using sqlConn As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
                 sqlConn.Open()
-                Dim objs = GetListAll(sqlConn)
+                Dim objs = GetListAll(sqlConn, "")
                 If objs IsNot Nothing Then
                     For Each item In objs
                         item.interfaceUrl = item.interfaceUrl.ToLower
@@ -62,7 +62,7 @@ Public Class ClassMqttInterfaceManager
     Public Function GetListFromReader(ByVal sqlConn As IDbConnection, ByVal cmdTxt As String, ByVal tag As String) As List(Of ClassMqttInterface) Implements InterfaceSqlCommonNew(Of ClassMqttInterface).GetListFromReader
         Return ModuleSql.GetListFromDataReader(Of ClassMqttInterface)(sqlConn, cmdTxt, tag)
     End Function
-    Public Function GetClassFromReader(ByVal sqlConn As IDbConnection, ByVal cmdTxt As String, ByVal tag As String) As ClassMqttInterface Implements InterfaceSqlCommonNew(Of ClassMqttInterface).GetClassFromReader
+    Public Overloads Function GetClassFromReader(ByVal sqlConn As IDbConnection, ByVal cmdTxt As String, ByVal tag As String) As ClassMqttInterface Implements InterfaceSqlCommonNew(Of ClassMqttInterface).GetClassFromReader
         Return ModuleSql.GetClassFromDataReader(Of ClassMqttInterface)(sqlConn, cmdTxt, tag)
     End Function
     Public Overloads Function GetClassFromReader(ByVal r As IDataReader) As ClassMqttInterface Implements InterfaceSqlCommonNew(Of ClassMqttInterface).GetClassFromReader
@@ -118,7 +118,7 @@ SET         name ='{0}', interfaceUrl ='{1}', maker ='{2}', createDate ='{3}', t
         Return Nothing
     End Function
 
-    Public Function GetListAll(ByVal sqlCon As IDbConnection, Optional ByVal name As String = "") As List(Of ClassMqttInterface) Implements InterfaceSqlCommonNew(Of ClassMqttInterface).GetListByFlag
+    Public Function GetListAll(ByVal sqlCon As IDbConnection, ByVal name As String) As List(Of ClassMqttInterface) Implements InterfaceSqlCommonNew(Of ClassMqttInterface).GetListByFlag
         Dim cmdTxt = String.Format("select * from  MqttInterface ", "")
         Return ModuleSql.GetListFromDataReader(Of ClassMqttInterface)(sqlCon, cmdTxt, "ClassMqttInterfaceManager_ GetListAll")
     End Function

@@ -38,7 +38,7 @@ Public Class ClassMqttServiceUserManager
             _dbStr = dbStr
             Using sqlConn As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
                 sqlConn.Open()
-                Dim objs = GetListAll(sqlConn)
+                Dim objs = GetListAll(sqlConn, "")
                 If objs IsNot Nothing Then
                     For Each item In objs
                         userHashManager.Add(item.userName, item, 0)
@@ -61,7 +61,7 @@ Public Class ClassMqttServiceUserManager
     Public Function GetListFromReader(ByVal sqlConn As IDbConnection, ByVal cmdTxt As String, ByVal tag As String) As List(Of ClassMqttServiceUser) Implements InterfaceSqlCommonNew(Of ClassMqttServiceUser).GetListFromReader
         Return ModuleSql.GetListFromDataReader(Of ClassMqttServiceUser)(sqlConn, cmdTxt, tag)
     End Function
-    Public Function GetClassFromReader(ByVal sqlConn As IDbConnection, ByVal cmdTxt As String, ByVal tag As String) As ClassMqttServiceUser Implements InterfaceSqlCommonNew(Of ClassMqttServiceUser).GetClassFromReader
+    Public Overloads Function GetClassFromReader(ByVal sqlConn As IDbConnection, ByVal cmdTxt As String, ByVal tag As String) As ClassMqttServiceUser Implements InterfaceSqlCommonNew(Of ClassMqttServiceUser).GetClassFromReader
         Return ModuleSql.GetClassFromDataReader(Of ClassMqttServiceUser)(sqlConn, cmdTxt, tag)
     End Function
     Public Overloads Function GetClassFromReader(ByVal r As IDataReader) As ClassMqttServiceUser Implements InterfaceSqlCommonNew(Of ClassMqttServiceUser).GetClassFromReader
@@ -117,7 +117,7 @@ SET         name ='{0}', userName ='{1}', pwd ='{2}', createDate ='{3}', tag ='{
         Return Nothing
     End Function
 
-    Public Function GetListAll(ByVal sqlCon As IDbConnection, Optional ByVal name As String = "") As List(Of ClassMqttServiceUser) Implements InterfaceSqlCommonNew(Of ClassMqttServiceUser).GetListByFlag
+    Public Function GetListAll(ByVal sqlCon As IDbConnection, ByVal name As String) As List(Of ClassMqttServiceUser) Implements InterfaceSqlCommonNew(Of ClassMqttServiceUser).GetListByFlag
         Dim cmdTxt = String.Format("select * from  MqttServiceUser", "")
         Return ModuleSql.GetListFromDataReader(Of ClassMqttServiceUser)(sqlCon, cmdTxt, "ClassMqttServiceUserManager_ GetListAll")
     End Function

@@ -2,7 +2,7 @@ Imports System.Net.Sockets
 Imports System.ServiceProcess
 Imports System.Threading
 Imports CommonDll
-Imports NetLibrary.ModulePublic
+Imports CommonDll.ModulePublic
 
 ''' <summary>
 ''' Asynchronous TCP client. It reads into an 8192-byte buffer and reports data, send

@@ -40,7 +40,7 @@ Public Module ModuleBCD
             If s.Length > length Then
                 s = Right(s, length)
             End If
-            s = StrDup(length - s.Length, "0") & s
+            s = Microsoft.VisualBasic.StrDup(length - s.Length, "0") & s
             For i As Integer = 0 To length - 1
                 ' CByte accepts only a decimal digit here. Any other character throws, and the
                 ' bytes not yet filled stay 0 in the returned array.
@@ -86,7 +86,7 @@ Public Module ModuleBCD
             Return Strings.Left(str, length)
         End If
 
-        Return StrDup(length - str.Length, "0") & str
+        Return Microsoft.VisualBasic.StrDup(length - str.Length, "0") & str
     End Function
 
 
@@ -101,7 +101,7 @@ Public Module ModuleBCD
             If s.Length > length Then
                 s = Right(s, length)
             End If
-            s = s & StrDup(length - s.Length, "F")
+            s = s & Microsoft.VisualBasic.StrDup(length - s.Length, "F")
             For i As Integer = 0 To length - 1
                 Dim num As Byte = Convert.ToByte(Mid(s, i + 1, 1), 16)
                 If i Mod 2 <> 0 Then
@@ -128,7 +128,7 @@ Public Module ModuleBCD
             If s.Length > length Then
                 s = Right(s, length)
             End If
-            s = s & StrDup(length - s.Length, "0")
+            s = s & Microsoft.VisualBasic.StrDup(length - s.Length, "0")
             For i As Integer = 0 To length - 1
                 Dim num As Byte = CByte(Mid(s, i + 1, 1))
                 If i Mod 2 <> 0 Then
@@ -154,7 +154,7 @@ Public Module ModuleBCD
             If s.Length > length Then
                 s = Right(s, length)
             End If
-            s = StrDup(length - s.Length, "0") & s
+            s = Microsoft.VisualBasic.StrDup(length - s.Length, "0") & s
             For i As Integer = 0 To length - 1
                 Dim num As Byte = CByte(Mid(s, i + 1, 1))
                 If i Mod 2 <> 0 Then
@@ -182,7 +182,7 @@ Public Module ModuleBCD
             If s.Length > length Then
                 s = Right(s, length)
             End If
-            s = StrDup(length - s.Length, "0") & s
+            s = Microsoft.VisualBasic.StrDup(length - s.Length, "0") & s
             For i As Integer = 0 To length - 1
                 Dim num As Byte = Convert.ToByte(Mid(s, i + 1, 1), 16)
                 If i Mod 2 <> 0 Then

@@ -453,7 +453,7 @@ Public Module ModuleDate
         Array.Copy(bcd, index, arrBcd, 0, arrBcd.Length)
         Dim s As String = BitConverter.ToString(arrBcd)
         s = s.Replace("-", "")
-        s = StrDup(length * 2 - s.Length, "0") & s
+        s = Microsoft.VisualBasic.StrDup(length * 2 - s.Length, "0") & s
         Return s
     End Function
 

@@ -59,7 +59,7 @@ Public Class FormDebug
         If srcHex.Length = 0 Then Exit Sub
         Dim srcBytes() As Byte
         With RichTextBoxRec
-            srcBytes = ModulePacket.ConvertHexStringToArray1(srcHex)
+            srcBytes = NetLibrary.ModuleHex.ConvertHexStringToArray1(srcHex)
             ' Each line is the time, then the bytes as dashed hex, then the same bytes as
             ' default-code-page text, with no separator. Bytes 41 42 give "41-42AB".
             .AppendText(String.Format("{0}---{1}{2}{3}", Now.ToString("yyyy-MM-dd HH:mm:ss"), BitConverter.ToString(srcBytes), System.Text.Encoding.Default.GetString(srcBytes), Chr(13) + Chr(10)))

@@ -227,6 +227,12 @@ Replace(Trim(.checkContent), "'", "''"), Replace(Trim(.checkResult), "'", "''"),
         Dim SqlStr As String = String.Format("select *  from   materialCheckLog where sn={0}", sn)
         Return GetClassFromReader(sqlCon, SqlStr, String.Format("{0}_ GetClassBySn", tag))
     End Function
+    ''' <summary>
+    ''' A log has no text key; like the other managers without one, the String lookup finds nothing.
+    ''' </summary>
+    Public Function GetClassByFlag(sqlCon As IDbConnection, flag As String) As ClassMaterialCheckLog Implements InterfaceSqlCommonNew(Of ClassMaterialCheckLog).GetClassByFlag
+        Return Nothing
+    End Function
     Private Function GetClassByFlag(sqlCon As IDbConnection, sn As Integer) As ClassMaterialCheckLog Implements InterfaceSqlCommonNew(Of ClassMaterialCheckLog).GetClassByFlag
         Return GetClassBySn(sqlCon, sn)
     End Function
@@ -361,6 +367,12 @@ Replace(Trim(.materialId), "'", "''"), Replace(Trim(.materialName), "'", "''"), 
     Public Function GetClassBySn(sqlCon As IDbConnection, sn As Integer) As ClassMaterialLog
         Dim SqlStr As String = String.Format("select *  from   materialLog where sn={0}", sn)
         Return GetClassFromReader(sqlCon, SqlStr, String.Format("{0}_ GetClassBySn", tag))
+    End Function
+    ''' <summary>
+    ''' A log has no text key; like the other managers without one, the String lookup finds nothing.
+    ''' </summary>
+    Public Function GetClassByFlag(sqlCon As IDbConnection, flag As String) As ClassMaterialLog Implements InterfaceSqlCommonNew(Of ClassMaterialLog).GetClassByFlag
+        Return Nothing
     End Function
     Private Function GetClassByFlag(sqlCon As IDbConnection, sn As Integer) As ClassMaterialLog Implements InterfaceSqlCommonNew(Of ClassMaterialLog).GetClassByFlag
         Return GetClassBySn(sqlCon, sn)

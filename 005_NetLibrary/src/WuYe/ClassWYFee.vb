@@ -258,6 +258,10 @@ EndHere:
         Return allList
     End Function
 
+    Public Function GetClassByFlag(sqlCon As IDbConnection, flag As String) As ClassWyFee Implements InterfaceSqlCommonNew(Of ClassWyFee).GetClassByFlag
+        Return Nothing
+    End Function
+
     Public Function GetClassByID(sqlCon As IDbConnection, id As Integer) As ClassWyFee Implements InterfaceSqlCommonNew(Of ClassWyFee).GetClassByFlag
         Dim cmdFetchOne = String.Format("select  * from wy_fee where id={0}", id)
         Dim cls As ClassWyFee = GetClassFromReader(sqlCon, cmdFetchOne, String.Format("{0} GetClassByID", tag))
