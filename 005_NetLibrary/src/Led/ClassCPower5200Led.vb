@@ -45,8 +45,10 @@ Public Class ClassCPower5200Led
             index += 2
             ' Returns without raising any event when the input is shorter than len + 6 bytes.
             If recBytes.Length < len + 4 + 2 Then Exit Sub
-            Dim buf(len - 1) As Byte
-            Array.Copy(recBytes, index, buf, 0, buf.Length)
+            ' A spare byte on each side stands where the serial flags are, which BatchEntirePacket
+            ' drops before parsing.
+            Dim buf(len + 1) As Byte
+            Array.Copy(recBytes, index, buf, 1, len)
             ' No unescaping here, matching the sender, which does not escape network packets.
             BatchEntirePacket(buf, EnumLedDataSrcType.网络, ledCard, itcp)
         Catch ex As Exception
