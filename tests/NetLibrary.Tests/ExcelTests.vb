@@ -1,0 +1,66 @@
+Imports ClosedXML.Excel
+Imports NetLibrary
+Imports NetLibrary.WuYe
+
+''' <summary>
+''' Excel export with ClosedXML: ModuleExcel's DataTable export and ClassExcelHelper's list export,
+''' read back by ClassExcelHelper's import.
+''' </summary>
+Public Class ExcelTests
+    Implements IDisposable
+
+    Private ReadOnly dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "excel-" & Guid.NewGuid.ToString("N"))
+
+    Public Sub New()
+        IO.Directory.CreateDirectory(dir)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        IO.Directory.Delete(dir, True)
+    End Sub
+
+    <Fact>
+    Public Sub DataTableGoesUnderAMergedTitle()
+        Dim dt As New DataTable
+        dt.Columns.Add("车牌", GetType(String))
+        dt.Columns.Add("里程", GetType(Double))
+        dt.Rows.Add("粤B12345", 12.5)
+        dt.Rows.Add("粤B54321", 3.0)
+        Dim file As String = IO.Path.Combine(dir, "report.xlsx")
+        Dim err As String = ""
+        ModuleExcel.ExportDataTableToExcel(dt, "里程统计", "日报", file, 16, 11, "宋体", False, err)
+        Assert.Equal("", err)
+        Using book As New XLWorkbook(file)
+            Dim sheet = book.Worksheet(1)
+            Assert.EndsWith("日报", sheet.Name)
+            Assert.Equal("里程统计", sheet.Cell(1, 1).GetString())
+            Assert.True(sheet.Cell(1, 2).IsMerged())
+            Assert.Equal("车牌", sheet.Cell(2, 1).GetString())
+            Assert.Equal("粤B54321", sheet.Cell(4, 1).GetString())
+            Assert.Equal(12.5, sheet.Cell(3, 2).GetDouble())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ListExportReadsBackThroughTheImport()
+        Dim fees As New List(Of ClassWyFee) From {
+            New ClassWyFee With {.YZXM = "张三", .JFXM = "wyf", .JFJE = 120.5D, .JFRQ = New Date(2024, 3, 1, 9, 30, 0)},
+            New ClassWyFee With {.YZXM = "李四", .JFXM = "sf", .JFJE = 8D, .JFRQ = New Date(2024, 3, 2)}}
+        Dim cols As String() = {"YZXM", "JFXM", "JFJE", "JFRQ"}
+        Dim err As String = ""
+        Dim helper As New ClassExcelHelper
+        Dim file As String = helper.ExportToExcel(Of ClassWyFee)("物业收费", dir, "fee.xlsx", cols, fees, err)
+        Assert.Equal("", err)
+        Using book As New XLWorkbook(file)
+            ' The header row carries each column's description.
+            Assert.Equal("业主姓名", book.Worksheet(1).Cell(1, 1).GetString())
+        End Using
+        Dim back = helper.ImportFromExcel(Of ClassWyFee)(file, cols, err)
+        Assert.Equal("", err)
+        Assert.Equal(2, back.Count)
+        Assert.Equal("李四", back(1).YZXM)
+        Assert.Equal("sf", back(1).JFXM)
+        Assert.Equal(120.5D, back(0).JFJE)
+        Assert.Equal(New Date(2024, 3, 1, 9, 30, 0), back(0).JFRQ)
+    End Sub
+End Class
