@@ -27,6 +27,8 @@ Public Class FormAutoUpdate
 
     Private Sub FormAutoUpdate_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
+            ' Files are swapped in the current directory: it is the folder of autoUpdate.ini.
+            My.Computer.FileSystem.CurrentDirectory = GetCurrentRunningDir()
             With My.Application.Log.DefaultFileLogWriter
                 .Location = LogFileLocation.Custom
                 .CustomLocation = My.Computer.FileSystem.CurrentDirectory
@@ -53,6 +55,8 @@ Public Class FormAutoUpdate
             Dim dtPath As String
             Dim FileInfoPelneRa As FileInfo
 
+            Dim ftpBase As String = iniOpr.ReadINI("ftpBase", Nothing)
+            If ftpBase.Length > 0 Then myFtpBase = ftpBase
 
             dtDate = iniOpr.ReadINI(myName, Nothing)
             If dtDate.Length = 0 Then
@@ -242,7 +246,7 @@ Public Class FormAutoUpdate
 
     '把临时目录中的文件列表拷贝至程序所在目录
     Function CopyFilesFromTmpToLocal(ByVal fileList As List(Of String), ByVal tmpDir As String) As List(Of String)
-        Dim CopyFailedFileList As New List(Of String)
+        Dim CopyFailedFileList As New List(Of String)(fileList)
         Try
             With My.Computer.FileSystem
                 For Each str As String In fileList
@@ -251,7 +255,7 @@ Public Class FormAutoUpdate
                     If Not .FileExists(tmpFile) Then
                         WriteLog(String.Format("复制文件{0}到本地", str))
                         .CopyFile(tmpDir & str, .CurrentDirectory & "\" & str)
-                        CopyFailedFileList.Add(str)
+                        CopyFailedFileList.Remove(str)
                     End If
                 Next
             End With
@@ -304,7 +308,7 @@ Public Class FormAutoUpdate
                 For Each str As String In fileList
                     Dim tmpFile As String
                     tmpFile = .CurrentDirectory & "\" & str
-                    If .FileExists(tmpFile) Then
+                    If .FileExists(tmpFile & ".tmp") Then
                         .RenameFile(tmpFile & ".tmp", str)
                         RestoreLocalFailedFileList.Add(str)
                     End If

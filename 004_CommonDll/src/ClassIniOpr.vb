@@ -22,7 +22,7 @@ Public Class ClassIniOpr
             Dim dirName = iniFileDir
             ' iniFileDir is a full file path. When it is empty, the file is ProgramName.ini in the
             ' running directory.
-            If iniFileDir.Length = 0 Then
+            If String.IsNullOrEmpty(iniFileDir) Then
                 dirName = GetCurrentRunningDir() + ProgramName & ".ini"
             End If
             ' An existing file is left untouched, so enum members added later are not written to
@@ -48,14 +48,14 @@ Public Class ClassIniOpr
 
             Dim iniSec = ProgramName
             Dim iniDirName = iniFileDir
-            If iniFileDir.Length = 0 Then
+            If String.IsNullOrEmpty(iniFileDir) Then
                 iniDirName = GetCurrentRunningDir() + ProgramName & ".ini"
             End If
             Dim readValue As IniData = iniOpr.ReadFile(iniDirName, System.Text.Encoding.UTF8)
             ' Any failure is logged as Critical, and the caller gets an empty string.
-            Dim vl = readValue.Sections(iniSec)(Section)
+            Dim vl = readValue(iniSec)(Section)
 
-            Return vl
+            Return If(vl, String.Empty)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ReadINI:" & Section)
         End Try
@@ -70,7 +70,7 @@ Public Class ClassIniOpr
 
             Dim iniSec = ProgramName
             Dim iniDirName = iniFileDir
-            If iniFileDir.Length = 0 Then
+            If String.IsNullOrEmpty(iniFileDir) Then
                 iniDirName = GetCurrentRunningDir() + ProgramName & ".ini"
             End If
             ' An empty file is created first so that ReadFile has something to parse.
@@ -79,7 +79,7 @@ Public Class ClassIniOpr
             End If
 
             Dim readValue As IniData = iniOpr.ReadFile(iniDirName, System.Text.Encoding.UTF8)
-            readValue.Sections(iniSec)(Section) = valueDefault
+            readValue(iniSec)(Section) = valueDefault
 
             iniOpr.WriteFile(iniDirName, readValue, System.Text.Encoding.UTF8)
         Catch ex As Exception
