@@ -1,39 +1,131 @@
 Imports AutoUpdate
 
+''' <summary>
+''' AutoUpdate against the local vsftpd that ftp-server.sh starts. Each run works on a copy of this folder (AutoUpdate.exe,
+''' its autoUpdate.ini and libraries), as an installed client would.
+''' </summary>
 Public Class AutoUpdateTests
-    Private Shared ReadOnly served As String = "/srv/pelnera-update"
+    Private Const served As String = "/srv/pelnera-update"
     Private Shared ReadOnly here As String = AppDomain.CurrentDomain.BaseDirectory
 
-    Private Shared Sub StartServer(ParamArray files As String())
+    Private Shared Function Ini(dateText As String) As String
+        Return "[autoUpdate]" & vbLf & "ftpBase=ftp://127.0.0.1/" & vbLf & "autoUpdate=" & dateText & vbLf
+    End Function
+
+    ''' <summary>Starts the FTP server and serves autoUpdate.ini with the given date and RepairPelnera.exe.</summary>
+    Private Shared Sub Serve(dateText As String)
         Dim p = Process.Start(New ProcessStartInfo("bash", Path.Combine(here, "..", "..", "ftp-server.sh")) With {.UseShellExecute = False})
         p.WaitForExit()
         Assert.Equal(0, p.ExitCode)
         For Each f In Directory.GetFiles(served) : File.Delete(f) : Next
+        File.WriteAllText(Path.Combine(served, "autoUpdate.ini"), Ini(dateText))
+        File.Copy(Path.Combine(here, "RepairPelnera.exe"), Path.Combine(served, "RepairPelnera.exe"))
+    End Sub
+
+    ''' <summary>A client folder: a copy of this one, with the given local date and an old RepairPelnera.exe.</summary>
+    Private Shared Function Install(dateText As String) As String
+        Dim dir = Path.Combine(Path.GetTempPath(), "client-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        For Each f In Directory.GetFiles(here) : File.Copy(f, Path.Combine(dir, Path.GetFileName(f))) : Next
+        File.WriteAllText(Path.Combine(dir, "autoUpdate.ini"), Ini(dateText))
+        File.WriteAllText(Path.Combine(dir, "RepairPelnera.exe"), "old version")
+        Return dir
+    End Function
+
+    Private Shared Function Snapshot(dir As String) As Dictionary(Of String, String)
+        Return Directory.GetFiles(dir).ToDictionary(Function(f) Path.GetFileName(f), Function(f) Convert.ToBase64String(File.ReadAllBytes(f)))
+    End Function
+
+    ''' <summary>Ids of the processes whose command line names the given file.</summary>
+    Private Shared Function Running(file As String) As List(Of Integer)
+        Return Directory.GetDirectories("/proc").Select(Function(d) Path.GetFileName(d)).Where(Function(d) d.All(AddressOf Char.IsDigit)).
+            Where(Function(d)
+                      Try
+                          Return IO.File.ReadAllText($"/proc/{d}/cmdline").Replace("\", "/").Contains(file)
+                      Catch ex As IOException
+                          Return False
+                      End Try
+                  End Function).Select(AddressOf Integer.Parse).ToList()
+    End Function
+
+    ''' <summary>Runs FormAutoUpdate as the program does, in a domain whose base folder is the client folder.</summary>
+    Public Class ClientDomainRun
+        Inherits MarshalByRefObject
+        Public Function Run() As List(Of String)
+            Using answer As New MessageBoxAnswer(DialogResult.Yes)
+                Application.Run(New FormAutoUpdate)
+                Return answer.Asked
+            End Using
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub NewerServerDateDownloadsSwapsInAndStartsTheListedPrograms()
+        Serve("2030-01-01")
+        Dim client = Install("2020-01-01")
+        Dim domain = AppDomain.CreateDomain("client", Nothing, New AppDomainSetup With {.ApplicationBase = client & "/"})
+        Try
+            Dim run = CType(domain.CreateInstanceAndUnwrap(GetType(ClientDomainRun).Assembly.FullName, GetType(ClientDomainRun).FullName), ClientDomainRun)
+            Assert.Equal({"UNIGPS升级", "unigps升级"}, run.Run())
+
+            Assert.Equal(File.ReadAllBytes(Path.Combine(served, "RepairPelnera.exe")), File.ReadAllBytes(Path.Combine(client, "RepairPelnera.exe")))
+            Assert.Contains("autoUpdate=2030-01-01", File.ReadAllText(Path.Combine(client, "autoUpdate.ini")))
+            Assert.Empty(Directory.GetFiles(client, "*.tmp"))
+            Dim started = Running(client & "/RepairPelnera.exe")
+            For i = 1 To 50
+                If started.Count > 0 Then Exit For
+                Threading.Thread.Sleep(100)
+                started = Running(client & "/RepairPelnera.exe")
+            Next
+            Assert.NotEmpty(started)
+            For Each id In started : Process.GetProcessById(id).Kill() : Next
+        Finally
+            AppDomain.Unload(domain)
+        End Try
     End Sub
 
     <Fact>
-    Public Sub NewerServerDateSwapsTheFilesInAndStartsTheListedPrograms()
-        StartServer()
-        File.WriteAllText(Path.Combine(served, "autoUpdate.ini"), "[autoUpdate]" & vbLf & "autoUpdate=2030-01-01" & vbLf & "ftpBase=ftp://127.0.0.1/" & vbLf)
-        File.Copy(Path.Combine(here, "RepairPelnera.exe"), Path.Combine(served, "RepairPelnera.exe"))
-        File.WriteAllText(Path.Combine(here, "autoUpdate.ini"), "[autoUpdate]" & vbLf & "ftpBase=ftp://127.0.0.1/" & vbLf & "autoUpdate=2020-01-01" & vbLf)
-        Dim domain = AppDomain.CreateDomain("AutoUpdate", Nothing, New AppDomainSetup With {.ApplicationBase = here & "/"})
-        Dim runner = CType(domain.CreateInstanceAndUnwrap(GetType(Runner).Assembly.FullName, GetType(Runner).FullName), Runner)
-        Console.WriteLine(runner.Run())
-        Console.WriteLine(File.ReadAllText(Path.Combine(here, "autoUpdate.ini")))
-        For Each p In Process.GetProcesses()
-            Console.WriteLine("proc " & p.Id & p.ProcessName)
-        Next
-    End Sub
-End Class
-Public Class Runner
-    Inherits MarshalByRefObject
-    Public Function Run() As String
-        Dim form As New FormAutoUpdate
-        Dim log = form.Controls.Find("RichTextBoxLog", True)(0)
-        Using answer As New MessageBoxAnswer(DialogResult.Yes)
-            Application.Run(form)
-            Return AppDomain.CurrentDomain.BaseDirectory & String.Join("|", answer.Asked) & log.Text
+    Public Sub NoNewerServerDateChangesNothing()
+        Serve("2020-01-01")
+        Dim client = Install("2020-01-01")
+        Dim elsewhere = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "cwd-" & Guid.NewGuid().ToString("N"))).FullName
+        Dim temp = Directory.CreateDirectory(Path.Combine(elsewhere, "temp")).FullName
+        Dim before = Snapshot(client)
+        Dim start As New ProcessStartInfo("mono", $"""{Path.Combine(client, "AutoUpdate.exe")}""") With {.UseShellExecute = False, .WorkingDirectory = elsewhere}
+        start.EnvironmentVariables("TMPDIR") = temp
+        Using p = Process.Start(start)
+            If Not p.WaitForExit(60000) Then p.Kill()
+            Assert.True(p.HasExited AndAlso p.ExitCode = 0)
         End Using
-    End Function
+        ' It fetched the server's date, and nothing else.
+        Assert.Equal({Path.Combine(temp, "autoUpdate.ini")}, Directory.GetFileSystemEntries(temp))
+        Assert.Equal(File.ReadAllText(Path.Combine(served, "autoUpdate.ini")), File.ReadAllText(Path.Combine(temp, "autoUpdate.ini")))
+        Assert.Equal({temp}, Directory.GetFileSystemEntries(elsewhere))
+        Assert.Equal(before, Snapshot(client))
+        Assert.Empty(Running(client & "/RepairPelnera.exe"))
+    End Sub
+
+    <Fact>
+    Public Sub FileThatFailsToCopyGetsItsOldVersionBack()
+        Dim work = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "swap-" & Guid.NewGuid().ToString("N"))).FullName
+        Dim downloads = Directory.CreateDirectory(Path.Combine(work, "downloads")).FullName & "/"
+        File.WriteAllText(Path.Combine(work, "a.exe"), "old a")
+        File.WriteAllText(Path.Combine(work, "b.dll"), "old b")
+        File.WriteAllText(Path.Combine(downloads, "a.exe"), "new a")
+        Dim files As New List(Of String) From {"a.exe", "b.dll"}
+        Dim saved = Environment.CurrentDirectory
+        Environment.CurrentDirectory = work
+        Try
+            Dim form As New FormAutoUpdate
+            Assert.Null(form.RenameAllLocalFile(files))
+            Dim failed = form.CopyFilesFromTmpToLocal(files, downloads)
+            Assert.Equal({"b.dll"}, failed)
+            form.RestoreAllLocalFile(failed)
+        Finally
+            Environment.CurrentDirectory = saved
+        End Try
+        Assert.Equal("new a", File.ReadAllText(Path.Combine(work, "a.exe")))
+        Assert.Equal("old b", File.ReadAllText(Path.Combine(work, "b.dll")))
+        Assert.False(File.Exists(Path.Combine(work, "b.dll.tmp")))
+    End Sub
 End Class

@@ -1,6 +1,6 @@
 ''' <summary>
-''' Answers the program's MsgBox questions while a form runs: every 200 ms each open message box gets the answer.
-''' The captions of the boxes answered are kept in Asked.
+''' Answers the MsgBox questions of a form that runs on this thread (or of the threads it starts): every 200 ms each
+''' open message box gets the answer. The captions of the boxes answered are kept in Asked.
 ''' </summary>
 Public Class MessageBoxAnswer
     Implements IDisposable
@@ -12,7 +12,7 @@ Public Class MessageBoxAnswer
         AddHandler timer.Tick,
             Sub()
                 For Each box In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType().DeclaringType Is GetType(MessageBox)).ToList()
-                    Asked.Add(box.Text)
+                    If Not Asked.Contains(box.Text) Then Asked.Add(box.Text)
                     box.BeginInvoke(Sub() box.DialogResult = answer)
                 Next
             End Sub

@@ -1,29 +1,51 @@
 Imports RepairPelnera
 
+''' <summary>
+''' Form1's button, clicked as a user would, with its question answered. The form looks in the folder that is %TEMP%
+''' less its last four characters ("Temp") plus "Application Data"; the test plants user.config files there.
+''' </summary>
 Public Class RepairPelneraTests
+    Private Shared Function Click(answer As DialogResult, ParamArray files As String()) As List(Of String)
+        Dim saved = Environment.CurrentDirectory
+        Environment.CurrentDirectory = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "repair-" & Guid.NewGuid().ToString("N"))).FullName
+        Try
+            Dim temp = My.Computer.FileSystem.SpecialDirectories.Temp
+            Dim appData = Path.GetFullPath(temp.Remove(temp.Length - 4) & "Application Data")
+            Dim company = Path.Combine(appData, "Company" & Guid.NewGuid().ToString("N"))
+            For i = 0 To files.Length - 1
+                files(i) = Path.Combine(company, files(i))
+                Directory.CreateDirectory(Path.GetDirectoryName(files(i)))
+                File.WriteAllText(files(i), "<configuration/>")
+            Next
+            Dim form As New Form1
+            Dim button = CType(form.Controls.Find("Button1", True)(0), Button)
+            AddHandler form.Shown, Sub()
+                                       button.PerformClick()
+                                       form.Close()
+                                   End Sub
+            Using answers As New MessageBoxAnswer(answer)
+                Application.Run(form)
+                Assert.Equal({"RepairPelnera"}, answers.Asked)
+            End Using
+            Return files.Where(AddressOf File.Exists).Select(Function(f) f.Substring(company.Length + 1)).ToList()
+        Finally
+            Environment.CurrentDirectory = saved
+        End Try
+    End Function
+
+    Private Shared ReadOnly planted As String() = {
+        "pelnera.exe_Url_abc/1.0.0.0/user.config",
+        "pelnera.exe_Url_abc/1.0.0.1/user.config",
+        "pelnera.exe_Url_abc/1.0.0.0/other.txt",
+        "other.exe_Url_def/1.0.0.0/user.config"}
+
     <Fact>
     Public Sub OkRemovesTheUserConfigFilesUnderPelneraExeFolders()
-        Dim work = Path.Combine(Path.GetTempPath(), "repair-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(work)
-        Environment.CurrentDirectory = work
-        Dim temp = My.Computer.FileSystem.SpecialDirectories.Temp
-        Dim appData = Path.GetFullPath(temp.Remove(temp.Length - 4) & "Application Data")
-        Dim target = Path.Combine(appData, "Company", "pelnera.exe_Url_" & Guid.NewGuid().ToString("N"), "1.0.0.0")
-        Directory.CreateDirectory(target)
-        File.WriteAllText(Path.Combine(target, "user.config"), "<configuration/>")
-        Console.WriteLine(target)
-        Dim form As New Form1
-        Dim button = CType(form.Controls.Find("Button1", True)(0), Button)
-        Dim log = form.Controls.Find("RichTextBoxLog", True)(0)
-        AddHandler form.Shown, Sub()
-                                   button.PerformClick()
-                                   form.Close()
-                               End Sub
-        Using answer As New MessageBoxAnswer(DialogResult.OK)
-            Application.Run(form)
-            Console.WriteLine(String.Join("|", answer.Asked))
-        End Using
-        Console.WriteLine(log.Text)
-        Console.WriteLine(File.Exists(Path.Combine(target, "user.config")))
+        Assert.Equal({"pelnera.exe_Url_abc/1.0.0.0/other.txt", "other.exe_Url_def/1.0.0.0/user.config"}, Click(DialogResult.OK, CType(planted.Clone(), String())))
+    End Sub
+
+    <Fact>
+    Public Sub CancelRemovesNothing()
+        Assert.Equal(planted, Click(DialogResult.Cancel, CType(planted.Clone(), String())))
     End Sub
 End Class
