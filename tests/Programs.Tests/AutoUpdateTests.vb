@@ -64,6 +64,7 @@ Public Class AutoUpdateTests
         Serve("2030-01-01")
         Dim client = Install("2020-01-01")
         Dim domain = AppDomain.CreateDomain("client", Nothing, New AppDomainSetup With {.ApplicationBase = client & "/"})
+        Dim saved = Environment.CurrentDirectory
         Try
             Dim run = CType(domain.CreateInstanceAndUnwrap(GetType(ClientDomainRun).Assembly.FullName, GetType(ClientDomainRun).FullName), ClientDomainRun)
             Assert.Equal({"UNIGPS升级", "unigps升级"}, run.Run())
@@ -81,6 +82,8 @@ Public Class AutoUpdateTests
             For Each id In started : Process.GetProcessById(id).Kill() : Next
         Finally
             AppDomain.Unload(domain)
+            Environment.CurrentDirectory = saved
+            Directory.Delete(client, True)
         End Try
     End Sub
 
@@ -103,6 +106,8 @@ Public Class AutoUpdateTests
         Assert.Equal({temp}, Directory.GetFileSystemEntries(elsewhere))
         Assert.Equal(before, Snapshot(client))
         Assert.Empty(Running(client & "/RepairPelnera.exe"))
+        Directory.Delete(client, True)
+        Directory.Delete(elsewhere, True)
     End Sub
 
     <Fact>
