@@ -48,7 +48,10 @@ Public Class AutoUpdateTests
                   End Function).Select(AddressOf Integer.Parse).ToList()
     End Function
 
-    ''' <summary>Runs FormAutoUpdate as the program does, in a domain whose base folder is the client folder.</summary>
+    ''' <summary>
+    ''' Runs FormAutoUpdate as the program does, in a domain whose base folder is the client folder, ending with a
+    ''' separator as a program's does (ClassIniOpr appends "autoUpdate.ini" to it; xunit's own domain has none).
+    ''' </summary>
     Public Class ClientDomainRun
         Inherits MarshalByRefObject
         Public Function Run() As List(Of String)
