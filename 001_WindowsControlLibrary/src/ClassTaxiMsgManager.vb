@@ -272,7 +272,7 @@ FROM {tableName} INNER JOIN Vehicle ON {tableName}.ackTid = Vehicle.TerminalID  
         Return ModuleSql.GetClassFromDataReader(Of ClassTaxiMsg)(sqlConn, cmdTxt, tag)
     End Function
 
-    Public Function Insert(dbStr As String, t As ClassTaxiMsg) As Integer Implements InterfaceSqlCommonNew(Of ClassTaxiMsg).Insert
+    Public Function Insert(dbStr As String, t As ClassTaxiMsg) As Integer
         Using sqlCon = GetIDbConntion(dbStr)
             sqlCon.Open()
             Insert = Insert(sqlCon, t)
@@ -369,7 +369,7 @@ FROM {tableName} INNER JOIN Vehicle ON {tableName}.ackTid = Vehicle.TerminalID  
         Return ModuleSql.GetClassFromDataReader(Of ClassTaxiMsg)(r, "taxiMsg_ GetClassFromReader")
     End Function
 
-    Public Function Update(dbstr As String, t As ClassTaxiMsg) As Integer Implements InterfaceSqlCommonNew(Of ClassTaxiMsg).Update
+    Public Function Update(dbstr As String, t As ClassTaxiMsg) As Integer
         Using sqlCon = GetIDbConntion(dbstr)
             sqlCon.Open()
             Update = Update(sqlCon, t)

@@ -413,7 +413,7 @@ Public Class ClassUserRightManager
         End Try
         Return -1
     End Function
-    Public Function Delete(dbStr As String, t As ClassUserRight) As Integer Implements InterfaceSqlCommonNew(Of ClassUserRight).Delete
+    Public Function Delete(dbStr As String, t As ClassUserRight) As Integer
         Try
             Using sqlCon As IDbConnection = GetIDbConntion(dbStr)
                 sqlCon.Open()
@@ -485,7 +485,7 @@ Public Class ClassUserRightManager
         Return Nothing
     End Function
 
-    Public Function Insert(dbStr As String, t As ClassUserRight) As Integer Implements InterfaceSqlCommonNew(Of ClassUserRight).Insert
+    Public Function Insert(dbStr As String, t As ClassUserRight) As Integer
         Try
             Using sqlCon As IDbConnection = GetIDbConntion(dbStr)
                 sqlCon.Open()
@@ -497,7 +497,7 @@ Public Class ClassUserRightManager
         Return -1
     End Function
 
-    Public Function Update(dbStr As String, t As ClassUserRight) As Integer Implements InterfaceSqlCommonNew(Of ClassUserRight).Update
+    Public Function Update(dbStr As String, t As ClassUserRight) As Integer
         Try
             Using sqlCon As IDbConnection = GetIDbConntion(dbStr)
                 sqlCon.Open()
