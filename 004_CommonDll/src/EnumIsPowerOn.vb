@@ -6,4 +6,7 @@ Public Enum EnumIsPowerOn As Byte
     点火 = 1
     未知 = 2
     否 = 255
+    行驶 = 点火
+    POWER = 点火
+    关闭 = 熄火
 End Enum

@@ -6,4 +6,12 @@ Public Enum EnumIsValideGps As Byte
     高精度 = 1
     粗精度 = 2
     否 = 255
+    有效 = 高精度
+    IsValide = 高精度
+    有效定位 = 高精度
+    已定位 = 高精度
+    VALUE_GPS = 高精度
+    未定位 = 无效
+    基站定位 = 粗精度
+    未知 = 3
 End Enum

@@ -15,4 +15,6 @@ Public Enum EnumLoadOnState As Byte
     重量突然上升 = 241
     重量突然下降 = 242
     否 = 255
+    空车 = 反转_空载
+    重车 = 满载
 End Enum

@@ -371,6 +371,8 @@ Public Module ModuleEnum
         冒号 = 6
         点号 = 7
         正斜线 = 8
+        竖线分割符 = 9
+        冒号分割符 = 冒号
     End Enum
 
     ''' <summary>

@@ -791,6 +791,8 @@ Public Module ModuleString
                     split = ":"
                 Case ModuleEnum.SplitStrType.正斜线
                     split = "/"
+                Case ModuleEnum.SplitStrType.竖线分割符
+                    split = "|"
             End Select
 
             Dim splitArray As String() = New String() {split}
