@@ -507,7 +507,7 @@ Public Module ModuleDate
     ''' <summary>
     ''' 按天分割，保存至不同的表中
     ''' </summary>
-    Public Sub GetMonthStr(ByVal startTime As DateTime, ByVal endTime As DateTime, ByRef dateInMonth As List(Of DateInMonth), tableStoreType As ModuleEnum.EnumTableStoreType)
+    Public Sub GetMonthStr(ByVal startTime As DateTime, ByVal endTime As DateTime, ByRef dateInMonth As List(Of DateInMonth), Optional tableStoreType As ModuleEnum.EnumTableStoreType = ModuleEnum.EnumTableStoreType.byMonth)
         Try
             ' A reversed range collapses to a single zero-length piece at endTime.
             If startTime > endTime Then

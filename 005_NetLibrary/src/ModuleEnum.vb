@@ -298,6 +298,8 @@ Public Module ModuleEnum
         ''' 0是所有
         ''' </summary>
         所有 = 0
+        全部 = 所有
+        未知 = 99
     End Enum
     ''' <summary>
     ''' 无压缩 is 0, so the default means no compression.
@@ -395,7 +397,15 @@ Public Module ModuleEnum
         ocData
         ocDataDailyReport
         taxiMsg
-
+        多媒体传输表
+        Run
+        ClassWorkState
+        multi_logs
+        Message
+        PhotoData
+        SendMsgTable
+        tb_DailyReport
+        定位数据
     End Enum
     ''' <summary>
     ''' byMonth is 0, so the default storage type splits by month.
@@ -403,6 +413,14 @@ Public Module ModuleEnum
     Public Enum EnumTableStoreType As Byte
         byMonth
         byDaily
+        月表 = byMonth
+        分月存储 = byMonth
+        month = byMonth
+        oneMonth = byMonth
+        EveryMonth = byMonth
+        day = byDaily
+        Daily = byDaily
+        everyday = byDaily
     End Enum
 
     ''' <summary>

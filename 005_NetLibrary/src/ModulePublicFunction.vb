@@ -153,7 +153,7 @@ Public Module ModulePublicFunction
     ''' </summary>
     ''' <param name="recDate">日期</param>
     ''' <returns></returns>
-    Public Function GetTableName(recDate As Date, tableName As ModuleEnum.EnumTableName, isDaily As ModuleEnum.EnumTableStoreType) As String
+    Public Function GetTableName(recDate As Date, tableName As ModuleEnum.EnumTableName, Optional isDaily As ModuleEnum.EnumTableStoreType = ModuleEnum.EnumTableStoreType.byMonth) As String
         Try
             Select Case isDaily
                 Case ModuleEnum.EnumTableStoreType.byDaily
