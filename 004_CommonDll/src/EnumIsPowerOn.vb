@@ -9,4 +9,6 @@ Public Enum EnumIsPowerOn As Byte
     行驶 = 点火
     POWER = 点火
     关闭 = 熄火
+    ACC_ON = 点火
+    ACC_OFF = 熄火
 End Enum

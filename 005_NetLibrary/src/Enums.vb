@@ -401,6 +401,8 @@ Public Enum EnumSex As Integer
     男 = 1
     女 = 2
     所有 = 99
+    male = 男
+    Men = 男
 End Enum
 ''' <summary>
 ''' Values 0 to 3 in the order listed.
@@ -596,6 +598,7 @@ Public Enum EnumOrgType As Integer
     ''' <remarks></remarks>
     重点用能单位
     所有 = 99
+    单位 = 无
 End Enum
 
 ''' <summary>
@@ -608,6 +611,7 @@ Public Enum EnumCertStatus As Integer
     ''' </summary>
     ''' <remarks></remarks>
     unauthenticated = 0
+    未等待认证 = unauthenticated
     ''' <summary>
     ''' 认证中
     ''' </summary>

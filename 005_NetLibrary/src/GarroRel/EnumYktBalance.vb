@@ -5,6 +5,7 @@ Public Enum EnumYktBalanceVehicleState As Integer
     过空 = 5
     过重 = 7
     离港 = 9
+    空闲 = 无
 End Enum
 
 ''' <summary>

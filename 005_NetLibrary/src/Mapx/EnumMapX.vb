@@ -7,6 +7,13 @@ Public Enum EnumIsGoogleMap As Byte
     isGoogleSate = 1
     isBaiduSate = 2
     other = 3
+    GoogleMap = isGoogleSate
+    EnumGooleMap = isGoogleSate
+    AMap = isGoogleSate
+    standard = notGoogleSate
+    baidu = isBaiduSate
+    isBaidu = isBaiduSate
+    百度 = isBaiduSate
 End Enum
 Public Enum EnumAddrResult As Byte
     无 = 0

@@ -160,7 +160,7 @@ Public Module ModuleMapx
     ''' <param name="lng"></param>
     ''' <param name="lat"></param>
     ''' <remarks></remarks>
-    Public Sub CorrectLngLat(ByVal isGoogleSateMap As EnumIsGoogleMap, ByRef lng As Double, ByRef lat As Double)
+    Public Sub CorrectLngLat(Optional ByVal isGoogleSateMap As EnumIsGoogleMap = EnumIsGoogleMap.isGoogleSate, Optional ByRef lng As Double = 0, Optional ByRef lat As Double = 0)
         Dim lat_gcj As Double
         Dim lng_gcj As Double
 
