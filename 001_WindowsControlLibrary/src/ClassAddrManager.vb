@@ -104,11 +104,11 @@ Public Class ClassAddrManager
     ''' throws on caList(0).
     ''' </summary>
     Public Function GetMinDistance(caList As List(Of ClassAddr), lng As Decimal, lat As Decimal) As Integer
-        Dim dis As Decimal = GetDistance(caList(0).X, caList(0).Y, lng, lat)
+        Dim dis As Decimal = NetLibrary.Mapx.ModuleMapx.GetDistance(caList(0).X, caList(0).Y, lng, lat)
         Dim index As Integer = 0
         Dim mindisIndex As Integer = 0
         For Each ca As ClassAddr In caList
-            Dim tDis As Decimal = GetDistance(ca.X, ca.Y, lng, lat)
+            Dim tDis As Decimal = NetLibrary.Mapx.ModuleMapx.GetDistance(ca.X, ca.Y, lng, lat)
             If tDis < dis Then
                 mindisIndex = index
                 dis = tDis

@@ -157,7 +157,7 @@ Public Class ClassAndroidUdpCompany
     Public Function GetSmListByDistance(lng As Double, lat As Double, distance As Double) As List(Of ClassSendMsg)
         ' Only empty cars with a fix less than 10 minutes old are considered. The distance bound
         ' is inclusive.
-        Dim result = GetCompanyLoadOffPositionList().[Select](Function(sm) sm).Where(Function(sm) DateDiff(DateInterval.Minute, sm.MyRecDate, Now) < 10 AndAlso ModuleMapx.GetDistance(Convert.ToDouble(sm.MyRecLongtitude), Convert.ToDouble(sm.MyRecLatitude), lng, lat) <= distance).ToList()
+        Dim result = GetCompanyLoadOffPositionList().[Select](Function(sm) sm).Where(Function(sm) DateDiff(DateInterval.Minute, sm.MyRecDate, Now) < 10 AndAlso NetLibrary.Mapx.ModuleMapx.GetDistance(Convert.ToDouble(sm.MyRecLongtitude), Convert.ToDouble(sm.MyRecLatitude), lng, lat) <= distance).ToList()
         If (result IsNot Nothing) Then
             ClassMyLog.WriteEntry(String.Format("net 查询到{0}个,{1}", result.Count, distance))
             Return result
@@ -170,7 +170,7 @@ Public Class ClassAndroidUdpCompany
     Public Function GetSmListByDistance(lng As Double, lat As Double, minDistance As Double, maxDistance As Double, interval As Integer) As List(Of ClassSendMsg)
         ' Half-open range [minDistance, maxDistance) lets successive rings not overlap. With
         ' 0–1000 then 1000–2000, a car at exactly 1000 is returned only by the second query.
-        Dim result = GetCompanyLoadOffPositionList().[Select](Function(sm) sm).Where(Function(sm) DateDiff(DateInterval.Minute, sm.MyRecDate, Now) < interval AndAlso ModuleMapx.GetDistance(Convert.ToDouble(sm.MyRecLongtitude), Convert.ToDouble(sm.MyRecLatitude), lng, lat) < maxDistance AndAlso ModuleMapx.GetDistance(Convert.ToDouble(sm.MyRecLongtitude), Convert.ToDouble(sm.MyRecLatitude), lng, lat) >= minDistance).ToList()
+        Dim result = GetCompanyLoadOffPositionList().[Select](Function(sm) sm).Where(Function(sm) DateDiff(DateInterval.Minute, sm.MyRecDate, Now) < interval AndAlso NetLibrary.Mapx.ModuleMapx.GetDistance(Convert.ToDouble(sm.MyRecLongtitude), Convert.ToDouble(sm.MyRecLatitude), lng, lat) < maxDistance AndAlso NetLibrary.Mapx.ModuleMapx.GetDistance(Convert.ToDouble(sm.MyRecLongtitude), Convert.ToDouble(sm.MyRecLatitude), lng, lat) >= minDistance).ToList()
         If (result IsNot Nothing) Then
             ClassMyLog.WriteEntry(String.Format("net 查询到{0}个,{1}--{2}", result.Count, minDistance, maxDistance))
             Return result

@@ -19,10 +19,10 @@ Public Class ClassBatchUdpLocinfo
       j += 1
       bs(j) = CType(hasResult, Byte)
       j += 1
-      Dim ibs As Byte() = ConvertInt32ToArray(lng * 1000000)
+      Dim ibs As Byte() = ConvertInt32ToArray(CInt(lng * 1000000))
       Array.Copy(ibs, 0, bs, j, ibs.Length)
       j = CType(j + ibs.Length, Byte)
-      ibs = ConvertInt32ToArray(lat * 1000000)
+      ibs = ConvertInt32ToArray(CInt(lat * 1000000))
       Array.Copy(ibs, 0, bs, j, ibs.Length)
       Return bs
     Catch ex As Exception

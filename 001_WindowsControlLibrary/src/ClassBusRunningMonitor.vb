@@ -203,7 +203,7 @@ Public Class ClassBusRunningMonitor
                 Dim guidList As List(Of String) = tmp.GetValue(one)
 
                 Dim dis As Double
-                dis = GetDistance(Convert.ToDouble(bs.lng), Convert.ToDouble(bs.lat), Convert.ToDouble(sm.MyRecLongtitude), Convert.ToDouble(sm.MyRecLatitude))
+                dis = NetLibrary.Mapx.ModuleMapx.GetDistance(Convert.ToDouble(bs.lng), Convert.ToDouble(bs.lat), Convert.ToDouble(sm.MyRecLongtitude), Convert.ToDouble(sm.MyRecLatitude))
 
                 If dis * 1000 < _alertDis Then
 
@@ -334,7 +334,7 @@ Public Class ClassBusRunningMonitor
 
             For i As Integer = 0 To road.stationList.Count - 1
                 Dim bs = road.stationList(i)
-                Dim dis = GetDistance(Convert.ToDouble(bs.lng), Convert.ToDouble(bs.lat), Convert.ToDouble(sm.MyRecLongtitude), Convert.ToDouble(sm.MyRecLatitude))
+                Dim dis = NetLibrary.Mapx.ModuleMapx.GetDistance(Convert.ToDouble(bs.lng), Convert.ToDouble(bs.lat), Convert.ToDouble(sm.MyRecLongtitude), Convert.ToDouble(sm.MyRecLatitude))
                 If tmpDis = -1 Then
                     tmpDis = dis
                     index = i
@@ -511,10 +511,10 @@ err:
                 End If
 
 
-                Dim disBase = GetDistance(Convert.ToDouble(sm.MyRecLongtitude), Convert.ToDouble(sm.MyRecLatitude), Convert.ToDouble(preBs.lng), Convert.ToDouble(preBs.lat))
-                Dim distemp = GetDistance(Convert.ToDouble(sm.MyRecLongtitude), Convert.ToDouble(sm.MyRecLatitude), Convert.ToDouble(curBs.lng), Convert.ToDouble(curBs.lat))
+                Dim disBase = NetLibrary.Mapx.ModuleMapx.GetDistance(Convert.ToDouble(sm.MyRecLongtitude), Convert.ToDouble(sm.MyRecLatitude), Convert.ToDouble(preBs.lng), Convert.ToDouble(preBs.lat))
+                Dim distemp = NetLibrary.Mapx.ModuleMapx.GetDistance(Convert.ToDouble(sm.MyRecLongtitude), Convert.ToDouble(sm.MyRecLatitude), Convert.ToDouble(curBs.lng), Convert.ToDouble(curBs.lat))
                 Dim distance As Double = distemp
-                Dim disNext = GetDistance(Convert.ToDouble(sm.MyRecLongtitude), Convert.ToDouble(sm.MyRecLatitude), Convert.ToDouble(nextBs.lng), Convert.ToDouble(nextBs.lat))
+                Dim disNext = NetLibrary.Mapx.ModuleMapx.GetDistance(Convert.ToDouble(sm.MyRecLongtitude), Convert.ToDouble(sm.MyRecLatitude), Convert.ToDouble(nextBs.lng), Convert.ToDouble(nextBs.lat))
                 brs.dis = distance
                 Dim arrivalFlag As Boolean = False
                 ' Used only in the log lines below.
@@ -532,7 +532,7 @@ err:
                 ' the one ahead. This is why the log labels them the other way round.
                 If brs.isReverse Then
                     If curState = EnumBusRunningState.进站 Then
-                        stationDis = GetDistance(Convert.ToDouble(nextBs.lng), Convert.ToDouble(nextBs.lat), Convert.ToDouble(curBs.lng), Convert.ToDouble(curBs.lat))
+                        stationDis = NetLibrary.Mapx.ModuleMapx.GetDistance(Convert.ToDouble(nextBs.lng), Convert.ToDouble(nextBs.lat), Convert.ToDouble(curBs.lng), Convert.ToDouble(curBs.lat))
                         If stationDis = 0 Then
                             brs.percent = 0
                         Else
@@ -541,7 +541,7 @@ err:
                         End If
                         ClassMyLog.WriteEntry($"{sm.Vno},公交反向，上一站{nextBs.name}状态:{nextState}距离:{disNext}-----当前站{curBs.name}状态:{curState},到站:{arrivalFlag}距离:{distemp}-----下一站{preBs.name}状态:{preState},距离:{disBase},{stationDis},{brs.percent}")
                     Else
-                        stationDis = -GetDistance(Convert.ToDouble(preBs.lng), Convert.ToDouble(preBs.lat), Convert.ToDouble(curBs.lng), Convert.ToDouble(curBs.lat))
+                        stationDis = -NetLibrary.Mapx.ModuleMapx.GetDistance(Convert.ToDouble(preBs.lng), Convert.ToDouble(preBs.lat), Convert.ToDouble(curBs.lng), Convert.ToDouble(curBs.lat))
                         If stationDis = 0 Then
                             brs.percent = 0
                         Else
@@ -553,7 +553,7 @@ err:
 
                 Else
                     If curState = EnumBusRunningState.进站 Then
-                        stationDis = GetDistance(Convert.ToDouble(preBs.lng), Convert.ToDouble(preBs.lat), Convert.ToDouble(curBs.lng), Convert.ToDouble(curBs.lat))
+                        stationDis = NetLibrary.Mapx.ModuleMapx.GetDistance(Convert.ToDouble(preBs.lng), Convert.ToDouble(preBs.lat), Convert.ToDouble(curBs.lng), Convert.ToDouble(curBs.lat))
                         If stationDis = 0 Then
                             brs.percent = 0
                         Else
@@ -562,7 +562,7 @@ err:
                         ClassMyLog.WriteEntry($"{sm.Vno},公交正向，上一站{preBs.name}状态:{preState},距离:{disBase}-----当前站{curBs.name}状态:{curState},到站:{arrivalFlag},距离:{distemp}-----下一站{nextBs.name}状态:{nextState},距离:{disNext},{stationDis},{brs.percent}")
 
                     Else
-                        stationDis = -GetDistance(Convert.ToDouble(nextBs.lng), Convert.ToDouble(nextBs.lat), Convert.ToDouble(curBs.lng), Convert.ToDouble(curBs.lat))
+                        stationDis = -NetLibrary.Mapx.ModuleMapx.GetDistance(Convert.ToDouble(nextBs.lng), Convert.ToDouble(nextBs.lat), Convert.ToDouble(curBs.lng), Convert.ToDouble(curBs.lat))
                         If stationDis = 0 Then
                             brs.percent = 0
                         Else
@@ -675,7 +675,7 @@ err:
     Private Function GetDis(ByVal pos As ClassSendMsg, station As ClassBusStation) As Double
         ' Rounds to two decimals. Example: 1.236 × 100 = 123.6, CLng gives 124, and the result is
         ' 1.24. CLng rounds halves to even, and \ 1 leaves the Long unchanged.
-        Return CLng(GetDistance(Convert.ToDouble(station.lng), Convert.ToDouble(station.lat), Convert.ToDouble(pos.MyRecLongtitude), Convert.ToDouble(pos.MyRecLatitude)) * 100) \ 1 / 100
+        Return CLng(NetLibrary.Mapx.ModuleMapx.GetDistance(Convert.ToDouble(station.lng), Convert.ToDouble(station.lat), Convert.ToDouble(pos.MyRecLongtitude), Convert.ToDouble(pos.MyRecLatitude)) * 100) \ 1 / 100
     End Function
     Private Function GetDisList(ByVal posList As List(Of ClassSendMsg), station As ClassBusStation) As Double()
         ' One distance per stored point, in the same order as posList.
@@ -683,7 +683,7 @@ err:
         Try
 
             For i = 0 To posList.Count - 1
-                result(i) = CLng(GetDistance(Convert.ToDouble(station.lng), Convert.ToDouble(station.lat), Convert.ToDouble(posList(i).MyRecLongtitude), Convert.ToDouble(posList(i).MyRecLatitude)) * 100) \ 1 / 100
+                result(i) = CLng(NetLibrary.Mapx.ModuleMapx.GetDistance(Convert.ToDouble(station.lng), Convert.ToDouble(station.lat), Convert.ToDouble(posList(i).MyRecLongtitude), Convert.ToDouble(posList(i).MyRecLatitude)) * 100) \ 1 / 100
             Next
 
         Catch ex As Exception
@@ -784,7 +784,7 @@ err:
                                 Dim PointList As List(Of ClassSendMsg) = runningHash.GetValue(vsn)
                                 If PointList IsNot Nothing AndAlso PointList.Count > 0 Then
                                     Dim curNode = PointList(PointList.Count - 1)
-                                    tmp.dis = GetDistance(Convert.ToDouble(bs.lng), Convert.ToDouble(bs.lat), Convert.ToDouble(curNode.MyRecLongtitude), Convert.ToDouble(curNode.MyRecLatitude))
+                                    tmp.dis = NetLibrary.Mapx.ModuleMapx.GetDistance(Convert.ToDouble(bs.lng), Convert.ToDouble(bs.lat), Convert.ToDouble(curNode.MyRecLongtitude), Convert.ToDouble(curNode.MyRecLatitude))
                                     ' Example: 1.26 × 10 = 12.6, CLng gives 13, so dis becomes
                                     ' 1.3.
                                     tmp.dis = CLng(tmp.dis * 10) \ 1 / 10
@@ -804,7 +804,7 @@ err:
                                 Dim PointList As List(Of ClassSendMsg) = runningHash.GetValue(vsn)
                                 If PointList IsNot Nothing AndAlso PointList.Count > 0 Then
                                     Dim curNode = PointList(PointList.Count - 1)
-                                    tmp.dis = GetDistance(Convert.ToDouble(bs.lng), Convert.ToDouble(bs.lat), Convert.ToDouble(curNode.MyRecLongtitude), Convert.ToDouble(curNode.MyRecLatitude))
+                                    tmp.dis = NetLibrary.Mapx.ModuleMapx.GetDistance(Convert.ToDouble(bs.lng), Convert.ToDouble(bs.lat), Convert.ToDouble(curNode.MyRecLongtitude), Convert.ToDouble(curNode.MyRecLatitude))
                                     tmp.dis = CLng(tmp.dis * 10) \ 1 / 10
                                     result.Add(tmp)
                                 Else
@@ -870,7 +870,7 @@ err:
                         Dim PointList As List(Of ClassSendMsg) = runningHash.GetValue(vsn)
                         If PointList IsNot Nothing AndAlso PointList.Count > 0 Then
                             Dim curNode = PointList(PointList.Count - 1)
-                            tmp.dis = GetDistance(Convert.ToDouble(bs.lng), Convert.ToDouble(bs.lat), Convert.ToDouble(curNode.MyRecLongtitude), Convert.ToDouble(curNode.MyRecLatitude))
+                            tmp.dis = NetLibrary.Mapx.ModuleMapx.GetDistance(Convert.ToDouble(bs.lng), Convert.ToDouble(bs.lat), Convert.ToDouble(curNode.MyRecLongtitude), Convert.ToDouble(curNode.MyRecLatitude))
                             tmp.dis = CLng(tmp.dis * 10) \ 1 / 10
                             result.Add(tmp)
                         Else
@@ -888,7 +888,7 @@ err:
                         Dim PointList As List(Of ClassSendMsg) = runningHash.GetValue(vsn)
                         If PointList IsNot Nothing AndAlso PointList.Count > 0 Then
                             Dim curNode = PointList(PointList.Count - 1)
-                            tmp.dis = GetDistance(Convert.ToDouble(bs.lng), Convert.ToDouble(bs.lat), Convert.ToDouble(curNode.MyRecLongtitude), Convert.ToDouble(curNode.MyRecLatitude))
+                            tmp.dis = NetLibrary.Mapx.ModuleMapx.GetDistance(Convert.ToDouble(bs.lng), Convert.ToDouble(bs.lat), Convert.ToDouble(curNode.MyRecLongtitude), Convert.ToDouble(curNode.MyRecLatitude))
                             tmp.dis = CLng(tmp.dis * 10) \ 1 / 10
                             result.Add(tmp)
                         Else

@@ -11,14 +11,14 @@ Public Class ClassBusStationManager
 
         Dim lst As List(Of ClassBusStation) = GetListByCreator(sqlConn, "")
         For Each c In lst
-            Dim enum1 = Mapx.EnumIsGoogleMap.EnumGooleMap
+            Dim enum1 = NetLibrary.Mapx.EnumIsGoogleMap.EnumGooleMap
             Dim lngOri = c.lngOri
             Dim latOri = c.latOri
             ' CorrectLngLat takes Double values and writes the result back into lng and lat, so
             ' the Decimal originals are converted first.
             Dim lng As Double = Convert.ToDouble(lngOri)
             Dim lat As Double = Convert.ToDouble(latOri)
-            Mapx.ModuleMapx.CorrectLngLat(enum1, lng, lat)
+            NetLibrary.Mapx.ModuleMapx.CorrectLngLat(enum1, lng, lat)
             ' Only the locals change here. c.lngOri and c.latOri keep their raw values, so Update
             ' stores the originals unchanged and they remain the input for any later run.
             latOri = lat

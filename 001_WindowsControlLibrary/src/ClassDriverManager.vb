@@ -170,44 +170,44 @@ Public Class ClassDriverManager
             Dim colIndex As Integer = 0
             Dim rowIndex As Integer = 1
             colIndex = 1
-            ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "姓名", 10)
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "姓名", 10)
             colIndex = colIndex + 1
-            ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "地址", 10)
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "地址", 10)
             colIndex = colIndex + 1
-            ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "IC卡号", 10)
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "IC卡号", 10)
             colIndex = colIndex + 1
 
-            ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "联系电话", 10)
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "联系电话", 10)
             colIndex = colIndex + 1
-            ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "驾龄", 10)
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "驾龄", 10)
             colIndex = colIndex + 1
-            ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "驾驶证", 10)
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "驾驶证", 10)
 
             colIndex = colIndex + 1
-            ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "身份证", 10)
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "身份证", 10)
             colIndex = colIndex + 1
-            ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "其它", 10)
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "其它", 10)
             colIndex = colIndex + 1
-            ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "有效期", 10)
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "有效期", 10)
 
             colIndex = colIndex + 1
-            ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "发证机构", 10)
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "发证机构", 10)
             colIndex = colIndex + 1
-            ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "驾驶证类别", 10)
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "驾驶证类别", 10)
             colIndex = colIndex + 1
-            ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "准驾车型", 10)
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "准驾车型", 10)
 
 
             colIndex = colIndex + 1
-            ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "家庭住址", 10)
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "家庭住址", 10)
             colIndex = colIndex + 1
-            ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "年审日期", 10)
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "年审日期", 10)
             colIndex = colIndex + 1
-            ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "年审周期", 10)
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "年审周期", 10)
             colIndex = colIndex + 1
-            ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "驾驶证照片", 10)
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "驾驶证照片", 10)
             colIndex = colIndex + 1
-            ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "驾驶员照片", 10)
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sheet, rowIndex, colIndex, rowIndex, colIndex, "驾驶员照片", 10)
             colIndex = colIndex + 1
             ' Resets the column counter to 1 so the 17 header columns can be given equal widths.
             colIndex = 1
@@ -305,7 +305,7 @@ Public Class ClassDriverManager
             sheet.RangeUsed.Style.Border.OutsideBorder = ClosedXML.Excel.XLBorderStyleValues.Thick
             sheet.RangeUsed.Style.Border.InsideBorder = ClosedXML.Excel.XLBorderStyleValues.Thin
 
-            ModuleExcel.ExcelSetCellBackGroundESheet(sheet, 1, 1, 1, 2, XLColor.Periwinkle)
+            NetLibrary.ModuleExcel.ExcelSetCellBackGroundESheet(sheet, 1, 1, 1, 2, XLColor.Periwinkle)
 
             ' The path is joined with a backslash, so dirSaveTo should not end with one.
             Dim filePathName As String = dirSaveTo & "\" & fileName

@@ -147,33 +147,33 @@ Public Class ClassFeeContractManager
             j = 1
             ' The header order here is the column layout ImportFromExcel reads by position, so
             ' reordering one side breaks the other.
-            ModuleExcel.ExcelMergeESheet(sA, i, j, i, j, "合同编号", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sA, i, j, i, j, "合同编号", 10, True, "")
             j = j + 1
-            ModuleExcel.ExcelMergeESheet(sA, i, j, i, j, "合同号码", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sA, i, j, i, j, "合同号码", 10, True, "")
             j = j + 1
-            ModuleExcel.ExcelMergeESheet(sA, i, j, i, j, "合同方", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sA, i, j, i, j, "合同方", 10, True, "")
             j = j + 1
-            ModuleExcel.ExcelMergeESheet(sA, i, j, i, j, "开始日期", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sA, i, j, i, j, "开始日期", 10, True, "")
             j = j + 1
-            ModuleExcel.ExcelMergeESheet(sA, i, j, i, j, "结束日期", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sA, i, j, i, j, "结束日期", 10, True, "")
             j = j + 1
-            ModuleExcel.ExcelMergeESheet(sA, i, j, i, j, "合同额度", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sA, i, j, i, j, "合同额度", 10, True, "")
             j = j + 1
-            ModuleExcel.ExcelMergeESheet(sA, i, j, i, j, "单价", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sA, i, j, i, j, "单价", 10, True, "")
             j = j + 1
-            ModuleExcel.ExcelMergeESheet(sA, i, j, i, j, "运价类型", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sA, i, j, i, j, "运价类型", 10, True, "")
             j = j + 1
-            ModuleExcel.ExcelMergeESheet(sA, i, j, i, j, "运价模型", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sA, i, j, i, j, "运价模型", 10, True, "")
             j = j + 1
-            ModuleExcel.ExcelMergeESheet(sA, i, j, i, j, "总数量", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sA, i, j, i, j, "总数量", 10, True, "")
             j = j + 1
-            ModuleExcel.ExcelMergeESheet(sA, i, j, i, j, "单位", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sA, i, j, i, j, "单位", 10, True, "")
             j = j + 1
-            ModuleExcel.ExcelMergeESheet(sA, i, j, i, j, "是否结束", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sA, i, j, i, j, "是否结束", 10, True, "")
             j = j + 1
-            ModuleExcel.ExcelMergeESheet(sA, i, j, i, j, "备注", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sA, i, j, i, j, "备注", 10, True, "")
             j = j + 1
-            ModuleExcel.ExcelMergeESheet(sA, i, j, i, j, "存储序号", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(sA, i, j, i, j, "存储序号", 10, True, "")
             j = j + 1
             'set column width
             j = 1
@@ -253,7 +253,7 @@ Public Class ClassFeeContractManager
             'set border
             sA.RangeUsed.Style.Border.OutsideBorder = XLBorderStyleValues.Thick
             sA.RangeUsed.Style.Border.InsideBorder = XLBorderStyleValues.Thin
-            ModuleExcel.ExcelSetCellBackGroundESheet(sA, 1, 1, 1, 2, XLColor.Periwinkle)
+            NetLibrary.ModuleExcel.ExcelSetCellBackGroundESheet(sA, 1, 1, 1, 2, XLColor.Periwinkle)
             ' Returns the full path of the saved file, or an empty string on any failure.
             Dim newFileName As String = dirSaveTo & "\" & fileName
             'save file

@@ -214,33 +214,33 @@ Partial Public Class ClassFeeRoadBridgeManager
             colNum = 1
             ' The captions in row 1 must stay in the same order in which ImportFromExcel reads the
             ' columns.
-            ModuleExcel.ExcelMergeESheet(workSheet, rowIndex, colNum, rowIndex, colNum, "车牌号", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(workSheet, rowIndex, colNum, rowIndex, colNum, "车牌号", 10, True, "")
             colNum += 1
-            ModuleExcel.ExcelMergeESheet(workSheet, rowIndex, colNum, rowIndex, colNum, "驾驶员", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(workSheet, rowIndex, colNum, rowIndex, colNum, "驾驶员", 10, True, "")
             colNum += 1
-            ModuleExcel.ExcelMergeESheet(workSheet, rowIndex, colNum, rowIndex, colNum, "驾驶证", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(workSheet, rowIndex, colNum, rowIndex, colNum, "驾驶证", 10, True, "")
             colNum += 1
-            ModuleExcel.ExcelMergeESheet(workSheet, rowIndex, colNum, rowIndex, colNum, "缴费站", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(workSheet, rowIndex, colNum, rowIndex, colNum, "缴费站", 10, True, "")
             colNum += 1
-            ModuleExcel.ExcelMergeESheet(workSheet, rowIndex, colNum, rowIndex, colNum, "缴费日期", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(workSheet, rowIndex, colNum, rowIndex, colNum, "缴费日期", 10, True, "")
             colNum += 1
-            ModuleExcel.ExcelMergeESheet(workSheet, rowIndex, colNum, rowIndex, colNum, "费用", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(workSheet, rowIndex, colNum, rowIndex, colNum, "费用", 10, True, "")
             colNum += 1
-            ModuleExcel.ExcelMergeESheet(workSheet, rowIndex, colNum, rowIndex, colNum, "费用说明", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(workSheet, rowIndex, colNum, rowIndex, colNum, "费用说明", 10, True, "")
             colNum += 1
-            ModuleExcel.ExcelMergeESheet(workSheet, rowIndex, colNum, rowIndex, colNum, "缴费单据", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(workSheet, rowIndex, colNum, rowIndex, colNum, "缴费单据", 10, True, "")
 
             colNum += 1
-            ModuleExcel.ExcelMergeESheet(workSheet, rowIndex, colNum, rowIndex, colNum, "当前任务", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(workSheet, rowIndex, colNum, rowIndex, colNum, "当前任务", 10, True, "")
 
             colNum += 1
-            ModuleExcel.ExcelMergeESheet(workSheet, rowIndex, colNum, rowIndex, colNum, "经办人", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(workSheet, rowIndex, colNum, rowIndex, colNum, "经办人", 10, True, "")
 
             colNum += 1
-            ModuleExcel.ExcelMergeESheet(workSheet, rowIndex, colNum, rowIndex, colNum, "备注", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(workSheet, rowIndex, colNum, rowIndex, colNum, "备注", 10, True, "")
 
             colNum += 1
-            ModuleExcel.ExcelMergeESheet(workSheet, rowIndex, colNum, rowIndex, colNum, "存储序号", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(workSheet, rowIndex, colNum, rowIndex, colNum, "存储序号", 10, True, "")
 
             colNum += 1
             Dim tpitem As Integer = 1
@@ -315,7 +315,7 @@ Partial Public Class ClassFeeRoadBridgeManager
             workSheet.Cell(rowIndex, 1).Value = remarkTitle
             workSheet.RangeUsed.Style.Border.OutsideBorder = XLBorderStyleValues.Thick
             workSheet.RangeUsed.Style.Border.InsideBorder = XLBorderStyleValues.Thin
-            ModuleExcel.ExcelSetCellBackGroundESheet(workSheet, 1, 1, 1, 2, XLColor.Periwinkle)
+            NetLibrary.ModuleExcel.ExcelSetCellBackGroundESheet(workSheet, 1, 1, 1, 2, XLColor.Periwinkle)
             ' Returns the full path of the saved file; an empty string signals failure.
             Dim se = dirSaveTo & "\" & fileName
             wb.SaveAs(se)

@@ -242,41 +242,41 @@ Partial Public Class ClassFeeViolationManager
             ' renaming a member changes the exported headers.
             Dim typeString As String = [Enum].GetName(GetType(EnumViolationActType), violationActType)
             intCol = 1
-            ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "驾驶员", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "驾驶员", 10, True, "")
             intCol += 1
-            ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "驾驶证", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "驾驶证", 10, True, "")
             intCol += 1
-            ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "驾驶车辆", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "驾驶车辆", 10, True, "")
             intCol += 1
 
-            ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, typeString + "日期", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, typeString + "日期", 10, True, "")
             intCol += 1
-            ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, typeString + "类型", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, typeString + "类型", 10, True, "")
             intCol += 1
-            ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, typeString + "地点", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, typeString + "地点", 10, True, "")
             intCol += 1
-            ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "扣分", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "扣分", 10, True, "")
             intCol += 1
-            ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "罚款", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "罚款", 10, True, "")
             intCol += 1
-            ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "其它费用", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "其它费用", 10, True, "")
             intCol += 1
-            ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "罚款单据", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "罚款单据", 10, True, "")
             intCol += 1
-            ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "当前任务", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "当前任务", 10, True, "")
             intCol += 1
             ' This must stay in step with the import, which skips exactly one column here for 事故.
             If violationActType = EnumViolationActType.事故 Then
-                ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "保险号", 10, True, "")
+                NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "保险号", 10, True, "")
                 intCol += 1
             End If
 
 
-            ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "经办人", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "经办人", 10, True, "")
             intCol += 1
-            ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "备注", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "备注", 10, True, "")
             intCol += 1
-            ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "存储序号", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "存储序号", 10, True, "")
             intCol += 1
 
 
@@ -376,7 +376,7 @@ Partial Public Class ClassFeeViolationManager
             xleSheet.RangeUsed.Style.Border.OutsideBorder = XLBorderStyleValues.Thick
             xleSheet.RangeUsed.Style.Border.InsideBorder = XLBorderStyleValues.Thin
 
-            ModuleExcel.ExcelSetCellBackGroundESheet(xleSheet, 1, 1, 1, 2, XLColor.Periwinkle)
+            NetLibrary.ModuleExcel.ExcelSetCellBackGroundESheet(xleSheet, 1, 1, 1, 2, XLColor.Periwinkle)
 
             Dim fullName As String = dirSaveTo + "\" + fileName
             xleReport.SaveAs(fullName)

@@ -151,19 +151,19 @@ Partial Public Class ClassFeeYingYunZhengManager
             cellj = 1
             ' These header columns must stay in the same order as the import reads them. Data
             ' starts on row 2, below this header.
-            ModuleExcel.ExcelMergeESheet(worksheet, celli, cellj, celli, cellj, "车牌号", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(worksheet, celli, cellj, celli, cellj, "车牌号", 10, True, "")
             cellj += 1
-            ModuleExcel.ExcelMergeESheet(worksheet, celli, cellj, celli, cellj, "营运证核准日期", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(worksheet, celli, cellj, celli, cellj, "营运证核准日期", 10, True, "")
             cellj += 1
-            ModuleExcel.ExcelMergeESheet(worksheet, celli, cellj, celli, cellj, "营运证号", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(worksheet, celli, cellj, celli, cellj, "营运证号", 10, True, "")
             cellj += 1
-            ModuleExcel.ExcelMergeESheet(worksheet, celli, cellj, celli, cellj, "营运证核查周期", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(worksheet, celli, cellj, celli, cellj, "营运证核查周期", 10, True, "")
             cellj += 1
-            ModuleExcel.ExcelMergeESheet(worksheet, celli, cellj, celli, cellj, "经办人", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(worksheet, celli, cellj, celli, cellj, "经办人", 10, True, "")
             cellj += 1
-            ModuleExcel.ExcelMergeESheet(worksheet, celli, cellj, celli, cellj, "备注", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(worksheet, celli, cellj, celli, cellj, "备注", 10, True, "")
             cellj += 1
-            ModuleExcel.ExcelMergeESheet(worksheet, celli, cellj, celli, cellj, "存储序号", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(worksheet, celli, cellj, celli, cellj, "存储序号", 10, True, "")
             cellj += 1
 
             Dim cellColumn As Integer = 1
@@ -215,7 +215,7 @@ Partial Public Class ClassFeeYingYunZhengManager
             ' RangeUsed covers the header, the data and the note row, so all three get borders.
             worksheet.RangeUsed.Style.Border.OutsideBorder = XLBorderStyleValues.Thick
             worksheet.RangeUsed.Style.Border.InsideBorder = XLBorderStyleValues.Thin
-            ModuleExcel.ExcelSetCellBackGroundESheet(worksheet, 1, 1, 1, 2, XLColor.Periwinkle)
+            NetLibrary.ModuleExcel.ExcelSetCellBackGroundESheet(worksheet, 1, 1, 1, 2, XLColor.Periwinkle)
             ' dirSaveTo must not end with a backslash, or the path will contain a doubled
             ' separator.
             Dim fileNameFull As String = dirSaveTo + "\" + fileName

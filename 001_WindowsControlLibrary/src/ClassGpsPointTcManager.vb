@@ -334,10 +334,10 @@ Public Class ClassGpsPointTcManager
             ' The distance is multiplied by 1000 and rounded by CInt before comparing with radius.
             ' For example, 0.1504 becomes 150, which is inside a radius of 150. The start circle
             ' is tested first, so a fix lying in both circles counts as start.
-            If CInt(GetDistance(tcb.StartLng, tcb.StartLat, lng, lat) * 1000) <= tcb.radius Then
+            If CInt(NetLibrary.Mapx.ModuleMapx.GetDistance(tcb.StartLng, tcb.StartLat, lng, lat) * 1000) <= tcb.radius Then
                 Return EnumIsPointInRadius.在起点范围内
             End If
-            If CInt(GetDistance(tcb.EndLng, tcb.EndLat, lng, lat) * 1000) <= tcb.radius Then
+            If CInt(NetLibrary.Mapx.ModuleMapx.GetDistance(tcb.EndLng, tcb.EndLat, lng, lat) * 1000) <= tcb.radius Then
                 Return EnumIsPointInRadius.在终点范围内
             End If
             ' Fixes outside both circles and this rectangle leave CurrentStatus unchanged, so a

@@ -99,7 +99,7 @@ Public Class ClassLocInfoManagerClient
         End If
         ' Left-pads with zeros, e.g. FormatHex("1A", 4) gives "001A"; strings already at or over
         ' the length, such as "12345", come back unchanged.
-        Return StrDup(length - s.Length, "0") & s
+        Return Microsoft.VisualBasic.StrDup(length - s.Length, "0") & s
     End Function
 
     Function AddInt(ByVal locSub As UInt32, ByVal locCell As UInt32, ByVal lng As Single, ByVal lat As Single, ByVal mnc As EnumChinaTelcom, ByVal mcc As Integer) As Integer
@@ -489,7 +489,7 @@ Public Class ClassLocinfoServerManager
         If s.Length >= length Then
             Return s
         End If
-        Return StrDup(length - s.Length, "0") & s
+        Return Microsoft.VisualBasic.StrDup(length - s.Length, "0") & s
     End Function
 
     Function AddHex(ByVal locSubHex As String, ByVal locCellHex As String, ByVal lng As Single, ByVal lat As Single, _

@@ -106,7 +106,7 @@ Public Class ClassLongTimeNotMovingOrNoDataAlert
                     tmpDistanceTip = 2
                 End If
                 '新信息与已存在的最后一个位置信息比较
-                If ModuleMapx.GetDistance(Convert.ToDouble(lastSm.MyRecLongtitude), Convert.ToDouble(lastSm.MyRecLatitude), _
+                If NetLibrary.Mapx.ModuleMapx.GetDistance(Convert.ToDouble(lastSm.MyRecLongtitude), Convert.ToDouble(lastSm.MyRecLatitude), _
                 Convert.ToDouble(sm.MyRecLongtitude), Convert.ToDouble(sm.MyRecLatitude)) > tmpDistanceTip Then
                     Me.firstStopSmHash(sm.MyTerminalID) = sm
                 Else

@@ -114,7 +114,7 @@ Public Class ClassMyAutoUpdate
             Catch ex As TimeoutException
                 WriteLog("服务器没有在指定的时间内响应")
                 Return False
-            Catch ex As Security.SecurityException
+            Catch ex As System.Security.SecurityException
                 WriteLog("用户身份验证失败或用户缺少必要的权限，无法执行网络操作")
                 Return False
             Catch ex As WebException

@@ -240,11 +240,11 @@ Public Class ClassOilOm
             For Each item In Me.OilOmList
                 ' The volume is scaled by 10 before the integer conversion, so only one decimal
                 ' place survives. For example, 400.5 is sent as 4005.
-                _temp = ConvertInt32ToArray(item.Value * 10)
+                _temp = ConvertInt32ToArray(CInt(item.Value * 10))
                 Array.Copy(_temp, 0, value0, value0_pos, _temp.Length)
                 value0_pos = value0_pos + _temp.Length
 
-                _temp = ConvertInt32ToArray(item.Key)
+                _temp = ConvertInt32ToArray(CInt(item.Key))
                 Array.Copy(_temp, 0, value0, value0_pos, _temp.Length)
                 value0_pos = value0_pos + _temp.Length
             Next

@@ -69,8 +69,8 @@ Public Class ClassSaveLine
 
                     If p.X <> pp.X And j < mml.pts.Length - 1 Then
                         If p.Y <> pp.Y Then
-                            Dim k = ModuleMapx.GetK(pp, p)
-                            Dim k1 = ModuleMapx.GetK(p, pn)
+                            Dim k = NetLibrary.Mapx.ModuleMapx.GetK(pp, p)
+                            Dim k1 = NetLibrary.Mapx.ModuleMapx.GetK(p, pn)
 
                             If k <> k1 Then SaveLine(p, salL, tmpPts)
 

@@ -39,7 +39,7 @@ Public Class ClassSendMsg
     ''' <summary>油量</summary>
     Public Property Oil As Single
     ''' <summary>重量</summary>
-    Public Property weight As Single
+    Public Property weight As Double
     Public Property temp As Single
     Public Property humidity As Single
     Public Property presure As Single
@@ -58,12 +58,12 @@ Public Class ClassSendMsg
     Public Property ocSensor As String = ""
     Public Property DataUsage As Single
     Public Property driverWorkInfo As String = ""
-    ''' <summary>上一次载货状态及其时间、本次载货状态开始时间</summary>
+    ''' <summary>上一次载货状态；载货、点火状态的上一段和本段时长（秒）</summary>
     Public Property LastLoadOnState As CommonDll.EnumLoadOnState
-    Public Property LastLoadOnTime As Date
-    Public Property CurLoadOnTime As Date
-    Public Property LastAccStateTime As Date
-    Public Property CurAccStateTime As Date
+    Public Property LastLoadOnTime As Long
+    Public Property CurLoadOnTime As Long
+    Public Property LastAccStateTime As Long
+    Public Property CurAccStateTime As Long
     <System.Web.Script.Serialization.ScriptIgnore>
     <Newtonsoft.Json.JsonIgnore>
     Public Property Tag As Object

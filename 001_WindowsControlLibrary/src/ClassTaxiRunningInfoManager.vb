@@ -61,7 +61,7 @@ Public Class ClassTaxiRunningInfoManager
             Dim listMonths As New List(Of DateInMonth)
             ModuleDate.GetMonthStr(beginDate, endDate, listMonths, EnumTableStoreType.月表)
             Dim listInfos As New List(Of ClassTaxiRunningInfo)
-            For Each month In listMonths
+            For Each month As DateInMonth In listMonths
                 Dim tableName As String = GetTableName(month.StartDate, EnumTableName.Run, EnumTableStoreType.月表)
                 ' The inner joins drop any trip without a user row whose vno equals vehicleNo and
                 ' a user row whose phone equals zhiGeZheng. Several user rows sharing one vno give
@@ -122,7 +122,7 @@ Public Class ClassTaxiRunningInfoManager
             Dim listMonths As New List(Of DateInMonth)
             ModuleDate.GetMonthStr(beginDate, endDate, listMonths, EnumTableStoreType.月表)
             Dim listInfos As New List(Of ClassTaxiRunningInfo)
-            For Each month In listMonths
+            For Each month As DateInMonth In listMonths
                 Dim tableName As String = GetTableName(month.StartDate, EnumTableName.Run, EnumTableStoreType.月表)
                 Dim cmdtxt As String = "select * from " & tableName
                 Dim listCmds As New List(Of String)
@@ -200,7 +200,7 @@ Public Class ClassTaxiRunningInfoManager
             Dim listMonths As New List(Of DateInMonth)
             ModuleDate.GetMonthStr(beginDate, endDate, listMonths, EnumTableStoreType.月表)
             Dim listInfos As New List(Of ClassTaxiRunningInfo)
-            For Each month In listMonths
+            For Each month As DateInMonth In listMonths
                 Dim tableName As String = GetTableName(month.StartDate, EnumTableName.Run, EnumTableStoreType.月表)
                 ' These comparisons are strict, so a trip starting exactly on a month bound is
                 ' left out. The other queries use >= and <=.
@@ -247,7 +247,7 @@ Public Class ClassTaxiRunningInfoManager
         Try
             ' Only the table for beginDate's month is touched. Matching rows in a later month up
             ' to endDate are not updated.
-            Dim tableName As String = ModulePublicFunction.GetTableName(beginDate, EnumTableName.Run, EnumTableStoreType.月表)
+            Dim tableName As String = NetLibrary.ModulePublicFunction.GetTableName(beginDate, EnumTableName.Run, EnumTableStoreType.月表)
             ' VB concatenation writes the enum's numeric value, which is what the pingjia column
             ' receives.
             Dim cmdTxt As String = "update " & tableName & " set pingjia=" & pingJia & _
@@ -292,7 +292,7 @@ Public Class ClassTaxiRunningInfoManager
                            ByVal yingYunID As Integer, ByVal payResult As EnumTaxiPayResult, ByVal payDate As Date, _
                               ByVal payFee As Decimal, ByVal payMode As EnumTaxiPayMode, ByRef cmdTxt As String) As Integer
         Try
-            Dim tableName As String = ModulePublicFunction.GetTableName(beginDate, EnumTableName.Run, EnumTableStoreType.月表)
+            Dim tableName As String = NetLibrary.ModulePublicFunction.GetTableName(beginDate, EnumTableName.Run, EnumTableStoreType.月表)
             ' The enums are cast to Int32 first because String.Format writes an enum by its name,
             ' while the columns take the number.
             Dim intPayResult As Int32 = payResult
@@ -436,7 +436,7 @@ Public Class ClassTaxiRunningInfoManager
             Dim t As ClassTaxiRunningInfo
             ' One table only, chosen from beginDate's month. A range reaching into the next month
             ' does not search that month's table.
-            Dim tableName As String = ModulePublicFunction.GetTableName(beginDate, EnumTableName.Run, EnumTableStoreType.月表)
+            Dim tableName As String = NetLibrary.ModulePublicFunction.GetTableName(beginDate, EnumTableName.Run, EnumTableStoreType.月表)
             Dim cmdTxt As String = "select * from " & tableName & " where (beginDate >= '" & beginDate & "') AND (beginDate <= '" & _
                      endDate & "') AND (zhiGeZheng = '" & EscapeSql(zhiGeZheng) & "') and dianZhaoID=" & dianZhaoID & _
                       " and yingYunZheng='" & EscapeSql(yingYunZheng) & "' and yingYunID=" & yingYunID
@@ -535,7 +535,7 @@ Public Class ClassTaxiRunningInfoManager
                 ' The table is picked from the current clock, not from t.beginDate. A trip that
                 ' began last month is stored in this month's table, while Update and GetClass pick
                 ' the table from beginDate.
-                Dim tableName As String = ModulePublicFunction.GetTableName(Now, EnumTableName.Run, EnumTableStoreType.月表)
+                Dim tableName As String = NetLibrary.ModulePublicFunction.GetTableName(Now, EnumTableName.Run, EnumTableStoreType.月表)
                 Dim intPayResult As Int32 = .payResult
                 Dim intTradeType = .tradeType
                 ' Dates and numbers are concatenated in the current culture's format, so the

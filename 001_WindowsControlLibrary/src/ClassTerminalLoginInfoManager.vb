@@ -362,14 +362,14 @@ Imports Newtonsoft.Json.Linq
                             ' The bound is inclusive. distance must be in the units
                             ' GetDistance returns. When isJudgeInvalide is True, only entries
                             ' with 有效定位 are considered.
-                            If CDec(GetDistance(lng, lat, vi.Lng, vi.Lat)) <= distance Then
+                            If CDec(NetLibrary.Mapx.ModuleMapx.GetDistance(lng, lat, vi.Lng, vi.Lat)) <= distance Then
                                 resultList.Add(vi)
                             End If
                         End If
                     End If
                 Else
                     If vi IsNot Nothing Then
-                        If CDec(GetDistance(lng, lat, vi.Lng, vi.Lat)) <= distance Then
+                        If CDec(NetLibrary.Mapx.ModuleMapx.GetDistance(lng, lat, vi.Lng, vi.Lat)) <= distance Then
                             resultList.Add(vi)
                         End If
                     End If

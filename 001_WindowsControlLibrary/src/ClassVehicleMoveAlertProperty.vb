@@ -45,7 +45,7 @@ Public Class ClassVehicleMoveAlertProperty
                     mapListTmp.Add(map)
                 End If
             Next
-            For Each map In mapListTmp
+            For Each map As ClassZoneAlertSet In mapListTmp
                 Me.MAP.Remove(map)
             Next
             Return True
@@ -154,7 +154,7 @@ Public Class ClassVehicleMoveAlertProperty
     Public Function IsContainsTypeName(mp As ClassZoneAlertSet) As Integer
         Try
             Dim i As Integer = 0
-            For Each map In Me.MAP
+            For Each map As ClassZoneAlertSet In Me.MAP
                 If map.Type = mp.Type And map.Name = mp.Name Then
                     Return i
                 End If
@@ -175,7 +175,7 @@ Public Class ClassVehicleMoveAlertProperty
     Public Function GetChangedMAPList() As List(Of ClassZoneAlertSet)
         Try
             Dim mapListTmp As New List(Of ClassZoneAlertSet)
-            For Each map In Me.MAP
+            For Each map As ClassZoneAlertSet In Me.MAP
                 ' Entries marked 删除 or 未动 are left out. An empty list means nothing changed;
                 ' Nothing is returned only after an exception.
                 If map.ChangeType <> ClassZoneAlertSet.EnumChangeType.删除 And map.ChangeType <> ClassZoneAlertSet.EnumChangeType.未动 Then

@@ -94,7 +94,7 @@ Public Class ClassWritePhotoDB
                         ' The table is chosen from writeDate, which the caller passes as Now, not
                         ' from each photo's SystemTime. A batch that crosses a table period
                         ' boundary therefore lands in one table.
-                        sqlbc.DestinationTableName = ModulePublicFunction.GetTableName(writeDate, NetLibrary.ModuleEnum.EnumTableName.PhotoData, tableStoreType)
+                        sqlbc.DestinationTableName = NetLibrary.ModulePublicFunction.GetTableName(writeDate, NetLibrary.ModuleEnum.EnumTableName.PhotoData, tableStoreType)
                         ' Sends the whole batch as a single batch instead of several smaller ones.
                         sqlbc.BatchSize = dt.Rows.Count
                         ' Columns are mapped by name, so these names must match GetInitTable and

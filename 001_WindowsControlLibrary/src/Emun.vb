@@ -787,6 +787,7 @@ Public Enum AckInfo As Integer
     None = 0 '无应答
     RecAckCmd = &H10 '16		收到应答命令
     RecIntervalPosition = &H11 '17		收到定时上传点
+    RecIntervalPositionGps = RecIntervalPosition
     RecCompressPosition = &H12 '18		收到 压缩上传点
     RecMessage = &H13 '19
     recRunningRoadTaskChange = &H14 '20 在途被调度数据  注意ab的区别 

@@ -862,6 +862,7 @@ End Enum
 ''' alarm.
 ''' </summary>
 Public Enum EnumGBAlarm As UInt16
+    AllandAngleAlarm = 0
     超速报警 = &H1
     疲劳驾驶报警 = &H2
     紧急报警 = &H3
@@ -1038,6 +1039,8 @@ Public Enum EnumGBVehicleType As Integer
     运营车辆 = 999
     运营车辆2 = 1000
     运营车辆3 = 1001
+    卡车 = 普通货车
+    中型货车 = 中型普通货车
     公厕 = 253
     摄像机 = 257
     空调 = 296

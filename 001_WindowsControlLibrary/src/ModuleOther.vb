@@ -39,7 +39,7 @@ Public Module ModuleOther
                     curGps.MSet(MyRecLongtitude, MyRecLatitude)
                     ' Each segment is narrowed to Single before being added, so each step keeps
                     ' only about seven significant digits.
-                    f1 = CSng(ModuleMapx.GetDistance(CDbl(preGps.X), CDbl(preGps.Y), CDbl(curGps.X), CDbl(curGps.Y))) '计算两个GPS之间的距离
+                    f1 = CSng(NetLibrary.Mapx.ModuleMapx.GetDistance(CDbl(preGps.X), CDbl(preGps.Y), CDbl(curGps.X), CDbl(curGps.Y))) '计算两个GPS之间的距离
                     f += f1
                     preGps.MSet(MyRecLongtitude, MyRecLatitude)
                 End If

@@ -55,7 +55,7 @@ Public Class PCodeManager
         Dim pCodeStr3 As String
         Try
             ' For example, syID 11 gives "110000", which is compared numerically with bbo.
-            Dim key1 = CStr(syID) & StrDup(4, "0")
+            Dim key1 = CStr(syID) & Microsoft.VisualBasic.StrDup(4, "0")
             Dim key2 = syID.ToString() & ModuleString.StrDup(xyId, 4)
             ' Each key1 match adds a province name. The first key2 match returns that prefix plus
             ' its own name; with no key2 match only the prefix is returned.

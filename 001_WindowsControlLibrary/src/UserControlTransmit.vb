@@ -21,7 +21,7 @@ Public Class UserControlTransmit
     End Sub
 
     Public Function Md5(ByVal s As String) As String
-        Return ModuleMd5.MD5_Calc(s)
+        Return CommonDll.ModulePublic.MD5_Calc(s)
     End Function
 
     ''' <summary>

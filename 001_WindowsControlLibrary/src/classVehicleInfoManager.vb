@@ -183,27 +183,27 @@ Public Class ClassVehicleInfoManager
             Dim columnIndex = 0
             Dim rowIndex = 1
             columnIndex = 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "房间名", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "房间名", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "设备名称", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "设备名称", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "终端号", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "终端号", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "SIM卡号", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "SIM卡号", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "所有人", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "所有人", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "所有人联系方式", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "所有人联系方式", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "设备类型", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "设备类型", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "设备型号", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "设备型号", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "查询密码", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "查询密码", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "注册时间", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "注册时间", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "到期时间", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "到期时间", 10, True, "")
             columnIndex += 1
 
             Dim i = 1
@@ -265,7 +265,7 @@ Public Class ClassVehicleInfoManager
 
             tmpSheet.RangeUsed.Style.Border.OutsideBorder = XLBorderStyleValues.Thick
             tmpSheet.RangeUsed.Style.Border.InsideBorder = XLBorderStyleValues.Thin
-            ModuleExcel.ExcelSetCellBackGroundESheet(tmpSheet, 1, 1, 1, 2, XLColor.Periwinkle)
+            NetLibrary.ModuleExcel.ExcelSetCellBackGroundESheet(tmpSheet, 1, 1, 1, 2, XLColor.Periwinkle)
             Dim savePathName As String = dirSaveTo & "\" & fileName
             wb.SaveAs(savePathName)
             Return savePathName
@@ -568,29 +568,29 @@ where runningRoadTask.driverPhone=@p0"
             Select Case vehicleType
                 Case EnumGBVehicleType.摩托车
                     columnIndex = 1
-                    ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "用户名称", 10, True, "")
+                    NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "用户名称", 10, True, "")
                     columnIndex += 1
-                    ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "联系电话", 10, True, "")
+                    NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "联系电话", 10, True, "")
                     columnIndex += 1
-                    ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "身份证号", 10, True, "")
+                    NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "身份证号", 10, True, "")
                     columnIndex += 1
-                    ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "标签号", 10, True, "")
+                    NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "标签号", 10, True, "")
                     columnIndex += 1
-                    ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "牌照", 10, True, "")
+                    NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "牌照", 10, True, "")
                     columnIndex += 1
-                    ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "车辆厂商", 10, True, "")
+                    NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "车辆厂商", 10, True, "")
                     columnIndex += 1
-                    ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "车辆型号", 10, True, "")
+                    NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "车辆型号", 10, True, "")
                     columnIndex += 1
-                    ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "车辆颜色", 10, True, "")
+                    NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "车辆颜色", 10, True, "")
                     columnIndex += 1
-                    ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "车架号", 10, True, "")
+                    NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "车架号", 10, True, "")
                     columnIndex += 1
-                    ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "电机号", 10, True, "")
+                    NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "电机号", 10, True, "")
                     columnIndex += 1
-                    ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "保险合同单号", 10, True, "")
+                    NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "保险合同单号", 10, True, "")
                     columnIndex += 1
-                    ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "备注", 10, True, "")
+                    NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "备注", 10, True, "")
                     columnIndex += 1
 
                     Dim i = 1
@@ -661,17 +661,17 @@ where runningRoadTask.driverPhone=@p0"
                     End If
                 Case EnumGBVehicleType.卡口路口
                     columnIndex = 1
-                    ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "基站设备ID", 10, True, "")
+                    NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "基站设备ID", 10, True, "")
                     columnIndex += 1
-                    ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "基站名称", 10, True, "")
+                    NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "基站名称", 10, True, "")
                     columnIndex += 1
-                    ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "经度", 10, True, "")
+                    NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "经度", 10, True, "")
                     columnIndex += 1
-                    ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "纬度", 10, True, "")
+                    NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "纬度", 10, True, "")
                     columnIndex += 1
-                    ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "SIM卡号", 10, True, "")
+                    NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "SIM卡号", 10, True, "")
                     columnIndex += 1
-                    ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "备注", 10, True, "")
+                    NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "备注", 10, True, "")
                     columnIndex += 1
                     Dim i = 1
                     tmpSheet.Columns(i, i).Width = 20
@@ -713,7 +713,7 @@ where runningRoadTask.driverPhone=@p0"
             End Select
             tmpSheet.RangeUsed.Style.Border.OutsideBorder = XLBorderStyleValues.Thick
             tmpSheet.RangeUsed.Style.Border.InsideBorder = XLBorderStyleValues.Thin
-            ModuleExcel.ExcelSetCellBackGroundESheet(tmpSheet, 1, 1, 1, 2, XLColor.Periwinkle)
+            NetLibrary.ModuleExcel.ExcelSetCellBackGroundESheet(tmpSheet, 1, 1, 1, 2, XLColor.Periwinkle)
             Dim savePathName As String = dirSaveTo & "\" & fileName
             wb.SaveAs(savePathName)
             Return savePathName
@@ -952,47 +952,47 @@ where runningRoadTask.driverPhone=@p0"
             Dim columnIndex = 0
             Dim rowIndex = 1
             columnIndex = 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "设备名称", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "设备名称", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "SIM卡号", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "SIM卡号", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "设备颜色", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "设备颜色", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "负责人", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "负责人", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "负责人联系方式", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "负责人联系方式", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "设备类型", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "设备类型", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "油箱大小", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "油箱大小", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "理论耗油", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "理论耗油", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "查询密码", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "查询密码", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "终端号", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "终端号", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "分组名称", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "分组名称", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "车架号", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "车架号", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "发动机号", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "发动机号", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "公司", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "公司", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "油箱大小", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "油箱大小", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "理论耗油", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "理论耗油", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "吨(座)位", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "吨(座)位", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "备注", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "备注", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "设备型号", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "设备型号", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "注册时间", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "注册时间", 10, True, "")
             columnIndex += 1
-            ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "到期时间", 10, True, "")
+            NetLibrary.ModuleExcel.ExcelMergeESheet(tmpSheet, rowIndex, columnIndex, rowIndex, columnIndex, "到期时间", 10, True, "")
             columnIndex += 1
 
             Dim i = 1
@@ -1098,7 +1098,7 @@ where runningRoadTask.driverPhone=@p0"
             End If
             tmpSheet.RangeUsed.Style.Border.OutsideBorder = XLBorderStyleValues.Thick
             tmpSheet.RangeUsed.Style.Border.InsideBorder = XLBorderStyleValues.Thin
-            ModuleExcel.ExcelSetCellBackGroundESheet(tmpSheet, 1, 1, 1, 2, XLColor.Periwinkle)
+            NetLibrary.ModuleExcel.ExcelSetCellBackGroundESheet(tmpSheet, 1, 1, 1, 2, XLColor.Periwinkle)
             Dim savePathName As String = dirSaveTo & "\" & fileName
             wb.SaveAs(savePathName)
             Return savePathName

@@ -219,6 +219,8 @@ Public Enum EnumZoneState As Byte
     错误
     未知 = 99
     进出区域 = 10
+    进区域 = 入区域
+    停留时间到 = 11
 End Enum
 ''' <summary>
 ''' 所有 is the only member with value 0, so an unset status reads as 所有.

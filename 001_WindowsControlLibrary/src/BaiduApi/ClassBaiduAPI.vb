@@ -181,7 +181,7 @@ Namespace BaiduApi
                                  ByVal row As System.Windows.Forms.DataGridViewRow)
             Try
 
-                ModuleMapx.CorrectLngLat(EnumIsGoogleMap.百度, lng, lat)
+                NetLibrary.Mapx.ModuleMapx.CorrectLngLat(EnumIsGoogleMap.百度, lng, lat)
                 ' The location parameter takes latitude before longitude, so the format puts {1}
                 ' before {0}: lng 116.4, lat 39.9 gives location=39.9,116.4.
                 Dim steamRq As HttpWebRequest = WebRequest.Create(String.Format("http://api.map.baidu.com/geocoder?output=xml&location={1},{0}&key={2}", lng, lat, key))
@@ -220,7 +220,7 @@ Namespace BaiduApi
                 Dim llng As Double = lng
                 Dim llat As Double = lat
 
-                ModuleMapx.CorrectLngLat(EnumIsGoogleMap.百度, lng, lat)
+                NetLibrary.Mapx.ModuleMapx.CorrectLngLat(EnumIsGoogleMap.百度, lng, lat)
                 ' Same latitude-first order as the row overload; keep the two URLs in step.
                 Dim steamRq As HttpWebRequest = WebRequest.Create(String.Format("http://api.map.baidu.com/geocoder?output=xml&location={1},{0}&key={2}", lng, lat, key))
                 steamRq.BeginGetResponse(New AsyncCallback(AddressOf GetBaiDuAddr), New Object() {steamRq, llng, llat})

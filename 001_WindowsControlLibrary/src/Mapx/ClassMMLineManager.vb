@@ -1243,7 +1243,7 @@ Public Class ClassMMLineManager
             Using sqlconn As New SqlConnection(dbStr)
                 sqlconn.Open()
                 Dim pt As New MMapPoint
-                pt.FromMML(mml)
+                pt = FromMML(mml)
                 Return CmdUpdatePtOld(csn, pt, sqlconn)
             End Using
         Catch ex As Exception

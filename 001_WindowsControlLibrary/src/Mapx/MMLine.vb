@@ -604,9 +604,9 @@ Namespace Mapx
                     ' Edges with equal X have no single Y at p.X and are skipped.
                     If (pi.X = pj.X) Then
                         i = (i + 1)
-                    ElseIf (p.X < ModuleMapx.Min(pi.X, pj.X)) Then
+                    ElseIf (p.X < NetLibrary.Mapx.ModuleMapx.Min(pi.X, pj.X)) Then
                         i = (i + 1)
-                    ElseIf (p.X >= ModuleMapx.Max(pi.X, pj.X)) Then
+                    ElseIf (p.X >= NetLibrary.Mapx.ModuleMapx.Max(pi.X, pj.X)) Then
                         i = (i + 1)
                     Else
                         ' Upward ray cast: an edge counts when p.X lies in the half-open range
@@ -643,7 +643,7 @@ Namespace Mapx
                 ' Sums consecutive segments without closing back to the first point. Any exception
                 ' yields 0.
                 For j As Integer = 1 To ps.Length - 1
-                    d += ModuleMapx.GetDistance(lp, ps(j))
+                    d += NetLibrary.Mapx.ModuleMapx.GetDistance(lp, ps(j))
                     lp = ps(j)
                 Next
                 Return d
@@ -725,21 +725,21 @@ Namespace Mapx
 
             Else
                 Dim p0 As MMapPoint = GetPToLinePoint(p, line)
-                Dim lnDistane As Double = ModuleMapx.GetDistance(p0, p)
+                Dim lnDistane As Double = NetLibrary.Mapx.ModuleMapx.GetDistance(p0, p)
                 ' The foot of the perpendicular counts only if it lies between P1 and P2 on both
                 ' axes; both products are non-negative exactly then. Otherwise the nearer endpoint
                 ' gives the distance.
                 If (p0.X - line.P1.X) * (line.P2.X - p0.X) >= 0 And (p0.Y - line.P1.Y) * (line.P2.Y - p0.Y) >= 0 Then
                     Return lnDistane
                 End If
-                Dim p1Distance As Double = ModuleMapx.GetDistance(line.P1, p)
-                Dim p2Distance As Double = ModuleMapx.GetDistance(line.P2, p)
+                Dim p1Distance As Double = NetLibrary.Mapx.ModuleMapx.GetDistance(line.P1, p)
+                Dim p2Distance As Double = NetLibrary.Mapx.ModuleMapx.GetDistance(line.P2, p)
                 Return CType(IIf((p1Distance > p2Distance), p2Distance, p1Distance), Double)
             End If
         End Function
         Private Function GetPToLinePoint(ByVal p As MMapPoint, ByVal line As MMSubLine) As MMapPoint
 
-            Dim k As Single = ModuleMapx.GetK(line.P1, line.P2)
+            Dim k As Single = NetLibrary.Mapx.ModuleMapx.GetK(line.P1, line.P2)
             Dim b As Single = line.P1.Y - k * line.P1.X
             ' Foot of the perpendicular from p to y = kx + b. For P1 (0,0), P2 (10,10) and p
             ' (0,4): k = 1, b = 0, h = (0 + 4 - 0) / 2 = 2, so the foot is (2,2). All steps run in

@@ -1,0 +1,14 @@
+Imports NetLibrary
+''' <summary>
+''' InterfaceSqlCommonNew / InterfaceSqlCommon members that these managers name in their Implements line and
+''' do not hold. Nothing calls them through the interface; each gives the plain empty result
+''' (Nothing, or 0 rows).
+''' </summary>
+Partial Public Class ClassDriverVehicleLicenseManager
+    Public Function ISqlCommonNew_DeleteByFlag(sqlCon As IDbConnection, flag As Integer) As Integer Implements InterfaceSqlCommonNew(Of ClassDriverVehicleLicense).DeleteByFlag
+        Return 0
+    End Function
+    Public Function ISqlCommonNew_GetListByFlag(sqlCon As IDbConnection, flag As String) As List(Of ClassDriverVehicleLicense) Implements InterfaceSqlCommonNew(Of ClassDriverVehicleLicense).GetListByFlag
+        Return Nothing
+    End Function
+End Class
