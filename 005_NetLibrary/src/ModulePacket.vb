@@ -83,6 +83,14 @@ Public Module ModulePacket
     End Function
 
     ''' <summary>
+    ''' A ULong plus a signed value is a Decimal in Visual Basic (flag words built that way): its 8
+    ''' bytes, as for a ULong.
+    ''' </summary>
+    Public Function ConvertLongToArray(para As Decimal) As Byte()
+        Return ConvertLongToArray(CULng(para))
+    End Function
+
+    ''' <summary>
     ''' An Integer (a 4-byte ID) gives its 4 bytes, high byte first.
     ''' </summary>
     Public Function ConvertLongToArray(para As Integer) As Byte()

@@ -24,6 +24,8 @@ Public Class ConversionTests
         Assert.Equal("192.168.1.10", ModulePacket.GetIpStrFromArr(b, 14))
         ' An Integer ID gives its own 4 bytes; negative values keep their bits.
         Assert.Equal(New Byte() {0, 0, 1, 2}, ModulePacket.ConvertLongToArray(258))
+        ' Video flags in the high half, position flags in the low half (a Decimal sum).
+        Assert.Equal(New Byte() {0, 0, 0, 1, 0, 0, 0, 2}, ModulePacket.ConvertLongToArray((CType(1, UInt64) << 32) + 2))
         Assert.Equal(New Byte() {&HFF, &HFF}, ModulePacket.ConvertShortToArray(-1))
         Assert.Equal(Enumerable.Repeat(CByte(&HFF), 8).ToArray(), ModulePacket.ConvertLongToArray(-1L))
     End Sub
