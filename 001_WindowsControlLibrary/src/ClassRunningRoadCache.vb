@@ -111,7 +111,7 @@ createDate ='{4}', memo ='{5}',dstCentersnStr='{6}',dstUserNameStr='{7}'  where 
     ''' <param name="sn"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function UpdateByColumn(sqlCon As System.Data.IDbConnection, colName As String, colVal As String, sn As Integer) As Integer Implements NetLibrary.InterfaceSqlCommonNew(Of ClassRunningRoadCache).UpdateByColumn
+    Public Function UpdateByColumn(sqlCon As System.Data.IDbConnection, colName As String, colVal As String, sn As Integer) As Integer
         Try
             Dim commandTxt As String = String.Format("UPDATE  RunningRoadCache SET [{0}] ='{1}'  where sn={2}", colName.Replace("]", "]]"), Trim(colVal).Replace("'", "''"), sn)
             Dim cnt As Integer = NetLibrary.SqlExecuteNonQuery(sqlCon, commandTxt)
@@ -387,7 +387,7 @@ FROM      runningRoadCache INNER JOIN
     End Function
 
 
-    Public Function GetLast(sqlCon As System.Data.IDbConnection, centersn As Integer) As WindowsControlLibrary.ClassRunningRoadCache
+    Public Function GetLast(sqlCon As System.Data.IDbConnection, centersn As Integer) As WindowsControlLibrary.ClassRunningRoadCache Implements NetLibrary.InterfaceSqlCommonNew(Of ClassRunningRoadCache).GetLast
         ' centersn is written as text into the creator comparison, e.g. 12 gives creator='12'. The
         ' newest such row by createDate is returned.
         Dim cmdtxt As String = String.Format("select top 1 * from RunningRoadCache where creator='{0}' order by createDate desc", centersn)

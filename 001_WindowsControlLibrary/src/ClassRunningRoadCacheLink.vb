@@ -100,7 +100,7 @@ SET         cacheSn ={0}, receiver ={1}, subCacheSn ={2}  where sn={3}", tmpCach
     ''' <param name="sn"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function UpdateByColumn(sqlCon As System.Data.IDbConnection, colName As String, colVal As String, sn As Integer) As Integer Implements NetLibrary.InterfaceSqlCommonNew(Of ClassRunningRoadCacheLink).UpdateByColumn
+    Public Function UpdateByColumn(sqlCon As System.Data.IDbConnection, colName As String, colVal As String, sn As Integer) As Integer
         Try
             ' Doubling "]" keeps colName a single bracketed identifier, and doubling "'" keeps the
             ' value inside one string literal. The value is trimmed and always sent as text, so
@@ -192,7 +192,7 @@ SET         cacheSn ={0}, receiver ={1}, subCacheSn ={2}  where sn={3}", tmpCach
         Return GetClassFromReader(sqlCon, cmdtxt, "ClassRunningRoadCacheLinkManager_ GetClassById")
     End Function
 
-    Public Function GetLast(sqlCon As System.Data.IDbConnection, centersn As Integer) As WindowsControlLibrary.ClassRunningRoadCacheLink
+    Public Function GetLast(sqlCon As System.Data.IDbConnection, centersn As Integer) As WindowsControlLibrary.ClassRunningRoadCacheLink Implements NetLibrary.InterfaceSqlCommonNew(Of ClassRunningRoadCacheLink).GetLast
         ' Only the row with the latest createDate is read.
         Dim cmtTxt As String = "select top 1 * from RunningRoadCacheLink  order by createDate desc"
         Return GetClassFromReader(sqlCon, cmtTxt, "ClassRunningRoadCacheLinkManager_ GetLast")

@@ -272,7 +272,7 @@ FROM {tableName} INNER JOIN Vehicle ON {tableName}.ackTid = Vehicle.TerminalID  
         Return ModuleSql.GetClassFromDataReader(Of ClassTaxiMsg)(sqlConn, cmdTxt, tag)
     End Function
 
-    Public Function Insert(dbStr As String, t As ClassTaxiMsg) As Integer Implements InterfaceSqlCommonNew(Of ClassTaxiMsg).Insert
+    Public Function Insert(dbStr As String, t As ClassTaxiMsg) As Integer
         Using sqlCon = GetIDbConntion(dbStr)
             sqlCon.Open()
             Insert = Insert(sqlCon, t)
@@ -344,7 +344,7 @@ FROM {tableName} INNER JOIN Vehicle ON {tableName}.ackTid = Vehicle.TerminalID  
     ''' taxiMsgNo is an Integer, so it goes into the SQL without quote escaping. Returns the
     ''' latest row with that number across the searched days.
     ''' </summary>
-    Public Function GetLast(sqlCon As IDbConnection, taxiMsgNo As Integer) As ClassTaxiMsg
+    Public Function GetLast(sqlCon As IDbConnection, taxiMsgNo As Integer) As ClassTaxiMsg Implements NetLibrary.InterfaceSqlCommonNew(Of ClassTaxiMsg).GetLast
         Dim errTableNum = 0
         Dim sendDate As Date = DateAdd(DateInterval.Day, 0 - errTableNum, Now)
         While errTableNum <= _maxQueryDays
@@ -369,7 +369,7 @@ FROM {tableName} INNER JOIN Vehicle ON {tableName}.ackTid = Vehicle.TerminalID  
         Return ModuleSql.GetClassFromDataReader(Of ClassTaxiMsg)(r, "taxiMsg_ GetClassFromReader")
     End Function
 
-    Public Function Update(dbstr As String, t As ClassTaxiMsg) As Integer Implements InterfaceSqlCommonNew(Of ClassTaxiMsg).Update
+    Public Function Update(dbstr As String, t As ClassTaxiMsg) As Integer
         Using sqlCon = GetIDbConntion(dbstr)
             sqlCon.Open()
             Update = Update(sqlCon, t)
