@@ -4,8 +4,6 @@ Imports CommonDll
 Namespace GBPlatform
 Partial Public Class ClassGBTerminalMsgManager
 
-    Public Property sendCacheManager As ClassGBsendCacheManager
-
     Public Event recFileUploadFinish As recFileUploadFinishEventHandler
     Public Event recTxtMsgUpload As recTxtMsgUploadEventHandler '接收到文本信息上传
     Public Event recVoiceUpload As recVoiceUploadEventHandler

@@ -1,7 +1,6 @@
 Imports CommonDll
 Imports NetLibrary
 Imports ClassLibraryGB
-Imports ClassLibraryGB.ClassLibraryGBMsgOption
 Namespace GBPlatform
 Partial Public Class ClassGBTerminalMsgManager
 
@@ -131,7 +130,7 @@ Partial Public Class ClassGBTerminalMsgManager
 		End Try
 	End Sub
 
-	Public Sub CmdTerminalControl(controlTypeId As ClassLibraryGBMsgOption.EnumVehicleControlTypeId, controlType As ClassLibraryGBMsgOption.EnumMsgOprMode, terminalID As String, itcp As NetLibrary.TITCP, udpServer As ClassUdpServer, ip As String, port As Integer)
+	Public Sub CmdTerminalControl(controlTypeId As EnumVehicleControlTypeId, controlType As EnumMsgOprMode, terminalID As String, itcp As NetLibrary.TITCP, udpServer As ClassUdpServer, ip As String, port As Integer)
 		Try
 			' Only the 车门 case fills a body: bytes 0 and 1, then controlType in byte 2. Every
 			' other control type is sent with an empty body.

@@ -1,5 +1,3 @@
-Imports WindowsControlLibrary.GBPlatform.ClassUPFLinkManager
-Imports WindowsControlLibrary.GBPlatform.ClassGBMsgDefineUpPlatForm
 Namespace GBPlatform
 
     Public Class ClassGNSSData
@@ -19,14 +17,14 @@ Namespace GBPlatform
     Public Class ClassExgMsg
         Public Property VehicleNo As String
         Public Property CarColor As EnumCarColor
-        Public Property SubDataType As ClassGBMsgDefineUpPlatForm.SubDataType
+        Public Property SubDataType As GBUpPlatformSubDataType
         ''' <summary>
         ''' Typed only as Array, so callers must cast to the element type they expect.
         ''' </summary>
         Public Property SubData As Array
     End Class
     Public Class cLASSPlatFormMsg
-        Public Property SubDataType As ClassGBMsgDefineUpPlatForm.SubDataType
+        Public Property SubDataType As GBUpPlatformSubDataType
         Public Property SubDataLen As UInt32
         Public Property SubData As Array
 
@@ -37,13 +35,13 @@ Namespace GBPlatform
         Public Property InfoID As UInt32
         Public Property InfoLen As UInt32
         Public Property Info As String
-        Public Property ObjectType As ClassUPFLinkManager.ENUMPlatFormMsgPOSTQueryACKOBJECTTYPE
+        Public Property ObjectType As EnumGBUpPlatFormMsgPostQueryACKObjectType
         Public Property ObjectID As String
     End Class
 
     Public Class ClassAlermMsgBasic
-        Public Property WarnSrc As ClassUPFLinkManager.EnumUpWarnMsgADPTiNFOWarnSrc
-        Public Property WarnType As ClassGBMsgDefineUpPlatForm.DcspAlarm
+        Public Property WarnSrc As EnumGBUpPlatformWarnMsgADPTInfoWarnSrc
+        Public Property WarnType As EnumGBAlarm
         Public Property AlertDate As DateTime
         Public Property WarnContent As String
     End Class

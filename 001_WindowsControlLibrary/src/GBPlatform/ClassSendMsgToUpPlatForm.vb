@@ -41,7 +41,7 @@ Public Class ClassSendMsgToUpPlatForm
     ''' <param name="msgBody"></param>
     ''' <param name="sendSerialNo"></param>
     ''' <remarks></remarks>
-    Public Sub BatchSendMsg(ByVal msgId As ClassGBMsgDefineUpPlatForm.DataType, ByVal msgBody As Byte(), _
+    Public Sub BatchSendMsg(ByVal msgId As GBUpPlatFormDataType, ByVal msgBody As Byte(), _
                             ByVal itcp As TITCP, ByRef sendSerialNo As UInt32)
         Try
             ' The header is marked unencrypted but still carries EncryptKey. A Nothing msgBody

@@ -4,7 +4,7 @@ Namespace TordaTor
 
 Public Class ClassJetProtocol
     Private recHeader As Byte() = {&H55, &H7A}
-    Private WithEvents batchEntir As New CommonDll.ClassBatchEntirePacket(recHeader, Nothing)
+    Private WithEvents batchEntir As New ClassBatchEntirePacket(recHeader, Nothing)
     Private terminalManagerValue As New ClassTerminalLoginInfoManager(10)
     '发送报文接口
 #Region "组包"
