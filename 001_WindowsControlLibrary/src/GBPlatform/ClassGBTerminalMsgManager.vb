@@ -161,6 +161,7 @@ Namespace GBPlatform
 
                         Dim gbMsg As New ClassGBMsgContent()
                         gbMsg.TITCP = itcp
+                        gbMsg.Tag = sender
                         gbMsg.EnCrypt = isEncrypt
                         gbMsg.IsSplit = isPacketSplit
                         gbMsg.MsgID = msgId
@@ -247,6 +248,164 @@ Namespace GBPlatform
                     WriteException(ex, TraceEventType.Critical, "gbPacketManager_RecEntireData" & BitConverter.ToString(recBytes) & " " & ex.StackTrace)
                 End If
 
+            End Try
+        End Sub
+
+        '' 收到完整的数据包:按消息ID分发
+        '' 长消息的中间分包由LongMsgManager合并,合并后的长消息由RecLongMsgEntirePacket分发
+        Private Sub ClassGBTerminalMsgManager_RecEntirePacket(ByVal sender As Object, ByVal mc As ClassGBMsgContent) Handles Me.RecEntirePacket
+            If mc.IsSplit = EnumGBIsPacketSplit.长消息需分包 Then Exit Sub
+            BatchTerminalMsg(sender, mc)
+        End Sub
+
+        '' 收到合并后的长消息,作为一个完整的消息分发
+        Private Sub ClassGBTerminalMsgManager_RecLongMsgEntirePacket(ByVal sender As Object, ByVal mc As ClassGBMsgContent, ByVal isFull As Boolean) Handles Me.RecLongMsgEntirePacket
+            mc.IsSplit = EnumGBIsPacketSplit.短消息不需分包
+            BatchTerminalMsg(sender, mc)
+        End Sub
+
+        '' 终端上行消息的处理:解析消息体,应答终端,触发对应的事件
+        '' sender : 原始数据
+        Private Sub BatchTerminalMsg(ByVal sender As Object, ByVal mc As ClassGBMsgContent)
+            Try
+                Dim body As Byte() = mc.Msgbody
+                If body Is Nothing Then body = New Byte() {}
+                Select Case mc.MsgID
+                    Case EnumGBMsgDefine.终端通用应答
+                        Dim na As New ClassGBNormalAck
+                        If na.FromBytes(mc) Then
+                            BatchCacheCommand(mc, na)
+                            RaiseEvent recTerminalNormalAck(sender, mc, na)
+                        End If
+                    Case EnumGBMsgDefine.终端心跳
+                        SendNormalACKToTerminal(mc, mc.SerialNo, mc.MsgID, EnumACKResult.成功_确认)
+                        RaiseEvent recTerminalHeart(sender, mc)
+                    Case EnumGBMsgDefine.终端补传分包请求
+                        '' 原始消息流水号(2),重传包总数(2),重传包ID列表(每个2)
+                        Dim reqPacketIDList As New List(Of Short)
+                        For k As Integer = 0 To ModulePacket.GetWordFromByte(body, 2) - 1
+                            reqPacketIDList.Add(ModulePacket.GetShortFromByteArray(body, 4 + k * 2))
+                        Next
+                        RaiseEvent recTerminalRetransReq(sender, ModulePacket.GetShortFromByteArray(body, 0), reqPacketIDList)
+                    Case EnumGBMsgDefine.终端注册
+                        Dim cr As New ClassGBTerminalRegister
+                        If cr.FromBytes(mc, isWriteLog, sender) Then
+                            RaiseEvent recTerminalRegMsg(sender, cr, mc)
+                        End If
+                    Case EnumGBMsgDefine.终端鉴权
+                        RaiseEvent recTerminalJianQuan(sender, ModuleString.GetStringFromByteArray(body), mc)
+                    Case EnumGBMsgDefine.查询终端参数应答
+                        Dim paraList As List(Of ClassGBTerminalParameter) = New ClassGBTerminalParameterManager().QueryTerminalParameterACK(mc, crcList, sender)
+                        Dim result As New System.Text.StringBuilder
+                        For Each para As ClassGBTerminalParameter In paraList
+                            result.Append(para.GetIDStr(para.ParameterID, para.ParameterValue, sender) & ";")
+                        Next
+                        RaiseEvent recTerminalQueryParaAck(sender, mc, result.ToString)
+                    Case EnumGBMsgDefine.远程升级结果通知
+                        '' 升级类型(1),升级结果(1)
+                        RaiseEvent recTerminalUpdateResult(sender, CType(body(0), EnumUpdateModule), CType(body(1), EnumACKResult))
+                    Case EnumGBMsgDefine.CCID上报
+                        RaiseEvent recCCID(sender, mc, ModuleBCD.GetBCDStr(body, body.Length * 2))
+                    Case EnumGBMsgDefine.位置信息汇报
+                        BatchPositionNoAck(mc, sender, False, sender, EnumGBIsNeedAck.需要确认)
+                    Case EnumGBMsgDefine.位置信息查询应答
+                        BatchPositionQueryAck(mc, sender, False, sender)
+                    Case EnumGBMsgDefine.定位数据批量上传
+                        '' 数据项个数(2),位置数据类型(1),每项为位置汇报数据体长度(2)+位置汇报数据体;整批只应答一次
+                        Dim itemCount As Integer = ModulePacket.GetWordFromByte(body, 0)
+                        Dim i As Integer = 3
+                        For k As Integer = 1 To itemCount
+                            Dim itemLen As Integer = ModulePacket.GetWordFromByte(body, i)
+                            i += 2
+                            Dim item(itemLen - 1) As Byte
+                            Array.Copy(body, i, item, 0, itemLen)
+                            i += itemLen
+                            BatchPosition(item, mc, crcList, If(k = itemCount, EnumGBIsNeedAck.需要确认, EnumGBIsNeedAck.不用确认), sender, True, mc.MsgID, sender, _is24bitLoadOn)
+                        Next
+                    Case EnumGBMsgDefine.文本信息上传
+                        Dim txt As New ClassGBTextMsg
+                        If txt.FromBytes(body) Then
+                            RaiseEvent recTxtMsgUpload(sender, mc, CType(body(0), EnumGBTextMsgFlag), txt.TxtMsg)
+                        End If
+                    Case EnumGBMsgDefine.电子运单上报
+                        '' 电子运单长度(4),电子运单内容
+                        Dim eWayBillData(CInt(ModulePacket.GetDWordFromByte(body, 0)) - 1) As Byte
+                        Array.Copy(body, 4, eWayBillData, 0, eWayBillData.Length)
+                        RaiseEvent recEWayBillData(sender, mc, eWayBillData)
+                    Case EnumGBMsgDefine.驾驶员身份信息采集上报, EnumGBMsgDefine.驾驶员身份信息采集上报九通
+                        '' 状态(1),时间(BCD6),插卡时:IC卡读取结果(1),读卡成功时:姓名长度(1),姓名,从业资格证编码(20),发证机构名称长度(1),发证机构名称,证件有效期(BCD4)
+                        Dim driverWorkState As EnumDriverWorkState = CType(body(0), EnumDriverWorkState)
+                        Dim icCardReadStatus As EnumDriverCardReadStatus = EnumDriverCardReadStatus.IC卡读卡成功
+                        Dim driverInfo As New ClassDriver
+                        driverInfo.TerminalID = mc.SimCard
+                        Dim i As Integer = 7
+                        If driverWorkState = EnumDriverWorkState.登签 Then
+                            icCardReadStatus = CType(body(i), EnumDriverCardReadStatus)
+                            i += 1
+                            If icCardReadStatus = EnumDriverCardReadStatus.IC卡读卡成功 Then
+                                Dim nameLen As Byte = body(i)
+                                i += 1
+                                driverInfo.DriverName = ModuleString.GetStringFromByteArray(body, nameLen, i)
+                                i += nameLen
+                                driverInfo.DriverZhengShu = ModuleString.GetStringFromByteArray(body, 20, i)
+                                i += 20
+                                Dim orgLen As Byte = body(i)
+                                i += 1
+                                driverInfo.zhengShuOrg = ModuleString.GetStringFromByteArray(body, orgLen, i)
+                                i += orgLen
+                                driverInfo.endDate = Date.ParseExact(ModuleBCD.GetBCDStr(body, 8, i), "yyyyMMdd", Nothing)
+                            End If
+                        End If
+                        RaiseEvent recDriverInfo(sender, driverWorkState, icCardReadStatus, driverInfo, mc)
+                    Case EnumGBMsgDefine.多媒体事件信息上传, EnumGBMsgDefine.多媒体数据上传
+                        multiMediaManager.BatchMultimediaDataUpload(body, mc, _is24bitLoadOn, sender)
+                    Case EnumGBMsgDefine.数据上行透传
+                        Dim dataTransMit As New ClassDataTransMit
+                        If dataTransMit.FromBytes(body) Then
+                            RaiseEvent recDataTransmitUpload(sender, mc, dataTransMit.Type, dataTransMit.MsgBody)
+                        End If
+                    Case EnumGBMsgDefine.数据压缩上报
+                        Dim dataGZip As New ClassDataGZIP
+                        If dataGZip.FromBytes(body) Then
+                            Dim hasError As Boolean
+                            RaiseEvent recZipDataUpload(sender, mc, dataGZip.GzipMsgBody, CommonDll.ModuleZip.UnZipGBKGZip(dataGZip.GzipMsgBody, hasError))
+                        End If
+                    Case EnumGBMsgDefine.对讲协议上传
+                        '' 操作代码(1),应答内容
+                        RaiseEvent recVoiceUpload(sender, mc, CType(body(0), EnumVoiceSubCmd), BitConverter.ToString(body, 1))
+                    Case EnumGBMsgDefine.校时请求
+                        SendCorrectDateToTerminal(mc, mc.SerialNo, mc.MsgID, EnumACKResult.成功_确认)
+                    Case EnumGBMsgDefine.终端上传音视频属性
+                        Dim avProperty As New StruGBAVProperty
+                        Dim isSuccess As Boolean = avProperty.FromBytes(body)
+                        RaiseEvent recAVProperty(sender, mc, avProperty, isSuccess)
+                    Case EnumGBMsgDefine.终端上传乘客流量
+                        '' 起始时间(BCD6),结束时间(BCD6),上车人数(2),下车人数(2)
+                        RaiseEvent recPassengerCount(sender, mc, ModuleDate.GetDateFromBCDStrYYMMDDHHmmss(body, 0), ModuleDate.GetDateFromBCDStrYYMMDDHHmmss(body, 6), ModulePacket.GetShortFromByteArray(body, 12), ModulePacket.GetShortFromByteArray(body, 14))
+                    Case EnumGBMsgDefine.终端上传音视频资源列表
+                        '' 流水号(2),音视频资源总数(4),每个资源28字节
+                        crcList.Remove(ModulePacket.GetWordFromByte(body, 0))
+                        Dim resourceList As New List(Of ClassGBVideoResourcesListFormatRet)
+                        For k As Integer = 0 To CInt(ModulePacket.GetDWordFromByte(body, 2)) - 1
+                            Dim resource As New ClassGBVideoResourcesListFormatRet
+                            If resource.FromBytes(body, 6 + k * 28) Then resourceList.Add(resource)
+                        Next
+                        RaiseEvent recAVResourceList(sender, mc, resourceList)
+                    Case EnumGBMsgDefine.文件上传完成通知
+                        '' 应答流水号(2),结果(1)
+                        RaiseEvent recFileUploadFinish(sender, mc, ModulePacket.GetWordFromByte(body, 0), CType(body(2), EnumACKResult))
+                    Case EnumGBMsgDefine.基站终端上报, EnumGBMsgDefine.基站终端历史数据上报, EnumGBMsgDefine.基站终端请示位置
+                        BatchLocTerminalPosition(mc, sender, mc.MsgID, sender)
+                    Case EnumGBMsgDefine.服务器设置终端参数应答_ZENVODEX
+                        '' 应答流水号(2),应答的子命令(1),结果(1)
+                        RaiseEvent recTerminalZENVODEXAck(sender, mc, ModulePacket.GetWordFromByte(body, 0), CType(body(2), EnumZenvodexSubMsgId), CType(body(3), EnumACKResult))
+                    Case EnumGBMsgDefine.DTF计价器补传客次数据, EnumGBMsgDefine.DTF计价器进入重车, EnumGBMsgDefine.DTF计价器退出重车, EnumGBMsgDefine.DTF计价器心跳,
+                         EnumGBMsgDefine.DTF计价器拼车进入重车, EnumGBMsgDefine.DTF计价器拼车退出重车, EnumGBMsgDefine.DTF计价器通知后台司机签到成功, EnumGBMsgDefine.DTF计价器通知后台司机签退成功,
+                         EnumGBMsgDefine.DTF下发数据包回复, EnumGBMsgDefine.DTF后台查询计价器信息回复, EnumGBMsgDefine.DTF后台查询计价器客次信息回复, EnumGBMsgDefine.DTF后台查询计价器参数回复
+                        RaiseEvent recDTFProtocolData(sender, mc, sender)
+                End Select
+            Catch ex As Exception
+                WriteException(ex, TraceEventType.Critical, "BatchTerminalMsg " & mc.ToString)
             End Try
         End Sub
 

@@ -337,6 +337,7 @@ Namespace GBPlatform
     Public Enum EnumGBIsPacketSplit As Byte
         短消息不需分包 = 0
         长消息需分包 = 1
+        正常包分包 = 短消息不需分包
     End Enum
 
 
