@@ -3,7 +3,7 @@ Public Class ClassTerminalInfo
 
 #Region "自身属性"
     Public Property terminalID As String
-    Public Property ITcp As TITCP
+    Public Property ITcp As NetLibrary.TITCP
     Public Property tIP As String
     Public Property tPort As Integer
     Public Property loginTime As Date = Now

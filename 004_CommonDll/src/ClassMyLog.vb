@@ -4,7 +4,7 @@
 Public Class ClassMyLog
 #Region "事件与方法"
     Public Shared Event WriteExceptionEvent(ex As Exception, tet As TraceEventType, ext As String)
-    Public Shared Sub WriteException(ex As Exception, tet As TraceEventType, ext As String)
+    Public Shared Sub WriteException(ex As Exception, Optional tet As TraceEventType = TraceEventType.Critical, Optional ext As String = "")
         RaiseEvent WriteExceptionEvent(ex, tet, ext)
     End Sub
     ''' <summary>

@@ -6,4 +6,5 @@ Public Enum EnumIsPowerOn As Byte
     点火 = 1
     未知 = 2
     否 = 255
+    Yes = 点火
 End Enum

@@ -6,4 +6,5 @@ Public Enum EnumIsValideGps As Byte
     高精度 = 1
     粗精度 = 2
     否 = 255
+    IsValide = 高精度
 End Enum

@@ -15,4 +15,16 @@ Public Enum EnumLoadOnState As Byte
     重量突然上升 = 241
     重量突然下降 = 242
     否 = 255
+    空载 = 反转_空载
+    半载 = 正转_半载
+    重载 = 停转_保留
+    未知 = 否
+    OFF = 否
+    空车 = 空载
+    重车 = 超载
+    熄火 = 停转_保留
+    上线 = 接客
+    OffSite = 46
+    OnSite = 47
+    Returning = 48
 End Enum

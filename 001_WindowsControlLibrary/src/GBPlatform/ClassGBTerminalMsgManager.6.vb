@@ -89,7 +89,7 @@ Partial Public Class ClassGBTerminalMsgManager
 			Dim intervalTemp(1) As Byte
 			intervalTemp = ModulePacket.ConvertShortToArray(interval)
 			Dim contTemp(3) As Byte
-			contTemp = ModulePublic.ConvertInt32ToArray(continueTime)
+			contTemp = CommonDll.ModulePublic.ConvertInt32ToArray(continueTime)
 
 			Array.Copy(intervalTemp, 0, checkResultTobeSend, 0, 2)
 			Array.Copy(contTemp, 0, checkResultTobeSend, 2, 4)

@@ -257,7 +257,7 @@ terminalModel As String, terminalid As String, simCard As String, pcode As Strin
             msgBody(index) = gnssDataList.Count
             index += 1
 
-            For Each data In gnssDataList
+            For Each data As ClassGBPlatformGNSSData In gnssDataList
                 Dim bb() As Byte = data.ToBytes
                 Array.Copy(bb, 0, msgBody, index, bb.Length)
                 index += bb.Length

@@ -42,12 +42,12 @@ Public Class ClassSendMsgToUpPlatForm
     ''' <param name="sendSerialNo"></param>
     ''' <remarks></remarks>
     Public Sub BatchSendMsg(ByVal msgId As GBUpPlatFormDataType, ByVal msgBody As Byte(), _
-                            ByVal itcp As TITCP, ByRef sendSerialNo As UInt32)
+                            ByVal itcp As NetLibrary.TITCP, ByRef sendSerialNo As UInt32)
         Try
             ' The header is marked unencrypted but still carries EncryptKey. A Nothing msgBody
             ' throws here, and the exception is logged below.
             Dim headArray() As Byte = CType(ModuleUpPlatform.BatchMsgHeadCombinUpPlatForm( _
-                               msgId, sendSerialNo, CenterID, IsEncrypt.无加密, EncryptKey, 0, 0, msgBody.Length), Byte())
+                               msgId, sendSerialNo, CenterID, EnumGBIsEncrypt.无加密, EncryptKey, 0, 0, msgBody.Length), Byte())
             Dim sendArr() As Byte = CType(ModuleUpPlatform.GetEscapeBasicPacketUpPlatform(headArray, msgBody), Byte())
             itcp.Send(sendArr)
             ' Values run 0..65536. 65535 becomes 65536, and 65536 wraps to 0. If the send throws,

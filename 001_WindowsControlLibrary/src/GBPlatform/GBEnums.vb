@@ -331,6 +331,7 @@ Namespace GBPlatform
         不用确认 = 0
         需要确认 = 1
         不需要确认 = 不用确认
+        需要应答 = 需要确认
         无 = 不用确认
     End Enum
 

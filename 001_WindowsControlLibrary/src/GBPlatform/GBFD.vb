@@ -252,6 +252,7 @@ Namespace GBPlatform
         UP_LINKTEST_REQ = &H1005
         UP_LINKTEST_RSP = &H1006
         UP_DISCONNECT_INFOR = &H1007
+        UP_DISCONNECT_INFORM = UP_DISCONNECT_INFOR
         UP_CloseLink_inform = &H1008
 
         ''' <summary>
@@ -262,8 +263,10 @@ Namespace GBPlatform
         Down_Authorize_Msg_video = &H9700
         Up_RealVideo_Msg_video = &H1800
         Down_RealVideo_Msg_video = &H9800
+        应答id_实时音视频请求 = Up_RealVideo_Msg_video
         Up_Search_Msg_video = &H1900
         Down_Search_Msg_video = &H9900
+        应答id_实时音视频资源列表请求 = Up_Search_Msg_video
         Up_Playback_Msg_video = &H1A00
         Down_Playback_Msg_video = &H9A00
         Up_Download_Msg_video = &H1B00
@@ -292,6 +295,7 @@ Namespace GBPlatform
         UP_PLATFORM_MSG = &H1300
         DOWN_PLATFORM_MSG = &H9300
         UP_WARN_MSG = &H1400
+        UP_WARN_MSG_INFO = UP_WARN_MSG
         DOWN_WARN_MSG = &H9400
         UP_CTRL_MSG = &H1500
         DOWN_CTRL_MSG = &H9500
@@ -572,6 +576,7 @@ Namespace GBPlatform
         设置驾驶员代码驾驶证号码 = 129
         设置记录仪中车辆VIN号车牌号分类 = 130
         设置记录仪时钟 = 194
+        校验记录仪实时时钟 = 设置记录仪时钟
         设置车辆特征系数 = 195
         上传命令出错 = 250
         下传参数命令出错 = 251
@@ -773,6 +778,7 @@ Namespace GBPlatform
         会话结束
         时效口令错误
         不满足跨域条件
+        状态_成功 = 成功
     End Enum
 
     ''' <summary>
@@ -799,6 +805,8 @@ Namespace GBPlatform
         关键帧快退回放
         关键帧播放
         单帧上传
+        快进回放增加指定快进倍数 = 快进回放
+        关键帧快退回放增加指定快退倍数 = 关键帧快退回放
     End Enum
 
     ''' <summary>
