@@ -31,7 +31,7 @@ Partial Public Class ClassGBTerminalMsgManager
 	Public Sub TerminalRegisterACK(mc As ClassGBMsgContent, track As ClassGBTerminalRegisterAck)
 		Try
 			If track.ToBytes IsNot Nothing Then
-				BatchSendMsg(EnumGBMsgDefine.终端注册, track.ToBytes, mc, EnumGBIsNeedAck.不用确认)
+				BatchSendMsg(EnumGBMsgDefine.终端注册应答, track.ToBytes, mc, EnumGBIsNeedAck.不用确认)
 			Else
 				ClassMyLog.WriteEntry("ClassGBTerminalRegisterAck 信息解析失败")
 			End If
