@@ -119,7 +119,7 @@ Public Class ClassRtcpGBManager
                     index += 4
                     ' The sender info takes 4+8+4+4+4 = 24 bytes of recData before the first
                     ' report block.
-                    Dim mntpTimeStamp As ULong = GetULongFromByteL(mData, index)
+                    Dim mntpTimeStamp As ULong = GetULongFromByteB(mData, index)
                     index += 8
                     Dim mRtcpTimeStamp As Int32 = GetInt32FromByteArray(mData, index)
                     index += 4
