@@ -253,7 +253,7 @@ Imports Newtonsoft.Json.Linq
     ''' <param name="isvalide"></param>
     ''' <param name="loginMode"></param>
     ''' <remarks></remarks>
-    Public Sub UpDateVehicle(ByVal tid As String, ByVal rip As String, ByVal rport As Integer, ByVal itcp As TITCP, ByVal isvalide As EnumIsValideGps, ByVal loginMode As EnumTerminalLoginMode, ByVal lng As Decimal, ByVal lat As Decimal, ByVal angle As Decimal, ByVal speed As Decimal, Optional ByVal infoSeq As String = "")
+    Public Sub UpDateVehicle(ByVal tid As String, ByVal rip As String, ByVal rport As Integer, ByVal itcp As TITCP, ByVal isvalide As EnumIsValideGps, ByVal loginMode As EnumTerminalLoginMode, Optional ByVal lng As Decimal = 0, Optional ByVal lat As Decimal = 0, Optional ByVal angle As Decimal = 0, Optional ByVal speed As Decimal = 0, Optional ByVal infoSeq As String = "")
         Try
             Dim info = IsContainsTerminal(tid)
             If info IsNot Nothing Then

@@ -719,6 +719,9 @@ End Enum
 Public Enum EnumTerminalLoginMode As Byte
     tcp = 0
     udp = 1
+    正常 = tcp
+    UDP登录模式 = udp
+    Gps定位 = udp
 End Enum
 
 Public Enum EnumWeiXinMenuButtonType As Byte

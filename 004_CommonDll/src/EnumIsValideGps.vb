@@ -7,4 +7,6 @@ Public Enum EnumIsValideGps As Byte
     粗精度 = 2
     否 = 255
     IsValide = 高精度
+    有效定位 = 高精度
+    有效 = 高精度
 End Enum
