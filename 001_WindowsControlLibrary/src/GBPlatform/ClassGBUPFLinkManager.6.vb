@@ -211,7 +211,7 @@ Partial Public Class ClassGBUPFLinkManager
                             CommonDll.ClassMyLog.WriteEntry($"收到巡检信息：ID:{bodyObj.InfoID}，长度：{bodyObj.InfoLen}，内容：{info}")
 
                             Dim obj2 As ClassSendMsg = New ClassSendMsg
-                            obj2.MyProtocolNo = NetLibrary.ModuleEnum.AckInfo.postquery
+                            obj2.MyProtocolNo = AckInfo.postquery
                             obj2.MyRecDate = Now
                             ' ClassSendMsg fields carry the message here: MyRemoteHostIP holds the
                             ' cleaned text and MyRemotePort the InfoID.
@@ -238,7 +238,7 @@ Partial Public Class ClassGBUPFLinkManager
                             CommonDll.ClassMyLog.WriteEntry($"收到报文信息：ID:{bodyObj.InfoID}，长度：{bodyObj.InfoLen}，内容：{info}")
 
                             Dim obj2 As ClassSendMsg = New ClassSendMsg
-                            obj2.MyProtocolNo = NetLibrary.ModuleEnum.AckInfo.postquery
+                            obj2.MyProtocolNo = AckInfo.postquery
                             obj2.MyRecDate = Now
 
                             obj2.MyRemoteHostIP = info
@@ -267,7 +267,7 @@ Partial Public Class ClassGBUPFLinkManager
                                     info = info.Replace("~", "-")
 
                                     Dim obj = New ClassSendMsg
-                                    obj.MyProtocolNo = NetLibrary.ModuleEnum.AckInfo.postquery
+                                    obj.MyProtocolNo = AckInfo.postquery
                                     obj.MyRecDate = Now
 
                                     obj.MyRemoteHostIP = info
@@ -290,7 +290,7 @@ Partial Public Class ClassGBUPFLinkManager
                                     info = info.Replace("~", "-")
 
                                     Dim obj2 As ClassSendMsg = New ClassSendMsg
-                                    obj2.MyProtocolNo = NetLibrary.ModuleEnum.AckInfo.postquery
+                                    obj2.MyProtocolNo = AckInfo.postquery
                                     obj2.MyRecDate = Now
                                     obj2.MyRemoteHostIP = info
                                     obj2.MyRemotePort = .SupervisionID
