@@ -4,6 +4,7 @@
 ''' </summary>
 Public Enum EnumCarTypeCn
     救护车2 = 36
+    未知 = 99
     男人 = 40
     女人 = 41
     厢式货车 = 66
