@@ -180,6 +180,31 @@ Public Class GBTerminalMsgManagerTests
     End Sub
 
     <Fact>
+    Public Sub DriverIdentity_CardInserted_IsParsed()
+        Dim m = NewManager()
+        Dim driver As ClassDriver = Nothing
+        Dim state As EnumDriverWorkState
+        Dim read As EnumDriverCardReadStatus = EnumDriverCardReadStatus.读卡失败原因为卡片已被锁定
+        AddHandler m.recDriverInfo, Sub(o, ws, rs, d, mc)
+                                        state = ws
+                                        read = rs
+                                        driver = d
+                                    End Sub
+        ' status 1 (card in), BCD time, read result 0, name length + name, certificate (20), issuer length + issuer, BCD[4] expiry
+        Dim body = Cat({1}, Bcd(Time), {0}, {CByte(Gbk("张三").Length)}, Gbk("张三"), Text.Encoding.ASCII.GetBytes("44030019800101123456"),
+                       {CByte(Gbk("深圳市交通局").Length)}, Gbk("深圳市交通局"), Bcd("20301231"))
+        m.BatchRecData(Frame(&H702, Sim, 13, body), Nothing, Nothing, Nothing, False)
+
+        Assert.NotNull(driver)
+        Assert.Equal(EnumDriverWorkState.登签, state)
+        Assert.Equal(EnumDriverCardReadStatus.IC卡读卡成功, read)
+        Assert.Equal("张三", driver.DriverName)
+        Assert.Equal("44030019800101123456", driver.DriverZhengShu)
+        Assert.Equal("深圳市交通局", driver.zhengShuOrg)
+        Assert.Equal(New Date(2030, 12, 31), driver.endDate)
+    End Sub
+
+    <Fact>
     Public Sub DownlinkCommands_AreBuiltAsTheLayoutSays()
         Using link As New LoopbackLink
             Dim m = NewManager()

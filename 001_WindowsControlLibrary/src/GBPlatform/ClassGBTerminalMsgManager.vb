@@ -353,7 +353,7 @@ Namespace GBPlatform
                                 i += 1
                                 driverInfo.zhengShuOrg = ModuleString.GetStringFromByteArray(body, orgLen, i)
                                 i += orgLen
-                                driverInfo.endDate = Date.ParseExact(ModuleBCD.GetBCDStr(body, 8, i), "yyyyMMdd", Nothing)
+                                driverInfo.endDate = Date.ParseExact(ModuleBCD.GetBCDStr(body, 4, i), "yyyyMMdd", Nothing)
                             End If
                         End If
                         RaiseEvent recDriverInfo(sender, driverWorkState, icCardReadStatus, driverInfo, mc)

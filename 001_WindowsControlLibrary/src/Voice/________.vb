@@ -49,6 +49,7 @@ Namespace Voice
     Public Enum EnumTaxiCallAckResult As Byte
         未知_失败 = 0
         已应答_成功确认 = 1
+        成功 = 已应答_成功确认
         超时无应答 = 2
         当地无服务 = 3
         系统服务失败 = 4
