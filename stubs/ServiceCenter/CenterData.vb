@@ -1,0 +1,100 @@
+' Stand-in for the service center that Pelnera connects to (stubs/ServiceCenter), not the real center.
+' The center's data: its own fields, users, groups, vehicles and the history of positions, read from
+' the files in the data folder. Changes made by clients are written back to those files. Positions
+' sent while the stand-in runs are kept in memory beside the history, so a track asked for the
+' current day finds what the client saw.
+
+Imports System.Globalization
+
+Public Class CenterData
+    Public ReadOnly SyncRoot As New Object
+    Public ReadOnly Center As TextTable
+    Public ReadOnly Users As TextTable
+    Public ReadOnly Groups As TextTable
+    Public ReadOnly Vehicles As TextTable
+    Public ReadOnly Positions As TextTable
+    Private ReadOnly livePositions As New List(Of Dictionary(Of String, String))
+
+    Public Sub New(dataDir As String)
+        Center = New TextTable(Path.Combine(dataDir, "center.txt"))
+        Users = New TextTable(Path.Combine(dataDir, "users.txt"))
+        Groups = New TextTable(Path.Combine(dataDir, "groups.txt"))
+        Vehicles = New TextTable(Path.Combine(dataDir, "vehicles.txt"))
+        Positions = New TextTable(Path.Combine(dataDir, "positions.txt"))
+    End Sub
+
+    Public Function FindUser(userName As String) As Dictionary(Of String, String)
+        SyncLock SyncRoot
+            Return Users.Find("UserName", userName).FirstOrDefault()
+        End SyncLock
+    End Function
+
+    ''' <summary>
+    ''' The vehicles a user sees: those of the user's center.
+    ''' </summary>
+    Public Function VehiclesOf(user As Dictionary(Of String, String)) As List(Of Dictionary(Of String, String))
+        SyncLock SyncRoot
+            Return Vehicles.Find("Centersn", user("CenterSN"))
+        End SyncLock
+    End Function
+
+    ''' <summary>
+    ''' The groups a user sees: those of the user's center and the shared ones.
+    ''' </summary>
+    Public Function GroupsOf(user As Dictionary(Of String, String)) As List(Of Dictionary(Of String, String))
+        SyncLock SyncRoot
+            Return Groups.Rows.Where(Function(g) g("Centersn") = user("CenterSN") OrElse g("IsShare") = "1").ToList()
+        End SyncLock
+    End Function
+
+    ''' <summary>
+    ''' A vehicle of the user named by terminal id, vehicle serial or plate, as commands name it.
+    ''' </summary>
+    Public Function FindVehicle(user As Dictionary(Of String, String), key As String) As Dictionary(Of String, String)
+        Return VehiclesOf(user).FirstOrDefault(Function(v) v("TID") = key OrElse v("Vsn") = key OrElse v("VehicleNO") = key)
+    End Function
+
+    ''' <summary>
+    ''' The stored history of one terminal, in time order.
+    ''' </summary>
+    Public Function HistoryOf(tid As String) As List(Of Dictionary(Of String, String))
+        SyncLock SyncRoot
+            Return Positions.Find("TID", tid).OrderBy(Function(p) ParseDate(p("Time"))).ToList()
+        End SyncLock
+    End Function
+
+    Public Sub AddLivePosition(position As Dictionary(Of String, String))
+        SyncLock SyncRoot
+            livePositions.Add(position)
+            If livePositions.Count > 100000 Then livePositions.RemoveAt(0)
+        End SyncLock
+    End Sub
+
+    ''' <summary>
+    ''' Stored and live positions of a terminal between two times, in time order.
+    ''' </summary>
+    Public Function PositionsBetween(tid As String, startTime As Date, endTime As Date) As List(Of Dictionary(Of String, String))
+        SyncLock SyncRoot
+            Return Positions.Rows.Concat(livePositions).
+                Where(Function(p) p("TID") = tid AndAlso ParseDate(p("Time")) >= startTime AndAlso ParseDate(p("Time")) <= endTime).
+                OrderBy(Function(p) ParseDate(p("Time"))).ToList()
+        End SyncLock
+    End Function
+
+    Public Function LastLivePosition(tid As String) As Dictionary(Of String, String)
+        SyncLock SyncRoot
+            Return livePositions.LastOrDefault(Function(p) p("TID") = tid)
+        End SyncLock
+    End Function
+
+    ''' <summary>
+    ''' Dates in the data files are yyyy-MM-dd HH:mm:ss; dates from the client are in its culture.
+    ''' </summary>
+    Public Shared Function ParseDate(text As String) As Date
+        Dim d As Date
+        If Date.TryParseExact(text, WireFormat.DateFormat, CultureInfo.InvariantCulture, DateTimeStyles.None, d) Then Return d
+        If Date.TryParse(text, CultureInfo.CurrentCulture, DateTimeStyles.None, d) Then Return d
+        If Date.TryParse(text, CultureInfo.InvariantCulture, DateTimeStyles.None, d) Then Return d
+        Return Date.MinValue
+    End Function
+End Class
