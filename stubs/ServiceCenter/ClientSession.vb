@@ -339,21 +339,26 @@ Public Class ClientSession
             For Each p In data.PositionsBetween(v("TID"), startTime, endTime)
                 If Not withZero AndAlso Val(p("Speed")) = 0 Then Continue For
                 If validOnly AndAlso p("Valid") <> "1" Then Continue For
-                Send("vehicletrack," & PositionMessage(p))
+                Send("vehicletrack," & PositionRecord(p))
             Next
         End If
         Send("vehicletrackok")
     End Sub
 
-    Private Function PositionMessage(p As Dictionary(Of String, String)) As String
+    Private Function PositionRecord(p As Dictionary(Of String, String)) As String
         Dim row As New Dictionary(Of String, String)(p)
         row("ProtocolNo") = WireFormat.IntervalPosition
         If Not row.ContainsKey("Interval") OrElse row("Interval") = "" Then row("Interval") = CStr(positionSeconds)
+        row("LoadOn") = "0"
         row("AlarmCode") = "0"
         row("RemoteHostIP") = "127.0.0.1"
         row("RemotePort") = "0"
         row("SendInfoSeq") = ""
         Return WireFormat.Join(row, WireFormat.PositionFields)
+    End Function
+
+    Private Function PositionMessage(p As Dictionary(Of String, String)) As String
+        Return WireFormat.IntervalPosition & "," & PositionRecord(p)
     End Function
 
     ''' <summary>

@@ -31,11 +31,13 @@ Public Module WireFormat
         "groupID", "GroupName", "GroupManager", "GroupAddress", "GroupPhone", "belongto", "Centersn", "IsShare"}
 
     ''' <summary>
-    ''' A position record. Field 0 is the message kind: 17 is a position sent at the terminal's interval.
+    ''' A position record, as the client's position reader takes it after the message's first field:
+    ''' a live position is "17," and the record (17 is a position sent at the terminal's interval), a
+    ''' track row is "vehicletrack," and the record.
     ''' </summary>
     Public ReadOnly PositionFields As String() = {
-        "ProtocolNo", "TID", "Time", "Lng", "Lat", "Speed", "Angle", "Valid", "Interval", "Acc", "AlarmCode",
-        "RemoteHostIP", "RemotePort", "SendInfoSeq"}
+        "TID", "Time", "Lng", "Lat", "Speed", "Angle", "Valid", "Interval", "Acc", "LoadOn",
+        "RemoteHostIP", "RemotePort", "AlarmCode", "SendInfoSeq", "ProtocolNo"}
     Public Const IntervalPosition As String = "17"
 
     ''' <summary>
