@@ -24,7 +24,7 @@ Public Class ClassCellIDLoc
             If Not notFoundList.Contains(oneRec) Then
                 ' The state array order must stay request, lac, cell, matching indexes 0 to 2 read
                 ' in GetLocAsync.
-                Dim req As Net.HttpWebRequest = Net.WebRequest.Create(String.Format("http://api.cellid.cn/cellid.php?lac={0}&cell_id={1}&token={2}", lac, cell, token))
+                Dim req As Net.HttpWebRequest = Net.WebRequest.Create(String.Format(My.Settings.appCellIdApiAddr & "/cellid.php?lac={0}&cell_id={1}&token={2}", lac, cell, token))
                 '## 异步获取
 
                 req.BeginGetResponse(AddressOf GetLocAsync, New Object() {req, lac, cell})

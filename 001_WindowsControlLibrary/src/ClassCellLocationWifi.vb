@@ -14,7 +14,7 @@ Public Class ClassCellLocationWifi
             ' Contains is an exact, case-sensitive match, so the same MAC in a different case is
             ' queried again.
             If Not notFoundList.Contains(mac) Then
-                Dim request As HttpWebRequest = CType(WebRequest.Create(String.Format("http://api.cellocation.com:81/wifi/?mac={0}&output=json", mac)), HttpWebRequest)
+                Dim request As HttpWebRequest = CType(WebRequest.Create(String.Format(My.Settings.appCellocationApiAddr & "/wifi/?mac={0}&output=json", mac)), HttpWebRequest)
                 ' The state array order, request then mac, must match how GetWifiAsync unpacks it.
                 request.BeginGetResponse(New AsyncCallback(AddressOf GetWifiAsync), New Object() {request, mac})
             Else

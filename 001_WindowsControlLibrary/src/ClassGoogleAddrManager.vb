@@ -26,7 +26,7 @@ Public Class ClassGoogleAddrManager
                        ByVal lat As Single)
         Try
             ' The geocoding latlng parameter takes latitude first, then longitude.
-            Dim hrq As HttpWebRequest = CType(WebRequest.Create("http://maps.googleapis.com/maps/api/geocode/xml?latlng=" & lat & "," & lng & "&sensor=true&language=zh-Hans"), HttpWebRequest)
+            Dim hrq As HttpWebRequest = CType(WebRequest.Create(My.Settings.appGoogleApisAddr & "/maps/api/geocode/xml?latlng=" & lat & "," & lng & "&sensor=true&language=zh-Hans"), HttpWebRequest)
 
             Dim car As New ClassAddrResult
             car.OriLat = lat
@@ -50,7 +50,7 @@ Public Class ClassGoogleAddrManager
     ''' <remarks></remarks>
     Public Sub GetAddr(ByVal addr As String)
         Try
-            Dim hrq As HttpWebRequest = CType(WebRequest.Create("http://maps.google.com/maps/api/geocode/xml?address=" & addr & "&sensor=false&language=zh-Hans"), HttpWebRequest)
+            Dim hrq As HttpWebRequest = CType(WebRequest.Create(My.Settings.appGoogleMapsAddr & "/maps/api/geocode/xml?address=" & addr & "&sensor=false&language=zh-Hans"), HttpWebRequest)
             Dim car As New ClassAddrResult
             car.OriAreaname = addr
             car.FindAddr = EnumFindAddr.根据地名查找经纬度

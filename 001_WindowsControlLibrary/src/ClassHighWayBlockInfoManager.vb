@@ -25,7 +25,7 @@ Public Class ClassHighWayBlockInfoManager
             ' A new list is assigned instead of clearing the old one, so a list already passed as
             ' the sender of recHighWayTotalDetailInfo is not emptied.
             hwList = New List(Of ClassHighWayBlockInfo)
-            Dim httpReq As Net.HttpWebRequest = CType(Net.WebRequest.Create(String.Format("http://glcx.moc.gov.cn/chinahighway/newMsg.do?callback=newBlockHandler")), Net.HttpWebRequest)
+            Dim httpReq As Net.HttpWebRequest = CType(Net.WebRequest.Create(String.Format(My.Settings.appHighWayInfoAddr & "/chinahighway/newMsg.do?callback=newBlockHandler")), Net.HttpWebRequest)
             ' The request travels as element 0 of a one-element array in the async state. The
             ' callback reads it back from there.
             httpReq.BeginGetResponse(AddressOf BatchGetHighWayInfo, New Net.HttpWebRequest() {httpReq})
@@ -153,7 +153,7 @@ Public Class ClassHighWayBlockInfoManager
     Public Sub BatchGetHighWayDetailInfo(ByVal block_id As String)
         Try
 
-            Dim httpReq As Net.HttpWebRequest = CType(Net.WebRequest.Create(String.Format("http://glcx.moc.gov.cn/chinahighway/idLinker.do?onePageCount=5&currentPage=1&id={0}", block_id)), Net.HttpWebRequest)
+            Dim httpReq As Net.HttpWebRequest = CType(Net.WebRequest.Create(String.Format(My.Settings.appHighWayInfoAddr & "/chinahighway/idLinker.do?onePageCount=5&currentPage=1&id={0}", block_id)), Net.HttpWebRequest)
             httpReq.BeginGetResponse(AddressOf BatchGetHighWayDetailInfo, New Net.HttpWebRequest() {httpReq})
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "BatchGetHighWayDetailInfo")

@@ -69,7 +69,7 @@ Public Class ClassKuaiDiInfoManager : Implements InterfaceSqlCommon(Of ClassKuai
         Try
 
 
-            Dim url As String = "http://poll.kuaidi100.com/poll/query.do"
+            Dim url As String = My.Settings.appKuaiDiPollAddr & "/poll/query.do"
             Dim charset As Encoding = Encoding.GetEncoding("utf-8")
 
             ' The service checks sign against this exact param text. Any change to the JSON must
@@ -127,7 +127,7 @@ Public Class ClassKuaiDiInfoManager : Implements InterfaceSqlCommon(Of ClassKuai
     ''' </summary>
     Public Function GetKaiDiDetailInfo(ByVal comCode As String, ByVal docNumber As String, sb As StringBuilder, ByVal key As String, ByVal customer As String) As ClassKuaiDiInfo
         Try
-            Dim url = String.Format("http://www.kuaidi100.com/query?type={0}&postid={1}", comCode, docNumber)
+            Dim url = String.Format(My.Settings.appKuaiDiAddr & "/query?type={0}&postid={1}", comCode, docNumber)
 
             ' An empty string from GetKdResult is expected to come back as Nothing and is reported
             ' as an empty result.
@@ -193,7 +193,7 @@ Public Class ClassKuaiDiInfoManager : Implements InterfaceSqlCommon(Of ClassKuai
             End If
             ' The detection result is used late-bound. It must expose length and yield items with
             ' a "comCode" entry, or the catch below returns Nothing.
-            Dim url As String = String.Format("http://www.kuaidi100.com/autonumber/auto?num={0}&key={1}", docNumber, key)
+            Dim url As String = String.Format(My.Settings.appKuaiDiAddr & "/autonumber/auto?num={0}&key={1}", docNumber, key)
             Dim fahuoObj = GetUrlObj(url, sb)
             If fahuoObj Is Nothing Then
                 sb.AppendLine(String.Format("{0} is nothing", docNumber))

@@ -34,7 +34,7 @@ Public Class ClassCellLocationLoc
                 Dim mncStr As Byte = CType(mnc, Byte) '网络提供商代码
                 Dim req As HttpWebRequest = DirectCast( _
                     WebRequest.Create( _
-                     String.Format("http://api.cellocation.com:81/cell/?mcc={3}&mnc={2}&lac={0}&ci={1}&output=json", lac, cell, mncStr, mcc)), HttpWebRequest)
+                     String.Format(My.Settings.appCellocationApiAddr & "/cell/?mcc={3}&mnc={2}&lac={0}&ci={1}&output=json", lac, cell, mncStr, mcc)), HttpWebRequest)
                 ' Returns at once. The request and both codes travel in the state array in this
                 ' order, and GetLocAsync reads them back by index 0 to 2.
                 req.BeginGetResponse(AddressOf GetLocAsync, New Object() {req, lac, cell})

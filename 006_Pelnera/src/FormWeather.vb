@@ -26,7 +26,7 @@ Public Class FormWeather
     ''' </summary>
     Private Shared Function writer() As String
         Dim sb As New StringBuilder()
-        sb.Append("<iframe src=""http://m.weather.com.cn/m/pn12/weather.htm "" width=""245"" height=""110"" marginwidth=""0""")
+        sb.Append("<iframe src=""" & My.Settings.appWeatherAddr & "/m/pn12/weather.htm "" width=""245"" height=""110"" marginwidth=""0""")
         sb.Append("")
         sb.Append("marginheight=""0"" hspace=""0"" vspace=""0"" frameborder=""0"" scrolling=""no""></iframe>")
         Return sb.ToString

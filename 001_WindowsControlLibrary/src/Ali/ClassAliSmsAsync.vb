@@ -18,7 +18,7 @@ Public Class ClassAliSmsAsync
     Public Function Send(ByVal mobileList As String, ByVal content As String, ByVal o As Object, ByVal signName As String,
         ByVal TemplateCode As String) As String
         Dim code As String = "{""code"":""" & content & """}"
-        Dim result As String = String.Format("http://dysmsapi.aliyuncs.com/?Action=SendSms&PhoneNumbers={0}&SignName={1}&TemplateCode={2}&TemplateParam={3}", mobileList, signName, TemplateCode, code)
+        Dim result As String = String.Format(My.Settings.appAliSmsApiAddr & "/?Action=SendSms&PhoneNumbers={0}&SignName={1}&TemplateCode={2}&TemplateParam={3}", mobileList, signName, TemplateCode, code)
         Try
             Dim req As System.Net.HttpWebRequest = System.Net.HttpWebRequest.Create(result)
             req.BeginGetResponse(AddressOf BatchGetSms, New Object() {req, o})

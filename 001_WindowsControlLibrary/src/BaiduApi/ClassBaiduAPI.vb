@@ -88,7 +88,7 @@ Namespace BaiduApi
         ''' </summary>
         Public Shared Function ConvertIp2AddrSyn(ByVal key As String, Optional ByVal ip As String = "") As MMapPoint
             Try
-                Dim url As String = String.Format("http://api.map.baidu.com/location/ip?ak={0}&coor=bd09ll", key)
+                Dim url As String = String.Format(My.Settings.appBaiduApiAddr & "/location/ip?ak={0}&coor=bd09ll", key)
                 '需要同步时，ip可为空
                 If ip.Length > 0 Then
                     url &= "&ip=" & ip
@@ -125,7 +125,7 @@ Namespace BaiduApi
         ''' </summary>
         Public Sub ConvertIP2Addr(ByVal key As String, Optional ByVal ip As String = "", Optional ByVal tcp As TITCP = Nothing)
             Try
-                Dim url As String = String.Format("http://api.map.baidu.com/location/ip?ak={0}&coor=bd09ll", key)
+                Dim url As String = String.Format(My.Settings.appBaiduApiAddr & "/location/ip?ak={0}&coor=bd09ll", key)
                 If ip.Length > 0 Then
                     url &= "&ip=" & ip
                 End If
@@ -184,7 +184,7 @@ Namespace BaiduApi
                 ModuleMapx.CorrectLngLat(EnumIsGoogleMap.百度, lng, lat)
                 ' The location parameter takes latitude before longitude, so the format puts {1}
                 ' before {0}: lng 116.4, lat 39.9 gives location=39.9,116.4.
-                Dim steamRq As HttpWebRequest = WebRequest.Create(String.Format("http://api.map.baidu.com/geocoder?output=xml&location={1},{0}&key={2}", lng, lat, key))
+                Dim steamRq As HttpWebRequest = WebRequest.Create(String.Format(My.Settings.appBaiduApiAddr & "/geocoder?output=xml&location={1},{0}&key={2}", lng, lat, key))
                 ' The state array order (request, row) must match the indices read back in
                 ' GetBaiduAddrRow.
                 steamRq.BeginGetResponse(New AsyncCallback(AddressOf GetBaiduAddrRow), New Object() {steamRq, row})
@@ -222,7 +222,7 @@ Namespace BaiduApi
 
                 ModuleMapx.CorrectLngLat(EnumIsGoogleMap.百度, lng, lat)
                 ' Same latitude-first order as the row overload; keep the two URLs in step.
-                Dim steamRq As HttpWebRequest = WebRequest.Create(String.Format("http://api.map.baidu.com/geocoder?output=xml&location={1},{0}&key={2}", lng, lat, key))
+                Dim steamRq As HttpWebRequest = WebRequest.Create(String.Format(My.Settings.appBaiduApiAddr & "/geocoder?output=xml&location={1},{0}&key={2}", lng, lat, key))
                 steamRq.BeginGetResponse(New AsyncCallback(AddressOf GetBaiDuAddr), New Object() {steamRq, llng, llat})
             Catch ex As Exception
                 ClassMyLog.WriteException(ex, TraceEventType.Critical, "GetBaiDuAddr")
@@ -247,7 +247,7 @@ Namespace BaiduApi
 
         Public Sub GetBaiduCoord(ByVal addr As String, ByVal key As String)
             Try
-                Dim steamRq As HttpWebRequest = WebRequest.Create(String.Format("http://api.map.baidu.com/place/v2/search?ak={1}&output=json&query={0}&scope =1&region=全国", addr, key))
+                Dim steamRq As HttpWebRequest = WebRequest.Create(String.Format(My.Settings.appBaiduApiAddr & "/place/v2/search?ak={1}&output=json&query={0}&scope =1&region=全国", addr, key))
                 steamRq.BeginGetResponse(New AsyncCallback(AddressOf GetBaiduCoord), New Object() {steamRq, addr})
             Catch ex As Exception
                 ClassMyLog.WriteException(ex, TraceEventType.Critical, "GetBaiDuAddr")

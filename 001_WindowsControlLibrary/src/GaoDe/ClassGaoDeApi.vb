@@ -49,7 +49,7 @@ Namespace GaoDe
             Try
                 Dim iglng As Double = lng
                 Dim iglat As Double = lat
-                Dim request As System.Net.HttpWebRequest = System.Net.WebRequest.Create(String.Format("http://restapi.amap.com/v3/geocode/regeo?location={0},{1}&key={2}&s=rsv3&radius=1000&extensions=all", lng, lat, GaoDeKey))
+                Dim request As System.Net.HttpWebRequest = System.Net.WebRequest.Create(String.Format(My.Settings.appGaoDeApiAddr & "/v3/geocode/regeo?location={0},{1}&key={2}&s=rsv3&radius=1000&extensions=all", lng, lat, GaoDeKey))
                 ' The state array order (request, lng, lat) must match the indexes read back in
                 ' the callback.
                 request.BeginGetResponse(AddressOf GetGaoDeAddr, New Object() {request, iglng, iglat})
@@ -111,7 +111,7 @@ Namespace GaoDe
             Try
                 Dim iglng As Double = lng
                 Dim iglat As Double = lat
-                Dim request As System.Net.HttpWebRequest = System.Net.WebRequest.Create(String.Format("http://restapi.amap.com/v3/geocode/regeo?location={0},{1}&key={2}&s=rsv3&radius=1000&extensions=all", lng, lat, GaoDeKey))
+                Dim request As System.Net.HttpWebRequest = System.Net.WebRequest.Create(String.Format(My.Settings.appGaoDeApiAddr & "/v3/geocode/regeo?location={0},{1}&key={2}&s=rsv3&radius=1000&extensions=all", lng, lat, GaoDeKey))
                 ' Same order as the single request, with rowIndex added at index 3.
                 request.BeginGetResponse(AddressOf GetGaoDeAddrRow, New Object() {request, iglng, iglat, rowIndex})
             Catch ex As Exception

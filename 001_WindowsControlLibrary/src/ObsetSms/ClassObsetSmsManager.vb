@@ -41,7 +41,7 @@ End Class
             Dim strMD5Pwd As String = BitConverter.ToString(System.Security.Cryptography.MD5.Create.ComputeHash(System.Text.Encoding.Default.GetBytes(userID & password & today))).Replace("-", "")
             ' Only the content is URL-encoded, in GB2312. The other query values are inserted as
             ' given.
-            Dim postUri As String = String.Format("http://sms3.mobset.com/SDK2/Sms_Send.asp?CorpID={0}&LoginName={1}&TimeStamp={2}&Passwd={3}&send_no={4}&msg={5}&LongSms=1", userID, account, today, strMD5Pwd, mobileList, HttpUtility.UrlEncode(content, System.Text.Encoding.GetEncoding("GB2312")))
+            Dim postUri As String = String.Format(My.Settings.appObsetSmsAddr & "/SDK2/Sms_Send.asp?CorpID={0}&LoginName={1}&TimeStamp={2}&Passwd={3}&send_no={4}&msg={5}&LongSms=1", userID, account, today, strMD5Pwd, mobileList, HttpUtility.UrlEncode(content, System.Text.Encoding.GetEncoding("GB2312")))
             Try
                 Dim request1 As HttpWebRequest = HttpWebRequest.Create(postUri)
                 request1.BeginGetResponse(AddressOf BatchGetSms, {request1, o})

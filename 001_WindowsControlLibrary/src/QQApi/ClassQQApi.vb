@@ -57,7 +57,7 @@ Namespace QQApi
                 Dim request As System.Net.HttpWebRequest
                 ' The query lists latitude first, then longitude. get_poi=1 asks for nearby points
                 ' of interest.
-                request = WebRequest.Create(String.Format("http://apis.map.qq.com/ws/geocoder/v1/?location={0},{1}&key={2}&get_poi=1", lat, lng, qqKey))
+                request = WebRequest.Create(String.Format(My.Settings.appQQApiAddr & "/ws/geocoder/v1/?location={0},{1}&key={2}&get_poi=1", lat, lng, qqKey))
                 ' The callback reads the request, longitude and latitude from this array by
                 ' position.
                 request.BeginGetResponse(AddressOf GetQQAddr, New Object() {request, lngDef, latDef})

@@ -35,7 +35,7 @@ Public Class ClassSogouApi
             Dim latMark As Double = lat
             DeCorrectLngLat(EnumIsGoogleMap.isBaidu, lng, lat)
             ' The points parameter takes longitude first, then latitude.
-            Dim r As System.Net.HttpWebRequest = System.Net.HttpWebRequest.Create(String.Format("http://api.go2map.com/engine/api/regeocoder/json?points={1},{0}&type=1", lat, lng, SogouKey))
+            Dim r As System.Net.HttpWebRequest = System.Net.HttpWebRequest.Create(String.Format(My.Settings.appSogouApiAddr & "/engine/api/regeocoder/json?points={1},{0}&type=1", lat, lng, SogouKey))
             ' The state array order (request, longitude, latitude) must match the casts in the
             ' callback.
             r.BeginGetResponse(AddressOf GetSogouAddr, New Object() {r, lngMark, latMark})

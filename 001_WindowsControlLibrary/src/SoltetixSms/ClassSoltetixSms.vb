@@ -83,7 +83,7 @@ Public Class ClassSoltetixSmsAsync
                          ByVal password As String, ByVal mobileList As String, _
                          ByVal content As String, ByVal o As Object) As String
         Try
-            Dim mb As String = String.Format("http://sms.example/sms.aspx?action=send&userid={0}&account={1}&password={2}&mobile={3}&content={4}", userID, account, password, mobileList, content)
+            Dim mb As String = String.Format(My.Settings.appSoltetixSmsAddr & "/sms.aspx?action=send&userid={0}&account={1}&password={2}&mobile={3}&content={4}", userID, account, password, mobileList, content)
             Try
                 Dim request As HttpWebRequest = WebRequest.Create(mb)
                 request.BeginGetResponse(AddressOf BatchGetSms, New Object() {request, o})
@@ -100,7 +100,7 @@ Public Class ClassSoltetixSmsAsync
                                ByVal password As String, ByVal mobileList As String, _
                                ByVal content As String, ByVal o As Object) As String
         Try
-            Dim mb As String = String.Format("http://203.0.113.10:6068/sms.aspx?action=send&userid={0}&account={1}&password={2}&mobile={3}&content={4}", userID, account, password, mobileList, content)
+            Dim mb As String = String.Format(My.Settings.appSoltetixSmsAddr2 & "/sms.aspx?action=send&userid={0}&account={1}&password={2}&mobile={3}&content={4}", userID, account, password, mobileList, content)
             Try
                 Dim request As HttpWebRequest = WebRequest.Create(mb)
                 request.BeginGetResponse(AddressOf BatchGetSms, New Object() {request, o})

@@ -32,7 +32,7 @@ Public Class ClassZJXLManager
             '校验车辆编号格式是否正确，检查VNO编号是否已经提交并且审核通过.
             Dim dataExchangeService As New ClassDataExchangeService(5000, 5000)
             Dim tokenPar As String = transCode.Encode(String.Format("token={0}&vclN={1}", loginResult.result, vno))
-            Dim ab As String = String.Format("https://{0}/apis/checkVehicleExist/{1}?client_id={2}", _server, tokenPar, GetEncodedClientID())
+            Dim ab As String = String.Format(My.Settings.appZJXLApiAddr & "/apis/checkVehicleExist/{1}?client_id={2}", _server, tokenPar, GetEncodedClientID())
             Dim res As String = dataExchangeService.GetResult(ab)
             Dim result As String = transCode.Decode(res)
             Dim setting As New JsonSerializerSettings
@@ -57,7 +57,7 @@ Public Class ClassZJXLManager
         Try
             Dim dataExchangeService As New ClassDataExchangeService(5000, 5000)
             Dim tokenPar As String = transCode.Encode(String.Format("token={0}&vclNs={1}&timeNearby={2}", loginResult.result, vnoListStr, timeNearby))
-            Dim ab As String = String.Format("https://{0}/apis/opGpVclPosBat/{1}?client_id={2}", _server, tokenPar, GetEncodedClientID())
+            Dim ab As String = String.Format(My.Settings.appZJXLApiAddr & "/apis/opGpVclPosBat/{1}?client_id={2}", _server, tokenPar, GetEncodedClientID())
             Dim res As String = dataExchangeService.GetResult(ab)
             Dim result As String = transCode.Decode(res)
             ClassMyLog.WriteEntry(result)
@@ -114,7 +114,7 @@ Public Class ClassZJXLManager
         Try
             Dim dataExchangeService As New ClassDataExchangeService(5000, 5000)
             Dim tokenPar As String = transCode.Encode(String.Format("token={0}&vclN={1}&qryBtm={2}&qryEtm={3}", loginResult.result, vno, startDate.ToString("yyyy-MM-dd HH:mm:ss"), endDate.ToString("yyyy-MM-dd HH:mm:ss")))
-            Dim ab As String = String.Format("https://{0}/apis/queryHisTrackInfo/{1}?client_id={2}", _server, tokenPar, GetEncodedClientID())
+            Dim ab As String = String.Format(My.Settings.appZJXLApiAddr & "/apis/queryHisTrackInfo/{1}?client_id={2}", _server, tokenPar, GetEncodedClientID())
             Dim res As String = dataExchangeService.GetResult(ab)
             Dim result As String = transCode.Decode(res)
             Dim setting As New JsonSerializerSettings
@@ -143,7 +143,7 @@ Public Class ClassZJXLManager
         Try
             Dim dataExchangeService As New ClassDataExchangeService(5000, 5000)
             Dim userParameter As String = transCode.Encode(String.Format("user={0}&pwd={1}", _userName, _password))
-            Dim ab As String = String.Format("https://{0}/apis/login/{1}?client_id={2}", _server, userParameter, GetEncodedClientID())
+            Dim ab As String = String.Format(My.Settings.appZJXLApiAddr & "/apis/login/{1}?client_id={2}", _server, userParameter, GetEncodedClientID())
             Dim res As String = dataExchangeService.GetResult(ab)
             Dim loginResult1 As ClassLoginResult = JsonConvert.DeserializeObject(Of ClassLoginResult)(transCode.Decode(res))
             loginResult = loginResult1
@@ -162,7 +162,7 @@ Public Class ClassZJXLManager
         Try
             Dim dataExchangeService As New ClassDataExchangeService(5000, 5000)
             Dim tokenPar As String = transCode.Encode(String.Format("token={0}&vclN={1}&timeNearby={2}", loginResult.result, vno, timeNearBy))
-            Dim ab As String = String.Format("https://{0}/apis/opGpVclPos/{1}?client_id={2}", _server, tokenPar, GetEncodedClientID())
+            Dim ab As String = String.Format(My.Settings.appZJXLApiAddr & "/apis/opGpVclPos/{1}?client_id={2}", _server, tokenPar, GetEncodedClientID())
             Dim res As String = dataExchangeService.GetResult(ab)
             Dim result As String = transCode.Decode(res)
             Dim setting As New JsonSerializerSettings

@@ -13,9 +13,9 @@ Public Class ClassFiveDataInterface
         Try
             ' Picks the host from the flags. isTest is applied last, so it wins when both flags
             ' are set.
-            Dim httpReq As HttpWebRequest = WebRequest.Create(String.Format("http://203.0.113.10:8082/logi/five_sheet/{0}", DocNum))
-            If isInterval Then httpReq = WebRequest.Create(String.Format("http://10.1.248.89:8082/logi/five_sheet/{0}", DocNum))
-            If isTest Then httpReq = WebRequest.Create(String.Format("http://10.1.248.86:8082/logi/five_sheet/{0}", DocNum))
+            Dim httpReq As HttpWebRequest = WebRequest.Create(String.Format(My.Settings.appFiveSheetAddr & "/logi/five_sheet/{0}", DocNum))
+            If isInterval Then httpReq = WebRequest.Create(String.Format(My.Settings.appFiveSheetIntervalAddr & "/logi/five_sheet/{0}", DocNum))
+            If isTest Then httpReq = WebRequest.Create(String.Format(My.Settings.appFiveSheetTestAddr & "/logi/five_sheet/{0}", DocNum))
             ' The callback reads this state array by index, so the order here must match the reads
             ' there.
             Dim arg(3) As Object

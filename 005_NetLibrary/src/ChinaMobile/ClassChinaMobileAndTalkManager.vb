@@ -5,7 +5,7 @@ Namespace ChinaMobile
     Public Class ClassChinaMobileAndTalkManager
         Dim isGetSessionOK As Boolean = False
 
-        Const authUrl As String = "http://112.33.0.176:4489/station/mobile/serverapi.action"
+        ReadOnly authUrl As String = My.Settings.appChinaMobileAndTalkAddr
 
         Dim contentType As String = "application/json"
 

@@ -27,14 +27,14 @@ Namespace GaoDe
         ''' <param name="city">可指定1个城市，例如北京</param>
         Public Sub GetGaoDeTips(ByVal keyWords As String, ByVal city As String)
             Try
-                Dim url As String = $"http://restapi.amap.com/v3/assistant/inputtips?output=json&keywords={keyWords}&key={GaoDeKey}"
+                Dim url As String = $"{My.Settings.appGaoDeApiAddr}/v3/assistant/inputtips?output=json&keywords={keyWords}&key={GaoDeKey}"
                 Dim httpRequest As System.Net.HttpWebRequest = CType(System.Net.WebRequest.Create(url), System.Net.HttpWebRequest)
                 ' A Nothing city throws here. The exception is logged and no request is sent, so
                 ' no event is raised.
                 If city.Length > 0 Then
                     ' With a city, the request is rebuilt with the extra city parameter, and only
                     ' this second request is sent.
-                    url = $"http://restapi.amap.com/v3/assistant/inputtips?output=json&keywords={keyWords}&key={GaoDeKey}&city={city}"
+                    url = $"{My.Settings.appGaoDeApiAddr}/v3/assistant/inputtips?output=json&keywords={keyWords}&key={GaoDeKey}&city={city}"
                     httpRequest = CType(System.Net.WebRequest.Create(url), System.Net.HttpWebRequest)
                 End If
                 With httpRequest

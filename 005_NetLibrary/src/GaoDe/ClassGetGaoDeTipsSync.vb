@@ -22,10 +22,10 @@ Public Class ClassGetGaoDeTipsSync
         
     Function GetTips(ByVal key As String, keyWords As String, Optional ByVal city As String = "") As ClassGaoDeTipsResult
         Try
-            Dim httpReq As System.Net.HttpWebRequest = System.Net.HttpWebRequest.Create(String.Format("http://restapi.amap.com/v3/assistant/inputtips?output=json&keywords={0}&key={1}", keyWords, key))
+            Dim httpReq As System.Net.HttpWebRequest = System.Net.HttpWebRequest.Create(String.Format(My.Settings.appGaoDeApiAddr & "/v3/assistant/inputtips?output=json&keywords={0}&key={1}", keyWords, key))
             ' A non-empty city adds the city parameter; a Nothing city throws and returns success
             ' False.
-            If city.Length > 0 Then httpReq = System.Net.HttpWebRequest.Create(String.Format("http://restapi.amap.com/v3/assistant/inputtips?output=json&keywords={0}&key={1}&city={2}", keyWords, key, city))
+            If city.Length > 0 Then httpReq = System.Net.HttpWebRequest.Create(String.Format(My.Settings.appGaoDeApiAddr & "/v3/assistant/inputtips?output=json&keywords={0}&key={1}&city={2}", keyWords, key, city))
             With httpReq
                 Using sr As New StreamReader(.GetResponse.GetResponseStream, True)
                     Dim strJson As String = sr.ReadToEnd

@@ -2,7 +2,7 @@ Imports CommonDll
 
 Namespace GarroRel
     Public Class ClassYktBalanceManager
-        Dim authUrl As String = "https://yktbalance.weighbridge.example/api/Auth"
+        Dim authUrl As String = My.Settings.appYktBalanceAddr & "/api/Auth"
         Dim contentType As String = "application/json"
         Private WithEvents checkTimer As Timers.Timer = New Timers.Timer
         Dim _appId As String = ""
@@ -45,7 +45,7 @@ Namespace GarroRel
             End If
             ' 黄 is appended here, so vehicleNo must be passed without it. endDate is formatted
             ' with the current culture's default Date format.
-            Dim url As String = $"https://yktbalance.weighbridge.example/api/Metage?Vehicle={vehicleNo}黄&TaskNo={ConsignNo}&EndTime={endDate}"
+            Dim url As String = $"{My.Settings.appYktBalanceAddr}/api/Metage?Vehicle={vehicleNo}黄&TaskNo={ConsignNo}&EndTime={endDate}"
             Dim result = GetAccessResult(Of ClassYktBalanceResultBase(Of List(Of ClassYktBalanceWeightInfo)))(url, isSuccess, errStr)
             If isSuccess Then
                 ' Only 成功 is treated as success here. Results with other codes are still returned,
@@ -72,7 +72,7 @@ Namespace GarroRel
         ''' <param name="ConsignNo">货运单号</param>
         ''' <returns></returns>
         Public Function GetConsignProgress(ByVal ConsignNo As String, ByRef isSuccess As Boolean, ByRef errStr As String) As ClassYktBalanceResultBase(Of ClassYktBalanceConsignProgress)
-            Dim url As String = $"https://yktbalance.weighbridge.example/api/Consign/{ConsignNo}"
+            Dim url As String = $"{My.Settings.appYktBalanceAddr}/api/Consign/{ConsignNo}"
             Dim result = GetAccessResult(Of ClassYktBalanceResultBase(Of ClassYktBalanceConsignProgress))(url, isSuccess, errStr)
             If isSuccess Then
                 Return result
@@ -87,7 +87,7 @@ Namespace GarroRel
         ''' <param name="ConsignNo">货运单据号</param>
         ''' <returns></returns>
         Public Function GetConsignInfo(ByVal ConsignNo As String, ByRef isSuccess As Boolean, ByRef errStr As String) As ClassYktBalanceResultBase(Of ClassYktBalanceConsignInfo)
-            Dim url As String = $"https://yktbalance.weighbridge.example/api/Consign/?taskno={ConsignNo}"
+            Dim url As String = $"{My.Settings.appYktBalanceAddr}/api/Consign/?taskno={ConsignNo}"
             Dim result = GetAccessResult(Of ClassYktBalanceResultBase(Of ClassYktBalanceConsignInfo))(url, isSuccess, errStr)
             If isSuccess Then
                 Return result
@@ -97,7 +97,7 @@ Namespace GarroRel
             End If
         End Function
         Public Function GetVehiclesState(ByRef isSuccess As Boolean, ByRef errStr As String) As ClassYktBalanceResultBase(Of List(Of ClassYktBalanceVehiclesState))
-            Dim result = GetAccessResult(Of ClassYktBalanceResultBase(Of List(Of ClassYktBalanceVehiclesState)))("https://yktbalance.weighbridge.example/api/YktVehState", isSuccess, errStr)
+            Dim result = GetAccessResult(Of ClassYktBalanceResultBase(Of List(Of ClassYktBalanceVehiclesState)))(My.Settings.appYktBalanceAddr & "/api/YktVehState", isSuccess, errStr)
             If isSuccess Then
                 If result.data.Count > 0 Then
                     ' Groups states by vehicle, with vehicles in the order they first appear.
@@ -117,7 +117,7 @@ Namespace GarroRel
                     ' This write-back overwrites isSuccess and errStr, so the caller sees the
                     ' outcome of the confirmation, not of the read. The regrouped data is returned
                     ' either way.
-                    Dim result0 = GetAccessResult(Of ClassYktBalanceResultBase(Of Object))($"https://yktbalance.weighbridge.example/api/YktVehState/{id}", isSuccess, errStr)
+                    Dim result0 = GetAccessResult(Of ClassYktBalanceResultBase(Of Object))($"{My.Settings.appYktBalanceAddr}/api/YktVehState/{id}", isSuccess, errStr)
                     If isSuccess Then
                         ClassMyLog.WriteEntry($"GetVehiclesState获取YKT车辆状态数据{carNums.Count}条,{ClassJSONHelper.JsSerializeShared(result.data)}, errStr :{errStr},回写:{id},回写结果:{ClassJSONHelper.JsSerializeShared(result0)}")
                     Else

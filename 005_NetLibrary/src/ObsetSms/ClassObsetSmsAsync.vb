@@ -18,7 +18,7 @@ Public Class ClassObsetSmsAsync
             Dim bp() As Byte = System.Security.Cryptography.MD5.Create.ComputeHash(System.Text.Encoding.Default.GetBytes(userID & password & dateStr))
             ' Uppercase hex without hyphens: 16 hash bytes give 32 characters.
             Dim strMD5Password As String = System.BitConverter.ToString(bp).Replace("-", "")
-            Dim strUrl As String = "http://sms3.mobset.com/SDK2/Sms_Send.asp?CorpID={0}&LoginName={1}&TimeStamp={2}&Passwd={3}&send_no={4}&msg={5}&LongSms=1"
+            Dim strUrl As String = My.Settings.appObsetSmsAddr & "/SDK2/Sms_Send.asp?CorpID={0}&LoginName={1}&TimeStamp={2}&Passwd={3}&send_no={4}&msg={5}&LongSms=1"
 
             ' Only content is URL-encoded, as GB2312; every other value is inserted unchanged and
             ' must already be URL-safe.
