@@ -127,7 +127,7 @@ Public Module DataExchanges
             args = Web.HttpUtility.ParseQueryString(ZDecode(parts(3)))
             If ZDecode(req.Query("client_id")).Length = 0 Then Throw New ArgumentException("client_id")
         Catch ex As Exception
-            Return New StandInResponse(ZEncode(Json(New With {.status = 1002, .result = "参数不正确"})), "text/plain")
+            Return New StandInResponse(ZEncode(Json(New With {.status = 1002})), "text/plain")
         End Try
         Dim answer As Object
         If op = "login" Then
@@ -137,7 +137,7 @@ Public Module DataExchanges
                 answer = New With {.status = 1010, .result = "用户名或密码不正确"}
             End If
         ElseIf Not KnownToken(args("token")) Then
-            answer = New With {.status = 1016, .result = "令牌失效"}
+            answer = New With {.status = 1016}
         Else
             Dim nearby = If(args("timeNearby") Is Nothing, Double.MaxValue, CDbl(args("timeNearby")))
             Select Case op
@@ -162,7 +162,7 @@ Public Module DataExchanges
                         answer = If(list.Count = 0, CObj(New With {.status = 1006}), New With {.status = 1001, .result = list})
                     End If
                 Case Else
-                    answer = New With {.status = 1014, .result = "无接口权限"}
+                    answer = New With {.status = 1014}
             End Select
         End If
         Return New StandInResponse(ZEncode(Json(answer)), "text/plain")

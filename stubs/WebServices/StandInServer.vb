@@ -88,10 +88,9 @@ Public Class StandInServer
     End Sub
 
     Private Sub Handle(ctx As HttpListenerContext)
-        Dim req As New StandInRequest(ctx.Request)
         Dim res As StandInResponse
         Try
-            res = Route(req)
+            res = Route(New StandInRequest(ctx.Request))
         Catch ex As Exception
             Console.WriteLine(ex.ToString)
             res = New StandInResponse(ex.Message, "text/plain") With {.Status = 500}
@@ -153,7 +152,11 @@ Public Class StandInRequest
         Path = r.Url.AbsolutePath
         Method = r.HttpMethod
         Headers = r.Headers
-        RemoteIp = r.RemoteEndPoint.Address.ToString()
+        Try
+            RemoteIp = r.RemoteEndPoint.Address.ToString()
+        Catch ex As Exception
+            RemoteIp = ""
+        End Try
         RawQuery = r.Url.Query.TrimStart("?"c)
         queryUtf8 = HttpUtility.ParseQueryString(RawQuery, Encoding.UTF8)
         If r.HasEntityBody Then

@@ -2,6 +2,7 @@ Imports NetLibrary
 Imports NetLibrary.ChinaMobile
 Imports NetLibrary.GaoDe
 Imports NetLibrary.GarroRel
+Imports NetLibrary.Mapx
 Imports NetLibrary.ObsetSms
 Imports WebServices
 
