@@ -24,7 +24,6 @@ Partial Public Class FrmGisClientNew
 
     Private WithEvents ComboBoxItemMapSelect As ComboBox
 
-    Public WithEvents myTempPointLyr As GMapOverlay
 
 
     ''' <summary>

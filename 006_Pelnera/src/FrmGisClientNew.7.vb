@@ -26,7 +26,6 @@ Imports NetLibrary.TianDiTu
 Imports PublicLibrary
 Imports Region = PublicClass.Region
 
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class FrmGisClientNew
     Inherits WeifenLuo.WinFormsUI.Docking.DockContent
 

@@ -76,6 +76,5 @@ Partial Public Class FrmMain
     Private Delegate Sub DelegateInvokeClose()
 
     Private Delegate Sub DelegateDoRecStr(ByVal myRecStr As [String])
-    Private Delegate Sub DelegateWriteStatus(ByVal o As Object)
 
 End Class

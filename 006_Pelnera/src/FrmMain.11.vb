@@ -8,7 +8,6 @@ Imports NetLibrary.Mapx
 Imports Newtonsoft
 Imports Newtonsoft.Json
 
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class FrmMain
     Inherits WeifenLuo.WinFormsUI.Docking.DockContent
 

@@ -7,12 +7,6 @@ Imports WeifenLuo.WinFormsUI.Docking
 Partial Public Class FrmMain
     Inherits WeifenLuo.WinFormsUI.Docking.DockContent
 
-    Private Property dataManager As ClassMyDataManager
-    ''' <summary>
-    ''' Decides where status text goes, and whether a reconnect calls Relogin or CheckLogin.
-    ''' </summary>
-    Public Property isHasLogin As Boolean
-    Public Property UserInfo As ClassUserInfo
 
     Private Sub 增加线ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 增加线ToolStripMenuItem.Click
         FrmGisClientNew.AddLine()

@@ -12,12 +12,6 @@ Imports WindowsControlLibrary.Mapx
 Partial Public Class FrmMain
     Inherits WeifenLuo.WinFormsUI.Docking.DockContent
 
-    Public loginOk As Boolean
-    Public PntManager As FormPLZManager
-    Public LnManager As FormPLZManager
-    Public ZoneManager As FormPLZManager
-    Public vehiclelist As System.Collections.Hashtable
-    Public ShowPhotoDetails As Boolean
 
     ''' <summary>
     ''' Progress lines are written only when ShowPhotoDetails is set. This event can be raised

@@ -1,4 +1,3 @@
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class FrmRegVehicle
     Inherits WindowsControlLibrary.MyControls.YWinForm
 

@@ -1,4 +1,3 @@
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Class FrmSystemConfig
     Inherits WindowsControlLibrary.MyControls.YWinForm
 

@@ -17,7 +17,6 @@ Imports NetLibrary
 Imports CommonDll
 Imports PublicClass
 
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class FrmTrack
     Inherits WeifenLuo.WinFormsUI.Docking.DockContent
 

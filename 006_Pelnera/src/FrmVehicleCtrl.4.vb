@@ -12,7 +12,6 @@ Imports MQTTnet.Client
 Imports MQTTnet
 Imports MQTTnet.Protocol
 Imports System.Threading.Channels
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class FrmVehicleCtrl
     Inherits WindowsControlLibrary.MyControls.YWinForm
 
