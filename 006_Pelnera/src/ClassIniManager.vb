@@ -1,5 +1,5 @@
 Public Class ClassIniManager
-    Private iniOpr As WindowsControlLibrary.ClassIniOpr
+    Private iniOpr As CommonDll.ClassIniOpr
     Enum EnumINI
         serverIP
         serverPort
@@ -12,7 +12,7 @@ Public Class ClassIniManager
         appGaodeKey
     End Enum
     Public Sub New(ByVal pName As String)
-        Me.iniOpr = New WindowsControlLibrary.ClassIniOpr(pName)
+        Me.iniOpr = New CommonDll.ClassIniOpr(pName)
         ' Keys are the EnumINI member names, so renaming a member changes which key is read and
         ' written.
         Me.iniOpr.InitIniFile(GetType(EnumINI))
