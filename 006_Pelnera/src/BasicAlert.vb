@@ -16,7 +16,7 @@ Public Class BasicAlert
     ''' throws an OverflowException when overflow checking is on.
     ''' </summary>
     Private speedValue As Byte
-    Private powerOnValue As WindowsControlLibrary.EnumIsPowerOn
+    Private powerOnValue As CommonDll.EnumIsPowerOn
     Private systemTimeValue As DateTime
     Private vnoValue As String
     Public Property AlertMsg() As String
@@ -59,11 +59,11 @@ Public Class BasicAlert
             Me.speedValue = value
         End Set
     End Property
-    Public Property PowerOn() As WindowsControlLibrary.EnumIsPowerOn
+    Public Property PowerOn() As CommonDll.EnumIsPowerOn
         Get
             Return Me.powerOnValue
         End Get
-        Set(ByVal value As WindowsControlLibrary.EnumIsPowerOn)
+        Set(ByVal value As CommonDll.EnumIsPowerOn)
             Me.powerOnValue = value
         End Set
     End Property

@@ -1,0 +1,318 @@
+Imports WindowsControlLibrary
+
+''' <summary>
+''' The reply handlers and helpers that DoRecStr (frmMain.7.vb) calls and that no other piece
+''' holds. Most replies come as "&lt;cmd&gt;,begin|list|end,...": begin empties what the last download
+''' left, each list row is kept, end hands the rows to the window that asked for them.
+''' </summary>
+Partial Public Class FrmMain
+
+    ''' <summary>
+    ''' Runs on a thread-pool thread for each received command (dataManager_RecNormalCmd) and
+    ''' hands it to DoRecStr on the form's thread.
+    ''' </summary>
+    Public Sub ap(ByVal myRecStr As Object)
+        Try
+            DoRecStrInvoke(CStr(myRecStr))
+        Catch ex As Exception
+            My.Application.Log.WriteException(ex, TraceEventType.Critical, "ap")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' "crc,&lt;index&gt;,&lt;command...&gt;": a command the service center sends with a check. It is
+    ''' acknowledged with "crcok,&lt;index&gt;" and then handled as the command it carries.
+    ''' </summary>
+    Public Sub BatchRecCrc(ByVal mySplit() As String)
+        If mySplit.Length < 3 Then Exit Sub
+        TcpClientMain.Send("crcok," & mySplit(1) & ";")
+        DoRecStr(String.Join(",", mySplit, 2, mySplit.Length - 2))
+    End Sub
+
+    ''' <summary>Orders track points by their time.</summary>
+    Public Function CompareClassPosition(ByVal x As KeyValuePair(Of DateTime, ClassSendMsg), ByVal y As KeyValuePair(Of DateTime, ClassSendMsg)) As Integer
+        Return x.Key.CompareTo(y.Key)
+    End Function
+
+#Region "日报"
+    ''' <summary>The index of a vehicle's daily report in dayLyReportList, or -1.</summary>
+    Public Function IsContainsDailyReport(ByVal vno As String) As Integer
+        For i As Integer = 0 To dayLyReportList.Count - 1
+            If dayLyReportList(i).Vno = vno Then Return i
+        Next
+        Return -1
+    End Function
+
+    ''' <summary>The index of a row with the same row index in a vehicle's rows, or -1.</summary>
+    Public Function IsContainsDailyReportBasic(ByVal drBasicList As List(Of ClassDayReportBasic), ByVal drBasic As ClassDayReportBasic) As Integer
+        For i As Integer = 0 To drBasicList.Count - 1
+            If drBasicList(i).Index = drBasic.Index Then Return i
+        Next
+        Return -1
+    End Function
+
+    ''' <summary>
+    ''' Once a vehicle's rows reach the total the center announced, they go to the extended report
+    ''' and leave the list.
+    ''' </summary>
+    Public Sub BatchDailyReportOk(ByVal vno As String, ByVal total As Integer)
+        Try
+            Dim index As Integer = IsContainsDailyReport(vno)
+            If index = -1 Then Exit Sub
+            Dim dr As ClassDayreport = dayLyReportList(index)
+            If dr.DRBasicList.Count < total Then Exit Sub
+            dayLyReportList.RemoveAt(index)
+            FormExtendReport.BatchExtendReportAdd(vno, ConvertHashtableToList(vehiclelist), dr.DRBasicList)
+        Catch ex As Exception
+            My.Application.Log.WriteException(ex, TraceEventType.Critical, "BatchDailyReportOk")
+        End Try
+    End Sub
+#End Region
+
+#Region "油耗报表"
+    ''' <summary>Whether a row of the same vehicle and time is already held.</summary>
+    Public Function IsContainsExtendInfo(ByVal sm As ClassSendMsg, ByVal bySystemTime As Boolean) As Boolean
+        For Each held As ClassSendMsg In extendInfo
+            If held.Vno = sm.Vno AndAlso If(bySystemTime, held.SystemTime = sm.SystemTime, held.MyRecDate = sm.MyRecDate) Then Return True
+        Next
+        Return False
+    End Function
+
+    ''' <summary>"cmdoilreportok": the rows are complete; late rows are refused and the oil report gets them.</summary>
+    Public Sub BatchOilReport()
+        Try
+            oilRecOver = True
+            FormOilReport.ProgressBarDownload.Value = 100
+            FormOilReport.SetExtendInfo = New List(Of ClassSendMsg)(extendInfo)
+        Catch ex As Exception
+            My.Application.Log.WriteException(ex, TraceEventType.Critical, "BatchOilReport")
+        End Try
+    End Sub
+#End Region
+
+    ''' <summary>
+    ''' "cmdreport,begin|list|end,...": the trip summary rows (list: the fields from 2 on, one row
+    ''' of the summary grid) of FormReport.
+    ''' </summary>
+    Public Sub CmdReport(ByVal mySplit() As String)
+        Try
+            With FormReport
+                If Not .IsHandleCreated Then Exit Sub
+                Select Case mySplit(1)
+                    Case "begin"
+                        .DataGridViewTotal.Rows.Clear()
+                        .LabelProgress.Text = "开始下载"
+                    Case "list"
+                        Dim cells As New List(Of Object)
+                        For i As Integer = 2 To Math.Min(mySplit.Length, .DataGridViewTotal.ColumnCount + 2) - 1
+                            cells.Add(mySplit(i))
+                        Next
+                        .DataGridViewTotal.Rows.Add(cells.ToArray())
+                        .LabelProgress.Text = "正在下载" & mySplit(2)
+                    Case "end"
+                        .LabelProgress.Text = "下载完成"
+                End Select
+            End With
+        Catch ex As Exception
+            My.Application.Log.WriteException(ex, TraceEventType.Critical, "CmdReport")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' "cmddriver,&lt;action&gt;,&lt;ok|fail&gt;": the answer to a driver command of FormDriverManager;
+    ''' the answer is logged and the driver list shown again.
+    ''' </summary>
+    Public Sub CmdDriver(ByVal mySplit() As String)
+        Try
+            FrmGisClientNew.CmdLogWrite("司机" & String.Join(",", mySplit, 1, mySplit.Length - 1))
+            If FormDriverManager.IsHandleCreated Then FormDriverManager.ShowDriver()
+        Catch ex As Exception
+            My.Application.Log.WriteException(ex, TraceEventType.Critical, "CmdDriver")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' "cmdzar,begin|list|end,&lt;vno&gt;,&lt;report&gt;": zone-alert report rows (ClassZoneAlertReport,
+    ''' "|"-separated) for FormZoneAlertReport.
+    ''' </summary>
+    Public Sub CmdZar(ByVal mySplit() As String, ByVal myRecStr As String)
+        Try
+            Select Case mySplit(1)
+                Case "begin"
+                    FormZoneAlertReport.Clear()
+                Case "list"
+                    Dim zar As ClassZoneAlertReport = New ClassZoneAlertReport().FromStr(mySplit(3))
+                    If zar IsNot Nothing Then FormZoneAlertReport.Add(zar, mySplit(2))
+            End Select
+        Catch ex As Exception
+            My.Application.Log.WriteException(ex, TraceEventType.Critical, "CmdZar:" & myRecStr)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' "cmdphorpt,begin|list|end,&lt;report&gt;": the photo counts per vehicle (ClassPhotoReport) for
+    ''' FormPhotoReport.
+    ''' </summary>
+    Public Sub CmdPhoRpt(ByVal mySplit() As String)
+        Try
+            Select Case mySplit(1)
+                Case "begin"
+                    photoReportManager.Clear()
+                Case "list"
+                    Dim cpr As New ClassPhotoReport
+                    cpr.FromStr(String.Join(",", mySplit, 2, mySplit.Length - 2))
+                    photoReportManager.Add(cpr)
+                Case "end"
+                    FormPhotoReport.DataBind(photoReportManager.PrList)
+            End Select
+        Catch ex As Exception
+            My.Application.Log.WriteException(ex, TraceEventType.Critical, "CmdPhoRpt")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' "cmduser,&lt;action&gt;,&lt;ok|fail&gt;": the answer to a user command (a password change sent by
+    ''' FrmChangePwd). After a changed password the new one is what a re-login sends.
+    ''' </summary>
+    Public Sub CmdUser(ByVal mySplit() As String)
+        Try
+            Dim action As String = mySplit(1)
+            Dim result As String = If(mySplit.Length > 2, mySplit(2).ToLower(Globalization.CultureInfo.CurrentCulture), "")
+            Select Case result
+                Case "ok"
+                    If action = "chanpwd" AndAlso mySplit.Length > 3 AndAlso mySplit(3).Length > 0 Then
+                        UserInfo.UserPwd = mySplit(3)
+                        My.Settings.appPassword = mySplit(3)
+                    End If
+                    MsgBox("修改成功！", MsgBoxStyle.Information, GetDisplayTitle())
+                Case "fail"
+                    MsgBox("修改失败！", MsgBoxStyle.Critical, GetDisplayTitle())
+            End Select
+            FrmGisClientNew.CmdLogWrite("用户" & action & ":" & result)
+        Catch ex As Exception
+            My.Application.Log.WriteException(ex, TraceEventType.Critical, "CmdUser")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' "cmdllj,begin|list|end,&lt;vno&gt;,&lt;index&gt;,&lt;position from 4&gt;": flow-meter rows for
+    ''' FormLiuLiangJi, kept in LiuLiangJiManager.
+    ''' </summary>
+    Public Sub CmdLiuLiangJi(ByVal mySplit() As String, ByVal myRecStr As String)
+        Try
+            Select Case mySplit(1)
+                Case "begin"
+                    LiuLiangJiManager.Clear()
+                    FormLiuLiangJi.DisplayStatus("开始下载")
+                Case "list"
+                    Dim sm As New ClassSendMsg
+                    If sm.FromStr(mySplit, 4) Then
+                        sm.Vno = mySplit(2)
+                        LiuLiangJiManager.Add(sm)
+                    End If
+                    FormLiuLiangJi.DisplayStatus("正在下载" & mySplit(2))
+                Case "end"
+                    FormLiuLiangJi.ShowList(LiuLiangJiManager.GetList())
+                    FormLiuLiangJi.DisplayStatus("下载完成")
+            End Select
+        Catch ex As Exception
+            My.Application.Log.WriteException(ex, TraceEventType.Critical, "CmdLiuLiangJi:" & myRecStr)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' "cmddt,&lt;vsn&gt;,&lt;tid&gt;,&lt;distance&gt;,&lt;tips&gt;": a distance (maintenance) tip of a
+    ''' vehicle; it is kept in dtList and written to the command log.
+    ''' </summary>
+    Public Sub CmdDistanceTIps(ByVal mySplit() As String)
+        Try
+            Dim dt As New DistanceTips
+            dt.Vsn = CInt(mySplit(1))
+            dt.Tid = mySplit(2)
+            dt.Distance = CSng(mySplit(3))
+            dt.TipsInfo = If(mySplit.Length > 4, mySplit(4), "")
+            dt.BatchTime = Now
+            dtList.RemoveAll(Function(d) d.Vsn = dt.Vsn)
+            dtList.Add(dt)
+            FrmGisClientNew.CmdLogWrite(String.Format("{0} 里程{1}:{2}", dt.Tid, dt.Distance, dt.TipsInfo))
+        Catch ex As Exception
+            My.Application.Log.WriteException(ex, TraceEventType.Critical, "CmdDistanceTIps")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' "cmdtangci,sql|details,begin|list|end,...": trip-count (趟次) rows for FormTangCiQuery;
+    ''' sql rows are vno, count, date, notes; details rows are vno, date, details.
+    ''' </summary>
+    Public Sub CmdTangCi(ByVal mySplit() As String)
+        Try
+            Dim kind As String = mySplit(1)
+            Dim flag As String = mySplit(2)
+            Select Case kind
+                Case "sql"
+                    Select Case flag
+                        Case "begin"
+                            TangCiSql.Clear()
+                        Case "list"
+                            Dim t As New TangCISql
+                            t.Vno = mySplit(3)
+                            t.TcNum = CInt(mySplit(4))
+                            t.RecDate = CDate(mySplit(5))
+                            t.Notes = If(mySplit.Length > 6, mySplit(6), "")
+                            TangCiSql.Add(t)
+                        Case "end"
+                            FormTangCiQuery.TangCiSQL = New List(Of TangCISql)(TangCiSql)
+                    End Select
+                Case "details"
+                    Select Case flag
+                        Case "begin"
+                            TangCiDetails.Clear()
+                        Case "list"
+                            Dim t As New TangCIDetails
+                            t.Vno = mySplit(3)
+                            t.RecDate = CDate(mySplit(4))
+                            t.Details = If(mySplit.Length > 5, mySplit(5), "")
+                            TangCiDetails.Add(t)
+                        Case "end"
+                            FormTangCiQuery.TangCiDetails = New List(Of TangCIDetails)(TangCiDetails)
+                    End Select
+            End Select
+        Catch ex As Exception
+            My.Application.Log.WriteException(ex, TraceEventType.Critical, "CmdTangCi")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' "cmdvmassql,&lt;ok|fail&gt;": the answer to saving the vehicles' map alert settings; it is
+    ''' written to the map object log.
+    ''' </summary>
+    Public Sub CmdVmassql(ByVal mySplit() As String)
+        Try
+            Dim result As String = If(mySplit.Length > 1, mySplit(1), "")
+            FrmGisClientNew.CmdLogWrite("车辆报警设置保存" & If(result = "ok", "成功", "失败"))
+        Catch ex As Exception
+            My.Application.Log.WriteException(ex, TraceEventType.Critical, "CmdVmassql")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' "cmdvehdisrep,begin|list|end,&lt;vno&gt;,&lt;start&gt;,&lt;end&gt;,&lt;distance&gt;": mileage rows for
+    ''' FormVehicleDistanceReport.
+    ''' </summary>
+    Public Sub CmdVehicleDistanceReport(ByVal mySplit() As String)
+        Try
+            Select Case mySplit(1)
+                Case "begin"
+                    FormVehicleDistanceReport.ClearRows()
+                    FormVehicleDistanceReport.DisplayStatus("开始下载")
+                Case "list"
+                    FormVehicleDistanceReport.AddRow(New String() {mySplit(2), mySplit(3), mySplit(4), mySplit(5)})
+                    FormVehicleDistanceReport.DisplayStatus("正在下载" & mySplit(2))
+                Case "end"
+                    FormVehicleDistanceReport.DisplayStatus("下载完成")
+            End Select
+        Catch ex As Exception
+            My.Application.Log.WriteException(ex, TraceEventType.Critical, "CmdVehicleDistanceReport")
+        End Try
+    End Sub
+End Class
