@@ -12,22 +12,6 @@ Imports WindowsControlLibrary
 Partial Public Class FrmGisClientNew
     Inherits WeifenLuo.WinFormsUI.Docking.DockContent
 
-    Private Delegate Sub DelegateAddAlertMsgListDoInvoke(ByVal alertMsg As List(Of WindowsControlLibrary.ClassAlertMsg))
-    Private Delegate Sub DelegateAddMsgListInvoke(ByVal recMsgInfo As PublicClass.RecMsgInfo)
-    Public Delegate Sub DelegateBytesInvoke(ByVal sendbytes As Byte())
-    Public Delegate Sub DelegateCmdAlert(ByVal mystr As String())
-    Private Delegate Sub DelegateCmdLogWriteDoInvoke(ByVal logStr As String)
-    Public Delegate Sub DelegateDataGridDispAddInvoke(ByVal sm As WindowsControlLibrary.ClassSendMsg)
-    Private Delegate Sub DelegateDataGridFocusInvoke(ByVal args As Object())
-    Private Delegate Sub DelegateDoRecStr(ByVal myRecStr As Object)
-    Private Delegate Sub DelegatePopUpDoInvoke(ByVal logStr As String)
-    '========================================================================
-    '刷新在线车辆数
-    '========================================================================
-    Private Delegate Sub DelegateRefreshOnlineVehicleCountDo()
-    Private Delegate Sub DelegateSendToComm(ByVal cmdStr As String)
-    Private Delegate Sub DelegateSystemLogWriteDoInvoke(ByVal logStr As String)
-    Private Delegate Sub DelegateVehicleListAddDisp(ByVal vl As Hashtable)
 
     Private Sub ToolStripMenuItemHideRoute_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemHideRoute.Click
         If currentEnterObject IsNot Nothing Then
@@ -366,7 +350,6 @@ Partial Public Class FrmGisClientNew
         Return vehicleList
     End Function
 
-    Private Delegate Sub DelegateInvoke(ByVal para As Object)
     Public Sub BatchGaoDeSearch(ByVal tip As ClassGaoDeTip)
         Try
             ' Both are cleared before the null check, so an empty selection still removes the
@@ -425,74 +408,5 @@ Partial Public Class FrmGisClientNew
         Clipboard.SetData(DataFormats.Text, CopyContentFromDataGridViewSelectedRows(Me.DataGridViewDisp))
     End Sub
 
-    Public Function CopyContentFromDataGridViewSelectedRows(dgv As DataGridView) As String
-        ' An empty selection returns an empty string, without the header line.
-        If dgv.SelectedRows.Count = 0 Then Return ""
-        Dim sb As New Text.StringBuilder()
-        sb.AppendLine(GetDataGridViewHeaders(dgv))
-        ' Rows come in SelectedRows order, which need not match the display order.
-        For Each row As DataGridViewRow In dgv.SelectedRows
-            sb.AppendLine(GetDataGridViewRowContent(row))
-        Next
-        Return sb.ToString
-    End Function
-
-    Public Function GetDataGridViewRowContent(r As DataGridViewRow) As String
-        Dim i As Integer = 0
-        Dim s As New Text.StringBuilder
-        While i < r.Cells.Count
-            ' Every cell, including the last, is followed by three spaces. A Nothing value adds
-            ' only the spaces.
-            s.Append(r.Cells(i).Value & Space(3))
-            i += 1
-        End While
-        Return s.ToString
-    End Function
-
-
-    Public Function GetDataGridViewHeaders(dgv As DataGridView) As String
-        Dim s As New Text.StringBuilder
-        For i As Integer = 0 To dgv.Columns.Count - 1
-            s.Append(dgv.Columns(i).HeaderText & Space(3))
-        Next
-        Return s.ToString
-    End Function
-
 #End Region
-
-
-    Private Sub 调试ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 调试ToolStripMenuItem.Click
-        Try
-            Dim vno As String = ToolStripMenuVehicleName
-            Dim vehicleinfo As ClassVehicleInfo = ModuleOther.GetVehicleInfoByVno(vno, publicModule.vehiclelist)
-            If vehicleinfo Is Nothing Then Exit Sub
-            ' One debug window per terminal ID. A repeat click while it is open does nothing,
-            ' which also keeps Hashtable.Add from meeting a duplicate key.
-            If debugFormHash.Contains(vehicleinfo.TerminalID) = False Then
-                Dim f As FormDebug = New FormDebug
-                With f
-                    .TabText = String.Format("车牌号:{0}终端号{1}调试窗口", vno, vehicleinfo.TerminalID)
-                    .Text = String.Format("车牌号:{0}终端号{1}调试窗口", vno, vehicleinfo.TerminalID)
-                    .Tag = String.Format("车牌号:{0}终端号{1}调试窗口", vno, vehicleinfo.TerminalID)
-                    .tid = vehicleinfo.TerminalID
-                    .vno = vehicleinfo.VehicleNO
-                    .ShowInTaskbar = False
-                    .Show(FrmMain.DockPanelMain)
-                    ' This handler removes the entry on close, so a new window can be opened for
-                    ' the same terminal.
-                    AddHandler f.FormClosed, AddressOf FormDebugClosed
-                End With
-                debugFormHash.Add(vehicleinfo.TerminalID, f)
-            End If
-        Catch ex As Exception
-            CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "调试ToolStripMenuItem_Click")
-        End Try
-    End Sub
-    Public Sub FormDebugClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
-        Dim f As FormDebug = CType(sender, FormDebug)
-        If f IsNot Nothing Then
-            ' Removing by tid matches the key used when the window was added.
-            debugFormHash.Remove(f.tid)
-        End If
-    End Sub
 End Class
