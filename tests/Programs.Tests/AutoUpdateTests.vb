@@ -48,7 +48,10 @@ Public Class AutoUpdateTests
                   End Function).Select(AddressOf Integer.Parse).ToList()
     End Function
 
-    ''' <summary>Runs FormAutoUpdate as the program does, in a domain whose base folder is the client folder.</summary>
+    ''' <summary>
+    ''' Runs FormAutoUpdate as the program does, in a domain whose base folder is the client folder, ending with a
+    ''' separator as a program's does (ClassIniOpr appends "autoUpdate.ini" to it; xunit's own domain has none).
+    ''' </summary>
     Public Class ClientDomainRun
         Inherits MarshalByRefObject
         Public Function Run() As List(Of String)
@@ -64,6 +67,7 @@ Public Class AutoUpdateTests
         Serve("2030-01-01")
         Dim client = Install("2020-01-01")
         Dim domain = AppDomain.CreateDomain("client", Nothing, New AppDomainSetup With {.ApplicationBase = client & "/"})
+        Dim saved = Environment.CurrentDirectory
         Try
             Dim run = CType(domain.CreateInstanceAndUnwrap(GetType(ClientDomainRun).Assembly.FullName, GetType(ClientDomainRun).FullName), ClientDomainRun)
             Assert.Equal({"UNIGPS升级", "unigps升级"}, run.Run())
@@ -81,6 +85,8 @@ Public Class AutoUpdateTests
             For Each id In started : Process.GetProcessById(id).Kill() : Next
         Finally
             AppDomain.Unload(domain)
+            Environment.CurrentDirectory = saved
+            Directory.Delete(client, True)
         End Try
     End Sub
 
@@ -103,6 +109,8 @@ Public Class AutoUpdateTests
         Assert.Equal({temp}, Directory.GetFileSystemEntries(elsewhere))
         Assert.Equal(before, Snapshot(client))
         Assert.Empty(Running(client & "/RepairPelnera.exe"))
+        Directory.Delete(client, True)
+        Directory.Delete(elsewhere, True)
     End Sub
 
     <Fact>
