@@ -114,14 +114,14 @@ Partial Public Class FrmGisClientNew
         ToolStripStatusLabelOnline.Text = String.Format("{1}/{0}", DataGridViewDisp.RowCount, onlineVehicleCount)
     End Sub
 
-    Private Sub FrmGisClientNew_Activated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FrmGisClientNew_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         ' The Map menu on the main window is shown only while this window is active. The string
         ' indexer returns Nothing for an unknown key, so renaming that menu item makes this line
         ' throw.
         My.Forms.FrmMain.MyMenuStripMain.Items("ToolStripMenuItemMap").Visible = True
     End Sub
 
-    Private Sub FrmGisClientNew_Deactivate(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FrmGisClientNew_Deactivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Deactivate
         ' This undoes the Activated handler. Both must use the same key so the menu never stays
         ' visible after focus leaves.
         My.Forms.FrmMain.MyMenuStripMain.Items("ToolStripMenuItemMap").Visible = False

@@ -31,7 +31,7 @@ Partial Public Class FrmGisClientNew
     ''' </summary>
     ''' <remarks></remarks>
 
-    Private Sub FrmGisClientNew_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub FrmGisClientNew_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
 
             ' Last positions are saved only when the parent MDI form is closing. That is also the
@@ -185,7 +185,7 @@ Partial Public Class FrmGisClientNew
         End Try
     End Sub
 
-    Private Sub FrmGisClientNew_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FrmGisClientNew_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
 
             BatchRecRefresh = New ClassBatchRecRefresh(My.Settings.appSingleRefreshTime, My.Settings.appTotalRefreshTime)
