@@ -17,4 +17,14 @@ Public Enum EnumLoadOnState As Byte
     否 = 255
     空车 = 反转_空载
     重车 = 满载
+    空载 = 反转_空载
+    半载 = 正转_半载
+    重载 = 停转_保留
+    未知 = 否
+    OFF = 否
+    熄火 = 停转_保留
+    上线 = 接客
+    OffSite = 46
+    OnSite = 47
+    Returning = 48
 End Enum

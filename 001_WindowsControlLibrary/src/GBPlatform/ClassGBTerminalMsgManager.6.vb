@@ -1,7 +1,6 @@
 Imports CommonDll
 Imports NetLibrary
 Imports ClassLibraryGB
-Imports ClassLibraryGB.ClassLibraryGBMsgOption
 Namespace GBPlatform
 Partial Public Class ClassGBTerminalMsgManager
 
@@ -32,7 +31,7 @@ Partial Public Class ClassGBTerminalMsgManager
 	Public Sub TerminalRegisterACK(mc As ClassGBMsgContent, track As ClassGBTerminalRegisterAck)
 		Try
 			If track.ToBytes IsNot Nothing Then
-				BatchSendMsg(EnumGBMsgDefine.终端注册, track.ToBytes, mc, EnumGBIsNeedAck.不用确认)
+				BatchSendMsg(EnumGBMsgDefine.终端注册应答, track.ToBytes, mc, EnumGBIsNeedAck.不用确认)
 			Else
 				ClassMyLog.WriteEntry("ClassGBTerminalRegisterAck 信息解析失败")
 			End If
@@ -90,7 +89,7 @@ Partial Public Class ClassGBTerminalMsgManager
 			Dim intervalTemp(1) As Byte
 			intervalTemp = ModulePacket.ConvertShortToArray(interval)
 			Dim contTemp(3) As Byte
-			contTemp = ModulePublic.ConvertInt32ToArray(continueTime)
+			contTemp = CommonDll.ModulePublic.ConvertInt32ToArray(continueTime)
 
 			Array.Copy(intervalTemp, 0, checkResultTobeSend, 0, 2)
 			Array.Copy(contTemp, 0, checkResultTobeSend, 2, 4)
@@ -131,7 +130,7 @@ Partial Public Class ClassGBTerminalMsgManager
 		End Try
 	End Sub
 
-	Public Sub CmdTerminalControl(controlTypeId As ClassLibraryGBMsgOption.EnumVehicleControlTypeId, controlType As ClassLibraryGBMsgOption.EnumMsgOprMode, terminalID As String, itcp As NetLibrary.TITCP, udpServer As ClassUdpServer, ip As String, port As Integer)
+	Public Sub CmdTerminalControl(controlTypeId As EnumVehicleControlTypeId, controlType As EnumMsgOprMode, terminalID As String, itcp As NetLibrary.TITCP, udpServer As ClassUdpServer, ip As String, port As Integer)
 		Try
 			' Only the 车门 case fills a body: bytes 0 and 1, then controlType in byte 2. Every
 			' other control type is sent with an empty body.

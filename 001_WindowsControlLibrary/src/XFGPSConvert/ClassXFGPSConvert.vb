@@ -47,7 +47,7 @@ Namespace XFGPSConvert
                 ' "00000012345". Longer values pass unchanged. A Nothing sjh or vno throws, is
                 ' logged, and gives an empty string.
                 If sjh.Length < 11 Then
-                    sjh = StrDup(11 - sjh.Length, "0") & sjh
+                    sjh = Strings.StrDup(11 - sjh.Length, "0") & sjh
                 End If
                 xmlDoc.Add(EnumXFXMLCommand.MsgContent, EnumXFXMLSubCommand.SJHM, sjh)
                 ' An empty plate falls back to the already padded phone number, so padding must
@@ -109,7 +109,7 @@ Namespace XFGPSConvert
                 xmlDoc.Add(EnumXFXMLCommand.MsgSendTime, CStr(Now))
 
                 If sjh.Length < 11 Then
-                    sjh = StrDup(11 - sjh.Length, "0") & sjh
+                    sjh = Strings.StrDup(11 - sjh.Length, "0") & sjh
                 End If
                 xmlDoc.Add(EnumXFXMLCommand.MsgContent, EnumXFXMLSubCommand.SJHM, sjh)
                 If vno.Length = 0 Then
