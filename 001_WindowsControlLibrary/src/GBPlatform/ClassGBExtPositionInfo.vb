@@ -395,11 +395,11 @@ Public Class ClassGBExtPositionInfo
                             index = index + 1
                             AccX = extBody(index)
                             index = index + 1
-                            AccY = ModulePublicFunction.GetTempNum(extBody(index))
+                            AccY = NetLibrary.ModulePublicFunction.GetTempNum(extBody(index))
                             index = index + 1
-                            AccZ = ModulePublicFunction.GetTempNum(extBody(index))
+                            AccZ = NetLibrary.ModulePublicFunction.GetTempNum(extBody(index))
                             index = index + 1
-                            temp = CType(ModulePublicFunction.GetTempNum(extBody(index)), Integer)
+                            temp = CType(NetLibrary.ModulePublicFunction.GetTempNum(extBody(index)), Integer)
 
                         Case EnumGBExtInfoIDEnum.人流量
                             Dim index As Integer = 0

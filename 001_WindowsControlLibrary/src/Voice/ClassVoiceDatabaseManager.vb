@@ -46,7 +46,7 @@ Namespace Voice
         Function GetVoiceListByUserIDTime(sqlConn As SqlClient.SqlConnection, userID As String, channelID As Integer, startTime As DateTime, endTime As DateTime) As List(Of ClassVoice)
             Try
                 ' The table is chosen from the current time, not from startTime or endTime.
-                Dim tableName As String = ModulePublicFunction.GetTableName(Now, EnumTableName.voice)
+                Dim tableName As String = NetLibrary.ModulePublicFunction.GetTableName(Now, EnumTableName.voice)
                 Dim CmdText As String = String.Empty
                 ' A channelID of 0 means every channel for the user.
                 If channelID = 0 Then
@@ -97,7 +97,7 @@ Namespace Voice
         ''' </summary>
         Function GetVoiceListByTerminalIDTime(sqlConn As SqlClient.SqlConnection, tid As String, startTime As DateTime, endTime As DateTime) As List(Of ClassVoice)
             Try
-                Dim tableName As String = ModulePublicFunction.GetTableName(Now, EnumTableName.voice)
+                Dim tableName As String = NetLibrary.ModulePublicFunction.GetTableName(Now, EnumTableName.voice)
                 Dim CmdText As String = "select * from " & tableName & " where tid=@tid and ((startTime between @startTime and @endTime ) or (endTime between @startTime and @endTime))"
                 Using cmd As New SqlCommand(CmdText, sqlConn)
                     cmd.Parameters.AddWithValue("@tid", If(tid, String.Empty))
@@ -139,7 +139,7 @@ Namespace Voice
                 Using cmd As New SqlCommand()
                     ' Rows go into the table for the current time, the same table the queries read
                     ' at that moment.
-                    Dim tableName As String = ModulePublicFunction.GetTableName(Now, EnumTableName.voice)
+                    Dim tableName As String = NetLibrary.ModulePublicFunction.GetTableName(Now, EnumTableName.voice)
                     cmd.CommandText = "INSERT INTO " & tableName & "(userID, tid, channelId, startTime, endTime, data) VALUES (@userID, @tid, @channelId, @startTime, @endTime, @data)"
                     cmd.Connection = sqlConn
                     With cmd
