@@ -1,0 +1,65 @@
+Imports System.Windows.Forms
+Imports WindowsControlLibrary
+
+''' <summary>User controls (under Xvfb) and the terminal command strings.</summary>
+Public Class ControlsAndCommandsTests
+
+    Private Shared Function Find(Of T As Control)(host As Control, name As String) As T
+        Return DirectCast(host.Controls.Find(name, True)(0), T)
+    End Function
+
+    <Fact>
+    Public Sub DateTimePicker_PresetsGiveWholeDays()
+        Using f As New Form, p As New UserControlDateTimePicker
+            f.Controls.Add(p)
+            f.Show()
+            Dim list = Find(Of ComboBox)(p, "ComboBoxList")
+            list.SelectedItem = "昨天"
+            Dim y = Date.Today.AddDays(-1)
+            Assert.Equal(New Date(y.Year, y.Month, y.Day, 0, 0, 1), p.StartTime)
+            Assert.Equal(New Date(y.Year, y.Month, y.Day, 23, 59, 59), p.EndTime)
+            list.SelectedItem = "本月"
+            Assert.Equal(New Date(Date.Today.Year, Date.Today.Month, 1, 0, 0, 1), p.StartTime)
+            Assert.Equal(Date.Today.AddHours(23).AddMinutes(59).AddSeconds(59), p.EndTime)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DateTimePicker_EndBeforeStartMovesTheEndThreeDaysOn()
+        Using f As New Form, p As New UserControlDateTimePicker
+            f.Controls.Add(p)
+            f.Show()
+            Dim raised = 0
+            AddHandler p.MyValueChange, Sub(s, e) raised += 1
+            p.StartTime = New Date(2024, 5, 10, 8, 0, 0)
+            p.EndTime = New Date(2024, 5, 9, 8, 0, 0)
+            Assert.Equal(New Date(2024, 5, 13, 8, 0, 0), p.EndTime)
+            Assert.True(raised > 0)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub YControls_OpenOnAForm()
+        Using f As New MyControls.YWinForm
+            Dim b As New MyControls.YNButton With {.Text = "确定"}
+            Dim g As New MyControls.YGroupBox
+            g.Controls.Add(New MyControls.YLabel With {.Text = "名称"})
+            Dim tabs As New MyControls.YTabControl
+            tabs.TabPages.Add(New MyControls.YTabPage With {.Text = "页"})
+            f.Controls.AddRange(New Control() {b, g, tabs, New MyControls.YPanel, New MyControls.YTableLayoutPanel, New MyControls.YSplitContainer, New MyControls.YDataGridView})
+            f.Show()
+            Assert.NotNull(b.BackgroundImage)
+            Assert.Equal(7, f.Controls.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TerminalCommands_CarryCenterTerminalAndArguments()
+        Assert.Equal("cmdoverspeed,3,013800001111,90,30;", ModuleTerminalCommand.GetCmdOverSpeed(3, "013800001111", 90, 30))
+        Assert.Null(ModuleTerminalCommand.GetCmdOverSpeed(3, "013800001111", 300, 30))
+        Assert.Null(ModuleTerminalCommand.GetCmdOverSpeed(3, "123", 90, 30))
+        Assert.Equal("cmdsendmsg,3,013800001111,a\\b//c,False;", ModuleTerminalCommand.GetCmdSendMsg(3, "013800001111", " a,b;c ", False))
+        Assert.Equal("cmdmodifyip,3,013800001111,127.0.0.1,浙A1,7001;", ModuleTerminalCommand.GetCmdModifyIp(3, "013800001111", "127.0.0.1", "浙A1", 7001))
+        Assert.Null(ModuleTerminalCommand.GetCmdModifyIp(3, "013800001111", "127.0.0.1", "浙A1", 0))
+    End Sub
+End Class

@@ -1,0 +1,79 @@
+Imports NetLibrary.Mapx
+Imports WindowsControlLibrary
+Imports WindowsControlLibrary.Mapx
+
+''' <summary>Map logic (zones, lines) and the report helpers that rest on weight series.</summary>
+Public Class MapAndReportTests
+
+    Private Shared Function Square() As MMLine
+        Dim zone As New MMLine With {.infoName = "场区"}
+        zone.AddPt(New MMapPoint(120, 30))
+        zone.AddPt(New MMapPoint(121, 30))
+        zone.AddPt(New MMapPoint(121, 31))
+        zone.AddPt(New MMapPoint(120, 31))
+        Return zone
+    End Function
+
+    <Fact>
+    Public Sub MMLine_PointInZone()
+        Dim zone = Square()
+        Assert.True(zone.IsPointInPolyGon(New MMapPoint(120.5F, 30.5F)))
+        Assert.False(zone.IsPointInPolyGon(New MMapPoint(122, 30.5F)))
+        Assert.False(zone.IsPointInPolyGon(New MMapPoint(120.5F, 31.5F)))
+    End Sub
+
+    <Fact>
+    Public Sub MMLine_DistanceToLine_IsZeroOnTheLineAndKilometresOffIt()
+        Dim road As New MMLine
+        road.AddPt(New MMapPoint(120, 30))
+        road.AddPt(New MMapPoint(121, 30))
+        Assert.Equal(0.0, road.GetPointToLineDistance(New MMapPoint(120.5F, 30)))
+        ' 0.1 degree of latitude is about 11.1 km.
+        Dim d = road.GetPointToLineDistance(New MMapPoint(120.5F, 30.1F))
+        Assert.InRange(d, 10.5, 11.7)
+    End Sub
+
+    <Fact>
+    Public Sub GetAddr_NamesTheZoneThatHoldsEachEnd()
+        Dim ld As New ClassTransLogDetails With {.lng = 120.5D, .lat = 30.5D, .endLng = 125D, .endLat = 35D}
+        ModulePublicFunction.GetAddr(ld, Nothing, "", New List(Of MMLine) From {Square()}, False)
+        Assert.Equal("场区", ld.zoneName)
+        Assert.Equal("", ld.endZoneName)
+    End Sub
+
+    Private Shared Function Weights(ParamArray w As Double()) As ClassSendMsg()
+        Return w.Select(Function(x, i) New ClassSendMsg With {.weight = x, .MyRecDate = New Date(2024, 1, 1).AddMinutes(i)}).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub GetAvgListInArrayWeight_SplitsAtAJump_AndDropsShortRuns()
+        Dim runs = ModulePublicFunction.GetAvgListInArrayWeight(Weights(10, 10.2, 9.9, 10.1, 30, 30.5, 29.8, 5), 3, 0.1D)
+        Assert.Equal(2, runs.Count)
+        Assert.Equal(4, runs(0).Length)
+        Assert.Equal(3, runs(1).Length)
+        Assert.Equal(30.0, runs(1)(0).weight)
+    End Sub
+
+    <Fact>
+    Public Sub GetContinueListInArray_FollowsNeighbourSteps()
+        Dim runs = ModulePublicFunction.GetContinueListInArray(Weights(10, 10.5, 11, 11.5, 12, 20, 20), 5, 0.1D)
+        Assert.Single(runs)
+        Assert.Equal(5, runs(0).Length)
+    End Sub
+
+    <Fact>
+    Public Sub PtToLineDistance()
+        Assert.Equal(1.0, ModulePublicFunction.GetPtToLineDistance(0, 1, -1, 0, 1, 0), 9)
+        Assert.Equal(5.0, ModulePublicFunction.GetPtToLineDistance(3, 4, 0, 0, 0, 0), 9)
+    End Sub
+
+    <Fact>
+    Public Sub BatchSamplingDouble_SmoothsANoisySeries_AndKeepsTheEnds()
+        Dim pos As Double() = {0, 10, 0, 10, 0, 10, 0, 10, 0, 10, 0, 10, 0, 10, 0, 10, 0, 10, 0, 10, 0, 10, 0, 10, 0, 10, 0, 10, 0, 10, 0, 10, 0, 10, 0, 10, 0, 10, 0, 10, 0, 10, 0, 10, 0, 10, 0, 10, 0, 10}
+        Dim smooth(pos.Length - 1) As Double
+        ModuleOther.BatchSamplingDouble(smooth, pos)
+        Assert.Equal(pos(0), smooth(0))
+        Assert.Equal(pos(pos.Length - 1), smooth(pos.Length - 1))
+        Assert.InRange(smooth(25), 3.0, 7.0)
+    End Sub
+End Class
