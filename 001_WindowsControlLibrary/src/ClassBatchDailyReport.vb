@@ -229,7 +229,7 @@ Public Class ClassBatchDailyReport
                 Dim curSm As ClassSendMsg = smList(i)
                 Dim _seconds As Double = DateDiff(DateInterval.Second, lastSm.MyRecDate, curSm.MyRecDate)
                 If _seconds > 0 Then
-                    If Mapx.ModuleMapx.GetDistance(New Mapx.MMapPoint(lastSm.MyRecLongtitude, lastSm.MyRecLatitude), New Mapx.MMapPoint(curSm.MyRecLongtitude, curSm.MyRecLatitude)) * 3600 / _seconds >= 150 Then
+                    If NetLibrary.Mapx.ModuleMapx.GetDistance(New NetLibrary.Mapx.MMapPoint(lastSm.MyRecLongtitude, lastSm.MyRecLatitude), New NetLibrary.Mapx.MMapPoint(curSm.MyRecLongtitude, curSm.MyRecLatitude)) * 3600 / _seconds >= 150 Then
                         i += 1
                         lastSm = smList(i - 1)
                         Return i

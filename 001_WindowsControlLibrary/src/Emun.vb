@@ -411,6 +411,7 @@ Public Enum EnumCarRunState As Byte
     正转 = 4
     停转 = 5
     所有 = 255
+    静止 = 停车
 End Enum
 
 '设备的通道列表
@@ -433,6 +434,8 @@ Public Enum EnumAccessDeviceType As Byte
     网约车苹果乘客端
     未知 = 99
     所有 = 100
+    APP_IOS = IOS
+    APP_安卓 = 安卓
 
 End Enum
 

@@ -7,6 +7,7 @@ Public Enum EnumDriverWorkState As Byte
     登签
     退签
     身份上报
+    其它
 End Enum
 
 Public Enum EnumCancelReason As Byte

@@ -162,6 +162,7 @@ End Enum
 Public Enum EnumRoadInfoSortRule As Byte
     时间优先 = 0
     距离优先 = 1
+    默认 = 时间优先
 End Enum
 
 Public Enum EnumListenType As Byte
@@ -516,6 +517,7 @@ Public Enum EnumReviewStatus As Byte
     保存 = 4
     未上传回单 = 98
     所有状态 = 99
+    全部 = 所有状态
 End Enum
 
 Public Enum EnumTransState As Byte
@@ -680,6 +682,8 @@ Public Enum EnumWeiXiuType As Byte
     事故维修 = 1
     保养 = 2
     所有 = 99
+    常规 = 正常维修
+    事故 = 事故维修
 End Enum
 
 Public Enum EnumViolationActType As Byte
@@ -752,6 +756,8 @@ End Enum
 
 Public Enum EnumPoiType As Integer
     公共设施_公共厕所 = 200300
+    交通设施_地铁站 = 150500
+    地铁 = 交通设施_地铁站
 End Enum
 
 Public Enum EnumHumanActFlowNode As Byte
@@ -1090,6 +1096,7 @@ End Enum
 Public Enum EnumToolsSiteType As Byte
     工具位 = 0
     锁 = 1
+    刀具 = 2
 End Enum
 
 Public Enum EnumToolsSiteStatus As Byte
@@ -1118,6 +1125,7 @@ Public Enum EnumToolsActDirection As Byte
     已结束 = 3
     所有 = 4
     未归还 = 99
+    领用 = 领取
 End Enum
 
 Public Enum EnumToolsUseLogType As Integer
@@ -1168,6 +1176,7 @@ Public Enum EnumTaxiFeiType As Byte
     充值 = 0
     扣费 = 1
     所有 = 2
+    在线评价 = 3
 End Enum
 
 Public Enum EnumMsgOprMode As Byte

@@ -12,4 +12,5 @@ Public Enum EnumIsPowerOn As Byte
     关闭 = 熄火
     ACC_ON = 点火
     ACC_OFF = 熄火
+    NOPOWER = 熄火
 End Enum
