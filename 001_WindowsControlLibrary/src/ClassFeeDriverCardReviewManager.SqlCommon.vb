@@ -8,4 +8,14 @@ Partial Public Class ClassFeeDriverCardReviewManager
     Public Function ISqlCommon_GetClassByFlag(dbStr As String, flag As String) As ClassFeeDriverCardReview Implements InterfaceSqlCommon(Of ClassFeeDriverCardReview).GetClassByFlag
         Return Nothing
     End Function
+    ''' <summary>The "not used" lookups the private interface members hand on to: the plain empty result.</summary>
+    Private Function GetListByProviderNotUse(dbStr As String, provider As String) As List(Of ClassFeeDriverCardReview)
+        Return Nothing
+    End Function
+    Private Function GetListByProviderNotUse(sqlCon As IDbConnection, provider As String) As List(Of ClassFeeDriverCardReview)
+        Return Nothing
+    End Function
+    Private Function GetClassByFlagNotUse(sqlCon As IDbConnection, flag As String) As ClassFeeDriverCardReview
+        Return Nothing
+    End Function
 End Class

@@ -34,4 +34,5 @@ Public Class ClassUserRight
     Public Property rightNameCn As String = ""
     Public Property rightID As Integer = -1
     Public Property isVisible As Boolean
+    Public Property isEnable As Boolean
 End Class
