@@ -39,7 +39,7 @@ Public Class ClassVehicleFeeYearReportManager
                     Else
                         .feeNianJian = 0
                     End If
-                    Dim list3 As List(Of ClassFeeBuyCar) = buyCarManager.GetListBy(sqlCon, centerSn, sDate, eDate, "", vehicleNo, "", "", NetLibrary.EnumYingYunStatus.已报废, NetLibrary.ModuleEnum.EnumCarTypeCn.全部, "")
+                    Dim list3 As List(Of ClassFeeBuyCar) = buyCarManager.GetListBy(sqlCon, centerSn, sDate, eDate, "", vehicleNo, "", "", EnumYingYunStatus.已报废, NetLibrary.ModuleEnum.EnumCarTypeCn.全部, "")
                     If list3 IsNot Nothing AndAlso list3.Count > 0 Then
                         .feeBuyCar = (From other In list3 Select other.carFee + other.extFee).Sum
                     Else
@@ -51,7 +51,7 @@ Public Class ClassVehicleFeeYearReportManager
                     Else
                         .feeCarDiscard = 0
                     End If
-                    Dim list5 As List(Of ClassFeeWeiXiu) = feeWeiXiuManager.GetListBy(sqlCon, centerSn, sDate, eDate, vehicleNo, "", "", "", NetLibrary.EnumWeiXiuType.保养)
+                    Dim list5 As List(Of ClassFeeWeiXiu) = feeWeiXiuManager.GetListBy(sqlCon, centerSn, sDate, eDate, vehicleNo, "", "", "", EnumWeiXiuType.保养)
                     If list5 IsNot Nothing AndAlso list5.Count > 0 Then
                         .feeBaoYang = (From other In list5 Select other.wxFee).Sum
                     Else

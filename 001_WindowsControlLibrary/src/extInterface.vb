@@ -232,6 +232,7 @@ Public Enum EnumYingYunStatus As Byte
     迁出过户 = 31
     迁出转籍 = 32
     报废 = 33
+    已报废 = 报废
     歇业 = 34
     注销 = 80
     其他 = 90
