@@ -54,6 +54,20 @@ Public Class ControlsAndCommandsTests
     End Sub
 
     <Fact>
+    Public Sub IPAddr_SetAndGet_ClampsPartsAndIgnoresBadAddresses()
+        Using f As New Form, ip As New UserControlIPAddr
+            f.Controls.Add(ip)
+            f.Show()
+            ip.SetIP("127.0.0.1")
+            Assert.Equal("127.0.0.1", ip.GetIP())
+            ip.IP = "10.20.30"
+            Assert.Equal("127.0.0.1", ip.IP)
+            ip.SetIP("192.168.300.4")
+            Assert.Equal("192.168.255.4", ip.GetIP())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TerminalCommands_CarryCenterTerminalAndArguments()
         Assert.Equal("cmdoverspeed,3,013800001111,90,30;", ModuleTerminalCommand.GetCmdOverSpeed(3, "013800001111", 90, 30))
         Assert.Null(ModuleTerminalCommand.GetCmdOverSpeed(3, "013800001111", 300, 30))
