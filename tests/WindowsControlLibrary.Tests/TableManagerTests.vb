@@ -1,0 +1,68 @@
+Imports System.Globalization
+Imports System.Threading
+Imports NetLibrary
+Imports WindowsControlLibrary
+
+''' <summary>
+''' 001's table managers against the PostgreSQL and MariaDB servers that tests/start-servers.sh starts
+''' (user, password and database pelnera), with 001's shipped schema (001_WindowsControlLibrary/sql).
+''' </summary>
+Public Class TableManagerTests
+    Implements IDisposable
+
+    Private ReadOnly savedCulture As CultureInfo = Thread.CurrentThread.CurrentCulture
+    Private ReadOnly errors As New List(Of String)
+    Private ReadOnly onError As CommonDll.ClassMyLog.WriteExceptionEventEventHandler = Sub(ex, tet, ext) errors.Add(ext & ": " & ex.Message)
+
+    Public Sub New()
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("zh-CN")
+        AddHandler CommonDll.ClassMyLog.WriteExceptionEvent, onError
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        RemoveHandler CommonDll.ClassMyLog.WriteExceptionEvent, onError
+        Thread.CurrentThread.CurrentCulture = savedCulture
+        ModuleSql.dllDatabaseType = ModuleSql.EnumDatabaseType.sqlServer
+    End Sub
+
+    Private Function OpenDatabase(type As ModuleSql.EnumDatabaseType) As String
+        ModuleSql.dllDatabaseType = type
+        Dim port As Integer = If(type = ModuleSql.EnumDatabaseType.postGreSql, 5432, 3306)
+        Dim dbStr As String = ModuleSql.GetDBConnectionString("127.0.0.1", port, "pelnera", "pelnera", "pelnera")
+        Dim file As String = If(type = ModuleSql.EnumDatabaseType.postGreSql, "windowscontrollibrary.postgresql.sql", "windowscontrollibrary.mysql.sql")
+        Dim schema As String = String.Join(vbLf, IO.File.ReadAllLines(IO.Path.Combine("sql", file)).Where(Function(l) Not l.StartsWith("--")))
+        For Each statement In schema.Split(";"c).Where(Function(s) s.Trim.Length > 0)
+            ModuleSql.SqlExecuteNonQuery(dbStr, statement)
+            Assert.True(errors.Count = 0, String.Join(vbLf, errors))
+        Next
+        Return dbStr
+    End Function
+
+    <Theory>
+    <InlineData(ModuleSql.EnumDatabaseType.postGreSql)>
+    <InlineData(ModuleSql.EnumDatabaseType.mySql)>
+    Public Sub TaxiCallRecord_IsInsertedListedUpdatedAndDeleted(type As ModuleSql.EnumDatabaseType)
+        Dim dbStr As String = OpenDatabase(type)
+        Dim csn As Integer = New Random().Next(100000, 900000)
+        Dim m As New ClassTaxiCallRecordManager
+        Using con As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
+            con.Open()
+            Dim r As New ClassTaxiCallRecord With {.callDate = New Date(2024, 3, 1, 9, 30, 0), .src = "火车站 o'neil", .callMan = "张三",
+                                                   .Dst = "机场", .humenNum = 2, .subscribeDate = New Date(2024, 3, 1, 10, 0, 0),
+                                                   .callPhone = "13900000000", .callType = 1, .InputMan = "admin", .centersn = csn, .memo = ""}
+            Assert.Equal(1, m.Insert(con, r))
+            Dim back = Assert.Single(m.GetListByCentersn(con, csn))
+            Assert.Equal("火车站 o'neil", back.src)
+            Assert.Equal(2, back.humenNum)
+            Assert.Equal(New Date(2024, 3, 1, 10, 0, 0), back.subscribeDate)
+
+            back.Dst = "汽车站"
+            Assert.Equal(1, m.UpdateBySn(con, back))
+            Assert.Equal("汽车站", m.GetClassBySn(con, back.sn).Dst)
+
+            Assert.Equal(1, m.Delete(con, back))
+            Assert.Empty(m.GetListByCentersn(con, csn))
+        End Using
+        Assert.Empty(errors)
+    End Sub
+End Class
