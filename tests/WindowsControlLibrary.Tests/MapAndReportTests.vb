@@ -77,3 +77,19 @@ Public Class MapAndReportTests
         Assert.InRange(smooth(25), 3.0, 7.0)
     End Sub
 End Class
+
+Public Class ZoneStateTests
+    <Fact>
+    Public Sub ZoneAlertState_KeepsOneStatePerVehicleAndZone()
+        Dim m As New ClassZoneAlertStateManager()
+        Assert.Null(m.GetZoneAlertState("T1", "场区", "test"))
+        m.Add("T1", "场区", EnumZoneState.入区域)
+        m.Add("T1", "码头", EnumZoneState.出区域)
+        Dim s = m.GetZoneAlertState("T1", "场区", "test")
+        Assert.Equal(EnumZoneState.入区域, s.ZoneState)
+        m.Add("T1", "场区", EnumZoneState.出区域)
+        Assert.Equal(EnumZoneState.出区域, s.ZoneState)
+        Assert.Equal(EnumZoneState.出区域, m.GetZoneAlertState("T1", "码头", "test").ZoneState)
+        Assert.Null(m.GetZoneAlertState("T2", "场区", "test"))
+    End Sub
+End Class
