@@ -127,4 +127,29 @@ Public Module ModulePublicFunction
         Return values.Min()
     End Function
 
+    ''' <summary>从中文文本中取 yyyy年M月d日 的日期；没有时为今天</summary>
+    Public Function GetDateFromCnStr(ByVal s As String) As Date
+        Dim m = System.Text.RegularExpressions.Regex.Match(If(s, ""), "(\d{4})年(\d{1,2})月(\d{1,2})日")
+        If m.Success Then
+            Return New Date(CInt(m.Groups(1).Value), CInt(m.Groups(2).Value), CInt(m.Groups(3).Value))
+        End If
+        Return Date.Today
+    End Function
+
+    ''' <summary>
+    ''' 按计划时间（如 08:00-17:30）在 d 这一天取开始、结束时间；结束不晚于开始时算到第二天（一个班次在24小时内）。
+    ''' 计划时间里没有两个时刻时两者不变。
+    ''' </summary>
+    Public Sub GetDateTimeIn24Hour(ByVal d As Date, ByVal planTime As String, ByRef beginDate As Date, ByRef endDate As Date)
+        Dim ms = System.Text.RegularExpressions.Regex.Matches(If(planTime, ""), "(\d{1,2})[:：](\d{2})")
+        If ms.Count < 2 Then
+            Return
+        End If
+        beginDate = d.Date.AddHours(CInt(ms(0).Groups(1).Value)).AddMinutes(CInt(ms(0).Groups(2).Value))
+        endDate = d.Date.AddHours(CInt(ms(1).Groups(1).Value)).AddMinutes(CInt(ms(1).Groups(2).Value))
+        If endDate <= beginDate Then
+            endDate = endDate.AddDays(1)
+        End If
+    End Sub
+
 End Module

@@ -93,3 +93,17 @@ Public Class ZoneStateTests
         Assert.Null(m.GetZoneAlertState("T2", "场区", "test"))
     End Sub
 End Class
+
+Public Class TaskDateTests
+    <Fact>
+    Public Sub TaskName_DateAndPlanTime_GiveTheShift_AndANightShiftEndsNextDay()
+        Dim d = ModulePublicFunction.GetDateFromCnStr("2024年3月5日铸件工单")
+        Assert.Equal(New Date(2024, 3, 5), d)
+        Dim b = Now, e = Now
+        ModulePublicFunction.GetDateTimeIn24Hour(d, "08:00-17:30", b, e)
+        Assert.Equal(New Date(2024, 3, 5, 8, 0, 0), b)
+        Assert.Equal(New Date(2024, 3, 5, 17, 30, 0), e)
+        ModulePublicFunction.GetDateTimeIn24Hour(d, "20:00～06:00", b, e)
+        Assert.Equal(New Date(2024, 3, 6, 6, 0, 0), e)
+    End Sub
+End Class
