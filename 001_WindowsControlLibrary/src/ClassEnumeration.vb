@@ -33,4 +33,9 @@ Public Enum EnumTransDataFormat As Byte
     无分隔HEX
 
     横线分隔HEX
+
+    Nomal = 横线分隔HEX
+    JT808 = 空格分隔HEX
+    NJGB = 无分隔HEX
+    文本 = 字符串
 End Enum

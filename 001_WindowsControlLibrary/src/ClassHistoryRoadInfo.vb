@@ -14,11 +14,15 @@ Public Class ClassHistoryRoadInfo
     Public Property endDate As Date = Now
     Public Property createDate As Date = Now
     ''' <summary>线路点</summary>
-    Public Property roadPoints As String = ""
+    Public Property roadPoints As Byte() = {}
     Public Property goods_name As String = ""
     Public Property goods_description As String = ""
     Public Property details As String = ""
     Public Property category_type As Integer
     Public Property isBest As Boolean
     Public Property send_Company As String = ""
+    ''' <summary>计价里程</summary>
+    Public Property distanceInPrice As Double
+    ''' <summary>计价金额</summary>
+    Public Property set_Price As Decimal
 End Class

@@ -794,8 +794,8 @@ Public Class ClassNormalGate
                         Dim advType As GBPlatform.EnumAdvType = str(3)
                         Dim advStr As String = str(4)
                         ' Both the content and the property fields arrive as Base64.
-                        Dim advContent As String = ModuleZip.FromBase64NoZip(advStr, False)
-                        Dim advProperty As String = ModuleZip.FromBase64NoZip(str(5), False)
+                        Dim advContent As String = CommonDll.ModuleZip.FromBase64NoZip(advStr, False)
+                        Dim advProperty As String = CommonDll.ModuleZip.FromBase64NoZip(str(5), False)
                         RaiseEvent RecVoiceAdv(str, ti, advType, advContent, advProperty)
                     Case EnumCommCmd.cmdtransdata
                         '透传数据

@@ -122,4 +122,11 @@ Public Class ClassSendMsg
     Public Sub Dispose() Implements IDisposable.Dispose
         Tag = Nothing
     End Sub
+
+    ''' <summary>
+    ''' 终端号,经度,纬度,速度,方向,时间; ——列出位置时用的短格式
+    ''' </summary>
+    Public Function ToShortStr() As String
+        Return String.Format("{0},{1},{2},{3},{4},{5:yyyy-MM-dd HH:mm:ss};", MyTerminalID, MyRecLongtitude, MyRecLatitude, MyRecSpeed, MyRecAngel, MyRecDate)
+    End Function
 End Class

@@ -433,6 +433,10 @@ Public Enum EnumAccessDeviceType As Byte
     网约车苹果乘客端
     未知 = 99
     所有 = 100
+    Android手机 = 安卓
+    APP_安卓 = 安卓
+    APP_IOS = IOS
+    Android_LNG设备 = 54
 
 End Enum
 
@@ -845,6 +849,7 @@ Public Enum AckInfo As Integer
     AckAtpSetOk = &H83 '131
     AckAccAlertOk = &H84 '132
     AckModeSelectOk = &H85 '133
+    AckCommTerSetInfoOK = AckModeSelectOk
     ExtendInfo = &H86 '134
     AckDistanceOk = &H87 '135  / / 查询/设置/取消连续行驶距离上报 功能--接收到服务器21--18指令Page18
     AckJZAreaOk = &H88 '136    / / 监测中心接收到服务器21--15指令 把上传的一段时间的区域更新到所有设备上 !!!

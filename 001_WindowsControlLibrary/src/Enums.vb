@@ -162,6 +162,7 @@ End Enum
 Public Enum EnumRoadInfoSortRule As Byte
     时间优先 = 0
     距离优先 = 1
+    默认 = 2
 End Enum
 
 Public Enum EnumListenType As Byte
@@ -722,6 +723,7 @@ Public Enum EnumTerminalLoginMode As Byte
     正常 = tcp
     UDP登录模式 = udp
     Gps定位 = udp
+    联网调试 = 2
 End Enum
 
 Public Enum EnumWeiXinMenuButtonType As Byte

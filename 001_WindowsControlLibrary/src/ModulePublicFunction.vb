@@ -127,4 +127,14 @@ Public Module ModulePublicFunction
         Return values.Min()
     End Function
 
+    ''' <summary>
+    ''' 去掉地址中区域名称及其之前的部分："广东省深圳市南山区科技园" 与 "南山区" 得 "科技园"；地址中没有该区域名称时原样返回。
+    ''' </summary>
+    Public Function GetCompactAddr(ByVal addr As String, ByVal regionName As String) As String
+        If String.IsNullOrEmpty(addr) OrElse String.IsNullOrEmpty(regionName) Then Return addr
+        Dim i As Integer = addr.IndexOf(regionName)
+        If i < 0 OrElse i + regionName.Length >= addr.Length Then Return addr
+        Return addr.Substring(i + regionName.Length)
+    End Function
+
 End Module

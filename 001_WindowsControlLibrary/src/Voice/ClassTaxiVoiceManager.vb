@@ -954,7 +954,7 @@ Public Class ClassTaxiVoiceManager
             Dim userId2 As ClassTaxiVoiceUserID = Me.voiceHash.GetValue(userID)
             If userId2 IsNot Nothing Then
                 If dstTid.Length < 20 Then
-                    dstTid = StrDup(20 - dstTid.Length, "0") & dstTid
+                    dstTid = Strings.StrDup(20 - dstTid.Length, "0") & dstTid
                 End If
 
                 Dim msg As Byte() = New Byte(0) {}

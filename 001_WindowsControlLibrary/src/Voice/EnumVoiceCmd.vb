@@ -66,5 +66,10 @@ Public Enum EnumVoiceCmd As Byte
     拼车派单取消 = &H9B
 
     文字播报下发 = &H9C
+
+    司机抢单成功地址 = 司机抢单确认
+    强插_转接器自动发送_语音 = 强插通话
+    拼车取消 = 拼车派单取消
+    文本叫车下发 = 非语音叫车下发
 End Enum
 End Namespace

@@ -51,6 +51,7 @@ Namespace Voice
         已应答_成功确认 = 1
         成功 = 已应答_成功确认
         超时无应答 = 2
+        应答超时 = 超时无应答
         当地无服务 = 3
         系统服务失败 = 4
         用户取消订单 = 5
@@ -79,6 +80,7 @@ Namespace Voice
     ''' <remarks></remarks>
     Public Enum EnumTaxiPinCheRequestCmd As Byte
         请求退出拼车模式_返回普通接单模式 = 0
+        退出拼车模式 = 请求退出拼车模式_返回普通接单模式
         进入拼车模式
     End Enum
 
