@@ -7,4 +7,7 @@ Public Enum EnumConnectState
     正在断开
     已断开
     无法连接
+    CONNECTED = 已连接
+    DISCONENCTED = 已断开
+    CONNECTTING = 正在连接
 End Enum

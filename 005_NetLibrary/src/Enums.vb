@@ -173,6 +173,7 @@ Public Enum EnumConnectState As Integer
     ''' </summary>
     ''' <remarks></remarks>
     无法连接
+    CONNECTION = 已连接
 End Enum
 
 ''' <summary>
