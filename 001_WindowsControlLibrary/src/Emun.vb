@@ -411,6 +411,7 @@ Public Enum EnumCarRunState As Byte
     正转 = 4
     停转 = 5
     所有 = 255
+    静止 = 停车
 End Enum
 
 '设备的通道列表
