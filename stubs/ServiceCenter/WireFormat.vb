@@ -13,8 +13,8 @@ Public Module WireFormat
     ''' A user record.
     ''' </summary>
     Public ReadOnly UserFields As String() = {
-        "UserName", "UserPwd", "CenterSN", "BelongsTo", "ContactUser", "Phone", "Address", "EnableState",
-        "CreateDate", "UpdateDate", "EndDate", "LocalLevel", "WeiXin", "RightExt"}
+        "CenterSN", "UserName", "UserPwd", "BelongsTo", "ContactUser", "Phone", "Address", "EnableState",
+        "CreateDate", "UpdateDate", "EndDate", "LocalLevel", "RightExt", "WeiXin", "OrgCode"}
 
     ''' <summary>
     ''' A vehicle record: the 22 fields the client's registration form writes.
