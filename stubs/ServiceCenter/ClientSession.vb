@@ -148,17 +148,19 @@ Public Class ClientSession
                 CmdVehicle(parts)
             Case "cmduser"
                 ' "cmduser,chanpwd,center,user record": the new password travels in the address field.
+                ' The answer is "cmduser,chanpwd,ok,new password" or "cmduser,chanpwd,fail".
                 If parts.Length > 2 AndAlso parts(1) = "chanpwd" Then
                     Dim sent = WireFormat.Split(parts, 3, WireFormat.UserFields)
-                    ChangePassword(sent("Address"))
+                    If ChangePassword(sent("Address")) Then
+                        Send("cmduser,chanpwd,ok," & sent("Address"))
+                    Else
+                        Send("cmduser,chanpwd,fail")
+                    End If
                 End If
             Case "cmdchangepwd"
                 ' "cmdchangepwd,center,old password,new password"
-                If parts.Length > 3 AndAlso parts(2) = user("UserPwd") Then
-                    ChangePassword(parts(3))
-                Else
-                    Send("cmdchangepwd,fail")
-                End If
+                Dim changed As Boolean = parts.Length > 3 AndAlso parts(2) = user("UserPwd") AndAlso ChangePassword(parts(3))
+                Send("cmdchangepwd," & If(changed, "ok", "fail"))
             Case "cmdviewcenterinfo"
                 SyncLock data.SyncRoot
                     Send("cmdviewcenterinfo," & WireFormat.Join(data.Center.Rows(0), WireFormat.CenterFields))
@@ -177,18 +179,18 @@ Public Class ClientSession
         End Select
     End Sub
 
-    Private Sub ChangePassword(newPassword As String)
-        If String.IsNullOrEmpty(newPassword) Then
-            Send("cmdchangepwd,fail")
-            Return
-        End If
+    ''' <summary>
+    ''' Gives the logged-in user a new password; an empty one is refused.
+    ''' </summary>
+    Private Function ChangePassword(newPassword As String) As Boolean
+        If String.IsNullOrEmpty(newPassword) Then Return False
         SyncLock data.SyncRoot
             user("UserPwd") = newPassword
             user("UpdateDate") = Now.ToString(WireFormat.DateFormat)
             data.Users.Save()
         End SyncLock
-        Send("cmdchangepwd,ok")
-    End Sub
+        Return True
+    End Function
 
     ''' <summary>
     ''' "cmdgroup,view,,center,": the user's groups as view begin/list/end.
