@@ -131,6 +131,30 @@ Public Class ServiceCenterTests
     End Sub
 
     <Fact>
+    Public Sub ARegisteredVehicleIsAnsweredListedAtTheNextLoginAndItsPlateThenExists()
+        Login("admin", "admin123")
+        ReadVehicleList()
+        ' The 22 fields in the order the registration form writes them.
+        Dim record As String = "第二车队,13800000009,京A00009,0,72,示范运输公司,13800000009,VIN0009,周九*False*0*0*,示范路19号,13600000009,0*i@example.com*100000*吴九*13500000009**,110000000000000009,ENG0009," &
+            New Date(2024, 7, 1) & "," & New Date(2099, 12, 31) & ",100,123456,8,10,12,True"
+        link.Send("cmdvreginfo,add,1," & record & ";")
+        Dim reply() As String = link.WaitFor("cmdvreginfo", "add")
+        Assert.Equal("ok", reply(2))
+        Dim added As New ClassVehicleInfo
+        Assert.True(added.FromStr(reply, 4))
+        Assert.Equal("京A00009", added.VehicleNO)
+        Assert.Equal("13800000009", added.TId)
+        Assert.True(added.Vsn > 4)
+
+        link.Send("cmdvreginfo,add,1," & record & ";")
+        Assert.Equal("fail", link.WaitFor("cmdvreginfo", "add")(2))
+        link.Send("cmdvreginfo,verifyno,1,京A00009;")
+        Assert.Equal("exist", link.WaitFor("cmdvreginfo", "verifyno")(2))
+        Login("admin", "admin123", "relogin")
+        Assert.True(ReadVehicleList().ContainsKey("13800000009"))
+    End Sub
+
+    <Fact>
     Public Sub GroupsAreAddedUpdatedAndDeleted()
         Login("admin", "admin123")
         ReadVehicleList()
