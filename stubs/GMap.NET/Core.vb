@@ -138,6 +138,10 @@ Namespace GMap.NET
             Me.Name = name
         End Sub
 
+        Public Sub Clear()
+            Points.Clear()
+        End Sub
+
         Public ReadOnly Property From As PointLatLng?
             Get
                 If Points.Count > 0 Then Return Points(0)
