@@ -19,9 +19,9 @@ Partial Public Class FrmMain
         MyMenuStripMain.BackColor = ModulePublicFunction.GetMenuBackGroundColor()
         MyMenuStripMain.ForeColor = ModulePublicFunction.GetMenuFontColor()
         DockPanelMain.DockBackColor = Color.FromArgb(240, 240, 240)
-        ' Apply SkinStyle before the two strip skins below, so those skins are set on the skin the
-        ' style selects.
-        DockPanelMain.SkinStyle = WeifenLuo.WinFormsUI.Docking.Skins.Style.VisualStudio2012Light
+        ' Apply the theme before the two strip skins below, so those skins are set on the skin the
+        ' theme holds.
+        DockPanelMain.Theme = New ClassDockTheme(DockPanelMain.Theme)
         DockPanelMain.Skin.DockPaneStripSkin = Functions.GetDockSkin()
         DockPanelMain.Skin.AutoHideStripSkin = Functions.GetAutoHideSkin()
         DockPanelMain.BorderStyle = BorderStyle.None
