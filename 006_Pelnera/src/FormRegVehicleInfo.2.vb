@@ -17,7 +17,7 @@ Partial Public Class FormRegVehicleInfo
 
 
     '在combox下拉列表中选择车辆编号触发事件
-    Private Sub ComboBoxSearchVehicle_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ComboBoxSearchVehicle_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxSearchVehicle.SelectedIndexChanged
         Try
             With ComboBoxSearchVehicle
 

@@ -90,7 +90,7 @@ Partial Public Class FormRegVehicleInfo
 #Region "删除"
 
 
-    Private Sub btnDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelete.Click
         Try
 
             Dim iType = "delete"
@@ -116,7 +116,7 @@ Partial Public Class FormRegVehicleInfo
 
 #End Region
 #Region "导出"
-    Private Sub ButtonExport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ButtonExport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonExport.Click
         Dim reportName = ExportDataGridViewToTxtFile(DataGridViewList, "车辆信息")
         ShowReportTxt(reportName, "车辆信息")
     End Sub
@@ -250,14 +250,14 @@ Partial Public Class FormRegVehicleInfo
         End Try
     End Sub
 #Region "labelvehiclename显示"
-    Private Sub Labelvehiclename_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Labelvehiclename_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LabelVehicleName.Click
         With LabelVehicleName
             GetComboxDisplayName(LabelVehicleName)
             ComboxVehicleRefresh(ConvertHashtableToList(FrmMain.vehicleRegInfolist), ComboBoxVehicle, .Tag)
         End With
     End Sub
 #End Region
-    Private Sub ButtonExportExcel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ButtonExportExcel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonExportExcel.Click
         ExportDataGridViewToExcel(DataGridViewList, "信息管理", "信息管理")
     End Sub
 #Region "取文本框中值"
@@ -394,7 +394,7 @@ Partial Public Class FormRegVehicleInfo
 #End Region
 #Region "选择关键词自动匹配"
     '选择关键词自动匹配     
-    Private Sub ComboBoxVehicle_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub ComboBoxVehicle_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ComboBoxVehicle.KeyDown
         Try
             If e.KeyCode = Keys.Enter Then
                 ComboBoxSearchVehicle.Items.Clear()
@@ -418,7 +418,7 @@ Partial Public Class FormRegVehicleInfo
 
     End Sub
 #End Region
-    Private Sub ComboBoxVehicle_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ComboBoxVehicle_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBoxVehicle.SelectedIndexChanged
         ' Selection is resolved against a list freshly built from vehicleRegInfolist on each
         ' change.
         SelectChange(LabelVehicleName, ComboBoxVehicle, DataGridViewList, FrmGisClientNew.GMapMain, ConvertHashtableToList(FrmMain.vehicleRegInfolist), ComboBoxSearchVehicle, False)
