@@ -1,0 +1,101 @@
+Imports System.Text
+
+''' <summary>
+''' The login as the program runs it: FrmMain starts, reads serverIP/serverPort from pelnera.ini
+''' beside it, connects to the service center (here a listener of the test on 127.0.0.1) and shows
+''' the login dialog; the user's name and password go out as "userlogin,crc,&lt;user&gt;,&lt;pwd&gt;,True;".
+''' </summary>
+Public Class LoginTests
+    ''' <summary>A service center that answers the first login with the given reply.</summary>
+    Private Class Center
+        Public ReadOnly Listener As New TcpListener(IPAddress.Loopback, 0)
+        Public ReadOnly Received As New List(Of String)
+        Private ReadOnly reply As String
+
+        Public Sub New(reply As String)
+            Me.reply = reply
+            Listener.Start()
+            Dim t As New Threading.Thread(AddressOf Serve) With {.IsBackground = True}
+            t.Start()
+        End Sub
+
+        Public ReadOnly Property Port As Integer
+            Get
+                Return CType(Listener.LocalEndpoint, IPEndPoint).Port
+            End Get
+        End Property
+
+        Private Sub Serve()
+            Try
+                Using client = Listener.AcceptTcpClient(), s = client.GetStream()
+                    Dim buf(4095) As Byte
+                    Dim text As New StringBuilder
+                    Do
+                        Dim n = s.Read(buf, 0, buf.Length)
+                        If n = 0 Then Exit Do
+                        text.Append(Encoding.Default.GetString(buf, 0, n))
+                        Dim all = text.ToString()
+                        Dim cut = all.LastIndexOf(";"c)
+                        If cut < 0 Then Continue Do
+                        text.Remove(0, cut + 1)
+                        For Each msg In all.Substring(0, cut).Split(";"c)
+                            SyncLock Received
+                                Received.Add(msg)
+                            End SyncLock
+                            If msg.StartsWith("userlogin") Then
+                                Dim b = Encoding.Default.GetBytes(reply)
+                                s.Write(b, 0, b.Length)
+                            End If
+                        Next
+                    Loop
+                End Using
+            Catch ex As Exception
+            End Try
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub AWrongPasswordIsRefusedAndTheDialogSaysSo()
+        Dim center As New Center("userlogin,fail;")
+        File.WriteAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "pelnera.ini"),
+                          String.Format("[pelnera]{0}serverIP=127.0.0.1{0}serverPort={1}{0}", vbLf, center.Port))
+        Pelnera.My.Settings.appUserName = ""
+        Pelnera.My.Settings.appRemLogin = False
+        Dim main As Pelnera.FrmMain = Pelnera.My.Forms.FrmMain
+        Dim statusSeen As String = Nothing
+        Dim typed As Boolean = False
+        Dim started = Now
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick,
+            Sub()
+                Dim dialog = Application.OpenForms.OfType(Of Pelnera.UserLogonDialog)().FirstOrDefault()
+                If dialog IsNot Nothing AndAlso dialog.Visible Then
+                    If Not typed Then
+                        typed = True
+                        dialog.TextBoxUserName.Text = "admin"
+                        dialog.TextBoxPassword.Text = "wrong"
+                        dialog.OK_Button.PerformClick()
+                    ElseIf dialog.LabelStatus.Text.Contains("登陆失败") Then
+                        statusSeen = dialog.LabelStatus.Text
+                    End If
+                End If
+                If statusSeen IsNot Nothing OrElse (Now - started).TotalSeconds > 60 Then
+                    timer.Stop()
+                    For Each f In Application.OpenForms.Cast(Of Form)().ToList()
+                        If f IsNot main Then f.Close()
+                    Next
+                    main.Close()
+                End If
+            End Sub
+        timer.Start()
+        Application.Run(main)
+        timer.Dispose()
+        center.Listener.Stop()
+
+        SyncLock center.Received
+            Assert.Contains("userlogin,crc,admin,wrong,True", center.Received)
+        End SyncLock
+        Assert.NotNull(statusSeen)
+        Assert.Contains("请检查用户名或密码", statusSeen)
+    End Sub
+End Class
