@@ -402,13 +402,13 @@ Partial Public Class FrmGisClientNew
     End Sub
 
     ''' <summary>Lists the addresses the center found ("cmdqueryaddr") in the search box of the map.</summary>
-    Public Sub DoAddAddrManagerInvoke(ByVal tips As List(Of GaoDe.ClassGaoDeTip))
+    Public Sub DoAddAddrManagerInvoke(ByVal tips As List(Of NetLibrary.GaoDe.ClassGaoDeTip))
         If Me.InvokeRequired Then
-            Me.BeginInvoke(New DelegateObjectInvoke(Sub(o) DoAddAddrManagerInvoke(CType(o, List(Of GaoDe.ClassGaoDeTip)))), New Object() {tips})
+            Me.BeginInvoke(New DelegateObjectInvoke(Sub(o) DoAddAddrManagerInvoke(CType(o, List(Of NetLibrary.GaoDe.ClassGaoDeTip)))), New Object() {tips})
             Exit Sub
         End If
         Me.ToolStripTextBoxSearch.Items.Clear()
-        For Each t As GaoDe.ClassGaoDeTip In tips
+        For Each t As NetLibrary.GaoDe.ClassGaoDeTip In tips
             Me.ToolStripTextBoxSearch.Items.Add(t.name)
         Next
     End Sub

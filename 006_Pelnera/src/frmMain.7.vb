@@ -697,8 +697,8 @@ Partial Public Class FrmMain
                     Select Case addrFlag
                         Case "begin"
                             Dim jsonHelper As New ClassJSONHelper
-                            Dim tipList As New List(Of WindowsControlLibrary.GaoDe.ClassGaoDeTip)
-                            tipList = jsonHelper.JsonDeserializerUzipNoUrl(Of List(Of WindowsControlLibrary.GaoDe.ClassGaoDeTip))(addrData, tipList)
+                            Dim tipList As New List(Of NetLibrary.GaoDe.ClassGaoDeTip)
+                            tipList = jsonHelper.JsonDeserializerUzipNoUrl(Of List(Of NetLibrary.GaoDe.ClassGaoDeTip))(addrData, tipList)
                             ' A payload that yields Nothing adds no addresses.
                             If tipList IsNot Nothing Then
                                 FrmGisClientNew.DoAddAddrManagerInvoke(tipList)
