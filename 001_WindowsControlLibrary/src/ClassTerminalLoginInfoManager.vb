@@ -253,7 +253,7 @@ Imports Newtonsoft.Json.Linq
     ''' <param name="isvalide"></param>
     ''' <param name="loginMode"></param>
     ''' <remarks></remarks>
-    Public Sub UpDateVehicle(ByVal tid As String, ByVal rip As String, ByVal rport As Integer, ByVal itcp As TITCP, ByVal isvalide As EnumIsValideGps, ByVal loginMode As EnumTerminalLoginMode, ByVal lng As Decimal, ByVal lat As Decimal, ByVal angle As Decimal, ByVal speed As Decimal, Optional ByVal infoSeq As String = "")
+    Public Sub UpDateVehicle(ByVal tid As String, ByVal rip As String, ByVal rport As Integer, ByVal itcp As TITCP, ByVal isvalide As EnumIsValideGps, ByVal loginMode As EnumTerminalLoginMode, Optional ByVal lng As Decimal = 0, Optional ByVal lat As Decimal = 0, Optional ByVal angle As Decimal = 0, Optional ByVal speed As Decimal = 0, Optional ByVal infoSeq As String = "")
         Try
             Dim info = IsContainsTerminal(tid)
             If info IsNot Nothing Then
@@ -362,14 +362,14 @@ Imports Newtonsoft.Json.Linq
                             ' The bound is inclusive. distance must be in the units
                             ' GetDistance returns. When isJudgeInvalide is True, only entries
                             ' with 有效定位 are considered.
-                            If CDec(GetDistance(lng, lat, vi.Lng, vi.Lat)) <= distance Then
+                            If CDec(NetLibrary.Mapx.ModuleMapx.GetDistance(lng, lat, vi.Lng, vi.Lat)) <= distance Then
                                 resultList.Add(vi)
                             End If
                         End If
                     End If
                 Else
                     If vi IsNot Nothing Then
-                        If CDec(GetDistance(lng, lat, vi.Lng, vi.Lat)) <= distance Then
+                        If CDec(NetLibrary.Mapx.ModuleMapx.GetDistance(lng, lat, vi.Lng, vi.Lat)) <= distance Then
                             resultList.Add(vi)
                         End If
                     End If

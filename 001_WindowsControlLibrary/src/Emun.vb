@@ -613,6 +613,10 @@ Public Enum EnumExternalDeviceIDF3 As Byte
     载重传感器1 = 114
     载重传感器2 = 115
     载重传感器3 = 116
+    多路重量传感数据1 = 载重传感器
+    多路重量传感数据2 = 载重传感器1
+    多路重量传感数据3 = 载重传感器2
+    多路重量传感数据4 = 载重传感器3
 
     门开关状态 = 117
 
@@ -787,6 +791,7 @@ Public Enum AckInfo As Integer
     None = 0 '无应答
     RecAckCmd = &H10 '16		收到应答命令
     RecIntervalPosition = &H11 '17		收到定时上传点
+    RecIntervalPositionGps = RecIntervalPosition
     RecCompressPosition = &H12 '18		收到 压缩上传点
     RecMessage = &H13 '19
     recRunningRoadTaskChange = &H14 '20 在途被调度数据  注意ab的区别 
