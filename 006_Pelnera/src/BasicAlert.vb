@@ -6,7 +6,7 @@ Public Class BasicAlert
 
     Private alertMsgValue As String
     Private locationValue As String
-    Private loadOnValue As WindowsControlLibrary.EnumLoadOnState
+    Private loadOnValue As CommonDll.EnumLoadOnState
     ''' <summary>
     ''' Direction is a Short, and this class does not restrict it to any heading range.
     ''' </summary>
@@ -35,11 +35,11 @@ Public Class BasicAlert
             Me.locationValue = value
         End Set
     End Property
-    Public Property LoadOn() As WindowsControlLibrary.EnumLoadOnState
+    Public Property LoadOn() As CommonDll.EnumLoadOnState
         Get
             Return Me.loadOnValue
         End Get
-        Set(ByVal value As WindowsControlLibrary.EnumLoadOnState)
+        Set(ByVal value As CommonDll.EnumLoadOnState)
             Me.loadOnValue = value
         End Set
     End Property

@@ -54,7 +54,7 @@ Public Class FormPLZManager
         Get
             Return ptsValue
         End Get
-        Set(value As List(Of WindowsControlLibrary.Mapx.MMapPoint))
+        Set(value As List(Of NetLibrary.Mapx.MMapPoint))
             ' ListView.Clear drops columns as well as items, so the name column and the check
             ' boxes are set up again on every assignment.
             Try

@@ -35,7 +35,7 @@ Partial Public Class FormRegVehicleInfo
                 .Clear()
                 .AddRange(Names)
             End With
-            Names = [Enum].GetNames(GetType(WindowsControlLibrary.EnumCarTypeCn))
+            Names = [Enum].GetNames(GetType(NetLibrary.EnumCarTypeCn))
             With ComboBoxVehicleType.Items
                 .Clear()
                 .AddRange(Names)

@@ -241,7 +241,7 @@ Partial Public Class FrmGisClientNew
     Dim flashCar As GMarkerGoogle
 
     Dim searchPointsList As List(Of ClassSearchPoint)  '搜索出来的点的集合
-    Dim isGoogleSateMap As WindowsControlLibrary.Mapx.EnumIsGoogleMap
+    Dim isGoogleSateMap As NetLibrary.Mapx.EnumIsGoogleMap
     ''' <summary>
     ''' A Boolean field starts as False, so login counts as failed until it is set.
     ''' </summary>

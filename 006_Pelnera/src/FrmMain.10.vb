@@ -70,7 +70,7 @@ Partial Public Class FrmMain
 
     Private Delegate Sub DelegateSendToComm(ByVal cmdStr As String)
     Private Delegate Sub DelegateShowPhoto(ByVal o As Object)
-    Delegate Sub DelegateList(ByVal t As List(Of WindowsControlLibrary.Mapx.MMapPoint))
+    Delegate Sub DelegateList(ByVal t As List(Of NetLibrary.Mapx.MMapPoint))
 
     Private Delegate Sub DelegateInvokeLogin(ByVal canShowDialog As Boolean)
     Private Delegate Sub DelegateInvokeClose()

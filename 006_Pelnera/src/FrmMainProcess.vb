@@ -384,7 +384,7 @@ Partial Public Class FrmMain
         End Try
     End Sub
 
-    Private Sub plzManagerValue_readPntsFromXMLOK(ByVal sender As Object, ByVal ptsList As System.Collections.Generic.List(Of Mapx.MMapPoint)) Handles plzManagerValue.readPntsFromXMLOK
+    Private Sub plzManagerValue_readPntsFromXMLOK(ByVal sender As Object, ByVal ptsList As System.Collections.Generic.List(Of NetLibrary.Mapx.MMapPoint)) Handles plzManagerValue.readPntsFromXMLOK
         DrawPntsForPlz(ptsList, False)
 
 

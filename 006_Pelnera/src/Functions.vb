@@ -503,15 +503,15 @@ Partial Module Functions
     ''' <param name="vNum"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function GetVtypeStr(ByVal vNum As WindowsControlLibrary.EnumCarTypeCn)
+    Public Function GetVtypeStr(ByVal vNum As NetLibrary.EnumCarTypeCn)
         ' Enum.GetName gives Nothing for a value with no named member.
-        Return [Enum].GetName(GetType(WindowsControlLibrary.EnumCarTypeCn), vNum)
+        Return [Enum].GetName(GetType(NetLibrary.EnumCarTypeCn), vNum)
     End Function
 
     Public Function GetVtypeInt(ByVal vStr As String)
         ' Parsing ignores case and also accepts a numeric string; an unknown name throws
         ' ArgumentException.
-        Return [Enum].Parse(GetType(WindowsControlLibrary.EnumCarTypeCn), vStr, True)
+        Return [Enum].Parse(GetType(NetLibrary.EnumCarTypeCn), vStr, True)
     End Function
 
     ''' <summary>

@@ -69,7 +69,7 @@ Module ModuleMM2GMAP
     ''' <param name="lyr"></param>
     ''' <param name="ptsList"></param>
     ''' <remarks></remarks>
-    Public Sub DrawPTListOnLyr(ByVal lyr As GMap.NET.WindowsForms.GMapOverlay, ByVal ptsList As List(Of WindowsControlLibrary.Mapx.MMapPoint), ByVal isOnlyAdd As Boolean)
+    Public Sub DrawPTListOnLyr(ByVal lyr As GMap.NET.WindowsForms.GMapOverlay, ByVal ptsList As List(Of NetLibrary.Mapx.MMapPoint), ByVal isOnlyAdd As Boolean)
         Try
             With lyr
                 ' Without isOnlyAdd, existing markers are cleared first. With it, nothing is
@@ -77,7 +77,7 @@ Module ModuleMM2GMAP
                 If Not isOnlyAdd Then
                     .Markers.Clear()
                 End If
-                For Each p As WindowsControlLibrary.Mapx.MMapPoint In ptsList
+                For Each p As NetLibrary.Mapx.MMapPoint In ptsList
                     .Markers.Add(CreateMarker(p))
                 Next
             End With

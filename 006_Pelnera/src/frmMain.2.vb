@@ -53,7 +53,7 @@ Partial Public Class FrmMain
     ''' Points, lines and zones are kept in separate maps by Int32 key; zones reuse the MMLine type.
     ''' Add throws on a repeated key.
     ''' </summary>
-    Dim mySavedPnts As New Dictionary(Of Int32, Mapx.MMapPoint) '当前已经保存的区域列表
+    Dim mySavedPnts As New Dictionary(Of Int32, NetLibrary.Mapx.MMapPoint) '当前已经保存的区域列表
     Dim mySavedLns As New Dictionary(Of Int32, Mapx.MMLine) '当前已经保存的区域列表
     Dim mySavedZones As New Dictionary(Of Int32, Mapx.MMLine) '当前已经保存的区域列表
     '---------------------------------
