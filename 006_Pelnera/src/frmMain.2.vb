@@ -19,9 +19,9 @@ Partial Public Class FrmMain
         MyMenuStripMain.BackColor = ModulePublicFunction.GetMenuBackGroundColor()
         MyMenuStripMain.ForeColor = ModulePublicFunction.GetMenuFontColor()
         DockPanelMain.DockBackColor = Color.FromArgb(240, 240, 240)
-        ' Apply SkinStyle before the two strip skins below, so those skins are set on the skin the
-        ' style selects.
-        DockPanelMain.SkinStyle = WeifenLuo.WinFormsUI.Docking.Skins.Style.VisualStudio2012Light
+        ' Apply the theme before the two strip skins below, so those skins are set on the skin the
+        ' theme holds.
+        DockPanelMain.Theme = New ClassDockTheme(DockPanelMain.Theme)
         DockPanelMain.Skin.DockPaneStripSkin = Functions.GetDockSkin()
         DockPanelMain.Skin.AutoHideStripSkin = Functions.GetAutoHideSkin()
         DockPanelMain.BorderStyle = BorderStyle.None
@@ -53,7 +53,7 @@ Partial Public Class FrmMain
     ''' Points, lines and zones are kept in separate maps by Int32 key; zones reuse the MMLine type.
     ''' Add throws on a repeated key.
     ''' </summary>
-    Dim mySavedPnts As New Dictionary(Of Int32, Mapx.MMapPoint) '当前已经保存的区域列表
+    Dim mySavedPnts As New Dictionary(Of Int32, NetLibrary.Mapx.MMapPoint) '当前已经保存的区域列表
     Dim mySavedLns As New Dictionary(Of Int32, Mapx.MMLine) '当前已经保存的区域列表
     Dim mySavedZones As New Dictionary(Of Int32, Mapx.MMLine) '当前已经保存的区域列表
     '---------------------------------

@@ -697,8 +697,8 @@ Partial Public Class FrmMain
                     Select Case addrFlag
                         Case "begin"
                             Dim jsonHelper As New ClassJSONHelper
-                            Dim tipList As New List(Of WindowsControlLibrary.GaoDe.ClassGaoDeTip)
-                            tipList = jsonHelper.JsonDeserializerUzipNoUrl(Of List(Of WindowsControlLibrary.GaoDe.ClassGaoDeTip))(addrData, tipList)
+                            Dim tipList As New List(Of NetLibrary.GaoDe.ClassGaoDeTip)
+                            tipList = jsonHelper.JsonDeserializerUzipNoUrl(Of List(Of NetLibrary.GaoDe.ClassGaoDeTip))(addrData, tipList)
                             ' A payload that yields Nothing adds no addresses.
                             If tipList IsNot Nothing Then
                                 FrmGisClientNew.DoAddAddrManagerInvoke(tipList)
@@ -786,7 +786,7 @@ Partial Public Class FrmMain
                                     Dim myGPSTime As DateTime = CDate(mySplit(3))
                                     Dim myLng As Single = CSng(mySplit(4))
                                     Dim myLat As Single = CSng(mySplit(5))
-                                    ModuleMapx.CorrectLngLat(WindowsControlLibrary.Mapx.EnumIsGoogleMap.GoogleMap, myLng, myLat)
+                                    ModuleMapx.CorrectLngLat(NetLibrary.Mapx.EnumIsGoogleMap.GoogleMap, myLng, myLat)
 
                                     Using myMsg As New ClassSendMsg
                                         Dim myRet As Boolean = myMsg.FromStr(mySplit, 6)
