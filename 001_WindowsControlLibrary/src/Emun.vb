@@ -6,6 +6,8 @@ Public Enum EnumAddrCmd As Byte
     请求地址
     返回地址请求结果
     强制查询
+    ' names 006_Pelnera writes
+    AddrCmd_GetOneAddr = 请求地址
 End Enum
 
 ''' <summary>
@@ -23,6 +25,8 @@ Public Enum EnumAddrReqCmdSrc As Byte
     其他2
     手动定位
 
+    ' names 006_Pelnera writes
+    CmdSrc_TimerMap = 实时监控
 End Enum
 
 ''' <summary>
@@ -39,6 +43,8 @@ Public Enum EnumConnectType As Byte '集群连接类型
     mapx客户端
     地址服务器
     顶级地址服务器
+    ' names 006_Pelnera writes
+    Vehicles = 客户端
 End Enum
 
 
@@ -61,6 +67,8 @@ Public Enum EnumCmdCorrectTimeMode2 As Byte
     查询设置 = 0
     设置8种类型工作日的工作时间点 = 1
     清除某类型工作日工作时间点 = 2
+    ' names 006_Pelnera writes
+    休眠 = 3
 End Enum
 
 Public Enum EnumCmdCorrectTimeMode6 As Byte
@@ -244,6 +252,43 @@ Public Enum EnumCommCmd As Integer
     ''' </summary>
     cmdHrt = &H270F
 
+    ' names 006_Pelnera writes
+    BatchOil = 5000
+    CCS_CMD_MAN_BATCH_ALERT_INFO = 5001
+    CCS_CMD_MAN_BATCH_OFF_INFO = 5002
+    CMD_TANG_CI_DETAILS_QUERY = 5003
+    CMD_TANG_CI_QUERY = 5004
+    CMD_TRACK_TRIP_SUMMARY = 5005
+    CancelAlert = 5006
+    CmdSendDataByTranData = 5007
+    CmdZoneAlertList = 5008
+    GETSORTTABLE = 5009
+    GET_REPORT = 5010
+    GetCenterState = 5011
+    InterCmdControl = 5012
+    LINE_ALERT_REPORTH = 5013
+    Map_LINE = 5014
+    Map_POINT = 5015
+    Map_ZONE = 5016
+    ModifyLine = 5017
+    ModifyPoint = 5018
+    ModifyZone = 5019
+    POINT_ALERT_REPORTH = 5020
+    RecTirePositionInfo = 5021
+    SendPostqueryMsg = 5022
+    TANGCI_SEND = 5023
+    TANGCI_UPDATE = 5024
+    View_Alert_Del = 5025
+    View_Alert_Finished = 5026
+    View_Alert_set = 5027
+    ZONE_ALERT_REPORTH = 5028
+    ZoneAlertReport = 5029
+    cmdRequestTrack = 5030
+    cmdlnsql = 5031
+    cmdptsql = 5032
+    cmdtrAckvplayback = 5033
+    停车报表 = 5034
+    频道图片_查询 = 5035
 End Enum
 
 Public Enum EnumCompressMode As Byte
@@ -272,6 +317,27 @@ Public Enum EnumCursorType As Integer
     CarStatus
     OneKeyNavi
     NaviRoute
+    ' names 006_Pelnera writes
+    [Default] = Arrow
+    None = IsNothing
+    EnumCursorNothing = IsNothing
+    EnumCursorPan = Pan
+    EnumCursorZoomIn = ZoomIn
+    EnumCursorZoomOut = ZoomOut
+    EnumCursorPt = AddPoint
+    EnumCursorMeterDis = Distance
+    EnumCursorLine1 = AddLine
+    SearchVehicle = SearchRect
+    RectSelect = SearchPasshere
+    AddCustom = 100
+    ClearDistance = 101
+    EnumCursorCircleOneCenter = 102
+    EnumCursorCircleTwoRaduis = 103
+    EnumCursorCircleTwoRaduisObb = 104
+    EnumCursorDelFeature = 105
+    EnumCursorFreehand = 106
+    EnumCursorMapSwitch = 107
+    EnumCursorTagPoint = 108
 End Enum
 
 
@@ -383,6 +449,19 @@ Public Enum EnumACKResult As Byte
     已存在
     开始
     结束
+    ' names 006_Pelnera writes
+    Success = 成功_确认
+    acksuccess = 成功_确认
+    Fail = 失败
+    ackfail = 失败
+    Exist = 已存在
+    Select_Start = 开始
+    Select_End = 结束
+    _0 = 0
+    _1 = 1
+    _5 = 5
+    _6 = 6
+    _7 = 7
 End Enum
 
 ''' <summary>
@@ -680,6 +759,8 @@ Public Enum EnumCheckedNodeType As Byte
     group
     vehicle
     user
+    ' names 006_Pelnera writes
+    car = vehicle
 End Enum
 ''' <summary>
 ''' Implicit values run from 东营流量计 = 0 to 设备四 = 5.
@@ -711,6 +792,11 @@ Public Enum EnumALertSoundType As Byte
     warn
     sound1
     sound2
+    ' names 006_Pelnera writes
+    Saos_Accident = warn
+    Saos_General = sound1
+    VehOffline = offLine
+    Warn2 = sound2
 End Enum
 ''' <summary>
 ''' Implicit values run from add = 0 to transEnd = 5.
@@ -731,6 +817,8 @@ Public Enum EmptyFlag As Integer '数据库的情况下
     零 = 0
     FF = 255
 
+    ' names 006_Pelnera writes
+    Photo = 1
 End Enum
 
 ''' <summary>

@@ -12,4 +12,6 @@ Public Enum EnumCarColor As Byte
     紫色
     灰色
     其它
+    ' names 006_Pelnera writes
+    白 = 白色
 End Enum

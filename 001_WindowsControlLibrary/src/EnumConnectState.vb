@@ -7,4 +7,6 @@ Public Enum EnumConnectState
     正在断开
     已断开
     无法连接
+    ' names 006_Pelnera writes
+    Connected = 已连接
 End Enum

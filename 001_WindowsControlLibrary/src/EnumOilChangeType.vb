@@ -6,4 +6,6 @@ Public Enum EnumOilChangeType
     稳定 = 1
     减少 = 2
     增加 = 3
+    ' names 006_Pelnera writes
+    filterZero = 4
 End Enum

@@ -7,6 +7,9 @@ Public Enum EnumReportSrcAddr As Byte
     开关点火统计 = 5
     综合统计 = 6
     综合统计结束 = 7
+    ' names 006_Pelnera writes
+    开始地址 = 8
+    结束地址 = 9
 End Enum
 
 Public Enum EnumOilState As Byte
@@ -19,6 +22,13 @@ Public Enum EnumOilState As Byte
     未知 = 6
     稳定 = 7
     未知2 = 8
+    ' names 006_Pelnera writes
+    addOil = 正常增加
+    addOilFast = 异常增加
+    drainOil = 异常减少
+    badOilStatus = 未知
+    badOilDerive = 未知2
+    moneyLostOil = 9
 End Enum
 
 Public Enum EnumSpeedChangeType As Integer
@@ -481,6 +491,9 @@ End Enum
 Public Enum EnumIsVehicleOnline As Byte
     离线 = 0
     在线 = 1
+    ' names 006_Pelnera writes
+    OffLine = 离线
+    Online = 在线
 End Enum
 
 Public Enum EnumLocOpr As Byte
@@ -543,6 +556,8 @@ End Enum
 Public Enum EnumIsClient As Integer
     客户端 = 0
     服务器端 = 1
+    ' names 006_Pelnera writes
+    Client = 客户端
 End Enum
 
 Public Enum EnumIsEnabled As Byte
@@ -651,6 +666,32 @@ Public Enum EnumUserRightsList As UInteger
     手动拍照 = 18
     自动拍照 = 19
     通用统计 = 20
+    ' names 006_Pelnera writes
+    AddUser = 创建子帐户
+    ModifyUser = 修改子帐户
+    DeleteUser = 删除子帐户
+    AddVehicle = 添加设备
+    ArrVehicle = 分配设备
+    DelVehicle = 删除设备
+    SetInterval = 短间隔定位
+    AllowCut = 断油断电
+    AllowListen = 监听
+    ModifyId = 修改ID
+    ModifyIP = 修改IP
+    ModifyEndVehicleServerDate = 修改设备到期时间
+    ModifyEndServerDate = 修改帐号到期时间
+    ModifyVehicle = 修改设备
+    SetOilOM = 设置采样值
+    SetDistanceTip = 设置里程提醒
+    BatchGpsLiXian = 处理GPS离线
+    BatchAlert = 处理报警信息
+    ManualTakePhoto = 手动拍照
+    AutoTakePhoto = 自动拍照
+    NormalReport = 通用统计
+    ExtendReport = 21
+    MultiReport = 22
+    OilReport = 23
+    TerminalDistanceReport = 24
 End Enum
 
 Public Enum EnumWeiXinInfoType As Integer
@@ -856,6 +897,17 @@ Public Enum EnumSubCmdType As Integer
     _add = 4
     _update = 5
     _delete = 6
+    ' names 006_Pelnera writes
+    _0 = _begin
+    _1 = _list
+    _2 = _end
+    _3 = _error
+    _4 = _add
+    _5 = _update
+    _6 = _delete
+    Delete = _delete
+    UpdateProperty = _update
+    Empty = 7
 End Enum
 
 ''' <summary>
@@ -966,6 +1018,21 @@ Public Enum EnumGBAlarm As UInt16
     特殊报警录像达到存储阈值报警 = &H107
     离线报警 = &HF00
     公交进出站报警 = &HF01
+    ' names 006_Pelnera writes
+    None = AllandAngleAlarm
+    OverSpeed = 超速报警
+    Speed_Over = 超速报警
+    Speeding = 超速报警
+    Pilaojiashi = 疲劳驾驶报警
+    Emergency = 紧急报警
+    ZoneIn = 进入区域报警
+    ZoneOut = 离开区域报警
+    Security = 盗警
+    PathAway = 偏离路线报警
+    OtherAlarmMove = 车辆移动报警
+    Accident = 碰撞侧翻报警
+    LongTimeStop = 超时停车
+    CutOff = 终端主电源掉电
 End Enum
 
 Public Enum EnumGBAlertManualAckType As Integer

@@ -251,6 +251,9 @@ Public Enum EnumWsResult As Byte
     终端号不存在
     审核未通过
     会话超时
+    ' names 006_Pelnera writes
+    ok = 成功
+    上传成功 = 成功
 End Enum
 
 #Region "904 Vehilce Talk and Video"
@@ -270,6 +273,9 @@ End Structure
 Public Enum SortTableAction As Byte
     add = 0
     remove
+    ' names 006_Pelnera writes
+    Enter = add
+    Leave = remove
 End Enum
 
 ''' <summary>

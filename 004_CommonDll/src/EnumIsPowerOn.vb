@@ -12,4 +12,9 @@ Public Enum EnumIsPowerOn As Byte
     关闭 = 熄火
     ACC_ON = 点火
     ACC_OFF = 熄火
+    ' names 006_Pelnera writes
+    [ON] = 点火
+    Off = 熄火
+    NoData = 未知
+    Invalid = 否
 End Enum

@@ -300,6 +300,11 @@ Public Module ModuleEnum
         所有 = 0
         全部 = 所有
         未知 = 99
+        ' names 006_Pelnera writes
+        Gps = 通用车
+        Mobile = 手机定位
+        一点通 = 手机定位
+        小轿车 = 轿车
     End Enum
     ''' <summary>
     ''' 无压缩 is 0, so the default means no compression.
@@ -308,6 +313,10 @@ Public Module ModuleEnum
         无压缩 = 0
         原有压缩 = 1
         GZIP压缩 = 2
+        ' names 006_Pelnera writes
+        None = 无压缩
+        Zip = 原有压缩
+        GZip = GZIP压缩
     End Enum
     Public Enum EnumEvalObject As Integer
         无 = 0

@@ -41,7 +41,7 @@ Partial Public Class FormRegVehicleInfo
                 .AddRange(Names)
             End With
 
-            Names = [Enum].GetNames(GetType(WindowsControlLibrary.EnumSex))
+            Names = [Enum].GetNames(GetType(NetLibrary.EnumSex))
             With ComboBoxSex.Items
                 .Clear()
                 .AddRange(Names)

@@ -17,7 +17,7 @@ Partial Public Class FrmVehicleCtrl
             ' below it may be left empty.
             ModuleFuctions.GroupTreeNewHash(TreeViewVehicleControl, Me, FrmMain.GroupManager.GroupList, FrmMain.vehiclelist)
             ComboBoxComControl.DataSource = [Enum].GetNames(GetType(WindowsControlLibrary.EnumComControlType))
-            ComboBoxTaxiMsgSex.DataSource = [Enum].GetNames(GetType(WindowsControlLibrary.EnumSex))
+            ComboBoxTaxiMsgSex.DataSource = [Enum].GetNames(GetType(NetLibrary.EnumSex))
 
             ' Fills the bend-angle list with 5, 10, ..., 85 in steps of 5, which gives 17 values.
             ' The loop stops before 90.

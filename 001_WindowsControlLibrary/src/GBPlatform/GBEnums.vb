@@ -199,6 +199,8 @@ Namespace GBPlatform
         音频
         视频
         按时间提取的历史轨迹 = &HF0
+        ' names 006_Pelnera writes
+        Image = 图像
     End Enum
 
     ''' <summary>
@@ -227,6 +229,8 @@ Namespace GBPlatform
         图像识别侧翻报警
         图像识别设备上报非法驾驶
         图像识别设备故障报警
+        ' names 006_Pelnera writes
+        TimedAction = 定时动作
     End Enum
 
     Public Enum EnumGBOverSpeedExtAlertType As Byte

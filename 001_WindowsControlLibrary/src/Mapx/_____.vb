@@ -51,6 +51,29 @@ Namespace Mapx
         Line = 1
         Region = 2
         all = 3
+        ' names 006_Pelnera writes
+        miObjectPoint = Point
+        miMapObjectsPoint = Point
+        miPointFeature = Point
+        miMapxPoint = Point
+        miMark = Point
+        miObjectLine = Line
+        miMapObjectsPolyline = Line
+        miLineFeature = Line
+        miMapxLine = Line
+        miObjectTypeLine = Line
+        miPline = Line
+        miObjectRegion = Region
+        miMapObjectsRegion = Region
+        miPolygonFeature = Region
+        miMapxZone = Region
+        miObjectTypeRegion = Region
+        miObjectTypeRect = Region
+        miPregion = Region
+        Station = 4
+        objBuffer = 5
+        objFeature = 6
+        objLabel = 7
     End Enum
 
     Public Enum EnumMapxColors As Integer

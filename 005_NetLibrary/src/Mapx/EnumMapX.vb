@@ -14,6 +14,9 @@ Public Enum EnumIsGoogleMap As Byte
     baidu = isBaiduSate
     isBaidu = isBaiduSate
     百度 = isBaiduSate
+    ' names 006_Pelnera writes
+    [False] = notGoogleSate
+    [True] = isGoogleSate
 End Enum
 Public Enum EnumAddrResult As Byte
     无 = 0
