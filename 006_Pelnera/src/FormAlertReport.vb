@@ -171,7 +171,7 @@ Partial Public Class FormAlertReport
     End Sub
 
     Private Sub 保存ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 保存ToolStripMenuItem.Click
-        ModuleFuctions.ExportDataGridViewToExcel(DataGridViewReport, "报警信息报表", "报警信息报表")
+        WindowsControlLibrary.ModuleExcel.ExportDataGridViewToExcel(DataGridViewReport, "报警信息报表", "报警信息报表")
     End Sub
 
     Private Sub FormAlertReport_Load(sender As Object, e As EventArgs) Handles MyBase.Load

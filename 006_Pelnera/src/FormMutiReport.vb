@@ -132,7 +132,7 @@ Public Class FormMutiReport
             MsgBox("必须选择一项", MsgBoxStyle.Critical)
             Exit Sub
         End If
-        ModuleFuctions.ExportDataGridViewToExcel(Me.DataGridViewTotal, Me.ClassMyTabPageReportTable.Text, "")
+        WindowsControlLibrary.ModuleExcel.ExportDataGridViewToExcel(Me.DataGridViewTotal, Me.ClassMyTabPageReportTable.Text, "")
     End Sub
 
     Private Sub 导出TXTToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 导出TXTToolStripMenuItem.Click
@@ -140,7 +140,7 @@ Public Class FormMutiReport
             MsgBox("必须选择一项", MsgBoxStyle.Critical)
             Exit Sub
         End If
-        Dim fileName As String = ModuleFuctions.ExportDataGridViewToTxtFile(Me.DataGridViewTotal, Me.ClassMyTabPageReportTable.Text)
+        Dim fileName As String = WindowsControlLibrary.ModuleExcel.ExportDataGridViewToTxtFile(Me.DataGridViewTotal, Me.ClassMyTabPageReportTable.Text)
         Functions.ShowReportTxt(fileName, Me.ClassMyTabPageReportTable.Text)
     End Sub
 
@@ -238,7 +238,7 @@ Public Class FormMutiReport
             drTotal.Item("总耗油") = sumOil.ToString("F2")
             drTotal.Item("总里程") = sumDistance.ToString("F2")
             ' sumTime is in seconds, e.g. 3600 + 1800 = 5400 passed to the converter.
-            drTotal.Item("总时间") = ModuleFuctions.ConvertSecondToHourStr(sumTime)
+            drTotal.Item("总时间") = NetLibrary.ModuleDate.ConvertSecondToHourStr(sumTime)
             tmpDataTable.Rows.Add(drTotal)
             ' Clearing DataSource first forces the grid to rebind. Assigning the same table object
             ' again would not regenerate columns for the new schema.
@@ -597,7 +597,7 @@ Public Class FormMutiReport
             End With
             Dim drTotal As System.Data.DataRow = tmpDataTable.NewRow()
             drTotal.Item("总里程") = sumDistance.ToString("F2")
-            drTotal.Item("总时间") = ModuleFuctions.ConvertSecondToHourStr(sumTime)
+            drTotal.Item("总时间") = NetLibrary.ModuleDate.ConvertSecondToHourStr(sumTime)
             tmpDataTable.Rows.Add(drTotal)
             ' Covers every report type sent here. Any other value would leave the previous chart
             ' in place.
@@ -664,7 +664,7 @@ Public Class FormMutiReport
             AddrManager.Start()
             Dim drTotal As System.Data.DataRow = tmpDataTable.NewRow()
             drTotal.Item("总里程") = sumDistance.ToString("F2")
-            drTotal.Item("总时间") = ModuleFuctions.ConvertSecondToHourStr(sumTime)
+            drTotal.Item("总时间") = NetLibrary.ModuleDate.ConvertSecondToHourStr(sumTime)
             tmpDataTable.Rows.Add(drTotal)
             Me.DataGridViewTotal.DataSource = Nothing
             Me.DataGridViewTotal.DataSource = tmpDataTable
@@ -873,13 +873,13 @@ Public Class FormMutiReport
                 Case EnumReportSrc.ACC开, EnumReportSrc.ACC关
                     ' Time reports hold seconds on Y, and CInt rounds them to a whole number
                     ' before conversion.
-                    y = String.Format("{0},时间{1},时长{2}", e.HitTestResult.Series.LegendText, dt, ModuleFuctions.ConvertSecondToHourStr(CInt(nValue)))
+                    y = String.Format("{0},时间{1},时长{2}", e.HitTestResult.Series.LegendText, dt, NetLibrary.ModuleDate.ConvertSecondToHourStr(CInt(nValue)))
                 Case EnumReportSrc.超速, EnumReportSrc.怠速, EnumReportSrc.常速
                     y = String.Format("{0},时间{1},速度{2}KM/H", e.HitTestResult.Series.LegendText, dt, nValue.ToString("f2"))
                 Case EnumReportSrc.加油, EnumReportSrc.耗油
                     y = String.Format("{0},时间{1},油耗{2}升", e.HitTestResult.Series.LegendText, dt, nValue.ToString("f2"))
                 Case EnumReportSrc.停车, EnumReportSrc.行车
-                    y = String.Format("{0},时间{1},时长{2}", e.HitTestResult.Series.LegendText, dt, ModuleFuctions.ConvertSecondToHourStr(CInt(nValue)))
+                    y = String.Format("{0},时间{1},时长{2}", e.HitTestResult.Series.LegendText, dt, NetLibrary.ModuleDate.ConvertSecondToHourStr(CInt(nValue)))
             End Select
             e.Text = y
         Catch ex As Exception
@@ -977,7 +977,7 @@ Public Class FormMutiReport
             AddrManager.Start()
             Dim drTotal As System.Data.DataRow = tmpDataTable.NewRow()
             drTotal.Item("总里程") = sumDistance.ToString("F2")
-            drTotal.Item("总时间") = ModuleFuctions.ConvertSecondToHourStr(sumTime)
+            drTotal.Item("总时间") = NetLibrary.ModuleDate.ConvertSecondToHourStr(sumTime)
             tmpDataTable.Rows.Add(drTotal)
             Me.DataGridViewTotal.DataSource = Nothing
             Me.DataGridViewTotal.DataSource = tmpDataTable

@@ -87,7 +87,7 @@ Partial Public Class FormRegVehicleInfo
 
     End Sub
     Public Sub FrmRegVehicleListInvoke()
-        FrmRegVehicleListDo(ModuleFuctions.ConvertHashtableToList(FrmMain.vehicleRegInfolist))
+        FrmRegVehicleListDo(WindowsControlLibrary.ModuleGroupTree.ConvertHashtableToList(FrmMain.vehicleRegInfolist))
 
     End Sub
 
@@ -116,7 +116,7 @@ Partial Public Class FormRegVehicleInfo
             End If
             ' The row is matched to its vehicle by the number in ColumnVsn, not by row position.
             Dim vsn As Integer = DataGridViewList.Rows(rowindex).Cells("ColumnVsn").Value
-            Dim info As ClassVehicleInfo = ModuleFuctions.GetVehicleInfoByVsn(vsn, FrmMain.vehicleRegInfolist)
+            Dim info As ClassVehicleInfo = WindowsControlLibrary.ModuleOther.GetVehicleInfoByVsn(vsn, FrmMain.vehicleRegInfolist)
             ' A vsn with no registered vehicle leaves the current details unchanged.
             If info Is Nothing Then
                 Return

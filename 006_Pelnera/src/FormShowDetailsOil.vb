@@ -7,7 +7,7 @@ Public Class FormShowDetailsOil
         Try
             ' The yyyyMMddHHmmss stamp is 14 digits running from year to second, so exports sort
             ' by time.
-            Dim firstText As String = WindowsControlLibrary.ModuleFuctions.ExportDataGridViewToTxtFile(Me.DataGridView1, Now.ToString("yyyyMMddHHmmss"))
+            Dim firstText As String = WindowsControlLibrary.ModuleExcel.ExportDataGridViewToTxtFile(Me.DataGridView1, Now.ToString("yyyyMMddHHmmss"))
 
             Functions.ShowReportTxt(firstText, Now.ToString("yyyyMMddHHmmss"))
         Catch ex As Exception
@@ -18,7 +18,7 @@ Public Class FormShowDetailsOil
 
     Private Sub 导出EXCELToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 导出EXCELToolStripMenuItem.Click
         Try
-            WindowsControlLibrary.ModuleFuctions.ExportDataGridViewToExcel(Me.DataGridView1, Now.ToString("yyyyMMddHHmmss"), Now.ToString("yyyyMMddHHmmss"))
+            WindowsControlLibrary.ModuleExcel.ExportDataGridViewToExcel(Me.DataGridView1, Now.ToString("yyyyMMddHHmmss"), Now.ToString("yyyyMMddHHmmss"))
 
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "导出EXCELToolStripMenuItem_Click")

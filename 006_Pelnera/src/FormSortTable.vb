@@ -176,12 +176,12 @@ Public Class FormSortTable
     End Sub
 
     Private Sub 保存为EXCELToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 保存为EXCELToolStripMenuItem.Click
-        ModuleFuctions.ExportDataGridViewToExcel(DataGridViewList, "出入站排序表", "出入站排序表")
+        WindowsControlLibrary.ModuleExcel.ExportDataGridViewToExcel(DataGridViewList, "出入站排序表", "出入站排序表")
     End Sub
 
     Private Sub 保存为文本ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 保存为文本ToolStripMenuItem.Click
         Dim myfilepath As String
-        myfilepath = ModuleFuctions.ExportDataGridViewToTxtFile(DataGridViewList, "出入站排序表")
+        myfilepath = WindowsControlLibrary.ModuleExcel.ExportDataGridViewToTxtFile(DataGridViewList, "出入站排序表")
         ShowReportTxt(myfilepath, "出入站排序表")
     End Sub
 

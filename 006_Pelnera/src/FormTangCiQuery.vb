@@ -128,9 +128,9 @@ Public Class FormTangCiQuery
         ' last, matched by control Name.
         Select Case clickDataGridView
             Case DataGridViewSql.Name
-                Call WindowsControlLibrary.ModuleFuctions.ExportDataGridViewToExcel(DataGridViewSql, "趟次统计信息", "趟次统计信息")
+                Call WindowsControlLibrary.ModuleExcel.ExportDataGridViewToExcel(DataGridViewSql, "趟次统计信息", "趟次统计信息")
             Case DataGridViewDetails.Name
-                Call WindowsControlLibrary.ModuleFuctions.ExportDataGridViewToExcel(DataGridViewDetails, "趟次详细信息", "趟次详细信息")
+                Call WindowsControlLibrary.ModuleExcel.ExportDataGridViewToExcel(DataGridViewDetails, "趟次详细信息", "趟次详细信息")
         End Select
     End Sub
 

@@ -46,7 +46,7 @@ Partial Public Class FrmGisClientNew
             Dim vnoStr As String = ToolStripMenuVehicleName
 
             Dim result As ClassVehicleInfo = Nothing
-            result = WindowsControlLibrary.ModuleFuctions.GetVehicleInfoByVno(vnoStr, Me.VehicleList)
+            result = WindowsControlLibrary.ModuleOther.GetVehicleInfoByVno(vnoStr, Me.VehicleList)
 
             ' An unknown vehicle name opens nothing.
             If result Is Nothing Then

@@ -156,7 +156,7 @@ Public Class FrmPassHere
 
     Private Sub 导出TXTToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 导出TXTToolStripMenuItem.Click
         Dim reportName = "区域查车"
-        Dim reportFile = WindowsControlLibrary.ModuleFuctions.ExportDataGridViewToTxtFile(DataGridViewPassHere, reportName)
+        Dim reportFile = WindowsControlLibrary.ModuleExcel.ExportDataGridViewToTxtFile(DataGridViewPassHere, reportName)
         ShowReportTxt(reportFile, reportName)
     End Sub
 

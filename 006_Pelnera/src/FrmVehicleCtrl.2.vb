@@ -15,7 +15,7 @@ Partial Public Class FrmVehicleCtrl
         Try
             ' Any failure in these fills is logged and the form is still created, so the lists
             ' below it may be left empty.
-            ModuleFuctions.GroupTreeNewHash(TreeViewVehicleControl, Me, FrmMain.GroupManager.GroupList, FrmMain.vehiclelist)
+            WindowsControlLibrary.ModuleGroupTree.GroupTreeNewHash(TreeViewVehicleControl, Me, FrmMain.GroupManager.GroupList, FrmMain.vehiclelist)
             ComboBoxComControl.DataSource = [Enum].GetNames(GetType(WindowsControlLibrary.EnumComControlType))
             ComboBoxTaxiMsgSex.DataSource = [Enum].GetNames(GetType(NetLibrary.EnumSex))
 

@@ -250,7 +250,7 @@ Partial Public Class FrmMain
                             cmduvlistEnd = False
                             Dim uv As New ClassUserVehicle
                             uv.UserInfo = UserInfo
-                            uv.VehicleInfoList = ModuleFuctions.ConvertHashtableToList(vehiclelist)
+                            uv.VehicleInfoList = WindowsControlLibrary.ModuleGroupTree.ConvertHashtableToList(vehiclelist)
                             UvManager.Add(uv)
                         Case "end"
                             ' cmduvlistEnd makes a repeated end refresh the user manager and stop
@@ -349,7 +349,7 @@ Partial Public Class FrmMain
                             myNuiId = CInt(mySplit(3))
                             ' For save, field 3 is the vehicle serial; an unknown serial shows no
                             ' message.
-                            myVno = ModuleFuctions.GetVNoByVsn(myNuiId, vehiclelist)
+                            myVno = WindowsControlLibrary.ModuleOther.GetVNoByVsn(myNuiId, vehiclelist)
                             If myVno Is Nothing Then
                                 Exit Sub
                             End If
@@ -402,7 +402,7 @@ Partial Public Class FrmMain
                             Case "save"
                                 Dim myvno As String
                                 Dim myvsn As Integer = CInt(mySplit(3))
-                                myvno = ModuleFuctions.GetVNoByVsn(myvsn, vehiclelist)
+                                myvno = WindowsControlLibrary.ModuleOther.GetVNoByVsn(myvsn, vehiclelist)
                                 If myvno Is Nothing Then
                                     Exit Sub
                                 End If
@@ -465,14 +465,14 @@ Partial Public Class FrmMain
                         ' The rate comes from the vehicle's emptyCostOil. An unknown vehicle
                         ' number makes this lookup throw before the Nothing check further down, so
                         ' the Catch logs it.
-                        Dim tmpOilTotal As Integer = Convert.ToInt32(ModuleFuctions.GetVehicleInfoByVno(mySplit(1), vehiclelist).emptyCostOil)
+                        Dim tmpOilTotal As Integer = Convert.ToInt32(WindowsControlLibrary.ModuleOther.GetVehicleInfoByVno(mySplit(1), vehiclelist).emptyCostOil)
 
                         If (Not FormReport.IsHandleCreated) Then
                             Exit Sub
                         End If
                         Dim tVno = mySplit(1)
 
-                        Dim myVehicleInfo As ClassVehicleInfo = ModuleFuctions.GetVehicleInfoByVno(tVno, vehiclelist)
+                        Dim myVehicleInfo As ClassVehicleInfo = WindowsControlLibrary.ModuleOther.GetVehicleInfoByVno(tVno, vehiclelist)
                         If (myVehicleInfo Is Nothing) Then
                             Exit Sub
                         End If
@@ -533,7 +533,7 @@ Partial Public Class FrmMain
                         Dim dayAccout As Integer = CInt(mySplit(7))
 
                         Dim dayMaxSpeed As Integer = CInt(mySplit(8))
-                        Dim tmpOilTotal As Integer = Convert.ToInt32(ModuleFuctions.GetVehicleInfoByVno(mySplit(1), vehiclelist).emptyCostOil)
+                        Dim tmpOilTotal As Integer = Convert.ToInt32(WindowsControlLibrary.ModuleOther.GetVehicleInfoByVno(mySplit(1), vehiclelist).emptyCostOil)
 
                         ' Oil is derived from distance and the vehicle rate, e.g. 350 × 8 / 100 =
                         ' 28.
@@ -715,7 +715,7 @@ Partial Public Class FrmMain
                         ' Field 2 is the terminal ID. An unknown terminal throws on VehicleNO and
                         ' is logged.
                         Dim terminalId As String = mySplit(2)
-                        Dim vehicleInfo As ClassVehicleInfo = ModuleFuctions.GetVehicleInfoByTId(terminalId, vehiclelist)
+                        Dim vehicleInfo As ClassVehicleInfo = WindowsControlLibrary.ModuleOther.GetVehicleInfoByTId(terminalId, vehiclelist)
                         Dim msgTip As String = String.Format("{0}信息点保存成功", vehicleInfo.VehicleNO)
                         WriteLog(msgTip)
                         MsgBox(msgTip)
@@ -793,7 +793,7 @@ Partial Public Class FrmMain
                                         If Not myRet Then
                                             Exit Sub
                                         End If
-                                        Dim mytmpVehicleInfo As ClassVehicleInfo = ModuleFuctions.GetVehicleInfoByVno(myVno, vehiclelist)
+                                        Dim mytmpVehicleInfo As ClassVehicleInfo = WindowsControlLibrary.ModuleOther.GetVehicleInfoByVno(myVno, vehiclelist)
                                         If mytmpVehicleInfo IsNot Nothing Then
                                             ' Coordinates are shown to five decimals. A vehicle
                                             ' not in the list gets no row.
@@ -1059,7 +1059,7 @@ Partial Public Class FrmMain
                     If mySplit.Length < 4 Then
                         Exit Sub
                     End If
-                    Dim myVehicleInfo As ClassVehicleInfo = ModuleFuctions.GetVehicleInfoByTId(mySplit(3), vehiclelist)
+                    Dim myVehicleInfo As ClassVehicleInfo = WindowsControlLibrary.ModuleOther.GetVehicleInfoByTId(mySplit(3), vehiclelist)
                     If myVehicleInfo Is Nothing Then
                         Exit Sub
                     End If
@@ -1078,13 +1078,13 @@ Partial Public Class FrmMain
                     ' There is no Nothing check, so an unknown terminal still logs the text with
                     ' no vehicle number, since & treats Nothing as an empty string. The same holds
                     ' for cmdoilalert, cmdchalert, cmdatpset and cmdpositionterminaloffline.
-                    FrmGisClientNew.CmdLogWrite("车辆" & ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist) & "设置打入打出命令已发送")
+                    FrmGisClientNew.CmdLogWrite("车辆" & WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist) & "设置打入打出命令已发送")
                     Exit Sub
                 Case "cmdoilalert"
-                    FrmGisClientNew.CmdLogWrite("车辆" & ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist) & "设置耗油命令已发送")
+                    FrmGisClientNew.CmdLogWrite("车辆" & WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist) & "设置耗油命令已发送")
                     Exit Sub
                 Case "cmdchalert"
-                    FrmGisClientNew.CmdLogWrite("车辆" & ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist) & "设置门限报警命令已发送")
+                    FrmGisClientNew.CmdLogWrite("车辆" & WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist) & "设置门限报警命令已发送")
                     Exit Sub
                 Case "144"
                     Using msg As New ClassSendMsg
@@ -1095,7 +1095,7 @@ Partial Public Class FrmMain
                         ' The COM control type comes from the message's interval value; CByte
                         ' throws above 255.
                         Dim comType As EnumComControlType = CByte(msg.MyRecInterval)
-                        FrmGisClientNew.CmdLogWrite(String.Format("车辆{0}设置串口{1}命令已发送", ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist), comType.ToString()))
+                        FrmGisClientNew.CmdLogWrite(String.Format("车辆{0}设置串口{1}命令已发送", WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist), comType.ToString()))
                     End Using
                     Exit Sub
                 Case "142"
@@ -1104,7 +1104,7 @@ Partial Public Class FrmMain
                         If Not ret Then
                             Exit Sub
                         End If
-                        Dim tVehicle As ClassVehicleInfo = ModuleFuctions.GetVehicleInfoByTId(msg.MyTerminalID, vehiclelist)
+                        Dim tVehicle As ClassVehicleInfo = WindowsControlLibrary.ModuleOther.GetVehicleInfoByTId(msg.MyTerminalID, vehiclelist)
                         If tVehicle Is Nothing Then
                             Exit Sub
                         End If
@@ -1156,123 +1156,123 @@ Partial Public Class FrmMain
                 Case "cmddistance"
                     ' The acknowledgements from here on share one shape: field 1 is the terminal
                     ' ID, and an unknown terminal writes no log line.
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "设置/查询里程命令已发送")
                     Exit Sub
                 Case "149"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "设置一键导航命令已发送")
                     Exit Sub
                 Case "148"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "设置拐点命令已发送")
                     Exit Sub
                 Case "cmdledalertok"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "LED报警命令已发送")
                     Exit Sub
                 Case "cmdmodeselect"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "设置传输模式命令已发送")
                     Exit Sub
                 Case "cmdmsg"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "透明传输命令已发送")
                     Exit Sub
                 Case "cmdaccalert"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "打开/关闭熄火报警命令已发送")
                     Exit Sub
                 Case "cmdsleep"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "睡眠命令已发送")
                     Exit Sub
                 Case "cmdlisten"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "监听命令已发送")
                     Exit Sub
                 Case "cmdpositionsendok"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "点名命令已发送")
                     Exit Sub
                 Case "cmdpositionterminaloffline"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "不在线")
                     Exit Sub
                 Case "cmdqueryok"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "查询命令已发送")
                     Exit Sub
                 Case "cmdintervalok"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "设置时间间隔命令已发送")
                     Exit Sub
                 Case "cmdoverspeedok"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "设置超速命令已发送")
                     Exit Sub
                 Case "cmdsendmsgok"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "下发短消息命令已发送")
                     Exit Sub
                 Case "cmdcutok"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "下发断电或通电命令已发送")
                     Exit Sub
                 Case "cmdmodifymsgok"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "修改短消息命令已发送")
                     Exit Sub
                 Case "cmdmodifyidok"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
@@ -1280,63 +1280,63 @@ Partial Public Class FrmMain
                     Exit Sub
                 Case "cmdmodifyipok"
                     Dim tid As String = mySplit(1)
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(tid, vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(tid, vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "修改车台IP命令已发送")
                     Exit Sub
                 Case "cmdcancelalertok"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "取消报警命令已发送")
                     Exit Sub
                 Case "cmdstopalertok"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "停车超时报警命令已发送")
                     Exit Sub
                 Case "cmdledopencloseok"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "LED开关命令已发送")
                     Exit Sub
                 Case "cmdledmsgboxdeleteok"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "LED信箱删除命令已发送")
                     Exit Sub
                 Case "cmdpositionsendanswer"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "点名信息已收到")
                     Exit Sub
                 Case "cmdreset"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "复位成功发送")
                     Exit Sub
                 Case "cmdzonedown"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "电子围栏成功发送")
                     Exit Sub
                 Case "cmdgatewaynotsupport"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
@@ -1344,38 +1344,38 @@ Partial Public Class FrmMain
                     FrmGisClientNew.CmdLogWrite(myVno & mySplit(2))
                     Exit Sub
                 Case "cmdtakephoto"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "拍照成功发送")
                     Exit Sub
                 Case "cmdatpset"
-                    FrmGisClientNew.CmdLogWrite("车辆" & ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist) & "设置自动拍照成功发送")
+                    FrmGisClientNew.CmdLogWrite("车辆" & WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist) & "设置自动拍照成功发送")
                     Exit Sub
                 Case "cmdatpopen"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "打开自动拍照成功发送")
                     Exit Sub
                 Case "cmdreadphoto"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "读照成功发送")
                     Exit Sub
                 Case "cmdphotolight"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "调整亮度成功发送")
                     Exit Sub
                 Case "cmdphotocontrast"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
@@ -1383,35 +1383,35 @@ Partial Public Class FrmMain
 
                     Exit Sub
                 Case "cmdphotocolor"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "调整色度成功发送")
                     Exit Sub
                 Case "cmdphototest"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "图像测试成功发送")
                     Exit Sub
                 Case "cmdcompress"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "设置压缩格式成功发送")
                     Exit Sub
                 Case "cmdledtimeok"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "LED时间校正命令发送成功")
                     Exit Sub
                 Case "cmdjzarea"
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(mySplit(1), vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
@@ -1425,7 +1425,7 @@ Partial Public Class FrmMain
                     End If
                     ' "150" takes the terminal ID from the parsed message rather than from field
                     ' 1.
-                    Dim myVno As String = ModuleFuctions.GetVNoByTid(msg.MyTerminalID, vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(msg.MyTerminalID, vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
