@@ -3,13 +3,14 @@ Imports WeifenLuo.WinFormsUI.Docking
 ''' <summary>
 ''' The theme of FrmMain.DockPanelMain. DockPanelSuite 3 shows a DockContent only on a DockPanel
 ''' whose Theme is not its built-in default, and its package brings no theme of its own; this one
-''' takes the default theme's skin, colours and window factories as they are.
+''' takes the default theme's colours and window factories as they are, and its skin or the one the
+''' designer gives.
 ''' </summary>
 Public Class ClassDockTheme
     Inherits ThemeBase
 
-    Public Sub New(ByVal basis As ThemeBase)
-        Skin = basis.Skin
+    Public Sub New(ByVal basis As ThemeBase, Optional ByVal dockSkin As DockPanelSkin = Nothing)
+        Skin = If(dockSkin, basis.Skin)
         ColorPalette = basis.ColorPalette
         ImageService = basis.ImageService
         PaintingService = basis.PaintingService

@@ -889,7 +889,7 @@ Partial Public Class FormOilReport
                 For Each dt As DataRow In dataTable.Rows
                     Dim tmpLng As Double = CDbl(dt("lng"))
                     Dim tmpLat As Double = CDbl(dt("lat"))
-                    ModuleMapx.CorrectLngLat(b, tmpLng, tmpLat)
+                    NetLibrary.Mapx.ModuleMapx.CorrectLngLat(b, tmpLng, tmpLat)
                     ' Values are written back after CorrectLngLat so that the copy holds the
                     ' corrected coordinates.
                     dt("lng") = tmpLng

@@ -248,7 +248,7 @@ Public Class FormPLZManager
     Private Sub ButtonMoveIn_Click(sender As Object, e As System.EventArgs) Handles ButtonMoveIn.Click
         Try
             Dim checkNodes As New List(Of ClassCheckedNode)
-            checkNodes = WindowsControlLibrary.ModuleFuctions.GetCheckedTreeNode(Me.TreeViewVehicleList, EnumCheckedNodeType.Vehicle)
+            checkNodes = WindowsControlLibrary.ModuleGroupTree.GetCheckedTreeNode(Me.TreeViewVehicleList, EnumCheckedNodeType.Vehicle)
             For Each it0 In checkNodes
                 For Each it As System.Windows.Forms.ListViewItem In Me.ListViewPointList.CheckedItems
                     Dim PtName As String = it.SubItems(0).Text
@@ -393,7 +393,7 @@ Public Class FormPLZManager
     Private Sub ButtonMoveOut_Click(sender As Object, e As System.EventArgs) Handles ButtonMoveOut.Click
         Try
             Dim checkNodes As New List(Of ClassCheckedNode)
-            checkNodes = WindowsControlLibrary.ModuleFuctions.GetCheckedTreeNode(Me.TreeViewVehicleList, EnumCheckedNodeType.Vehicle)
+            checkNodes = WindowsControlLibrary.ModuleGroupTree.GetCheckedTreeNode(Me.TreeViewVehicleList, EnumCheckedNodeType.Vehicle)
             For Each it0 In checkNodes
                 For Each it As System.Windows.Forms.ListViewItem In Me.ListViewVehiclePointList.CheckedItems
                     Dim VehicleNO As String = it0.NodeName
@@ -451,7 +451,7 @@ Public Class FormPLZManager
                 For Each zoneAP As WindowsControlLibrary.ClassZoneAlertSet In vehicleMap.MAP
                     ' Vsn must be stamped before ToString, because the serialized text is what
                     ' gets sent.
-                    zoneAP.Vsn = WindowsControlLibrary.ModuleFuctions.GetVsnByTid(tid, FrmMain.vehiclelist)
+                    zoneAP.Vsn = WindowsControlLibrary.ModuleOther.GetVsnByTid(tid, FrmMain.vehiclelist)
                     SendMsgToComm(EnumCommCmd.View_Alert_set, zoneAP.ToString)
                 Next
             Next
@@ -543,7 +543,7 @@ Public Class FormPLZManager
             With TreeViewVehicleList
                 ' Selects and scrolls to the first match. With no match, the current selection
                 ' stays.
-                Dim tn As System.Windows.Forms.TreeNode = WindowsControlLibrary.ModuleFuctions.FindTreeNodeByKeys(.Nodes, Trim(TextBoxSearchVno.Text))
+                Dim tn As System.Windows.Forms.TreeNode = WindowsControlLibrary.ModuleGroupTree.FindTreeNodeByKeys(.Nodes, Trim(TextBoxSearchVno.Text))
                 If Not tn Is Nothing Then
                     .SelectedNode = tn
                     .TopNode = tn

@@ -42,7 +42,6 @@ Partial Class FormUserManager
         'TimerProcess
         '
         Me.TimerProcess.Interval = 1000
-        Me.TimerProcess.Name = "TimerProcess"
         '
         'StatusStrip1
         '

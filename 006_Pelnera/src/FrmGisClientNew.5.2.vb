@@ -339,7 +339,7 @@ Partial Public Class FrmGisClientNew
                 If myMonitor.IsLoadOn = EnumLoadOnState.On Then Continue For
                 ' MMapPoint takes longitude first, unlike PointLatLng, so the search point and
                 ' each vehicle position are both built as (lng, lat).
-                Dim myDistance As Decimal = GetDistance(New MMapPoint(CSng(p.Lng), CSng(p.Lat)), New MMapPoint(Convert.ToSingle(myMonitor.MyRecLongtitude), Convert.ToSingle(myMonitor.MyRecLatitude)))
+                Dim myDistance As Decimal = NetLibrary.Mapx.ModuleMapx.GetDistance(New MMapPoint(CSng(p.Lng), CSng(p.Lat)), New MMapPoint(Convert.ToSingle(myMonitor.MyRecLongtitude), Convert.ToSingle(myMonitor.MyRecLatitude)))
                 ' The distance is multiplied by 1000 before the compare, so the radius settings
                 ' are in thousandths of the unit GetDistance returns.
                 myDistance = myDistance * 1000D

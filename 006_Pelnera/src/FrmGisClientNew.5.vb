@@ -387,7 +387,7 @@ Partial Public Class FrmGisClientNew
         Arrow()
     End Sub
     Public Sub Arrow()
-        WindowsControlLibrary.ModuleCursor.SetCursor(Me.GMapMain, EnumCursorType.Arrow)
+        ModuleCursor.SetCursor(Me.GMapMain, EnumCursorType.Arrow)
     End Sub
 
     Private Sub ToolStripButtonAddLine_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonAddLine.Click

@@ -764,7 +764,7 @@ Partial Class FrmMain
         DockPaneStripToolWindowGradient1.InactiveTabGradient = TabGradient7
         DockPaneStripSkin1.ToolWindowGradient = DockPaneStripToolWindowGradient1
         DockPanelSkin1.DockPaneStripSkin = DockPaneStripSkin1
-        Me.DockPanelMain.Skin = DockPanelSkin1
+        Me.DockPanelMain.Theme = New ClassDockTheme(Me.DockPanelMain.Theme, DockPanelSkin1)
         Me.DockPanelMain.TabIndex = 8
         '
         'TimerGetAdv

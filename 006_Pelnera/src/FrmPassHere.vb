@@ -70,8 +70,8 @@ Public Class FrmPassHere
                     Dim latEast As Single = row.Cells("ColumnLatRight").Value
                     Dim lngWest As Single = row.Cells("ColumnLngLeft").Value
                     Dim latWest As Single = row.Cells("ColumnLatLeft").Value
-                    ModuleMapx.DeCorrectLngLat(IsGoogleMap(FrmGisClientNew.GMapMain), lngEast, latEast)
-                    ModuleMapx.DeCorrectLngLat(IsGoogleMap(FrmGisClientNew.GMapMain), lngWest, latWest)
+                    NetLibrary.Mapx.ModuleMapx.DeCorrectLngLat(IsGoogleMap(FrmGisClientNew.GMapMain), lngEast, latEast)
+                    NetLibrary.Mapx.ModuleMapx.DeCorrectLngLat(IsGoogleMap(FrmGisClientNew.GMapMain), lngWest, latWest)
                     ' Each rectangle adds "*lngW//latW//lngE//latE". Two rectangles give
                     ' "*a//b//c//d*e//f//g//h". Both corners go through DeCorrectLngLat first,
                     ' according to the main map's type.

@@ -786,7 +786,7 @@ Partial Public Class FrmMain
                                     Dim myGPSTime As DateTime = CDate(mySplit(3))
                                     Dim myLng As Single = CSng(mySplit(4))
                                     Dim myLat As Single = CSng(mySplit(5))
-                                    ModuleMapx.CorrectLngLat(NetLibrary.Mapx.EnumIsGoogleMap.GoogleMap, myLng, myLat)
+                                    NetLibrary.Mapx.ModuleMapx.CorrectLngLat(NetLibrary.Mapx.EnumIsGoogleMap.GoogleMap, myLng, myLat)
 
                                     Using myMsg As New ClassSendMsg
                                         Dim myRet As Boolean = myMsg.FromStr(mySplit, 6)

@@ -172,7 +172,7 @@ Partial Public Class FrmMain
         Dim esapByte As Byte()
         Try
             esapByte = dataManager.GetEsapForLed(transInfo)
-            sendByte = WindowsControlLibrary.ModuleFuctions.GetBinarySendBytes("ledcmd", esapByte)
+            sendByte = NetLibrary.ModuleFuctions.GetBinarySendBytes("ledcmd", esapByte)
             TcpClientMain.Send(sendByte)
 
         Catch ex As Exception
