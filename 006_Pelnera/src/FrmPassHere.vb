@@ -70,8 +70,8 @@ Public Class FrmPassHere
                     Dim latEast As Single = row.Cells("ColumnLatRight").Value
                     Dim lngWest As Single = row.Cells("ColumnLngLeft").Value
                     Dim latWest As Single = row.Cells("ColumnLatLeft").Value
-                    ModuleMapx.DeCorrectLngLat(IsGoogleMap(FrmGisClientNew.GMapMain), lngEast, latEast)
-                    ModuleMapx.DeCorrectLngLat(IsGoogleMap(FrmGisClientNew.GMapMain), lngWest, latWest)
+                    NetLibrary.Mapx.ModuleMapx.DeCorrectLngLat(IsGoogleMap(FrmGisClientNew.GMapMain), lngEast, latEast)
+                    NetLibrary.Mapx.ModuleMapx.DeCorrectLngLat(IsGoogleMap(FrmGisClientNew.GMapMain), lngWest, latWest)
                     ' Each rectangle adds "*lngW//latW//lngE//latE". Two rectangles give
                     ' "*a//b//c//d*e//f//g//h". Both corners go through DeCorrectLngLat first,
                     ' according to the main map's type.
@@ -156,7 +156,7 @@ Public Class FrmPassHere
 
     Private Sub 导出TXTToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 导出TXTToolStripMenuItem.Click
         Dim reportName = "区域查车"
-        Dim reportFile = WindowsControlLibrary.ModuleFuctions.ExportDataGridViewToTxtFile(DataGridViewPassHere, reportName)
+        Dim reportFile = WindowsControlLibrary.ModuleExcel.ExportDataGridViewToTxtFile(DataGridViewPassHere, reportName)
         ShowReportTxt(reportFile, reportName)
     End Sub
 
