@@ -1,6 +1,7 @@
 Imports System.Net
 Imports System.Net.Sockets
 Imports WindowsControlLibrary
+Imports NetLibrary
 
 ''' <summary>
 ''' Runs the service center stand-in (stubs/ServiceCenter) as its own process on a free port of this
@@ -89,11 +90,11 @@ Public Class CenterLink
         Return False
     End Function
 
-    Private Sub TcpClientMain_ConnectedState(sender As Object, connectState As NetLibrary.TcpClientConnState) Handles TcpClientMain.ConnectedState
-        Connections.Add(connectState.SocketConnState = EnumConnectState.已连接)
+    Private Sub TcpClientMain_ConnectedState(sender As Object, connectState As TcpClientConnState) Handles TcpClientMain.ConnectedState
+        Connections.Add(connectState.SocketConnState = EnumConnectState.Connected)
     End Sub
 
-    Private Sub TcpClientMain_DataArrival(sender As Object, ar As NetLibrary.TcpClientConnState, data() As Byte) Handles TcpClientMain.DataArrival
+    Private Sub TcpClientMain_DataArrival(sender As Object, ar As TcpClientConnState, data() As Byte) Handles TcpClientMain.DataArrival
         DataManager.BatchRecData(data, ar.Itcp, False)
     End Sub
 
@@ -128,7 +129,7 @@ Public Class CenterLink
         Dim message As String = Nothing
         Do While received.TryTake(message, CInt(Math.Max(0, (deadline - Now).TotalMilliseconds)))
             Dim fields() As String = message.Split(","c)
-            If fields(0) <> first(0) Then Continue Do
+            If fields(0) <> first(0) AndAlso fields(0) <> last(0) Then Continue Do
             rows.Add(fields)
             If fields.Length >= last.Length AndAlso last.Select(Function(s, i) fields(i) = s).All(Function(b) b) Then Return rows
         Loop
