@@ -121,7 +121,9 @@ Public Class ServiceCenterTests
     Public Sub VehicleCommandsAreAcknowledgedAndUnknownTerminalsReportedOffline()
         Login("admin", "admin123")
         ReadVehicleList()
-        link.Send("cmdquery,1,13800000002,0;")
+        ' Queued commands go out as "crc,index,command" and the index comes back in crcok.
+        link.Send("crc,7,cmdquery,1,13800000002,0;")
+        Assert.Equal("7", link.WaitFor("crcok")(1))
         Assert.Equal("13800000002", link.WaitFor("cmdqueryok")(1))
         link.Send("cmdoverspeed,1,13800000003,80,10;")
         Assert.Equal("13800000003", link.WaitFor("cmdoverspeedok")(1))
