@@ -256,6 +256,14 @@ Public Class ClientSession
         Dim op As String = parts(1)
         Dim center As String = user("CenterSN")
         Select Case op
+            Case "list"
+                ' "cmd,list,center": the center's vehicles as list begin, "list,list,center,vehicle record" rows, list end.
+                Send(cmd & ",list,begin")
+                For Each v In data.VehiclesOf(user)
+                    Send(String.Format("{0},list,list,{1},{2}", cmd, center, WireFormat.Join(v, WireFormat.VehicleFields)))
+                Next
+                Send(cmd & ",list,end")
+                Return
             Case "verifyno"
                 ' "cmd,verifyno,center,plate"
                 Dim exists As Boolean
