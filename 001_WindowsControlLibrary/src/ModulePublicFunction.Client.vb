@@ -46,11 +46,6 @@ Partial Public Module ModulePublicFunction
         Return SystemColors.MenuText
     End Function
 
-    ''' <summary>A compass direction for an angle.</summary>
-    Public Function GetFangXiang(ByVal angle As Int16) As String
-        Return NetLibrary.ModuleConvert.GetFangXiang(angle)
-    End Function
-
     ''' <summary>Numbers a grid's rows in their header cells, from 1.</summary>
     Public Sub DisplayDatagridViewHeader(ByVal dgv As DataGridView)
         For Each r As DataGridViewRow In dgv.Rows

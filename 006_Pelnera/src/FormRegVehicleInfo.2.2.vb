@@ -53,7 +53,7 @@ Partial Public Class FormRegVehicleInfo
             vehicleExist = False
             LabelVehicleName.Tag = PublicClass.ComboxDisplayTypeCn.车牌号
             ' Runs on a pool thread so Load returns without waiting for it.
-            Threading.ThreadPool.QueueUserWorkItem(AddressOf z)
+            Threading.ThreadPool.QueueUserWorkItem(AddressOf FrmRegVehicleList)
         Catch ex As Exception
             MsgBox(ex.Message + "Load")
         End Try

@@ -1070,7 +1070,7 @@ Public Class FormTaxiCall
                 MsgBox("请在叫车记录中选择一行")
                 Exit Sub
             End If
-            FrmMain.SendMsgToComm(WindowsControlLibrary.EnumGPSIDFunID.用户取消叫车, String.Format("{0},{1}", callPhone, ackTaxiMsgNo))
+            FrmMain.SendMsgToComm(WindowsControlLibrary.EnumCommCmd.cmdtmsgCancel, String.Format("{0},{1}", callPhone, ackTaxiMsgNo))
             AddLog(String.Format("叫车电话{0}的消息{1}取消叫车命令已发出", callPhone, ackTaxiMsgNo))
         Catch ex As Exception
             MsgBox(ex.Message)

@@ -204,11 +204,11 @@ Partial Public Class FrmGisClientNew
                             If myRecState Then
                                 ' The tid is added only once. Checking an already tracked vehicle
                                 ' changes nothing.
-                                If monitorTid.isContainsKey(tid) = False Then
-                                    monitorTid.Add(tid, tid, 0)
+                                If monitorTid.ContainsKey(tid) = False Then
+                                    monitorTid.Add(tid, tid)
                                 End If
                             Else
-                                If monitorTid.isContainsKey(tid) Then
+                                If monitorTid.ContainsKey(tid) Then
                                     monitorTid.Remove(tid)
                                     Dim myvehicle As ClassVehicleInfo = ModuleOther.GetVehicleInfoByTId(tid, vehiclelist)
                                     If myvehicle IsNot Nothing Then

@@ -440,4 +440,113 @@ Partial Public Class FrmGisClientNew
         End With
     End Sub
 #End Region
+#Region "地图与监控的补充"
+    Private flashVno As String = String.Empty
+
+    ''' <summary>A message list downloaded from the center ({log name, terminal id, text, time}).</summary>
+    Public Sub CmdRecMsg(ByVal mystr() As String)
+        Try
+            Dim sm As New ClassSendMsg
+            sm.MyTerminalID = If(mystr.Length > 1, mystr(1), "")
+            sm.MyRemoteHostIP = If(mystr.Length > 2, mystr(2), "")
+            Dim recDate As DateTime
+            If mystr.Length > 3 AndAlso DateTime.TryParse(mystr(3), recDate) Then sm.MyRecDate = recDate
+            CmdRecMsg(sm)
+        Catch ex As Exception
+            SystemLogWrite("CmdRecMsg:" & ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>The interval shown for a vehicle when its own is not shown: the last one it reported.</summary>
+    Public Function ReturnInterval(ByVal vno As String) As String
+        If vArray IsNot Nothing AndAlso vArray.ContainsKey(vno) Then
+            Dim m As ClassMonitor = CType(vArray(vno), ClassMonitor)
+            If m IsNot Nothing Then Return CStr(m.MyRecInterval)
+        End If
+        Return String.Empty
+    End Function
+
+    ''' <summary>Lists alerts that arrive one by one (CmdAlertInvoke) in the alert grid.</summary>
+    Public Sub AddAlertMsgByThread(ByVal alerts As List(Of ClassAlertMsg))
+        AddAlertMsgListDoInvokeOnly(alerts)
+    End Sub
+
+    ''' <summary>Saves a picture of the map when an alert comes (appAutoSaveAlertImage), under AlertImage beside the program.</summary>
+    Public Sub SubAutoSaveAlertImage(ByVal vno As String, ByVal alert As EnumGBAlarm, ByVal content As String)
+        Try
+            Dim dir As String = IO.Path.Combine(Application.StartupPath, "AlertImage")
+            IO.Directory.CreateDirectory(dir)
+            Using img As Image = GMapMain.ToImage()
+                img.Save(IO.Path.Combine(dir, String.Format("{0}_{1}_{2:yyyyMMddHHmmss}.png", vno, CInt(alert), Now)), Drawing.Imaging.ImageFormat.Png)
+            End Using
+        Catch ex As Exception
+            SystemLogWrite("SubAutoSaveAlertImage:" & ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>A vehicle renamed: its row of the monitor grid is found under the new number.</summary>
+    Public Sub ChangeDatagridviewRowVehicleno(ByVal tid As String, ByVal vno As String)
+        dataGridDispManager.ChangeVno(tid, vno)
+    End Sub
+
+    ''' <summary>Centres the map on a vehicle's marker and lets it flash (TimerFlash).</summary>
+    Public Sub SetFlash(ByVal vno As String)
+        Try
+            If lyrMyLayer Is Nothing Then Exit Sub
+            Dim gm As GMap.NET.WindowsForms.Markers.GMarkerGoogle = GetGMarkerIndex(vno, lyrMyLayer)
+            If gm Is Nothing Then Exit Sub
+            flashVno = vno
+            GMapMain.Position = gm.Position
+            TimerFlash.Enabled = True
+        Catch ex As Exception
+            SystemLogWrite("SetFlash:" & ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>Thread-pool entry of the batch refresh: draws one vehicle ({vehicle, position}) on the form's thread.</summary>
+    Public Sub DrawCarInvoke(ByVal o As Object)
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New DelegateObjectInvoke(AddressOf DrawCarInvoke), New Object() {o})
+            Exit Sub
+        End If
+        Try
+            Dim vi As ClassVehicleInfo = o(0)
+            Dim sm As ClassSendMsg = o(1)
+            If lyrMyLayer IsNot Nothing Then DrawCar(sm, vi.VehicleNO, lyrMyLayer, False, GMapMain, trAckVID, isVnoAlwaysDisplayed, vi.VehicleType, EnumGBAlarm.None)
+        Catch ex As Exception
+            SystemLogWrite("DrawCarInvoke:" & ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>Marks a found address ({text, position, zoom}) on the search layer and centres the map on it.</summary>
+    Public Sub CreateSearchAddr(ByVal para As Object)
+        Try
+            CreateSearchLyr(GMapMain, searchLyr)
+            Dim p As PointLatLng = CType(para(1), PointLatLng)
+            Dim m As New GMap.NET.WindowsForms.Markers.GMarkerGoogle(p, GMap.NET.WindowsForms.Markers.GMarkerGoogleType.red_pushpin)
+            m.ToolTipText = CStr(para(0))
+            m.ToolTipMode = MarkerTooltipMode.Always
+            searchLyr.Markers.Add(m)
+            GMapMain.Position = p
+        Catch ex As Exception
+            SystemLogWrite("CreateSearchAddr:" & ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The address queries go to the service center on a second connection (TcpClientAddr), at the
+    ''' serverIP/serverPort of pelnera.ini.
+    ''' </summary>
+    Public Sub ConnectForAddr()
+        Try
+            Dim ip As String = iniManager.ReadIniValue(ClassIniManager.EnumINI.serverIP)
+            Dim port As Integer
+            If ip.Length = 0 OrElse Not Integer.TryParse(iniManager.ReadIniValue(ClassIniManager.EnumINI.serverPort), port) Then Exit Sub
+            If TcpClientAddr Is Nothing Then TcpClientAddr = New ClassTcpClient
+            TcpClientAddr.Connect(ip, port, True)
+        Catch ex As Exception
+            SystemLogWrite("ConnectForAddr:" & ex.Message)
+        End Try
+    End Sub
+#End Region
 End Class

@@ -164,7 +164,7 @@ Partial Public Class FrmMain
                             Dim pMapLine As New MMLine
                             Dim isok As Boolean = pMapLine.FromStrForTrans(mystr, 3)
                             If isok Then
-                                plzManager.SaveLineToXmlFile(pMapLine, , EnumMapxObjectType.Line)
+                                plzManager.SaveLineToXmlFile(pMapLine, infoName, EnumMapxObjectType.Line)
                             End If
                         Case EnumACKResult.Fail
                             MsgBox("线保存失败" & infoName, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, GetDisplayTitle)

@@ -315,4 +315,28 @@ Partial Public Class FrmMain
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "CmdVehicleDistanceReport")
         End Try
     End Sub
+#Region "点线区域保存"
+    ''' <summary>Thread-pool entry: writes the downloaded points to the point xml file.</summary>
+    Public Sub SavePointToXmlFileInvoke(ByVal pts As Object)
+        Try
+            plzManagerValue.SavePointToXmlFile(CType(pts, List(Of NetLibrary.Mapx.MMapPoint)))
+        Catch ex As Exception
+            My.Application.Log.WriteException(ex, TraceEventType.Critical, "SavePointToXmlFileInvoke")
+        End Try
+    End Sub
+
+    ''' <summary>Writes downloaded lines; the argument is {list of lines, object type}.</summary>
+    Public Sub SaveLineToXmlFileInvoke(ByVal o As Object)
+        Try
+            plzManagerValue.SaveLineToXmlFile(o)
+        Catch ex As Exception
+            My.Application.Log.WriteException(ex, TraceEventType.Critical, "SaveLineToXmlFileInvoke")
+        End Try
+    End Sub
+
+    ''' <summary>Thread-pool entry: writes downloaded zones (kept as lines) to the zone xml file; {list, type}.</summary>
+    Public Sub SaveZoneToXmlFileInvoke(ByVal o As Object)
+        SaveLineToXmlFileInvoke(o)
+    End Sub
+#End Region
 End Class

@@ -286,8 +286,8 @@ Partial Public Class FrmMain
             '绘制点
             Dim ptlist As New List(Of MMapPoint)
             For Each L_ln As MMLine In lns
-                If L_ln.GetPts().Length > 0 Then
-                    Dim l_pt = L_ln.GetPts()(0)
+                If L_ln.pts.Length > 0 Then
+                    Dim l_pt = L_ln.pts(0)
                     Dim pt As New MMapPoint(l_pt.X, l_pt.Y)
                     pt.PtName = L_ln.infoName
                     pt.LineSn = L_ln.sn

@@ -509,4 +509,40 @@ Public Class FrmPhoto
         End Try
 
     End Sub
+
+    ''' <summary>
+    ''' Takes the last path segment and splits it on "-". The first part's first 14 characters are
+    ''' the timestamp, the second-to-last part is vno, and the last part minus its 4-character
+    ''' ".jpg" is the camera number. A vno containing "-" keeps only its final piece. On a parse
+    ''' failure the ByRef outputs keep whatever was already assigned.
+    ''' </summary>
+    Public Sub GetPhotoDetailsStr(ByVal filename As String, ByRef photoDate As Date, ByRef vno As String, ByRef detailInfo As String, ByRef cameraNo As Integer)
+        Dim strings1 As String()
+        Dim length As Integer
+        '2016073000153603780002-icu-1.jpg
+        Try
+
+            strings1 = filename.Split("\")
+            length = strings1.Length
+            strings1 = strings1(length - 1).Split("-")
+            length = strings1.Length
+
+            Dim m As String = strings1(0)
+            Dim n As String = strings1(length - 1)
+
+            photoDate = New Date(Mid(m, 1, 4), Mid(m, 5, 2), Mid(m, 7, 2), _
+                                Mid(m, 9, 2), Mid(m, 11, 2), Mid(m, 13, 2))
+            vno = strings1(length - 2)
+
+            length = n.Length
+            cameraNo = CInt(n.Remove(length - 4))
+
+
+            detailInfo = String.Format("{0}年{1}月{2}日{3}时{4}分{5}秒，车辆{6}摄像头{7}的照片", Mid(m, 1, 4), Mid(m, 5, 2), Mid(m, 7, 2), Mid(m, 9, 2), Mid(m, 11, 2), Mid(m, 13, 2), vno, cameraNo)
+
+        Catch ex As Exception
+            ClassMyLog.WriteException(ex, TraceEventType.Critical, "GetPhotoDetailsStr")
+
+        End Try
+    End Sub
 End Class

@@ -67,4 +67,18 @@ Partial Public Class FrmRegVehicle
             Me.txtTerminalID.Text = String.Empty
         End If
     End Sub
+
+    ''' <summary>The vehicles FrmMain holds (SynVehicleList); setting it lists them all.</summary>
+    Public Property VehicleList As Hashtable
+        Get
+            Return vehicleListValue
+        End Get
+        Set(ByVal value As Hashtable)
+            vehicleListValue = value
+            If value Is Nothing Then Exit Property
+            For Each v As ClassVehicleInfo In ConvertHashtableToList(value)
+                DataGridViewListAdd(v)
+            Next
+        End Set
+    End Property
 End Class

@@ -15,22 +15,6 @@ Imports GMap.NET.Internals
 Partial Public Class FrmTrack
     Inherits WeifenLuo.WinFormsUI.Docking.DockContent
 
-    ''' <summary>
-    ''' 初始化人员和车辆列表
-    ''' </summary>
-    ''' <param name="value"></param>
-    ''' <remarks></remarks>
-    Public Sub InitVehicleList(value As Hashtable)
-
-        Dim cmb As ComboBox = Me.ComboBoxGroup
-        cmb.DataSource = Functions.GetGroupNameListFromVehiclelist(ModuleGroupTree.ConvertHashtableToList(value), True)
-        cmb.DisplayMember = "groupName"
-
-        ' This only clears the local reference; the combo box keeps its data source.
-        cmb = Nothing
-
-
-    End Sub
 
     Public Property myTempPointLyr() As GMapOverlay
         Get

@@ -79,24 +79,6 @@ Partial Public Class FrmVehicleCtrl
         End If
         
     End Sub
-    Public Sub TreeViewVehicleCtrlUncheckAll()
-        Dim pNode As TreeNode 
-        ' Root nodes keep their own check state; only the nodes below each root are cleared.
-        For Each pNode In TreeViewVehicleControl.Nodes
-            TreeViewVehicleCtrlUncheckSingle(pNode)
-        Next
-    End Sub
-    Public Sub TreeViewVehicleCtrlUncheckSingle(pNode As TreeNode)
-        Try
-            Dim eachnode As TreeNode
-            For Each eachnode In pNode.Nodes
-                eachnode.Checked = False
-                TreeViewVehicleCtrlUncheckSingle(eachnode)
-        Next
-        Catch pEx As Exception
-            ClassMyLog.WriteException(pEx, TraceEventType.Critical, "TreeViewVehicleCtrlUncheckSingle")
-        End Try
-    End Sub
     ''' <summary>
     ''' Group nodes are searched recursively, and vehicle nodes are only compared by text. Exit Sub
     ''' leaves just this level of the search. Outer calls keep scanning, so a vehicle with the same

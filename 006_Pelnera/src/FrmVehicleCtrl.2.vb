@@ -269,4 +269,24 @@ Partial Public Class FrmVehicleCtrl
         End If
 
     End Sub
+
+    Public Sub TreeViewVehicleCtrlUncheckAll()
+        Dim pNode As TreeNode 
+        ' Root nodes keep their own check state; only the nodes below each root are cleared.
+        For Each pNode In TreeViewVehicleControl.Nodes
+            TreeViewVehicleCtrlUncheckSingle(pNode)
+        Next
+    End Sub
+
+    Public Sub TreeViewVehicleCtrlUncheckSingle(pNode As TreeNode)
+        Try
+            Dim eachnode As TreeNode
+            For Each eachnode In pNode.Nodes
+                eachnode.Checked = False
+                TreeViewVehicleCtrlUncheckSingle(eachnode)
+        Next
+        Catch pEx As Exception
+            ClassMyLog.WriteException(pEx, TraceEventType.Critical, "TreeViewVehicleCtrlUncheckSingle")
+        End Try
+    End Sub
 End Class

@@ -220,4 +220,20 @@ Partial Public Class FrmVehicleCtrl
         If RadioButtonDriveLongTimeCancel.Checked Then Return "3"
         Return "1," & Trim(MaskedTextBoxDriveLongTime.Text) & "," & Trim(MaskedTextBoxDriveLongTimeRest.Text)
     End Function
+    ''' <summary>
+    ''' Fills the taxi message page with a call taken by FormTaxiCall: departure address and
+    ''' position, destination, the caller's phone; the message number and the cars wanted go with
+    ''' the page (its Tag) for the sender.
+    ''' </summary>
+    Public Sub SetDepartAddr(ByVal departAddr As String, ByVal departLng As Decimal, ByVal departLat As Decimal,
+                             ByVal dstLng As Decimal, ByVal dstLat As Decimal, ByVal callPhone As String,
+                             ByVal taxiMsgNo As String, ByVal useCarNum As Integer)
+        TextBoxTaxiMsgStart.Text = departAddr
+        TextBoxDepartLng.Text = CStr(departLng)
+        TextBoxDepartLat.Text = CStr(departLat)
+        TextBoxDstLng.Text = CStr(dstLng)
+        TextBoxDstLat.Text = CStr(dstLat)
+        TextBoxTaxiPhoneNo.Text = callPhone
+        ClassMyTabPageTaxiMsg.Tag = New Object() {taxiMsgNo, useCarNum}
+    End Sub
 End Class

@@ -19,7 +19,6 @@ Module Functions
     ''' DrawCar colouring until restart.
     ''' </summary>
     Private isCheckLoadOn As Boolean = My.Settings.appIsCheckLoadOn
-    Public isGoogleSateMap As EnumIsGoogleMap
     Public Delegate Sub DelegateInvokeObject(ByVal para As Object)
 #Region "消息框函数"
 
@@ -2166,17 +2165,6 @@ Module Functions
         End Try
     End Sub
 
-    ''' <summary>
-    ''' DataType is not set, so the column keeps the DataColumn default, String.
-    ''' </summary>
-    Public Function NewDataTableCol(ByVal columnName As String, ByVal caption As String, Optional ByVal width As Integer = 0, Optional ByVal isShow As Boolean = False) As DataColumn
-        Dim col As New DataColumn
-        With col
-            .Caption = caption
-            .ColumnName = columnName
-        End With
-        Return col
-    End Function
 
     ''' <summary>
     ''' Falls back to defaultV's name when v is not defined in T, and returns Nothing if defaultV is

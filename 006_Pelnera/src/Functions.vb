@@ -7,6 +7,7 @@ Imports System.Math
 Imports GMap.NET.WindowsForms
 
 Partial Module Functions
+    Public isGoogleSateMap As EnumIsGoogleMap
 
     Private isCheckLoadOn As Boolean = My.Settings.appIsCheckLoadOn
 
@@ -2427,4 +2428,16 @@ Partial Module Functions
 
     Public Delegate Sub DelegateInvokeObject(ByVal para As Object)
 
+
+    ''' <summary>
+    ''' DataType is not set, so the column keeps the DataColumn default, String.
+    ''' </summary>
+    Public Function NewDataTableCol(ByVal columnName As String, ByVal caption As String, Optional ByVal width As Integer = 0, Optional ByVal isShow As Boolean = False) As DataColumn
+        Dim col As New DataColumn
+        With col
+            .Caption = caption
+            .ColumnName = columnName
+        End With
+        Return col
+    End Function
 End Module

@@ -20,7 +20,7 @@ Module ModuleMM2GMAP
         Return gp
     End Function
     Public Function ConvertMLine2GRoute(ByVal mml As MMLine) As GMapRoute
-        Dim arrPt() As MMapPoint = mml.GetPts
+        Dim arrPt() As MMapPoint = mml.pts
         Dim result As New List(Of GMap.NET.PointLatLng)
         For Each p As MMapPoint In arrPt
             result.Add(ConvertMPoint2GPoint(p))
@@ -34,7 +34,7 @@ Module ModuleMM2GMAP
         Return gr
     End Function
     Public Function ConvertMLine2GPolygon(ByVal mml As MMLine) As GMapPolygon
-        Dim arrPt() As MMapPoint = mml.GetPts
+        Dim arrPt() As MMapPoint = mml.pts
         Dim result As New List(Of GMap.NET.PointLatLng)
         For Each p As MMapPoint In arrPt
             result.Add(ConvertMPoint2GPoint(p))

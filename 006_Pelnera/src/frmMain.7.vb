@@ -797,7 +797,7 @@ Partial Public Class FrmMain
                                         If mytmpVehicleInfo IsNot Nothing Then
                                             ' Coordinates are shown to five decimals. A vehicle
                                             ' not in the list gets no row.
-                                            .DataGridViewPassHere.Rows.Add(mytmpVehicleInfo.groupName, myVno, myMsg.MyRecSpeed, "", myGPSTime, ModulePublicFunction.GetFangXiang(myMsg.MyRecAngel), myLng.ToString("f5"), myLat.ToString("f5"), mytmpVehicleInfo.TId)
+                                            .DataGridViewPassHere.Rows.Add(mytmpVehicleInfo.groupName, myVno, myMsg.MyRecSpeed, "", myGPSTime, NetLibrary.ModuleConvert.GetFangXiang(myMsg.MyRecAngel), myLng.ToString("f5"), myLat.ToString("f5"), mytmpVehicleInfo.TId)
                                         End If
                                     End Using
                                 End If

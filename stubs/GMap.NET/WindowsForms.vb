@@ -115,6 +115,7 @@ Namespace GMap.NET.WindowsForms
         Public Property SelectedAreaFillColor As Color
         Public Property ShowTileGridLines As Boolean
         Public Property ShowCenter As Boolean = True
+        Public Property MapScaleInfoEnabled As Boolean
         Public Property ForceDoubleBuffer As Boolean
         Public Property IgnoreMarkerOnMouseWheel As Boolean
         Public Property MouseWheelZoomType As MouseWheelZoomType = MouseWheelZoomType.MousePositionAndCenter
@@ -368,6 +369,9 @@ Namespace GMap.NET.WindowsForms.Markers
         Public Property Bearing As Int16
         Public Property Speed As Int16
         Public Property IsDot As Boolean
+        ''' <summary>The fork's alert marker: while IsAnimateNow it is drawn with a ring in AnimateColor.</summary>
+        Public Property IsAnimateNow As Boolean
+        Public Property AnimateColor As Color = Color.Red
         Public ReadOnly Property Bitmap As Bitmap
 
         Public Sub New(p As PointLatLng, type As GMarkerGoogleType)
@@ -401,6 +405,11 @@ Namespace GMap.NET.WindowsForms.Markers
             Using b As New SolidBrush(c)
                 g.FillEllipse(b, LocalPosition.X - Size.Width \ 2, LocalPosition.Y - Size.Height \ 2, Size.Width, Size.Height)
             End Using
+            If IsAnimateNow Then
+                Using p As New Pen(AnimateColor, 2)
+                    g.DrawEllipse(p, LocalPosition.X - Size.Width, LocalPosition.Y - Size.Height, Size.Width * 2, Size.Height * 2)
+                End Using
+            End If
         End Sub
     End Class
 
