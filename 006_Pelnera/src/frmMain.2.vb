@@ -22,8 +22,8 @@ Partial Public Class FrmMain
         ' Apply the theme before the two strip skins below, so those skins are set on the skin the
         ' theme holds.
         DockPanelMain.Theme = New ClassDockTheme(DockPanelMain.Theme)
-        DockPanelMain.Skin.DockPaneStripSkin = Functions.GetDockSkin()
-        DockPanelMain.Skin.AutoHideStripSkin = Functions.GetAutoHideSkin()
+        DockPanelMain.Theme.Skin.DockPaneStripSkin = Functions.GetDockSkin()
+        DockPanelMain.Theme.Skin.AutoHideStripSkin = Functions.GetAutoHideSkin()
         DockPanelMain.BorderStyle = BorderStyle.None
         Me.Text = Functions.GetDisplayTitle()
         With Me
