@@ -54,6 +54,15 @@ Public Class ClientSession
         Console.WriteLine("client gone")
     End Sub
 
+    ''' <summary>
+    ''' The client handles each message on its own thread-pool thread, so the lines of a multi-row
+    ''' answer could be handled out of order; a short pause after the first line and before the last
+    ''' keeps begin, rows and end in their order.
+    ''' </summary>
+    Private Sub Pause()
+        Thread.Sleep(100)
+    End Sub
+
     Private Sub Send(message As String)
         Dim bytes() As Byte = Encoding.Default.GetBytes(message & ";")
         SyncLock sendLock
@@ -114,9 +123,11 @@ Public Class ClientSession
     Private Sub SendVehicleList()
         Dim vehicles = data.VehiclesOf(user)
         Send("vehiclelist,begin," & vehicles.Count)
+        Pause()
         For i As Integer = 0 To vehicles.Count - 1
             Send(String.Format("vehiclelist,list,{0},{1},{2}", i + 1, vehicles.Count, WireFormat.Join(vehicles(i), WireFormat.VehicleFields)))
         Next
+        Pause()
         Send("vehiclelist,end")
     End Sub
 
@@ -200,9 +211,11 @@ Public Class ClientSession
         Dim op As String = parts(1)
         If op = "view" Then
             Send("cmdgroup,view,begin")
+            Pause()
             For Each g In data.GroupsOf(user)
                 Send("cmdgroup,view,list," & WireFormat.Join(g, WireFormat.GroupFields))
             Next
+            Pause()
             Send("cmdgroup,view,end")
             Return
         End If
@@ -259,9 +272,11 @@ Public Class ClientSession
             Case "list"
                 ' "cmd,list,center": the center's vehicles as list begin, "list,list,center,vehicle record" rows, list end.
                 Send(cmd & ",list,begin")
+                Pause()
                 For Each v In data.VehiclesOf(user)
                     Send(String.Format("{0},list,list,{1},{2}", cmd, center, WireFormat.Join(v, WireFormat.VehicleFields)))
                 Next
+                Pause()
                 Send(cmd & ",list,end")
                 Return
             Case "verifyno"
@@ -352,6 +367,7 @@ Public Class ClientSession
                 Send("vehicletrack," & PositionRecord(p))
             Next
         End If
+        Pause()
         Send("vehicletrackok")
     End Sub
 
@@ -393,7 +409,9 @@ Public Class ClientSession
                 Send(PositionMessage(p))
                 If p("Alert").Length > 0 Then
                     Send("cmdalert,normal,begin," & v("Vsn"))
+                    Pause()
                     Send("cmdalert,normal,list," & WireFormat.AlertRow(v("Vsn"), Now, p("Alert"), p("Lng"), p("Lat"), withBatchRight))
+                    Pause()
                     Send("cmdalert,normal,end," & v("Vsn"))
                 End If
             Next
