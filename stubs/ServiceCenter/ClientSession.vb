@@ -125,7 +125,7 @@ Public Class ClientSession
         Send("vehiclelist,begin," & vehicles.Count)
         Pause()
         For i As Integer = 0 To vehicles.Count - 1
-            Send(String.Format("vehiclelist,list,{0},{1},{2}", i + 1, vehicles.Count, WireFormat.Join(vehicles(i), WireFormat.VehicleFields)))
+            Send(String.Format("vehiclelist,list,{0},{1},{2}", i + 1, vehicles.Count, WireFormat.Join(vehicles(i), WireFormat.VehicleSendFields)))
         Next
         Pause()
         Send("vehiclelist,end")
@@ -274,7 +274,7 @@ Public Class ClientSession
                 Send(cmd & ",list,begin")
                 Pause()
                 For Each v In data.VehiclesOf(user)
-                    Send(String.Format("{0},list,list,{1},{2}", cmd, center, WireFormat.Join(v, WireFormat.VehicleFields)))
+                    Send(String.Format("{0},list,list,{1},{2}", cmd, center, WireFormat.Join(v, WireFormat.VehicleSendFields)))
                 Next
                 Pause()
                 Send(cmd & ",list,end")
@@ -296,7 +296,7 @@ Public Class ClientSession
                 If found Is Nothing Then
                     Send(cmd & ",verifyid,no")
                 Else
-                    Send(String.Format("{0},verifyid,exist,{1},{2}", cmd, center, WireFormat.Join(found, WireFormat.VehicleFields)))
+                    Send(String.Format("{0},verifyid,exist,{1},{2}", cmd, center, WireFormat.Join(found, WireFormat.VehicleSendFields)))
                 End If
                 Return
         End Select
@@ -336,7 +336,7 @@ Public Class ClientSession
             End Select
             If result = "ok" Then data.Vehicles.Save()
         End SyncLock
-        Send(String.Format("{0},{1},{2},{3},{4}", cmd, op, result, center, WireFormat.Join(answer, WireFormat.VehicleFields)))
+        Send(String.Format("{0},{1},{2},{3},{4}", cmd, op, result, center, WireFormat.Join(answer, WireFormat.VehicleSendFields)))
     End Sub
 
     ''' <summary>

@@ -25,6 +25,12 @@ Public Module WireFormat
         "endSerVerTime", "SerVerCharge", "QueryPWD", "emptyCostOil", "halfCostOil", "fullCostOil", "VehicleEnableState"}
 
     ''' <summary>
+    ''' A vehicle record as the center sends it: the 22 fields and then the vehicle's group id, which
+    ''' the client's group tree matches vehicles by (with the group name).
+    ''' </summary>
+    Public ReadOnly VehicleSendFields As String() = VehicleFields.Concat({"GroupID"}).ToArray()
+
+    ''' <summary>
     ''' A group record.
     ''' </summary>
     Public ReadOnly GroupFields As String() = {

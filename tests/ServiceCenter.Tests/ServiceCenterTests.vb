@@ -160,7 +160,7 @@ Public Class ServiceCenterTests
     Public Sub GroupsAreAddedUpdatedAndDeleted()
         Login("admin", "admin123")
         ReadVehicleList()
-        Dim group As New ClassGroup With {.GroupName = "第三车队", .GroupManager = "某人", .GroupAddress = "某地", .GroupPhone = "123", .belongto = 0, .Centersn = 1}
+        Dim group As New ClassGroup With {.GroupName = "第三车队", .GroupManager = "某人", .GroupAddress = "某地", .GroupPhone = "123", .belongto = -1, .Centersn = 1}
         link.Send("cmdgroup,add,,1," & group.ToString & ";")
         Dim groupManager As New ClassGroupManager
         Dim added() As String = link.WaitFor("cmdgroup", "add")
