@@ -324,8 +324,8 @@ Public Class ClassLedXml
                         If xmlRead.Name = "UserID" Then
                             name = xmlRead.ReadElementString("UserID")
                         End If
-                        If xmlRead.Name = "UserPwd" Then
-                            pass = xmlRead.ReadElementString("UserPwd")
+                        If xmlRead.Name = "UserPWD" Then
+                            pass = xmlRead.ReadElementString("UserPWD")
                             ' Undoes CreateLoginReqStr by turning the Base64 text back into UTF-8
                             ' bytes and then into the password string.
                             pass = System.Text.Encoding.UTF8.GetString(Convert.FromBase64String(pass))
