@@ -22,3 +22,31 @@ Public Class VoiceTests
                      ModuleFunction.ReqSendCallVoice("12345", "013912345678", 3, EnumAccessDeviceType.网约车安卓司机端, 2, 300, "13800138000"))
     End Sub
 End Class
+
+''' <summary>
+''' A voice channel (ClassTaxiVoiceChannel): one speaker at a time, and what one terminal says
+''' goes to the others on the channel as 7E, command, result, length WORD, voice, 7F.
+''' </summary>
+Public Class TaxiVoiceChannelTests
+    <Fact>
+    Public Sub FloorControl_AndVoiceToTheOtherTerminals_OverLoopback()
+        Using a As New LoopbackLink, b As New LoopbackLink
+            Dim ch As New ClassTaxiVoiceChannel(3, "00000000013900000001", a.Itcp, False)
+            ch.AddTerminal("00000000013900000002", b.Itcp)
+            Dim over As Byte() = Nothing
+            AddHandler ch.SpeakOverEvent, Sub(o, tid, channelId, startTime, endTime, data) over = {channelId}
+
+            Assert.Equal(EnumVoiceCmdResult.成功, ch.ReqSpeaking("00000000013900000001"))
+            Assert.Equal(EnumVoiceCmdResult.失败_通道被占用, ch.ReqSpeaking("00000000013900000002"))
+
+            ch.SendVoiceMsgToAll({1, 2, 3}, a.Itcp, False, False, Nothing, EnumVoiceCmd.通话, EnumVoiceCmdResult.成功)
+            Assert.Equal(Cat({&H7E, CByte(EnumVoiceCmd.通话), CByte(EnumVoiceCmdResult.成功)}, W(3), {1, 2, 3}, {&H7F}), b.Receive(9))
+            Assert.Empty(a.Receive(1, 300))   ' not back to the speaker
+
+            Assert.Equal(EnumVoiceCmdResult.失败_别人在占用通道您无法结束, ch.EndSpeaking("00000000013900000002"))
+            Assert.Equal(EnumVoiceCmdResult.成功, ch.EndSpeaking("00000000013900000001"))
+            Assert.Equal(New Byte() {3}, over)
+            Assert.Equal(EnumVoiceCmdResult.成功, ch.ReqSpeaking("00000000013900000002"))
+        End Using
+    End Sub
+End Class
