@@ -127,16 +127,6 @@ Public Module ModulePublicFunction
         Return values.Min()
     End Function
 
-    ''' <summary>
-    ''' 去掉地址中区域名称及其之前的部分："广东省深圳市南山区科技园" 与 "南山区" 得 "科技园"；地址中没有该区域名称时原样返回。
-    ''' </summary>
-    Public Function GetCompactAddr(ByVal addr As String, ByVal regionName As String) As String
-        If String.IsNullOrEmpty(addr) OrElse String.IsNullOrEmpty(regionName) Then Return addr
-        Dim i As Integer = addr.IndexOf(regionName)
-        If i < 0 OrElse i + regionName.Length >= addr.Length Then Return addr
-        Return addr.Substring(i + regionName.Length)
-    End Function
-
     ''' <summary>从中文文本中取 yyyy年M月d日 的日期；没有时为今天</summary>
     Public Function GetDateFromCnStr(ByVal s As String) As Date
         Dim m = System.Text.RegularExpressions.Regex.Match(If(s, ""), "(\d{4})年(\d{1,2})月(\d{1,2})日")
@@ -161,5 +151,15 @@ Public Module ModulePublicFunction
             endDate = endDate.AddDays(1)
         End If
     End Sub
+
+    ''' <summary>
+    ''' 去掉地址中区域名称及其之前的部分："广东省深圳市南山区科技园" 与 "南山区" 得 "科技园"；地址中没有该区域名称时原样返回。
+    ''' </summary>
+    Public Function GetCompactAddr(ByVal addr As String, ByVal regionName As String) As String
+        If String.IsNullOrEmpty(addr) OrElse String.IsNullOrEmpty(regionName) Then Return addr
+        Dim i As Integer = addr.IndexOf(regionName)
+        If i < 0 OrElse i + regionName.Length >= addr.Length Then Return addr
+        Return addr.Substring(i + regionName.Length)
+    End Function
 
 End Module
