@@ -79,6 +79,21 @@ Public Class GBTerminalMsgManagerTests
     End Sub
 
     <Fact>
+    Public Sub Heartbeat_FromAUdpTerminal_IsAnsweredToItsAddress()
+        Using terminal As New Net.Sockets.UdpClient(New Net.IPEndPoint(Net.IPAddress.Loopback, 0))
+            terminal.Client.ReceiveTimeout = 3000
+            Dim m = NewManager()
+            ' the host passes the datagram's sender as the third argument
+            Dim from As New NetLibrary.UdpClientStateObject With {.REP = CType(terminal.Client.LocalEndPoint, Net.IPEndPoint)}
+            from.SetProperty()
+            m.BatchRecData(Frame(&H2, Sim, 40, New Byte() {}), Nothing, from, Nothing, False)
+            Dim answer = Jt808.Frames(terminal.Receive(Nothing)).Single
+            Assert.Equal(&H8001, answer.MsgId)
+            Assert.Equal(Cat(W(40), W(&H2), {0}), answer.Body)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub BadChecksum_IsRefused()
         Dim m = NewManager()
         Dim heart As Boolean = False
