@@ -220,6 +220,49 @@ Public Class GBTerminalMsgManagerTests
     End Sub
 
     <Fact>
+    Public Sub OtherUplinkMessages_ReachTheirEvents()
+        Dim m = NewManager()
+        Dim got As New Dictionary(Of String, Object)
+        AddHandler m.recDataTransmitUpload, Sub(o, mc, t, d) got("transmit") = Tuple.Create(CInt(t), d)
+        AddHandler m.recZipDataUpload, Sub(o, mc, z, txt) got("zip") = txt
+        AddHandler m.recPassengerCount, Sub(o, mc, st, et, onCar, offCar) got("passengers") = Tuple.Create(st, et, CInt(onCar), CInt(offCar))
+        AddHandler m.recFileUploadFinish, Sub(o, mc, sn, r) got("file") = Tuple.Create(CInt(sn), r)
+        AddHandler m.recAVResourceList, Sub(o, mc, l) got("resources") = l
+
+        ' 0x0900 pass-through: type, data
+        m.BatchRecData(Frame(&H900, Sim, 50, {&H41, 9, 8, 7}), Nothing, Nothing, Nothing, False)
+        ' 0x0901 compressed report (as ClassDataGZIP reads it: one length byte, then GZip of GBK text)
+        Dim zipped As Byte()
+        Using ms As New IO.MemoryStream
+            Using gz As New IO.Compression.GZipStream(ms, IO.Compression.CompressionMode.Compress)
+                Dim t = Gbk("车辆正常")
+                gz.Write(t, 0, t.Length)
+            End Using
+            zipped = ms.ToArray
+        End Using
+        m.BatchRecData(Frame(&H901, Sim, 51, Cat({CByte(zipped.Length And 255)}, zipped)), Nothing, Nothing, Nothing, False)
+        ' 0x1005 passenger flow: start, end (BCD[6]), on, off (WORD)
+        m.BatchRecData(Frame(&H1005, Sim, 52, Cat(Bcd("251214080000"), Bcd("251214090000"), W(12), W(7))), Nothing, Nothing, Nothing, False)
+        ' 0x1206 file upload finished: answered serial, result
+        m.BatchRecData(Frame(&H1206, Sim, 53, Cat(W(321), {0})), Nothing, Nothing, Nothing, False)
+        ' 0x1205 resource list: serial, count (DWORD), 28-byte items: channel, start, end (BCD[6]), alarms (8), type, stream, storage, size (DWORD)
+        Dim item = Cat({2}, Bcd("251214080000"), Bcd("251214081000"), New Byte(7) {}, {0, 1, 1}, DW(1048576))
+        m.BatchRecData(Frame(&H1205, Sim, 54, Cat(W(99), DW(1), item)), Nothing, Nothing, Nothing, False)
+
+        Dim transmit = CType(got("transmit"), Tuple(Of Integer, Byte()))
+        Assert.Equal(&H41, transmit.Item1)
+        Assert.Equal(New Byte() {9, 8, 7}, transmit.Item2)
+        Assert.Equal("车辆正常", got("zip"))
+        Assert.Equal(Tuple.Create(New Date(2025, 12, 14, 8, 0, 0), New Date(2025, 12, 14, 9, 0, 0), 12, 7), got("passengers"))
+        Assert.Equal(Tuple.Create(321, EnumACKResult.成功_确认), got("file"))
+        Dim list = CType(got("resources"), List(Of ClassGBVideoResourcesListFormatRet))
+        Assert.Equal(1, list.Count)
+        Assert.Equal(2, CInt(list(0).logicalChannelID))
+        Assert.Equal(New Date(2025, 12, 14, 8, 10, 0), list(0).endTime)
+        Assert.Equal(1048576UI, list(0).fileSize)
+    End Sub
+
+    <Fact>
     Public Sub DownlinkCommands_AreBuiltAsTheLayoutSays()
         Using link As New LoopbackLink
             Dim m = NewManager()
