@@ -89,7 +89,7 @@ Public Class ClassGBVideoResourcesListFormatReq
         index += byteendTime.Length
         ' Video alert bits fill the high 32 bits and position alert bits the low 32, written as
         ' one 8-byte value.
-        Dim byteFlag() = ConvertLongToArray(CULng((CType(videoAlertFlag.ToInt32, UInt64) << 32) + positionAlertFlag.ToInt))
+        Dim byteFlag() = ConvertLongToArray((CType(videoAlertFlag.ToInt32, UInt64) << 32) + positionAlertFlag.ToInt)
         Array.Copy(byteFlag, 0, outBytes, index, byteFlag.Length)
         index += byteFlag.Length
         outBytes(index) = resourceType
@@ -118,7 +118,7 @@ Public Class ClassGBVideoResourcesListFormatReq
         Dim byteendTime() = ConvertDateToUtcBytes(tempDate)
         Array.Copy(byteendTime, 0, outBytes, index, byteendTime.Length)
         index += byteendTime.Length
-        Dim byteFlag() = ConvertLongToArray(CULng((CType(videoAlertFlag.ToInt32, UInt64) << 32) + positionAlertFlag.ToInt))
+        Dim byteFlag() = ConvertLongToArray((CType(videoAlertFlag.ToInt32, UInt64) << 32) + positionAlertFlag.ToInt)
         Array.Copy(byteFlag, 0, outBytes, index, byteFlag.Length)
         index += byteFlag.Length
         outBytes(index) = resourceType
