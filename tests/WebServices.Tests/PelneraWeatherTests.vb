@@ -1,9 +1,6 @@
 Imports System.Text.RegularExpressions
 
-''' <summary>
-''' 006's weather window against the stand-in's weather widget. Kept out of the build until 006 builds
-''' (then reference 006_Pelnera/src/Pelnera.vbproj and drop the Compile Remove).
-''' </summary>
+''' <summary>006's weather window against the stand-in's weather widget.</summary>
 Public Class PelneraWeatherTests
     <Fact>
     Public Sub WeatherWindow_FramesTheWidgetOfTheConfiguredAddress()
