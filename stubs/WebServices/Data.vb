@@ -116,12 +116,15 @@ Public Module Geo
         Return Data.Places.OrderBy(Function(p) Distance(p.Lng, p.Lat, lng, lat)).ToList()
     End Function
 
-    ''' <summary>Places whose name, address or district holds the keyword, limited to a city (name, city code or adcode) when given.</summary>
+    ''' <summary>
+    ''' Places that hold every word of the keywords (split on spaces) in their name, address, district, city or
+    ''' province, limited to a city (name, city code or adcode) when given.
+    ''' </summary>
     Public Function Search(keyword As String, Optional city As String = "") As List(Of Place)
-        keyword = If(keyword, "").Trim()
+        Dim words = If(keyword, "").Split({" "c, "　"c}, StringSplitOptions.RemoveEmptyEntries)
         city = If(city, "").Trim()
-        If keyword.Length = 0 Then Return New List(Of Place)
-        Return Data.Places.Where(Function(p) (p.Name.Contains(keyword) OrElse p.Address.Contains(keyword) OrElse p.District.Contains(keyword) OrElse p.City.Contains(keyword) OrElse keyword.Contains(p.Name)) AndAlso
+        If words.Length = 0 Then Return New List(Of Place)
+        Return Data.Places.Where(Function(p) words.All(Function(w) p.Name.Contains(w) OrElse p.Address.Contains(w) OrElse p.District.Contains(w) OrElse p.City.Contains(w) OrElse p.Province.Contains(w) OrElse w.Contains(p.Name)) AndAlso
                                      (city.Length = 0 OrElse city = "全国" OrElse p.City.Contains(city) OrElse city.Contains(p.City.TrimEnd("市"c)) OrElse p.Citycode = city OrElse p.Adcode = city)).ToList()
     End Function
 

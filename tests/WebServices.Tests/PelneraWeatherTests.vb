@@ -17,3 +17,4 @@ Public Class PelneraWeatherTests
         End Using
     End Sub
 End Class
+
