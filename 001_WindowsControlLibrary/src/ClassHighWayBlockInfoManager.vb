@@ -143,8 +143,8 @@ Public Class ClassHighWayBlockInfoManager
             ' With zero entries no detail request starts, so no detail event is raised and nothing
             ' is saved.
             If Me.hwList.Count > 0 Then
-                BatchGetHighWayDetailInfo(Me.hwList(Me.totalHighwayInfoCOunt).block_id)
                 Me.totalHighwayInfoCOunt += 1
+                BatchGetHighWayDetailInfo(Me.hwList(Me.totalHighwayInfoCOunt - 1).block_id)
             End If
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassHighWayBlockInfoManager_recHighWayTotalInfo")
@@ -181,8 +181,8 @@ Public Class ClassHighWayBlockInfoManager
                                 ' The next request starts only here, so detail requests never
                                 ' overlap.
                                 If totalHighwayInfoCOunt < hwList.Count Then
-                                    BatchGetHighWayDetailInfo(hwList(totalHighwayInfoCOunt).block_id)
                                     totalHighwayInfoCOunt += 1
+                                    BatchGetHighWayDetailInfo(hwList(totalHighwayInfoCOunt - 1).block_id)
                                 Else
                                     ' Turns the appended arrays into one array; for example,
                                     ' [{a}][{b}] becomes [{a},{b}].

@@ -63,7 +63,7 @@ Public Class NetLibraryWebServicesTests
         Assert.Empty(SmsTo("12345"))
     End Sub
 
-    <Fact(Skip:="ClassMVCCall is built as New ClassMVCCall(Of T)(contentType, """", Nothing, """") by ChinaMobile and GarroRel, but its New takes (isWriteLog As Boolean, contentType, ...): InvalidCastException, no sign-in request is sent")>
+    <Fact>
     Public Sub ChinaMobileTalk_LoadsTheMembersOnlyAfterSignIn()
         Dim refused As New ClassChinaMobileAndTalkManager("127.0.0.1", "platform", "pwd", "dispatcher", "dpwd", Now, False)
         Assert.Equal("", refused.GetVehicleNoByUid("u1001"))
@@ -85,7 +85,7 @@ Public Class NetLibraryWebServicesTests
         Assert.Null(m.GetConsignProgress("T20261201", ok, err))
     End Sub
 
-    <Fact(Skip:="ClassMVCCall is built as New ClassMVCCall(Of T)(contentType, """", Nothing, """") by ChinaMobile and GarroRel, but its New takes (isWriteLog As Boolean, contentType, ...): InvalidCastException, no sign-in request is sent")>
+    <Fact>
     Public Sub YktBalance_WeighingsAndConsignProgress()
         StandInServer.SignInAccepted = True
         Try
@@ -105,7 +105,7 @@ Public Class NetLibraryWebServicesTests
         End Try
     End Sub
 
-    <Fact(Skip:="ClassMVCCall is built as New ClassMVCCall(Of T)(contentType, """", Nothing, """") by ChinaMobile and GarroRel, but its New takes (isWriteLog As Boolean, contentType, ...): InvalidCastException, no sign-in request is sent")>
+    <Fact>
     Public Sub YktBalance_VehicleStatesAreReadOnceAndWrittenBack()
         StandInServer.SignInAccepted = True
         Try

@@ -88,7 +88,7 @@ Partial Public Class WindowsControlLibraryWebServicesTests
         Assert.Equal("车辆离线提醒", SmsTo("13900000006").Last().Content)
     End Sub
 
-    <Fact(Skip:="Race in ClassHighWayBlockInfoManager: the next detail request starts before totalHighwayInfoCOunt is advanced, so a quick reply asks for the same block again (seen: G15, G4, G4); passes when run alone")>
+    <Fact>
     Public Sub HighWayBlocks_CollectsTheDetailOfEveryBlock()
         Dim m As New ClassHighWayBlockInfoManager("")
         Dim got As List(Of ClassHighWayBlockDetailInfo) = Nothing
@@ -103,7 +103,7 @@ Partial Public Class WindowsControlLibraryWebServicesTests
         Assert.Equal("施工", got(0).block_reason)
     End Sub
 
-    <Fact(Skip:="ZJXL.ClassDataExchangeService POSTs without a body and sets no ContentLength; Mono then sends no Content-Length and the server answers 411 (ContentLength = 0 there makes this pass)")>
+    <Fact>
     Public Sub ZJXL_PositionsOnlyWithASignedInToken()
         Dim server = Base.Substring("http://".Length)
         Dim refused As New WindowsControlLibrary.ZJXL.ClassZJXLManager(server, "user", "pwd", "client")

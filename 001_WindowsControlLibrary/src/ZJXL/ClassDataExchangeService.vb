@@ -48,6 +48,7 @@ Public Class ClassDataExchangeService
         HttpWRQ.Accept = "*/*"
         HttpWRQ.Timeout = CONNECT_TIMEOUT
         HttpWRQ.ReadWriteTimeout = READ_TIMEOUT
+        HttpWRQ.ContentLength = 0
 
         HttpWRQ.BeginGetResponse(AddressOf PostDataExchangeResultAsync, New Object() {HttpWRQ, basUrl})
         sp.WaitOne(CONNECT_TIMEOUT)

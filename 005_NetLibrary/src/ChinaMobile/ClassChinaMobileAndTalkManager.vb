@@ -63,7 +63,7 @@ Namespace ChinaMobile
         Public Sub GetServiceCode()
             Dim success As Boolean
             Try
-                Dim mvcRequest_auth As New ClassMVCCall(Of ClassChinaMobileAndTalkAuthResult)(contentType, "", Nothing, "")
+                Dim mvcRequest_auth As New ClassMVCCall(Of ClassChinaMobileAndTalkAuthResult)(False, contentType, Nothing, "")
 
                 Dim auth As New ClassChinaMobileAndTalkAuthBody() With {
                     .HostIp = Me.localHostIp,
@@ -102,7 +102,7 @@ Namespace ChinaMobile
         Public Sub GetSession(DispatcherId As String, DispatcherPwd As String)
             Dim success As Boolean
             Try
-                Dim mvcRequest_Senssion As New ClassMVCCall(Of ClassChinaMobileAndTalkSenssionResult)(contentType, "", Nothing, "")
+                Dim mvcRequest_Senssion As New ClassMVCCall(Of ClassChinaMobileAndTalkSenssionResult)(False, contentType, Nothing, "")
 
                 Dim Senssion As New ClassChinaMobileAndTalkSenssionBody() With {
                     .ServiceCode = Me.serviceCode,
@@ -151,7 +151,7 @@ Namespace ChinaMobile
                                      ByRef errStr As String, ByRef isSuccess As Boolean) As EnumChinaMobileAndTalkResult
             Try
                 If Not (isGetSessionOK) Then Return EnumChinaMobileAndTalkResult.密码已经输错3次请等待10分钟后再登录
-                Dim mvcRequest As New ClassMVCCall(Of ClassChinaMobileAndTalkResetPwdResult)(contentType, "", Nothing, "")
+                Dim mvcRequest As New ClassMVCCall(Of ClassChinaMobileAndTalkResetPwdResult)(False, contentType, Nothing, "")
 
                 Dim req_Body As New ClassChinaMobileAndTalkResetPwdBody() With {
                     .SessionId = Me.sessionId,
@@ -190,7 +190,7 @@ Namespace ChinaMobile
         Public Function GetUsersList(ByRef errStr As String, ByRef isSuccess As Boolean) As ClassChinaMobileAndTalkUserResult
             Try
                 If Not (isGetSessionOK) Then Return New ClassChinaMobileAndTalkUserResult
-                Dim mvcRequest As New ClassMVCCall(Of ClassChinaMobileAndTalkUserResult)(contentType, "", Nothing, "")
+                Dim mvcRequest As New ClassMVCCall(Of ClassChinaMobileAndTalkUserResult)(False, contentType, Nothing, "")
 
                 Dim req_Body As New ClassChinaMobileAndTalkSessionIdBody() With {
                     .SessionId = Me.sessionId
@@ -291,7 +291,7 @@ Namespace ChinaMobile
                 Next
 
 
-                Dim mvcRequest As New ClassMVCCall(Of ClassChinaMobileAndTalkPositionResult)(contentType, "", Nothing, "")
+                Dim mvcRequest As New ClassMVCCall(Of ClassChinaMobileAndTalkPositionResult)(False, contentType, Nothing, "")
 
                 Dim req_Body As New ClassChinaMobileAndTalkPositionReqBody() With {
                     .SessionId = Me.sessionId,

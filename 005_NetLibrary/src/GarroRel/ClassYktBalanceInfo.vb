@@ -158,7 +158,7 @@ Namespace GarroRel
         Public Sub GetAccessToken()
             Try
                 ClassMyLog.WriteEntry("获取YKT的ACCESStOKEN")
-                Dim menageCall As New ClassMVCCall(Of ClassYktBalanceResultBase(Of ClassYktBalanceBodyAuth))(contentType, "", Nothing, "")
+                Dim menageCall As New ClassMVCCall(Of ClassYktBalanceResultBase(Of ClassYktBalanceBodyAuth))(False, contentType, Nothing, "")
                 ' These values replace the placeholder defaults of ClassYktBalanceAuthContent.
                 Dim str = ClassJSONHelper.JsSerializeShared(New ClassYktBalanceAuthContent With {.appId = _appId, .appSecret = _appSecret})
                 Dim ret As Boolean
