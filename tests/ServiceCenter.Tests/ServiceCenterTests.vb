@@ -7,7 +7,17 @@ Imports WindowsControlLibrary
 Public Class ServiceCenterTests
     Implements IDisposable
     Private ReadOnly center As New StandInCenter()
-    Private ReadOnly link As New CenterLink(center.Port)
+    Private ReadOnly link As CenterLink
+
+    Public Sub New()
+        ' A failed connection leaves no stand-in running: xunit calls no Dispose after a failed constructor.
+        Try
+            link = New CenterLink(center.Port)
+        Catch
+            center.Dispose()
+            Throw
+        End Try
+    End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         link.Dispose()
