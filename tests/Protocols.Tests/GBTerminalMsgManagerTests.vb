@@ -263,6 +263,23 @@ Public Class GBTerminalMsgManagerTests
     End Sub
 
     <Fact>
+    Public Sub PhotoUpload_SplitInTwo_ReachesRecTerminalPhotoPacketWhole()
+        Dim m = NewManager()
+        Dim photos As New List(Of Tuple(Of Byte(), Integer, ClassGBMultiMediaData))
+        AddHandler m.recTerminalPhotoPacket, Sub(o, mmb, mc, gps, mmd) photos.Add(Tuple.Create(mmb.MultiMediaData, gps.Lat, mmd))
+        ' 0x0801: media id, type 0 (image), format 0 (JPEG), event, channel, the 28-byte position, then the data
+        Dim jpeg = Enumerable.Range(0, 1500).Select(Function(k) CByte(k Mod 251)).ToArray
+        Dim body = Cat(DW(77), {0, 0, 1, 2}, PositionBody(0, 3, 31234567, 121500000), jpeg)
+        m.BatchRecData(Frame(&H801, Sim, 60, body.Take(1000).ToArray, total:=2, index:=1), Nothing, Nothing, Nothing, False)
+        m.BatchRecData(Frame(&H801, Sim, 61, body.Skip(1000).ToArray, total:=2, index:=2), Nothing, Nothing, Nothing, False)
+
+        Assert.Equal(1, photos.Count)
+        Assert.Equal(jpeg, photos(0).Item1)
+        Assert.Equal(31234567, photos(0).Item2)
+        Assert.Equal(77UI, photos(0).Item3.ID)
+    End Sub
+
+    <Fact>
     Public Sub DownlinkCommands_AreBuiltAsTheLayoutSays()
         Using link As New LoopbackLink
             Dim m = NewManager()
