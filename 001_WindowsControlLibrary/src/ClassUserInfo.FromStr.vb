@@ -32,4 +32,9 @@ Partial Public Class ClassUserInfo
         End Try
         Return False
     End Function
+
+    ''' <summary>按 FromStr 读的顺序写成逗号分隔的文本（修改密码时整条发给中心）。</summary>
+    Public Overrides Function ToString() As String
+        Return String.Join(",", CenterSN, UserName, UserPwd, BelongsTo, ContactUser, Phone, Address, EnableState, CreateDate, UpdateDate, EndDate, LocalLevel, RightExt, WeiXin, OrgCode)
+    End Function
 End Class

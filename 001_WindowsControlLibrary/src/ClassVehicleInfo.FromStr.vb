@@ -54,6 +54,8 @@ Partial Public Class ClassVehicleInfo
             halfCostOil = CDec(myStr(i + 19))
             fullCostOil = CDec(myStr(i + 20))
             VehicleEnableState = CBool(myStr(i + 21))
+            ' 车辆列表里其后有分组序号（分组树按分组名和分组序号找车辆）
+            If myStr.Length > i + 22 Then GroupID = CInt(myStr(i + 22))
             Return True
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Warning, "ClassVehicleInfo.FromStr")
