@@ -357,4 +357,293 @@ Partial Public Class FrmVehicleCtrl
             ShowTab("ClassMyTabPageModifyIP")
         End If
     End Sub
+
+    Private Sub RadioButtonACCAlert_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonACCAlert.CheckedChanged
+        If RadioButtonACCAlert.Checked Then
+            ShowTab("ClassMyTabPageACCAlert")
+        End If
+    End Sub
+
+    Private Sub RadioButtonAutoTake_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonAutoTake.CheckedChanged
+        If RadioButtonAutoTake.Checked Then
+            ShowTab("ClassMyTabPageAutoTake")
+        End If
+    End Sub
+
+    Private Sub RadioButtonCancelAlert_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonCancelAlert.CheckedChanged
+        If RadioButtonCancelAlert.Checked Then
+            ShowTab("ClassMyTabPageCancelAlert")
+        End If
+    End Sub
+
+    Private Sub RadioButtonChannelAlert_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonChannelAlert.CheckedChanged
+        If RadioButtonChannelAlert.Checked Then
+            ShowTab("ClassMyTabPageChannelAlert")
+        End If
+    End Sub
+
+    Private Sub RadioButtonComControl_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonComControl.CheckedChanged
+        If RadioButtonComControl.Checked Then
+            ShowTab("ClassMyTabPageComControl")
+        End If
+    End Sub
+
+    Private Sub RadioButtonContrast_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonContrast.CheckedChanged
+        If RadioButtonContrast.Checked Then
+            ShowTab("ClassMyTabPageContrast")
+        End If
+    End Sub
+
+    Private Sub RadioButtonCorrectTime_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonCorrectTime.CheckedChanged
+        If RadioButtonCorrectTime.Checked Then
+            ShowTab("TabPageCorrectTime")
+        End If
+    End Sub
+
+    Private Sub RadioButtonDistance_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonDistance.CheckedChanged
+        If RadioButtonDistance.Checked Then
+            ShowTab("ClassMyTabPageDistance")
+        End If
+    End Sub
+
+    Private Sub RadioButtonDriveLongTime_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonDriveLongTime.CheckedChanged
+        If RadioButtonDriveLongTime.Checked Then
+            ShowTab("ClassMyTabPageDriveLongTime")
+        End If
+    End Sub
+
+    Private Sub RadioButtonGuaiDian_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonGuaiDian.CheckedChanged
+        If RadioButtonGuaiDian.Checked Then
+            ShowTab("TabPageGuaiDian")
+        End If
+    End Sub
+
+    Private Sub RadioButtonLedAlert_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonLedAlert.CheckedChanged
+        If RadioButtonLedAlert.Checked Then
+            ShowTab("TabPageLedAlert")
+        End If
+    End Sub
+
+    Private Sub RadioButtonLight_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonLight.CheckedChanged
+        If RadioButtonLight.Checked Then
+            ShowTab("ClassMyTabPageLight")
+        End If
+    End Sub
+
+    Private Sub RadioButtonListen_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonListen.CheckedChanged
+        If RadioButtonListen.Checked Then
+            ShowTab("ClassMyTabPageListen")
+        End If
+    End Sub
+
+    Private Sub RadioButtonLongTimeWorkMode_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonLongTimeWorkMode.CheckedChanged
+        If RadioButtonLongTimeWorkMode.Checked Then
+            ShowTab("TabPageLongTimeWorkMode")
+        End If
+    End Sub
+
+    Private Sub RadioButtonLowSpeedAlert_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonLowSpeedAlert.CheckedChanged
+        If RadioButtonLowSpeedAlert.Checked Then
+            ShowTab("ClassMyTabPageLowSpeedAlert")
+        End If
+    End Sub
+
+    Private Sub RadioButtonMsg_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonMsg.CheckedChanged
+        If RadioButtonMsg.Checked Then
+            ShowTab("ClassMyTabPageMsg")
+        End If
+    End Sub
+
+    Private Sub RadioButtonOilAlert_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonOilAlert.CheckedChanged
+        If RadioButtonOilAlert.Checked Then
+            ShowTab("ClassMyTabPageOilAlert")
+        End If
+    End Sub
+
+    Private Sub RadioButtonPhoneSet_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonPhoneSet.CheckedChanged
+        If RadioButtonPhoneSet.Checked Then
+            ShowTab("ClassMyTabPagePhoneSet")
+        End If
+    End Sub
+
+    Private Sub RadioButtonPhotoColor_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonPhotoColor.CheckedChanged
+        If RadioButtonPhotoColor.Checked Then
+            ShowTab("ClassMyTabPagePhotoColor")
+        End If
+    End Sub
+
+    Private Sub RadioButtonPhotoTest_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonPhotoTest.CheckedChanged
+        If RadioButtonPhotoTest.Checked Then
+            ShowTab("ClassMyTabPagePhotoTest")
+        End If
+    End Sub
+
+    Private Sub RadioButtonPosition_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonPosition.CheckedChanged
+        If RadioButtonPosition.Checked Then
+            ShowTab("ClassMyTabPagePosition")
+        End If
+    End Sub
+
+    Private Sub RadioButtonReadPhoto_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonReadPhoto.CheckedChanged
+        If RadioButtonReadPhoto.Checked Then
+            ShowTab("ClassMyTabPageReadPhoto")
+        End If
+    End Sub
+
+    Private Sub RadioButtonReset_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonReset.CheckedChanged
+        If RadioButtonReset.Checked Then
+            ShowTab("ClassMyTabPageReset")
+        End If
+    End Sub
+
+    Private Sub RadioButtonSaturation_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonSaturation.CheckedChanged
+        If RadioButtonSaturation.Checked Then
+            ShowTab("ClassMyTabPageSaturation")
+        End If
+    End Sub
+
+    Private Sub RadioButtonSendSms_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonSendSms.CheckedChanged
+        If RadioButtonSendSms.Checked Then
+            ShowTab("TabPageSendSms")
+        End If
+    End Sub
+
+    Private Sub RadioButtonSetDistance_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonSetDistance.CheckedChanged
+        If RadioButtonSetDistance.Checked Then
+            ShowTab("ClassMyTabPageSetDistance")
+        End If
+    End Sub
+
+    Private Sub RadioButtonSleep_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonSleep.CheckedChanged
+        If RadioButtonSleep.Checked Then
+            ShowTab("ClassMyTabPageSleep")
+        End If
+    End Sub
+
+    Private Sub RadioButtonStopAlert_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonStopAlert.CheckedChanged
+        If RadioButtonStopAlert.Checked Then
+            ShowTab("ClassMyTabPageStopAlert")
+        End If
+    End Sub
+
+    Private Sub RadioButtonTTS_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonTTS.CheckedChanged
+        If RadioButtonTTS.Checked Then
+            ShowTab("ClassMyTabPageTTS")
+        End If
+    End Sub
+
+    Private Sub RadioButtonTakePhoto_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonTakePhoto.CheckedChanged
+        If RadioButtonTakePhoto.Checked Then
+            ShowTab("ClassMyTabPageTakePhoto")
+        End If
+    End Sub
+
+    Private Sub RadioButtonTaxiMsg_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonTaxiMsg.CheckedChanged
+        If RadioButtonTaxiMsg.Checked Then
+            ShowTab("ClassMyTabPageTaxiMsg")
+        End If
+    End Sub
+
+    Private Sub RadioButtonTransMode_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonTransMode.CheckedChanged
+        If RadioButtonTransMode.Checked Then
+            ShowTab("ClassMyTabPageTransMode")
+        End If
+    End Sub
+
+    Private Sub RadioButtonUpdate_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonUpdate.CheckedChanged
+        If RadioButtonUpdate.Checked Then
+            ShowTab("ClassMyTabPageUpdate")
+        End If
+    End Sub
+
+    Private Sub RadioButtonWeiYiAlert_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonWeiYiAlert.CheckedChanged
+        If RadioButtonWeiYiAlert.Checked Then
+            ShowTab("ClassMyTabPageWeiYiAlert")
+        End If
+    End Sub
+
+    Private Sub RadioButtonWorkSheetSet_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonWorkSheetSet.CheckedChanged
+        If RadioButtonWorkSheetSet.Checked Then
+            ShowTab("TabPageWorkSheetSet")
+        End If
+    End Sub
+
+    Private Sub RadioButtonPosition_Click(sender As System.Object, e As System.EventArgs) Handles RadioButtonPosition.Click
+        ShowTab("ClassMyTabPagePosition")
+    End Sub
+
+    Private Sub RadioButtonCompressMode_Click(sender As System.Object, e As System.EventArgs) Handles RadioButtonCompressMode.Click
+        ShowTab("ClassMyTabPageCompressMode")
+    End Sub
+
+    ''' <summary>A page chosen by its tab selects the command's radio button of the same name, as the radio buttons choose the page.</summary>
+    Private Sub TabControlCmdPara_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles TabControlCmdPara.SelectedIndexChanged
+        If TabControlCmdPara.SelectedTab Is Nothing Then Exit Sub
+        Dim rbName As String = "RadioButton" & TabControlCmdPara.SelectedTab.Name.Replace("ClassMyTabPage", "").Replace("TabPage", "")
+        Dim found() As Control = Me.Controls.Find(rbName, True)
+        If found.Length > 0 AndAlso TypeOf found(0) Is RadioButton Then
+            CType(found(0), RadioButton).Checked = True
+        End If
+    End Sub
+
+    Private Sub RadioButtonAutoTakeStart_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonAutoTakeStart.CheckedChanged
+        ' The interval and the period are asked only when auto photo starts.
+        GroupBoxAutoTakeSel.Visible = RadioButtonAutoTakeStart.Checked
+    End Sub
+
+    Private Sub RadioButtonTalk_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonTalk.CheckedChanged
+        SetListenNoEnabled()
+    End Sub
+
+    Private Sub RadioButtonSetNo_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonSetNo.CheckedChanged
+        SetListenNoEnabled()
+    End Sub
+
+    Private Sub RadioButtonBackUpCenter_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonBackUpCenter.CheckedChanged
+        SetListenNoEnabled()
+    End Sub
+
+    ''' <summary>The number goes with listening, talking, setting the number and the backup center; a query of the number sends none.</summary>
+    Private Sub SetListenNoEnabled()
+        MaskedTextBoxListenNo.Enabled = Not RadioButtonQueryNo.Checked
+    End Sub
+
+    Private Sub RadioButtonDisSet_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonDisSet.CheckedChanged
+        TextBoxDisSet.Enabled = RadioButtonDisSet.Checked
+    End Sub
+
+    Private Sub CheckBoxBatch_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles CheckBoxBatch.CheckedChanged
+        TextBoxBatch.Enabled = CheckBoxBatch.Checked
+    End Sub
+
+    Private Sub CheckBoxGprs_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles CheckBoxGprs.CheckedChanged
+        ' Ticking a query item makes the parameter query the command to send.
+        If CheckBoxGprs.Checked Then RadioButtonParaQuery.Checked = True
+    End Sub
+
+    Private Sub ComboBoxLowAlertNum_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles ComboBoxLowAlertNum.SelectedIndexChanged
+        ' The high threshold stays at or above the low one; "取消" (index 0) cancels both.
+        If ComboBoxLowAlertNum.SelectedIndex = 0 Then
+            ComboBoxHighAlertNum.SelectedIndex = 0
+        ElseIf ComboBoxHighAlertNum.SelectedIndex < ComboBoxLowAlertNum.SelectedIndex AndAlso ComboBoxLowAlertNum.SelectedIndex < ComboBoxHighAlertNum.Items.Count Then
+            ComboBoxHighAlertNum.SelectedIndex = ComboBoxLowAlertNum.SelectedIndex
+        End If
+    End Sub
+
+    Private Sub TextBoxSearchVno_TextChanged(sender As System.Object, e As System.EventArgs) Handles TextBoxSearchVno.TextChanged
+        If Trim(TextBoxSearchVno.Text).Length > 0 Then
+            TreeViewVehicleCtrlSel(Trim(TextBoxSearchVno.Text))
+        End If
+    End Sub
+
+    Private Sub TreeViewVehicleControl_AfterCheck(sender As System.Object, e As System.Windows.Forms.TreeViewEventArgs) Handles TreeViewVehicleControl.AfterCheck
+        ' A user's check spreads to the children; the children set here raise AfterCheck with Unknown.
+        If e.Action = TreeViewAction.Unknown Then Exit Sub
+        WindowsControlLibrary.ModuleGroupTree.TreeViewAfterCheck(e.Node)
+        ' A checked vehicle shows the interval page of its kind (Mobile or GPS).
+        If e.Node.Checked AndAlso FrmMain.vehiclelist IsNot Nothing AndAlso FrmMain.vehiclelist.ContainsKey(e.Node.Name) Then
+            selectedVehicleType = CType(FrmMain.vehiclelist(e.Node.Name), WindowsControlLibrary.ClassVehicleInfo).VehicleType
+            ChangeDisplayByVehicleType()
+        End If
+    End Sub
 End Class
