@@ -370,20 +370,20 @@ Partial Public Class FrmGisClientNew
 
     End Sub
 
-    Private Sub ToolStripButtonZoomIn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonZoomIn.Click
+    Private Sub ToolStripButtonZoomIn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonZoomIn.Click, ToolStripMenuItemZoomIn.Click
         ZoomInCursor(Me.GMapMain)
     End Sub
 
-    Private Sub ToolStripButtonZoomOut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonZoomOut.Click
+    Private Sub ToolStripButtonZoomOut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonZoomOut.Click, ToolStripMenuItemZoomOut.Click
         ZoomOutCursor(Me.GMapMain)
     End Sub
 
-    Private Sub ToolStripButtonPan_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonPan.Click
+    Private Sub ToolStripButtonPan_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonPan.Click, ToolStripMenuItemPan.Click
         Pan(Me.GMapMain)
     End Sub
 
 
-    Private Sub ToolStripButtonArrow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonArrow.Click
+    Private Sub ToolStripButtonArrow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonArrow.Click, ToolStripMenuItemArrow.Click
         Arrow()
     End Sub
     Public Sub Arrow()
@@ -558,4 +558,282 @@ Partial Public Class FrmGisClientNew
 
     End Sub
 
+#Region "地图切换"
+    Private Sub ArcGisToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ArcGisToolStripMenuItem.Click
+        Functions.ResetMap("ArcGis", GMapProviders.ArcGIS_World_Physical_Map, Me.GMapMain, isGoogleSateMap)
+    End Sub
+
+    Private Sub MapABCToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MapABCToolStripMenuItem.Click
+        Functions.ResetMap("MapABC", GMapProviders.MapABC, Me.GMapMain, isGoogleSateMap)
+    End Sub
+
+    Private Sub 百度ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 百度ToolStripMenuItem.Click
+        Functions.ResetMap("Baidu", GMapProviders.BaiduMap, Me.GMapMain, isGoogleSateMap)
+    End Sub
+
+    Private Sub ToolStripTextBoxGoogleMap_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripTextBoxGoogleMap.Click
+        Functions.ResetMap("GoogleMap", GMapProviders.GoogleMap, Me.GMapMain, isGoogleSateMap)
+    End Sub
+
+    Private Sub ToolStripTextBoxGoogleSat_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripTextBoxGoogleSat.Click
+        Functions.ResetMap("GoogleSat", GMapProviders.GoogleSatelliteMap, Me.GMapMain, isGoogleSateMap)
+    End Sub
+
+    Private Sub ToolStripTextBoxGoogleHybrid_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripTextBoxGoogleHybrid.Click
+        Functions.ResetMap("GoogleHybrid", GMapProviders.GoogleHybridMap, Me.GMapMain, isGoogleSateMap)
+    End Sub
+
+    Private Sub ToolStripTextBoxGoogleMapChina_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripTextBoxGoogleMapChina.Click
+        Functions.ResetMap("GoogleMapChina", GMapProviders.GoogleChinaMap, Me.GMapMain, isGoogleSateMap)
+    End Sub
+
+    Private Sub ToolStripMenuItemGoogleMapChinaHybrid_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemGoogleMapChinaHybrid.Click
+        Functions.ResetMap("GoogleMapChinaHybrid", GMapProviders.GoogleChinaHybridMap, Me.GMapMain, isGoogleSateMap)
+    End Sub
+
+    Private Sub Google地形图ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Google地形图ToolStripMenuItem.Click
+        Functions.ResetMap("GoogleTerrain", GMapProviders.GoogleTerrainMap, Me.GMapMain, isGoogleSateMap)
+    End Sub
+
+    Private Sub ToolStripMenuItemBingMap_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemBingMap.Click
+        Functions.ResetMap("BingMap", GMapProviders.BingMap, Me.GMapMain, isGoogleSateMap)
+    End Sub
+
+    Private Sub ToolStripMenuItemBingSat_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemBingSat.Click
+        Functions.ResetMap("BingSat", GMapProviders.BingSatelliteMap, Me.GMapMain, isGoogleSateMap)
+    End Sub
+
+    Private Sub ToolStripMenuItemBingHybrid_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemBingHybrid.Click
+        Functions.ResetMap("BingHybrid", GMapProviders.BingHybridMap, Me.GMapMain, isGoogleSateMap)
+    End Sub
+
+    Private Sub ToolStripMenuItemYahooMap_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemYahooMap.Click
+        Functions.ResetMap("YahooMap", GMapProviders.YahooMap, Me.GMapMain, isGoogleSateMap)
+    End Sub
+
+    Private Sub ToolStripMenuItemYahooSat_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemYahooSat.Click
+        Functions.ResetMap("YahooSat", GMapProviders.YahooSatelliteMap, Me.GMapMain, isGoogleSateMap)
+    End Sub
+
+    Private Sub ToolStripMenuItemYahooMapHybrid_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemYahooMapHybrid.Click
+        Functions.ResetMap("YahooHybrid", GMapProviders.YahooHybridMap, Me.GMapMain, isGoogleSateMap)
+    End Sub
+
+    Private Sub Yahoo中国ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Yahoo中国ToolStripMenuItem.Click
+        Functions.ResetMap("YahooChina", GMapProviders.YahooChinaMap, Me.GMapMain, isGoogleSateMap)
+    End Sub
+
+    Private Sub 平面ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 平面ToolStripMenuItem.Click
+        Functions.ResetMap("QQMap", GMapProviders.QQMap, Me.GMapMain, isGoogleSateMap)
+    End Sub
+
+    Private Sub 卫星ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 卫星ToolStripMenuItem.Click
+        Functions.ResetMap("QQSateMap", GMapProviders.QQSateMap, Me.GMapMain, isGoogleSateMap)
+    End Sub
+
+    Private Sub 地形图ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 地形图ToolStripMenuItem.Click
+        Functions.ResetMap("QQTerrainMap", GMapProviders.QQTerrainMap, Me.GMapMain, isGoogleSateMap)
+    End Sub
+
+    Private Sub 道路图ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 道路图ToolStripMenuItem.Click
+        Functions.ResetMap("TianDiTuMap", GMapProviders.TianDiTuMap, Me.GMapMain, isGoogleSateMap)
+    End Sub
+
+    Private Sub 卫星图ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 卫星图ToolStripMenuItem.Click
+        Functions.ResetMap("TianDiTuSateMap", GMapProviders.TianDiTuSateMap, Me.GMapMain, isGoogleSateMap)
+    End Sub
+
+    ''' <summary>The map chosen by its provider's name.</summary>
+    Private Sub ComboBoxItemMapSelect_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxItemMapSelect.SelectedIndexChanged
+        For Each p As GMapProvider In GMapProviders.List
+            If p.Name = ComboBoxItemMapSelect.Text Then
+                Functions.ResetMap(p.Name, p, Me.GMapMain, isGoogleSateMap)
+                Exit For
+            End If
+        Next
+    End Sub
+
+    Private Sub 清除地图缓存ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 清除地图缓存ToolStripMenuItem.Click
+        Try
+            Dim count As Integer = GMapMain.Manager.PrimaryCache.DeleteOlderThan(Now, Nothing)
+            GMapMain.ReloadMap()
+            SystemLogWrite("清除地图缓存:" & count)
+        Catch ex As Exception
+            SystemLogWrite("清除地图缓存:" & ex.Message)
+        End Try
+    End Sub
+#End Region
+
+#Region "地图工具"
+    Private Sub ToolStripButtonFullMap_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonFullMap.Click, ToolStripMenuItemEntireMap.Click
+        ShowEntireMap()
+    End Sub
+
+    ''' <summary>The map fills the screen: the main window loses its frame and is maximised, or gets them back.</summary>
+    Private Sub ToolStripButtonFullScreen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonFullScreen.Click
+        With FrmMain
+            If .FormBorderStyle = FormBorderStyle.None Then
+                .FormBorderStyle = FormBorderStyle.Sizable
+                .WindowState = FormWindowState.Normal
+            Else
+                .FormBorderStyle = FormBorderStyle.None
+                .WindowState = FormWindowState.Maximized
+            End If
+        End With
+    End Sub
+
+    ''' <summary>Keeps the current view as the view the maps open with (appCurrentLa/Lon/Zoom).</summary>
+    Private Sub ToolStripButtonSaveCurrView_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonSaveCurrView.Click
+        With My.Settings
+            .appCurrentLa = GMapMain.Position.Lat
+            .appCurrentLon = GMapMain.Position.Lng
+            .appCurrentZoom = GMapMain.Zoom
+            .Save()
+        End With
+        PopNotify("默认视图已保存")
+    End Sub
+
+    Private Sub ComboBoxViewList_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxViewList.SelectedIndexChanged
+        If viewList Is Nothing Then Exit Sub
+        For Each v As PublicClass.ViewList In viewList
+            If v.ViewName = Me.ComboBoxViewList.Text Then
+                MapCenter(v.X, v.Y, GMapMain, v.Zoom)
+                Exit For
+            End If
+        Next
+    End Sub
+
+    Private Sub ToolStripButtonSearchRect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonSearchRect.Click, ToolStripMenuItemSearchVehicle.Click
+        SearchRect(EnumCursorType.SearchRect)
+    End Sub
+
+    Private Sub ToolStripMenuItemPassHere_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemPassHere.Click
+        SearchRect(EnumCursorType.SearchPasshere)
+    End Sub
+
+    Private Sub ToolStripButtonAddZone_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonAddZone.Click
+        Try
+            CreateTempLyr(GMapMain, myTempPointLyr)
+            Dim d As New DialogSelectColorWidth
+            If d.ShowDialog() <> DialogResult.OK Then Exit Sub
+            myAddLineName = d.LineName
+            myAddLineWith = d.UWidth
+            myAddLineColor = d.UColor
+            ModuleCursor.SetCursor(Me.GMapMain, EnumCursorType.AddZone)
+        Catch ex As Exception
+            My.Application.Log.WriteException(ex, TraceEventType.Critical, "AddZone")
+        End Try
+    End Sub
+
+    ''' <summary>Hides every line of the map's own layer, or shows them again.</summary>
+    Private Sub ToolStripButtonHideLine_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonHideLine.Click
+        ToolStripButtonHideLine.Checked = Not ToolStripButtonHideLine.Checked
+        SetRoutesVisible(Not ToolStripButtonHideLine.Checked)
+    End Sub
+
+    Private Sub ToolStripButtonHideRegion_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonHideRegion.Click
+        ToolStripButtonHideRegion.Checked = Not ToolStripButtonHideRegion.Checked
+        SetPolygonsVisible(Not ToolStripButtonHideRegion.Checked)
+    End Sub
+
+    Private Sub ToolStripMenuItemDisplayAllRoute_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemDisplayAllRoute.Click
+        SetRoutesVisible(True)
+    End Sub
+
+    Private Sub ToolStripMenuItemHideAllRouts_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemHideAllRouts.Click
+        SetRoutesVisible(False)
+    End Sub
+
+    Private Sub ToolStripMenuItemDisplayAllRegion_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemDisplayAllRegion.Click
+        SetPolygonsVisible(True)
+    End Sub
+
+    Private Sub ToolStripMenuItemHideAllRegions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemHideAllRegions.Click
+        SetPolygonsVisible(False)
+    End Sub
+
+    Private Sub ToolStripMenuItemDisplayAllPoint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemDisplayAllPoint.Click
+        SetMarkersVisible(True)
+    End Sub
+
+    Private Sub ToolStripMenuItemHideAllPoints_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemHideAllPoints.Click
+        SetMarkersVisible(False)
+    End Sub
+
+    Private Sub SetRoutesVisible(ByVal visible As Boolean)
+        If myTempPointLyr Is Nothing Then Exit Sub
+        For Each r As GMapRoute In myTempPointLyr.Routes
+            r.IsVisible = visible
+        Next
+    End Sub
+
+    Private Sub SetPolygonsVisible(ByVal visible As Boolean)
+        If myTempPointLyr Is Nothing Then Exit Sub
+        For Each p As GMapPolygon In myTempPointLyr.Polygons
+            p.IsVisible = visible
+        Next
+    End Sub
+
+    Private Sub SetMarkersVisible(ByVal visible As Boolean)
+        If myTempPointLyr Is Nothing Then Exit Sub
+        For Each m As GMapMarker In myTempPointLyr.Markers
+            m.IsVisible = visible
+        Next
+    End Sub
+
+    Private Sub ToolStripMenuItemHidePoint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemHidePoint.Click
+        If TypeOf currentEnterObject Is GMapMarker Then CType(currentEnterObject, GMapMarker).IsVisible = False
+    End Sub
+
+    ''' <summary>Takes the point, line or zone under the mouse off the map.</summary>
+    Private Sub ToolStripMenuItemDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemDelete.Click
+        If myTempPointLyr Is Nothing OrElse currentEnterObject Is Nothing Then Exit Sub
+        If TypeOf currentEnterObject Is GMapMarker Then myTempPointLyr.Markers.Remove(CType(currentEnterObject, GMapMarker))
+        If TypeOf currentEnterObject Is GMapRoute Then myTempPointLyr.Routes.Remove(CType(currentEnterObject, GMapRoute))
+        If TypeOf currentEnterObject Is GMapPolygon Then myTempPointLyr.Polygons.Remove(CType(currentEnterObject, GMapPolygon))
+        currentEnterObject = Nothing
+    End Sub
+
+    Private Sub ToolStripMenuItemClrTmpLyr_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemClrTmpLyr.Click
+        If myTempPointLyr Is Nothing Then Exit Sub
+        myTempPointLyr.Markers.Clear()
+        myTempPointLyr.Routes.Clear()
+        myTempPointLyr.Polygons.Clear()
+    End Sub
+
+    ''' <summary>Marks the places of the listed alerts on the map, or takes the marks away.</summary>
+    Private Sub ToolStripButtonAlertPoint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonAlertPoint.Click
+        CreateTempLyr(GMapMain, myTempPointLyr)
+        Dim marks As List(Of GMapMarker) = myTempPointLyr.Markers.Where(Function(m) CStr(m.Tag) = "alertPoint").ToList()
+        For Each m As GMapMarker In marks
+            myTempPointLyr.Markers.Remove(m)
+        Next
+        If marks.Count > 0 Then Exit Sub
+        For Each r As DataGridViewRow In DataGridViewAlertMsg.Rows
+            Dim lng As Double, lat As Double
+            If Double.TryParse(CStr(r.Cells(3).Value), lng) AndAlso Double.TryParse(CStr(r.Cells(4).Value), lat) Then
+                Dim m As New GMarkerGoogle(New PointLatLng(lat, lng), GMarkerGoogleType.red_small)
+                m.ToolTipText = r.Cells(0).Value & " " & r.Cells(1).Value
+                m.Tag = "alertPoint"
+                myTempPointLyr.Markers.Add(m)
+            End If
+        Next
+    End Sub
+
+    ''' <summary>Searches the place typed in the search box, as Enter in it does.</summary>
+    Private Sub ButtonItemSearchPoint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonItemSearchPoint.Click
+        ToolStripTextBoxSearch_KeyDown(ToolStripTextBoxSearch, New KeyEventArgs(Keys.Enter))
+    End Sub
+
+    ''' <summary>Centres the map on the position typed in (定位) and marks it with its address.</summary>
+    Private Sub ButtonManualSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonManualSearch.Click
+        Dim lng As Double, lat As Double
+        If Not Double.TryParse(Trim(TextBoxLng.Text), lng) OrElse Not Double.TryParse(Trim(TextBoxLat.Text), lat) OrElse Math.Abs(lng) > 180 OrElse Math.Abs(lat) > 90 Then
+            MsgBox("经纬度错误", MsgBoxStyle.Critical, GetDisplayTitle())
+            Exit Sub
+        End If
+        LabelRetAddr.Text = GetAreaNameForReport(lng, lat, Nothing)
+        CreateSearchAddr(New Object() {LabelRetAddr.Text, New PointLatLng(lat, lng)})
+    End Sub
+#End Region
 End Class

@@ -177,6 +177,16 @@ Namespace GMap.NET
         Public Property UseRouteCache As Boolean
         Public Property UseDirectionsCache As Boolean
         Public Property UseUrlCache As Boolean
+        ''' <summary>The tile cache on disk; the stand-in loads no tiles, so it holds none.</summary>
+        Public ReadOnly Property PrimaryCache As New PureImageCache
+    End Class
+
+    ''' <summary>The stand-in's tile cache: empty, as the stand-in loads no tiles.</summary>
+    Public Class PureImageCache
+        ''' <summary>Deletes the tiles cached before the date (of one map type, or all with Nothing); returns how many.</summary>
+        Public Function DeleteOlderThan(ByVal [date] As DateTime, ByVal type As Integer?) As Integer
+            Return 0
+        End Function
     End Class
 
 End Namespace

@@ -205,7 +205,7 @@ Namespace GMap.NET.MapProviders
     End Class
 
     ''' <summary>The providers by name, and the list of all of them.</summary>
-    Public NotInheritable Class GMapProviders
+    Partial Public NotInheritable Class GMapProviders
         Private Sub New()
         End Sub
         Public Shared ReadOnly EmptyProvider As EmptyProvider = MapProviders.EmptyProvider.Instance
