@@ -82,7 +82,9 @@ Public Module ModulePublic
         End Try
     End Sub
     Public Function GetCurrentRunningDir() As String
-        Return AppDomain.CurrentDomain.BaseDirectory
+        ' Callers append a file name, so the directory always ends with a separator (a host such
+        ' as a test runner may give the base directory without one).
+        Return AppDomain.CurrentDomain.BaseDirectory.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
     End Function
     ''' <summary>
     ''' Copies by writing obj with DataContractSerializer and reading it back, so T must be

@@ -169,7 +169,7 @@ Partial Class FrmGisClientNew
         Me.ColumnMemo.Width = 66
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.AutoSize = True
+        Me.AutoSize = False
         Me.BackColor = System.Drawing.SystemColors.Control
         Me.ClientSize = New System.Drawing.Size(1125, 573)
         Me.Controls.Add(Me.PanelEx1)

@@ -878,7 +878,7 @@ Partial Class FrmTrack
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.AutoSize = True
+        Me.AutoSize = False
         Me.ClientSize = New System.Drawing.Size(1053, 741)
         Me.Controls.Add(Me.ToolStrip1)
         Me.Controls.Add(Me.TableLayoutPanelMain)

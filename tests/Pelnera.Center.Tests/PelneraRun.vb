@@ -1,0 +1,97 @@
+Imports System.Reflection
+Imports Xunit.Abstractions
+Imports Xunit.Sdk
+
+''' <summary>
+''' Pelnera as a user starts it: pelnera.ini beside the program points at the service center
+''' stand-in (stubs/ServiceCenter, started on a free port of this machine on a copy of its data),
+''' then FrmMain runs its message loop on its own thread. The tests act on the forms through that
+''' thread, as a user's clicks and keys would.
+''' </summary>
+Public Class PelneraRun
+    Implements IDisposable
+    Public ReadOnly Center As StandInCenter
+    Public Main As Pelnera.FrmMain
+    Private ReadOnly ui As Thread
+
+    Public Sub New()
+        Center = New StandInCenter()
+        File.WriteAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "pelnera.ini"),
+                          String.Format("[pelnera]{0}serverIP=127.0.0.1{0}serverPort={1}{0}", vbLf, Center.Port))
+        Pelnera.My.Settings.appUserName = ""
+        Pelnera.My.Settings.appRemLogin = False
+        Dim ready As New ManualResetEventSlim()
+        ui = New Thread(
+            Sub()
+                Main = Pelnera.My.Forms.FrmMain
+                AddHandler Main.Load, Sub() ready.Set()
+                Application.Run(Main)
+            End Sub) With {.IsBackground = True}
+        ui.SetApartmentState(ApartmentState.STA)
+        ui.Start()
+        If Not ready.Wait(60000) Then Throw New TimeoutException("Pelnera did not start")
+    End Sub
+
+    ''' <summary>Runs the function on the program's UI thread and gives back its result.</summary>
+    Public Function OnUi(Of T)(f As Func(Of T)) As T
+        Return CType(Main.Invoke(f), T)
+    End Function
+
+    Public Sub OnUi(a As Action)
+        Main.Invoke(a)
+    End Sub
+
+    ''' <summary>Waits until the condition, checked on the UI thread, holds.</summary>
+    Public Function WaitUntil(condition As Func(Of Boolean), Optional seconds As Integer = 30) As Boolean
+        Dim deadline As Date = Now.AddSeconds(seconds)
+        Do
+            If OnUi(condition) Then Return True
+            Thread.Sleep(200)
+        Loop While Now < deadline
+        Return False
+    End Function
+
+    Public Function OpenForm(Of T As Form)() As T
+        Return OnUi(Function() Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible))
+    End Function
+
+    ''' <summary>Types name and password into the login dialog once it shows, and presses its OK button.</summary>
+    Public Sub LogIn(user As String, password As String)
+        Assert.True(WaitUntil(Function() OpenForm0(Of Pelnera.UserLogonDialog)() IsNot Nothing, 60),
+                    "no login dialog: " & OnUi(Function() String.Join("|", Application.OpenForms.Cast(Of Form).Select(Function(f) f.Name & "/" & f.Visible))))
+        OnUi(Sub()
+                 Dim dialog = OpenForm0(Of Pelnera.UserLogonDialog)()
+                 dialog.TextBoxUserName.Text = user
+                 dialog.TextBoxPassword.Text = password
+                 dialog.OK_Button.PerformClick()
+             End Sub)
+    End Sub
+
+    Private Shared Function OpenForm0(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
+    End Function
+
+    ''' <summary>Logs in as admin unless the program is logged in already.</summary>
+    Public Sub EnsureLoggedIn()
+        If OnUi(Function() Main.isHasLogin) Then Return
+        LogIn("admin", "admin123")
+        Assert.True(WaitUntil(Function() Main.loginOk, 60), "not logged in")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Try
+            OnUi(Sub() Main.Close())
+        Catch ex As Exception
+        End Try
+        ui.Join(10000)
+        Center.Dispose()
+    End Sub
+End Class
+
+''' <summary>Runs the tests of a class in the order of their names: they act on one running program.</summary>
+Public Class ByNameOrderer
+    Implements ITestCaseOrderer
+    Public Function OrderTestCases(Of TTestCase As ITestCase)(testCases As IEnumerable(Of TTestCase)) As IEnumerable(Of TTestCase) Implements ITestCaseOrderer.OrderTestCases
+        Return testCases.OrderBy(Function(t) t.TestMethod.Method.Name)
+    End Function
+End Class
