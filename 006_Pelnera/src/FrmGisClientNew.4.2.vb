@@ -484,4 +484,444 @@ Partial Public Class FrmGisClientNew
         End Try
     End Sub
 
+#Region "下载"
+    ''' <summary>Sets the vehicle chooser for a download of the period and shows it; its 下载 sends the command for each checked vehicle.</summary>
+    Private Sub ShowDownload(ByVal cmd As EnumCommCmd, ByVal dtp As Object, ByVal para3 As String)
+        With FrmPosition
+            .CmdType = cmd
+            .StartTime = dtp.StartTime
+            .EndTime = dtp.EndTime
+            .para3 = para3
+            .para4 = String.Empty
+            .AlertReportDownloadStr = String.Empty
+            .AlertSelected = String.Empty
+            If .Visible = False Then
+                .Show(FrmMain)
+            Else
+                .Show()
+            End If
+        End With
+    End Sub
+
+    Private Sub ButtonDownLoad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonDownLoad.Click
+        Me.DataGridViewOffline.Rows.Clear()
+        ShowDownload(EnumCommCmd.CmdOfflineDownload, UserControlDateTimePickerOffLine, If(CheckBoxOfflineBatched.Checked, "1", "0"))
+    End Sub
+
+    Private Sub ButtonAlertMsgDownload_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonAlertMsgDownload.Click
+        Me.DataGridViewAlertMsg.Rows.Clear()
+        ShowDownload(EnumCommCmd.CmdNormalAlertmsg, UserControlDateTimePickerAlertMsg, String.Empty)
+    End Sub
+
+    Private Sub ButtonMsgDownload_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonMsgDownload.Click
+        Me.DataGridViewMsgList.Rows.Clear()
+        ShowDownload(EnumCommCmd.CmdMsgs, UserControlDateTimePickerMsg, String.Empty)
+    End Sub
+
+    ''' <summary>The user's operation log of the period ("cmdoprlognew" rows come back into the command log).</summary>
+    Private Sub ButtonOprLogDownLoad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOprLogDownLoad.Click
+        Me.DataGridViewCmdLogList.Rows.Clear()
+        FrmMain.SendMsgToComm(EnumCommCmd.CmdOprlogNew, EnumSubCmdType.Empty, UserControlDateTimePickerCmdOpr.StartTime.ToString("yyyy-MM-dd HH:mm:ss") & "," & UserControlDateTimePickerCmdOpr.EndTime.ToString("yyyy-MM-dd HH:mm:ss"))
+    End Sub
+
+    ''' <summary>The vehicles offline in the period ("cmdoflc" rows come back into the offline list).</summary>
+    Private Sub ButtonOfflineReport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOfflineReport.Click
+        Me.DataGridViewOfflineReport.Rows.Clear()
+        FrmMain.SendMsgToComm(EnumCommCmd.CmdOfflineBatch, EnumSubCmdType.Empty, UserControlDateTimePickerOfflineReport.StartTime.ToString("yyyy-MM-dd HH:mm:ss") & "," & UserControlDateTimePickerOfflineReport.EndTime.ToString("yyyy-MM-dd HH:mm:ss"))
+    End Sub
+
+    Private Sub CheckBoxShowPhotoDetails_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxShowPhotoDetails.CheckedChanged
+        FrmMain.ShowPhotoDetails = CheckBoxShowPhotoDetails.Checked
+    End Sub
+
+    Private Sub CheckBoxShowPopupPhoto_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxShowPopupPhoto.CheckedChanged
+        My.Settings.appIsPopupPhoto = CheckBoxShowPopupPhoto.Checked
+    End Sub
+#End Region
+
+#Region "列表"
+    Private Sub NumberAddedRows(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsAddedEventArgs) Handles DataGridViewAlertMsg.RowsAdded, DataGridViewCmdLogList.RowsAdded, DataGridViewDisp.RowsAdded, DataGridViewDriverWorkLog.RowsAdded, DataGridViewFocusOne.RowsAdded, DataGridViewMsgList.RowsAdded, DataGridViewOffline.RowsAdded, DataGridViewOfflineReport.RowsAdded, DataGridViewSystemLog.RowsAdded
+        Dim dgv As DataGridView = CType(sender, DataGridView)
+        ' Rows inserted at the top move the ones below, so all rows from the first new one are numbered again.
+        For i As Integer = e.RowIndex To dgv.Rows.Count - 1
+            DisplayDatagridViewRowHeader(dgv, i)
+        Next
+    End Sub
+
+    Private Sub NumberSortedRows(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGridViewAlertMsg.Sorted, DataGridViewCmdLogList.Sorted, DataGridViewDisp.Sorted, DataGridViewDriverWorkLog.Sorted, DataGridViewMsgList.Sorted, DataGridViewOfflineReport.Sorted, DataGridViewSystemLog.Sorted
+        DisplayDatagridViewHeader(CType(sender, DataGridView))
+    End Sub
+
+    Private Sub DataGridViewDisp_RowsRemoved(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsRemovedEventArgs) Handles DataGridViewDisp.RowsRemoved
+        DisplayDatagridViewHeader(DataGridViewDisp)
+    End Sub
+
+    ''' <summary>A click on a vehicle's row centres the map on it.</summary>
+    Private Sub DataGridViewDisp_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridViewDisp.CellClick
+        If e.RowIndex < 0 Then Exit Sub
+        With DataGridViewDisp.Rows(e.RowIndex)
+            ToolStripMenuVehicleName = CStr(.Cells("colVehicleName").Value)
+            SetMapCenterByTid(CStr(.Cells("ColumnTerminalID").Value), False)
+        End With
+    End Sub
+
+    ''' <summary>A right click picks the vehicle its menu (ContextMenuStripPosition) commands.</summary>
+    Private Sub DataGridViewDisp_CellMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DataGridViewDisp.CellMouseDown
+        If e.Button <> MouseButtons.Right OrElse e.RowIndex < 0 Then Exit Sub
+        DataGridViewDisp.ClearSelection()
+        DataGridViewDisp.Rows(e.RowIndex).Selected = True
+        ToolStripMenuVehicleName = CStr(DataGridViewDisp.Rows(e.RowIndex).Cells("colVehicleName").Value)
+    End Sub
+
+    ''' <summary>While the wheel scrolls the list, its automatic re-sort waits a full interval.</summary>
+    Private Sub DataGridViewDisp_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DataGridViewDisp.MouseWheel
+        If TimerResort.Enabled Then
+            TimerResort.Stop()
+            TimerResort.Start()
+        End If
+    End Sub
+
+    Private Sub DataGridViewAlertMsg_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridViewAlertMsg.CellClick
+        If e.RowIndex < 0 Then Exit Sub
+        Dim lng As Double, lat As Double
+        With DataGridViewAlertMsg.Rows(e.RowIndex)
+            If Double.TryParse(CStr(.Cells("ColumnLongtitude").Value), lng) AndAlso Double.TryParse(CStr(.Cells("ColumnLatitude").Value), lat) AndAlso (lng <> 0 OrElse lat <> 0) Then
+                MapCenter(lng, lat, GMapMain, False)
+            End If
+        End With
+    End Sub
+
+    ''' <summary>The 处理 button of an alert opens the handling dialog for it.</summary>
+    Private Sub DataGridViewAlertMsg_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridViewAlertMsg.CellContentClick
+        If e.RowIndex < 0 OrElse DataGridViewAlertMsg.Columns(e.ColumnIndex).Name <> "ColumnAlertBatch" Then Exit Sub
+        With DataGridViewAlertMsg.Rows(e.RowIndex)
+            ShowBatchDialog(DialogBatchOffline.EnumShowType.alert, CStr(.Cells("ColumnVehicleNOAlert").Value), .Cells("ColumnAlertTime").Value, CStr(.Cells("ColumnAlertInfo").Value))
+        End With
+    End Sub
+
+    Private Sub DataGridViewOffline_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridViewOffline.CellContentClick
+        If e.RowIndex < 0 OrElse DataGridViewOffline.Columns(e.ColumnIndex).Name <> "ColumnOfflineBatch" Then Exit Sub
+        With DataGridViewOffline.Rows(e.RowIndex)
+            ShowBatchDialog(DialogBatchOffline.EnumShowType.offline, CStr(.Cells("ColumnOfflineVno").Value), .Cells("ColumnOfflineDate").Value, CStr(.Cells("ColumnOfflineContent").Value))
+        End With
+    End Sub
+
+    Private Sub ShowBatchDialog(ByVal showType As DialogBatchOffline.EnumShowType, ByVal vno As String, ByVal d As Object, ByVal tips As String)
+        Dim dlg As New DialogBatchOffline
+        dlg.ShowTYpe = showType
+        dlg.Vno = vno
+        If IsDate(d) Then dlg.OfflineDate = CDate(d)
+        dlg.OfflineTips = tips
+        dlg.ShowDialog(Me)
+    End Sub
+
+    ''' <summary>The 处理 button of a maintenance tip marks it handled now.</summary>
+    Private Sub DataGridViewBaoYang_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridViewBaoYang.CellContentClick
+        If e.RowIndex < 0 OrElse DataGridViewBaoYang.Columns(e.ColumnIndex).Name <> "ColumnBatchCmd" Then Exit Sub
+        With DataGridViewBaoYang.Rows(e.RowIndex)
+            .Cells("ColumnIsBatch").Value = True
+            .Cells("ColumnBatchTime").Value = Now
+            CmdLogWrite(String.Format("{0}保养提示已处理", .Cells("ColumnVno").Value))
+        End With
+    End Sub
+
+    ''' <summary>The list the common menu was opened on.</summary>
+    Private Function GetMenuGrid() As DataGridView
+        Dim dgv As DataGridView = TryCast(ContextMenuStripCommon.SourceControl, DataGridView)
+        If dgv Is Nothing Then dgv = DataGridViewDisp
+        Return dgv
+    End Function
+
+    Private Sub 保存为EXCELToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 保存为EXCELToolStripMenuItem.Click
+        Dim dgv As DataGridView = GetMenuGrid()
+        ExportDataGridViewToExcel(dgv, dgv.Name, GetDisplayTitle())
+    End Sub
+
+    Private Sub 保存为文本ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 保存为文本ToolStripMenuItem.Click, 保存信息ToolStripMenuItem.Click
+        Dim dgv As DataGridView = GetMenuGrid()
+        ShowReportTxt(ExportDataGridViewToTxtFile(dgv, dgv.Name), "保存信息")
+    End Sub
+
+    Private Sub 导出为EXCELToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 导出为EXCELToolStripMenuItem.Click
+        ExportDataGridViewToExcel(DataGridViewDisp, "监控信息", GetDisplayTitle())
+    End Sub
+
+    Private Sub 导出为文本ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 导出为文本ToolStripMenuItem.Click
+        ShowReportTxt(ExportDataGridViewToTxtFile(DataGridViewDisp, "监控信息"), "监控信息")
+    End Sub
+
+    Private Sub ShowDetailsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowDetailsToolStripMenuItem.Click
+        showDetails = Not showDetails
+        ShowDetailsToolStripMenuItem.Text = If(showDetails, "隐藏详细信息", "显示详细信息")
+    End Sub
+#End Region
+
+#Region "车辆选择"
+    ''' <summary>The vehicles of the chosen group fill the vehicle list.</summary>
+    Private Sub ComboBoxGroup_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxGroup.SelectedIndexChanged
+        Dim vl As New List(Of ClassVehicleInfo)
+        For Each v As ClassVehicleInfo In ConvertHashtableToList(vehiclelist)
+            If v.groupName = ComboBoxGroup.Text Then vl.Add(v)
+        Next
+        ComboxVehicleRefresh(vl, ComboBoxVehicleList, LabelVehicle.Tag)
+    End Sub
+
+    ''' <summary>A group chosen by the user leaves only its vehicles in the monitor list.</summary>
+    Private Sub ComboBoxGroup_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxGroup.SelectionChangeCommitted
+        Dim groupName As String = CStr(ComboBoxGroup.SelectedItem)
+        For Each r As DataGridViewRow In DataGridViewDisp.Rows
+            If Not r.IsNewRow Then r.Visible = String.IsNullOrEmpty(groupName) OrElse CStr(r.Cells("ColGroupName").Value) = groupName
+        Next
+    End Sub
+
+    ''' <summary>Enter in the vehicle box lists the vehicles the text finds (by the kind LabelVehicle shows); one found is shown at once.</summary>
+    Private Sub ComboBoxVehicleList_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ComboBoxVehicleList.KeyDown
+        If e.KeyCode <> Keys.Enter Then Exit Sub
+        Dim text As String = Trim(ComboBoxVehicleList.Text)
+        If text.Length = 0 Then Exit Sub
+        Dim found As List(Of ClassVehicleInfo) = GetComboxVehicleRefresh(ConvertHashtableToList(vehiclelist), text, LabelVehicle)
+        ComboBoxSearchVehicle.Items.Clear()
+        If found Is Nothing Then Exit Sub
+        For Each v As ClassVehicleInfo In found
+            ComboBoxSearchVehicle.Items.Add(v.VehicleNO)
+        Next
+        If found.Count = 1 Then ShowVehicle(found(0).VehicleNO)
+    End Sub
+
+    Private Sub ComboBoxVehicleList_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxVehicleList.SelectedIndexChanged
+        Dim found As List(Of ClassVehicleInfo) = GetComboxVehicleRefresh(ConvertHashtableToList(vehiclelist), ComboBoxVehicleList.Text, LabelVehicle)
+        If found IsNot Nothing AndAlso found.Count > 0 Then ToolStripMenuVehicleName = found(0).VehicleNO
+    End Sub
+
+    Private Sub ComboBoxVehicleList_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxVehicleList.SelectionChangeCommitted
+        Dim found As List(Of ClassVehicleInfo) = GetComboxVehicleRefresh(ConvertHashtableToList(vehiclelist), CStr(ComboBoxVehicleList.SelectedItem), LabelVehicle)
+        If found IsNot Nothing AndAlso found.Count > 0 Then ShowVehicle(found(0).VehicleNO)
+    End Sub
+
+    Private Sub ComboBoxSearchVehicle_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxSearchVehicle.SelectedIndexChanged
+        ToolStripMenuVehicleName = CStr(ComboBoxSearchVehicle.SelectedItem)
+    End Sub
+
+    Private Sub ComboBoxSearchVehicle_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxSearchVehicle.SelectionChangeCommitted
+        ShowVehicle(CStr(ComboBoxSearchVehicle.SelectedItem))
+    End Sub
+
+    ''' <summary>Selects a vehicle's row, centres the map on it and lets its marker flash.</summary>
+    Private Sub ShowVehicle(ByVal vno As String)
+        If String.IsNullOrEmpty(vno) Then Exit Sub
+        ToolStripMenuVehicleName = vno
+        For Each r As DataGridViewRow In DataGridViewDisp.Rows
+            If CStr(r.Cells("colVehicleName").Value) = vno Then
+                DataGridViewDisp.ClearSelection()
+                r.Selected = True
+                If r.Visible Then DataGridViewDisp.FirstDisplayedScrollingRowIndex = r.Index
+                SetMapCenterByTid(CStr(r.Cells("ColumnTerminalID").Value), True)
+                Exit For
+            End If
+        Next
+        SetFlash(vno)
+    End Sub
+
+    ''' <summary>Keeps the alert counters at the right edge of the monitor box.</summary>
+    Private Sub GroupBoxMonitor_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles GroupBoxMonitor.Resize
+        If pAlertPanel Is Nothing Then Exit Sub
+        pAlertPanel.Left = Math.Max(0, GroupBoxMonitor.Width - pAlertPanel.Width - 5)
+    End Sub
+#End Region
+
+#Region "车辆命令"
+    ''' <summary>The vehicle the right-click menu was opened on, or Nothing.</summary>
+    Private Function GetMenuVehicle() As ClassVehicleInfo
+        If String.IsNullOrEmpty(ToolStripMenuVehicleName) Then Return Nothing
+        Return GetVehicleInfoByVno(ToolStripMenuVehicleName, vehiclelist)
+    End Function
+
+    ''' <summary>Opens the vehicle command window on a command's page for the menu's vehicle.</summary>
+    Private Sub CallCommandPage(ByVal tabName As String, ByVal rd As RadioButton)
+        If String.IsNullOrEmpty(ToolStripMenuVehicleName) Then Exit Sub
+        CallSubFunction(tabName, rd, "ClassMyTabPageCustomCmd", ToolStripMenuVehicleName)
+    End Sub
+
+    Private Sub ToolStripMenuItemPosition_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemPosition.Click
+        CallCommandPage("ClassMyTabPagePosition", FrmVehicleCtrl.RadioButtonPosition)
+    End Sub
+
+    Private Sub ToolStripMenuItemSendMsg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemSendMsg.Click
+        CallCommandPage("ClassMyTabPageSendMsg", FrmVehicleCtrl.RadioButtonSendMsg)
+    End Sub
+
+    Private Sub ToolStripMenuItemSetInterval_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemSetInterval.Click
+        CallCommandPage("ClassMyTabPageSetInterval", FrmVehicleCtrl.RadioButtonSetInterval)
+    End Sub
+
+    Private Sub ToolStripMenuItemTakePhoto_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemTakePhoto.Click
+        If String.IsNullOrEmpty(ToolStripMenuVehicleName) Then Exit Sub
+        CallSubFunction("ClassMyTabPageTakePhoto", FrmVehicleCtrl.RadioButtonTakePhoto, "ClassMyTabPageCameraCmd", ToolStripMenuVehicleName)
+    End Sub
+
+    Private Sub ToolStripMenuItemOverSpeed_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemOverSpeed.Click
+        CallCommandPage("ClassMyTabPageOverSpeed", FrmVehicleCtrl.RadioButtonOverSpeed)
+    End Sub
+
+    Private Sub ToolStripMenuItemListenStart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemListenStart.Click
+        CallCommandPage("ClassMyTabPageListen", FrmVehicleCtrl.RadioButtonListen)
+    End Sub
+
+    ''' <summary>Asks the menu's vehicle for its listening number (listen mode 4, as the listen page sends it).</summary>
+    Private Sub ToolStripMenuItemListenQuery_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemListenQuery.Click
+        SendToMenuVehicle("cmdlisten", "4,", "查询监听号码")
+    End Sub
+
+    Private Sub ToolStripMenuItemCancelAlert_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemCancelAlert.Click
+        SendToMenuVehicle("cmdcancelalert", "", "解除报警")
+    End Sub
+
+    Private Sub ToolStripMenuItemCutOff_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemCutOff.Click
+        If Not FrmMain.UserInfo.AllowCut Then
+            MsgBox("您没有此权限", MsgBoxStyle.Critical, GetDisplayTitle())
+            Exit Sub
+        End If
+        SendToMenuVehicle("cmdcut", "1", "断油断电")
+    End Sub
+
+    Private Sub ToolStripMenuItemNotCut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemNotCut.Click
+        If Not FrmMain.UserInfo.AllowCut Then
+            MsgBox("您没有此权限", MsgBoxStyle.Critical, GetDisplayTitle())
+            Exit Sub
+        End If
+        SendToMenuVehicle("cmdcut", "0", "通油通电")
+    End Sub
+
+    ''' <summary>Sends a command to the menu's vehicle as the command window's pages send it: "cmd,terminal id[,values]".</summary>
+    Private Sub SendToMenuVehicle(ByVal cmd As String, ByVal values As String, ByVal logText As String)
+        Dim v As ClassVehicleInfo = GetMenuVehicle()
+        If v Is Nothing Then Exit Sub
+        FrmMain.SendMsgToComm(cmd, v.TerminalID & If(values.Length > 0, "," & values, ""))
+        CmdLogWrite("向" & v.VehicleNO & "车台," & logText)
+    End Sub
+
+    ''' <summary>Asks the last position of every vehicle (as 最后位置 does for one).</summary>
+    Private Sub RefreshAllPositions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem1.Click, ToolStripMenuItem2.Click
+        For Each v As ClassVehicleInfo In ConvertHashtableToList(vehiclelist)
+            FrmMain.SendMsgToComm("cmdlastpos", v.vehiclesn)
+        Next
+    End Sub
+
+    Private Sub ToolStripMenuItemTrAckDo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemTrAckDo.Click
+        If String.IsNullOrEmpty(ToolStripMenuVehicleName) Then Exit Sub
+        SetTrAck(ToolStripMenuVehicleName)
+    End Sub
+
+    Private Sub ToolStripMenuItemTrAckCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemTrAckCancel.Click
+        CancelTrAck()
+    End Sub
+
+    Private Sub 单窗口监控ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 单窗口监控ToolStripMenuItem.Click
+        If String.IsNullOrEmpty(ToolStripMenuVehicleName) Then Exit Sub
+        If singleMonitorId Is Nothing Then singleMonitorId = New List(Of FormSingleMonitor)
+        Dim f As FormSingleMonitor = singleMonitorId.FirstOrDefault(Function(x) CStr(x.Tag) = ToolStripMenuVehicleName AndAlso Not x.IsDisposed)
+        If f Is Nothing Then
+            f = New FormSingleMonitor
+            f.Tag = ToolStripMenuVehicleName
+            f.Text = ToolStripMenuVehicleName
+            singleMonitorId.Add(f)
+        End If
+        f.Show(FrmMain)
+    End Sub
+
+    Private Sub ToolStripMenuItem3GMonitor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem3GMonitor.Click
+        If String.IsNullOrEmpty(ToolStripMenuVehicleName) Then Exit Sub
+        With Form3GView
+            .Text = ToolStripMenuVehicleName
+            .Show(FrmMain)
+        End With
+    End Sub
+
+    Private Sub ToolStripMenuItemVehicleNO_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemVehicleNO.Click
+        Dim v As ClassVehicleInfo = GetMenuVehicle()
+        With FormRegVehicleInfo
+            .Show(FrmMain)
+            If v IsNot Nothing Then .DisplayInTextBox(v)
+        End With
+    End Sub
+#End Region
+
+#Region "状态栏与定时器"
+    Private Sub ToolStripStatusLabelAlert_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripStatusLabelAlert.Click
+        TabControlBottom.SelectTab("TabPageAlert")
+    End Sub
+
+    Private Sub ToolStripDropDownButtonMessage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripDropDownButtonMessage.Click
+        If Not String.IsNullOrEmpty(advString) Then MsgBox(advString, MsgBoxStyle.Information, GetDisplayTitle())
+    End Sub
+
+    ''' <summary>The marker SetFlash chose blinks ten times.</summary>
+    Private Sub TimerFlash_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimerFlash.Tick
+        Dim gm As GMarkerGoogle = If(lyrMyLayer Is Nothing, Nothing, GetGMarkerIndex(flashVno, lyrMyLayer))
+        flashCount += 1
+        If gm Is Nothing OrElse flashCount > 10 Then
+            TimerFlash.Enabled = False
+            flashCount = 0
+            If gm IsNot Nothing Then gm.IsVisible = True
+            Exit Sub
+        End If
+        gm.IsVisible = Not gm.IsVisible
+    End Sub
+
+    ''' <summary>Every ten seconds the status line shows how many alerts are listed.</summary>
+    Private Sub TimerForAlert_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles TimerForAlert.Elapsed
+        If Me.IsDisposed OrElse Not Me.IsHandleCreated Then Exit Sub
+        Me.BeginInvoke(New MethodInvoker(AddressOf ShowAlertCount))
+    End Sub
+
+    Private Sub ShowAlertCount()
+        Dim n As Integer = DataGridViewAlertMsg.Rows.Count
+        ToolStripStatusLabelAlert.Text = If(n = 0, "无报警", "报警:" & n)
+        ToolStripStatusLabelAlert.ForeColor = If(n = 0, Color.Black, Color.Red)
+    End Sub
+
+    ''' <summary>Saves a picture of the map every appAutoTakeScreenInterval minutes, under AutoScreen beside the program.</summary>
+    Private Sub autoTakeScreen_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles autoTakeScreen.Elapsed
+        If Me.IsDisposed OrElse Not Me.IsHandleCreated Then Exit Sub
+        Me.BeginInvoke(New MethodInvoker(AddressOf SaveScreen))
+    End Sub
+
+    Private Sub SaveScreen()
+        Try
+            Dim dir As String = IO.Path.Combine(Application.StartupPath, "AutoScreen")
+            IO.Directory.CreateDirectory(dir)
+            Using img As Image = GMapMain.ToImage()
+                img.Save(IO.Path.Combine(dir, Now.ToString("yyyyMMddHHmmss") & ".png"), Drawing.Imaging.ImageFormat.Png)
+            End Using
+        Catch ex As Exception
+            SystemLogWrite("autoTakeScreen:" & ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>The notice in the status line scrolls one letter each tick.</summary>
+    Private Sub timerScroll_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles timerScroll.Elapsed
+        If Me.IsDisposed OrElse Not Me.IsHandleCreated OrElse String.IsNullOrEmpty(advString) Then Exit Sub
+        Me.BeginInvoke(New MethodInvoker(Sub()
+                                             Dim t As String = ToolStripDropDownButtonMessage.Text
+                                             If String.IsNullOrEmpty(t) OrElse Not (advString & advString).Contains(t) Then t = advString
+                                             ToolStripDropDownButtonMessage.Text = t.Substring(1) & t.Substring(0, 1)
+                                         End Sub))
+    End Sub
+#End Region
+
+#Region "地址连接"
+    Private Sub TcpClientAddr_ConnectedState(ByVal sender As Object, ByVal connectState As TcpClientConnState) Handles TcpClientAddr.ConnectedState
+        SystemLogWrite("地址服务:" & [Enum].GetName(GetType(EnumConnectState), connectState.SocketConnState))
+    End Sub
+
+    ''' <summary>Address answers arrive in pieces; the packet manager joins them into whole answers.</summary>
+    Private Sub TcpClientAddr_DataArrival(ByVal sender As Object, ByVal ar As TcpClientConnState, ByVal data() As Byte) Handles TcpClientAddr.DataArrival
+        Try
+            If addrManager Is Nothing Then addrManager = New ClassPacketManager
+            addrManager.BatchRecData(data, ar.Itcp)
+        Catch ex As Exception
+            SystemLogWrite("TcpClientAddr_DataArrival:" & ex.Message)
+        End Try
+    End Sub
+#End Region
 End Class
