@@ -7,7 +7,17 @@ Imports WindowsControlLibrary
 Public Class ServiceCenterTests
     Implements IDisposable
     Private ReadOnly center As New StandInCenter()
-    Private ReadOnly link As New CenterLink(center.Port)
+    Private ReadOnly link As CenterLink
+
+    Public Sub New()
+        ' A failed connection leaves no stand-in running: xunit calls no Dispose after a failed constructor.
+        Try
+            link = New CenterLink(center.Port)
+        Catch
+            center.Dispose()
+            Throw
+        End Try
+    End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         link.Dispose()
@@ -121,7 +131,9 @@ Public Class ServiceCenterTests
     Public Sub VehicleCommandsAreAcknowledgedAndUnknownTerminalsReportedOffline()
         Login("admin", "admin123")
         ReadVehicleList()
-        link.Send("cmdquery,1,13800000002,0;")
+        ' Queued commands go out as "crc,index,command" and the index comes back in crcok.
+        link.Send("crc,7,cmdquery,1,13800000002,0;")
+        Assert.Equal("7", link.WaitFor("crcok")(1))
         Assert.Equal("13800000002", link.WaitFor("cmdqueryok")(1))
         link.Send("cmdoverspeed,1,13800000003,80,10;")
         Assert.Equal("13800000003", link.WaitFor("cmdoverspeedok")(1))
@@ -158,7 +170,7 @@ Public Class ServiceCenterTests
     Public Sub GroupsAreAddedUpdatedAndDeleted()
         Login("admin", "admin123")
         ReadVehicleList()
-        Dim group As New ClassGroup With {.GroupName = "第三车队", .GroupManager = "某人", .GroupAddress = "某地", .GroupPhone = "123", .belongto = 0, .Centersn = 1}
+        Dim group As New ClassGroup With {.GroupName = "第三车队", .GroupManager = "某人", .GroupAddress = "某地", .GroupPhone = "123", .belongto = -1, .Centersn = 1}
         link.Send("cmdgroup,add,,1," & group.ToString & ";")
         Dim groupManager As New ClassGroupManager
         Dim added() As String = link.WaitFor("cmdgroup", "add")
