@@ -1,0 +1,47 @@
+Imports WindowsControlLibrary
+
+''' <summary>
+''' What the forms need of a logged-in client: FrmMain (this thread's default instance) with a user of
+''' center 7 and one vehicle; the commands the forms send are read from FrmMain's own send queue
+''' (sendCmdSyn), the text TimerSendCmdSyn hands to the service center.
+''' </summary>
+Public Module Client
+    Public Const CenterSN As Integer = 7
+
+    Public Function Vehicle() As ClassVehicleInfo
+        Dim v As New ClassVehicleInfo
+        v.TerminalID = "T100"
+        v.TId = "T100"
+        v.VehicleNO = "A100"
+        v.Vsn = 100
+        v.vehiclesn = 100
+        v.groupName = "G1"
+        Return v
+    End Function
+
+    Public Function LoggedIn() As Pelnera.FrmMain
+        Dim main As Pelnera.FrmMain = Pelnera.My.Forms.FrmMain
+        Dim u As New ClassUserInfo
+        u.CenterSN = CenterSN
+        u.UserName = "admin"
+        u.AllowCut = True
+        main.UserInfo = u
+        If main.sendCmdSyn Is Nothing Then main.sendCmdSyn = New List(Of String)
+        main.sendCmdSyn.Clear()
+        Dim v = Vehicle()
+        main.vehiclelist.Clear()
+        main.vehiclelist.Add(v.TerminalID, v)
+        Return main
+    End Function
+
+    ''' <summary>Lets the forms' timers and background workers run until the condition holds or the time is up.</summary>
+    Public Function WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 10) As Boolean
+        Dim until As Date = Now.AddSeconds(seconds)
+        Do Until condition()
+            If Now > until Then Return False
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Return True
+    End Function
+End Module
