@@ -1,0 +1,168 @@
+Imports GMap.NET
+Imports GMap.NET.MapProviders
+Imports GMap.NET.WindowsForms
+Imports WindowsControlLibrary
+
+''' <summary>
+''' FrmGisClientNew, the monitor window: its map menus and tools, the downloads and searches it asks
+''' the service center for, its exports, and the commands of its vehicle menu.
+''' </summary>
+Public Class GisClientTests
+
+    Private Shared Function Open() As Pelnera.FrmGisClientNew
+        Client.LoggedIn()
+        Dim f As New Pelnera.FrmGisClientNew
+        Dim vl As Hashtable = Hashtable.Synchronized(New Hashtable)
+        Dim v = Client.Vehicle()
+        vl.Add(v.TerminalID, v)
+        f.VehicleList = vl
+        f.Show()
+        Return f
+    End Function
+
+    ''' <summary>Brings the tab page holding a control to the front, as the user does before clicking it.</summary>
+    Private Shared Sub ShowPageOf(ByVal c As Control)
+        Dim p As Control = c
+        Do While p IsNot Nothing
+            If TypeOf p Is TabPage AndAlso TypeOf p.Parent Is TabControl Then CType(p.Parent, TabControl).SelectedTab = CType(p, TabPage)
+            p = p.Parent
+        Loop
+    End Sub
+
+    <Fact>
+    Public Sub AMapMenuSwitchesTheMapAndKeepsItForTheNextStart()
+        Dim f = Open()
+        Try
+            f.ToolStripMenuItemBingSat.PerformClick()
+            Assert.Same(GMapProviders.BingSatelliteMap, f.GMapMain.MapProvider)
+            Assert.Equal(GMapProviders.BingSatelliteMap.DbId, Pelnera.My.Settings.appCureentMap)
+            f.平面ToolStripMenuItem.PerformClick()
+            Assert.Same(GMapProviders.QQMap, f.GMapMain.MapProvider)
+            ' The next start finds the kept map among the providers by its number.
+            Assert.Same(GMapProviders.QQMap, GMapProviders.TryGetProvider(Pelnera.My.Settings.appCureentMap))
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ThePanToolDragsWithTheLeftButtonAndTheArrowGivesItBack()
+        Dim f = Open()
+        Try
+            f.ToolStripMenuItemPan.PerformClick()
+            Assert.Equal(MouseButtons.Left, f.GMapMain.DragButton)
+            f.ToolStripMenuItemArrow.PerformClick()
+            Assert.Equal(MouseButtons.Right, f.GMapMain.DragButton)
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheWholeMapMenuShowsAllOfChina()
+        Dim f = Open()
+        Try
+            f.GMapMain.Zoom = 15
+            f.ToolStripMenuItemEntireMap.PerformClick()
+            Assert.Equal(4.0, f.GMapMain.Zoom)
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheMessageDownloadAsksTheCenterForTheCheckedVehiclesInThePeriod()
+        Dim main = Client.LoggedIn()
+        Dim f = Open()
+        Try
+            ShowPageOf(f.ButtonMsgDownload)
+            f.ButtonMsgDownload.PerformClick()
+            Dim chooser As Pelnera.FrmPosition = Pelnera.My.Forms.FrmPosition
+            Assert.True(chooser.Visible)
+            Assert.Equal(EnumCommCmd.CmdMsgs, chooser.CmdType)
+            Assert.Equal(f.UserControlDateTimePickerMsg.StartTime, chooser.StartTime)
+            Dim request = chooser.GetRequestStr(Client.Vehicle())
+            Assert.Equal("100," & chooser.StartTime.ToString("yyyy-MM-dd HH:mm:ss") & "," & chooser.EndTime.ToString("yyyy-MM-dd HH:mm:ss"), request)
+            chooser.Dispose()
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheOperationLogDownloadSendsItsPeriod()
+        Dim main = Client.LoggedIn()
+        Dim f = Open()
+        Try
+            ShowPageOf(f.ButtonOprLogDownLoad)
+            f.ButtonOprLogDownLoad.PerformClick()
+            Dim p = f.UserControlDateTimePickerCmdOpr
+            Assert.Contains("cmdoprlognew,7," & p.StartTime.ToString("yyyy-MM-dd HH:mm:ss") & "," & p.EndTime.ToString("yyyy-MM-dd HH:mm:ss") & ";", main.sendCmdSyn)
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheVehicleMenuCommandsTheVehicleRightClickedInTheList()
+        Dim main = Client.LoggedIn()
+        Dim f = Open()
+        Try
+            Dim r = f.DataGridViewDisp.Rows.Add()
+            f.DataGridViewDisp.Rows(r).Cells("colVehicleName").Value = "A100"
+            f.DataGridViewDisp.Rows(r).Cells("ColumnTerminalID").Value = "T100"
+            Dim mouseDown = GetType(DataGridView).GetMethod("OnCellMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            mouseDown.Invoke(f.DataGridViewDisp, {New DataGridViewCellMouseEventArgs(1, r, 2, 2, New MouseEventArgs(MouseButtons.Right, 1, 2, 2, 0))})
+            f.ToolStripMenuItemCancelAlert.PerformClick()
+            f.ToolStripMenuItemCutOff.PerformClick()
+            Assert.Contains("cmdcancelalert,7,T100;", main.sendCmdSyn)
+            Assert.Contains("cmdcut,7,T100,1;", main.sendCmdSyn)
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheManualSearchCentresTheMapOnThePositionAndMarksIt()
+        Dim f = Open()
+        Try
+            f.TextBoxLng.Text = "116.5"
+            f.TextBoxLat.Text = "39.5"
+            ShowPageOf(f.ButtonManualSearch)
+            f.ButtonManualSearch.PerformClick()
+            Assert.Equal(New PointLatLng(39.5, 116.5), f.GMapMain.Position)
+            Assert.Contains(f.GMapMain.Overlays.SelectMany(Function(o) o.Markers), Function(m) m.Position = New PointLatLng(39.5, 116.5))
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheMonitorExportWritesTheListToText()
+        Dim f = Open()
+        Try
+            Dim r = f.DataGridViewDisp.Rows.Add()
+            f.DataGridViewDisp.Rows(r).Cells("colVehicleName").Value = "A100"
+            f.导出为文本ToolStripMenuItem.PerformClick()
+            Dim file = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "监控信息" & Now.ToString("yyyyMMdd") & ".txt")
+            Assert.Contains("A100", IO.File.ReadAllText(file, System.Text.Encoding.Default))
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LogRowsAreNumberedAgainWhenOneIsInsertedAtTheTop()
+        Dim f = Open()
+        Try
+            With f.DataGridViewSystemLog
+                .Rows.Add()
+                .Rows.Add()
+                .Rows.Insert(0, 1)
+                Assert.Equal({"1", "2", "3"}, .Rows.Cast(Of DataGridViewRow)().Where(Function(x) Not x.IsNewRow).Select(Function(x) CStr(x.HeaderCell.Value)).ToArray())
+            End With
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+End Class
