@@ -20,6 +20,12 @@ Public Module Client
     End Function
 
     Public Function LoggedIn() As Pelnera.FrmMain
+        ' As FrmMain_Load does at the program's start: the program logs to its own file, apart from the libraries' log.
+        With Pelnera.My.Application.Log.DefaultFileLogWriter
+            .Location = Microsoft.VisualBasic.Logging.LogFileLocation.Custom
+            .CustomLocation = AppDomain.CurrentDomain.BaseDirectory
+            .BaseFileName = "UniGPSlog"
+        End With
         Dim main As Pelnera.FrmMain = Pelnera.My.Forms.FrmMain
         Dim u As New ClassUserInfo
         u.CenterSN = CenterSN
