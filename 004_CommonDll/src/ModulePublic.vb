@@ -82,7 +82,11 @@ Public Module ModulePublic
         End Try
     End Sub
     Public Function GetCurrentRunningDir() As String
-        Return AppDomain.CurrentDomain.BaseDirectory
+        ' Callers append a file name to it, so it ends with the separator also where the domain's
+        ' base directory is given without one (a test runner's domain).
+        Dim dir As String = AppDomain.CurrentDomain.BaseDirectory
+        If Not dir.EndsWith(IO.Path.DirectorySeparatorChar.ToString()) Then dir &= IO.Path.DirectorySeparatorChar
+        Return dir
     End Function
     ''' <summary>
     ''' Copies by writing obj with DataContractSerializer and reading it back, so T must be

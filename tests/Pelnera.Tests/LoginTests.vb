@@ -76,14 +76,15 @@ Public Class LoginTests
                         dialog.TextBoxPassword.Text = "wrong"
                         dialog.OK_Button.PerformClick()
                     ElseIf dialog.LabelStatus.Text.Contains("登陆失败") Then
+                        ' The refusal is shown in the dialog again; the user gives up: Cancel
+                        ' closes the program before any login.
                         statusSeen = dialog.LabelStatus.Text
+                        timer.Stop()
+                        dialog.Cancel_Button.PerformClick()
                     End If
                 End If
-                If statusSeen IsNot Nothing OrElse (Now - started).TotalSeconds > 60 Then
+                If statusSeen Is Nothing AndAlso (Now - started).TotalSeconds > 60 Then
                     timer.Stop()
-                    For Each f In Application.OpenForms.Cast(Of Form)().ToList()
-                        If f IsNot main Then f.Close()
-                    Next
                     main.Close()
                 End If
             End Sub
