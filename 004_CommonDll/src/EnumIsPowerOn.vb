@@ -12,6 +12,7 @@ Public Enum EnumIsPowerOn As Byte
     关闭 = 熄火
     ACC_ON = 点火
     ACC_OFF = 熄火
+    NOPOWER = 熄火
     ' names 006_Pelnera writes
     [ON] = 点火
     Off = 熄火

@@ -7,7 +7,17 @@ Imports WindowsControlLibrary
 Public Class ServiceCenterTests
     Implements IDisposable
     Private ReadOnly center As New StandInCenter()
-    Private ReadOnly link As New CenterLink(center.Port)
+    Private ReadOnly link As CenterLink
+
+    Public Sub New()
+        ' A failed connection leaves no stand-in running: xunit calls no Dispose after a failed constructor.
+        Try
+            link = New CenterLink(center.Port)
+        Catch
+            center.Dispose()
+            Throw
+        End Try
+    End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         link.Dispose()
@@ -121,7 +131,9 @@ Public Class ServiceCenterTests
     Public Sub VehicleCommandsAreAcknowledgedAndUnknownTerminalsReportedOffline()
         Login("admin", "admin123")
         ReadVehicleList()
-        link.Send("cmdquery,1,13800000002,0;")
+        ' Queued commands go out as "crc,index,command" and the index comes back in crcok.
+        link.Send("crc,7,cmdquery,1,13800000002,0;")
+        Assert.Equal("7", link.WaitFor("crcok")(1))
         Assert.Equal("13800000002", link.WaitFor("cmdqueryok")(1))
         link.Send("cmdoverspeed,1,13800000003,80,10;")
         Assert.Equal("13800000003", link.WaitFor("cmdoverspeedok")(1))
@@ -131,10 +143,34 @@ Public Class ServiceCenterTests
     End Sub
 
     <Fact>
+    Public Sub ARegisteredVehicleIsAnsweredListedAtTheNextLoginAndItsPlateThenExists()
+        Login("admin", "admin123")
+        ReadVehicleList()
+        ' The 22 fields in the order the registration form writes them.
+        Dim record As String = "第二车队,13800000009,京A00009,0,72,示范运输公司,13800000009,VIN0009,周九*False*0*0*,示范路19号,13600000009,0*i@example.com*100000*吴九*13500000009**,110000000000000009,ENG0009," &
+            New Date(2024, 7, 1) & "," & New Date(2099, 12, 31) & ",100,123456,8,10,12,True"
+        link.Send("cmdvreginfo,add,1," & record & ";")
+        Dim reply() As String = link.WaitFor("cmdvreginfo", "add")
+        Assert.Equal("ok", reply(2))
+        Dim added As New ClassVehicleInfo
+        Assert.True(added.FromStr(reply, 4))
+        Assert.Equal("京A00009", added.VehicleNO)
+        Assert.Equal("13800000009", added.TId)
+        Assert.True(added.Vsn > 4)
+
+        link.Send("cmdvreginfo,add,1," & record & ";")
+        Assert.Equal("fail", link.WaitFor("cmdvreginfo", "add")(2))
+        link.Send("cmdvreginfo,verifyno,1,京A00009;")
+        Assert.Equal("exist", link.WaitFor("cmdvreginfo", "verifyno")(2))
+        Login("admin", "admin123", "relogin")
+        Assert.True(ReadVehicleList().ContainsKey("13800000009"))
+    End Sub
+
+    <Fact>
     Public Sub GroupsAreAddedUpdatedAndDeleted()
         Login("admin", "admin123")
         ReadVehicleList()
-        Dim group As New ClassGroup With {.GroupName = "第三车队", .GroupManager = "某人", .GroupAddress = "某地", .GroupPhone = "123", .belongto = 0, .Centersn = 1}
+        Dim group As New ClassGroup With {.GroupName = "第三车队", .GroupManager = "某人", .GroupAddress = "某地", .GroupPhone = "123", .belongto = -1, .Centersn = 1}
         link.Send("cmdgroup,add,,1," & group.ToString & ";")
         Dim groupManager As New ClassGroupManager
         Dim added() As String = link.WaitFor("cmdgroup", "add")

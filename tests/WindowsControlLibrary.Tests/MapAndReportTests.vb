@@ -77,3 +77,33 @@ Public Class MapAndReportTests
         Assert.InRange(smooth(25), 3.0, 7.0)
     End Sub
 End Class
+
+Public Class ZoneStateTests
+    <Fact>
+    Public Sub ZoneAlertState_KeepsOneStatePerVehicleAndZone()
+        Dim m As New ClassZoneAlertStateManager()
+        Assert.Null(m.GetZoneAlertState("T1", "场区", "test"))
+        m.Add("T1", "场区", EnumZoneState.入区域)
+        m.Add("T1", "码头", EnumZoneState.出区域)
+        Dim s = m.GetZoneAlertState("T1", "场区", "test")
+        Assert.Equal(EnumZoneState.入区域, s.ZoneState)
+        m.Add("T1", "场区", EnumZoneState.出区域)
+        Assert.Equal(EnumZoneState.出区域, s.ZoneState)
+        Assert.Equal(EnumZoneState.出区域, m.GetZoneAlertState("T1", "码头", "test").ZoneState)
+        Assert.Null(m.GetZoneAlertState("T2", "场区", "test"))
+    End Sub
+End Class
+
+Public Class TaskDateTests
+    <Fact>
+    Public Sub TaskName_DateAndPlanTime_GiveTheShift_AndANightShiftEndsNextDay()
+        Dim d = ModulePublicFunction.GetDateFromCnStr("2024年3月5日铸件工单")
+        Assert.Equal(New Date(2024, 3, 5), d)
+        Dim b = Now, e = Now
+        ModulePublicFunction.GetDateTimeIn24Hour(d, "08:00-17:30", b, e)
+        Assert.Equal(New Date(2024, 3, 5, 8, 0, 0), b)
+        Assert.Equal(New Date(2024, 3, 5, 17, 30, 0), e)
+        ModulePublicFunction.GetDateTimeIn24Hour(d, "20:00～06:00", b, e)
+        Assert.Equal(New Date(2024, 3, 6, 6, 0, 0), e)
+    End Sub
+End Class
