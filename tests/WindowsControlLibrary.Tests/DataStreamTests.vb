@@ -1,0 +1,21 @@
+Imports System.Text
+Imports WindowsControlLibrary
+
+Public Class DataStreamTests
+    <Fact>
+    Public Sub MyDataManager_SplitsTheSemicolonStream_AcrossReads_AndPicksOutHeartbeats()
+        Dim m As New ClassMyDataManager
+        Dim cmds As New List(Of String)
+        Dim hearts As New List(Of String)
+        AddHandler m.RecNormalCmd, Sub(s, str, tcp) cmds.Add(str)
+        AddHandler m.RecHeart, Sub(s, str, tcp) hearts.Add(str)
+        Using tcp As New NetLibrary.TITCP()
+            m.BatchRecData(Encoding.Default.GetBytes("cmdgps,1,2"), tcp, False)
+            Assert.Empty(cmds)
+            m.BatchRecData(Encoding.Default.GetBytes(",3;cmdhrt,77;cmdx,9;cmdy"), tcp, False)
+            m.BatchRecData(Encoding.Default.GetBytes(",8;"), tcp, False)
+        End Using
+        Assert.Equal(New String() {"cmdgps,1,2,3", "cmdx,9", "cmdy,8"}, cmds.ToArray())
+        Assert.Equal(New String() {"cmdhrt,77;"}, hearts.ToArray())
+    End Sub
+End Class
