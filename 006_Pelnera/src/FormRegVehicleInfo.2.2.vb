@@ -35,13 +35,13 @@ Partial Public Class FormRegVehicleInfo
                 .Clear()
                 .AddRange(Names)
             End With
-            Names = [Enum].GetNames(GetType(WindowsControlLibrary.EnumCarTypeCn))
+            Names = [Enum].GetNames(GetType(NetLibrary.EnumCarTypeCn))
             With ComboBoxVehicleType.Items
                 .Clear()
                 .AddRange(Names)
             End With
 
-            Names = [Enum].GetNames(GetType(WindowsControlLibrary.EnumSex))
+            Names = [Enum].GetNames(GetType(NetLibrary.EnumSex))
             With ComboBoxSex.Items
                 .Clear()
                 .AddRange(Names)
@@ -53,7 +53,7 @@ Partial Public Class FormRegVehicleInfo
             vehicleExist = False
             LabelVehicleName.Tag = PublicClass.ComboxDisplayTypeCn.车牌号
             ' Runs on a pool thread so Load returns without waiting for it.
-            Threading.ThreadPool.QueueUserWorkItem(AddressOf z)
+            Threading.ThreadPool.QueueUserWorkItem(AddressOf FrmRegVehicleList)
         Catch ex As Exception
             MsgBox(ex.Message + "Load")
         End Try
@@ -87,7 +87,7 @@ Partial Public Class FormRegVehicleInfo
 
     End Sub
     Public Sub FrmRegVehicleListInvoke()
-        FrmRegVehicleListDo(ModuleFuctions.ConvertHashtableToList(FrmMain.vehicleRegInfolist))
+        FrmRegVehicleListDo(WindowsControlLibrary.ModuleGroupTree.ConvertHashtableToList(FrmMain.vehicleRegInfolist))
 
     End Sub
 
@@ -116,7 +116,7 @@ Partial Public Class FormRegVehicleInfo
             End If
             ' The row is matched to its vehicle by the number in ColumnVsn, not by row position.
             Dim vsn As Integer = DataGridViewList.Rows(rowindex).Cells("ColumnVsn").Value
-            Dim info As ClassVehicleInfo = ModuleFuctions.GetVehicleInfoByVsn(vsn, FrmMain.vehicleRegInfolist)
+            Dim info As ClassVehicleInfo = WindowsControlLibrary.ModuleOther.GetVehicleInfoByVsn(vsn, FrmMain.vehicleRegInfolist)
             ' A vsn with no registered vehicle leaves the current details unchanged.
             If info Is Nothing Then
                 Return

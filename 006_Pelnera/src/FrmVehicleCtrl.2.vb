@@ -15,9 +15,9 @@ Partial Public Class FrmVehicleCtrl
         Try
             ' Any failure in these fills is logged and the form is still created, so the lists
             ' below it may be left empty.
-            ModuleFuctions.GroupTreeNewHash(TreeViewVehicleControl, Me, FrmMain.GroupManager.GroupList, FrmMain.vehiclelist)
+            WindowsControlLibrary.ModuleGroupTree.GroupTreeNewHash(TreeViewVehicleControl, Me, FrmMain.GroupManager.GroupList, FrmMain.vehiclelist)
             ComboBoxComControl.DataSource = [Enum].GetNames(GetType(WindowsControlLibrary.EnumComControlType))
-            ComboBoxTaxiMsgSex.DataSource = [Enum].GetNames(GetType(WindowsControlLibrary.EnumSex))
+            ComboBoxTaxiMsgSex.DataSource = [Enum].GetNames(GetType(NetLibrary.EnumSex))
 
             ' Fills the bend-angle list with 5, 10, ..., 85 in steps of 5, which gives 17 values.
             ' The loop stops before 90.
@@ -268,5 +268,25 @@ Partial Public Class FrmVehicleCtrl
 
         End If
 
+    End Sub
+
+    Public Sub TreeViewVehicleCtrlUncheckAll()
+        Dim pNode As TreeNode 
+        ' Root nodes keep their own check state; only the nodes below each root are cleared.
+        For Each pNode In TreeViewVehicleControl.Nodes
+            TreeViewVehicleCtrlUncheckSingle(pNode)
+        Next
+    End Sub
+
+    Public Sub TreeViewVehicleCtrlUncheckSingle(pNode As TreeNode)
+        Try
+            Dim eachnode As TreeNode
+            For Each eachnode In pNode.Nodes
+                eachnode.Checked = False
+                TreeViewVehicleCtrlUncheckSingle(eachnode)
+        Next
+        Catch pEx As Exception
+            ClassMyLog.WriteException(pEx, TraceEventType.Critical, "TreeViewVehicleCtrlUncheckSingle")
+        End Try
     End Sub
 End Class

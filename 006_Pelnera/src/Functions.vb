@@ -7,6 +7,7 @@ Imports System.Math
 Imports GMap.NET.WindowsForms
 
 Partial Module Functions
+    Public isGoogleSateMap As EnumIsGoogleMap
 
     Private isCheckLoadOn As Boolean = My.Settings.appIsCheckLoadOn
 
@@ -503,15 +504,15 @@ Partial Module Functions
     ''' <param name="vNum"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function GetVtypeStr(ByVal vNum As WindowsControlLibrary.EnumCarTypeCn)
+    Public Function GetVtypeStr(ByVal vNum As NetLibrary.EnumCarTypeCn)
         ' Enum.GetName gives Nothing for a value with no named member.
-        Return [Enum].GetName(GetType(WindowsControlLibrary.EnumCarTypeCn), vNum)
+        Return [Enum].GetName(GetType(NetLibrary.EnumCarTypeCn), vNum)
     End Function
 
     Public Function GetVtypeInt(ByVal vStr As String)
         ' Parsing ignores case and also accepts a numeric string; an unknown name throws
         ' ArgumentException.
-        Return [Enum].Parse(GetType(WindowsControlLibrary.EnumCarTypeCn), vStr, True)
+        Return [Enum].Parse(GetType(NetLibrary.EnumCarTypeCn), vStr, True)
     End Function
 
     ''' <summary>
@@ -2427,4 +2428,16 @@ Partial Module Functions
 
     Public Delegate Sub DelegateInvokeObject(ByVal para As Object)
 
+
+    ''' <summary>
+    ''' DataType is not set, so the column keeps the DataColumn default, String.
+    ''' </summary>
+    Public Function NewDataTableCol(ByVal columnName As String, ByVal caption As String, Optional ByVal width As Integer = 0, Optional ByVal isShow As Boolean = False) As DataColumn
+        Dim col As New DataColumn
+        With col
+            .Caption = caption
+            .ColumnName = columnName
+        End With
+        Return col
+    End Function
 End Module

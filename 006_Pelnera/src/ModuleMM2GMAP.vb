@@ -20,7 +20,7 @@ Module ModuleMM2GMAP
         Return gp
     End Function
     Public Function ConvertMLine2GRoute(ByVal mml As MMLine) As GMapRoute
-        Dim arrPt() As MMapPoint = mml.GetPts
+        Dim arrPt() As MMapPoint = mml.pts
         Dim result As New List(Of GMap.NET.PointLatLng)
         For Each p As MMapPoint In arrPt
             result.Add(ConvertMPoint2GPoint(p))
@@ -34,7 +34,7 @@ Module ModuleMM2GMAP
         Return gr
     End Function
     Public Function ConvertMLine2GPolygon(ByVal mml As MMLine) As GMapPolygon
-        Dim arrPt() As MMapPoint = mml.GetPts
+        Dim arrPt() As MMapPoint = mml.pts
         Dim result As New List(Of GMap.NET.PointLatLng)
         For Each p As MMapPoint In arrPt
             result.Add(ConvertMPoint2GPoint(p))
@@ -69,7 +69,7 @@ Module ModuleMM2GMAP
     ''' <param name="lyr"></param>
     ''' <param name="ptsList"></param>
     ''' <remarks></remarks>
-    Public Sub DrawPTListOnLyr(ByVal lyr As GMap.NET.WindowsForms.GMapOverlay, ByVal ptsList As List(Of WindowsControlLibrary.Mapx.MMapPoint), ByVal isOnlyAdd As Boolean)
+    Public Sub DrawPTListOnLyr(ByVal lyr As GMap.NET.WindowsForms.GMapOverlay, ByVal ptsList As List(Of NetLibrary.Mapx.MMapPoint), ByVal isOnlyAdd As Boolean)
         Try
             With lyr
                 ' Without isOnlyAdd, existing markers are cleared first. With it, nothing is
@@ -77,7 +77,7 @@ Module ModuleMM2GMAP
                 If Not isOnlyAdd Then
                     .Markers.Clear()
                 End If
-                For Each p As WindowsControlLibrary.Mapx.MMapPoint In ptsList
+                For Each p As NetLibrary.Mapx.MMapPoint In ptsList
                     .Markers.Add(CreateMarker(p))
                 Next
             End With

@@ -13,8 +13,8 @@ Public Module WireFormat
     ''' A user record.
     ''' </summary>
     Public ReadOnly UserFields As String() = {
-        "UserName", "UserPwd", "CenterSN", "BelongsTo", "ContactUser", "Phone", "Address", "EnableState",
-        "CreateDate", "UpdateDate", "EndDate", "LocalLevel", "WeiXin", "RightExt"}
+        "CenterSN", "UserName", "UserPwd", "BelongsTo", "ContactUser", "Phone", "Address", "EnableState",
+        "CreateDate", "UpdateDate", "EndDate", "LocalLevel", "RightExt", "WeiXin", "OrgCode"}
 
     ''' <summary>
     ''' A vehicle record: the 22 fields the client's registration form writes.
@@ -23,6 +23,12 @@ Public Module WireFormat
         "groupName", "TID", "VehicleNO", "Vsn", "VehicleType", "GongSi", "SimNo", "CheJiaoHao", "OwnerInfo",
         "OwnerAddress", "OwnerMobileTelephone", "OwnerPhone1", "OwnerId", "FaDongJiHao", "RegisterTime",
         "endSerVerTime", "SerVerCharge", "QueryPWD", "emptyCostOil", "halfCostOil", "fullCostOil", "VehicleEnableState"}
+
+    ''' <summary>
+    ''' A vehicle record as the center sends it: the 22 fields and then the vehicle's group id, which
+    ''' the client's group tree matches vehicles by (with the group name).
+    ''' </summary>
+    Public ReadOnly VehicleSendFields As String() = VehicleFields.Concat({"GroupID"}).ToArray()
 
     ''' <summary>
     ''' A group record.
