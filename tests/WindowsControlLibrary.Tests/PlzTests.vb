@@ -1,0 +1,24 @@
+Imports WindowsControlLibrary
+Imports WindowsControlLibrary.Mapx
+
+Public Class PlzTests
+    <Fact>
+    Public Sub PLZManager_AddsChangesAndMarksDeletedZonesPerVehicle()
+        Dim m As New ClassPLZManager
+        Dim z1 As New ClassZoneAlertSet With {.Name = "场区", .Type = EnumMapxObjectType.Region, .PtSn = 3}
+        m.Add("T1", z1)
+        Assert.Equal(0, m.IsContainsTidInVmap("T1"))
+        Assert.Equal(-1, m.IsContainsTidInVmap("T2"))
+        Assert.Equal(ClassZoneAlertSet.EnumChangeType.新加, m.GetMap("T1", EnumMapxObjectType.Region, "场区").ChangeType)
+
+        Dim z1b As New ClassZoneAlertSet With {.Name = "场区", .Type = EnumMapxObjectType.Region, .PtSn = 4}
+        m.Add("T1", z1b)
+        Dim got = m.GetMap("T1", EnumMapxObjectType.Region, "场区")
+        Assert.Equal(4, got.PtSn)
+        Assert.Equal(ClassZoneAlertSet.EnumChangeType.修改, got.ChangeType)
+        Assert.Same(got, m.GetMAPByNameType("场区", EnumMapxObjectType.Region, "T1"))
+
+        m.Delete("T1", z1b)
+        Assert.Equal(ClassZoneAlertSet.EnumChangeType.删除, m.GetMap("T1", EnumMapxObjectType.Region, "场区").ChangeType)
+    End Sub
+End Class
