@@ -54,36 +54,31 @@ Public Class LoginTests
         End Sub
     End Class
 
-    <Fact>
-    Public Sub AWrongPasswordIsRefusedAndTheDialogSaysSo()
-        Dim center As New Center("userlogin,fail;")
+    ''' <summary>
+    ''' Starts the program against a center answering the login with loginReply; the user types
+    ''' the name and password in the login dialog; check is asked on every tick until it gives True.
+    ''' </summary>
+    Private Shared Function Run(loginReply As String, password As String, check As Func(Of Pelnera.FrmMain, Pelnera.UserLogonDialog, Boolean)) As Center
+        Dim center As New Center(loginReply)
         File.WriteAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "pelnera.ini"),
                           String.Format("[pelnera]{0}serverIP=127.0.0.1{0}serverPort={1}{0}", vbLf, center.Port))
         Pelnera.My.Settings.appUserName = ""
         Pelnera.My.Settings.appRemLogin = False
         Dim main As Pelnera.FrmMain = Pelnera.My.Forms.FrmMain
-        Dim statusSeen As String = Nothing
         Dim typed As Boolean = False
         Dim started = Now
         Dim timer As New Timer With {.Interval = 200}
         AddHandler timer.Tick,
             Sub()
                 Dim dialog = Application.OpenForms.OfType(Of Pelnera.UserLogonDialog)().FirstOrDefault()
-                If dialog IsNot Nothing AndAlso dialog.Visible Then
-                    If Not typed Then
-                        typed = True
-                        dialog.TextBoxUserName.Text = "admin"
-                        dialog.TextBoxPassword.Text = "wrong"
-                        dialog.OK_Button.PerformClick()
-                    ElseIf dialog.LabelStatus.Text.Contains("登陆失败") Then
-                        ' The refusal is shown in the dialog again; the user gives up: Cancel
-                        ' closes the program before any login.
-                        statusSeen = dialog.LabelStatus.Text
-                        timer.Stop()
-                        dialog.Cancel_Button.PerformClick()
-                    End If
-                End If
-                If statusSeen Is Nothing AndAlso (Now - started).TotalSeconds > 60 Then
+                If dialog IsNot Nothing AndAlso dialog.Visible AndAlso Not typed Then
+                    typed = True
+                    dialog.TextBoxUserName.Text = "admin"
+                    dialog.TextBoxPassword.Text = password
+                    dialog.OK_Button.PerformClick()
+                ElseIf typed AndAlso check(main, dialog) Then
+                    timer.Stop()
+                ElseIf (Now - started).TotalSeconds > 60 Then
                     timer.Stop()
                     main.Close()
                 End If
@@ -92,11 +87,42 @@ Public Class LoginTests
         Application.Run(main)
         timer.Dispose()
         center.Listener.Stop()
+        Return center
+    End Function
 
+    <Fact>
+    Public Sub AWrongPasswordIsRefusedAndTheDialogSaysSo()
+        Dim statusSeen As String = Nothing
+        Dim center = Run("userlogin,fail;", "wrong",
+            Function(main, dialog)
+                If dialog Is Nothing OrElse Not dialog.Visible OrElse Not dialog.LabelStatus.Text.Contains("登陆失败") Then Return False
+                ' The refusal is shown in the dialog again; the user gives up: Cancel closes the
+                ' program before any login.
+                statusSeen = dialog.LabelStatus.Text
+                dialog.Cancel_Button.PerformClick()
+                Return True
+            End Function)
         SyncLock center.Received
             Assert.Contains("userlogin,crc,admin,wrong,True", center.Received)
         End SyncLock
         Assert.NotNull(statusSeen)
         Assert.Contains("请检查用户名或密码", statusSeen)
+    End Sub
+
+    <Fact>
+    Public Sub TheRightPasswordOpensTheMainWindowWithTheMonitor()
+        Dim opened As Boolean = False
+        Dim userName As String = Nothing
+        Dim user = "1,admin,admin123,0,张三,13800000000,示范路1号,True,2024-01-01 08:00:00,2024-01-01 08:00:00,2099-12-31 00:00:00,0,2097151"
+        Run("userlogin,ok,crc," & user & ";vehiclelist,begin,0;vehiclelist,end;", "admin123",
+            Function(main, dialog)
+                If Not (main.Visible AndAlso main.isHasLogin AndAlso Pelnera.My.Forms.FrmGisClientNew.IsHandleCreated) Then Return False
+                opened = True
+                userName = main.UserInfo.UserName
+                main.Close()
+                Return True
+            End Function)
+        Assert.True(opened)
+        Assert.Equal("admin", userName)
     End Sub
 End Class
