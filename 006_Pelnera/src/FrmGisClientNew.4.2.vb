@@ -559,10 +559,14 @@ Partial Public Class FrmGisClientNew
     ''' <summary>A click on a vehicle's row centres the map on it.</summary>
     Private Sub DataGridViewDisp_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridViewDisp.CellClick
         If e.RowIndex < 0 Then Exit Sub
-        With DataGridViewDisp.Rows(e.RowIndex)
-            ToolStripMenuVehicleName = CStr(.Cells("colVehicleName").Value)
-            SetMapCenterByTid(CStr(.Cells("ColumnTerminalID").Value), False)
-        End With
+        Try
+            With DataGridViewDisp.Rows(e.RowIndex)
+                ToolStripMenuVehicleName = CStr(.Cells("colVehicleName").Value)
+                SetMapCenterByTid(CStr(.Cells("ColumnTerminalID").Value), False)
+            End With
+        Catch ex As Exception
+            SystemLogWrite("DataGridViewDisp_CellClick:" & ex.Message)
+        End Try
     End Sub
 
     ''' <summary>A right click picks the vehicle its menu (ContextMenuStripPosition) commands.</summary>
@@ -710,15 +714,19 @@ Partial Public Class FrmGisClientNew
     Private Sub ShowVehicle(ByVal vno As String)
         If String.IsNullOrEmpty(vno) Then Exit Sub
         ToolStripMenuVehicleName = vno
-        For Each r As DataGridViewRow In DataGridViewDisp.Rows
-            If CStr(r.Cells("colVehicleName").Value) = vno Then
-                DataGridViewDisp.ClearSelection()
-                r.Selected = True
-                If r.Visible Then DataGridViewDisp.FirstDisplayedScrollingRowIndex = r.Index
-                SetMapCenterByTid(CStr(r.Cells("ColumnTerminalID").Value), True)
-                Exit For
-            End If
-        Next
+        Try
+            For Each r As DataGridViewRow In DataGridViewDisp.Rows
+                If CStr(r.Cells("colVehicleName").Value) = vno Then
+                    DataGridViewDisp.ClearSelection()
+                    r.Selected = True
+                    If r.Visible Then DataGridViewDisp.FirstDisplayedScrollingRowIndex = r.Index
+                    SetMapCenterByTid(CStr(r.Cells("ColumnTerminalID").Value), True)
+                    Exit For
+                End If
+            Next
+        Catch ex As Exception
+            SystemLogWrite("ShowVehicle:" & ex.Message)
+        End Try
         SetFlash(vno)
     End Sub
 

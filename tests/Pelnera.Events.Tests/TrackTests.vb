@@ -120,4 +120,21 @@ Public Class TrackTests
             f.Dispose()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub TheTrackGoesToTheTerminalAsANavigationRoute()
+        Dim f = OpenWithTrack()
+        Try
+            Dim main As Pelnera.FrmMain = Pelnera.My.Forms.FrmMain
+            f.发到终端ToolStripMenuItem.PerformClick()
+            Dim sent = main.sendCmdSyn.Single(Function(s) s.StartsWith("naviroute,7,T100,A100,"))
+            ' The gateway reads the route from field 3 on (MMLine.FromStrForTrans).
+            Dim route As New WindowsControlLibrary.Mapx.MMLine
+            Assert.True(route.FromStrForTrans(sent.TrimEnd(";"c).Split(","c), 3))
+            Assert.Equal(4, route.pts.Length)
+            Assert.Equal(116.33, CDbl(route.pts(3).X), 2)
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
 End Class
