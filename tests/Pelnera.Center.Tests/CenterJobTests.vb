@@ -45,10 +45,10 @@ Public Class CenterJobTests
         Assert.True(run.WaitUntil(Function() run.Main.vehiclelist.Count = 3), "vehicles: " & run.OnUi(Function() run.Main.vehiclelist.Count))
         Dim numbers = run.OnUi(Function() run.Main.vehiclelist.Values.Cast(Of ClassVehicleInfo).Select(Function(v) v.VehicleNO).OrderBy(Function(n) n).ToList())
         Assert.Equal({"京A00001", "京A00002", "京A00003"}, numbers)
-        Dim treeText = run.OnUi(Function() String.Join("|", AllNodes(Pelnera.My.Forms.FormVehicleTree.TreeViewVehicle.Nodes).Select(Function(n) n.Text)))
-        Assert.Contains("第一车队", treeText)
-        Assert.Contains("第二车队", treeText)
-        Assert.Contains("京A00003", treeText)
+        Dim treeText = Function() String.Join("|", AllNodes(Pelnera.My.Forms.FormVehicleTree.TreeViewVehicle.Nodes).Select(Function(n) n.Text))
+        Assert.True(run.WaitUntil(Function() treeText().Contains("京A00003")), run.OnUi(treeText))
+        Assert.Contains("第一车队", run.OnUi(treeText))
+        Assert.Contains("第二车队", run.OnUi(treeText))
 
         ' The stand-in replays each vehicle's stored positions, one a second: every vehicle gets its row in the monitor grid.
         Assert.True(run.WaitUntil(Function() numbers.All(Function(n) GridColumn(gis.DataGridViewDisp, "colVehicleName").Contains(n))),
@@ -66,6 +66,104 @@ Public Class CenterJobTests
     Private Shared Function AllNodes(nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
         Return nodes.Cast(Of TreeNode).SelectMany(Function(n) {n}.Concat(AllNodes(n.Nodes)))
     End Function
+
+    <Fact>
+    Public Sub A2_AfterTheCenterRestartsTheProgramReconnectsAndLogsInAgain()
+        run.EnsureLoggedIn()
+        Dim status = Function() Pelnera.My.Forms.FrmGisClientNew.ToolStripStatusLabelLinkStatus.Text
+        run.Center.Stop()
+        Assert.True(run.WaitUntil(Function() status() = Pelnera.My.Resources.strDisconnectServer, 150), "no disconnect seen: " & run.OnUi(status))
+        run.Center.Start()
+        Assert.True(run.WaitUntil(Function() status().StartsWith("登陆成功"), 150), "not logged in again: " & run.OnUi(status))
+        Assert.True(run.WaitUntil(Function() run.Main.loginOk AndAlso run.Main.vehiclelist.Count = 3, 60))
+    End Sub
+
+    <Fact>
+    Public Sub C1_TheMainMenusOpenTheirScreens()
+        run.EnsureLoggedIn()
+        Dim screens As New List(Of KeyValuePair(Of Func(Of Pelnera.FrmMain, ToolStripMenuItem), Type)) From {
+            New KeyValuePair(Of Func(Of Pelnera.FrmMain, ToolStripMenuItem), Type)(Function(m) m.ToolStripMenuItemTrAck, GetType(Pelnera.FrmTrack)),
+            New KeyValuePair(Of Func(Of Pelnera.FrmMain, ToolStripMenuItem), Type)(Function(m) m.参数查询ToolStripMenuItem, GetType(Pelnera.FrmVehicleCtrl)),
+            New KeyValuePair(Of Func(Of Pelnera.FrmMain, ToolStripMenuItem), Type)(Function(m) m.参数设置ToolStripMenuItem, GetType(Pelnera.FrmSystemConfig)),
+            New KeyValuePair(Of Func(Of Pelnera.FrmMain, ToolStripMenuItem), Type)(Function(m) m.车辆注册ToolStripMenuItem, GetType(Pelnera.FormRegVehicleInfo)),
+            New KeyValuePair(Of Func(Of Pelnera.FrmMain, ToolStripMenuItem), Type)(Function(m) m.ToolStripMenuItemRegVehicle, GetType(Pelnera.FrmRegVehicle)),
+            New KeyValuePair(Of Func(Of Pelnera.FrmMain, ToolStripMenuItem), Type)(Function(m) m.ToolStripMenuItemGroupManager, GetType(Pelnera.FrmGroupManager)),
+            New KeyValuePair(Of Func(Of Pelnera.FrmMain, ToolStripMenuItem), Type)(Function(m) m.ToolStripMenuItemChangePwd, GetType(Pelnera.FrmChangePwd)),
+            New KeyValuePair(Of Func(Of Pelnera.FrmMain, ToolStripMenuItem), Type)(Function(m) m.ToolStripMenuItemCenterInfo, GetType(Pelnera.FrmCenterInfo)),
+            New KeyValuePair(Of Func(Of Pelnera.FrmMain, ToolStripMenuItem), Type)(Function(m) m.ToolStripMenuItemDistanceReport, GetType(Pelnera.FormReport))}
+        Dim missing As New List(Of String)
+        For Each screen In screens
+            run.ClickMenu(screen.Key)
+            Dim opened = Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType() Is screen.Value AndAlso f.Visible)
+            If Not run.WaitUntil(Function() opened() IsNot Nothing, 20) Then
+                missing.Add(screen.Value.Name)
+                Continue For
+            End If
+            Dim form = run.OnUi(opened)
+            ' Docked screens stay open (they are the program's pages); the others close as their Cancel does.
+            If TypeOf form Is WeifenLuo.WinFormsUI.Docking.DockContent AndAlso CType(form, WeifenLuo.WinFormsUI.Docking.DockContent).DockPanel IsNot Nothing Then Continue For
+            form.BeginInvoke(Sub() form.Close())
+            run.WaitUntil(Function() Not form.Visible, 10)
+        Next
+        Assert.Empty(missing)
+    End Sub
+
+    <Fact>
+    Public Sub C2_CenterInfoShowsTheCentersAnswer()
+        run.EnsureLoggedIn()
+        run.ClickMenu(Function(m) m.ToolStripMenuItemCenterInfo)
+        Dim form = run.WaitForm(Of Pelnera.FrmCenterInfo)()
+        Assert.True(run.WaitUntil(Function() form.txtCenterName.Text = "示范监控中心"), run.OnUi(Function() form.txtCenterName.Text))
+        Assert.Equal("张三", run.OnUi(Function() form.txtLinkMan.Text))
+        run.OnUi(Sub() form.Close())
+    End Sub
+
+    <Fact>
+    Public Sub C3_APasswordChangeIsAnsweredByTheCenter()
+        run.EnsureLoggedIn()
+        run.ClickMenu(Function(m) m.ToolStripMenuItemChangePwd)
+        Dim form = run.WaitForm(Of Pelnera.FrmChangePwd)()
+        form.BeginInvoke(Sub()
+                             form.MaskedTextBoxNewPWD.Text = "admin456"
+                             form.OK_Button.PerformClick()
+                         End Sub)
+        Assert.True(run.WaitUntil(Function() run.CommandLog().Any(Function(l) l.Contains("chanpwd:ok"))), String.Join("|", run.CommandLog()))
+        Assert.Equal("admin456", run.OnUi(Function() run.Main.UserInfo.UserPwd))
+    End Sub
+
+    <Fact>
+    Public Sub C4_TrackPlaybackGetsTheStoredPositionsOfThePeriod()
+        run.EnsureLoggedIn()
+        run.ClickMenu(Function(m) m.ToolStripMenuItemTrAck)
+        ' The playback page, once docked, stays among the pages; the menu brings it forward.
+        Assert.True(run.WaitUntil(Function() Pelnera.My.Forms.FrmTrack.DockPanel IsNot Nothing), "FrmTrack did not open")
+        Dim track = run.OnUi(Function() Pelnera.My.Forms.FrmTrack)
+        run.OnUi(Sub() track.Activate())
+        run.OnUi(Sub()
+                     track.ComboBoxGroup.SelectedItem = track.ComboBoxGroup.Items.Cast(Of Object).First(Function(g) CStr(g) = "第一车队")
+                     track.ComboBoxVehicleList.SelectedItem = track.ComboBoxVehicleList.Items.Cast(Of ClassVehicleInfo).First(Function(v) v.VehicleNO = "京A00001")
+                     track.UserControlDateTimePickerTrack.StartTime = #2024-06-01 08:00:00#
+                     track.UserControlDateTimePickerTrack.EndTime = #2024-06-01 08:10:00#
+                     track.BtnTrackDownload.PerformClick()
+                 End Sub)
+        ' The stand-in holds eleven positions of 京A00001 from 08:00 to 08:10 that day.
+        Assert.True(run.WaitUntil(Function() track.DataGridViewTrack.Rows.Count >= 11 AndAlso track.btnTrackPlay.Enabled), "track rows: " & run.OnUi(Function() track.DataGridViewTrack.Rows.Count))
+    End Sub
+
+    <Fact>
+    Public Sub C5_AVehicleQueryIsAcknowledged()
+        run.EnsureLoggedIn()
+        run.ClickMenu(Function(m) m.参数查询ToolStripMenuItem)
+        Dim ctrl = run.WaitForm(Of Pelnera.FrmVehicleCtrl)()
+        run.OnUi(Sub()
+                     For Each n In AllNodes(ctrl.TreeViewVehicleControl.Nodes)
+                         n.Checked = n.Text.Contains("京A00002")
+                     Next
+                     ctrl.CheckBoxGprs.Checked = True
+                     ctrl.ButtonParaQuery.PerformClick()
+                 End Sub)
+        Assert.True(run.WaitUntil(Function() run.CommandLog().Any(Function(l) l.Contains("车辆京A00002查询命令已发送"))), String.Join("|", run.CommandLog()))
+    End Sub
 
     <Fact>
     Public Sub Z9_Layout()

@@ -24,6 +24,15 @@ Public Class PelneraRun
         ui = New Thread(
             Sub()
                 Main = Pelnera.My.Forms.FrmMain
+                ' A user answers the program's message boxes with OK.
+                Dim answer As New Windows.Forms.Timer With {.Interval = 200}
+                AddHandler answer.Tick,
+                    Sub()
+                        For Each box In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType().DeclaringType Is GetType(MessageBox)).ToList()
+                            box.BeginInvoke(Sub() box.DialogResult = DialogResult.OK)
+                        Next
+                    End Sub
+                answer.Start()
                 AddHandler Main.Load, Sub() ready.Set()
                 Application.Run(Main)
             End Sub) With {.IsBackground = True}
@@ -49,6 +58,23 @@ Public Class PelneraRun
             Thread.Sleep(200)
         Loop While Now < deadline
         Return False
+    End Function
+
+    ''' <summary>Clicks the menu item of the main window as a user does (a modal screen it opens does not hold the test).</summary>
+    Public Sub ClickMenu(item As Func(Of Pelnera.FrmMain, ToolStripMenuItem))
+        Main.BeginInvoke(Sub() item(Main).PerformClick())
+    End Sub
+
+    ''' <summary>Waits for the program's screen of the given type to show.</summary>
+    Public Function WaitForm(Of T As Form)() As T
+        Assert.True(WaitUntil(Function() OpenForm0(Of T)() IsNot Nothing), GetType(T).Name & " did not open")
+        Return OnUi(Function() OpenForm0(Of T)())
+    End Function
+
+    ''' <summary>The lines of the monitor window's command log.</summary>
+    Public Function CommandLog() As List(Of String)
+        Return OnUi(Function() Pelnera.My.Forms.FrmGisClientNew.DataGridViewCmdLogList.Rows.Cast(Of DataGridViewRow).
+                        Select(Function(r) String.Join(" ", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.FormattedValue)))).ToList())
     End Function
 
     Public Function OpenForm(Of T As Form)() As T
