@@ -477,6 +477,8 @@ Partial Public Class FrmMain
     Private Sub ToolStripMenuItemTrAck_Click_1(sender As Object, e As EventArgs) Handles ToolStripMenuItemTrAck.Click
         FrmGisClientNew.ShowVehicleNoForTrAck()
         Dim frm As FrmTrack = FrmTrack
+        ' The playback lists the user's vehicles by group to choose the one to download.
+        frm.VehicleInfoList = vehiclelist
         If frm.IsHandleCreated = False Then
             frm.ShowHint = DockState.Document
             frm.Show(DockPanelMain)

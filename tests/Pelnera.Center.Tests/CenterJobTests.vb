@@ -146,8 +146,9 @@ Public Class CenterJobTests
                      track.UserControlDateTimePickerTrack.EndTime = #2024-06-01 08:10:00#
                      track.BtnTrackDownload.PerformClick()
                  End Sub)
-        ' The stand-in holds eleven positions of 京A00001 from 08:00 to 08:10 that day.
-        Assert.True(run.WaitUntil(Function() track.DataGridViewTrack.Rows.Count >= 11 AndAlso track.btnTrackPlay.Enabled), "track rows: " & run.OnUi(Function() track.DataGridViewTrack.Rows.Count))
+        ' The stand-in holds eleven positions of 京A00001 from 08:00 to 08:10 that day; the one at a standstill (08:00)
+        ' is left out, as the zero-speed box is not ticked.
+        Assert.True(run.WaitUntil(Function() track.DataGridViewTrack.Rows.Count = 10 AndAlso track.btnTrackPlay.Enabled), "track rows: " & run.OnUi(Function() track.DataGridViewTrack.Rows.Count))
     End Sub
 
     <Fact>
