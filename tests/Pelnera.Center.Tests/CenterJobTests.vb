@@ -167,18 +167,23 @@ Public Class CenterJobTests
     End Sub
 
     <Fact>
-    Public Sub Z9_Layout()
+    Public Sub C6_ANewGroupIsAddedByTheCenterAndListed()
         run.EnsureLoggedIn()
-        Dim dump As New Text.StringBuilder
-        run.OnUi(Sub() DumpControl(run.Main, 0, dump))
-        File.WriteAllText("/tmp/h10-layout.txt", dump.ToString())
+        run.ClickMenu(Function(m) m.ToolStripMenuItemGroupManager)
+        Dim form = run.WaitForm(Of Pelnera.FrmGroupManager)()
+        run.OnUi(Sub()
+                     form.ButtonAdd.PerformClick()
+                     With CType(form.ClassGroupBindingSource.DataSource, ClassGroup)
+                         .GroupName = "第四车队"
+                         .GroupManager = "钱七"
+                         .Centersn = run.Main.UserInfo.CenterSN
+                     End With
+                     form.ButtonAdd.PerformClick()
+                 End Sub)
+        Assert.True(run.WaitUntil(Function() AllNodes(form.TreeViewGroupList.Nodes).Any(Function(n) n.Text.Contains("第四车队"))),
+                    run.OnUi(Function() String.Join("|", AllNodes(form.TreeViewGroupList.Nodes).Select(Function(n) n.Text))))
+        Assert.True(run.OnUi(Function() run.Main.GroupManager.GroupList.Cast(Of Object).Any(Function(g) CType(If(TypeOf g Is DictionaryEntry, CType(g, DictionaryEntry).Value, g), ClassGroup).GroupName = "第四车队")))
+        form.BeginInvoke(Sub() form.Close())
     End Sub
 
-    Private Shared Sub DumpControl(c As Control, depth As Integer, dump As Text.StringBuilder)
-        If depth > 9 Then Return
-        dump.AppendLine(New String(" "c, depth * 2) & c.GetType().Name & " " & c.Name & " " & c.Bounds.ToString() & " vis=" & c.Visible & " dock=" & c.Dock.ToString())
-        For Each child As Control In c.Controls
-            DumpControl(child, depth + 1, dump)
-        Next
-    End Sub
 End Class

@@ -106,6 +106,9 @@ Public Class PelneraRun
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Try
+            ' The monitor window's tray icon goes with its window while the display is there (its
+            ' finalizer would reach for the display after the program's loop has ended).
+            OnUi(Sub() Pelnera.My.Forms.FrmGisClientNew.NotifyIconGis.Dispose())
             OnUi(Sub() Main.Close())
         Catch ex As Exception
         End Try
