@@ -100,7 +100,6 @@ Partial Class FrmGisClientNew
 		DataGridViewCellStyle38.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
 		Me.DataGridViewDisp.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle38
 		Me.DataGridViewDisp.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
-		Me.DataGridViewDisp.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.ColRecNow, Me.ColGroupName, Me.colVehicleName, Me.colVehicleSpeed, Me.colAngle, Me.ColAreaName, Me.colInterval, Me.colDate, Me.colIsValide, Me.colIsOnline, Me.ColumnIsLoadOn, Me.ColumnIsPowerOn, Me.ColumnWeight, Me.ColumnOther, Me.colLongtitude, Me.colLatitude, Me.ColumnTerminalID, Me.ColumnMemo})
 		Me.DataGridViewDisp.ContextMenuStrip = Me.ContextMenuStripPosition
 		DataGridViewCellStyle39.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
 		DataGridViewCellStyle39.BackColor = System.Drawing.SystemColors.Window
@@ -228,7 +227,6 @@ Partial Class FrmGisClientNew
 		DataGridViewCellStyle41.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
 		Me.DataGridViewMsgList.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle41
 		Me.DataGridViewMsgList.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
-		Me.DataGridViewMsgList.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.ColumnVehicleNo, Me.ColumnMsgContent, Me.ColumnRecTime})
 		Me.DataGridViewMsgList.ContextMenuStrip = Me.ContextMenuStripCommon
 		Me.DataGridViewMsgList.Dock = System.Windows.Forms.DockStyle.Fill
 		Me.DataGridViewMsgList.EditMode = System.Windows.Forms.DataGridViewEditMode.EditProgrammatically
