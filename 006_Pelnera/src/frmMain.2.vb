@@ -25,6 +25,11 @@ Partial Public Class FrmMain
         DockPanelMain.Theme.Skin.DockPaneStripSkin = Functions.GetDockSkin()
         DockPanelMain.Theme.Skin.AutoHideStripSkin = Functions.GetAutoHideSkin()
         DockPanelMain.BorderStyle = BorderStyle.None
+        ' The auto-hide strip spans the whole panel and is cut to its edges by its Region, which
+        ' Mono does not apply: it goes behind the docked windows so that they stay in sight.
+        For Each strip In DockPanelMain.Controls.OfType(Of AutoHideStripBase)().ToList()
+            strip.SendToBack()
+        Next
         Me.Text = Functions.GetDisplayTitle()
         With Me
             ' The rename-user item is hidden and the user manager item is shown on every start,

@@ -58,6 +58,9 @@ Public Class CenterJobTests
         ' 京A00001's fourth stored position raises an overspeed alert.
         Assert.True(run.WaitUntil(Function() gis.DataGridViewAlertMsg.Rows.Cast(Of DataGridViewRow).Any(Function(r) CStr(r.Cells(0).Value) = "京A00001" AndAlso CStr(r.Cells(1).Value).Contains("超速")), 30),
                     "alerts: " & run.OnUi(Function() String.Join("|", gis.DataGridViewAlertMsg.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0).Value & "/" & r.Cells(1).Value))))
+        ' The docked tree and lists are not hidden under the auto-hide strip (it lies behind every docked window).
+        Assert.True(run.OnUi(Function() run.Main.DockPanelMain.Controls.OfType(Of WeifenLuo.WinFormsUI.Docking.AutoHideStripBase)().
+                                 All(Function(strip) run.Main.DockPanelMain.Controls.GetChildIndex(strip) = run.Main.DockPanelMain.Controls.Count - 1)))
         ' Each column stands once in the grid (a column held twice leaves its cells unpainted under Mono).
         Assert.Equal(18, run.OnUi(Function() gis.DataGridViewDisp.Columns.Count))
         Assert.True(run.OnUi(Function() gis.DataGridViewDisp.Visible AndAlso gis.DataGridViewDisp.Height > 40 AndAlso
