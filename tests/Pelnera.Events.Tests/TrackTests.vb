@@ -137,4 +137,22 @@ Public Class TrackTests
             f.Dispose()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub TheVehiclesHandedToTheTrackWindowAreListedUnderTheirGroup()
+        Client.LoggedIn()
+        Dim f As New Pelnera.FrmTrack
+        Try
+            f.Show()
+            Dim v = Client.Vehicle()
+            Dim vl As Hashtable = Hashtable.Synchronized(New Hashtable)
+            vl.Add(v.TerminalID, v)
+            f.InitVehicleList(vl)
+            Assert.Equal("G1", CStr(f.ComboBoxGroup.SelectedItem))
+            f.ComboBoxVehicleList.SelectedItem = v
+            Assert.Same(v, f.ComboBoxVehicleList.SelectedItem)
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
 End Class
