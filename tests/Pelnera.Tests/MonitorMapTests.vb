@@ -1,0 +1,24 @@
+Imports GMap.NET.MapProviders
+
+''' <summary>
+''' The map menus of the monitor window: an item shows its provider on the map and keeps it as the
+''' map of the next start.
+''' </summary>
+Public Class MonitorMapTests
+    <Fact>
+    Public Sub AMapMenuItemSwitchesTheProviderAndKeepsIt()
+        Dim gis As New Pelnera.FrmGisClientNew
+        Try
+            gis.Show()
+            Application.DoEvents()
+            gis.百度ToolStripMenuItem.PerformClick()
+            Assert.Same(GMapProviders.BaiduMap, gis.GMapMain.MapProvider)
+            Assert.Equal(GMapProviders.BaiduMap.DbId, Pelnera.My.Settings.appCureentMap)
+            gis.ToolStripMenuItemBingSat.PerformClick()
+            Assert.Same(GMapProviders.BingSatelliteMap, gis.GMapMain.MapProvider)
+            Assert.Equal(GMapProviders.BingSatelliteMap.DbId, Pelnera.My.Settings.appCureentMap)
+        Finally
+            gis.Dispose()
+        End Try
+    End Sub
+End Class
