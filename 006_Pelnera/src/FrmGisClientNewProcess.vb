@@ -34,7 +34,6 @@ Partial Public Class FrmGisClientNew
 
     Private Sub LogWrite(ByVal dgv As DataGridView, ByVal logStr As String, ByVal logTime As DateTime)
         Try
-            My.Application.Log.WriteEntry(logTime & " " & logStr)
             If dgv Is Nothing OrElse Not Me.IsHandleCreated Then Exit Sub
             If dgv.InvokeRequired Then
                 dgv.BeginInvoke(New Action(Of DataGridView, String, DateTime)(AddressOf LogWrite), dgv, logStr, logTime)
@@ -44,7 +43,8 @@ Partial Public Class FrmGisClientNew
             ' The log keeps the newest 1000 lines.
             If dgv.Rows.Count > 1000 Then dgv.Rows.RemoveAt(dgv.Rows.Count - 1)
         Catch ex As Exception
-            My.Application.Log.WriteException(ex, TraceEventType.Critical, "LogWrite")
+            ' The log grids are the log: a line that cannot be shown is only traced.
+            Debug.WriteLine("LogWrite: " & ex.Message)
         End Try
     End Sub
 

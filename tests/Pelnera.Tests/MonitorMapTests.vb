@@ -22,3 +22,24 @@ Public Class MonitorMapTests
         End Try
     End Sub
 End Class
+
+''' <summary>The monitor window's logs number their lines, newest first.</summary>
+Public Class MonitorLogTests
+    <Fact>
+    Public Sub TheSystemLogNumbersItsLinesNewestFirst()
+        Dim gis As New Pelnera.FrmGisClientNew
+        Try
+            gis.Show()
+            Application.DoEvents()
+            gis.SystemLogWrite("first")
+            gis.SystemLogWrite("second")
+            With gis.DataGridViewSystemLog
+                Assert.Equal(2, .Rows.Count)
+                Assert.Equal("second", CStr(.Rows(0).Cells(1).Value))
+                Assert.Equal({"1", "2"}, { CStr(.Rows(0).HeaderCell.Value), CStr(.Rows(1).HeaderCell.Value)})
+            End With
+        Finally
+            gis.Dispose()
+        End Try
+    End Sub
+End Class
