@@ -764,8 +764,6 @@ Public Enum EnumCheckedNodeType As Byte
     group
     vehicle
     user
-    ' names 006_Pelnera writes
-    car = vehicle
 End Enum
 ''' <summary>
 ''' Implicit values run from 东营流量计 = 0 to 设备四 = 5.

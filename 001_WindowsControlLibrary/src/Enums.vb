@@ -1025,21 +1025,6 @@ Public Enum EnumGBAlarm As UInt16
     特殊报警录像达到存储阈值报警 = &H107
     离线报警 = &HF00
     公交进出站报警 = &HF01
-    ' names 006_Pelnera writes
-    None = AllandAngleAlarm
-    OverSpeed = 超速报警
-    Speed_Over = 超速报警
-    Speeding = 超速报警
-    Pilaojiashi = 疲劳驾驶报警
-    Emergency = 紧急报警
-    ZoneIn = 进入区域报警
-    ZoneOut = 离开区域报警
-    Security = 盗警
-    PathAway = 偏离路线报警
-    OtherAlarmMove = 车辆移动报警
-    Accident = 碰撞侧翻报警
-    LongTimeStop = 超时停车
-    CutOff = 终端主电源掉电
 End Enum
 
 Public Enum EnumGBAlertManualAckType As Integer

@@ -29,19 +29,19 @@ Public Class AlertMsgList
                 ' Only these seven types change a count. Any other type is still stored, but the
                 ' event then reports unchanged totals.
                 Select Case alertMsg.AlertType
-                    Case WindowsControlLibrary.EnumGBAlarm.OverSpeed
+                    Case WindowsControlLibrary.EnumGBAlarm.超速报警
                         Me.alertCounter.LabelOverSpeedCount += 1
-                    Case WindowsControlLibrary.EnumGBAlarm.CutOff
+                    Case WindowsControlLibrary.EnumGBAlarm.终端主电源掉电
                         Me.alertCounter.LabelCutOffCount += 1
-                    Case WindowsControlLibrary.EnumGBAlarm.PathAway
+                    Case WindowsControlLibrary.EnumGBAlarm.偏离路线报警
                         Me.alertCounter.LabelPathAwayCount += 1
-                    Case WindowsControlLibrary.EnumGBAlarm.Pilaojiashi
+                    Case WindowsControlLibrary.EnumGBAlarm.疲劳驾驶报警
                         Me.alertCounter.LabelPilaojiashiCount += 1
-                    Case WindowsControlLibrary.EnumGBAlarm.ZoneIn
+                    Case WindowsControlLibrary.EnumGBAlarm.进入区域报警
                         Me.alertCounter.LabelZoneInCount += 1
-                    Case WindowsControlLibrary.EnumGBAlarm.ZoneOut
+                    Case WindowsControlLibrary.EnumGBAlarm.离开区域报警
                         Me.alertCounter.LabelZoneOutCount += 1
-                    Case WindowsControlLibrary.EnumGBAlarm.LongTimeStop
+                    Case WindowsControlLibrary.EnumGBAlarm.超时停车
                         Me.alertCounter.LabelLongTimeStopCount += 1
                     Case Else
 

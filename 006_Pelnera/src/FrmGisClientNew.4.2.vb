@@ -32,16 +32,16 @@ Partial Public Class FrmGisClientNew
             ' list entry, sound or marker for that type. Note the pairings: gateway gates
             ' Security, power cut gates Emergency, and emergent gates Accident.
             If Not appDisplayGateway Then
-                If curalert = EnumGBAlarm.Security Then Exit Sub
+                If curalert = EnumGBAlarm.盗警 Then Exit Sub
             End If
             If Not appDisplayOverspeed Then
-                If curalert = EnumGBAlarm.Speed_Over Then Exit Sub
+                If curalert = EnumGBAlarm.超速报警 Then Exit Sub
             End If
             If Not appDisplayPowerCut Then
-                If curalert = EnumGBAlarm.Emergency Then Exit Sub
+                If curalert = EnumGBAlarm.紧急报警 Then Exit Sub
             End If
             If Not appDisplayEmergent Then
-                If curalert = EnumGBAlarm.Accident Then Exit Sub
+                If curalert = EnumGBAlarm.碰撞侧翻报警 Then Exit Sub
             End If
             Try
                 ' A longitude shorter than 3 characters, such as "0", is replaced by the position

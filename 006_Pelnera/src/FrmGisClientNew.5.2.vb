@@ -374,7 +374,7 @@ Partial Public Class FrmGisClientNew
                 Me.lyrMyLayer.Clear()
                 For Each myMonitor As WindowsControlLibrary.ClassMonitor In nearVehicleList
                     Dim vehicleInfo As ClassVehicleInfo = ModuleOther.GetVehicleInfoByVno(myMonitor.Vno, vehiclelist)
-                    Functions.DrawCar(myMonitor, myMonitor.Vno, lyrMyLayer, False, GMapMain, "", True, vehicleInfo.VehicleType, EnumGBAlarm.None)
+                    Functions.DrawCar(myMonitor, myMonitor.Vno, lyrMyLayer, False, GMapMain, "", True, vehicleInfo.VehicleType, EnumGBAlarm.AllandAngleAlarm)
                 Next
                 With FormTaxiCall
                     .SetDistanceButtons(New Object() {nearVehicleList, tip.district & tip.name, tip.lng, tip.lat})

@@ -512,7 +512,7 @@ Partial Public Class FrmGisClientNew
         Try
             Dim vi As ClassVehicleInfo = o(0)
             Dim sm As ClassSendMsg = o(1)
-            If lyrMyLayer IsNot Nothing Then DrawCar(sm, vi.VehicleNO, lyrMyLayer, False, GMapMain, trAckVID, isVnoAlwaysDisplayed, vi.VehicleType, EnumGBAlarm.None)
+            If lyrMyLayer IsNot Nothing Then DrawCar(sm, vi.VehicleNO, lyrMyLayer, False, GMapMain, trAckVID, isVnoAlwaysDisplayed, vi.VehicleType, EnumGBAlarm.AllandAngleAlarm)
         Catch ex As Exception
             SystemLogWrite("DrawCarInvoke:" & ex.Message)
         End Try

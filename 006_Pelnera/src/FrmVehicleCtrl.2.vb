@@ -55,7 +55,7 @@ Partial Public Class FrmVehicleCtrl
             ' Nodes tagged as cars are matched by their text. Any other node is treated as a group
             ' and searched recursively.
             For Each n As TreeNode In tn.Nodes
-                If n.Tag = GetCheckedNodeTypeStr(EnumCheckedNodeType.car) Then
+                If n.Tag = GetCheckedNodeTypeStr(EnumCheckedNodeType.vehicle) Then
                     With n
                         If .Text = vno Then
                             .Checked = True

@@ -619,7 +619,7 @@ Partial Module Functions
                 Select Case alertType
                     Case 171
                         alerColor = Color.Blue
-                    Case EnumGBAlarm.OtherAlarmMove
+                    Case EnumGBAlarm.车辆移动报警
                         alerColor = Color.Black
                     Case Else
                         alerColor = Color.Red

@@ -7,7 +7,7 @@ Module ModuleAlert
 
         Try
             Dim s As String = System.Enum.GetName(GetType(EnumGBAlarm), alertType)
-            If alertType = EnumGBAlarm.Speeding Then
+            If alertType = EnumGBAlarm.超速报警 Then
                 ' The speed is appended straight after the name with no separator, e.g. name then
                 ' "120KM/H；".
                 s &= alertNumber & "KM/H；"
