@@ -492,9 +492,6 @@ End Enum
 Public Enum EnumIsVehicleOnline As Byte
     离线 = 0
     在线 = 1
-    ' names 006_Pelnera writes
-    OffLine = 离线
-    Online = 在线
 End Enum
 
 Public Enum EnumLocOpr As Byte

@@ -13,9 +13,4 @@ Public Enum EnumIsPowerOn As Byte
     ACC_ON = 点火
     ACC_OFF = 熄火
     NOPOWER = 熄火
-    ' names 006_Pelnera writes
-    [ON] = 点火
-    Off = 熄火
-    NoData = 未知
-    Invalid = 否
 End Enum

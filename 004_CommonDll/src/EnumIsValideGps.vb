@@ -15,7 +15,6 @@ Public Enum EnumIsValideGps As Byte
     基站定位 = 粗精度
     未知 = 3
     ' names 006_Pelnera writes
-    Now = 高精度
     其他 = 4
     固定 = 5
 End Enum

@@ -28,9 +28,5 @@ Public Enum EnumLoadOnState As Byte
     OnSite = 47
     Returning = 48
     ' names 006_Pelnera writes
-    [False] = 反转_空载
-    [True] = 正转_半载
-    [On] = 正转_半载
-    [Stop] = 停转_保留
     Alarm = 6
 End Enum

@@ -407,8 +407,6 @@ Public Enum EnumSex As Integer
     所有 = 99
     male = 男
     Men = 男
-    ' names 006_Pelnera writes
-    先生 = 男
 End Enum
 ''' <summary>
 ''' Values 0 to 3 in the order listed.

@@ -300,11 +300,6 @@ Public Module ModuleEnum
         所有 = 0
         全部 = 所有
         未知 = 99
-        ' names 006_Pelnera writes
-        Gps = 通用车
-        Mobile = 手机定位
-        一点通 = 手机定位
-        小轿车 = 轿车
     End Enum
     ''' <summary>
     ''' 无压缩 is 0, so the default means no compression.

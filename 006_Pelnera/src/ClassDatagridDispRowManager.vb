@@ -182,25 +182,25 @@ Public Class ClassDatagridDispRowManager
             Dim dr As ClassDatagridDispRow = CType(rowListTid(tid), ClassDatagridDispRow)
             ' Any string other than the exact name of the Online member, Nothing included, is
             ' treated as offline.
-            If onlineStr = [Enum].GetName(GetType(WindowsControlLibrary.EnumIsVehicleOnline), WindowsControlLibrary.EnumIsVehicleOnline.Online) Then
+            If onlineStr = [Enum].GetName(GetType(WindowsControlLibrary.EnumIsVehicleOnline), WindowsControlLibrary.EnumIsVehicleOnline.在线) Then
 
                 ' The count moves and the event fires only on a real state change, so repeated
                 ' reports of the same state leave onlineCount unchanged and raise nothing.
-                If dr.isOnline = WindowsControlLibrary.EnumIsVehicleOnline.Offline Then
-                    dr.isOnline = WindowsControlLibrary.EnumIsVehicleOnline.Online
+                If dr.isOnline = WindowsControlLibrary.EnumIsVehicleOnline.离线 Then
+                    dr.isOnline = WindowsControlLibrary.EnumIsVehicleOnline.在线
                     onlineCount += 1
 
                     ' The event carries the count after the change; with 3 online, a newly
                     ' connected terminal is reported with 4.
-                    RaiseEvent onlineCountEvent(Me, onlineCount, WindowsControlLibrary.EnumIsVehicleOnline.Online, tid)
+                    RaiseEvent onlineCountEvent(Me, onlineCount, WindowsControlLibrary.EnumIsVehicleOnline.在线, tid)
                 End If
             Else
 
-                If dr.isOnline = WindowsControlLibrary.EnumIsVehicleOnline.Online Then
-                    dr.isOnline = WindowsControlLibrary.EnumIsVehicleOnline.Offline
+                If dr.isOnline = WindowsControlLibrary.EnumIsVehicleOnline.在线 Then
+                    dr.isOnline = WindowsControlLibrary.EnumIsVehicleOnline.离线
                     onlineCount -= 1
 
-                    RaiseEvent onlineCountEvent(Me, onlineCount, WindowsControlLibrary.EnumIsVehicleOnline.Offline, tid)
+                    RaiseEvent onlineCountEvent(Me, onlineCount, WindowsControlLibrary.EnumIsVehicleOnline.离线, tid)
 
                 End If
 

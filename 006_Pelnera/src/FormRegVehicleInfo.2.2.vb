@@ -177,8 +177,8 @@ Partial Public Class FormRegVehicleInfo
                 ' The service period defaults to one year from now, e.g. registered on 10 March,
                 ' it ends on 10 March the following year.
                 info.endSerVerTime = DateAdd(DateInterval.Year, 1, Now())
-                info.Sex = EnumSex.先生
-                info.VehicleType = EnumCarTypeCn.小轿车
+                info.Sex = EnumSex.男
+                info.VehicleType = EnumCarTypeCn.轿车
                 info.CarModel = 20
                 ' CarColor holds the enum name, matching the names loaded into ComboBoxCarColor.
                 info.CarColor = [Enum].GetName(GetType(WindowsControlLibrary.EnumCarColor), EnumCarColor.白)

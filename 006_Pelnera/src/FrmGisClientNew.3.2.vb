@@ -81,7 +81,7 @@ Partial Public Class FrmGisClientNew
 
             sShow = sShow & "点火：" + vbCrLf
             ' The "previous" ignition state is shown as the opposite of the current one.
-            sShow = sShow & String.Format("上次{0}{1}秒", IIf(sm.IsPowerOn = EnumIsPowerOn.ON, EnumIsPowerOn.off, EnumIsPowerOn.ON), ConvertSecondToHourStr(sm.LastAccStateTime)) + vbCrLf
+            sShow = sShow & String.Format("上次{0}{1}秒", IIf(sm.IsPowerOn = EnumIsPowerOn.点火, EnumIsPowerOn.熄火, EnumIsPowerOn.点火), ConvertSecondToHourStr(sm.LastAccStateTime)) + vbCrLf
             sShow = sShow & String.Format("本次{0}{1}秒", sm.IsPowerOn, ConvertSecondToHourStr(sm.CurAccStateTime)) + vbCrLf
             sShow = sShow & appLoadOnHeader & ":" + vbCrLf
             sShow = sShow & String.Format("上次{0}{1}秒", sm.LastLoadOnState, ConvertSecondToHourStr(sm.LastAccStateTime)) + vbCrLf

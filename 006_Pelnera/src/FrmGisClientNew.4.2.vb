@@ -139,7 +139,7 @@ Partial Public Class FrmGisClientNew
                 If appAutoCenterWhenAlert Then
                     ' Centering happens only when the fix is currently valid. Center takes
                     ' latitude first, while MapCenter above takes longitude as x.
-                    If sendmsg.IsValideGpsInfo = EnumIsValideGps.Now Then
+                    If sendmsg.IsValideGpsInfo = EnumIsValideGps.高精度 Then
                         Center(GMapMain, Convert.ToSingle(sendmsg.MyRecLatitude), Convert.ToSingle(sendmsg.MyRecLongtitude))
                     End If
                 End If

@@ -188,7 +188,7 @@ Partial Public Class FrmGisClientNew
                                 driverOff += 1
                             Case EnumLoadOnState.Alarm
                                 driverAlarm += 1
-                            Case EnumLoadOnState.On
+                            Case EnumLoadOnState.正转_半载
                                 driverOn += 1
                         End Select
                     Next
@@ -234,16 +234,16 @@ Partial Public Class FrmGisClientNew
     Private Sub dataGridDispManager_onlineCountEvent(ByVal sender As Object, ByVal onlineCount As Integer, ByVal isOnline As EnumIsVehicleOnline, ByVal tid As String) Handles dataGridDispManager.onlineCountEvent
         Try
             Select Case isOnline
-                Case EnumIsVehicleOnline.Online
+                Case EnumIsVehicleOnline.在线
                     ' The counter is changed through Interlocked because it is a shared field.
                     ' Only the decrement is guarded against going below zero.
                     Interlocked.Add(onlineVehicleCount, 1)
-                    ModuleGroupTree.UpdateGroupTreeCountAndColor(FormVehicleTree.TreeViewVehicle.Nodes.Item(0), tid, EnumIsVehicleOnline.Online)
-                Case EnumIsVehicleOnline.OffLine
+                    ModuleGroupTree.UpdateGroupTreeCountAndColor(FormVehicleTree.TreeViewVehicle.Nodes.Item(0), tid, EnumIsVehicleOnline.在线)
+                Case EnumIsVehicleOnline.离线
                     If onlineVehicleCount > 0 Then
                         Interlocked.Add(onlineVehicleCount, -1)
                     End If
-                    ModuleGroupTree.UpdateGroupTreeCountAndColor(FormVehicleTree.TreeViewVehicle.Nodes.Item(0), tid, EnumIsVehicleOnline.OffLine)
+                    ModuleGroupTree.UpdateGroupTreeCountAndColor(FormVehicleTree.TreeViewVehicle.Nodes.Item(0), tid, EnumIsVehicleOnline.离线)
                     AlertPlaySound(EnumALertSoundType.VehOffline)
             End Select
             ' Shown as online/total rows, for example 12/40.
@@ -336,7 +336,7 @@ Partial Public Class FrmGisClientNew
                 Dim myMonitor As WindowsControlLibrary.ClassMonitor = CType(row2.Value, WindowsControlLibrary.ClassMonitor)
                 ' Loaded vehicles are skipped. Unloaded and alarm-state vehicles are both kept as
                 ' dispatch candidates.
-                If myMonitor.IsLoadOn = EnumLoadOnState.On Then Continue For
+                If myMonitor.IsLoadOn = EnumLoadOnState.正转_半载 Then Continue For
                 ' MMapPoint takes longitude first, unlike PointLatLng, so the search point and
                 ' each vehicle position are both built as (lng, lat).
                 Dim myDistance As Decimal = NetLibrary.Mapx.ModuleMapx.GetDistance(New MMapPoint(CSng(p.Lng), CSng(p.Lat)), New MMapPoint(Convert.ToSingle(myMonitor.MyRecLongtitude), Convert.ToSingle(myMonitor.MyRecLatitude)))

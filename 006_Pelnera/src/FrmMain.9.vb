@@ -527,7 +527,7 @@ Partial Public Class FrmMain
             ' Nothing, and the message is then only the retry suffix.
             connstateMsg = [Enum].GetName(GetType(EnumConnectState), connectState.SocketConnState)
             Select Case connectState.SocketConnState
-                Case EnumConnectState.Connected
+                Case EnumConnectState.已连接
                     Try
                         ' A new heartbeat manager is created for each Connected event. Any other
                         ' state disposes it.

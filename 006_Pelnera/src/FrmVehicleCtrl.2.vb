@@ -3,7 +3,7 @@ Imports WindowsControlLibrary
 Partial Public Class FrmVehicleCtrl
     Inherits WindowsControlLibrary.MyControls.YWinForm
 
-    Private selectedVehicleType As EnumCarTypeCn = EnumCarTypeCn.Gps
+    Private selectedVehicleType As EnumCarTypeCn = EnumCarTypeCn.通用车
     Private defaultPlace As String = My.Settings.appServiceAddr
 
     Public Sub New()
@@ -174,7 +174,7 @@ Partial Public Class FrmVehicleCtrl
             ' Every type other than Mobile, including the Gps default, shows the GPS interval
             ' fields.
             Select Case selectedVehicleType
-                Case EnumCarTypeCn.Mobile
+                Case EnumCarTypeCn.手机定位
                     SetIntervalMobile(True)
                     SetIntervalGps(False)
                 Case Else

@@ -197,7 +197,7 @@ Partial Public Class FrmVehicleCtrl
                     ' This device type takes its ignition interval from the combo box and
                     ' overrides the validated GPRS text value. It also sends 7 fields, without the
                     ' not-logged-in and emergency intervals.
-                    Case EnumCarTypeCn.一点通 '一点通
+                    Case EnumCarTypeCn.手机定位 '一点通
                         Dim obj
                         obj = ComboBoxMobileInterval.SelectedItem
                         If obj Is Nothing Then

@@ -138,11 +138,11 @@ Partial Module Functions
     Public Function GetLoadOnStr(ByVal isLoadOn As EnumLoadOnState, ByVal loadOnFalseStr As String, ByVal loadOnTrueStr As String, ByVal loadOnStopStr As String) As String
         ' Any value outside the three states shows the stop text.
         Select Case isLoadOn
-            Case EnumLoadOnState.False
+            Case EnumLoadOnState.反转_空载
                 Return loadOnFalseStr
-            Case EnumLoadOnState.True
+            Case EnumLoadOnState.正转_半载
                 Return loadOnTrueStr
-            Case EnumLoadOnState.Stop
+            Case EnumLoadOnState.停转_保留
                 Return loadOnStopStr
             Case Else
                 Return loadOnStopStr
@@ -156,13 +156,13 @@ Partial Module Functions
         ' GetLoadOnStr.
         Select Case loadOnStr
             Case loadOnFalseStr
-                Return EnumLoadOnState.False
+                Return EnumLoadOnState.反转_空载
             Case loadOnTrueStr
-                Return EnumLoadOnState.True
+                Return EnumLoadOnState.正转_半载
             Case loadOnStopStr
-                Return EnumLoadOnState.Stop
+                Return EnumLoadOnState.停转_保留
             Case Else
-                Return EnumLoadOnState.Stop
+                Return EnumLoadOnState.停转_保留
         End Select
     End Function
 
@@ -637,25 +637,25 @@ Partial Module Functions
                     ' change to that setting does not affect this choice until the next start.
                     If isCheckLoadOn Then
                         Select Case sm.IsLoadOn
-                            Case EnumLoadOnState.True
+                            Case EnumLoadOnState.正转_半载
                                 m = GetGreenCarGM(carType, myRecPosition, angle, speed)
-                            Case EnumLoadOnState.False
+                            Case EnumLoadOnState.反转_空载
                                 ' Loaded and stopped is green. Empty and stopped falls back to the
                                 ' power state: brown with power on, black otherwise.
                                 Select Case sm.IsPowerOn
-                                    Case EnumIsPowerOn.On
+                                    Case EnumIsPowerOn.点火
                                         m = GetBrownCarGM(carType, myRecPosition, angle, speed)
-                                    Case EnumIsPowerOn.Off, EnumIsPowerOn.Invalid, EnumIsPowerOn.NoData
+                                    Case EnumIsPowerOn.熄火, EnumIsPowerOn.否, EnumIsPowerOn.未知
                                         m = GetBlackCarGM(carType, myRecPosition, angle, speed)
                                 End Select
-                            Case EnumLoadOnState.Stop
+                            Case EnumLoadOnState.停转_保留
                                 m = GetBlackCarGM(carType, myRecPosition, angle, speed)
                         End Select
                     Else
                         Select Case sm.IsPowerOn
-                            Case EnumIsPowerOn.On
+                            Case EnumIsPowerOn.点火
                                 m = GetBrownCarGM(carType, myRecPosition, angle, speed)
-                            Case EnumIsPowerOn.Off, EnumIsPowerOn.Invalid, EnumIsPowerOn.NoData
+                            Case EnumIsPowerOn.熄火, EnumIsPowerOn.否, EnumIsPowerOn.未知
                                 m = GetBlackCarGM(carType, myRecPosition, angle, speed)
                         End Select
                     End If
