@@ -540,17 +540,6 @@ Partial Public Class FrmGisClientNew
 #End Region
 
 #Region "列表"
-    Private Sub NumberAddedRows(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsAddedEventArgs) Handles DataGridViewAlertMsg.RowsAdded, DataGridViewCmdLogList.RowsAdded, DataGridViewDisp.RowsAdded, DataGridViewDriverWorkLog.RowsAdded, DataGridViewFocusOne.RowsAdded, DataGridViewMsgList.RowsAdded, DataGridViewOffline.RowsAdded, DataGridViewOfflineReport.RowsAdded, DataGridViewSystemLog.RowsAdded
-        Dim dgv As DataGridView = CType(sender, DataGridView)
-        ' Rows inserted at the top move the ones below, so all rows from the first new one are numbered again.
-        For i As Integer = e.RowIndex To dgv.Rows.Count - 1
-            DisplayDatagridViewRowHeader(dgv, i)
-        Next
-    End Sub
-
-    Private Sub NumberSortedRows(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGridViewAlertMsg.Sorted, DataGridViewCmdLogList.Sorted, DataGridViewDisp.Sorted, DataGridViewDriverWorkLog.Sorted, DataGridViewMsgList.Sorted, DataGridViewOfflineReport.Sorted, DataGridViewSystemLog.Sorted
-        DisplayDatagridViewHeader(CType(sender, DataGridView))
-    End Sub
 
     Private Sub DataGridViewDisp_RowsRemoved(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsRemovedEventArgs) Handles DataGridViewDisp.RowsRemoved
         DisplayDatagridViewHeader(DataGridViewDisp)

@@ -370,20 +370,20 @@ Partial Public Class FrmGisClientNew
 
     End Sub
 
-    Private Sub ToolStripButtonZoomIn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonZoomIn.Click, ToolStripMenuItemZoomIn.Click
+    Private Sub ToolStripButtonZoomIn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonZoomIn.Click
         ZoomInCursor(Me.GMapMain)
     End Sub
 
-    Private Sub ToolStripButtonZoomOut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonZoomOut.Click, ToolStripMenuItemZoomOut.Click
+    Private Sub ToolStripButtonZoomOut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonZoomOut.Click
         ZoomOutCursor(Me.GMapMain)
     End Sub
 
-    Private Sub ToolStripButtonPan_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonPan.Click, ToolStripMenuItemPan.Click
+    Private Sub ToolStripButtonPan_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonPan.Click
         Pan(Me.GMapMain)
     End Sub
 
 
-    Private Sub ToolStripButtonArrow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonArrow.Click, ToolStripMenuItemArrow.Click
+    Private Sub ToolStripButtonArrow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonArrow.Click
         Arrow()
     End Sub
     Public Sub Arrow()
@@ -559,76 +559,9 @@ Partial Public Class FrmGisClientNew
     End Sub
 
 #Region "地图切换"
-    Private Sub ArcGisToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ArcGisToolStripMenuItem.Click
-        Functions.ResetMap("ArcGis", GMapProviders.ArcGIS_World_Physical_Map, Me.GMapMain, isGoogleSateMap)
-    End Sub
-
-    Private Sub MapABCToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MapABCToolStripMenuItem.Click
-        Functions.ResetMap("MapABC", GMapProviders.MapABC, Me.GMapMain, isGoogleSateMap)
-    End Sub
-
-    Private Sub 百度ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 百度ToolStripMenuItem.Click
-        Functions.ResetMap("Baidu", GMapProviders.BaiduMap, Me.GMapMain, isGoogleSateMap)
-    End Sub
-
-    Private Sub ToolStripTextBoxGoogleMap_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripTextBoxGoogleMap.Click
-        Functions.ResetMap("GoogleMap", GMapProviders.GoogleMap, Me.GMapMain, isGoogleSateMap)
-    End Sub
-
-    Private Sub ToolStripTextBoxGoogleSat_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripTextBoxGoogleSat.Click
-        Functions.ResetMap("GoogleSat", GMapProviders.GoogleSatelliteMap, Me.GMapMain, isGoogleSateMap)
-    End Sub
-
-    Private Sub ToolStripTextBoxGoogleHybrid_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripTextBoxGoogleHybrid.Click
-        Functions.ResetMap("GoogleHybrid", GMapProviders.GoogleHybridMap, Me.GMapMain, isGoogleSateMap)
-    End Sub
-
-    Private Sub ToolStripTextBoxGoogleMapChina_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripTextBoxGoogleMapChina.Click
-        Functions.ResetMap("GoogleMapChina", GMapProviders.GoogleChinaMap, Me.GMapMain, isGoogleSateMap)
-    End Sub
-
-    Private Sub ToolStripMenuItemGoogleMapChinaHybrid_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemGoogleMapChinaHybrid.Click
-        Functions.ResetMap("GoogleMapChinaHybrid", GMapProviders.GoogleChinaHybridMap, Me.GMapMain, isGoogleSateMap)
-    End Sub
-
-    Private Sub Google地形图ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Google地形图ToolStripMenuItem.Click
-        Functions.ResetMap("GoogleTerrain", GMapProviders.GoogleTerrainMap, Me.GMapMain, isGoogleSateMap)
-    End Sub
-
-    Private Sub ToolStripMenuItemBingMap_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemBingMap.Click
-        Functions.ResetMap("BingMap", GMapProviders.BingMap, Me.GMapMain, isGoogleSateMap)
-    End Sub
-
-    Private Sub ToolStripMenuItemBingSat_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemBingSat.Click
-        Functions.ResetMap("BingSat", GMapProviders.BingSatelliteMap, Me.GMapMain, isGoogleSateMap)
-    End Sub
-
-    Private Sub ToolStripMenuItemBingHybrid_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemBingHybrid.Click
-        Functions.ResetMap("BingHybrid", GMapProviders.BingHybridMap, Me.GMapMain, isGoogleSateMap)
-    End Sub
-
-    Private Sub ToolStripMenuItemYahooMap_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemYahooMap.Click
-        Functions.ResetMap("YahooMap", GMapProviders.YahooMap, Me.GMapMain, isGoogleSateMap)
-    End Sub
-
-    Private Sub ToolStripMenuItemYahooSat_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemYahooSat.Click
-        Functions.ResetMap("YahooSat", GMapProviders.YahooSatelliteMap, Me.GMapMain, isGoogleSateMap)
-    End Sub
-
-    Private Sub ToolStripMenuItemYahooMapHybrid_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemYahooMapHybrid.Click
-        Functions.ResetMap("YahooHybrid", GMapProviders.YahooHybridMap, Me.GMapMain, isGoogleSateMap)
-    End Sub
-
-    Private Sub Yahoo中国ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Yahoo中国ToolStripMenuItem.Click
-        Functions.ResetMap("YahooChina", GMapProviders.YahooChinaMap, Me.GMapMain, isGoogleSateMap)
-    End Sub
 
     Private Sub 平面ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 平面ToolStripMenuItem.Click
         Functions.ResetMap("QQMap", GMapProviders.QQMap, Me.GMapMain, isGoogleSateMap)
-    End Sub
-
-    Private Sub 卫星ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 卫星ToolStripMenuItem.Click
-        Functions.ResetMap("QQSateMap", GMapProviders.QQSateMap, Me.GMapMain, isGoogleSateMap)
     End Sub
 
     Private Sub 地形图ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 地形图ToolStripMenuItem.Click
@@ -665,9 +598,6 @@ Partial Public Class FrmGisClientNew
 #End Region
 
 #Region "地图工具"
-    Private Sub ToolStripButtonFullMap_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonFullMap.Click, ToolStripMenuItemEntireMap.Click
-        ShowEntireMap()
-    End Sub
 
     ''' <summary>The map fills the screen: the main window loses its frame and is maximised, or gets them back.</summary>
     Private Sub ToolStripButtonFullScreen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonFullScreen.Click
@@ -682,28 +612,7 @@ Partial Public Class FrmGisClientNew
         End With
     End Sub
 
-    ''' <summary>Keeps the current view as the view the maps open with (appCurrentLa/Lon/Zoom).</summary>
-    Private Sub ToolStripButtonSaveCurrView_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonSaveCurrView.Click
-        With My.Settings
-            .appCurrentLa = GMapMain.Position.Lat
-            .appCurrentLon = GMapMain.Position.Lng
-            .appCurrentZoom = GMapMain.Zoom
-            .Save()
-        End With
-        PopNotify("默认视图已保存")
-    End Sub
-
-    Private Sub ComboBoxViewList_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxViewList.SelectedIndexChanged
-        If viewList Is Nothing Then Exit Sub
-        For Each v As PublicClass.ViewList In viewList
-            If v.ViewName = Me.ComboBoxViewList.Text Then
-                MapCenter(v.X, v.Y, GMapMain, v.Zoom)
-                Exit For
-            End If
-        Next
-    End Sub
-
-    Private Sub ToolStripButtonSearchRect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonSearchRect.Click, ToolStripMenuItemSearchVehicle.Click
+    Private Sub ToolStripMenuItemSearchVehicle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemSearchVehicle.Click
         SearchRect(EnumCursorType.SearchRect)
     End Sub
 
