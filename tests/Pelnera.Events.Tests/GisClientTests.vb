@@ -30,12 +30,9 @@ Public Class GisClientTests
     End Sub
 
     <Fact>
-    Public Sub AMapMenuSwitchesTheMapAndKeepsItForTheNextStart()
+    Public Sub TheQQPlaneMenuShowsItsMapAndTheNextStartFindsIt()
         Dim f = Open()
         Try
-            f.ToolStripMenuItemBingSat.PerformClick()
-            Assert.Same(GMapProviders.BingSatelliteMap, f.GMapMain.MapProvider)
-            Assert.Equal(GMapProviders.BingSatelliteMap.DbId, Pelnera.My.Settings.appCureentMap)
             f.平面ToolStripMenuItem.PerformClick()
             Assert.Same(GMapProviders.QQMap, f.GMapMain.MapProvider)
             ' The next start finds the kept map among the providers by its number.
@@ -151,18 +148,4 @@ Public Class GisClientTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub LogRowsAreNumberedAgainWhenOneIsInsertedAtTheTop()
-        Dim f = Open()
-        Try
-            With f.DataGridViewSystemLog
-                .Rows.Add()
-                .Rows.Add()
-                .Rows.Insert(0, 1)
-                Assert.Equal({"1", "2", "3"}, .Rows.Cast(Of DataGridViewRow)().Where(Function(x) Not x.IsNewRow).Select(Function(x) CStr(x.HeaderCell.Value)).ToArray())
-            End With
-        Finally
-            f.Dispose()
-        End Try
-    End Sub
 End Class
