@@ -162,4 +162,27 @@ Public Module ModulePublicFunction
         Return addr.Substring(i + regionName.Length)
     End Function
 
+    ''' <summary>
+    ''' Sends a taxi call's SMS (ClassTaxiVoiceManager, once a driver's answer reaches the order) to the passenger's
+    ''' phone by the voice server's provider: 皓星通 and 皓星通1 through the Soltetix gateway's first and second
+    ''' address, 广州易信 through the Obset gateway (customer id, user name and password of the SMS account), 阿里云
+    ''' through Ali's SendSms (sign smsUserName, template taxiCompanyCode). 001 holds no client for the others.
+    ''' </summary>
+    Public Sub SendSmsToPhone(ByVal content As String, ByVal phone As String, ByVal vno As String, ByVal callIndex As Integer, ByVal userId As String, ByVal tid As String,
+                              ByVal dbStr As String, ByVal smsProvider As EnumSmsProvider, ByVal smsCustomerID As Integer, ByVal smsUserName As String,
+                              ByVal smsPwd As String, ByVal taxiCompanyCode As String, ByVal servicePhone As String)
+        Select Case smsProvider
+            Case EnumSmsProvider.皓星通
+                Call New SoltetixSms.ClassSoltetixSmsManager().SendSms1(smsCustomerID, smsUserName, smsPwd, phone, content, vno)
+            Case EnumSmsProvider.皓星通1
+                Call New SoltetixSms.ClassSoltetixSmsManager().SendSms(smsCustomerID, smsUserName, smsPwd, phone, content, vno)
+            Case EnumSmsProvider.广州易信
+                Call New ObsetSms.ClassObsetSmsManager().SendSms(smsCustomerID, smsUserName, smsPwd, phone, content, vno)
+            Case EnumSmsProvider.阿里云
+                Call New Ali.ClassAliSmsManager().SendSms(smsUserName, taxiCompanyCode, phone, content, vno)
+            Case Else
+                ClassMyLog.WriteEntry(String.Format("SendSmsToPhone: no client for {0}, not sent to {1}", smsProvider, phone))
+        End Select
+    End Sub
+
 End Module
