@@ -15,7 +15,8 @@ CREATE TABLE IF NOT EXISTS taxiCallRecord (
   createDate DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
 ) CHARACTER SET utf8mb4;
 -- The taxi call servers' companies, drivers and vehicles (Voice.ClassTaxiCompanyInfoManager,
--- ClassTaxiCallUserinfoManager, ClassVehicleInfoManager.GetVehicleInfoByTid) and their calls (ClassTaxiCallMsgManager).
+-- ClassTaxiCallUserinfoManager, ClassVehicleInfoManager.GetVehicleInfoByTid), their calls (ClassTaxiCallMsgManager) and
+-- the zip codes that ClassTaxiVoiceManager.INitZipCode loads (ClassZipCodeManager).
 CREATE TABLE IF NOT EXISTS taxiCompanyInfo (
   sn INT AUTO_INCREMENT PRIMARY KEY,
   companyID VARCHAR(200) NOT NULL DEFAULT '',
@@ -108,4 +109,14 @@ CREATE TABLE IF NOT EXISTS taxiCallMsg (
   companyID VARCHAR(200) NOT NULL DEFAULT '',
   oprState INT NOT NULL DEFAULT 0,
   createDate DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
+) CHARACTER SET utf8mb4;
+CREATE TABLE IF NOT EXISTS ZipCode (
+  sn INT AUTO_INCREMENT PRIMARY KEY,
+  zip VARCHAR(200) NOT NULL DEFAULT '',
+  provinceCode VARCHAR(200) NOT NULL DEFAULT '',
+  provinceName VARCHAR(200) NOT NULL DEFAULT '',
+  cityCode VARCHAR(200) NOT NULL DEFAULT '',
+  cityName VARCHAR(200) NOT NULL DEFAULT '',
+  regionName VARCHAR(200) NOT NULL DEFAULT '',
+  memo VARCHAR(200) NOT NULL DEFAULT ''
 ) CHARACTER SET utf8mb4;
