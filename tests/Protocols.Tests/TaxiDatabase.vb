@@ -28,8 +28,8 @@ Public Class TaxiDatabase
         Assert.True(Errors.Count = 0, String.Join(vbLf, Errors))
     End Sub
 
-    ''' <summary>Runs one statement whose values are @p0, @p1 ...</summary>
-    Public Sub Execute(sql As String, ParamArray values As Object())
+    ''' <summary>Runs one statement whose values are @p0, @p1 ...; returns its first value, if any.</summary>
+    Public Function Execute(sql As String, ParamArray values As Object()) As Object
         Using con As IDbConnection = ModuleSql.GetIDbConntion(DbStr)
             con.Open()
             Using cmd As IDbCommand = con.CreateCommand()
@@ -40,10 +40,10 @@ Public Class TaxiDatabase
                     p.Value = values(i)
                     cmd.Parameters.Add(p)
                 Next
-                cmd.ExecuteNonQuery()
+                Return cmd.ExecuteScalar()
             End Using
         End Using
-    End Sub
+    End Function
 
     ''' <summary>Sets one of 001's address settings (My.Settings, which 001 keeps to itself).</summary>
     Public Shared Sub SetSetting(name As String, value As String)

@@ -109,4 +109,42 @@ Public Class TaxiVoiceManagerTests
                         Assert.Empty(db.Errors.Where(Function(e) Not e.Contains("CmdGetZoneListOldByCompanyid")))
         End Using
     End Sub
+
+    <Theory>
+    <InlineData(ModuleSql.EnumDatabaseType.postGreSql)>
+    <InlineData(ModuleSql.EnumDatabaseType.mySql)>
+    Public Sub AppCallReachesNearbyDriver_PassengerCancelEndsIt(type As ModuleSql.EnumDatabaseType)
+        Using db As New TaxiDatabase(type), driver As New LoopbackLink
+            db.Execute("DELETE FROM taxiCompanyInfo WHERE companyID=@p0", Company)
+            db.Execute("INSERT INTO taxiCompanyInfo (companyID, companyName, addr, isEnable) VALUES (@p0, @p1, @p2, @p3)", Company, "Taxi", "City ", True)
+            db.Execute("DELETE FROM taxiCallMsg WHERE callPhone=@p0", Passenger)
+            Dim sn As Integer = CInt(db.Execute("INSERT INTO taxiCallMsg (callPhone, callSrc, companyID, depAddr) VALUES (@p0, @p1, @p2, @p3); SELECT MAX(sn) FROM taxiCallMsg",
+                                                 Passenger, CInt(EnumAccessDeviceType.安卓), Company, "Station"))
+            Dim manager As New ClassTaxiVoiceManager(False, "")
+            manager.INitZipCode(db.DbStr)
+            Dim dSeen As Integer
+            ' the driver's heartbeat: DWORD lng and lat (1e-5 degree), valid, ACC, empty, two spare bytes
+            manager.BatchRec(Pack(EnumVoiceCmd.心跳包_设备空闲, DriverTid, 1, Cat({0, &HAC, &HCD, &H48}, {0, &H22, &H55, &H10}, {1, 1, 0, 0, 0})),
+                             driver.Itcp, False, False, Nothing, 1, "", "", "", db.DbStr, EnumSmsProvider.皓星通, "")
+            Assert.Equal(EnumVoiceCmdResult.成功, Await(driver, dSeen, EnumVoiceCmd.心跳包确认).Item1)
+
+            ' a call from the app 500 m away reaches the driver as text: source, index, length WORD, text
+            Dim companyInfo = New ClassTaxiCompanyInfoManager().GetClassByCompanyID(db.DbStr, Company)
+            Dim tcm As New ClassTaxiCallMsg With {.sn = sn, .callPhone = Passenger, .callSrc = EnumAccessDeviceType.安卓, .companyID = Company,
+                                                  .depLng = 113.25, .depLat = 22.5045, .callContent = ""}
+            Assert.Equal(EnumTaxiCallAckResult.已应答_成功确认, manager.BatchNonVoiceCall(companyInfo, tcm, Passenger, "City Station", "Airport", False, False, False, "app"))
+            Dim sent = Await(driver, dSeen, EnumVoiceCmd.非语音叫车下发).Item2
+            Assert.Equal(CByte(EnumAccessDeviceType.安卓), sent(0))
+            Dim callIndex As Integer = sent(1) * 256 + sent(2)
+            Assert.Contains("从Station,到,Airport", ModuleString.GetStringFromByteArray(sent, sent(3) * 256 + sent(4), 5))   ' the company's region left out
+
+            ' the passenger cancels in the app; the driver who then takes the call is told so
+            Assert.Equal(1, New ClassTaxiCallMsgManager().Update(db.DbStr, callIndex, Passenger, EnumTaxiCallAckResult.用户取消订单, Now, Company))
+            manager.BatchRec(Pack(EnumVoiceCmd.司机抢单, DriverTid, 1, Cat(W(callIndex), {0, &HAC, &HCD, &H48}, {0, &H22, &H55, &H10}, {0, 0, CByte(EnumAccessDeviceType.安卓)})),
+                             driver.Itcp, False, False, Nothing, 1, "", "", "", db.DbStr, EnumSmsProvider.皓星通, "")
+            Dim cancelled = ModuleString.ConvertStringToArray("乘客取消订单")
+            Assert.Equal(Cat(W(callIndex), {CByte(cancelled.Length)}, cancelled), Await(driver, dSeen, EnumVoiceCmd.乘客取消订单).Item2)
+            Assert.Empty(db.Errors.Where(Function(e) Not e.Contains("CmdGetZoneListOldByCompanyid")))
+        End Using
+    End Sub
 End Class
