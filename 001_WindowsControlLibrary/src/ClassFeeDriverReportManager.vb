@@ -47,7 +47,7 @@ Public Class ClassFeeDriverReportManager
                         If Not feeViolationList Is Nothing AndAlso feeViolationList.Count > 0 Then
                             .feeViolation = (From other In feeViolationList Select other.totalFee).Sum
                         End If
-                        Dim feeShiGuViolationList As List(Of ClassFeeViolation) = feeViolationManager.GetListBy(sqlCon, centerSn, startDate, endDate, driver.DriverName, 1, "", "", "", "", "")
+                        Dim feeShiGuViolationList As List(Of ClassFeeViolation) = feeViolationManager.GetListBy(sqlCon, centerSn, startDate, endDate, driver.DriverName, EnumViolationActType.事故, "", "", "", "", "")
                         .feeShiGu = 0
                         If Not feeShiGuViolationList Is Nothing AndAlso feeShiGuViolationList.Count > 0 Then
                             .feeShiGu = (From other In feeShiGuViolationList Select other.totalFee).Sum
@@ -77,7 +77,7 @@ Public Class ClassFeeDriverReportManager
                         ' Repairs use the licence string from the input list. Their flag runs the
                         ' other way from the violation calls: 1 fills feeWeiXiuNormal and 0 fills
                         ' feeWeiXiuShiGu.
-                        Dim wexiulist As List(Of ClassFeeWeiXiu) = feeWeiXiuManager.GetListBy(sqlCon, centerSn, startDate, endDate, driverzhengshu, "", "", "", 1)
+                        Dim wexiulist As List(Of ClassFeeWeiXiu) = feeWeiXiuManager.GetListBy(sqlCon, centerSn, startDate, endDate, driverzhengshu, "", "", "", EnumWeiXiuType.事故维修)
                         .feeWeiXiuNormal = 0
                         If Not wexiulist Is Nothing AndAlso wexiulist.Count > 0 Then
                             .feeWeiXiuNormal = (From other In wexiulist Select other.totalFee).Sum

@@ -279,7 +279,7 @@ Public Class ClassTangCiRoadAutoManager
     End Function
     Public Sub InitZone(centersn As Integer, dbStr As String)
         Try
-            Dim mmlist = mmlManager.GetListBy(-1, dbStr, EnumMapxObjectType.Region, 99, -1, False, Nothing)
+            Dim mmlist = mmlManager.GetListBy(-1, dbStr, EnumMapxObjectType.Region, EnumZoneType.所有, -1, False, Nothing)
             ' If the load returns Nothing, the zone lists already loaded are kept unchanged.
             If mmlist Is Nothing Then
                 Exit Sub

@@ -317,7 +317,7 @@ Public Class ClassWriteDBManaual
             Dim blgps = CDbl(sm.MyRecLongtitude())
             Dim blgtd = CDbl(sm.MyRecLatitude())
 
-            NetLibrary.ModulePublicFunction.CorrectLngLat(CommonDll.ClassLngLat.EnumIsGoogleMap.GPS数据, blgps, blgtd)
+            NetLibrary.Mapx.ModuleMapx.CorrectLngLat(CommonDll.ClassLngLat.EnumIsGoogleMap.GPS数据, blgps, blgtd)
 
             ' Cells are set by index, so each index must match the column order in GetInitTable.
             ' The bulk copy maps columns by name, so the target table's order does not matter.

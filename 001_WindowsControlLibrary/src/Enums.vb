@@ -640,6 +640,14 @@ Public Enum EnumMultiLogType As Integer
     用户审核通知 = 40
     运力池图表 = 41
     所有类型 = 9999
+    ' names ClassMultiLogManager writes
+    门禁操作日志 = 通道门日志
+    工序流转日志 = 作业流水
+    刀具操作日志 = 工器具日志
+    流转卡操作日志 = 物料日志
+    应用事件日志 = APPCrash
+    传感器 = 传感器变化日志
+    乘客缴费记录 = iPay支付日志
 End Enum
 
 ''' <summary>

@@ -95,6 +95,20 @@ Public Module ModulePublicFunction
         Return ldList
     End Function
 
+    ''' <summary>
+    ''' 给传感器工作状态明细填起点、终点在地址库里的地址（ClassSensorWorkStateReportManager）。
+    ''' </summary>
+    Public Function GetAddr(ByVal details As List(Of ClassSensorWorkStateReportDetail), ByVal addrManager As ClassAddrManager, ByVal addrDbStr As String) As List(Of ClassSensorWorkStateReportDetail)
+        If details Is Nothing Then
+            Return details
+        End If
+        For Each d In details
+            If d.startSm IsNot Nothing Then d.addr = GetZoneNameOrAddr(d.startSm.MyRecLongtitude, d.startSm.MyRecLatitude, addrManager, addrDbStr, Nothing, True)
+            If d.endSm IsNot Nothing Then d.endAddr = GetZoneNameOrAddr(d.endSm.MyRecLongtitude, d.endSm.MyRecLatitude, addrManager, addrDbStr, Nothing, True)
+        Next
+        Return details
+    End Function
+
     Private Function GetZoneNameOrAddr(ByVal lng As Decimal, ByVal lat As Decimal, ByVal addrManager As ClassAddrManager, ByVal addrDbStr As String, ByVal zoneList As List(Of MMLine), ByVal isGetAddr As Boolean) As String
         Try
             If zoneList IsNot Nothing Then

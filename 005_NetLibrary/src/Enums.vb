@@ -223,6 +223,11 @@ Public Enum EnumMsgCmd As Integer
     AV
     网页唤醒
     地址请求
+    ' names 001's ClassMultiLogManager writes
+    公交站点查询公交车 = 公交站点查询线路
+    公交车查询公交车到站线路 = 公交车查询线路
+    聊天消息 = 聊天信息
+    运力池图表创建 = 运力池图表
 End Enum
 
 ''' <summary>

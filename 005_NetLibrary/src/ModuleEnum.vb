@@ -356,6 +356,9 @@ Public Module ModuleEnum
         ''' </summary>
         小时 = 5
 
+        ' names 001's ClassOcSensorDailyReportManager writes: the caller gives the start and end
+        Custom = 6
+        CustomDay = 7
     End Enum
     ''' <summary>
     ''' :: 1蓝色 2黄色 3黑色 4白色 9其它
@@ -430,6 +433,10 @@ Public Module ModuleEnum
         day = byDaily
         Daily = byDaily
         everyday = byDaily
+        ' names 001 writes: IndividualDB is a table for each day (ClassWriteDailyReport), 数据表 one table
+        ' without a date (ClassMultiLogManager)
+        IndividualDB = byDaily
+        数据表 = 2
     End Enum
 
     ''' <summary>

@@ -160,11 +160,20 @@ Public Module ModulePublicFunction
                     Return GetTablePrefixName(tableName) & recDate.ToString("yyyyMMdd")
                 Case ModuleEnum.EnumTableStoreType.byMonth
                     Return GetTablePrefixName(tableName) & recDate.Month.ToString("d2")
+                Case ModuleEnum.EnumTableStoreType.数据表
+                    Return GetTablePrefixName(tableName)
             End Select
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "GetTableName")
         End Try
         Return String.Empty
+    End Function
+
+    ''' <summary>
+    ''' The month's daily report table (001's ClassDailyReport names it by the date alone).
+    ''' </summary>
+    Public Function GetTableName(recDate As Date) As String
+        Return GetTableName(recDate, ModuleEnum.EnumTableName.dailyReport)
     End Function
 
     Public Function GetTablePrefixName(tableName As ModuleEnum.EnumTableName) As String

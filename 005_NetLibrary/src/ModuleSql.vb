@@ -673,6 +673,8 @@ Public Module ModuleSql
         autoCreateOCData
         autoCreateOCDataDailyReport
         autoCreateDailyTaxiMsg
+        ' the procedure 001's ClassWriteMultiLog names
+        CreateTableDaily
     End Enum
 
     Public Enum EnumDatabaseType As Byte

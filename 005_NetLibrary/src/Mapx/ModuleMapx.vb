@@ -488,6 +488,22 @@ Public Module ModuleMapx
     ''' <param name="sides">边数</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
+    ''' <summary>
+    ''' The unit of a distance given to GetDegreeCoordinates (001's ClassPOIManager).
+    ''' </summary>
+    Public Enum EnumLengthUnit As Byte
+        metre = 0
+        kilometre = 1
+    End Enum
+
+    ''' <summary>
+    ''' The four corners of the square around a point, with the distance in the given unit.
+    ''' </summary>
+    Public Function GetDegreeCoordinates(ByVal lng0 As Double, ByVal lat0 As Double, ByVal distance As Double, ByVal unit As EnumLengthUnit) As MMapPoint()
+        If unit = EnumLengthUnit.metre Then distance = distance / 1000
+        Return GetDegreeCoordinates(lng0, lat0, distance, 4)
+    End Function
+
     Public Function GetDegreeCoordinates(ByVal lng0 As Double, ByVal lat0 As Double, ByVal distance As Double, Optional ByVal sides As Integer = 4) As MMapPoint()
         ' Vertices go clockwise from north, with sine feeding longitude and cosine feeding
         ' latitude. This start angle centres one edge on due west. Example: sides=4 gives -45°,
