@@ -245,7 +245,6 @@ Partial Class UserControlGateGB
         Me.TextBoxCommAddr.Name = "TextBoxCommAddr"
         Me.TextBoxCommAddr.Size = New System.Drawing.Size(86, 21)
         Me.TextBoxCommAddr.TabIndex = 30
-        Me.TextBoxCommAddr.Text = "127.0.0.1"
         '
         'LabelCommAddr
         '

@@ -1,0 +1,102 @@
+Imports System.Net
+Imports System.Net.Sockets
+Imports WindowsControlLibrary
+
+''' <summary>
+''' The heartbeat to the service center, the speed report and the weight report over a day's records.
+''' </summary>
+Public Class ReportJobsTests
+
+    Private Shared Function Track(start As Date, minutes As Integer, speeds As Single(), Optional weights As Double() = Nothing) As List(Of ClassSendMsg)
+        Dim list As New List(Of ClassSendMsg)
+        For i = 0 To speeds.Length - 1
+            list.Add(New ClassSendMsg With {.MyTerminalID = "T1", .MyRecDate = start.AddMinutes(i * minutes), .MyRecSpeed = speeds(i),
+                     .MyRecLongtitude = 120 + i * 0.001, .MyRecLatitude = 30, .weight = If(weights Is Nothing, 0, weights(i))})
+        Next
+        Return list
+    End Function
+
+    <Fact>
+    Public Sub HeartManager_SendsTheHeartbeatOnItsTimer_UntilDisposed()
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        Try
+            Using tcp As New NetLibrary.TITCP
+                tcp.Connect("127.0.0.1", CType(listener.LocalEndpoint, IPEndPoint).Port)
+                tcp.SetConnected(True)
+                Using server = listener.AcceptTcpClient()
+                    server.ReceiveTimeout = 5000
+                    Dim heart As New ClassHeart With {.ConnectType = EnumConnectType.客户端, .Name = "admin"}
+                    Dim expected As String = "cmdhrt,1,admin;"
+                    Dim hm As New ClassHeartManager(tcp, heart, 100)
+                    Dim got As New Text.StringBuilder
+                    Dim buf(255) As Byte
+                    While got.Length < expected.Length * 2
+                        Dim n = server.GetStream.Read(buf, 0, buf.Length)
+                        Assert.True(n > 0)
+                        got.Append(Text.Encoding.ASCII.GetString(buf, 0, n))
+                    End While
+                    Assert.StartsWith(expected & expected, got.ToString)
+                    hm.Dispose()
+                    Threading.Thread.Sleep(200)
+                    While server.Available > 0
+                        server.GetStream.Read(buf, 0, buf.Length)
+                    End While
+                    Threading.Thread.Sleep(400)
+                    Assert.Equal(0, server.Available)
+                End Using
+            End Using
+        Finally
+            listener.Stop()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SpeedReport_SplitsATrackIntoStopsRunsIdlingAndOverspeed()
+        ' overspeed above 80, idling below 5
+        Dim t = Track(New Date(2024, 5, 6, 8, 0, 0), 1, {0, 0, 3, 3, 50, 90, 95, 50, 0, 0})
+        Dim m As New ClassSpeedReportManager
+        m.BatchExtendInfoForSpeedChange(t, 80, 5)
+        Dim over = Assert.Single(m.overSpeedList)
+        Assert.Same(t(5), over.PreExtendInfo)
+        Assert.Same(t(6), over.CurExtendInfo)
+        Dim idle = Assert.Single(m.lowSpeedList)
+        Assert.Same(t(2), idle.PreExtendInfo)
+        Assert.Same(t(3), idle.CurExtendInfo)
+        Dim run = Assert.Single(m.RunList)
+        Assert.Same(t(2), run.PreExtendInfo)
+        Assert.Same(t(7), run.CurExtendInfo)
+        ' a second batch starts from empty lists
+        m.BatchExtendInfoForSpeedChange(Track(New Date(2024, 5, 7), 1, {0, 0, 0}), 80, 5)
+        Assert.Empty(m.overSpeedList)
+        Assert.Empty(m.RunList)
+    End Sub
+
+    <Fact>
+    Public Sub WeightReport_FindsTheLoadAndGivesALegWithTheNetWeight()
+        Dim speeds As Single() = {0, 0, 0, 0, 40, 40, 40, 40, 40, 40, 40, 40, 0, 0, 0, 0, 0, 0, 40, 40, 40, 40}
+        Dim weights As Double() = {0, 0, 0, 0, 5000, 10000, 15000, 20000, 20000, 20000, 20000, 20000, 20000, 20000, 20000, 20000, 20000, 20000, 20000, 20000, 20000, 20000}
+        Dim t = Track(New Date(2024, 5, 6, 8, 0, 0), 1, speeds, weights)
+        Dim vi As New ClassVehicleInfo With {.VehicleNO = "浙A1", .loadWeight = 30}
+        ' a zone around the start only
+        Dim zone As New WindowsControlLibrary.Mapx.MMLine With {.infoName = "料场"}
+        zone.AddPt(New NetLibrary.Mapx.MMapPoint(119.9F, 29.9F))
+        zone.AddPt(New NetLibrary.Mapx.MMapPoint(120.012F, 29.9F))
+        zone.AddPt(New NetLibrary.Mapx.MMapPoint(120.012F, 30.1F))
+        zone.AddPt(New NetLibrary.Mapx.MMapPoint(119.9F, 30.1F))
+        Dim r = New ClassBatchWeightReport("", Nothing).BatchWeightReport(vi, t, False, 0, 0, New List(Of WindowsControlLibrary.Mapx.MMLine) From {zone})
+        ' the legs lie before and after the load, which lies in neither
+        Assert.Equal(2, r.Count)
+        Assert.Equal(New Date(2024, 5, 6, 8, 0, 0), r(0).loadDate)
+        Assert.True(r(0).unloadDate < New Date(2024, 5, 6, 8, 4, 0))
+        Assert.True(r(1).loadDate > New Date(2024, 5, 6, 8, 7, 0))
+        Assert.Equal(New Date(2024, 5, 6, 8, 21, 0), r(1).unloadDate)
+        Assert.Equal("浙A1", r(1).vehicleNo)
+        ' a leg that ends in a zone is a transport log, one that ends outside every zone an alarm point
+        Assert.Equal(EnumTransLogLogType.运输日志, r(0).logType)
+        Assert.Equal("料场", r(0).unLoadSite)
+        Assert.Equal(EnumTransLogLogType.异常报警点, r(1).logType)
+        ' the caller gets the list back rounded and without negative weights
+        Assert.All(t, Sub(sm) Assert.True(sm.weight >= 0 AndAlso sm.weight = Math.Round(sm.weight, 2)))
+    End Sub
+End Class
