@@ -513,8 +513,8 @@ Public Module ModuleDate
             If startTime > endTime Then
                 startTime = endTime
             End If
-            ' Store types other than daily and monthly add nothing. Exceptions are logged and
-            ' swallowed, keeping the pieces already added.
+            ' One table (数据表) takes the whole range as one piece; other store types add nothing.
+            ' Exceptions are logged and swallowed, keeping the pieces already added.
             Select Case tableStoreType
                 Case ModuleEnum.EnumTableStoreType.byDaily
                     Dim di As New DateInMonth
@@ -554,6 +554,8 @@ Public Module ModuleDate
                         nt = DateAdd(DateInterval.Month, 1, nt)
                         GetMonthStr(nt, endTime, dateInMonth, tableStoreType)
                     End If
+                Case ModuleEnum.EnumTableStoreType.数据表
+                    dateInMonth.Add(New DateInMonth With {.StartDate = startTime, .EndDate = endTime})
             End Select
 
 

@@ -33,7 +33,6 @@ Public Class TableManagerTests
         Dim schema As String = String.Join(vbLf, IO.File.ReadAllLines(IO.Path.Combine("sql", file)).Where(Function(l) Not l.StartsWith("--")))
         For Each statement In schema.Split(";"c).Where(Function(s) s.Trim.Length > 0)
             ModuleSql.SqlExecuteNonQuery(dbStr, statement)
-            Assert.True(errors.Count = 0, String.Join(vbLf, errors))
         Next
         Return dbStr
     End Function
@@ -62,6 +61,28 @@ Public Class TableManagerTests
 
             Assert.Equal(1, m.Delete(con, back))
             Assert.Empty(m.GetListByCentersn(con, csn))
+        End Using
+        Assert.Empty(errors)
+    End Sub
+    <Theory>
+    <InlineData(ModuleSql.EnumDatabaseType.postGreSql)>
+    <InlineData(ModuleSql.EnumDatabaseType.mySql)>
+    Public Sub MultiLog_SensorLogIsWrittenFoundByDeviceAndTypeAndDeleted(type As ModuleSql.EnumDatabaseType)
+        Dim dbStr As String = OpenDatabase(type)
+        Dim device As String = "T" & New Random().Next(100000, 900000)
+        Dim m As New ClassMultiLogManager(0, dbStr)
+        Using con As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
+            con.Open()
+            Assert.Equal(1, m.InsertSensorLog(con, "浙A1", device, "油量 o'k", 3, "t"))
+            Dim typeList As String = CInt(EnumMultiLogType.传感器).ToString
+            Dim back = Assert.Single(m.GetList(con, "", device, "", "", "", typeList, "", Now.AddMinutes(-5), Now.AddMinutes(5), "", Nothing, True))
+            Assert.Equal(EnumMultiLogType.传感器变化日志, back.msgType)
+            Assert.Equal("油量 o'k", back.msgContent)
+            Assert.Equal(3, back.subMsgType)
+            ' another type finds nothing
+            Assert.Empty(m.GetList(con, "", device, "", "", "", CInt(EnumMultiLogType.普通消息日志).ToString, "", Now.AddMinutes(-5), Now, "", Nothing, True))
+            Assert.Equal(1, m.DeleteBySn(con, back.sn))
+            Assert.Empty(m.GetList(con, "", device, "", "", "", typeList, "", Now.AddMinutes(-5), Now, "", Nothing, True))
         End Using
         Assert.Empty(errors)
     End Sub
