@@ -86,4 +86,27 @@ Public Class TableManagerTests
         End Using
         Assert.Empty(errors)
     End Sub
+    <Fact>
+    Public Sub POI_ListByCenter_TakesTheKilometreSquareAndTheType()
+        Dim dbStr As String = OpenDatabase(ModuleSql.EnumDatabaseType.postGreSql)
+        ' a centre of its own for each run
+        Dim lng As Decimal = 100D + New Random().Next(0, 100000) / 10000D
+        Dim lat As Decimal = 30D
+        Dim m As New ClassPOIManager
+        Using con As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
+            con.Open()
+            ' 0.0045 degree of latitude is about 0.5 km, 0.027 about 3 km
+            Assert.Equal(1, m.Insert(con, New ClassPOI With {.poiName = "近站", .poiType = EnumPoiType.地铁, .lng = lng, .lat = lat + 0.0045D}))
+            Assert.Equal(1, m.Insert(con, New ClassPOI With {.poiName = "远站", .poiType = EnumPoiType.地铁, .lng = lng, .lat = lat + 0.027D}))
+            Assert.Equal(1, m.Insert(con, New ClassPOI With {.poiName = "厕所", .poiType = EnumPoiType.公共设施_公共厕所, .lng = lng, .lat = lat}))
+            Dim near = Assert.Single(m.GetListByCenter(con, lng, lat, 1D, EnumPoiType.地铁))
+            Assert.Equal("近站", near.poiName)
+            Assert.InRange(near.distance, 450D, 550D)
+            Assert.Equal(2, m.GetListByCenter(con, lng, lat, 5D, EnumPoiType.地铁).Count)
+            For Each p In m.GetListByCenter(con, lng, lat, 5D, EnumPoiType.地铁).Concat(m.GetListByCenter(con, lng, lat, 1D, EnumPoiType.公共设施_公共厕所))
+                Assert.Equal(1, m.Delete(con, p))
+            Next
+        End Using
+        Assert.Empty(errors)
+    End Sub
 End Class
