@@ -23,3 +23,36 @@ Public Class VehicleCommandTests
         End Try
     End Sub
 End Class
+
+''' <summary>
+''' The monitor grid's vehicle menu: after a right click on a vehicle's row, a command item opens the
+''' command window on that command's page, and the track items follow the vehicle or stop.
+''' </summary>
+Public Class VehicleMenuTests
+    <Fact>
+    Public Sub TheVehicleMenuActsOnTheRightClickedRow()
+        Dim gis As Pelnera.FrmGisClientNew = Pelnera.My.Forms.FrmGisClientNew
+        Try
+            gis.Show()
+            Application.DoEvents()
+            Dim r = gis.DataGridViewDisp.Rows.Add()
+            gis.DataGridViewDisp.Rows(r).Cells("colVehicleName").Value = "粤B54321"
+            Dim cellMouseDown = GetType(Pelnera.FrmGisClientNew).GetMethod("DataGridViewDisp_CellMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            cellMouseDown.Invoke(gis, {gis.DataGridViewDisp, New DataGridViewCellMouseEventArgs(0, r, 5, 5, New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0))})
+            gis.ToolStripMenuItemSendMsg.PerformClick()
+            Application.DoEvents()
+            With Pelnera.My.Forms.FrmVehicleCtrl
+                Assert.True(.Visible)
+                Assert.True(.RadioButtonSendMsg.Checked)
+                Assert.Equal("ClassMyTabPageSendMsg", .TabControlCmdPara.SelectedTab.Name)
+                .Close()
+            End With
+            gis.ToolStripMenuItemTrAckDo.PerformClick()
+            Assert.Equal("跟踪：粤B54321", gis.ToolStripStatusLabelTrAck.Text)
+            gis.ToolStripMenuItemTrAckCancel.PerformClick()
+            Assert.Equal("跟踪：", gis.ToolStripStatusLabelTrAck.Text)
+        Finally
+            gis.Dispose()
+        End Try
+    End Sub
+End Class
