@@ -43,3 +43,32 @@ Public Class MonitorLogTests
         End Try
     End Sub
 End Class
+
+''' <summary>The monitor grid's text export writes the rows shown, with their headers, to a file.</summary>
+Public Class MonitorExportTests
+    <Fact>
+    Public Sub TheTextExportWritesTheMonitorRows()
+        Dim gis As New Pelnera.FrmGisClientNew
+        Try
+            gis.Show()
+            Application.DoEvents()
+            Dim r = gis.DataGridViewDisp.Rows.Add()
+            gis.DataGridViewDisp.Rows(r).Cells("colVehicleName").Value = "粤C11111"
+            Dim before = Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory, "*.txt").ToList()
+            gis.导出为文本ToolStripMenuItem.PerformClick()
+            Dim written = Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory, "*.txt").Where(Function(f) f.Contains("实时监控")).ToList()
+            Assert.NotEmpty(written)
+            Dim text = File.ReadAllText(written(0), System.Text.Encoding.Default)
+            Assert.Contains("粤C11111", text)
+            Assert.Contains(gis.DataGridViewDisp.Columns("colVehicleName").HeaderText, text)
+            For Each f In written
+                File.Delete(f)
+            Next
+        Finally
+            For Each f In Application.OpenForms.OfType(Of Pelnera.FormReportTxt)().ToList()
+                f.Close()
+            Next
+            gis.Dispose()
+        End Try
+    End Sub
+End Class
