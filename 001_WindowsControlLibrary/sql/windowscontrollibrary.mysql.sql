@@ -144,6 +144,7 @@ CREATE TABLE IF NOT EXISTS TaxiDriverAckInfo (
   callSrc INT NOT NULL DEFAULT 0,
   ackLng DOUBLE NOT NULL DEFAULT 0,
   ackLat DOUBLE NOT NULL DEFAULT 0
+) CHARACTER SET utf8mb4;
 
 -- ClassMultiLogManager's log table (EnumTableStoreType.数据表: one table, named after EnumTableName.多媒体传输表).
 CREATE TABLE IF NOT EXISTS 多媒体传输表 (

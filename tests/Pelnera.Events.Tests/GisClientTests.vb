@@ -156,6 +156,7 @@ Public Class GisClientTests
         Dim f = Open()
         Try
             With f.DataGridViewSystemLog
+                .Rows.Clear()
                 .Rows.Add()
                 .Rows.Add()
                 .Rows.Insert(0, 1)

@@ -31,6 +31,7 @@ Public Class MonitorLogTests
         Try
             gis.Show()
             Application.DoEvents()
+            gis.DataGridViewSystemLog.Rows.Clear()
             gis.SystemLogWrite("first")
             gis.SystemLogWrite("second")
             With gis.DataGridViewSystemLog
