@@ -10,11 +10,14 @@ runner=$(ls -d ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48)/xunit.c
 rm -rf tests/results; mkdir -p tests/results
 for dll in tests/*.Tests/bin/Debug/*.Tests.dll; do
   name=$(basename "$dll" .dll)
-  (cd "$(dirname "$dll")" && timeout 1200 xvfb-run -a mono "$runner" "$(basename "$dll")" -noshadow -parallel none -xml "../../../results/$name.xml")
+  (cd "$(dirname "$dll")" && timeout 300 xvfb-run -a mono "$runner" "$(basename "$dll")" -noshadow -parallel none -xml "../../../results/$name.xml")
+  [ -s "tests/results/$name.xml" ] || echo "$name" >> tests/results/missing.txt
 done
 python3 - <<'PY'
 import glob, sys, xml.etree.ElementTree as ET
 p = f = 0
+try: f += len(open("tests/results/missing.txt").read().split())
+except OSError: pass
 for x in glob.glob("tests/results/*.xml"):
     for a in ET.parse(x).getroot().iter("assembly"):
         p += int(a.get("passed", 0)); f += int(a.get("failed", 0)) + int(a.get("errors", 0))
