@@ -87,6 +87,8 @@ Public Class LoginTests
         Application.Run(main)
         timer.Dispose()
         center.Listener.Stop()
+        ' The monitor window docked by the login holds a tray icon: it goes while the display is there.
+        Pelnera.My.Forms.FrmGisClientNew.Dispose()
         Return center
     End Function
 

@@ -29,6 +29,8 @@ Public Class TrackTests
             Assert.False(lineLyr.IsVisibile)
         Finally
             track.Dispose()
+            ' The monitor window the track window logs to holds a tray icon: it goes while the display is there.
+            Pelnera.My.Forms.FrmGisClientNew.Dispose()
         End Try
     End Sub
 End Class

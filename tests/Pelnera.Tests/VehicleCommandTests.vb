@@ -20,6 +20,7 @@ Public Class VehicleCommandTests
             Assert.Contains(Pelnera.My.Forms.FrmMain.sendCmdSyn, Function(s) s.StartsWith("cmdsleep,") AndAlso s.EndsWith(",T100,1;"))
         Finally
             ctrl.Dispose()
+            Pelnera.My.Forms.FrmGisClientNew.Dispose()
         End Try
     End Sub
 End Class
