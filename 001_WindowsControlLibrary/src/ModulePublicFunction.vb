@@ -95,6 +95,20 @@ Public Module ModulePublicFunction
         Return ldList
     End Function
 
+    ''' <summary>
+    ''' 给传感器工作状态明细填起点、终点在地址库里的地址（ClassSensorWorkStateReportManager）。
+    ''' </summary>
+    Public Function GetAddr(ByVal details As List(Of ClassSensorWorkStateReportDetail), ByVal addrManager As ClassAddrManager, ByVal addrDbStr As String) As List(Of ClassSensorWorkStateReportDetail)
+        If details Is Nothing Then
+            Return details
+        End If
+        For Each d In details
+            If d.startSm IsNot Nothing Then d.addr = GetZoneNameOrAddr(d.startSm.MyRecLongtitude, d.startSm.MyRecLatitude, addrManager, addrDbStr, Nothing, True)
+            If d.endSm IsNot Nothing Then d.endAddr = GetZoneNameOrAddr(d.endSm.MyRecLongtitude, d.endSm.MyRecLatitude, addrManager, addrDbStr, Nothing, True)
+        Next
+        Return details
+    End Function
+
     Private Function GetZoneNameOrAddr(ByVal lng As Decimal, ByVal lat As Decimal, ByVal addrManager As ClassAddrManager, ByVal addrDbStr As String, ByVal zoneList As List(Of MMLine), ByVal isGetAddr As Boolean) As String
         Try
             If zoneList IsNot Nothing Then
@@ -161,5 +175,28 @@ Public Module ModulePublicFunction
         If i < 0 OrElse i + regionName.Length >= addr.Length Then Return addr
         Return addr.Substring(i + regionName.Length)
     End Function
+
+    ''' <summary>
+    ''' Sends a taxi call's SMS (ClassTaxiVoiceManager, once a driver's answer reaches the order) to the passenger's
+    ''' phone by the voice server's provider: 皓星通 and 皓星通1 through the Soltetix gateway's first and second
+    ''' address, 广州易信 through the Obset gateway (customer id, user name and password of the SMS account), 阿里云
+    ''' through Ali's SendSms (sign smsUserName, template taxiCompanyCode). 001 holds no client for the others.
+    ''' </summary>
+    Public Sub SendSmsToPhone(ByVal content As String, ByVal phone As String, ByVal vno As String, ByVal callIndex As Integer, ByVal userId As String, ByVal tid As String,
+                              ByVal dbStr As String, ByVal smsProvider As EnumSmsProvider, ByVal smsCustomerID As Integer, ByVal smsUserName As String,
+                              ByVal smsPwd As String, ByVal taxiCompanyCode As String, ByVal servicePhone As String)
+        Select Case smsProvider
+            Case EnumSmsProvider.皓星通
+                Call New SoltetixSms.ClassSoltetixSmsManager().SendSms1(smsCustomerID, smsUserName, smsPwd, phone, content, vno)
+            Case EnumSmsProvider.皓星通1
+                Call New SoltetixSms.ClassSoltetixSmsManager().SendSms(smsCustomerID, smsUserName, smsPwd, phone, content, vno)
+            Case EnumSmsProvider.广州易信
+                Call New ObsetSms.ClassObsetSmsManager().SendSms(smsCustomerID, smsUserName, smsPwd, phone, content, vno)
+            Case EnumSmsProvider.阿里云
+                Call New Ali.ClassAliSmsManager().SendSms(smsUserName, taxiCompanyCode, phone, content, vno)
+            Case Else
+                ClassMyLog.WriteEntry(String.Format("SendSmsToPhone: no client for {0}, not sent to {1}", smsProvider, phone))
+        End Select
+    End Sub
 
 End Module
