@@ -558,14 +558,6 @@ Partial Public Class FrmGisClientNew
         End Try
     End Sub
 
-    ''' <summary>A right click picks the vehicle its menu (ContextMenuStripPosition) commands.</summary>
-    Private Sub DataGridViewDisp_CellMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DataGridViewDisp.CellMouseDown
-        If e.Button <> MouseButtons.Right OrElse e.RowIndex < 0 Then Exit Sub
-        DataGridViewDisp.ClearSelection()
-        DataGridViewDisp.Rows(e.RowIndex).Selected = True
-        ToolStripMenuVehicleName = CStr(DataGridViewDisp.Rows(e.RowIndex).Cells("colVehicleName").Value)
-    End Sub
-
     ''' <summary>While the wheel scrolls the list, its automatic re-sort waits a full interval.</summary>
     Private Sub DataGridViewDisp_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DataGridViewDisp.MouseWheel
         If TimerResort.Enabled Then
@@ -633,14 +625,6 @@ Partial Public Class FrmGisClientNew
     Private Sub 保存为文本ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 保存为文本ToolStripMenuItem.Click, 保存信息ToolStripMenuItem.Click
         Dim dgv As DataGridView = GetMenuGrid()
         ShowReportTxt(ExportDataGridViewToTxtFile(dgv, dgv.Name), "保存信息")
-    End Sub
-
-    Private Sub 导出为EXCELToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 导出为EXCELToolStripMenuItem.Click
-        ExportDataGridViewToExcel(DataGridViewDisp, "监控信息", GetDisplayTitle())
-    End Sub
-
-    Private Sub 导出为文本ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 导出为文本ToolStripMenuItem.Click
-        ShowReportTxt(ExportDataGridViewToTxtFile(DataGridViewDisp, "监控信息"), "监控信息")
     End Sub
 
     Private Sub ShowDetailsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowDetailsToolStripMenuItem.Click
@@ -733,84 +717,11 @@ Partial Public Class FrmGisClientNew
         Return GetVehicleInfoByVno(ToolStripMenuVehicleName, vehiclelist)
     End Function
 
-    ''' <summary>Opens the vehicle command window on a command's page for the menu's vehicle.</summary>
-    Private Sub CallCommandPage(ByVal tabName As String, ByVal rd As RadioButton)
-        If String.IsNullOrEmpty(ToolStripMenuVehicleName) Then Exit Sub
-        CallSubFunction(tabName, rd, "ClassMyTabPageCustomCmd", ToolStripMenuVehicleName)
-    End Sub
-
-    Private Sub ToolStripMenuItemPosition_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemPosition.Click
-        CallCommandPage("ClassMyTabPagePosition", FrmVehicleCtrl.RadioButtonPosition)
-    End Sub
-
-    Private Sub ToolStripMenuItemSendMsg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemSendMsg.Click
-        CallCommandPage("ClassMyTabPageSendMsg", FrmVehicleCtrl.RadioButtonSendMsg)
-    End Sub
-
-    Private Sub ToolStripMenuItemSetInterval_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemSetInterval.Click
-        CallCommandPage("ClassMyTabPageSetInterval", FrmVehicleCtrl.RadioButtonSetInterval)
-    End Sub
-
-    Private Sub ToolStripMenuItemTakePhoto_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemTakePhoto.Click
-        If String.IsNullOrEmpty(ToolStripMenuVehicleName) Then Exit Sub
-        CallSubFunction("ClassMyTabPageTakePhoto", FrmVehicleCtrl.RadioButtonTakePhoto, "ClassMyTabPageCameraCmd", ToolStripMenuVehicleName)
-    End Sub
-
-    Private Sub ToolStripMenuItemOverSpeed_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemOverSpeed.Click
-        CallCommandPage("ClassMyTabPageOverSpeed", FrmVehicleCtrl.RadioButtonOverSpeed)
-    End Sub
-
-    Private Sub ToolStripMenuItemListenStart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemListenStart.Click
-        CallCommandPage("ClassMyTabPageListen", FrmVehicleCtrl.RadioButtonListen)
-    End Sub
-
-    ''' <summary>Asks the menu's vehicle for its listening number (listen mode 4, as the listen page sends it).</summary>
-    Private Sub ToolStripMenuItemListenQuery_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemListenQuery.Click
-        SendToMenuVehicle("cmdlisten", "4,", "查询监听号码")
-    End Sub
-
-    Private Sub ToolStripMenuItemCancelAlert_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemCancelAlert.Click
-        SendToMenuVehicle("cmdcancelalert", "", "解除报警")
-    End Sub
-
-    Private Sub ToolStripMenuItemCutOff_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemCutOff.Click
-        If Not FrmMain.UserInfo.AllowCut Then
-            MsgBox("您没有此权限", MsgBoxStyle.Critical, GetDisplayTitle())
-            Exit Sub
-        End If
-        SendToMenuVehicle("cmdcut", "1", "断油断电")
-    End Sub
-
-    Private Sub ToolStripMenuItemNotCut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemNotCut.Click
-        If Not FrmMain.UserInfo.AllowCut Then
-            MsgBox("您没有此权限", MsgBoxStyle.Critical, GetDisplayTitle())
-            Exit Sub
-        End If
-        SendToMenuVehicle("cmdcut", "0", "通油通电")
-    End Sub
-
-    ''' <summary>Sends a command to the menu's vehicle as the command window's pages send it: "cmd,terminal id[,values]".</summary>
-    Private Sub SendToMenuVehicle(ByVal cmd As String, ByVal values As String, ByVal logText As String)
-        Dim v As ClassVehicleInfo = GetMenuVehicle()
-        If v Is Nothing Then Exit Sub
-        FrmMain.SendMsgToComm(cmd, v.TerminalID & If(values.Length > 0, "," & values, ""))
-        CmdLogWrite("向" & v.VehicleNO & "车台," & logText)
-    End Sub
-
     ''' <summary>Asks the last position of every vehicle (as 最后位置 does for one).</summary>
     Private Sub RefreshAllPositions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem1.Click, ToolStripMenuItem2.Click
         For Each v As ClassVehicleInfo In ConvertHashtableToList(vehiclelist)
             FrmMain.SendMsgToComm("cmdlastpos", v.vehiclesn)
         Next
-    End Sub
-
-    Private Sub ToolStripMenuItemTrAckDo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemTrAckDo.Click
-        If String.IsNullOrEmpty(ToolStripMenuVehicleName) Then Exit Sub
-        SetTrAck(ToolStripMenuVehicleName)
-    End Sub
-
-    Private Sub ToolStripMenuItemTrAckCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemTrAckCancel.Click
-        CancelTrAck()
     End Sub
 
     Private Sub 单窗口监控ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 单窗口监控ToolStripMenuItem.Click

@@ -703,13 +703,6 @@ Partial Public Class FrmGisClientNew
         currentEnterObject = Nothing
     End Sub
 
-    Private Sub ToolStripMenuItemClrTmpLyr_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemClrTmpLyr.Click
-        If myTempPointLyr Is Nothing Then Exit Sub
-        myTempPointLyr.Markers.Clear()
-        myTempPointLyr.Routes.Clear()
-        myTempPointLyr.Polygons.Clear()
-    End Sub
-
     ''' <summary>Marks the places of the listed alerts on the map, or takes the marks away.</summary>
     Private Sub ToolStripButtonAlertPoint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonAlertPoint.Click
         CreateTempLyr(GMapMain, myTempPointLyr)
