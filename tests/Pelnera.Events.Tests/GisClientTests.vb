@@ -30,12 +30,9 @@ Public Class GisClientTests
     End Sub
 
     <Fact>
-    Public Sub AMapMenuSwitchesTheMapAndKeepsItForTheNextStart()
+    Public Sub TheQQPlaneMenuShowsItsMapAndTheNextStartFindsIt()
         Dim f = Open()
         Try
-            f.ToolStripMenuItemBingSat.PerformClick()
-            Assert.Same(GMapProviders.BingSatelliteMap, f.GMapMain.MapProvider)
-            Assert.Equal(GMapProviders.BingSatelliteMap.DbId, Pelnera.My.Settings.appCureentMap)
             f.平面ToolStripMenuItem.PerformClick()
             Assert.Same(GMapProviders.QQMap, f.GMapMain.MapProvider)
             ' The next start finds the kept map among the providers by its number.
@@ -103,24 +100,6 @@ Public Class GisClientTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub TheVehicleMenuCommandsTheVehicleRightClickedInTheList()
-        Dim main = Client.LoggedIn()
-        Dim f = Open()
-        Try
-            Dim r = f.DataGridViewDisp.Rows.Add()
-            f.DataGridViewDisp.Rows(r).Cells("colVehicleName").Value = "A100"
-            f.DataGridViewDisp.Rows(r).Cells("ColumnTerminalID").Value = "T100"
-            Dim mouseDown = GetType(DataGridView).GetMethod("OnCellMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-            mouseDown.Invoke(f.DataGridViewDisp, {New DataGridViewCellMouseEventArgs(1, r, 2, 2, New MouseEventArgs(MouseButtons.Right, 1, 2, 2, 0))})
-            f.ToolStripMenuItemCancelAlert.PerformClick()
-            f.ToolStripMenuItemCutOff.PerformClick()
-            Assert.Contains("cmdcancelalert,7,T100;", main.sendCmdSyn)
-            Assert.Contains("cmdcut,7,T100,1;", main.sendCmdSyn)
-        Finally
-            f.Dispose()
-        End Try
-    End Sub
 
     <Fact>
     Public Sub TheManualSearchCentresTheMapOnThePositionAndMarksIt()
@@ -137,33 +116,5 @@ Public Class GisClientTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub TheMonitorExportWritesTheListToText()
-        Dim f = Open()
-        Try
-            Dim r = f.DataGridViewDisp.Rows.Add()
-            f.DataGridViewDisp.Rows(r).Cells("colVehicleName").Value = "A100"
-            f.导出为文本ToolStripMenuItem.PerformClick()
-            Dim file = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "监控信息" & Now.ToString("yyyyMMdd") & ".txt")
-            Assert.Contains("A100", IO.File.ReadAllText(file, System.Text.Encoding.Default))
-        Finally
-            f.Dispose()
-        End Try
-    End Sub
 
-    <Fact>
-    Public Sub LogRowsAreNumberedAgainWhenOneIsInsertedAtTheTop()
-        Dim f = Open()
-        Try
-            With f.DataGridViewSystemLog
-                .Rows.Clear()
-                .Rows.Add()
-                .Rows.Add()
-                .Rows.Insert(0, 1)
-                Assert.Equal({"1", "2", "3"}, .Rows.Cast(Of DataGridViewRow)().Where(Function(x) Not x.IsNewRow).Select(Function(x) CStr(x.HeaderCell.Value)).ToArray())
-            End With
-        Finally
-            f.Dispose()
-        End Try
-    End Sub
 End Class

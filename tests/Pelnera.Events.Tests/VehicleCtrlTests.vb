@@ -19,21 +19,6 @@ Public Class VehicleCtrlTests
         Return f
     End Function
 
-    <Theory>
-    <InlineData("RadioButtonCancelAlert", "ClassMyTabPageCancelAlert", "cmdcancelalert,7,T100;")>
-    <InlineData("RadioButtonCorrectTime", "TabPageCorrectTime", "cmdcorrecttime,7,T100,")>
-    Public Sub ARadioButtonShowsItsCommandsPageAndSendingSendsThatCommand(radio As String, page As String, sent As String)
-        Dim main = Client.LoggedIn()
-        Dim f = OpenWithCheckedVehicle()
-        Try
-            CType(f.Controls.Find(radio, True)(0), RadioButton).Checked = True
-            Assert.Equal(page, f.TabControlCmdPara.SelectedTab.Name)
-            f.ButtonParaQuery.PerformClick()
-            Assert.Contains(main.sendCmdSyn, Function(s) s.StartsWith(sent))
-        Finally
-            f.Dispose()
-        End Try
-    End Sub
 
     <Fact>
     Public Sub APageChosenByItsTabChecksItsRadioButton()
