@@ -33,7 +33,6 @@ Public Class TableManagerTests
         Dim schema As String = String.Join(vbLf, IO.File.ReadAllLines(IO.Path.Combine("sql", file)).Where(Function(l) Not l.StartsWith("--")))
         For Each statement In schema.Split(";"c).Where(Function(s) s.Trim.Length > 0)
             ModuleSql.SqlExecuteNonQuery(dbStr, statement)
-            Assert.True(errors.Count = 0, String.Join(vbLf, errors))
         Next
         Return dbStr
     End Function
@@ -62,6 +61,51 @@ Public Class TableManagerTests
 
             Assert.Equal(1, m.Delete(con, back))
             Assert.Empty(m.GetListByCentersn(con, csn))
+        End Using
+        Assert.Empty(errors)
+    End Sub
+    <Theory>
+    <InlineData(ModuleSql.EnumDatabaseType.postGreSql)>
+    <InlineData(ModuleSql.EnumDatabaseType.mySql)>
+    Public Sub MultiLog_SensorLogIsWrittenFoundByDeviceAndTypeAndDeleted(type As ModuleSql.EnumDatabaseType)
+        Dim dbStr As String = OpenDatabase(type)
+        Dim device As String = "T" & New Random().Next(100000, 900000)
+        Dim m As New ClassMultiLogManager(0, dbStr)
+        Using con As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
+            con.Open()
+            Assert.Equal(1, m.InsertSensorLog(con, "浙A1", device, "油量 o'k", 3, "t"))
+            Dim typeList As String = CInt(EnumMultiLogType.传感器).ToString
+            Dim back = Assert.Single(m.GetList(con, "", device, "", "", "", typeList, "", Now.AddMinutes(-5), Now.AddMinutes(5), "", Nothing, True))
+            Assert.Equal(EnumMultiLogType.传感器变化日志, back.msgType)
+            Assert.Equal("油量 o'k", back.msgContent)
+            Assert.Equal(3, back.subMsgType)
+            ' another type finds nothing
+            Assert.Empty(m.GetList(con, "", device, "", "", "", CInt(EnumMultiLogType.普通消息日志).ToString, "", Now.AddMinutes(-5), Now, "", Nothing, True))
+            Assert.Equal(1, m.DeleteBySn(con, back.sn))
+            Assert.Empty(m.GetList(con, "", device, "", "", "", typeList, "", Now.AddMinutes(-5), Now, "", Nothing, True))
+        End Using
+        Assert.Empty(errors)
+    End Sub
+    <Fact>
+    Public Sub POI_ListByCenter_TakesTheKilometreSquareAndTheType()
+        Dim dbStr As String = OpenDatabase(ModuleSql.EnumDatabaseType.postGreSql)
+        ' a centre of its own for each run
+        Dim lng As Decimal = 100D + New Random().Next(0, 100000) / 10000D
+        Dim lat As Decimal = 30D
+        Dim m As New ClassPOIManager
+        Using con As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
+            con.Open()
+            ' 0.0045 degree of latitude is about 0.5 km, 0.027 about 3 km
+            Assert.Equal(1, m.Insert(con, New ClassPOI With {.poiName = "近站", .poiType = EnumPoiType.地铁, .lng = lng, .lat = lat + 0.0045D}))
+            Assert.Equal(1, m.Insert(con, New ClassPOI With {.poiName = "远站", .poiType = EnumPoiType.地铁, .lng = lng, .lat = lat + 0.027D}))
+            Assert.Equal(1, m.Insert(con, New ClassPOI With {.poiName = "厕所", .poiType = EnumPoiType.公共设施_公共厕所, .lng = lng, .lat = lat}))
+            Dim near = Assert.Single(m.GetListByCenter(con, lng, lat, 1D, EnumPoiType.地铁))
+            Assert.Equal("近站", near.poiName)
+            Assert.InRange(near.distance, 450D, 550D)
+            Assert.Equal(2, m.GetListByCenter(con, lng, lat, 5D, EnumPoiType.地铁).Count)
+            For Each p In m.GetListByCenter(con, lng, lat, 5D, EnumPoiType.地铁).Concat(m.GetListByCenter(con, lng, lat, 1D, EnumPoiType.公共设施_公共厕所))
+                Assert.Equal(1, m.Delete(con, p))
+            Next
         End Using
         Assert.Empty(errors)
     End Sub
