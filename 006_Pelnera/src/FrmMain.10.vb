@@ -38,6 +38,9 @@ Partial Public Class FrmMain
 
     Private Sub 车辆注册ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 车辆注册ToolStripMenuItem.Click
         Dim vehiclereg As FormRegVehicleInfo = FormRegVehicleInfo
+        ' The screen lists the center's registered vehicles (vehicleRegInfolist), which the
+        ' center sends on request.
+        If vehiclereg.Created = False Then SendMsgToComm("cmdvreginfo,list", "")
         With vehiclereg
             .StartPosition = FormStartPosition.CenterScreen
             ' The dialog opens only while the form has not been created, so a click while it

@@ -68,6 +68,18 @@ Public Class CenterJobTests
                     "the monitor grid is out of sight")
     End Sub
 
+    <Fact>
+    Public Sub C7_VehicleRegistrationListsTheCentersVehicles()
+        run.EnsureLoggedIn()
+        run.ClickMenu(Function(m) m.车辆注册ToolStripMenuItem)
+        Dim form = run.WaitForm(Of Pelnera.FormRegVehicleInfo)()
+        Dim plates = Function() form.DataGridViewList.Rows.Cast(Of DataGridViewRow).
+                         SelectMany(Function(r) r.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.FormattedValue))).ToList()
+        Assert.True(run.WaitUntil(Function() {"京A00001", "京A00002", "京A00003"}.All(Function(p) plates().Contains(p))), String.Join("|", run.OnUi(plates)))
+        form.BeginInvoke(Sub() form.Close())
+        run.WaitUntil(Function() Not form.Visible, 10)
+    End Sub
+
     Private Shared Function AllNodes(nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
         Return nodes.Cast(Of TreeNode).SelectMany(Function(n) {n}.Concat(AllNodes(n.Nodes)))
     End Function
