@@ -137,6 +137,8 @@ Public Class ClientSession
                 CmdGroup(parts)
             Case "vehicletrack"
                 VehicleTrack(parts)
+            Case "cmd_track_trip_summary"
+                TripSummary(parts)
             Case "cmdlastpos"
                 ' "cmdlastpos,center,vsn": the vehicle's latest position.
                 Dim v = data.FindVehicle(user, parts(2))
@@ -370,6 +372,32 @@ Public Class ClientSession
         Pause()
         Send("vehicletrackok")
     End Sub
+
+    ''' <summary>
+    ''' "cmd_track_trip_summary,center,vsn,start,end" (the report download): the vehicle's distance and
+    ''' driving time over the stored positions of that period, as "cmdvtreport,plate,distance km,hours
+    ''' driven,oil,distance km,oil change"; the stand-in has no oil readings, so those are 0.
+    ''' </summary>
+    Private Sub TripSummary(parts As String())
+        Dim v = data.FindVehicle(user, parts(2))
+        If v Is Nothing Then Return
+        Dim points = data.PositionsBetween(v("TID"), CenterData.ParseDate(parts(3)), CenterData.ParseDate(parts(4)))
+        Dim km As Double = 0
+        Dim hours As Double = 0
+        For i As Integer = 1 To points.Count - 1
+            km += Kilometres(points(i - 1), points(i))
+            If Val(points(i - 1)("Speed")) > 0 Then hours += (CenterData.ParseDate(points(i)("Time")) - CenterData.ParseDate(points(i - 1)("Time"))).TotalHours
+        Next
+        Send(String.Format(Globalization.CultureInfo.InvariantCulture, "cmdvtreport,{0},{1:0.###},{2:0.###},0,{1:0.###},0", v("VehicleNO"), km, hours))
+    End Sub
+
+    ''' <summary>The great-circle distance between two positions, in kilometres.</summary>
+    Private Shared Function Kilometres(a As Dictionary(Of String, String), b As Dictionary(Of String, String)) As Double
+        Dim lat1 As Double = Val(a("Lat")) * Math.PI / 180, lat2 As Double = Val(b("Lat")) * Math.PI / 180
+        Dim dLat As Double = lat2 - lat1, dLng As Double = (Val(b("Lng")) - Val(a("Lng"))) * Math.PI / 180
+        Dim h As Double = Math.Sin(dLat / 2) ^ 2 + Math.Cos(lat1) * Math.Cos(lat2) * Math.Sin(dLng / 2) ^ 2
+        Return 6371 * 2 * Math.Asin(Math.Sqrt(h))
+    End Function
 
     Private Function PositionRecord(p As Dictionary(Of String, String)) As String
         Dim row As New Dictionary(Of String, String)(p)

@@ -80,6 +80,34 @@ Public Class CenterJobTests
         run.WaitUntil(Function() Not form.Visible, 10)
     End Sub
 
+    <Fact>
+    Public Sub C8_TheDistanceReportGetsEachVehiclesTotals()
+        run.EnsureLoggedIn()
+        run.ClickMenu(Function(m) m.ToolStripMenuItemDistanceReport)
+        Assert.True(run.WaitUntil(Function() Pelnera.My.Forms.FormReport.DockPanel IsNot Nothing), "FormReport did not open")
+        Dim report = run.OnUi(Function() Pelnera.My.Forms.FormReport)
+        run.OnUi(Sub()
+                     report.Activate()
+                     report.UserControlDateTimePickerReport.StartTime = #2024-06-01 08:00:00#
+                     report.UserControlDateTimePickerReport.EndTime = #2024-06-01 08:10:00#
+                     report.ButtonDownLoad.PerformClick()
+                 End Sub)
+        Dim chooser = run.WaitForm(Of Pelnera.FrmPosition)()
+        run.OnUi(Sub()
+                     For Each n In AllNodes(chooser.TreeViewVehicleList.Nodes)
+                         n.Checked = n.Text.Contains("京A00001")
+                     Next
+                     chooser.ButtonDownLoad.PerformClick()
+                 End Sub)
+        ' 京A00001 stood at 08:00 and drove on to 08:10 that day: nine minutes, a few kilometres.
+        Dim row = Function() report.DataGridViewTotal.Rows.Cast(Of DataGridViewRow).FirstOrDefault(Function(r) CStr(r.Cells("ColumnVnoTotal").Value) = "京A00001")
+        Assert.True(run.WaitUntil(Function() row() IsNot Nothing), "no report row")
+        Dim distance As Double = run.OnUi(Function() CDbl(row().Cells(2).Value))
+        Dim hours As Double = run.OnUi(Function() CDbl(row().Cells(3).Value))
+        Assert.InRange(distance, 1.0, 10.0)
+        Assert.InRange(hours, 0.14, 0.16)
+    End Sub
+
     Private Shared Function AllNodes(nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
         Return nodes.Cast(Of TreeNode).SelectMany(Function(n) {n}.Concat(AllNodes(n.Nodes)))
     End Function
