@@ -675,7 +675,7 @@ err:
     Private Function GetDis(ByVal pos As ClassSendMsg, station As ClassBusStation) As Double
         ' Rounds to two decimals. Example: 1.236 × 100 = 123.6, CLng gives 124, and the result is
         ' 1.24. CLng rounds halves to even, and \ 1 leaves the Long unchanged.
-        Return CLng(NetLibrary.Mapx.ModuleMapx.GetDistance(Convert.ToDouble(station.lng), Convert.ToDouble(station.lat), Convert.ToDouble(pos.MyRecLongtitude), Convert.ToDouble(pos.MyRecLatitude)) * 100) \ 1 / 100
+        Return (CLng(NetLibrary.Mapx.ModuleMapx.GetDistance(Convert.ToDouble(station.lng), Convert.ToDouble(station.lat), Convert.ToDouble(pos.MyRecLongtitude), Convert.ToDouble(pos.MyRecLatitude)) * 100) \ 1) / 100
     End Function
     Private Function GetDisList(ByVal posList As List(Of ClassSendMsg), station As ClassBusStation) As Double()
         ' One distance per stored point, in the same order as posList.
@@ -683,7 +683,7 @@ err:
         Try
 
             For i = 0 To posList.Count - 1
-                result(i) = CLng(NetLibrary.Mapx.ModuleMapx.GetDistance(Convert.ToDouble(station.lng), Convert.ToDouble(station.lat), Convert.ToDouble(posList(i).MyRecLongtitude), Convert.ToDouble(posList(i).MyRecLatitude)) * 100) \ 1 / 100
+                result(i) = (CLng(NetLibrary.Mapx.ModuleMapx.GetDistance(Convert.ToDouble(station.lng), Convert.ToDouble(station.lat), Convert.ToDouble(posList(i).MyRecLongtitude), Convert.ToDouble(posList(i).MyRecLatitude)) * 100) \ 1) / 100
             Next
 
         Catch ex As Exception

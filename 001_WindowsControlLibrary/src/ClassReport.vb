@@ -35,7 +35,7 @@ Public Class ClassDriveReport
 				' Gives a fraction from 0 to 1, not a percent: CLng rounds the percent to a whole
 				' number, then dividing by 100 scales it back. For example, 3600 s running and
 				' 1800 s stopped gives 66.67, rounded to 67, so 0.67.
-				result = CDec(CLng(totalRunTime / totalSeconds * 100) \ 1 / 100)
+				result = CDec((CLng(totalRunTime / totalSeconds * 100) \ 1) / 100)
 			End If
 			Return result
 		End Get

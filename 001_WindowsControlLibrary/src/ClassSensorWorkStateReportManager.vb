@@ -157,10 +157,10 @@ Public Class ClassSensorWorkStateReportManager
             If relList.Count > 0 Then
                 ' CLng rounds to the nearest whole number and / 100 restores two decimals, e.g.
                 ' 3.14159 becomes 3.14.
-                .distance = CLng(ModuleMapx.GetDistance(relList) * 100) \ 1 / 100
+                .distance = (CLng(ModuleMapx.GetDistance(relList) * 100) \ 1) / 100
                 ' Oil is scaled by the tank size, e.g. going from 0.40 to 0.30 with a size of 200
                 ' gives -20.
-                .oil = CLng((relList.Last.Oil - relList.First.Oil) * tanksize * 100) \ 1 / 100
+                .oil = (CLng((relList.Last.Oil - relList.First.Oil) * tanksize * 100) \ 1) / 100
                 ' Jump points are only searched when the level ends higher than it started;
                 ' otherwise oil keeps the plain end-minus-start value, which is zero or negative
                 ' when fuel was used.
@@ -173,13 +173,13 @@ Public Class ClassSensorWorkStateReportManager
                         End If
                         Dim jumpList = ClassBatchOilByCross.GetJumpPoint(relList, 0.05, isIgnore, vi.tankSize)
                         If jumpList IsNot Nothing AndAlso jumpList.Count > 0 Then
-                            .oil = CLng(jumpList.Where(Function(ei) ei.OilState = EnumOilState.正常减少).Sum(Function(ei) ei.TotalAddOil) * tanksize * 100) \ 1 / 100
-                            .oilAdd = CLng(jumpList.Where(Function(ei) ei.OilState = EnumOilState.正常增加).Sum(Function(ei) ei.TotalAddOil) * tanksize * 100) \ 1 / 100
+                            .oil = (CLng(jumpList.Where(Function(ei) ei.OilState = EnumOilState.正常减少).Sum(Function(ei) ei.TotalAddOil) * tanksize * 100) \ 1) / 100
+                            .oilAdd = (CLng(jumpList.Where(Function(ei) ei.OilState = EnumOilState.正常增加).Sum(Function(ei) ei.TotalAddOil) * tanksize * 100) \ 1) / 100
                             ' When only additions were found, consumption becomes the last level
                             ' minus the window's peak, so it is zero or negative.
                             If .oilAdd > 0 AndAlso .oil = 0 Then
                                 Dim maxOil As Decimal = relList.Max(Function(sm) sm.Oil)
-                                .oil = CLng((relList.Last.Oil - maxOil) * tanksize * 100) \ 1 / 100
+                                .oil = (CLng((relList.Last.Oil - maxOil) * tanksize * 100) \ 1) / 100
                             End If
                         End If
                     Else
@@ -190,11 +190,11 @@ Public Class ClassSensorWorkStateReportManager
                         End If
                         Dim jumpList = ClassBatchOilByCross.GetJumpPoint(relList, 0.05, isIgnore, vi.tankSize)
                         If jumpList IsNot Nothing AndAlso jumpList.Count > 0 Then
-                            .oil = CLng(jumpList.Where(Function(ei) ei.OilState = EnumOilState.正常减少).Sum(Function(ei) ei.TotalAddOil) * tanksize * 100) \ 1 / 100
-                            .oilAdd = CLng(jumpList.Where(Function(ei) ei.OilState = EnumOilState.正常增加).Sum(Function(ei) ei.TotalAddOil) * tanksize * 100) \ 1 / 100
+                            .oil = (CLng(jumpList.Where(Function(ei) ei.OilState = EnumOilState.正常减少).Sum(Function(ei) ei.TotalAddOil) * tanksize * 100) \ 1) / 100
+                            .oilAdd = (CLng(jumpList.Where(Function(ei) ei.OilState = EnumOilState.正常增加).Sum(Function(ei) ei.TotalAddOil) * tanksize * 100) \ 1) / 100
                             If .oilAdd > 0 AndAlso .oil = 0 Then
                                 Dim maxOil As Decimal = relList.Max(Function(sm) sm.Oil)
-                                .oil = CLng((relList.Last.Oil - maxOil) * tanksize * 100) \ 1 / 100
+                                .oil = (CLng((relList.Last.Oil - maxOil) * tanksize * 100) \ 1) / 100
                             End If
                         End If
                     End If

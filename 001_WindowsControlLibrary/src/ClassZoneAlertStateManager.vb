@@ -758,11 +758,11 @@ Public Class ClassBatchTangCi
                         ' Rounds to two decimals: CLng(x × 100) rounds to an integer (ties go to
                         ' even), and \ 1 leaves it unchanged. Example: 12.346 becomes 1234.6, then
                         ' 1235, then 12.35.
-                        stopDetails.inOil = CLng(stopBeginSm.Oil * 100) \ 1 / 100
-                        stopDetails.inWeight = CLng(stopBeginSm.weight * 100) \ 1 / 100
+                        stopDetails.inOil = (CLng(stopBeginSm.Oil * 100) \ 1) / 100
+                        stopDetails.inWeight = (CLng(stopBeginSm.weight * 100) \ 1) / 100
                         stopDetails.outDate = stopEndSm.MyRecDate
-                        stopDetails.outOil = CLng(stopEndSm.Oil * 100) \ 1 / 100
-                        stopDetails.outWeight = CLng(stopEndSm.weight * 100) \ 1 / 100
+                        stopDetails.outOil = (CLng(stopEndSm.Oil * 100) \ 1) / 100
+                        stopDetails.outWeight = (CLng(stopEndSm.weight * 100) \ 1) / 100
                         stopDetails.lng = stopBeginSm.MyRecLongtitude
                         stopDetails.lat = stopBeginSm.MyRecLatitude
                         stopDetails.endLng = stopEndSm.MyRecLongtitude

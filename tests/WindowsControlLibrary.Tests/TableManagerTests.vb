@@ -109,4 +109,62 @@ Public Class TableManagerTests
         End Using
         Assert.Empty(errors)
     End Sub
+    Private Shared Function FirstSn(con As IDbConnection, sql As String) As Integer
+        Using r As IDataReader = ModuleSql.SqlGetReader(con, sql, "test")
+            Assert.True(r.Read())
+            Return CInt(r(0))
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub BusMonitor_LoadsItsRoads_AndRaisesTheArrivalAlertOnceWithinTheDistance()
+        Dim dbStr As String = OpenDatabase(ModuleSql.EnumDatabaseType.postGreSql)
+        Dim key As String = New Random().Next(100000, 900000).ToString
+        Using con As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
+            con.Open()
+            Dim roadSn, stationSn As Integer
+            Try
+                ModuleSql.SqlExecuteNonQuery(con, "insert into vehicle (terminalid, vehicleno) values ('139" & key & "', '浙b" & key & "')")
+                Dim vsn As Integer = FirstSn(con, "select vehiclesn from vehicle where terminalid='139" & key & "'")
+                Assert.Equal(1, New ClassBusRoadManager().Insert(con, New ClassBusRoad With {.name = "k" & key}))
+                roadSn = FirstSn(con, "select sn from busroad where name='k" & key & "'")
+                ' three stops 2.2 km apart on a north-south road; the alert watches the middle one
+                Dim stationSns As New List(Of Integer)
+                For n = 1 To 3
+                    Assert.Equal(1, New ClassBusStationManager().Insert(con, New ClassBusStation With {.name = "站" & n & key, .lng = 120.1D, .lat = 30.18D + (n - 1) * 0.02D, .creator = "t"}))
+                    stationSns.Add(FirstSn(con, "select sn from busstation where name='站" & n & key & "'"))
+                    Assert.Equal(1, New ClassBusRoadStationManager().Insert(con, New ClassBusRoadStation With {.stationSn = stationSns.Last, .roadSn = roadSn, .stationNo = n}))
+                Next
+                stationSn = stationSns(1)
+                Assert.Equal(1, New ClassBusRoadVehicleManager().Insert(con, New ClassBusRoadVehicle With {.vehicleSn = vsn, .roadSn = roadSn}))
+
+                Dim m As New ClassBusRunningMonitor(dbStr, 300)
+                Dim entries As New List(Of String)
+                Dim h As CommonDll.ClassMyLog.WriteEntryEventEventHandler = Sub(t) entries.Add(t)
+                AddHandler CommonDll.ClassMyLog.WriteEntryEvent, h
+                m.init()
+                RemoveHandler CommonDll.ClassMyLog.WriteEntryEvent, h
+                Assert.True(m.GetRunningRoadByTerminalID("139" & key) IsNot Nothing, String.Join(vbLf, entries.Concat(errors)))
+                Assert.Equal("k" & key, m.GetRunningRoadByTerminalID("139" & key).name)
+                Dim arrived As New List(Of String), running As New List(Of Integer)
+                AddHandler m.busStationArriveAlert, Sub(s, tid, vno, station, guid, dis) arrived.Add(guid & "@" & station.name & "," & vno)
+                AddHandler m.busStationRunning, Sub(s, tid, vno, station, guid, dis, speed) running.Add(dis)
+                m.SetArrivalAlert("139" & key, "g1", stationSn)
+                ' 0.01 degree of latitude is about 1.1 km: far; 0.001 about 110 m: within 300 m
+                For Each lat In {30.21, 30.201, 30.2}
+                    m.BatchRec(New ClassSendMsg With {.MyTerminalID = "139" & key, .MyRecLongtitude = 120.1, .MyRecLatitude = lat, .MyRecSpeed = 20,
+                               .IsValideGpsInfo = CommonDll.EnumIsValideGps.VALUE_GPS, .MyRecDate = Now})
+                Next
+                Assert.Equal({1}, running.ToArray())
+                Assert.Equal({"g1@站2" & key & ",浙b" & key}, arrived.ToArray())
+            Finally
+                ModuleSql.SqlExecuteNonQuery(con, "delete from busroadvehicle where roadsn=" & roadSn)
+                ModuleSql.SqlExecuteNonQuery(con, "delete from busroadstation where roadsn=" & roadSn)
+                ModuleSql.SqlExecuteNonQuery(con, "delete from busstation where name like '站_" & key & "'")
+                ModuleSql.SqlExecuteNonQuery(con, "delete from busroad where sn=" & roadSn)
+                ModuleSql.SqlExecuteNonQuery(con, "delete from vehicle where terminalid='139" & key & "'")
+            End Try
+        End Using
+        Assert.True(errors.Count = 0, String.Join(vbLf, errors))
+    End Sub
 End Class
