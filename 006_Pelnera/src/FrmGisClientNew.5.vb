@@ -558,4 +558,191 @@ Partial Public Class FrmGisClientNew
 
     End Sub
 
+#Region "地图切换"
+
+    Private Sub 平面ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 平面ToolStripMenuItem.Click
+        Functions.ResetMap("QQMap", GMapProviders.QQMap, Me.GMapMain, isGoogleSateMap)
+    End Sub
+
+    Private Sub 地形图ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 地形图ToolStripMenuItem.Click
+        Functions.ResetMap("QQTerrainMap", GMapProviders.QQTerrainMap, Me.GMapMain, isGoogleSateMap)
+    End Sub
+
+    Private Sub 道路图ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 道路图ToolStripMenuItem.Click
+        Functions.ResetMap("TianDiTuMap", GMapProviders.TianDiTuMap, Me.GMapMain, isGoogleSateMap)
+    End Sub
+
+    Private Sub 卫星图ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 卫星图ToolStripMenuItem.Click
+        Functions.ResetMap("TianDiTuSateMap", GMapProviders.TianDiTuSateMap, Me.GMapMain, isGoogleSateMap)
+    End Sub
+
+    ''' <summary>The map chosen by its provider's name.</summary>
+    Private Sub ComboBoxItemMapSelect_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxItemMapSelect.SelectedIndexChanged
+        For Each p As GMapProvider In GMapProviders.List
+            If p.Name = ComboBoxItemMapSelect.Text Then
+                Functions.ResetMap(p.Name, p, Me.GMapMain, isGoogleSateMap)
+                Exit For
+            End If
+        Next
+    End Sub
+
+    Private Sub 清除地图缓存ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 清除地图缓存ToolStripMenuItem.Click
+        Try
+            Dim count As Integer = GMapMain.Manager.PrimaryCache.DeleteOlderThan(Now, Nothing)
+            GMapMain.ReloadMap()
+            SystemLogWrite("清除地图缓存:" & count)
+        Catch ex As Exception
+            SystemLogWrite("清除地图缓存:" & ex.Message)
+        End Try
+    End Sub
+#End Region
+
+#Region "地图工具"
+
+    ''' <summary>The map fills the screen: the main window loses its frame and is maximised, or gets them back.</summary>
+    Private Sub ToolStripButtonFullScreen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonFullScreen.Click
+        With FrmMain
+            If .FormBorderStyle = FormBorderStyle.None Then
+                .FormBorderStyle = FormBorderStyle.Sizable
+                .WindowState = FormWindowState.Normal
+            Else
+                .FormBorderStyle = FormBorderStyle.None
+                .WindowState = FormWindowState.Maximized
+            End If
+        End With
+    End Sub
+
+    Private Sub ToolStripMenuItemSearchVehicle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemSearchVehicle.Click
+        SearchRect(EnumCursorType.SearchRect)
+    End Sub
+
+    Private Sub ToolStripMenuItemPassHere_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemPassHere.Click
+        SearchRect(EnumCursorType.SearchPasshere)
+    End Sub
+
+    Private Sub ToolStripButtonAddZone_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonAddZone.Click
+        Try
+            CreateTempLyr(GMapMain, myTempPointLyr)
+            Dim d As New DialogSelectColorWidth
+            If d.ShowDialog() <> DialogResult.OK Then Exit Sub
+            myAddLineName = d.LineName
+            myAddLineWith = d.UWidth
+            myAddLineColor = d.UColor
+            ModuleCursor.SetCursor(Me.GMapMain, EnumCursorType.AddZone)
+        Catch ex As Exception
+            My.Application.Log.WriteException(ex, TraceEventType.Critical, "AddZone")
+        End Try
+    End Sub
+
+    ''' <summary>Hides every line of the map's own layer, or shows them again.</summary>
+    Private Sub ToolStripButtonHideLine_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonHideLine.Click
+        ToolStripButtonHideLine.Checked = Not ToolStripButtonHideLine.Checked
+        SetRoutesVisible(Not ToolStripButtonHideLine.Checked)
+    End Sub
+
+    Private Sub ToolStripButtonHideRegion_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonHideRegion.Click
+        ToolStripButtonHideRegion.Checked = Not ToolStripButtonHideRegion.Checked
+        SetPolygonsVisible(Not ToolStripButtonHideRegion.Checked)
+    End Sub
+
+    Private Sub ToolStripMenuItemDisplayAllRoute_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemDisplayAllRoute.Click
+        SetRoutesVisible(True)
+    End Sub
+
+    Private Sub ToolStripMenuItemHideAllRouts_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemHideAllRouts.Click
+        SetRoutesVisible(False)
+    End Sub
+
+    Private Sub ToolStripMenuItemDisplayAllRegion_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemDisplayAllRegion.Click
+        SetPolygonsVisible(True)
+    End Sub
+
+    Private Sub ToolStripMenuItemHideAllRegions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemHideAllRegions.Click
+        SetPolygonsVisible(False)
+    End Sub
+
+    Private Sub ToolStripMenuItemDisplayAllPoint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemDisplayAllPoint.Click
+        SetMarkersVisible(True)
+    End Sub
+
+    Private Sub ToolStripMenuItemHideAllPoints_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemHideAllPoints.Click
+        SetMarkersVisible(False)
+    End Sub
+
+    Private Sub SetRoutesVisible(ByVal visible As Boolean)
+        If myTempPointLyr Is Nothing Then Exit Sub
+        For Each r As GMapRoute In myTempPointLyr.Routes
+            r.IsVisible = visible
+        Next
+    End Sub
+
+    Private Sub SetPolygonsVisible(ByVal visible As Boolean)
+        If myTempPointLyr Is Nothing Then Exit Sub
+        For Each p As GMapPolygon In myTempPointLyr.Polygons
+            p.IsVisible = visible
+        Next
+    End Sub
+
+    Private Sub SetMarkersVisible(ByVal visible As Boolean)
+        If myTempPointLyr Is Nothing Then Exit Sub
+        For Each m As GMapMarker In myTempPointLyr.Markers
+            m.IsVisible = visible
+        Next
+    End Sub
+
+    Private Sub ToolStripMenuItemHidePoint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemHidePoint.Click
+        If TypeOf currentEnterObject Is GMapMarker Then CType(currentEnterObject, GMapMarker).IsVisible = False
+    End Sub
+
+    ''' <summary>Takes the point, line or zone under the mouse off the map.</summary>
+    Private Sub ToolStripMenuItemDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemDelete.Click
+        If myTempPointLyr Is Nothing OrElse currentEnterObject Is Nothing Then Exit Sub
+        If TypeOf currentEnterObject Is GMapMarker Then myTempPointLyr.Markers.Remove(CType(currentEnterObject, GMapMarker))
+        If TypeOf currentEnterObject Is GMapRoute Then myTempPointLyr.Routes.Remove(CType(currentEnterObject, GMapRoute))
+        If TypeOf currentEnterObject Is GMapPolygon Then myTempPointLyr.Polygons.Remove(CType(currentEnterObject, GMapPolygon))
+        currentEnterObject = Nothing
+    End Sub
+
+    Private Sub ToolStripMenuItemClrTmpLyr_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemClrTmpLyr.Click
+        If myTempPointLyr Is Nothing Then Exit Sub
+        myTempPointLyr.Markers.Clear()
+        myTempPointLyr.Routes.Clear()
+        myTempPointLyr.Polygons.Clear()
+    End Sub
+
+    ''' <summary>Marks the places of the listed alerts on the map, or takes the marks away.</summary>
+    Private Sub ToolStripButtonAlertPoint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonAlertPoint.Click
+        CreateTempLyr(GMapMain, myTempPointLyr)
+        Dim marks As List(Of GMapMarker) = myTempPointLyr.Markers.Where(Function(m) CStr(m.Tag) = "alertPoint").ToList()
+        For Each m As GMapMarker In marks
+            myTempPointLyr.Markers.Remove(m)
+        Next
+        If marks.Count > 0 Then Exit Sub
+        For Each r As DataGridViewRow In DataGridViewAlertMsg.Rows
+            Dim lng As Double, lat As Double
+            If Double.TryParse(CStr(r.Cells(3).Value), lng) AndAlso Double.TryParse(CStr(r.Cells(4).Value), lat) Then
+                Dim m As New GMarkerGoogle(New PointLatLng(lat, lng), GMarkerGoogleType.red_small)
+                m.ToolTipText = r.Cells(0).Value & " " & r.Cells(1).Value
+                m.Tag = "alertPoint"
+                myTempPointLyr.Markers.Add(m)
+            End If
+        Next
+    End Sub
+
+    ''' <summary>Searches the place typed in the search box, as Enter in it does.</summary>
+    Private Sub ButtonItemSearchPoint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonItemSearchPoint.Click
+        ToolStripTextBoxSearch_KeyDown(ToolStripTextBoxSearch, New KeyEventArgs(Keys.Enter))
+    End Sub
+
+    ''' <summary>Centres the map on the position typed in (定位) and marks it with its address.</summary>
+    Private Sub ButtonManualSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonManualSearch.Click
+        Dim lng As Double, lat As Double
+        If Not Double.TryParse(Trim(TextBoxLng.Text), lng) OrElse Not Double.TryParse(Trim(TextBoxLat.Text), lat) OrElse Math.Abs(lng) > 180 OrElse Math.Abs(lat) > 90 Then
+            MsgBox("经纬度错误", MsgBoxStyle.Critical, GetDisplayTitle())
+            Exit Sub
+        End If
+        LabelRetAddr.Text = GetAreaNameForReport(lng, lat, Nothing)
+        CreateSearchAddr(New Object() {LabelRetAddr.Text, New PointLatLng(lat, lng)})
+    End Sub
+#End Region
 End Class
