@@ -187,3 +187,45 @@ CREATE TABLE IF NOT EXISTS poi (
   createDate TIMESTAMP NOT NULL DEFAULT now(),
   memo VARCHAR(500) NOT NULL DEFAULT ''
 );
+
+-- The bus roads that ClassBusRunningMonitor loads (ClassBusRoadManager, ClassBusStationManager,
+-- ClassBusRoadStationManager, ClassBusRoadVehicleManager); its vehicles are in Vehicle above.
+CREATE TABLE IF NOT EXISTS busRoad (
+  sn SERIAL PRIMARY KEY,
+  name VARCHAR(100) NOT NULL DEFAULT '',
+  beginTime VARCHAR(20) NOT NULL DEFAULT '',
+  endTime VARCHAR(20) NOT NULL DEFAULT '',
+  interval INT NOT NULL DEFAULT 0,
+  fee NUMERIC(12,2) NOT NULL DEFAULT 0,
+  payDesc VARCHAR(200) NOT NULL DEFAULT '',
+  createDate TIMESTAMP NOT NULL DEFAULT now(),
+  creator VARCHAR(50) NOT NULL DEFAULT '',
+  startPos VARCHAR(100) NOT NULL DEFAULT '',
+  endPos VARCHAR(100) NOT NULL DEFAULT '',
+  totalSites INT NOT NULL DEFAULT 0,
+  distance INT NOT NULL DEFAULT 0,
+  tag VARCHAR(500) NOT NULL DEFAULT ''
+);
+CREATE TABLE IF NOT EXISTS busStation (
+  sn SERIAL PRIMARY KEY,
+  name VARCHAR(100) NOT NULL DEFAULT '',
+  lng NUMERIC(12,6) NOT NULL DEFAULT 0,
+  lat NUMERIC(12,6) NOT NULL DEFAULT 0,
+  createDate TIMESTAMP NOT NULL DEFAULT now(),
+  creator VARCHAR(50) NOT NULL DEFAULT '',
+  lngOri NUMERIC(12,6) NOT NULL DEFAULT 0,
+  latOri NUMERIC(12,6) NOT NULL DEFAULT 0
+);
+CREATE TABLE IF NOT EXISTS busRoadStation (
+  sn SERIAL PRIMARY KEY,
+  stationSn INT NOT NULL DEFAULT 0,
+  roadSn INT NOT NULL DEFAULT 0,
+  createDate TIMESTAMP NOT NULL DEFAULT now(),
+  stationNo INT NOT NULL DEFAULT 0
+);
+CREATE TABLE IF NOT EXISTS busRoadVehicle (
+  sn SERIAL PRIMARY KEY,
+  vehicleSn INT NOT NULL DEFAULT 0,
+  roadSn INT NOT NULL DEFAULT 0,
+  createDate TIMESTAMP NOT NULL DEFAULT now()
+);
