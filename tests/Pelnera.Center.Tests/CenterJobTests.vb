@@ -32,7 +32,7 @@ Public Class CenterJobTests
         Return Pelnera.My.Forms.UserLogonDialog.LabelStatus.Text
     End Function
 
-    ''' <summary>Vehicle numbers in a grid's first column, row by row.</summary>
+    ''' <summary>The values of one column of a grid, row by row.</summary>
     Private Shared Function GridColumn(grid As DataGridView, column As String) As List(Of String)
         Return grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(column).FormattedValue)).ToList()
     End Function
