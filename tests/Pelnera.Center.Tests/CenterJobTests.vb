@@ -86,8 +86,9 @@ Public Class CenterJobTests
         run.ClickMenu(Function(m) m.ToolStripMenuItemDistanceReport)
         Assert.True(run.WaitUntil(Function() Pelnera.My.Forms.FormReport.DockPanel IsNot Nothing), "FormReport did not open")
         Dim report = run.OnUi(Function() Pelnera.My.Forms.FormReport)
+        run.OnUi(Sub() report.Activate())
+        Assert.True(run.WaitUntil(Function() report.Visible AndAlso report.ButtonDownLoad.CanSelect), "the report page is not in front")
         run.OnUi(Sub()
-                     report.Activate()
                      report.UserControlDateTimePickerReport.StartTime = #2024-06-01 08:00:00#
                      report.UserControlDateTimePickerReport.EndTime = #2024-06-01 08:10:00#
                      report.ButtonDownLoad.PerformClick()
@@ -184,6 +185,7 @@ Public Class CenterJobTests
         Assert.True(run.WaitUntil(Function() Pelnera.My.Forms.FrmTrack.DockPanel IsNot Nothing), "FrmTrack did not open")
         Dim track = run.OnUi(Function() Pelnera.My.Forms.FrmTrack)
         run.OnUi(Sub() track.Activate())
+        Assert.True(run.WaitUntil(Function() track.Visible AndAlso track.BtnTrackDownload.CanSelect), "the playback page is not in front")
         run.OnUi(Sub()
                      track.ComboBoxGroup.SelectedItem = track.ComboBoxGroup.Items.Cast(Of Object).First(Function(g) CStr(g) = "第一车队")
                      track.ComboBoxVehicleList.SelectedItem = track.ComboBoxVehicleList.Items.Cast(Of ClassVehicleInfo).First(Function(v) v.VehicleNO = "京A00001")

@@ -43,12 +43,18 @@ Public Class PelneraRun
 
     ''' <summary>Runs the function on the program's UI thread and gives back its result.</summary>
     Public Function OnUi(Of T)(f As Func(Of T)) As T
-        Return CType(Main.Invoke(f), T)
+        Return CType(Answer(Main.BeginInvoke(f)), T)
     End Function
 
     Public Sub OnUi(a As Action)
-        Main.Invoke(a)
+        Answer(Main.BeginInvoke(a))
     End Sub
+
+    ''' <summary>The result of a call on the UI thread; a window that no longer answers fails the test instead of holding it.</summary>
+    Private Function Answer(pending As IAsyncResult) As Object
+        If Not pending.AsyncWaitHandle.WaitOne(60000) Then Throw New TimeoutException("the program's window does not answer")
+        Return Main.EndInvoke(pending)
+    End Function
 
     ''' <summary>Waits until the condition, checked on the UI thread, holds.</summary>
     Public Function WaitUntil(condition As Func(Of Boolean), Optional seconds As Integer = 30) As Boolean
