@@ -26,10 +26,12 @@ Public Class PelneraRun
                 Main = Pelnera.My.Forms.FrmMain
                 ' A user answers the program's message boxes with OK.
                 Dim answer As New Windows.Forms.Timer With {.Interval = 200}
+                Dim answered As New HashSet(Of Form)
                 AddHandler answer.Tick,
                     Sub()
-                        For Each box In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType().DeclaringType Is GetType(MessageBox)).ToList()
-                            box.BeginInvoke(Sub() box.DialogResult = DialogResult.OK)
+                        For Each box In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType().DeclaringType Is GetType(MessageBox) AndAlso f.Visible).ToList()
+                            ' Each box is answered once: a box that is closing takes no more clicks.
+                            If answered.Add(box) Then box.BeginInvoke(Sub() box.DialogResult = DialogResult.OK)
                         Next
                     End Sub
                 answer.Start()
