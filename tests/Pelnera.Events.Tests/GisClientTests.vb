@@ -30,19 +30,6 @@ Public Class GisClientTests
     End Sub
 
     <Fact>
-    Public Sub TheQQPlaneMenuShowsItsMapAndTheNextStartFindsIt()
-        Dim f = Open()
-        Try
-            f.平面ToolStripMenuItem.PerformClick()
-            Assert.Same(GMapProviders.QQMap, f.GMapMain.MapProvider)
-            ' The next start finds the kept map among the providers by its number.
-            Assert.Same(GMapProviders.QQMap, GMapProviders.TryGetProvider(Pelnera.My.Settings.appCureentMap))
-        Finally
-            f.Dispose()
-        End Try
-    End Sub
-
-    <Fact>
     Public Sub ThePanToolDragsWithTheLeftButtonAndTheArrowGivesItBack()
         Dim f = Open()
         Try

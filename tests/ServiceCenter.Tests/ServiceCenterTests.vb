@@ -1,8 +1,9 @@
 Imports WindowsControlLibrary
 
 ''' <summary>
-''' Pelnera's jobs against the service center stand-in, through the client's own code: its TCP client
-''' and message splitter, and its readers of users, vehicles, groups, positions and alerts.
+''' Pelnera's jobs against the service center stand-in, through the client's own code, that the
+''' program-level tests (Pelnera.Center.Tests, Pelnera.Tests) do not run: its TCP client's reconnect and
+''' relogin, and its group manager's reading and writing of groups.
 ''' </summary>
 Public Class ServiceCenterTests
     Implements IDisposable
@@ -50,20 +51,6 @@ Public Class ServiceCenterTests
     End Function
 
     <Fact>
-    Public Sub LoginRefusesWrongPasswordAndGivesTheUserAndVehiclesForTheRightOne()
-        link.Send("userlogin,crc,admin,wrong,True;")
-        Assert.Equal("fail", link.WaitFor("userlogin")(1))
-
-        Dim user As ClassUserInfo = Login("admin", "admin123")
-        Assert.Equal("admin", user.UserName)
-        Assert.Equal(1, user.CenterSN)
-        Assert.True(user.BatchAlert)
-        Dim vehiclelist As Hashtable = ReadVehicleList()
-        Assert.Equal({"京A00001", "京A00002", "京A00003"}, vehiclelist.Values.Cast(Of ClassVehicleInfo).Select(Function(v) v.VehicleNO).OrderBy(Function(s) s).ToArray())
-        Assert.Equal("13800000002", CType(vehiclelist("13800000002"), ClassVehicleInfo).SimNo)
-    End Sub
-
-    <Fact>
     Public Sub LoginAgainAfterTheCenterRestarts()
         Login("demo", "demo123")
         ReadVehicleList()
@@ -88,82 +75,6 @@ Public Class ServiceCenterTests
         Next
         Assert.Equal({"公共车队", "第一车队", "第二车队"}, groupManager.GroupList.Select(Function(g) g.GroupName).OrderBy(Function(s) s).ToArray())
         Assert.True(groupManager.GroupList.Single(Function(g) g.GroupName = "公共车队").IsShare)
-    End Sub
-
-    <Fact>
-    Public Sub PositionsMoveEachVehicleAndAnAlertArrives()
-        Dim user As ClassUserInfo = Login("admin", "admin123")
-        Dim vehiclelist As Hashtable = ReadVehicleList()
-        Dim first As New ClassSendMsg
-        Assert.True(first.FromStr(link.WaitFor("17", "13800000001")))
-        Dim second As New ClassSendMsg
-        Assert.True(second.FromStr(link.WaitFor("17", "13800000001")))
-        Assert.NotEqual(first.MyRecLongtitude, second.MyRecLongtitude)
-        Assert.True(second.MyRecDate > Now.AddMinutes(-1))
-
-        Dim row() As String = link.WaitFor("cmdalert", "normal", "list")
-        Dim vehicle As ClassVehicleInfo = vehiclelist.Values.Cast(Of ClassVehicleInfo).Single(Function(v) CStr(v.Vsn) = row(3))
-        Dim alert As New ClassAlertMsg
-        Assert.True(alert.FromStr(row, user.BatchAlert, vehicle.VehicleNO, 3))
-        Assert.Equal("超速报警", alert.MsgContent)
-        Assert.False(alert.IsBatched)
-    End Sub
-
-    <Fact>
-    Public Sub TrackGivesTheStoredPositionsOfThePeriod()
-        Login("admin", "admin123")
-        ReadVehicleList()
-        Dim startTime As New Date(2024, 6, 1, 8, 0, 0)
-        link.Send("vehicletrack,1," & "1," & startTime & "," & startTime.AddMinutes(5) & "," & False & "," & True & ";")
-        Dim points As New List(Of ClassSendMsg)
-        For Each row In link.Collect({"vehicletrack"}, {"vehicletrackok"}).Where(Function(r) r(0) = "vehicletrack")
-            Dim point As New ClassSendMsg
-            Assert.True(point.FromStr(row, 1))
-            points.Add(point)
-        Next
-        ' Minutes 1 to 5: the stopped point at 8:00 is left out.
-        Assert.Equal(5, points.Count)
-        Assert.All(points, Sub(p) Assert.InRange(p.MyRecDate, startTime.AddMinutes(1), startTime.AddMinutes(5)))
-        Assert.All(points, Sub(p) Assert.Equal("13800000001", p.MyTerminalID))
-    End Sub
-
-    <Fact>
-    Public Sub VehicleCommandsAreAcknowledgedAndUnknownTerminalsReportedOffline()
-        Login("admin", "admin123")
-        ReadVehicleList()
-        ' Queued commands go out as "crc,index,command" and the index comes back in crcok.
-        link.Send("crc,7,cmdquery,1,13800000002,0;")
-        Assert.Equal("7", link.WaitFor("crcok")(1))
-        Assert.Equal("13800000002", link.WaitFor("cmdqueryok")(1))
-        link.Send("cmdoverspeed,1,13800000003,80,10;")
-        Assert.Equal("13800000003", link.WaitFor("cmdoverspeedok")(1))
-        ' A vehicle of another center is not the user's.
-        link.Send("cmdsendmsg,1,13900000001,hello,False;")
-        Assert.Equal("13900000001", link.WaitFor("cmdpositionterminaloffline")(1))
-    End Sub
-
-    <Fact>
-    Public Sub ARegisteredVehicleIsAnsweredListedAtTheNextLoginAndItsPlateThenExists()
-        Login("admin", "admin123")
-        ReadVehicleList()
-        ' The 22 fields in the order the registration form writes them.
-        Dim record As String = "第二车队,13800000009,京A00009,0,72,示范运输公司,13800000009,VIN0009,周九*False*0*0*,示范路19号,13600000009,0*i@example.com*100000*吴九*13500000009**,110000000000000009,ENG0009," &
-            New Date(2024, 7, 1) & "," & New Date(2099, 12, 31) & ",100,123456,8,10,12,True"
-        link.Send("cmdvreginfo,add,1," & record & ";")
-        Dim reply() As String = link.WaitFor("cmdvreginfo", "add")
-        Assert.Equal("ok", reply(2))
-        Dim added As New ClassVehicleInfo
-        Assert.True(added.FromStr(reply, 4))
-        Assert.Equal("京A00009", added.VehicleNO)
-        Assert.Equal("13800000009", added.TId)
-        Assert.True(added.Vsn > 4)
-
-        link.Send("cmdvreginfo,add,1," & record & ";")
-        Assert.Equal("fail", link.WaitFor("cmdvreginfo", "add")(2))
-        link.Send("cmdvreginfo,verifyno,1,京A00009;")
-        Assert.Equal("exist", link.WaitFor("cmdvreginfo", "verifyno")(2))
-        Login("admin", "admin123", "relogin")
-        Assert.True(ReadVehicleList().ContainsKey("13800000009"))
     End Sub
 
     <Fact>
