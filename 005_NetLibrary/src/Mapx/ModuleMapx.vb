@@ -480,15 +480,6 @@ Public Module ModuleMapx
     ''' </summary>
     Private Const EARTH_RADIUS As Single = 6378.137
     ''' <summary>
-    ''' 计算经纬度坐标，包括起始点、中间点、和 
-    ''' </summary>
-    ''' <param name="lng0">经度</param>
-    ''' <param name="lat0">纬度</param>
-    ''' <param name="distance">距离</param>
-    ''' <param name="sides">边数</param>
-    ''' <returns></returns>
-    ''' <remarks></remarks>
-    ''' <summary>
     ''' The unit of a distance given to GetDegreeCoordinates (001's ClassPOIManager).
     ''' </summary>
     Public Enum EnumLengthUnit As Byte
@@ -504,6 +495,15 @@ Public Module ModuleMapx
         Return GetDegreeCoordinates(lng0, lat0, distance, 4)
     End Function
 
+    ''' <summary>
+    ''' 计算经纬度坐标，包括起始点、中间点、和 
+    ''' </summary>
+    ''' <param name="lng0">经度</param>
+    ''' <param name="lat0">纬度</param>
+    ''' <param name="distance">距离</param>
+    ''' <param name="sides">边数</param>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
     Public Function GetDegreeCoordinates(ByVal lng0 As Double, ByVal lat0 As Double, ByVal distance As Double, Optional ByVal sides As Integer = 4) As MMapPoint()
         ' Vertices go clockwise from north, with sine feeding longitude and cosine feeding
         ' latitude. This start angle centres one edge on due west. Example: sides=4 gives -45°,
