@@ -173,10 +173,10 @@ Public Enum EnumConnectState As Integer
     ''' </summary>
     ''' <remarks></remarks>
     无法连接
-CONNECTTING = 正在连接
-CONNECTION = 已连接
-CONNECTED = 已连接
-DISCONENCTED = 已断开
+    CONNECTTING = 正在连接
+    CONNECTION = 已连接
+    CONNECTED = 已连接
+    DISCONENCTED = 已断开
 End Enum
 
 ''' <summary>
