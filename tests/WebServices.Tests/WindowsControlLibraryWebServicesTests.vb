@@ -162,15 +162,6 @@ Partial Public Class WindowsControlLibraryWebServicesTests
         Assert.Null(m.GetKaiDiDetailInfo("shunfeng", "SF0", sb, "key", "customer"))
     End Sub
 
-    <Fact(Skip:="ClassFiveDataInterface logs with My.Application.Log from the response thread; under Mono each thread gets its own file listener and the second one throws IOException (sharing violation) unhandled, which ends the test run")>
-    Public Sub FiveSheet_KnownAndUnknownDocument()
-        Dim api As New ZenriRen.ClassFiveDataInterface
-        Dim got As New Concurrent.ConcurrentQueue(Of ZenriRen.ClassFiveDataAldaNex)
-        Dim done As New Threading.SemaphoreSlim(0)
-        AddHandler api.recFiveData, Sub(o, f, s)
-                                        got.Enqueue(f)
-                                        done.Release()
-                                    End Sub
         api.GetFiveData("D2026120001", False, False)
         Assert.True(done.Wait(15000))
         Dim sheet = got.Last()
