@@ -144,14 +144,14 @@ Public Class ClassDataTransitManager
                                         Dim talk As New ClassTcpClientAsync(5)
                                         RemoveHandler talk.ConnectedState, AddressOf TcpClientConnectedState
                                         AddHandler talk.ConnectedState, AddressOf TcpClientConnectedState
-                                        ' The CONNECTED handler later finds this channel by
-                                        ' the ip and port key stored in ipPortHash below.
-                                        talk.Connect(.ip, .port, True)
                                         Dim v = New KeyValuePair(Of String, Integer)(.ip, .port)
                                         If Not ipPortHash.ContainsKey(v) Then
                                             .tidListArr = tl
                                             ipPortHash.Add(v, dt)
                                         End If
+                                        ' The CONNECTED handler finds this channel by the ip
+                                        ' and port key stored in ipPortHash above.
+                                        talk.Connect(.ip, .port, True)
                                         For Each t In tl
                                             If Not transitTidList.Contains(t) Then
                                                 transitTidList.Add(t)
@@ -188,7 +188,6 @@ Public Class ClassDataTransitManager
             Dim talk As New ClassTcpClientAsync(5)
             RemoveHandler talk.ConnectedState, AddressOf TcpClientConnectedState
             AddHandler talk.ConnectedState, AddressOf TcpClientConnectedState
-            talk.Connect(ip, port, True)
             Dim v = New KeyValuePair(Of String, Integer)(ip, port)
             If Not ipPortHash.ContainsKey(v) Then
                 '缺少一个代表该通道的DataTransitClass数据
@@ -202,6 +201,7 @@ Public Class ClassDataTransitManager
                 dt.tidList = String.Join(",", tl)
                 ipPortHash.Add(v, dt)
             End If
+            talk.Connect(ip, port, True)
             For Each t In tl
                 If Not transitTidList.Contains(t) Then
                     transitTidList.Add(t)
