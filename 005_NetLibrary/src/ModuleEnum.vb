@@ -300,11 +300,6 @@ Public Module ModuleEnum
         所有 = 0
         全部 = 所有
         未知 = 99
-        ' names 006_Pelnera writes
-        Gps = 通用车
-        Mobile = 手机定位
-        一点通 = 手机定位
-        小轿车 = 轿车
     End Enum
     ''' <summary>
     ''' 无压缩 is 0, so the default means no compression.
@@ -356,6 +351,9 @@ Public Module ModuleEnum
         ''' </summary>
         小时 = 5
 
+        ' names 001's ClassOcSensorDailyReportManager writes: the caller gives the start and end
+        Custom = 6
+        CustomDay = 7
     End Enum
     ''' <summary>
     ''' :: 1蓝色 2黄色 3黑色 4白色 9其它
@@ -430,6 +428,10 @@ Public Module ModuleEnum
         day = byDaily
         Daily = byDaily
         everyday = byDaily
+        ' names 001 writes: IndividualDB is a table for each day (ClassWriteDailyReport), 数据表 one table
+        ' without a date (ClassMultiLogManager)
+        IndividualDB = byDaily
+        数据表 = 2
     End Enum
 
     ''' <summary>

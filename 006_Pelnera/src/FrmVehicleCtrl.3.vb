@@ -197,7 +197,7 @@ Partial Public Class FrmVehicleCtrl
                     ' This device type takes its ignition interval from the combo box and
                     ' overrides the validated GPRS text value. It also sends 7 fields, without the
                     ' not-logged-in and emergency intervals.
-                    Case EnumCarTypeCn.一点通 '一点通
+                    Case EnumCarTypeCn.手机定位 '一点通
                         Dim obj
                         obj = ComboBoxMobileInterval.SelectedItem
                         If obj Is Nothing Then
@@ -355,6 +355,85 @@ Partial Public Class FrmVehicleCtrl
     Private Sub RadioButtonModifyIP_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonModifyIP.CheckedChanged
         If RadioButtonModifyIP.Checked Then
             ShowTab("ClassMyTabPageModifyIP")
+        End If
+    End Sub
+
+    Private Sub RadioButtonPosition_Click(sender As System.Object, e As System.EventArgs) Handles RadioButtonPosition.Click
+        ShowTab("ClassMyTabPagePosition")
+    End Sub
+
+    Private Sub RadioButtonCompressMode_Click(sender As System.Object, e As System.EventArgs) Handles RadioButtonCompressMode.Click
+        ShowTab("ClassMyTabPageCompressMode")
+    End Sub
+
+    ''' <summary>A page chosen by its tab selects the command's radio button of the same name, as the radio buttons choose the page.</summary>
+    Private Sub TabControlCmdPara_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles TabControlCmdPara.SelectedIndexChanged
+        If TabControlCmdPara.SelectedTab Is Nothing Then Exit Sub
+        Dim rbName As String = "RadioButton" & TabControlCmdPara.SelectedTab.Name.Replace("ClassMyTabPage", "").Replace("TabPage", "")
+        Dim found() As Control = Me.Controls.Find(rbName, True)
+        If found.Length > 0 AndAlso TypeOf found(0) Is RadioButton Then
+            CType(found(0), RadioButton).Checked = True
+        End If
+    End Sub
+
+    Private Sub RadioButtonAutoTakeStart_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonAutoTakeStart.CheckedChanged
+        ' The interval and the period are asked only when auto photo starts.
+        GroupBoxAutoTakeSel.Visible = RadioButtonAutoTakeStart.Checked
+    End Sub
+
+    Private Sub RadioButtonTalk_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonTalk.CheckedChanged
+        SetListenNoEnabled()
+    End Sub
+
+    Private Sub RadioButtonSetNo_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonSetNo.CheckedChanged
+        SetListenNoEnabled()
+    End Sub
+
+    Private Sub RadioButtonBackUpCenter_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonBackUpCenter.CheckedChanged
+        SetListenNoEnabled()
+    End Sub
+
+    ''' <summary>The number goes with listening, talking, setting the number and the backup center; a query of the number sends none.</summary>
+    Private Sub SetListenNoEnabled()
+        MaskedTextBoxListenNo.Enabled = Not RadioButtonQueryNo.Checked
+    End Sub
+
+    Private Sub RadioButtonDisSet_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonDisSet.CheckedChanged
+        TextBoxDisSet.Enabled = RadioButtonDisSet.Checked
+    End Sub
+
+    Private Sub CheckBoxBatch_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles CheckBoxBatch.CheckedChanged
+        TextBoxBatch.Enabled = CheckBoxBatch.Checked
+    End Sub
+
+    Private Sub CheckBoxGprs_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles CheckBoxGprs.CheckedChanged
+        ' Ticking a query item makes the parameter query the command to send.
+        If CheckBoxGprs.Checked Then RadioButtonParaQuery.Checked = True
+    End Sub
+
+    Private Sub ComboBoxLowAlertNum_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles ComboBoxLowAlertNum.SelectedIndexChanged
+        ' The high threshold stays at or above the low one; "取消" (index 0) cancels both.
+        If ComboBoxLowAlertNum.SelectedIndex = 0 Then
+            ComboBoxHighAlertNum.SelectedIndex = 0
+        ElseIf ComboBoxHighAlertNum.SelectedIndex < ComboBoxLowAlertNum.SelectedIndex AndAlso ComboBoxLowAlertNum.SelectedIndex < ComboBoxHighAlertNum.Items.Count Then
+            ComboBoxHighAlertNum.SelectedIndex = ComboBoxLowAlertNum.SelectedIndex
+        End If
+    End Sub
+
+    Private Sub TextBoxSearchVno_TextChanged(sender As System.Object, e As System.EventArgs) Handles TextBoxSearchVno.TextChanged
+        If Trim(TextBoxSearchVno.Text).Length > 0 Then
+            TreeViewVehicleCtrlSel(Trim(TextBoxSearchVno.Text))
+        End If
+    End Sub
+
+    Private Sub TreeViewVehicleControl_AfterCheck(sender As System.Object, e As System.Windows.Forms.TreeViewEventArgs) Handles TreeViewVehicleControl.AfterCheck
+        ' A user's check spreads to the children; the children set here raise AfterCheck with Unknown.
+        If e.Action = TreeViewAction.Unknown Then Exit Sub
+        WindowsControlLibrary.ModuleGroupTree.TreeViewAfterCheck(e.Node)
+        ' A checked vehicle shows the interval page of its kind (Mobile or GPS).
+        If e.Node.Checked AndAlso FrmMain.vehiclelist IsNot Nothing AndAlso FrmMain.vehiclelist.ContainsKey(e.Node.Name) Then
+            selectedVehicleType = CType(FrmMain.vehiclelist(e.Node.Name), WindowsControlLibrary.ClassVehicleInfo).VehicleType
+            ChangeDisplayByVehicleType()
         End If
     End Sub
 End Class
