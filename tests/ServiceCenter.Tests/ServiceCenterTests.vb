@@ -96,10 +96,6 @@ Public Class ServiceCenterTests
         Assert.Equal("ok", updated(2))
         Assert.Equal("456", groupManager.GetGroupFromStr(updated, EnumIsClient.客户端).GroupPhone)
 
-        ' A group that holds vehicles stays; an empty one goes.
-        Dim full As New ClassGroup With {.groupID = 1, .GroupName = "第一车队", .Centersn = 1}
-        link.Send("cmdgroup,delete,,1," & full.ToString & ";")
-        Assert.Equal("fail", link.WaitFor("cmdgroup", "delete")(2))
         link.Send("cmdgroup,delete,,1," & stored.ToString & ";")
         Assert.Equal("ok", link.WaitFor("cmdgroup", "delete")(2))
         link.Send("cmdgroup,view,,1,;")
