@@ -43,7 +43,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:18090/station/mobile/serverapi.action")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://112.33.0.176:4489/station/mobile/serverapi.action")>  _
         Public Property appChinaMobileAndTalkAddr() As String
             Get
                 Return CType(Me("appChinaMobileAndTalkAddr"),String)
