@@ -17,7 +17,7 @@ Public Class ClassCardId
         photo1 = ""
         photo2 = ""
         photo3 = ""
-        sex = NetLibrary.EnumSex.male
+        sex = NetLibrary.EnumSex.男
         sn = -1
         memo = ""
     End Sub

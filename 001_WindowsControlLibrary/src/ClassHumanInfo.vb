@@ -16,7 +16,7 @@ Public Class ClassHumanInfo
 
     Public Property workCardID As String = ""
 
-    Public Property sex As EnumSex = EnumSex.Men
+    Public Property sex As EnumSex = EnumSex.男
 
     Public Property companyName As String = ""
 

@@ -125,7 +125,7 @@ Public Class ClassRunningRoadOrderManager ' 短驳道路单
     End Function
 
     Public Function GetClassFromReader(sqlConn As IDbConnection, cmdTxt As String,
-                                       tag As String) As ClassRunningRoadOrder
+                                       tag As String) As ClassRunningRoadOrder Implements InterfaceSqlCommonNew(Of ClassRunningRoadOrder).GetClassFromReader
 
         Return GetClassFromDataReader(Of ClassRunningRoadOrder)(sqlConn, cmdTxt, tag)
     End Function
@@ -585,7 +585,7 @@ SET         status={1} where logisticsCode='{0}'",
 
     Public Function GetListFromReader(sqlConn As IDbConnection, cmdTxt As String,
                                       tag As String) _
-                                      As List(Of ClassRunningRoadOrder)
+                                      As List(Of ClassRunningRoadOrder) Implements InterfaceSqlCommonNew(Of ClassRunningRoadOrder).GetListFromReader
 
         Return GetListFromDataReader(Of ClassRunningRoadOrder)(sqlConn, cmdTxt,
                                                                tag)
@@ -601,11 +601,11 @@ SET         status={1} where logisticsCode='{0}'",
     End Function
 
     ''' <summary>
-    ''' Despite the name, this is not the interface's GetListByFlag; it filters by
-    ''' runningRoadSn. The interface method is GetListByRouteCode.
+    ''' The interface's GetListByFlag(Integer): it filters by runningRoadSn. The String overload
+    ''' is GetListByRouteCode.
     ''' </summary>
     Public Function GetListByFlag(ByVal sqlCon As IDbConnection, roadSn As Integer) _
-        As List(Of ClassRunningRoadOrder)
+        As List(Of ClassRunningRoadOrder) Implements InterfaceSqlCommonNew(Of ClassRunningRoadOrder).GetListByFlag
         Dim cmdTxt As String = String.Format("select * from runningRoadOrder where runningRoadSn={0}", roadSn)
         Return GetListFromDataReader(Of ClassRunningRoadOrder)(sqlCon, cmdTxt,
                             "ClassRunningRoadOrderManager GetListByRoadSn")
@@ -677,11 +677,11 @@ SET         status={1} where logisticsCode='{0}'",
     End Function
 
     ''' <summary>
-    ''' Not the interface's GetClassByFlag: this looks up by logisticsCode, and the value is not
-    ''' trimmed. The interface's lookup by sn is GetClassBySn.
+    ''' The interface's GetClassByFlag(String): this looks up by logisticsCode, and the value is not
+    ''' trimmed. The Integer overload, the lookup by sn, is GetClassBySn.
     ''' </summary>
     Function GetClassByFlag(ByVal sqlCon As IDbConnection, logisticsCode As String) _
-        As ClassRunningRoadOrder
+        As ClassRunningRoadOrder Implements InterfaceSqlCommonNew(Of ClassRunningRoadOrder).GetClassByFlag
 
         Dim cmdTxt = String.Format("select * from runningRoadOrder where logisticsCode='{0}'", SqlQuote(logisticsCode))
 
@@ -705,7 +705,7 @@ SET         status={1} where logisticsCode='{0}'",
     ''' query.
     ''' </summary>
     Public Function GetLast(ByVal sqlCon As IDbConnection, centersn As Integer) _
-        As ClassRunningRoadOrder
+        As ClassRunningRoadOrder Implements InterfaceSqlCommonNew(Of ClassRunningRoadOrder).GetLast
 
         Dim cmdTxt = "select top 1 * from runningRoadOrder  order by createDate desc"
 

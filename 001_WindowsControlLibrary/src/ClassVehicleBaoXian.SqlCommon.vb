@@ -5,16 +5,10 @@ Imports NetLibrary
 ''' (Nothing, or 0 rows).
 ''' </summary>
 Partial Public Class ClassVehicleBaoXianManager
-    Public Function ISqlCommonNew_GetClassFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As ClassVehicleBaoXian Implements InterfaceSqlCommonNew(Of ClassVehicleBaoXian).GetClassFromReader
-        Return Nothing
-    End Function
     Public Function ISqlCommonNew_GetLast(sqlCon As IDbConnection, centersn As Integer) As ClassVehicleBaoXian Implements InterfaceSqlCommonNew(Of ClassVehicleBaoXian).GetLast
         Return Nothing
     End Function
     Public Function ISqlCommonNew_GetListByFlag(sqlCon As IDbConnection, flag As String) As List(Of ClassVehicleBaoXian) Implements InterfaceSqlCommonNew(Of ClassVehicleBaoXian).GetListByFlag
-        Return Nothing
-    End Function
-    Public Function ISqlCommonNew_GetListFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As List(Of ClassVehicleBaoXian) Implements InterfaceSqlCommonNew(Of ClassVehicleBaoXian).GetListFromReader
         Return Nothing
     End Function
 End Class

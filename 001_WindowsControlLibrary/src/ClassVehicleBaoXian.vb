@@ -70,12 +70,12 @@ End Class
 Public Class ClassVehicleBaoXianManager
     Implements InterfaceSqlCommonNew(Of ClassVehicleBaoXian)
     Public Function GetListFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) _
-        As List(Of ClassVehicleBaoXian)
+        As List(Of ClassVehicleBaoXian) Implements InterfaceSqlCommonNew(Of ClassVehicleBaoXian).GetListFromReader
         Return ModuleSql.GetListFromDataReader(Of ClassVehicleBaoXian) _
             (sqlConn, cmdTxt, "ClassVehicleBaoXianManager_ GetListFromReader")
     End Function
     Public Function GetClassFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) _
-        As ClassVehicleBaoXian
+        As ClassVehicleBaoXian Implements InterfaceSqlCommonNew(Of ClassVehicleBaoXian).GetClassFromReader
         Return ModuleSql.GetClassFromDataReader(Of ClassVehicleBaoXian) _
             (sqlConn, cmdTxt, "ClassVehicleBaoXianManager_ GetClassFromReader")
     End Function

@@ -410,8 +410,6 @@ Public Enum EnumSex As Integer
     男 = 1
     女 = 2
     所有 = 99
-    male = 男
-    Men = 男
 End Enum
 ''' <summary>
 ''' Values 0 to 3 in the order listed.

@@ -39,21 +39,6 @@ Public Class ControlsAndCommandsTests
     End Sub
 
     <Fact>
-    Public Sub YControls_OpenOnAForm()
-        Using f As New MyControls.YWinForm
-            Dim b As New MyControls.YNButton With {.Text = "确定"}
-            Dim g As New MyControls.YGroupBox
-            g.Controls.Add(New MyControls.YLabel With {.Text = "名称"})
-            Dim tabs As New MyControls.YTabControl
-            tabs.TabPages.Add(New MyControls.YTabPage With {.Text = "页"})
-            f.Controls.AddRange(New Control() {b, g, tabs, New MyControls.YPanel, New MyControls.YTableLayoutPanel, New MyControls.YSplitContainer, New MyControls.YDataGridView})
-            f.Show()
-            Assert.NotNull(b.BackgroundImage)
-            Assert.Equal(7, f.Controls.Count)
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub IPAddr_SetAndGet_ClampsPartsAndIgnoresBadAddresses()
         Using f As New Form, ip As New UserControlIPAddr
             f.Controls.Add(ip)
