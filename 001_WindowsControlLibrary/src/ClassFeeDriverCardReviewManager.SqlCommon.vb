@@ -1,10 +1,15 @@
 Imports NetLibrary
 ''' <summary>
 ''' InterfaceSqlCommonNew / InterfaceSqlCommon members that these managers name in their Implements line and
-''' do not hold. Nothing calls them through the interface; each gives the plain empty result
-''' (Nothing, or 0 rows).
+''' did not hold. Nothing calls them through the interface; each one left with the plain empty result
+''' (Nothing, or 0 rows) says why.
 ''' </summary>
 Partial Public Class ClassFeeDriverCardReviewManager
+    ''' <summary>
+    ''' Left empty (Nothing): the connection form this would open a connection for,
+    ''' GetClassByFlag(sqlCon, String), hands on to GetClassByFlagNotUse, the empty lookup:
+    ''' feeDriverCardReview has no text key.
+    ''' </summary>
     Public Function ISqlCommon_GetClassByFlag(dbStr As String, flag As String) As ClassFeeDriverCardReview Implements InterfaceSqlCommon(Of ClassFeeDriverCardReview).GetClassByFlag
         Return Nothing
     End Function

@@ -1,16 +1,21 @@
 Imports NetLibrary
 ''' <summary>
 ''' InterfaceSqlCommonNew / InterfaceSqlCommon members that these managers name in their Implements line and
-''' do not hold. Nothing calls them through the interface; each gives the plain empty result
-''' (Nothing, or 0 rows).
+''' did not hold. Nothing calls them through the interface; each one left with the plain empty result
+''' (Nothing, or 0 rows) says why.
 ''' </summary>
 Partial Public Class ClassUserRoleManager
     Public Function ISqlCommonNew_GetClassByFlag(sqlCon As IDbConnection, flag As Integer) As ClassUserRole Implements InterfaceSqlCommonNew(Of ClassUserRole).GetClassByFlag
-        Return Nothing
+        Return GetClassByRoleID(sqlCon, flag)
     End Function
     Public Function ISqlCommonNew_GetClassByFlag(sqlCon As IDbConnection, flag As String) As ClassUserRole Implements InterfaceSqlCommonNew(Of ClassUserRole).GetClassByFlag
-        Return Nothing
+        Return GetClassByRoleNameEn(sqlCon, flag)
     End Function
+    ''' <summary>
+    ''' Left empty (Nothing): the class holds no newest-row query for userRole, and what centersn would
+    ''' narrow (creator, center or a parent sn) is not evident from its members; writing one would be
+    ''' new SQL.
+    ''' </summary>
     Public Function ISqlCommonNew_GetLast(sqlCon As IDbConnection, centersn As Integer) As ClassUserRole Implements InterfaceSqlCommonNew(Of ClassUserRole).GetLast
         Return Nothing
     End Function

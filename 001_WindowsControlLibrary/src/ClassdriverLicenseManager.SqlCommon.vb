@@ -1,16 +1,26 @@
 Imports NetLibrary
 ''' <summary>
 ''' InterfaceSqlCommonNew / InterfaceSqlCommon members that these managers name in their Implements line and
-''' do not hold. Nothing calls them through the interface; each gives the plain empty result
-''' (Nothing, or 0 rows).
+''' did not hold. Nothing calls them through the interface; each one left with the plain empty result
+''' (Nothing, or 0 rows) says why.
 ''' </summary>
 Partial Public Class ClassdriverLicenseManager
     Public Function ISqlCommonNew_DeleteByFlag(sqlCon As IDbConnection, flag As Integer) As Integer Implements InterfaceSqlCommonNew(Of ClassDriverLicense).DeleteByFlag
-        Return 0
+        Dim t = GetClassById(sqlCon, flag)
+        If t Is Nothing Then Return 0
+        Return Delete(sqlCon, t)
     End Function
+    ''' <summary>
+    ''' Left empty (Nothing): the class holds no list of driverLicense rows by a number (it lists by
+    ''' search fields or by end of service per center), and no integer column is evident for one.
+    ''' </summary>
     Public Function ISqlCommonNew_GetListByFlag(sqlCon As IDbConnection, flag As Integer) As List(Of ClassDriverLicense) Implements InterfaceSqlCommonNew(Of ClassDriverLicense).GetListByFlag
         Return Nothing
     End Function
+    ''' <summary>
+    ''' Left empty (Nothing): the class lists driverLicense rows only by several search fields at once
+    ''' (GetListBy); it holds no list by a String flag and no text column is evident for one.
+    ''' </summary>
     Public Function ISqlCommonNew_GetListByFlag(sqlCon As IDbConnection, flag As String) As List(Of ClassDriverLicense) Implements InterfaceSqlCommonNew(Of ClassDriverLicense).GetListByFlag
         Return Nothing
     End Function
