@@ -43,10 +43,10 @@ Partial Public Class ClassTaxiMsgManager
     End Function
     ''' <summary>
     ''' Left empty (0): the class holds no insert SQL for taxiMsg rows (one table per day, named by send
-    ''' date); the dbStr Insert names an Insert(sqlCon, t) but the columns and the day's table would be
+    ''' date), which the dbStr Insert hands on to; the columns and the day's table would be
     ''' new SQL, not evident from the class.
     ''' </summary>
-    Public Function ISqlCommonNew_Insert(sqlCon As IDbConnection, t As ClassTaxiMsg) As Integer Implements NetLibrary.InterfaceSqlCommonNew(Of ClassTaxiMsg).Insert
+    Public Function Insert(sqlCon As IDbConnection, t As ClassTaxiMsg) As Integer Implements NetLibrary.InterfaceSqlCommonNew(Of ClassTaxiMsg).Insert
         Return 0
     End Function
     ''' <summary>
@@ -54,7 +54,7 @@ Partial Public Class ClassTaxiMsgManager
     ''' UpdateRunState, ...); a whole-row update of the day's table would be new SQL, not evident from
     ''' the class.
     ''' </summary>
-    Public Function ISqlCommonNew_Update(sqlCon As IDbConnection, t As ClassTaxiMsg) As Integer Implements NetLibrary.InterfaceSqlCommonNew(Of ClassTaxiMsg).Update
+    Public Function Update(sqlCon As IDbConnection, t As ClassTaxiMsg) As Integer Implements NetLibrary.InterfaceSqlCommonNew(Of ClassTaxiMsg).Update
         Return 0
     End Function
 End Class
