@@ -173,10 +173,10 @@ Public Enum EnumConnectState As Integer
     ''' </summary>
     ''' <remarks></remarks>
     无法连接
-CONNECTTING = 正在连接
-CONNECTION = 已连接
-CONNECTED = 已连接
-DISCONENCTED = 已断开
+    CONNECTTING = 正在连接
+    CONNECTION = 已连接
+    CONNECTED = 已连接
+    DISCONENCTED = 已断开
 End Enum
 
 ''' <summary>
@@ -410,8 +410,6 @@ Public Enum EnumSex As Integer
     男 = 1
     女 = 2
     所有 = 99
-    male = 男
-    Men = 男
 End Enum
 ''' <summary>
 ''' Values 0 to 3 in the order listed.
