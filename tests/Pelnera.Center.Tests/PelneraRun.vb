@@ -45,11 +45,16 @@ Public Class PelneraRun
 
     ''' <summary>Runs the function on the program's UI thread and gives back its result.</summary>
     Public Function OnUi(Of T)(f As Func(Of T)) As T
+        If Not Main.InvokeRequired Then Return f()
         Return CType(Answer(Main.BeginInvoke(f)), T)
     End Function
 
     Public Sub OnUi(a As Action)
-        Answer(Main.BeginInvoke(a))
+        If Not Main.InvokeRequired Then
+            a()
+        Else
+            Answer(Main.BeginInvoke(a))
+        End If
     End Sub
 
     ''' <summary>The result of a call on the UI thread; a window that no longer answers fails the test instead of holding it.</summary>
