@@ -18,6 +18,11 @@ if command -v mariadbd >/dev/null 2>&1; then
     service mariadb start >/dev/null 2>&1 || (mysqld_safe >/dev/null 2>&1 &)
     for i in $(seq 1 60); do mariadb-admin ping >/dev/null 2>&1 && break; sleep 1; done
   fi
+  # A server started by the package's install did not read the file above: start it again.
+  if [ "$(mariadb -N -e 'SELECT @@lower_case_table_names' 2>/dev/null)" != "1" ]; then
+    service mariadb restart >/dev/null 2>&1 || { mariadb-admin shutdown; (mysqld_safe >/dev/null 2>&1 &); }
+    for i in $(seq 1 60); do mariadb-admin ping >/dev/null 2>&1 && break; sleep 1; done
+  fi
   # MySql.Data 6.9 also breaks the connection on a statement that leaves a note, such as
   # CREATE TABLE IF NOT EXISTS on a table that is there: notes are not recorded.
   mariadb -e "SET GLOBAL old_mode='NO_NULL_COLLATION_IDS'; SET GLOBAL sql_notes=0;
