@@ -50,4 +50,26 @@ Public Module Client
         Loop
         Return True
     End Function
+
+    ''' <summary>
+    ''' Answers the next modal dialog the UI thread opens (an input box, a file dialog): types text into its
+    ''' text or file-name box and presses its accept button, as the user does.
+    ''' </summary>
+    Public Sub AnswerNextDialogWith(ByVal text As String, ByVal owner As Form)
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               Dim dlg = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso f.Modal AndAlso f IsNot owner)
+                               If dlg Is Nothing OrElse dlg.AcceptButton Is Nothing Then Exit Sub
+                               t.Stop()
+                               t.Dispose()
+                               Dim box = AllControls(dlg).FirstOrDefault(Function(c) (TypeOf c Is TextBox OrElse (TypeOf c Is ComboBox AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown)) AndAlso c.Visible AndAlso c.Enabled)
+                               box.Text = text
+                               dlg.AcceptButton.PerformClick()
+                           End Sub
+        t.Start()
+    End Sub
+
+    Private Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(AllControls(x)))
+    End Function
 End Module

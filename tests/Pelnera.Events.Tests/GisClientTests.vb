@@ -104,4 +104,61 @@ Public Class GisClientTests
     End Sub
 
 
+    <Fact>
+    Public Sub TheOfflineAndAlertDownloadsOpenTheChooserWithTheirCommandPeriodAndBatchFlag()
+        Client.LoggedIn()
+        Dim f = Open()
+        Try
+            ShowPageOf(f.ButtonDownLoad)
+            f.CheckBoxOfflineBatched.Checked = True
+            f.ButtonDownLoad.PerformClick()
+            Dim chooser As Pelnera.FrmPosition = Pelnera.My.Forms.FrmPosition
+            Assert.Equal(EnumCommCmd.CmdOfflineDownload, chooser.CmdType)
+            Assert.Equal(f.UserControlDateTimePickerOffLine.EndTime, chooser.EndTime)
+            Assert.EndsWith("," & chooser.EndTime.ToString("yyyy-MM-dd HH:mm:ss") & ",1", chooser.GetRequestStr(Client.Vehicle()))
+            ShowPageOf(f.ButtonAlertMsgDownload)
+            f.ButtonAlertMsgDownload.PerformClick()
+            Assert.Equal(EnumCommCmd.CmdNormalAlertmsg, chooser.CmdType)
+            Assert.Equal(f.UserControlDateTimePickerAlertMsg.StartTime, chooser.StartTime)
+            Assert.EndsWith("," & chooser.EndTime.ToString("yyyy-MM-dd HH:mm:ss"), chooser.GetRequestStr(Client.Vehicle()))
+            chooser.Dispose()
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheOfflineReportAsksTheCenterForItsPeriod()
+        Dim main = Client.LoggedIn()
+        Dim f = Open()
+        Try
+            ShowPageOf(f.ButtonOfflineReport)
+            f.ButtonOfflineReport.PerformClick()
+            Dim p = f.UserControlDateTimePickerOfflineReport
+            Assert.Contains("cmdofflinebatch,7," & p.StartTime.ToString("yyyy-MM-dd HH:mm:ss") & "," & p.EndTime.ToString("yyyy-MM-dd HH:mm:ss") & ";", main.sendCmdSyn)
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheCommonMenuSavesTheListItWasOpenedOnAsText()
+        Dim f = Open()
+        Try
+            ShowPageOf(f.DataGridViewCmdLogList)
+            f.CmdLogWrite("保存测试一行")
+            Assert.True(Client.WaitFor(Function() f.DataGridViewCmdLogList.Rows.Cast(Of DataGridViewRow).Any(Function(r) r.Cells.Cast(Of DataGridViewCell).Any(Function(c) CStr(c.Value) = "保存测试一行"))))
+            ' The menu key on the list (WM_CONTEXTMENU) opens the common menu on it.
+            Dim wndProc = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            wndProc.Invoke(f.DataGridViewCmdLogList, {Message.Create(f.DataGridViewCmdLogList.Handle, &H7B, f.DataGridViewCmdLogList.Handle, New IntPtr(-1))})
+            Dim file = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DataGridViewCmdLogList" & Now.ToString("yyyyMMdd") & ".txt")
+            IO.File.Delete(file)
+            f.保存为文本ToolStripMenuItem.PerformClick()
+            f.ContextMenuStripCommon.Close()
+            Assert.Contains("保存测试一行", IO.File.ReadAllText(file, System.Text.Encoding.Default))
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
 End Class

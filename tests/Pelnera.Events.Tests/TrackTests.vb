@@ -155,4 +155,59 @@ Public Class TrackTests
             f.Dispose()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub TheExcelExportWritesEveryRowOfTheTrackUnderItsHeader()
+        Dim f = OpenWithTrack()
+        Try
+            Dim dir = AppDomain.CurrentDomain.BaseDirectory
+            Dim before = IO.Directory.GetFiles(dir, "轨迹*.xlsx")
+            f.ToolStripButtonExportExcel.PerformClick()
+            Dim written As String = Nothing
+            Assert.True(Client.WaitFor(Function()
+                                           written = IO.Directory.GetFiles(dir, "轨迹*.xlsx").Except(before).FirstOrDefault()
+                                           Return written IsNot Nothing
+                                       End Function, 30))
+            Threading.Thread.Sleep(500)
+            Using wb As New ClosedXML.Excel.XLWorkbook(written)
+                Dim sheet = wb.Worksheet(1)
+                Assert.Equal("轨迹", sheet.Cell(1, 1).GetString())
+                Assert.Equal("序号", sheet.Cell(2, 1).GetString())
+                Assert.Equal("4", sheet.Cell(6, 1).GetString())
+                Dim rows = Enumerable.Range(3, 4).Select(Function(r) String.Join("|", sheet.Row(r).CellsUsed().Select(Function(c) c.GetString()))).ToList()
+                Assert.All(rows, Sub(r) Assert.Contains("A100", r))
+            End Using
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ASavedLineIsKeptUnderItsNameWithTheTrackPoints()
+        Dim f = OpenWithTrack()
+        Try
+            Client.AnswerNextDialogWith("测试线路", f)
+            f.保存线路ToolStripMenuItem.PerformClick()
+            Dim saved = New ClassPLZManager().ReadLines().Last(Function(l) l.infoName = "测试线路")
+            Assert.StartsWith("116.3//39.9*", saved.points)
+            Assert.Equal(4, saved.points.Split("*"c).Count(Function(p) p.Length > 0))
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AnImportedLineFileIsDrawnOnTheMap()
+        Dim f = OpenWithTrack()
+        Try
+            Dim file = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "导入测试.txt")
+            IO.File.WriteAllLines(file, {"116.1,39.1", "not a point", "116.2,39.2"})
+            Client.AnswerNextDialogWith(file, f)
+            f.导入线路ToolStripMenuItem.PerformClick()
+            Dim r = f.myTempPointLyr.Routes.Single(Function(x) x.Name = "导入测试")
+            Assert.Equal({New PointLatLng(39.1, 116.1), New PointLatLng(39.2, 116.2)}, r.Points)
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
 End Class
