@@ -163,6 +163,26 @@ Partial Public Class WindowsControlLibraryWebServicesTests
     End Sub
 
     <Fact>
+    Public Sub FiveSheet_KnownAndUnknownDocument()
+        Dim api As New ZenriRen.ClassFiveDataInterface
+        Dim got As New Concurrent.ConcurrentQueue(Of ZenriRen.ClassFiveDataAldaNex)
+        Dim done As New Threading.SemaphoreSlim(0)
+        AddHandler api.recFiveData, Sub(o, f, s)
+                                        got.Enqueue(f)
+                                        done.Release()
+                                    End Sub
+        api.GetFiveData("D2026120001", False, False)
+        Assert.True(done.Wait(15000))
+        Dim sheet = got.Last()
+        Assert.True(sheet.success)
+        Assert.Equal("东方叶片厂|江苏盐城基地", sheet.five_sheet.Send_Name)
+        Assert.All(sheet.five_sheets_details, Sub(d) Assert.Equal("D2026120001", d.Header_Id))
+        api.GetFiveData("NONE", False, True)
+        Assert.True(done.Wait(15000))
+        Assert.False(got.Last().success)
+    End Sub
+
+    <Fact>
     Public Sub BaiduIpLocation_KnownAndUnknownAddress()
         Dim p = BaiduApi.ClassBaiduAPI.ConvertIp2AddrSyn("ak", "61.135.1.1")
         Assert.Equal("北京市", p.PtName)
