@@ -355,7 +355,7 @@ Public Class FormTaxiCall
     ''' so SelectedItem may be a fresh first suggestion or Nothing.
     ''' </summary>
     Private Sub ComboBoxAddr_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxAddr.SelectedIndexChanged
-        _frmGisClientNew.BatchGaoDeSearch(ComboBoxAddr.SelectedItem)
+        FrmGisClientNew.BatchGaoDeSearch(ComboBoxAddr.SelectedItem)
     End Sub
     Public Delegate Sub DelegateInvoke(ByVal gdTips As List(Of GaoDe.ClassGaoDeTip))
     Public Sub DoAddAddrManagerInvoke(ByVal gdTips As List(Of GaoDe.ClassGaoDeTip))

@@ -401,16 +401,26 @@ Partial Public Class FrmGisClientNew
         FrmMain.TcpClientMain.Send(data)
     End Sub
 
-    ''' <summary>Lists the addresses the center found ("cmdqueryaddr") in the search box of the map.</summary>
+    ''' <summary>
+    ''' Lists the addresses found (the GaoDe tips of the search box, or the center's "cmdqueryaddr")
+    ''' in the search box of the map, by name; choosing one hands its tip to BatchGaoDeSearch.
+    ''' </summary>
     Public Sub DoAddAddrManagerInvoke(ByVal tips As List(Of NetLibrary.GaoDe.ClassGaoDeTip))
         If Me.InvokeRequired Then
             Me.BeginInvoke(New DelegateObjectInvoke(Sub(o) DoAddAddrManagerInvoke(CType(o, List(Of NetLibrary.GaoDe.ClassGaoDeTip)))), New Object() {tips})
             Exit Sub
         End If
-        Me.ToolStripTextBoxSearch.Items.Clear()
-        For Each t As NetLibrary.GaoDe.ClassGaoDeTip In tips
-            Me.ToolStripTextBoxSearch.Items.Add(t.name)
-        Next
+        If tips Is Nothing Then Exit Sub
+        With Me.ToolStripTextBoxSearch.ComboBox
+            .DataSource = tips
+            .DisplayMember = "name"
+        End With
+    End Sub
+
+    Private Sub gaodeAddrManager_recGaoDeTips(o As Object, GaoDeTipsResult As NetLibrary.GaoDe.ClassGaoDeTipsResult, recStr As String) Handles gaodeAddrManager.recGaoDeTips
+        If GaoDeTipsResult IsNot Nothing Then
+            DoAddAddrManagerInvoke(GaoDeTipsResult.tips)
+        End If
     End Sub
 
     ''' <summary>

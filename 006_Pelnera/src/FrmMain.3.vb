@@ -121,6 +121,8 @@ Partial Public Class FrmMain
                 iniManager.WriteIni(ClassIniManager.EnumINI.appGaodeKey, "YOUR_GAODE_KEY")
 
             End If
+            ' The taxi-call window's tips ask with this key (publicModule.appGaodeKey).
+            appGaodeKey = iniManager.ReadIniValue(ClassIniManager.EnumINI.appGaodeKey)
             recDataDate = Now()
             ' The main window stays hidden while connecting.
             Me.Visible = False

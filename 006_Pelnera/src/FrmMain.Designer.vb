@@ -46,6 +46,7 @@ Partial Class FrmMain
         Me.ToolStripMenuItemGroupManager = New System.Windows.Forms.ToolStripMenuItem()
         Me.司机管理ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.车辆注册ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.出租叫车管理ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripMenuItemMap = New System.Windows.Forms.ToolStripMenuItem()
         Me.放大ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.缩小ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -190,7 +191,7 @@ Partial Class FrmMain
         '打开窗口ToolStripMenuItem
         '
         Me.打开窗口ToolStripMenuItem.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
-        Me.打开窗口ToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripMenuItemMonitor, Me.ToolStripMenuItemTrAck, Me.ToolStripMenuItem1VehicleList, Me.ToolStripMenuItem2, Me.ToolStripMenuItem3, Me.ToolStripMenuItemOneKeyNavi, Me.ToolStripMenuItemSearch, Me.ToolStripSeparator6, Me.ToolStripMenuItemCenterInfo, Me.ToolStripMenuItemRegVehicle, Me.ToolStripMenuItemGroupManager, Me.司机管理ToolStripMenuItem, Me.车辆注册ToolStripMenuItem})
+        Me.打开窗口ToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripMenuItemMonitor, Me.ToolStripMenuItemTrAck, Me.ToolStripMenuItem1VehicleList, Me.ToolStripMenuItem2, Me.ToolStripMenuItem3, Me.ToolStripMenuItemOneKeyNavi, Me.ToolStripMenuItemSearch, Me.ToolStripSeparator6, Me.ToolStripMenuItemCenterInfo, Me.ToolStripMenuItemRegVehicle, Me.ToolStripMenuItemGroupManager, Me.司机管理ToolStripMenuItem, Me.车辆注册ToolStripMenuItem, Me.出租叫车管理ToolStripMenuItem})
         Me.打开窗口ToolStripMenuItem.Name = "打开窗口ToolStripMenuItem"
         Me.打开窗口ToolStripMenuItem.Size = New System.Drawing.Size(65, 20)
         Me.打开窗口ToolStripMenuItem.Text = "监控管理"
@@ -272,6 +273,12 @@ Partial Class FrmMain
         Me.车辆注册ToolStripMenuItem.Name = "车辆注册ToolStripMenuItem"
         Me.车辆注册ToolStripMenuItem.Size = New System.Drawing.Size(152, 22)
         Me.车辆注册ToolStripMenuItem.Text = "车辆信息管理"
+        '
+        '出租叫车管理ToolStripMenuItem
+        '
+        Me.出租叫车管理ToolStripMenuItem.Name = "出租叫车管理ToolStripMenuItem"
+        Me.出租叫车管理ToolStripMenuItem.Size = New System.Drawing.Size(152, 22)
+        Me.出租叫车管理ToolStripMenuItem.Text = "出租叫车管理"
         '
         'ToolStripMenuItemMap
         '

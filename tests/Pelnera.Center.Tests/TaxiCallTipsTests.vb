@@ -1,0 +1,80 @@
+Imports System.Reflection
+Imports NetLibrary.GaoDe
+
+''' <summary>
+''' The GaoDe address tips as the program's screens ask for them, logged in against the service center
+''' stand-in, with NetLibrary's GaoDe address pointed at the web-services stand-in (stubs/WebServices,
+''' started in this process): the taxi-call window's address box and the monitor window's search box.
+''' </summary>
+<TestCaseOrderer("Pelnera.Center.Tests.ByNameOrderer", "Pelnera.Center.Tests")>
+Public Class TaxiCallTipsTests
+    Implements IClassFixture(Of PelneraRun)
+    Private ReadOnly run As PelneraRun
+
+    Public Sub New(run As PelneraRun)
+        Me.run = run
+        PointAt(GetType(ClassGaoDeTipsApi), "appGaoDeApiAddr")
+        ' The search radius and count as the program ships them (Mono's user.config of another run may hold them empty).
+        For Each name In {"appSearchRadiusMin", "appSearchRadiusMax", "appSearchMinVehicleCount"}
+            Pelnera.My.Settings(name) = Pelnera.My.Settings.Properties(name).DefaultValue
+        Next
+    End Sub
+
+    Private Shared Function TipNames(box As ComboBox) As List(Of String)
+        Return If(TryCast(box.DataSource, List(Of ClassGaoDeTip)), New List(Of ClassGaoDeTip)).Select(Function(t) t.name).ToList()
+    End Function
+
+    ''' <summary>The monitor window's search pin (its tooltip) and the map's centre.</summary>
+    Private Function SearchPin() As String
+        Return run.OnUi(Function()
+                            Dim gis = Pelnera.My.Forms.FrmGisClientNew
+                            Dim layer = gis.GMapMain.Overlays.FirstOrDefault(Function(o) o.Id = "mysearchlyr")
+                            If layer Is Nothing OrElse layer.Markers.Count = 0 Then Return ""
+                            Return String.Format("{0} {1:f4},{2:f4}", layer.Markers.Last().ToolTipText, gis.GMapMain.Position.Lat, gis.GMapMain.Position.Lng)
+                        End Function)
+    End Function
+
+    <Fact>
+    Public Sub A1_TheTaxiCallAddressBoxListsTheTipsSortedAndTheChosenOneIsPinnedOnTheMap()
+        run.EnsureLoggedIn()
+        ' A desktop-sized main window: the taxi-call panel (a quarter of it) is wider than its fixed columns.
+        run.OnUi(Sub()
+                     run.Main.WindowState = FormWindowState.Normal
+                     run.Main.Size = New Drawing.Size(1400, 900)
+                 End Sub)
+        run.ClickMenu(Function(m) m.出租叫车管理ToolStripMenuItem)
+        Assert.True(run.WaitUntil(Function() Pelnera.My.Forms.FormTaxiCall.DockPanel IsNot Nothing), "FormTaxiCall did not open")
+        Dim taxi = run.OnUi(Function() Pelnera.My.Forms.FormTaxiCall)
+        ' The window opens auto-hidden on the right; the user pins it there (its pin button) and types the address.
+        ' (Under Mono a multi-column list box laid out narrower than its border throws while the panel grows;
+        ' the program logs that and goes on.)
+        taxi.BeginInvoke(Sub() taxi.DockState = WeifenLuo.WinFormsUI.Docking.DockState.DockRight)
+        Assert.True(run.WaitUntil(Function() taxi.YnButtonSearch.CanSelect), "the taxi-call window is not out")
+        run.OnUi(Sub()
+                     taxi.ComboBoxAddr.Text = "广场"
+                     taxi.YnButtonSearch.PerformClick()
+                 End Sub)
+        ' The stand-in's places named with 广场, listed by name.
+        Dim expected = {"二七广场", "五一广场", "五四广场", "人民广场", "天府广场", "泉城广场"}
+        Assert.True(run.WaitUntil(Function() TipNames(taxi.ComboBoxAddr).Count = expected.Length), String.Join("|", run.OnUi(Function() TipNames(taxi.ComboBoxAddr))))
+        Assert.Equal(expected, run.OnUi(Function() TipNames(taxi.ComboBoxAddr)))
+
+        ' Choosing a tip pins it on the monitor window's map and centres the map there.
+        run.OnUi(Sub() taxi.ComboBoxAddr.SelectedIndex = 3)
+        Assert.True(run.WaitUntil(Function() SearchPin().StartsWith("地址：人民广场-上海市黄浦区 31.2304,121.4737")), SearchPin())
+    End Sub
+
+    <Fact>
+    Public Sub A2_TheMonitorWindowsSearchBoxListsTheTipsAndPinsTheFirst()
+        run.EnsureLoggedIn()
+        Dim gis = run.OnUi(Function() Pelnera.My.Forms.FrmGisClientNew)
+        Dim box = run.OnUi(Function() gis.ToolStripTextBoxSearch.ComboBox)
+        ' The user types the address into the map's search box and presses Enter.
+        run.OnUi(Sub()
+                     gis.ToolStripTextBoxSearch.Text = "天安门"
+                     GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(box, {New KeyEventArgs(Keys.Enter)})
+                 End Sub)
+        Assert.True(run.WaitUntil(Function() TipNames(box).SequenceEqual({"天安门"})), String.Join("|", run.OnUi(Function() TipNames(box))))
+        Assert.True(run.WaitUntil(Function() SearchPin().StartsWith("地址：天安门-北京市东城区 39.9087,116.3975")), SearchPin())
+    End Sub
+End Class
