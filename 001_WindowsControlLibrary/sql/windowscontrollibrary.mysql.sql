@@ -161,3 +161,16 @@ CREATE TABLE IF NOT EXISTS 多媒体传输表 (
   tag VARCHAR(500) NOT NULL DEFAULT '',
   isRead TINYINT(1) NOT NULL DEFAULT 0
 ) CHARACTER SET utf8mb4;
+
+-- The ZenriRen contracts that ZenriRen.ClassZenriRenContractManager reads by receiver (ClassZenriRenContract).
+CREATE TABLE IF NOT EXISTS ZenriRenContract (
+  contractSn VARCHAR(50) NOT NULL DEFAULT '',
+  project_no VARCHAR(50) NOT NULL DEFAULT '',
+  Rcv_Name VARCHAR(200) NOT NULL DEFAULT '',
+  blade_model VARCHAR(50) NOT NULL DEFAULT '',
+  machine_model VARCHAR(50) NOT NULL DEFAULT '',
+  quantity INT NOT NULL DEFAULT 0,
+  lastYearArriveQty INT NOT NULL DEFAULT 0,
+  currentYearPlanQty INT NOT NULL DEFAULT 0,
+  createDate DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
+) CHARACTER SET utf8mb4;

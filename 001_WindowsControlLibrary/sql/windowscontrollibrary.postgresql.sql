@@ -229,3 +229,15 @@ CREATE TABLE IF NOT EXISTS busRoadVehicle (
   roadSn INT NOT NULL DEFAULT 0,
   createDate TIMESTAMP NOT NULL DEFAULT now()
 );
+-- The ZenriRen contracts that ZenriRen.ClassZenriRenContractManager reads by receiver (ClassZenriRenContract).
+CREATE TABLE IF NOT EXISTS ZenriRenContract (
+  contractSn VARCHAR(50) NOT NULL DEFAULT '',
+  project_no VARCHAR(50) NOT NULL DEFAULT '',
+  Rcv_Name VARCHAR(200) NOT NULL DEFAULT '',
+  blade_model VARCHAR(50) NOT NULL DEFAULT '',
+  machine_model VARCHAR(50) NOT NULL DEFAULT '',
+  quantity INT NOT NULL DEFAULT 0,
+  lastYearArriveQty INT NOT NULL DEFAULT 0,
+  currentYearPlanQty INT NOT NULL DEFAULT 0,
+  createDate TIMESTAMP NOT NULL DEFAULT now()
+);
