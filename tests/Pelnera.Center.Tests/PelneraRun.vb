@@ -2,19 +2,26 @@ Imports System.Reflection
 Imports Xunit.Abstractions
 Imports Xunit.Sdk
 
+<Assembly: TestCollectionOrderer("Pelnera.Center.Tests.ByNameOrderer", "Pelnera.Center.Tests")>
+
 ''' <summary>
 ''' Pelnera as a user starts it: pelnera.ini beside the program points at the service center
 ''' stand-in (stubs/ServiceCenter, started on a free port of this machine on a copy of its data),
 ''' then FrmMain runs its message loop on its own thread. The tests act on the forms through that
-''' thread, as a user's clicks and keys would.
+''' thread, as a user's clicks and keys would. The program is started once in the test process and
+''' every test class uses it (its login and lists live in Pelnera's modules, which a second start in
+''' the same process would not find fresh); it closes when the tests' application domain ends.
 ''' </summary>
 Public Class PelneraRun
     Implements IDisposable
-    Public ReadOnly Center As StandInCenter
-    Public Main As Pelnera.FrmMain
-    Private ReadOnly ui As Thread
+    Public Shared Center As StandInCenter
+    Public Shared Main As Pelnera.FrmMain
+    Private Shared ui As Thread
 
     Public Sub New()
+        If ui IsNot Nothing Then Return
+        AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() Close()
+        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() Close()
         Center = New StandInCenter()
         File.WriteAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "pelnera.ini"),
                           String.Format("[pelnera]{0}serverIP=127.0.0.1{0}serverPort={1}{0}", vbLf, Center.Port))
@@ -117,23 +124,36 @@ Public Class PelneraRun
         Assert.True(WaitUntil(Function() Main.loginOk, 60), "not logged in")
     End Sub
 
+    ''' <summary>The program stays for the next test class.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
+    End Sub
+
+    Private Shared Sub Close()
+        If ui Is Nothing Then Return
         Try
             ' The monitor window's tray icon goes with its window while the display is there (its
             ' finalizer would reach for the display after the program's loop has ended).
-            OnUi(Sub() Pelnera.My.Forms.FrmGisClientNew.NotifyIconGis.Dispose())
-            OnUi(Sub() Main.Close())
+            Main.BeginInvoke(Sub()
+                                 Pelnera.My.Forms.FrmGisClientNew.NotifyIconGis.Dispose()
+                                 Main.Close()
+                             End Sub).AsyncWaitHandle.WaitOne(10000)
         Catch ex As Exception
         End Try
         ui.Join(10000)
+        ui = Nothing
         Center.Dispose()
     End Sub
 End Class
 
 ''' <summary>Runs the tests of a class in the order of their names: they act on one running program.</summary>
 Public Class ByNameOrderer
-    Implements ITestCaseOrderer
+    Implements ITestCaseOrderer, ITestCollectionOrderer
     Public Function OrderTestCases(Of TTestCase As ITestCase)(testCases As IEnumerable(Of TTestCase)) As IEnumerable(Of TTestCase) Implements ITestCaseOrderer.OrderTestCases
         Return testCases.OrderBy(Function(t) t.TestMethod.Method.Name)
+    End Function
+
+    ''' <summary>The test classes in the order of their names too: CenterJobTests begins with the login.</summary>
+    Public Function OrderTestCollections(testCollections As IEnumerable(Of ITestCollection)) As IEnumerable(Of ITestCollection) Implements ITestCollectionOrderer.OrderTestCollections
+        Return testCollections.OrderBy(Function(c) c.DisplayName, StringComparer.Ordinal)
     End Function
 End Class
