@@ -284,10 +284,11 @@ Public Class FormTaxiCall
     ''' <summary>
     ''' Drops everything up to and including the last occurrence of appServiceAddr. With
     ''' appServiceAddr "City", "City Main St" becomes " Main St": Mid is 1-based, so ind + length +
-    ''' 1 is the first character after the match. Text without it is returned unchanged.
+    ''' 1 is the first character after the match. Text without it, or an empty appServiceAddr (which
+    ''' LastIndexOf finds at the last character), leaves it unchanged.
     ''' </summary>
     Public Function CompactStartPos(ByVal startPos As String) As String
-        Dim ind = startPos.LastIndexOf(My.Settings.appServiceAddr)
+        Dim ind = If(My.Settings.appServiceAddr.Length = 0, -1, startPos.LastIndexOf(My.Settings.appServiceAddr))
         If ind <> -1 Then
             startPos = Mid(startPos, ind + My.Settings.appServiceAddr.Length + 1)
         End If

@@ -305,6 +305,11 @@ Partial Public Class FrmGisClientNew
                 Case AckInfo.RecAlert
                     CmdAlertInvoke(sm)
             End Select
+            ' The vehicle's latest record by plate, which the nearby-vehicle search (GetVehicleListByDistance) reads.
+            SyncLock vArray.SyncRoot
+                If Not vArray.ContainsKey(v.VehicleNO) Then vArray(v.VehicleNO) = New ClassMonitor
+                CType(vArray(v.VehicleNO), ClassMonitor).FromSendMsg(sm)
+            End SyncLock
             DataGridDispAddDoInvoke(New Object() {v, sm})
             If lyrMyLayer IsNot Nothing Then
                 DrawCar(sm, v.VehicleNO, lyrMyLayer, kind = AckInfo.RecAlert, GMapMain, trAckVID, isVnoAlwaysDisplayed, v.VehicleType, CType(CUShort(sm.MyRecBytesTotal), EnumGBAlarm))

@@ -65,7 +65,38 @@ Public Class TaxiCallTipsTests
     End Sub
 
     <Fact>
-    Public Sub A2_TheMonitorWindowsSearchBoxListsTheTipsAndPinsTheFirst()
+    Public Sub A2_ACallFromAChosenTipGoesToTheVehiclesNearItAsATaxiMessage()
+        run.EnsureLoggedIn()
+        Dim taxi = run.OnUi(Function() Pelnera.My.Forms.FormTaxiCall)
+        Assert.True(run.WaitUntil(Function() taxi.YnButtonSearch.CanSelect), "the taxi-call window is not out")
+        ' The command window left open by another job is closed: the call opens it as a dialog.
+        run.OnUi(Sub() Pelnera.My.Forms.FrmVehicleCtrl.Close())
+        ' The user widens the search to 20 km: the center's vehicles drive in Beijing.
+        Pelnera.My.Settings.appSearchRadiusMax = "20000"
+        run.OnUi(Sub()
+                     taxi.ComboBoxAddr.Text = "天安门"
+                     taxi.YnButtonSearch.PerformClick()
+                 End Sub)
+        ' The single tip is chosen as it arrives; the vehicles near it are listed, all ticked.
+        Dim near = Function() taxi.CheckedListBoxSendList.CheckedItems.Cast(Of String).ToList()
+        Assert.True(run.WaitUntil(Function() near().Contains("京A00001")), String.Join("|", run.OnUi(near)))
+        run.OnUi(Sub() taxi.TextBoxPhoneNum.Text = "13912345678")
+        taxi.BeginInvoke(Sub() taxi.YnButtonSendCall.PerformClick())
+        ' The command window opens on its taxi page, filled with the call, the vehicles near it ticked.
+        Dim ctrl = run.WaitForm(Of Pelnera.FrmVehicleCtrl)()
+        Try
+            Assert.True(run.WaitUntil(Function() ctrl.TextBoxTaxiMsgStart.Text = "北京市东城区天安门" AndAlso ctrl.TextBoxTaxiPhoneNo.Text = "13912345678"),
+                        run.OnUi(Function() ctrl.TextBoxTaxiMsgStart.Text & " " & ctrl.TextBoxTaxiPhoneNo.Text))
+            ctrl.BeginInvoke(Sub() ctrl.ButtonParaQuery.PerformClick())
+            Assert.True(run.WaitUntil(Function() run.CommandLog().Any(Function(l) l.Contains("京A00001车台,发送出租车信息"))), String.Join("|", run.CommandLog()))
+        Finally
+            ctrl.BeginInvoke(Sub() ctrl.Close())
+            run.WaitUntil(Function() Not ctrl.Visible, 10)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub A3_TheMonitorWindowsSearchBoxListsTheTipsAndPinsTheFirst()
         run.EnsureLoggedIn()
         Dim gis = run.OnUi(Function() Pelnera.My.Forms.FrmGisClientNew)
         Dim box = run.OnUi(Function() gis.ToolStripTextBoxSearch.ComboBox)
