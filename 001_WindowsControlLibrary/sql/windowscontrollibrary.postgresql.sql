@@ -162,7 +162,7 @@ CREATE TABLE IF NOT EXISTS 多媒体传输表 (
   isRead BOOLEAN NOT NULL DEFAULT false
 );
 
--- ClassPOIManager's points of interest. (MariaDB is left out: Insert writes isIT as 'True'/'False' text.)
+-- ClassPOIManager's points of interest.
 CREATE TABLE IF NOT EXISTS poi (
   id SERIAL PRIMARY KEY,
   poiName VARCHAR(200) NOT NULL DEFAULT '',
@@ -227,5 +227,186 @@ CREATE TABLE IF NOT EXISTS busRoadVehicle (
   sn SERIAL PRIMARY KEY,
   vehicleSn INT NOT NULL DEFAULT 0,
   roadSn INT NOT NULL DEFAULT 0,
+  createDate TIMESTAMP NOT NULL DEFAULT now()
+);
+
+-- The running-road pools that ClassRunningRoadMonitorWithCache loads and writes: the pool
+-- (ClassRunningRoadCacheManager), its order (ClassRunningRoadOrderManager), the vehicle lists
+-- (ClassRunningRoadSubCacheManager, linked by ClassRunningRoadCacheLinkManager), the road (ClassRunningRoadManager),
+-- each vehicle's task and log (ClassRunningRoadTaskManager, ClassRunningRoadLogManager), and the carrier's
+-- organisation code (UserInfo, only the columns the pool reads, with the user's role: userRole, UserRoleRelate). A
+-- flag the given SQL writes as 'True'/'False' text is BOOLEAN, one it writes as 0/1 SMALLINT.
+CREATE TABLE IF NOT EXISTS runningRoadCache (
+  sn SERIAL PRIMARY KEY,
+  logisticsCode VARCHAR(100) NOT NULL DEFAULT '',
+  vehicleNum INT NOT NULL DEFAULT 0,
+  status INT NOT NULL DEFAULT 0,
+  creator VARCHAR(100) NOT NULL DEFAULT '',
+  createDate TIMESTAMP NOT NULL DEFAULT now(),
+  memo VARCHAR(500) NOT NULL DEFAULT '',
+  dstCentersnStr VARCHAR(1000) NOT NULL DEFAULT '',
+  dstUserNameStr VARCHAR(1000) NOT NULL DEFAULT ''
+);
+CREATE TABLE IF NOT EXISTS runningRoadSubCache (
+  sn SERIAL PRIMARY KEY,
+  creator VARCHAR(100) NOT NULL DEFAULT '',
+  reqVehicleList VARCHAR(2000) NOT NULL DEFAULT '',
+  reqDate TIMESTAMP NOT NULL DEFAULT now(),
+  reviewedVehicleList VARCHAR(2000) NOT NULL DEFAULT '',
+  reviewSuggestion VARCHAR(500) NOT NULL DEFAULT '',
+  reviewDate TIMESTAMP NOT NULL DEFAULT now(),
+  createDate TIMESTAMP NOT NULL DEFAULT now(),
+  reviewStatus INT NOT NULL DEFAULT 0,
+  num INT NOT NULL DEFAULT 0,
+  reviewPerson VARCHAR(100) NOT NULL DEFAULT ''
+);
+CREATE TABLE IF NOT EXISTS runningRoadCacheLink (
+  sn SERIAL PRIMARY KEY,
+  cacheSn INT NOT NULL DEFAULT 0,
+  receiver INT NOT NULL DEFAULT 0,
+  subCacheSn INT NOT NULL DEFAULT 0,
+  createDate TIMESTAMP NOT NULL DEFAULT now()
+);
+CREATE TABLE IF NOT EXISTS runningRoadOrder (
+  sn SERIAL PRIMARY KEY,
+  logisticsCode VARCHAR(100) NOT NULL DEFAULT '',
+  goodsName VARCHAR(200) NOT NULL DEFAULT '',
+  goodsWeight NUMERIC(14,2) NOT NULL DEFAULT 0,
+  finishedGoodsWeight NUMERIC(14,2) NOT NULL DEFAULT 0,
+  goodsWeightUnit VARCHAR(20) NOT NULL DEFAULT '',
+  platformClientOrgCode VARCHAR(100) NOT NULL DEFAULT '',
+  clientOrgName VARCHAR(200) NOT NULL DEFAULT '',
+  clientLinkman VARCHAR(100) NOT NULL DEFAULT '',
+  clientLinkmanPhone VARCHAR(50) NOT NULL DEFAULT '',
+  platformCarrierOrgCode VARCHAR(100) NOT NULL DEFAULT '',
+  serviceSupplyOrgCode VARCHAR(100) NOT NULL DEFAULT '',
+  serviceSupplyOrgName VARCHAR(200) NOT NULL DEFAULT '',
+  serviceSupplLinkman VARCHAR(100) NOT NULL DEFAULT '',
+  serviceSupplPhone VARCHAR(50) NOT NULL DEFAULT '',
+  loadingProvinceCode VARCHAR(20) NOT NULL DEFAULT '',
+  loadingCityCode VARCHAR(20) NOT NULL DEFAULT '',
+  loadingCountyCode VARCHAR(20) NOT NULL DEFAULT '',
+  loadingAddress VARCHAR(500) NOT NULL DEFAULT '',
+  unloadingProvinceCode VARCHAR(20) NOT NULL DEFAULT '',
+  unloadingCityCode VARCHAR(20) NOT NULL DEFAULT '',
+  unloadingCountyCode VARCHAR(20) NOT NULL DEFAULT '',
+  unloadingAddress VARCHAR(500) NOT NULL DEFAULT '',
+  routeCode VARCHAR(100) NOT NULL DEFAULT '',
+  routeName VARCHAR(200) NOT NULL DEFAULT '',
+  ownerOrgCode VARCHAR(100) NOT NULL DEFAULT '',
+  ownerOrgName VARCHAR(200) NOT NULL DEFAULT '',
+  createDate TIMESTAMP NOT NULL DEFAULT now(),
+  status INT NOT NULL DEFAULT 0,
+  beginDate TIMESTAMP NOT NULL DEFAULT now(),
+  endDate TIMESTAMP NOT NULL DEFAULT now(),
+  memo VARCHAR(500) NOT NULL DEFAULT '',
+  clientOrgCode VARCHAR(100) NOT NULL DEFAULT '',
+  carrierOrgCode VARCHAR(100) NOT NULL DEFAULT '',
+  carrierOrgName VARCHAR(200) NOT NULL DEFAULT '',
+  runningRoadSn INT NOT NULL DEFAULT -1,
+  wtConsignNo VARCHAR(100) NOT NULL DEFAULT '',
+  wtCompany VARCHAR(200) NOT NULL DEFAULT '',
+  wtClient VARCHAR(200) NOT NULL DEFAULT '',
+  wtShip VARCHAR(200) NOT NULL DEFAULT '',
+  wtType VARCHAR(100) NOT NULL DEFAULT '',
+  wtBillNumber VARCHAR(100) NOT NULL DEFAULT '',
+  wtCargo VARCHAR(200) NOT NULL DEFAULT '',
+  wtCreateTime VARCHAR(50) NOT NULL DEFAULT ''
+);
+CREATE TABLE IF NOT EXISTS runningRoad (
+  sn SERIAL PRIMARY KEY,
+  roadName VARCHAR(200) NOT NULL DEFAULT '',
+  lineSnListStr VARCHAR(1000) NOT NULL DEFAULT '',
+  departZone INT NOT NULL DEFAULT -1,
+  dstZone INT NOT NULL DEFAULT -1,
+  maxSpeed INT NOT NULL DEFAULT 0,
+  plDistance INT NOT NULL DEFAULT 0,
+  maxRunTime INT NOT NULL DEFAULT 0,
+  stayOutTime INT NOT NULL DEFAULT 0,
+  memo VARCHAR(500) NOT NULL DEFAULT '',
+  createDate TIMESTAMP NOT NULL DEFAULT now(),
+  centersn INT NOT NULL DEFAULT -1,
+  isOver BOOLEAN NOT NULL DEFAULT false,
+  routeCode VARCHAR(100) NOT NULL DEFAULT '',
+  workZoneList VARCHAR(1000) NOT NULL DEFAULT '',
+  attendanceZoneList VARCHAR(1000) NOT NULL DEFAULT ''
+);
+CREATE TABLE IF NOT EXISTS runningRoadTask (
+  sn SERIAL PRIMARY KEY,
+  taskNo VARCHAR(50) NOT NULL DEFAULT '',
+  driver VARCHAR(100) NOT NULL DEFAULT '',
+  driverPhone VARCHAR(50) NOT NULL DEFAULT '',
+  driverEvalLevel INT NOT NULL DEFAULT 0,
+  vehicleNo VARCHAR(50) NOT NULL DEFAULT '',
+  roadSn INT NOT NULL DEFAULT -1,
+  goodsName VARCHAR(200) NOT NULL DEFAULT '',
+  logisticsCode VARCHAR(100) NOT NULL DEFAULT '',
+  loadWeight NUMERIC(14,2) NOT NULL DEFAULT 0,
+  tag VARCHAR(200) NOT NULL DEFAULT '',
+  createDate TIMESTAMP NOT NULL DEFAULT now(),
+  createSrc INT NOT NULL DEFAULT 0,
+  vehicleSn INT NOT NULL DEFAULT -1,
+  isOver SMALLINT NOT NULL DEFAULT 0,
+  terminalId VARCHAR(50) NOT NULL DEFAULT '',
+  runningStatus INT NOT NULL DEFAULT 0,
+  loadingGoodsWeightUnit VARCHAR(20) NOT NULL DEFAULT '',
+  unloadingGoodsNum NUMERIC(14,2) NOT NULL DEFAULT 0,
+  unloadingGoodsNumUnit VARCHAR(20) NOT NULL DEFAULT '',
+  platformTruckCode VARCHAR(100) NOT NULL DEFAULT '',
+  platformDriverCode VARCHAR(100) NOT NULL DEFAULT '',
+  ownerOrgCode VARCHAR(100) NOT NULL DEFAULT '',
+  ownerOrgName VARCHAR(200) NOT NULL DEFAULT '',
+  carrierOrgCode VARCHAR(100) NOT NULL DEFAULT ''
+);
+CREATE TABLE IF NOT EXISTS runningRoadLog (
+  sn SERIAL PRIMARY KEY,
+  roadName VARCHAR(200) NOT NULL DEFAULT '',
+  vehicleNo VARCHAR(50) NOT NULL DEFAULT '',
+  departTime TIMESTAMP NOT NULL DEFAULT now(),
+  departZone VARCHAR(200) NOT NULL DEFAULT '',
+  arriveTime TIMESTAMP NOT NULL DEFAULT now(),
+  dstZone VARCHAR(200) NOT NULL DEFAULT '',
+  distance BIGINT NOT NULL DEFAULT 0,
+  driver VARCHAR(100) NOT NULL DEFAULT '',
+  oilAdd NUMERIC(14,2) NOT NULL DEFAULT 0,
+  oilSub NUMERIC(14,2) NOT NULL DEFAULT 0,
+  runTime BIGINT NOT NULL DEFAULT 0,
+  stopTime BIGINT NOT NULL DEFAULT 0,
+  departWeight NUMERIC(14,2) NOT NULL DEFAULT 0,
+  arriveWeight NUMERIC(14,2) NOT NULL DEFAULT 0,
+  trackInfo TEXT NOT NULL DEFAULT '',
+  tag VARCHAR(200) NOT NULL DEFAULT '',
+  taskNo VARCHAR(50) NOT NULL DEFAULT '',
+  isOver SMALLINT NOT NULL DEFAULT 0,
+  runningStatus INT NOT NULL DEFAULT 0,
+  roadSn INT NOT NULL DEFAULT -1,
+  roadMap TEXT NOT NULL DEFAULT '',
+  createDate TIMESTAMP NOT NULL DEFAULT now(),
+  inPortTime TIMESTAMP NOT NULL DEFAULT now(),
+  inWeighTime TIMESTAMP NOT NULL DEFAULT now(),
+  outWeighTime TIMESTAMP NOT NULL DEFAULT now(),
+  outPortTime TIMESTAMP NOT NULL DEFAULT now(),
+  inDstZoneTime TIMESTAMP NOT NULL DEFAULT now(),
+  outDstZoneTime TIMESTAMP NOT NULL DEFAULT now(),
+  inDepartTime TIMESTAMP NOT NULL DEFAULT now(),
+  isPort BOOLEAN NOT NULL DEFAULT false
+);
+CREATE TABLE IF NOT EXISTS UserInfo (
+  CenterSN SERIAL PRIMARY KEY,
+  UserName VARCHAR(100) NOT NULL DEFAULT '',
+  OrgCode VARCHAR(100) NOT NULL DEFAULT ''
+);
+CREATE TABLE IF NOT EXISTS userRole (
+  roleID SERIAL PRIMARY KEY,
+  roleNameCn VARCHAR(100) NOT NULL DEFAULT '',
+  roleNameEn VARCHAR(100) NOT NULL DEFAULT '',
+  roleType INT NOT NULL DEFAULT 0,
+  createDate TIMESTAMP NOT NULL DEFAULT now(),
+  roleTypeListStr VARCHAR(500) NOT NULL DEFAULT ''
+);
+CREATE TABLE IF NOT EXISTS UserRoleRelate (
+  sn SERIAL PRIMARY KEY,
+  roleID INT NOT NULL DEFAULT 0,
+  centerSn INT NOT NULL DEFAULT 0,
   createDate TIMESTAMP NOT NULL DEFAULT now()
 );

@@ -14,7 +14,13 @@ Public Module ModuleSql
         cmdStr = cmdStr.Replace(vbTab, " ")
         Select Case dllDatabaseType
             Case EnumDatabaseType.postGreSql
-                cmdStr = cmdStr.ToLower
+                ' Lower case outside the quoted values only (the even pieces between quotes), so
+                ' that a value is stored and matched as written.
+                Dim pieces() As String = cmdStr.Split("'"c)
+                For i As Integer = 0 To pieces.Length - 1 Step 2
+                    pieces(i) = pieces(i).ToLower
+                Next
+                cmdStr = String.Join("'", pieces)
                 Dim idx As Integer = cmdStr.ToLower.IndexOf("datediff")
                 If idx = -1 Then
                 Else

@@ -25,7 +25,7 @@ Public Class TableManagerTests
         ModuleSql.dllDatabaseType = ModuleSql.EnumDatabaseType.sqlServer
     End Sub
 
-    Private Function OpenDatabase(type As ModuleSql.EnumDatabaseType) As String
+    Friend Shared Function OpenDatabase(type As ModuleSql.EnumDatabaseType) As String
         ModuleSql.dllDatabaseType = type
         Dim port As Integer = If(type = ModuleSql.EnumDatabaseType.postGreSql, 5432, 3306)
         Dim dbStr As String = ModuleSql.GetDBConnectionString("127.0.0.1", port, "pelnera", "pelnera", "pelnera")
@@ -109,7 +109,7 @@ Public Class TableManagerTests
         End Using
         Assert.Empty(errors)
     End Sub
-    Private Shared Function FirstSn(con As IDbConnection, sql As String) As Integer
+    Friend Shared Function FirstSn(con As IDbConnection, sql As String) As Integer
         Using r As IDataReader = ModuleSql.SqlGetReader(con, sql, "test")
             Assert.True(r.Read())
             Return CInt(r(0))
