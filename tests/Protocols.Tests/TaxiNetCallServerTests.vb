@@ -12,7 +12,7 @@ Imports WindowsControlLibrary.Voice
 ''' the vehicle come from the database's taxiCompanyInfo, taxiCallUserinfo and Vehicle tables.
 ''' </summary>
 Public Class TaxiNetCallServerTests
-    Const Company As String = "3301"   ' on PostgreSQL ModuleSql lower-cases the whole command, values too
+    Const Company As String = "3301"
     Const DriverTid As String = "13900000071"
     Const PassengerTid As String = "13800000072"
     Const Vno As String = "浙A12345"
