@@ -822,7 +822,7 @@ Partial Public Class FrmGisClientNew
         SystemLogWrite("地址服务:" & [Enum].GetName(GetType(EnumConnectState), connectState.SocketConnState))
     End Sub
 
-    ''' <summary>Address answers arrive in pieces; the packet manager joins them into whole answers.</summary>
+    ''' <summary>Address answers arrive framed (5B ... 5D); the packet manager takes each whole answer out of the bytes.</summary>
     Private Sub TcpClientAddr_DataArrival(ByVal sender As Object, ByVal ar As TcpClientConnState, ByVal data() As Byte) Handles TcpClientAddr.DataArrival
         Try
             If addrManager Is Nothing Then addrManager = New ClassPacketManager
@@ -830,6 +830,21 @@ Partial Public Class FrmGisClientNew
         Catch ex As Exception
             SystemLogWrite("TcpClientAddr_DataArrival:" & ex.Message)
         End Try
+    End Sub
+
+    ''' <summary>A whole address answer goes, on the form's thread, to who asked it: the manual locate (定位) or the pass-here report.</summary>
+    Private Sub addrManager_RecEntireData(ByVal sender As Object, ByVal recBytes() As Byte, ByVal itcp As TITCP) Handles addrManager.RecEntireData
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New Action(Of Object, Byte(), TITCP)(AddressOf addrManager_RecEntireData), sender, recBytes, itcp)
+            Exit Sub
+        End If
+        Dim addrRsp As New ClassAddrRsp
+        If Not addrRsp.FromBytes(recBytes) Then Exit Sub
+        If addrRsp.CmdSrc = EnumAddrReqCmdSrc.手动定位 Then
+            LabelRetAddr.Text = addrRsp.Addr
+        ElseIf FrmPassHere.Visible Then
+            FrmPassHere.SetAddr(addrRsp)
+        End If
     End Sub
 #End Region
 End Class

@@ -212,6 +212,7 @@ Partial Public Class FrmGisClientNew
 
             Me.ToolStripButtonAlertPoint.Enabled = FrmMain.UserInfo.BatchAlert
             advString = My.Settings.appAdvStr
+            timerScroll.Start()
             With Me.ToolStripDropDownButtonMessage
                 .TextAlign = ContentAlignment.MiddleRight
                 Dim g As Graphics = StatusStrip1.CreateGraphics
@@ -727,7 +728,7 @@ Partial Public Class FrmGisClientNew
         ToolStripTextBoxSearch_KeyDown(ToolStripTextBoxSearch, New KeyEventArgs(Keys.Enter))
     End Sub
 
-    ''' <summary>Centres the map on the position typed in (定位) and marks it with its address.</summary>
+    ''' <summary>Centres the map on the position typed in (定位), marks it and asks its address on the address link.</summary>
     Private Sub ButtonManualSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonManualSearch.Click
         Dim lng As Double, lat As Double
         If Not Double.TryParse(Trim(TextBoxLng.Text), lng) OrElse Not Double.TryParse(Trim(TextBoxLat.Text), lat) OrElse Math.Abs(lng) > 180 OrElse Math.Abs(lat) > 90 Then
@@ -736,6 +737,9 @@ Partial Public Class FrmGisClientNew
         End If
         LabelRetAddr.Text = GetAreaNameForReport(lng, lat, Nothing)
         CreateSearchAddr(New Object() {LabelRetAddr.Text, New PointLatLng(lat, lng)})
+        Using addrReq As New ClassAddrReq With {.AddrCmd = EnumAddrCmd.请求地址, .CmdSrc = EnumAddrReqCmdSrc.手动定位, .Lng = CSng(lng), .Lat = CSng(lat), .SocketID = -1, .IndexID = -1}
+            SendAddr(addrReq.ToBytes)
+        End Using
     End Sub
 #End Region
 End Class

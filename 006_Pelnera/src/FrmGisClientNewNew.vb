@@ -11,6 +11,9 @@ Partial Class FrmGisClientNew
         alertMsgList = New AlertMsgList
         autoTakeScreen = New Timers.Timer
         TimerForAlert = New Timers.Timer
+        timerScroll = New Timers.Timer(500)
+        ' The map list Load and the map menus keep at the provider's name; no designer of this version places it.
+        ComboBoxItemMapSelect = New ComboBox
         pAlertPanel = New WindowsControlLibrary.MyControls.YPanel
         vArray = New Hashtable
         monitorTid = New Hashtable

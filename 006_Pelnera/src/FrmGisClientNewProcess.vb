@@ -396,9 +396,11 @@ Partial Public Class FrmGisClientNew
         Return String.Format("{0:f5},{1:f5}", lng, lat)
     End Function
 
-    ''' <summary>Sends an address request to the service center.</summary>
+    ''' <summary>Sends an address request, framed as the answers come, on the address link (TcpClientAddr).</summary>
     Public Sub SendAddr(ByVal data() As Byte)
-        FrmMain.TcpClientMain.Send(data)
+        If TcpClientAddr Is Nothing Then Exit Sub
+        If addrManager Is Nothing Then addrManager = New ClassPacketManager
+        TcpClientAddr.Send(addrManager.GetEscap(data))
     End Sub
 
     ''' <summary>Lists the addresses the center found ("cmdqueryaddr") in the search box of the map.</summary>

@@ -21,7 +21,7 @@ Public Class GisClientTests
     End Function
 
     ''' <summary>Brings the tab page holding a control to the front, as the user does before clicking it.</summary>
-    Private Shared Sub ShowPageOf(ByVal c As Control)
+    Friend Shared Sub ShowPageOf(ByVal c As Control)
         Dim p As Control = c
         Do While p IsNot Nothing
             If TypeOf p Is TabPage AndAlso TypeOf p.Parent Is TabControl Then CType(p.Parent, TabControl).SelectedTab = CType(p, TabPage)
