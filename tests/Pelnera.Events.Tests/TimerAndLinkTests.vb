@@ -254,4 +254,33 @@ Public Class TimerAndLinkTests
             center.Tcp.Stop()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub ThePrintButtonWritesThePictureOfTheTrackMapAndOpensIt()
+        Client.LoggedIn()
+        Dim f As New Pelnera.FrmTrack
+        Try
+            f.Show()
+            Dim dir = My.Computer.FileSystem.SpecialDirectories.Temp
+            Dim before = IO.Directory.GetFiles(dir, "*.bmp")
+            ' With no picture viewer here, opening it fails and the handler says so in a message box.
+            Dim t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   For Each dlg In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x IsNot f).ToList()
+                                       dlg.Close()
+                                   Next
+                               End Sub
+            t.Start()
+            f.ToolStripButtonPrintTrack.PerformClick()
+            t.Dispose()
+            Dim written = IO.Directory.GetFiles(dir, "*.bmp").Except(before).Single()
+            Using img As New Bitmap(written)
+                Assert.Equal(Drawing.Imaging.ImageFormat.Bmp, img.RawFormat)
+                Assert.Equal(f.GMapControlTrack.Size, img.Size)
+            End Using
+            IO.File.Delete(written)
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
 End Class
