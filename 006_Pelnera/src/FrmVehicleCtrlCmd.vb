@@ -168,15 +168,18 @@ Partial Public Class FrmVehicleCtrl
     End Sub
 
     Private Sub ButtonCorrectTimeClick()
-        SendToCheckedVehicles("cmdcorrecttime", CStr(ComboBoxCorrect.SelectedIndex) & "," & Now.ToString("yyyy-MM-dd HH:mm:ss"), "校时")
+        SendToCheckedVehicles("cmdcorrecttime", CByte(EnumCmdCorrectTimeMode.校时) & "," & ComboBoxCorrect.SelectedIndex, "校时")
     End Sub
 
     Private Sub ButtonWorkSheetSetClick()
-        SendToCheckedVehicles("cmdworksheet", UserControlWorkSheet.ToString(), "工时设置")
+        With UserControlWorkSheet
+            Dim day = .GetWorkDayData()(Math.Max(.SelectedWorkDay, 1) - 1)
+            SendToCheckedVehicles("cmdcorrecttime", String.Join(",", CByte(EnumCmdCorrectTimeMode.设置工作日作息时间表), CByte(.SetMode), day.WorkDayIndex, day.ToBytesString()), "工时设置")
+        End With
     End Sub
 
     Private Sub ButtonLongTimeWorkModeClick()
-        SendToCheckedVehicles("cmdlongtimework", UserControlLongTimeControl.ToString(), "长时间工作模式")
+        SendToCheckedVehicles("cmdcorrecttime", CByte(EnumCmdCorrectTimeMode.设置追踪器工作模式) & "," & UserControlLongTimeControl.GetParaSet(), "长时间工作模式")
     End Sub
 
     Private Sub ButtonLedAlertClick()
