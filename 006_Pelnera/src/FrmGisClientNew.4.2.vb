@@ -726,7 +726,6 @@ Partial Public Class FrmGisClientNew
 
     Private Sub 单窗口监控ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 单窗口监控ToolStripMenuItem.Click
         If String.IsNullOrEmpty(ToolStripMenuVehicleName) Then Exit Sub
-        If singleMonitorId Is Nothing Then singleMonitorId = New List(Of FormSingleMonitor)
         Dim f As FormSingleMonitor = singleMonitorId.FirstOrDefault(Function(x) CStr(x.Tag) = ToolStripMenuVehicleName AndAlso Not x.IsDisposed)
         If f Is Nothing Then
             f = New FormSingleMonitor

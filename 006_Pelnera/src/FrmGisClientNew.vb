@@ -173,7 +173,7 @@ Partial Public Class FrmGisClientNew
     Dim navigateMapRoutValue As GMap.NET.MapRoute '导航路线
 
 
-    Dim singleMonitorId As List(Of FormSingleMonitor)   '单监控窗体序号和窗体对象
+    Dim singleMonitorId As New List(Of FormSingleMonitor)   '单监控窗体序号和窗体对象
     Dim trAckVID As String
     Dim focusVid As String
 

@@ -89,6 +89,27 @@ Public Class GisClientTests
 
 
     <Fact>
+    Public Sub TheSingleMonitorOfAVehicleFollowsItsPositions()
+        Dim f = Open()
+        Try
+            Dim r = f.DataGridViewDisp.Rows.Add()
+            f.DataGridViewDisp.Rows(r).Cells("colVehicleName").Value = "A100"
+            Dim cellMouseDown = GetType(Pelnera.FrmGisClientNew).GetMethod("DataGridViewDisp_CellMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            cellMouseDown.Invoke(f, {f.DataGridViewDisp, New DataGridViewCellMouseEventArgs(0, r, 5, 5, New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0))})
+            f.单窗口监控ToolStripMenuItem.PerformClick()
+            Dim monitor = Application.OpenForms.OfType(Of Pelnera.FormSingleMonitor).Single(Function(s) CStr(s.Tag) = "A100")
+            f.DoRecStrByThread({"17", "T100", "2026-12-15 08:00:10", "116.4", "39.9", "30", "90", "1"})
+            Assert.True(Client.WaitFor(Function() monitor.GMapControlMain1.Overlays.SelectMany(Function(o) o.Markers).Any()))
+            Dim car = monitor.GMapControlMain1.Overlays.SelectMany(Function(o) o.Markers).First().Position
+            Assert.InRange(car.Lat, 39.89, 39.91)
+            Assert.InRange(monitor.GMapControlMain1.Position.Lng, 116.39, 116.42)
+            monitor.Close()
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TheManualSearchCentresTheMapOnThePositionAndMarksIt()
         Dim f = Open()
         Try
