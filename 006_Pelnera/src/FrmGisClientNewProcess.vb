@@ -396,8 +396,14 @@ Partial Public Class FrmGisClientNew
         End With
     End Sub
 
-    ''' <summary>The address of a report point, from the address list the center answered, or its coordinates.</summary>
+    ''' <summary>
+    ''' Asks the address of a report point on the address link (统计报表, the report's column in IndexID); the answer goes
+    ''' to FormMutiReport.SetAddr. Returns the point's coordinates meanwhile.
+    ''' </summary>
     Public Function GetAreaNameForReport(ByVal lng As Double, ByVal lat As Double, ByVal src As EnumReportSrcAddr) As String
+        Using addrReq As New ClassAddrReq With {.AddrCmd = EnumAddrCmd.请求地址, .CmdSrc = EnumAddrReqCmdSrc.统计报表, .Lng = CSng(lng), .Lat = CSng(lat), .SocketID = -1, .IndexID = src}
+            SendAddr(addrReq.ToBytes)
+        End Using
         Return String.Format("{0:f5},{1:f5}", lng, lat)
     End Function
 

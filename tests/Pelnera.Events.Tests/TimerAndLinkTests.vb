@@ -189,6 +189,43 @@ Public Class TimerAndLinkTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A report's row asks its place's address on the address link, marked as the report's (统计报表) with the column
+    ''' it fills (FormMutiReport asks so; its chart doesn't open under Mono, so it is asked here as it asks).
+    ''' </summary>
+    <Fact>
+    Public Sub AReportPointAsksItsAddressOnTheAddressLink()
+        Dim server As New Listener
+        Dim ini As New Pelnera.ClassIniManager("pelnera")
+        Dim port = ini.ReadIniValue(Pelnera.ClassIniManager.EnumINI.serverPort)
+        ini.WriteIni(Pelnera.ClassIniManager.EnumINI.serverPort, CStr(server.Port))
+        Dim f As Pelnera.FrmGisClientNew = Nothing
+        Try
+            f = Open()
+            Assert.True(Client.WaitFor(Function() server.Stream IsNot Nothing))
+            Assert.Equal("116.20000,39.20000", f.GetAreaNameForReport(116.2, 39.2, EnumReportSrcAddr.结束地址))
+            Dim frames As New ClassPacketManager
+            Dim request As ClassAddrReq = Nothing
+            AddHandler frames.RecEntireData, Sub(s, b, t)
+                                                 request = New ClassAddrReq
+                                                 If Not request.FromBytes(b) Then request = Nothing
+                                             End Sub
+            Assert.True(Client.WaitFor(Function()
+                                           SyncLock server.Received
+                                               frames.BatchRecData(server.Received.ToArray(), Nothing)
+                                           End SyncLock
+                                           Return request IsNot Nothing
+                                       End Function))
+            Assert.Equal(EnumAddrReqCmdSrc.统计报表, request.CmdSrc)
+            Assert.Equal(CInt(EnumReportSrcAddr.结束地址), request.IndexID)
+            Assert.Equal(116.2F, request.Lng)
+        Finally
+            ini.WriteIni(Pelnera.ClassIniManager.EnumINI.serverPort, port)
+            If f IsNot Nothing Then f.Dispose()
+            server.Tcp.Stop()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub TheCommonMenuSavesTheListItWasOpenedOnAsAnExcelBook()
         Dim f = Open()
