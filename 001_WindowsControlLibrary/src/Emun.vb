@@ -795,11 +795,6 @@ Public Enum EnumALertSoundType As Byte
     warn
     sound1
     sound2
-    ' names 006_Pelnera writes
-    Saos_Accident = warn
-    Saos_General = sound1
-    VehOffline = offLine
-    Warn2 = sound2
 End Enum
 ''' <summary>
 ''' Implicit values run from add = 0 to transEnd = 5.

@@ -27,7 +27,7 @@ Public Class FormAlertBox
             End With
             ' Played once here so the first warning is not held back by the 2-second wait for the
             ' first tick.
-            FrmGisClientNew.AlertPlaySound(EnumALertSoundType.Warn2)
+            FrmGisClientNew.AlertPlaySound(EnumALertSoundType.sound2)
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "FormAlertBox_Load")
         End Try
@@ -41,7 +41,7 @@ Public Class FormAlertBox
         If i > 3 Then
             Me.Close()
         End If
-        FrmGisClientNew.AlertPlaySound(EnumALertSoundType.Warn2)
+        FrmGisClientNew.AlertPlaySound(EnumALertSoundType.sound2)
          i += 1   
     End Sub
   

@@ -76,7 +76,7 @@ Partial Public Class FrmGisClientNew
                     ' code gets the general sound.
                     Select Case curalert
                         Case CUShort(appEmergent)
-                            AlertPlaySound(EnumALertSoundType.Saos_Accident)
+                            AlertPlaySound(EnumALertSoundType.warn)
                             ' The pop-up and map centering apply only to the emergent type.
                             If appIsPopupEmergencyAlert Then
                                 Dim alertBox As FormAlertBox = New FormAlertBox(v.VehicleNO, v.TerminalID)
@@ -96,7 +96,7 @@ Partial Public Class FrmGisClientNew
                         Case CUShort(appOffline)
                             AlertPlaySound(CByte(appOfflineWave))
                         Case Else
-                            AlertPlaySound(EnumALertSoundType.Saos_General)
+                            AlertPlaySound(EnumALertSoundType.sound1)
                     End Select
                     If vArray.ContainsKey(v.VehicleNO) Then
                         Dim vhash As ClassMonitor = CType(vArray(v.VehicleNO), ClassMonitor)

@@ -244,7 +244,7 @@ Partial Public Class FrmGisClientNew
                         Interlocked.Add(onlineVehicleCount, -1)
                     End If
                     ModuleGroupTree.UpdateGroupTreeCountAndColor(FormVehicleTree.TreeViewVehicle.Nodes.Item(0), tid, EnumIsVehicleOnline.离线)
-                    AlertPlaySound(EnumALertSoundType.VehOffline)
+                    AlertPlaySound(EnumALertSoundType.offLine)
             End Select
             ' Shown as online/total rows, for example 12/40.
             Me.ToolStripStatusLabelOnline.Text = String.Format("{1}/{0}", Me.DataGridViewDisp.RowCount, onlineVehicleCount)
