@@ -1,5 +1,6 @@
 ' Stand-in for the service center that Pelnera connects to (stubs/ServiceCenter), not the real center.
-' The center's data: its own fields, users, groups, vehicles and the history of positions, read from
+' The center's data: its own fields, users, groups, vehicles, the history of positions and the places
+' the address link names, read from
 ' the files in the data folder. Changes made by clients are written back to those files. Positions
 ' sent while the stand-in runs are kept in memory beside the history, so a track asked for the
 ' current day finds what the client saw.
@@ -13,6 +14,7 @@ Public Class CenterData
     Public ReadOnly Groups As TextTable
     Public ReadOnly Vehicles As TextTable
     Public ReadOnly Positions As TextTable
+    Public ReadOnly Places As TextTable
     Private ReadOnly livePositions As New List(Of Dictionary(Of String, String))
 
     Public Sub New(dataDir As String)
@@ -21,6 +23,7 @@ Public Class CenterData
         Groups = New TextTable(Path.Combine(dataDir, "groups.txt"))
         Vehicles = New TextTable(Path.Combine(dataDir, "vehicles.txt"))
         Positions = New TextTable(Path.Combine(dataDir, "positions.txt"))
+        Places = New TextTable(Path.Combine(dataDir, "places.txt"))
     End Sub
 
     Public Function FindUser(userName As String) As Dictionary(Of String, String)
@@ -85,6 +88,24 @@ Public Class CenterData
         SyncLock SyncRoot
             Return livePositions.LastOrDefault(Function(p) p("TID") = tid)
         End SyncLock
+    End Function
+
+    ''' <summary>
+    ''' The name of the place nearest to a position, Nothing when there is no place.
+    ''' </summary>
+    Public Function NearestPlace(lng As Double, lat As Double) As String
+        SyncLock SyncRoot
+            Dim nearest = Places.Rows.OrderBy(Function(p) Kilometres(lng, lat, Val(p("Lng")), Val(p("Lat")))).FirstOrDefault()
+            Return If(nearest Is Nothing, Nothing, nearest("Name"))
+        End SyncLock
+    End Function
+
+    ''' <summary>The great-circle distance between two positions, in kilometres.</summary>
+    Public Shared Function Kilometres(lng1 As Double, lat1 As Double, lng2 As Double, lat2 As Double) As Double
+        Dim phi1 As Double = lat1 * Math.PI / 180, phi2 As Double = lat2 * Math.PI / 180
+        Dim dLat As Double = phi2 - phi1, dLng As Double = (lng2 - lng1) * Math.PI / 180
+        Dim h As Double = Math.Sin(dLat / 2) ^ 2 + Math.Cos(phi1) * Math.Cos(phi2) * Math.Sin(dLng / 2) ^ 2
+        Return 6371 * 2 * Math.Asin(Math.Sqrt(h))
     End Function
 
     ''' <summary>

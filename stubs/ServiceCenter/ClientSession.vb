@@ -1,7 +1,9 @@
 ' Stand-in for the service center that Pelnera connects to (stubs/ServiceCenter), not the real center.
 ' One connected client: reads its ';'-ended messages, answers each from the center's data and, while
 ' a user is logged in, sends a position for each of the user's vehicles every few seconds, replaying
-' each vehicle's stored history, and the alerts that history holds.
+' each vehicle's stored history, and the alerts that history holds. A connection whose first byte is
+' 5B is the client's address link: it sends framed address requests, each answered with the nearest
+' place.
 
 Imports System.Net.Sockets
 
@@ -13,6 +15,7 @@ Public Class ClientSession
     Private ReadOnly positionSeconds As Integer
     Private user As Dictionary(Of String, String)
     Private connected As Boolean = True
+    Private addressLink As Boolean?
     Private ReadOnly replayIndex As New Dictionary(Of String, Integer)
 
     Public Sub New(client As TcpClient, data As CenterData, positionSeconds As Integer)
@@ -36,6 +39,11 @@ Public Class ClientSession
             Do
                 Dim count As Integer = stream.Read(buffer, 0, buffer.Length)
                 If count <= 0 Then Exit Do
+                If Not addressLink.HasValue Then addressLink = (buffer(0) = WireFormat.FrameHead)
+                If addressLink Then
+                    ReadAddressRequests(buffer, count, pending)
+                    Continue Do
+                End If
                 For i As Integer = 0 To count - 1
                     If buffer(i) = AscW(";"c) Then
                         Dim message As String = Encoding.Default.GetString(pending.ToArray())
@@ -52,6 +60,35 @@ Public Class ClientSession
         connected = False
         client.Close()
         Console.WriteLine("client gone")
+    End Sub
+
+    ''' <summary>
+    ''' Takes each whole frame (5B ... 5D) out of what arrived, keeping a part frame for the next read,
+    ''' and answers each address request in it with the name of the nearest place, framed the same way.
+    ''' </summary>
+    Private Sub ReadAddressRequests(buffer As Byte(), count As Integer, pending As List(Of Byte))
+        pending.AddRange(buffer.Take(count))
+        Do
+            Dim head As Integer = pending.IndexOf(WireFormat.FrameHead)
+            If head < 0 Then
+                pending.Clear()
+                Return
+            End If
+            Dim tail As Integer = pending.IndexOf(WireFormat.FrameEnd, head)
+            If tail < 0 Then
+                pending.RemoveRange(0, head)
+                Return
+            End If
+            Dim request = WireFormat.AddrRequest.FromBytes(WireFormat.Unframe(pending.GetRange(head + 1, tail - head - 1)))
+            pending.RemoveRange(0, tail + 1)
+            If request Is Nothing Then Continue Do
+            Dim place As String = data.NearestPlace(request.Lng, request.Lat)
+            Console.WriteLine("<- address of {0},{1} (source {2}): {3}", request.Lng, request.Lat, request.CmdSrc, place)
+            Dim bytes() As Byte = WireFormat.Frame(request.Answer(place))
+            SyncLock sendLock
+                stream.Write(bytes, 0, bytes.Length)
+            End SyncLock
+        Loop
     End Sub
 
     ''' <summary>
@@ -177,6 +214,12 @@ Public Class ClientSession
             Case "cmdviewcenterinfo"
                 SyncLock data.SyncRoot
                     Send("cmdviewcenterinfo," & WireFormat.Join(data.Center.Rows(0), WireFormat.CenterFields))
+                End SyncLock
+            Case "getadv"
+                ' The center's notice, which the client keeps and scrolls in its status line: a comma
+                ' travels as "///" and a ";" as "*".
+                SyncLock data.SyncRoot
+                    Send("advinfo," & data.Center.Rows(0)("Notice").Replace(",", "///").Replace(";", "*"))
                 End SyncLock
             Case "cmdupdatecenterinfo"
                 ' "cmdupdatecenterinfo,center,8 fields"
@@ -393,10 +436,7 @@ Public Class ClientSession
 
     ''' <summary>The great-circle distance between two positions, in kilometres.</summary>
     Private Shared Function Kilometres(a As Dictionary(Of String, String), b As Dictionary(Of String, String)) As Double
-        Dim lat1 As Double = Val(a("Lat")) * Math.PI / 180, lat2 As Double = Val(b("Lat")) * Math.PI / 180
-        Dim dLat As Double = lat2 - lat1, dLng As Double = (Val(b("Lng")) - Val(a("Lng"))) * Math.PI / 180
-        Dim h As Double = Math.Sin(dLat / 2) ^ 2 + Math.Cos(lat1) * Math.Cos(lat2) * Math.Sin(dLng / 2) ^ 2
-        Return 6371 * 2 * Math.Asin(Math.Sqrt(h))
+        Return CenterData.Kilometres(Val(a("Lng")), Val(a("Lat")), Val(b("Lng")), Val(b("Lat")))
     End Function
 
     Private Function PositionRecord(p As Dictionary(Of String, String)) As String
