@@ -63,6 +63,22 @@ Public Class TimerAndLinkTests
                 Return Encoding.Default.GetString(Received.ToArray())
             End SyncLock
         End Function
+        ''' <summary>The first address request received, framed (5B ... 5D) as the answers are; Nothing when none came in time.</summary>
+        Public Function AddressRequest() As ClassAddrReq
+            Dim frames As New ClassPacketManager
+            Dim request As ClassAddrReq = Nothing
+            AddHandler frames.RecEntireData, Sub(s, b, t)
+                                                 request = New ClassAddrReq
+                                                 If Not request.FromBytes(b) Then request = Nothing
+                                             End Sub
+            Client.WaitFor(Function()
+                               SyncLock Received
+                                   frames.BatchRecData(Received.ToArray(), Nothing)
+                               End SyncLock
+                               Return request IsNot Nothing
+                           End Function)
+            Return request
+        End Function
     End Class
 
     <Fact>
@@ -163,23 +179,13 @@ Public Class TimerAndLinkTests
             GisClientTests.ShowPageOf(f.ButtonManualSearch)
             f.ButtonManualSearch.PerformClick()
             ' The request comes framed (5B ... 5D) as the answers do.
-            Dim frames As New ClassPacketManager
-            Dim request As ClassAddrReq = Nothing
-            AddHandler frames.RecEntireData, Sub(s, b, t)
-                                                 request = New ClassAddrReq
-                                                 If Not request.FromBytes(b) Then request = Nothing
-                                             End Sub
-            Assert.True(Client.WaitFor(Function()
-                                           SyncLock server.Received
-                                               frames.BatchRecData(server.Received.ToArray(), Nothing)
-                                           End SyncLock
-                                           Return request IsNot Nothing
-                                       End Function))
+            Dim request = server.AddressRequest()
+            Assert.NotNull(request)
             Assert.Equal(EnumAddrReqCmdSrc.手动定位, request.CmdSrc)
             Assert.Equal(116.5F, request.Lng)
             ' DataArrival: the framed answer is taken out of what arrives and goes to the label.
             Dim answer As New ClassAddrRsp With {.AddrCmd = EnumAddrCmd.返回地址请求结果, .CmdSrc = request.CmdSrc, .Lng = request.Lng, .Lat = request.Lat, .SocketID = -1, .IndexID = -1, .Addr = "北京市朝阳区"}
-            Dim bytes = frames.GetEscap(answer.ToBytes())
+            Dim bytes = New ClassPacketManager().GetEscap(answer.ToBytes())
             server.Stream.Write(bytes, 0, bytes.Length)
             Assert.True(Client.WaitFor(Function() f.LabelRetAddr.Text = "北京市朝阳区"), f.LabelRetAddr.Text)
         Finally
@@ -204,18 +210,8 @@ Public Class TimerAndLinkTests
             f = Open()
             Assert.True(Client.WaitFor(Function() server.Stream IsNot Nothing))
             Assert.Equal("116.20000,39.20000", f.GetAreaNameForReport(116.2, 39.2, EnumReportSrcAddr.结束地址))
-            Dim frames As New ClassPacketManager
-            Dim request As ClassAddrReq = Nothing
-            AddHandler frames.RecEntireData, Sub(s, b, t)
-                                                 request = New ClassAddrReq
-                                                 If Not request.FromBytes(b) Then request = Nothing
-                                             End Sub
-            Assert.True(Client.WaitFor(Function()
-                                           SyncLock server.Received
-                                               frames.BatchRecData(server.Received.ToArray(), Nothing)
-                                           End SyncLock
-                                           Return request IsNot Nothing
-                                       End Function))
+            Dim request = server.AddressRequest()
+            Assert.NotNull(request)
             Assert.Equal(EnumAddrReqCmdSrc.统计报表, request.CmdSrc)
             Assert.Equal(CInt(EnumReportSrcAddr.结束地址), request.IndexID)
             Assert.Equal(116.2F, request.Lng)
