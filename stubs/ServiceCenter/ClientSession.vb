@@ -39,7 +39,7 @@ Public Class ClientSession
             Do
                 Dim count As Integer = stream.Read(buffer, 0, buffer.Length)
                 If count <= 0 Then Exit Do
-                If Not addressLink.HasValue Then addressLink = (buffer(0) = WireFormat.FrameHead)
+                If Not addressLink.HasValue Then addressLink = (buffer(0) = FrameHead)
                 If addressLink Then
                     ReadAddressRequests(buffer, count, pending)
                     Continue Do
@@ -62,33 +62,45 @@ Public Class ClientSession
         Console.WriteLine("client gone")
     End Sub
 
+    Private Const FrameHead As Byte = &H5B
+    Private Const FrameEnd As Byte = &H5D
+    Private WithEvents frames As New WindowsControlLibrary.ClassPacketManager
+
     ''' <summary>
     ''' Takes each whole frame (5B ... 5D) out of what arrived, keeping a part frame for the next read,
-    ''' and answers each address request in it with the name of the nearest place, framed the same way.
+    ''' and hands it to the client's own ClassPacketManager, which unframes it (frames_RecEntireData).
     ''' </summary>
     Private Sub ReadAddressRequests(buffer As Byte(), count As Integer, pending As List(Of Byte))
         pending.AddRange(buffer.Take(count))
         Do
-            Dim head As Integer = pending.IndexOf(WireFormat.FrameHead)
+            Dim head As Integer = pending.IndexOf(FrameHead)
             If head < 0 Then
                 pending.Clear()
                 Return
             End If
-            Dim tail As Integer = pending.IndexOf(WireFormat.FrameEnd, head)
+            Dim tail As Integer = pending.IndexOf(FrameEnd, head)
             If tail < 0 Then
                 pending.RemoveRange(0, head)
                 Return
             End If
-            Dim request = WireFormat.AddrRequest.FromBytes(WireFormat.Unframe(pending.GetRange(head + 1, tail - head - 1)))
+            frames.BatchRecData(pending.GetRange(head, tail - head + 1).ToArray(), Nothing)
             pending.RemoveRange(0, tail + 1)
-            If request Is Nothing Then Continue Do
-            Dim place As String = data.NearestPlace(request.Lng, request.Lat)
-            Console.WriteLine("<- address of {0},{1} (source {2}): {3}", request.Lng, request.Lat, request.CmdSrc, place)
-            Dim bytes() As Byte = WireFormat.Frame(request.Answer(place))
-            SyncLock sendLock
-                stream.Write(bytes, 0, bytes.Length)
-            End SyncLock
         Loop
+    End Sub
+
+    ''' <summary>Answers an address request (the client's ClassAddrReq) with the name of the nearest place, framed the same way.</summary>
+    Private Sub frames_RecEntireData(sender As Object, recBytes As Byte(), itcp As NetLibrary.TITCP) Handles frames.RecEntireData
+        Dim request As New WindowsControlLibrary.ClassAddrReq
+        If Not request.FromBytes(recBytes) Then Return
+        Dim place As String = data.NearestPlace(request.Lng, request.Lat)
+        Console.WriteLine("<- address of {0},{1} (source {2}): {3}", request.Lng, request.Lat, request.CmdSrc, place)
+        Dim answer As New WindowsControlLibrary.ClassAddrRsp With {.AddrCmd = WindowsControlLibrary.EnumAddrCmd.返回地址请求结果, .VehicleNo = request.VehicleNo,
+            .Lng = request.Lng, .Lat = request.Lat, .SocketID = request.SocketID, .IndexID = request.IndexID, .CmdSrc = request.CmdSrc, .Addr = place,
+            .AddrResult = If(String.IsNullOrEmpty(place), WindowsControlLibrary.EnumAddrResult.无, WindowsControlLibrary.EnumAddrResult.有)}
+        Dim bytes() As Byte = frames.GetEscap(answer.ToBytes())
+        SyncLock sendLock
+            stream.Write(bytes, 0, bytes.Length)
+        End SyncLock
     End Sub
 
     ''' <summary>

@@ -5,8 +5,8 @@
 ' record in the order the client's vehicle registration writes it, a group as the client's group
 ' reader takes it, a position as the client's position reader takes it, an alert row as the client's
 ' alert reader takes it (with or without the right to handle alerts).
-' The address link is bytes, not text: each request and answer travels framed as 5B ... 5D, with
-' 5A, 5B, 5E and 5D inside escaped, in the byte layout of the client's address request and answer.
+' The address link is bytes, not text: its requests and answers are the client's own ClassAddrReq and
+' ClassAddrRsp, framed (5B ... 5D) by its ClassPacketManager (ClientSession).
 
 Public Module WireFormat
     Public Const DateFormat As String = "yyyy-MM-dd HH:mm:ss"
@@ -92,98 +92,4 @@ Public Module WireFormat
         ' Vsn, time, content, lng, lat, why
         Return String.Join(",", vsn, timeText, alertText, lng, lat, alertText)
     End Function
-
-    Public Const FrameHead As Byte = &H5B
-    Public Const FrameEnd As Byte = &H5D
-    Private Const HeadEscape As Byte = &H5A
-    Private Const EndEscape As Byte = &H5E
-
-    ''' <summary>
-    ''' Frames bytes for the address link: 5A becomes 5A 02, 5B becomes 5A 01, 5E becomes 5E 02 and
-    ''' 5D becomes 5E 01, between a 5B and a 5D.
-    ''' </summary>
-    Public Function Frame(payload As Byte()) As Byte()
-        Dim framed As New List(Of Byte) From {FrameHead}
-        For Each b As Byte In payload
-            Select Case b
-                Case HeadEscape, FrameHead
-                    framed.Add(HeadEscape)
-                    framed.Add(If(b = FrameHead, CByte(1), CByte(2)))
-                Case EndEscape, FrameEnd
-                    framed.Add(EndEscape)
-                    framed.Add(If(b = FrameEnd, CByte(1), CByte(2)))
-                Case Else
-                    framed.Add(b)
-            End Select
-        Next
-        framed.Add(FrameEnd)
-        Return framed.ToArray()
-    End Function
-
-    ''' <summary>
-    ''' The bytes between a 5B and its 5D, unescaped.
-    ''' </summary>
-    Public Function Unframe(inside As IList(Of Byte)) As Byte()
-        Dim payload As New List(Of Byte)
-        Dim i As Integer = 0
-        Do While i < inside.Count
-            Dim b As Byte = inside(i)
-            If (b = HeadEscape OrElse b = EndEscape) AndAlso i + 1 < inside.Count AndAlso (inside(i + 1) = 1 OrElse inside(i + 1) = 2) Then
-                If b = HeadEscape Then
-                    payload.Add(If(inside(i + 1) = 1, FrameHead, HeadEscape))
-                Else
-                    payload.Add(If(inside(i + 1) = 1, FrameEnd, EndEscape))
-                End If
-                i += 2
-            Else
-                payload.Add(b)
-                i += 1
-            End If
-        Loop
-        Return payload.ToArray()
-    End Function
-
-    ''' <summary>
-    ''' An address request: command byte, vehicle number length byte, the vehicle number (UTF-8),
-    ''' longitude and latitude (4-byte floats), socket id and index id (4-byte integers), source byte.
-    ''' The answer repeats it with the command "returned" (2), then the result byte (1 found, 0 not),
-    ''' the address length (2 bytes) and the address (UTF-8).
-    ''' </summary>
-    Public Class AddrRequest
-        Public Const AnswerCmd As Byte = 2
-        Public VehicleNo As Byte() = {}
-        Public Lng As Single
-        Public Lat As Single
-        Public SocketID As Integer
-        Public IndexID As Integer
-        Public CmdSrc As Byte
-
-        Public Shared Function FromBytes(b As Byte()) As AddrRequest
-            If b.Length < 19 OrElse b.Length < 19 + b(1) Then Return Nothing
-            Dim r As New AddrRequest
-            Dim idx As Integer = 2 + b(1)
-            r.VehicleNo = b.Skip(2).Take(b(1)).ToArray()
-            r.Lng = BitConverter.ToSingle(b, idx)
-            r.Lat = BitConverter.ToSingle(b, idx + 4)
-            r.SocketID = BitConverter.ToInt32(b, idx + 8)
-            r.IndexID = BitConverter.ToInt32(b, idx + 12)
-            r.CmdSrc = b(idx + 16)
-            Return r
-        End Function
-
-        Public Function Answer(addr As String) As Byte()
-            Dim bytes As New List(Of Byte) From {AnswerCmd, CByte(VehicleNo.Length)}
-            bytes.AddRange(VehicleNo)
-            bytes.AddRange(BitConverter.GetBytes(Lng))
-            bytes.AddRange(BitConverter.GetBytes(Lat))
-            bytes.AddRange(BitConverter.GetBytes(SocketID))
-            bytes.AddRange(BitConverter.GetBytes(IndexID))
-            bytes.Add(CmdSrc)
-            Dim text() As Byte = Encoding.UTF8.GetBytes(If(addr, ""))
-            bytes.Add(If(text.Length > 0, CByte(1), CByte(0)))
-            bytes.AddRange(BitConverter.GetBytes(CUShort(text.Length)))
-            bytes.AddRange(text)
-            Return bytes.ToArray()
-        End Function
-    End Class
 End Module
