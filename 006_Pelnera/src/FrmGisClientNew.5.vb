@@ -737,9 +737,7 @@ Partial Public Class FrmGisClientNew
         End If
         LabelRetAddr.Text = String.Format("{0:f5},{1:f5}", lng, lat)
         CreateSearchAddr(New Object() {LabelRetAddr.Text, New PointLatLng(lat, lng)})
-        Using addrReq As New ClassAddrReq With {.AddrCmd = EnumAddrCmd.请求地址, .CmdSrc = EnumAddrReqCmdSrc.手动定位, .Lng = CSng(lng), .Lat = CSng(lat), .SocketID = -1, .IndexID = -1}
-            SendAddr(addrReq.ToBytes)
-        End Using
+        AskAddr(lng, lat, EnumAddrReqCmdSrc.手动定位, -1)
     End Sub
 #End Region
 End Class

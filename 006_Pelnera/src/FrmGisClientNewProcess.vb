@@ -401,11 +401,16 @@ Partial Public Class FrmGisClientNew
     ''' to FormMutiReport.SetAddr. Returns the point's coordinates meanwhile.
     ''' </summary>
     Public Function GetAreaNameForReport(ByVal lng As Double, ByVal lat As Double, ByVal src As EnumReportSrcAddr) As String
-        Using addrReq As New ClassAddrReq With {.AddrCmd = EnumAddrCmd.请求地址, .CmdSrc = EnumAddrReqCmdSrc.统计报表, .Lng = CSng(lng), .Lat = CSng(lat), .SocketID = -1, .IndexID = src}
-            SendAddr(addrReq.ToBytes)
-        End Using
+        AskAddr(lng, lat, EnumAddrReqCmdSrc.统计报表, src)
         Return String.Format("{0:f5},{1:f5}", lng, lat)
     End Function
+
+    ''' <summary>Asks the address of a place on the address link; the answer comes back with the same source and index.</summary>
+    Public Sub AskAddr(ByVal lng As Double, ByVal lat As Double, ByVal cmdSrc As EnumAddrReqCmdSrc, ByVal indexId As Integer)
+        Using addrReq As New ClassAddrReq With {.AddrCmd = EnumAddrCmd.请求地址, .CmdSrc = cmdSrc, .Lng = CSng(lng), .Lat = CSng(lat), .SocketID = -1, .IndexID = indexId}
+            SendAddr(addrReq.ToBytes)
+        End Using
+    End Sub
 
     ''' <summary>Sends an address request, framed as the answers come, on the address link (TcpClientAddr).</summary>
     Public Sub SendAddr(ByVal data() As Byte)
