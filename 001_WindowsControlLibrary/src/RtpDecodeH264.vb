@@ -157,9 +157,9 @@ Public Class RtpDecode2H264
 
                 Case 28 To 29
                     Try
+                        ' The FU indicator is the first byte, the one read above as the NAL header.
                         Dim fuIndicator As New Fu_Indicator
-                        fuIndicator.FromByte(b(index))
-                        index += 1
+                        fuIndicator.FromByte(header.headByte)
                         Dim fuHeader As New Fu_Header
                         fuHeader.FromByte(b(index))
                         index += 1
@@ -171,11 +171,13 @@ Public Class RtpDecode2H264
                                 Dim arr(p.dataBody.Length - 1 - index) As Byte
                                 Dim i = 0
                                 Array.Copy(p.dataBody, index, arr, i, p.dataBody.Length - index)
+                                outPut = arr
 
                             Case EnumGBVideoSplitFlag.分包处理时的中间包
                                 Dim arr(p.dataBody.Length - 1 - index) As Byte
                                 Dim i = 0
                                 Array.Copy(p.dataBody, index, arr, i, p.dataBody.Length - index)
+                                outPut = arr
                             Case EnumGBVideoSplitFlag.分包处理时第一个包
                                 Dim outPutTemp(frameHead.Length + 1 + p.dataBody.Length - 1 - index) As Byte
                                 Dim i = 0
@@ -187,6 +189,7 @@ Public Class RtpDecode2H264
                                 outPutTemp(i) = (fuIndicator.f << 7) Or (fuIndicator.nri << 5) Or fuHeader.type
                                 i += 1
                                 Array.Copy(p.dataBody, index, outPutTemp, i, p.dataBody.Length - index)
+                                outPut = outPutTemp
 
                             Case EnumGBVideoSplitFlag.原子包不可被拆分
 
@@ -215,24 +218,21 @@ Public Class RtpDecode2H264
 End Class
 
 ''' <summary>
-''' FromByte reads f from bit 0, nri from bits 1-2 and type from bits 3-7, and keeps the raw byte in
-''' headByte. For example, 0xC0 gives type 24. ToBytes packs the same layout, so FromByte followed
-''' by ToBytes returns the original byte.
+''' FromByte reads f from bit 7, nri from bits 5-6 and type from bits 0-4, and keeps the raw byte in
+''' headByte. For example, 0x7C gives nri 3 and type 28. ToBytes packs the same layout, so FromByte
+''' followed by ToBytes returns the original byte.
 ''' </summary>
 Public Class Nalu_Header
     Public Property headByte As Byte
     Public Function ToBytes() As Byte
-        Return (((type << 2) + nri) << 1) + f
+        Return (f << 7) Or (nri << 5) Or type
     End Function
 
 
     Public Sub FromByte(ByVal b As Byte)
-        Dim bitStartPos As Integer = 0
-        f = b >> (bitStartPos Mod 8) And &H1
-        bitStartPos += 1
-        nri = b >> (bitStartPos Mod 8) And &H3
-        bitStartPos += 2
-        type = b >> (bitStartPos Mod 8) And &H1F
+        f = b >> 7 And &H1
+        nri = b >> 5 And &H3
+        type = b And &H1F
         headByte = b
     End Sub
 
@@ -244,21 +244,18 @@ Public Class Nalu_Header
 End Class
 
 ''' <summary>
-''' Uses the same bit layout as Nalu_Header (f bit 0, nri bits 1-2, type bits 3-7), and ToBytes
+''' Uses the same bit layout as Nalu_Header (f bit 7, nri bits 5-6, type bits 0-4), and ToBytes
 ''' packs it back the same way.
 ''' </summary>
 Public Class Fu_Indicator
     Public Sub FromByte(ByVal b As Byte)
-        Dim bitStartPos As Integer = 0
-        f = b >> (bitStartPos Mod 8) And &H1
-        bitStartPos += 1
-        nri = b >> (bitStartPos Mod 8) And &H3
-        bitStartPos += 2
-        type = b >> (bitStartPos Mod 8) And &H1F
+        f = b >> 7 And &H1
+        nri = b >> 5 And &H3
+        type = b And &H1F
     End Sub
 
     Public Function ToBytes() As Byte
-        Return (((type << 2) + nri) << 1) + f
+        Return (f << 7) Or (nri << 5) Or type
     End Function
 
     Public Property type As Byte
@@ -268,23 +265,19 @@ Public Class Fu_Indicator
 End Class
 
 ''' <summary>
-''' FromByte reads s from bit 0, e from bit 1, r from bit 2 and type from bits 3-7.
+''' FromByte reads s from bit 7, e from bit 6, r from bit 5 and type from bits 0-4.
 ''' </summary>
 Public Class Fu_Header
     Public Sub FromByte(ByVal b As Byte)
 
-        Dim bitStartPos As Integer = 0
-        s = b >> (bitStartPos Mod 8) And &H1
-        bitStartPos += 1
-        e = b >> (bitStartPos Mod 8) And &H1
-        bitStartPos += 1
-        r = b >> (bitStartPos Mod 8) And &H1
-        bitStartPos += 1
-        type = b >> (bitStartPos Mod 8) And &H1F
+        s = b >> 7 And &H1
+        e = b >> 6 And &H1
+        r = b >> 5 And &H1
+        type = b And &H1F
     End Sub
 
     Public Function ToBytes() As Byte
-        Return (((((type << 3) + r) << 1) + e) << 1) + s
+        Return (s << 7) Or (e << 6) Or (r << 5) Or type
     End Function
 
     Public Property type As Byte

@@ -310,9 +310,7 @@ Public Module ModuleExcel
                 Next
                 colCount = colCount + 1
             Next
-            ' After the loop colCount is the next free sheet row, Rows.Count + 3. For example, 10
-            ' data rows report 13.
-            errorStr = String.Format("共计{0}行", colCount)
+            errorStr = String.Format("共计{0}行", myDt.Rows.Count)
             ExcelSetCellsFont(sht, 2, 1, myDt.Rows.Count + 2, rowCount, contentFontSize, fontNAME, isWrapText, HorizontalAlign)
             sht.RangeUsed.Style.Border.OutsideBorder = XLBorderStyleValues.Thick
             sht.RangeUsed.Style.Border.InsideBorder = XLBorderStyleValues.Thin

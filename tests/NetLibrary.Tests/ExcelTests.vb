@@ -42,6 +42,20 @@ Public Class ExcelTests
     End Sub
 
     <Fact>
+    Public Sub WorkbookExportCountsTheTableRows()
+        Dim dt As New DataTable
+        dt.Columns.Add("车牌", GetType(String))
+        For Each plate In {"粤B1", "粤B2", "粤B3"}
+            dt.Rows.Add(plate)
+        Next
+        Dim msg As String = ""
+        Using book = ModuleExcel.ExportDataTableToExcel(dt, "车辆", "清单", 16, 11, "宋体", False, msg)
+            Assert.Equal("粤B3", book.Worksheet(1).Cell(5, 1).GetString())
+        End Using
+        Assert.Equal("共计3行", msg)
+    End Sub
+
+    <Fact>
     Public Sub ListExportReadsBackThroughTheImport()
         Dim fees As New List(Of ClassWyFee) From {
             New ClassWyFee With {.YZXM = "张三", .JFXM = "wyf", .JFJE = 120.5D, .JFRQ = New Date(2024, 3, 1, 9, 30, 0)},

@@ -66,6 +66,18 @@ Public Class MediaAndSmallProtocolTests
     End Sub
 
     <Fact>
+    Public Sub RtpDecodeH264_FuAPair_GivesTheNalUnit()
+        ' FU indicator 7C = F 0, NRI 3, type 28 (FU-A); FU headers 85 (S, type 5) and 45 (E, type 5):
+        ' the NAL header is 0 << 7 Or 3 << 5 Or 5 = 65.
+        Dim decoder As New RtpDecode2H264
+        Dim first As Byte() = Nothing, last As Byte() = Nothing
+        Dim what = decoder.BatchRec(New ClassRTPGB With {.dataBody = {&H7C, &H85, &H88, &H84}, .splitFlag = EnumGBVideoSplitFlag.分包处理时第一个包}, first)
+        decoder.BatchRec(New ClassRTPGB With {.dataBody = {&H7C, &H45, &H21, &HF0}, .splitFlag = EnumGBVideoSplitFlag.分包处理时最后一个包}, last)
+        Assert.Equal(New Byte() {0, 0, 1, &H65, &H88, &H84, &H21, &HF0}, first.Concat(last).ToArray)
+        Assert.Contains("FU-A", what)
+    End Sub
+
+    <Fact>
     Public Sub Rtcp_SenderAndReceiverReports_AreParsed()
         ' SR: V=2, RC=1, PT=200, length 12 words: SSRC, NTP (8), RTP timestamp, packet count, octet count, one report block
         Dim block = Cat(DW(&H11223344), {5}, {0, 1, 2}, DW(1000), DW(7), DW(8), DW(9))

@@ -64,7 +64,7 @@ Public Class NetLibraryWebServicesTests
     End Sub
 
     <Fact>
-    Public Sub ChinaMobileTalk_LoadsTheMembersOnlyAfterSignIn()
+    Public Sub ChinaMobileTalk_LoadsTheMembersOnlyAfterSignIn_AndLocatesThemByPlate()
         Dim refused As New ClassChinaMobileAndTalkManager("127.0.0.1", "platform", "pwd", "dispatcher", "dpwd", Now, False)
         Assert.Equal("", refused.GetVehicleNoByUid("u1001"))
         Assert.Equal("uidCount:0,nameCount:0", refused.GetCount())
@@ -73,6 +73,13 @@ Public Class NetLibraryWebServicesTests
             Dim signedIn As New ClassChinaMobileAndTalkManager("127.0.0.1", "platform", "pwd", "dispatcher", "dpwd", Now, False)
             Assert.Equal("浙B12345", signedIn.GetVehicleNoByUid("u1001"))
             Assert.Equal("uidCount:2,nameCount:2", signedIn.GetCount())
+            Assert.Equal("浙B12345", signedIn.GetVehicleNoByUid("U1001"))
+            Assert.Equal("u1001", signedIn.GetUidByVehicleNo("浙B12345"))
+            Dim ok As Boolean, err As String = ""
+            Dim at = signedIn.GetPositionList(err, ok, New List(Of String) From {"浙B12345"})
+            Assert.True(ok, err)
+            Assert.Equal("浙B12345", at.Single().name)
+            Assert.Equal("29.862000", at(0).GpsLatitude)
         Finally
             StandInServer.SignInAccepted = False
         End Try

@@ -230,7 +230,7 @@ Namespace ChinaMobile
         End Function
 
         Public Function GetUidByVehicleNo(vehicleNo As String) As String
-            Dim item As ClassChinaMobileAndTalkUser = usersHashByName.GetValue(vehicleNo)
+            Dim item As ClassChinaMobileAndTalkUser = usersHashByName.GetValue(vehicleNo.ToLower)
             If item IsNot Nothing Then
                 Return item.Uid
             End If
@@ -239,7 +239,7 @@ Namespace ChinaMobile
         End Function
 
         Public Function GetVehicleNoByUid(uid As String) As String
-            Dim item As ClassChinaMobileAndTalkUser = usersHashByUid.GetValue(uid)
+            Dim item As ClassChinaMobileAndTalkUser = usersHashByUid.GetValue(uid.ToLower)
             If item IsNot Nothing Then
                 Return item.Name
             End If
