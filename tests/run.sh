@@ -8,6 +8,8 @@ bash tests/start-servers.sh
 dotnet build Pelnera.slnx -nologo -v q -clp:ErrorsOnly || { echo "0 passed, 1 failed"; exit 1; }
 runner=$(ls -d ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48)/xunit.console.exe
 rm -rf tests/results; mkdir -p tests/results
+# The README's LANG for the programs: zh-CN culture and UTF-8 text on the service link (.ci/run makes the locale).
+export LANG=zh_CN.UTF-8
 for dll in tests/*.Tests/bin/Debug/*.Tests.dll; do
   name=$(basename "$dll" .dll)
   # A second run only when the first wrote no results: under Mono, libgdiplus and X11 finalizers can abort the

@@ -53,6 +53,8 @@ Public Class CenterJobTests
         ' The stand-in replays each vehicle's stored positions, one a second: every vehicle gets its row in the monitor grid.
         Assert.True(run.WaitUntil(Function() numbers.All(Function(n) GridColumn(gis.DataGridViewDisp, "colVehicleName").Contains(n))),
                     "grid: " & run.OnUi(Function() String.Join("|", GridColumn(gis.DataGridViewDisp, "colVehicleName")) & " log: " & String.Join("|", gis.DataGridViewSystemLog.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join(" ", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) c.FormattedValue)))) & " " & run.Main.loginOk))
+        ' The plate of vehicles.txt shows in the grid with its Chinese character (the link's text is in the locale's encoding).
+        Assert.Contains("京A00001", run.OnUi(Function() GridColumn(gis.DataGridViewDisp, "colVehicleName")))
         Dim firstLng = run.OnUi(Function() GridColumn(gis.DataGridViewDisp, "colLongtitude"))
         Assert.True(run.WaitUntil(Function() Not GridColumn(gis.DataGridViewDisp, "colLongtitude").SequenceEqual(firstLng)), "no vehicle moved")
         ' 京A00001's fourth stored position raises an overspeed alert.
