@@ -1,7 +1,7 @@
 Imports NetLibrary
 ''' <summary>
 ''' InterfaceSqlCommonNew / InterfaceSqlCommon members that these managers name in their Implements line and
-''' did not hold. Nothing calls them through the interface; each one left with the plain empty result
+''' hold here. Nothing calls them through the interface; each one left with the plain empty result
 ''' (Nothing, or 0 rows) says why.
 ''' </summary>
 Partial Public Class ClassFeeDriverCardReviewManager

@@ -1,7 +1,7 @@
 Imports NetLibrary
 ''' <summary>
-''' The InterfaceSqlCommonNew members that ClassVehicleInfoManager named in its Implements line and
-''' did not hold. They go through the class's own queries.
+''' The InterfaceSqlCommonNew members that ClassVehicleInfoManager names in its Implements line and
+''' holds here. They go through the class's own queries.
 ''' </summary>
 Partial Public Class ClassVehicleInfoManager
 

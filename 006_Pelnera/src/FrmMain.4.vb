@@ -344,8 +344,8 @@ Partial Public Class FrmMain
                                 ' The synthetic entry is added after all server groups. Its id and
                                 ' parent values are kept as they stand.
                                 GroupManager.Add(vehicleGroup)
-                                ' After a re-login the tree was loaded with the vehicles before
-                                ' the groups came: it is loaded again with them.
+                                ' The vehicles come before the groups: a tree made already (after a
+                                ' re-login) is loaded again with the groups.
                                 If FormVehicleTree.IsHandleCreated Then FormVehicleTree.LoadTree()
                                 If My.Settings.appShowCheckAll = False Then
                                     FrmGisClientNew.SelectAllGroup()
