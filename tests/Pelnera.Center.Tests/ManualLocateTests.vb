@@ -15,6 +15,9 @@ Public Class ManualLocateTests
     Public Sub TheManualLocateShowsTheNearestPlaceTheCenterAnswers()
         run.EnsureLoggedIn()
         Dim gis = run.OnUi(Function() Pelnera.My.Forms.FrmGisClientNew)
+        ' The address link's state goes to the system log.
+        Dim logged = Function() gis.DataGridViewSystemLog.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value)).ToList()
+        Assert.True(run.WaitUntil(Function() logged().Contains("地址服务:" & NetLibrary.EnumConnectState.已连接.ToString())), String.Join("|", run.OnUi(logged)))
         ' The monitor window comes to the front (a screen opened before may stand over it), its 手动定位 page too.
         run.OnUi(Sub()
                      gis.Activate()

@@ -162,39 +162,6 @@ Public Class TimerAndLinkTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub TheManualLocateAsksTheAddressLinkAndShowsTheAnswer()
-        Dim server As New Listener
-        Dim ini As New Pelnera.ClassIniManager("pelnera")
-        Dim port = ini.ReadIniValue(Pelnera.ClassIniManager.EnumINI.serverPort)
-        ini.WriteIni(Pelnera.ClassIniManager.EnumINI.serverPort, CStr(server.Port))
-        Dim f As Pelnera.FrmGisClientNew = Nothing
-        Try
-            f = Open()
-            ' ConnectedState: the link's state is written to the system log.
-            Dim logged As Func(Of List(Of String)) = Function() f.DataGridViewSystemLog.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value)).ToList()
-            Assert.True(Client.WaitFor(Function() logged().Contains("地址服务:" & [Enum].GetName(GetType(NetLibrary.EnumConnectState), NetLibrary.EnumConnectState.已连接))), String.Join("|", logged()))
-            f.TextBoxLng.Text = "116.5"
-            f.TextBoxLat.Text = "39.5"
-            GisClientTests.ShowPageOf(f.ButtonManualSearch)
-            f.ButtonManualSearch.PerformClick()
-            ' The request comes framed (5B ... 5D) as the answers do.
-            Dim request = server.AddressRequest()
-            Assert.NotNull(request)
-            Assert.Equal(EnumAddrReqCmdSrc.手动定位, request.CmdSrc)
-            Assert.Equal(116.5F, request.Lng)
-            ' DataArrival: the framed answer is taken out of what arrives and goes to the label.
-            Dim answer As New ClassAddrRsp With {.AddrCmd = EnumAddrCmd.返回地址请求结果, .CmdSrc = request.CmdSrc, .Lng = request.Lng, .Lat = request.Lat, .SocketID = -1, .IndexID = -1, .Addr = "北京市朝阳区"}
-            Dim bytes = New ClassPacketManager().GetEscap(answer.ToBytes())
-            server.Stream.Write(bytes, 0, bytes.Length)
-            Assert.True(Client.WaitFor(Function() f.LabelRetAddr.Text = "北京市朝阳区"), f.LabelRetAddr.Text)
-        Finally
-            ini.WriteIni(Pelnera.ClassIniManager.EnumINI.serverPort, port)
-            If f IsNot Nothing Then f.Dispose()
-            server.Tcp.Stop()
-        End Try
-    End Sub
-
     ''' <summary>
     ''' A report's row asks its place's address on the address link, marked as the report's (统计报表) with the column
     ''' it fills (FormMutiReport asks so; its chart doesn't open under Mono, so it is asked here as it asks).

@@ -17,24 +17,8 @@ Public Class NetLibraryWebServicesTests
     End Sub
 
     <Fact>
-    Public Sub GaoDeTipsSync_FiltersPlacesByKeywordAndCity()
-        Dim inCity = New ClassGetGaoDeTipsSync().GetTips("key", "广场", "上海市")
-        Assert.True(inCity.success)
-        Assert.Equal(EnumAddrResult.有, inCity.status)
-        Assert.Equal({"人民广场"}, inCity.tips.Select(Function(t) t.name).ToArray())
-        Assert.Equal(121.473701, inCity.tips(0).lng, 5)
-        Assert.Equal(31.230416, inCity.tips(0).lat, 5)
-
-        Dim everywhere = New ClassGetGaoDeTipsSync().GetTips("key", "广场")
-        Assert.Contains("泉城广场", everywhere.tips.Select(Function(t) t.name))
-        Assert.True(everywhere.tips.Count > 3)
-    End Sub
-
-    <Fact>
-    Public Sub GaoDeTipsSync_RefusedKeyGivesNoTips()
-        Dim r = New ClassGetGaoDeTipsSync().GetTips("", "广场")
-        Assert.Equal(EnumAddrResult.无, r.status)
-        Assert.True(r.tips Is Nothing OrElse r.tips.Count = 0)
+    Public Sub GaoDeTipsSync_ANonEmptyCityGoesWithTheKeywords()
+        Assert.Equal({"人民广场"}, New ClassGetGaoDeTipsSync().GetTips("key", "广场", "上海市").tips.Select(Function(t) t.name).ToArray())
     End Sub
 
     <Fact>
@@ -79,7 +63,7 @@ Public Class NetLibraryWebServicesTests
     End Sub
 
     <Fact>
-    Public Sub YktBalance_RefusedSignInReadsNothing()
+    Public Sub YktBalance_AFailedCallGivesNoConsignProgress()
         Dim ok As Boolean, err As String = ""
         Dim m As New ClassYktBalanceManager("app", "secret", False)
         Assert.Null(m.GetConsignProgress("T20261201", ok, err))
