@@ -3,28 +3,48 @@ Imports WindowsControlLibrary
 ''' <summary>
 ''' The senders of the command pages of FrmVehicleCtrl that the send button (Buttonparaquery_Click)
 ''' calls and no other piece holds. Each sends its command with the page's values to every vehicle
-''' checked in the tree, as the senders beside it do: "&lt;cmd&gt;,&lt;CenterSN&gt;,&lt;terminal id&gt;,&lt;values&gt;;"
-''' through FrmMain.SendMsgToComm, logs it, and waits delayTime between vehicles. The service
-''' center answers each with "&lt;cmd&gt;ok" or "&lt;cmd&gt;,&lt;tid&gt;", which FrmMain.DoRecStr logs.
+''' checked in the tree through FrmMain.SendMsgToComm, logs it, and waits delayTime between vehicles.
+''' The commands are those of 001's gate to the terminals (ClassNormalGate): the string of
+''' ModuleTerminalCommand's builder where it has one, else the EnumCommCmd word with the fields the
+''' gate reads for it, "&lt;cmd&gt;,&lt;CenterSN&gt;,&lt;terminal id&gt;,&lt;values&gt;;". The pages of modify
+''' message, read photo, light, contrast, saturation, colour, photo test, TTS, channel alert and SMS
+''' have no command in 001 and send their own words; the compress page's cmdcompress is built by
+''' ModuleTerminalCommand but not read by the gate. The service center answers a command with what
+''' FrmMain.DoRecStr logs for it ("&lt;cmd&gt;ok,&lt;tid&gt;", "&lt;cmd&gt;,&lt;tid&gt;" or an AckInfo number).
 ''' </summary>
 Partial Public Class FrmVehicleCtrl
 
-    ''' <summary>Sends a command with its values to each checked vehicle.</summary>
+    ''' <summary>Sends a command word with its values to each checked vehicle.</summary>
     Private Sub SendToCheckedVehicles(ByVal cmd As String, ByVal values As String, ByVal logText As String)
+        SendToCheckedVehicles(Function(csn, tid, vno) cmd & "," & csn & "," & tid & If(values.Length > 0, "," & values, "") & ";", logText)
+    End Sub
+
+    ''' <summary>
+    ''' Sends to each checked vehicle the command that build makes of the center's number, the terminal
+    ''' id and the plate. A builder of ModuleTerminalCommand gives Nothing for values it refuses: then
+    ''' the user is told and nothing more is sent.
+    ''' </summary>
+    Private Sub SendToCheckedVehicles(ByVal build As Func(Of Integer, String, String, String), ByVal logText As String)
         Try
             For Each node As ClassCheckedNode In GetCheckedTreeNode(TreeViewVehicleControl, EnumCheckedNodeType.Vehicle)
-                FrmMain.SendMsgToComm(cmd, node.NodeName & If(values.Length > 0, "," & values, ""))
+                Dim cmdStr As String = build(FrmMain.UserInfo.CenterSN, node.NodeName, Trim(node.NodeText))
+                If cmdStr Is Nothing Then
+                    MsgBox(logText & "参数错误", MsgBoxStyle.Critical, GetDisplayTitle())
+                    Exit For
+                End If
+                FrmMain.SendMsgToComm(cmdStr)
                 FrmGisClientNew.CmdLogWrite("向" & node.NodeText & "车台," & logText)
                 System.Threading.Thread.Sleep(delayTime)
                 Application.DoEvents()
             Next
         Catch ex As Exception
-            My.Application.Log.WriteException(ex, TraceEventType.Critical, cmd)
+            My.Application.Log.WriteException(ex, TraceEventType.Critical, logText)
         End Try
     End Sub
 
     Private Sub btnCutOKClick()
-        SendToCheckedVehicles("cmdcut", If(RadioButtonCutOff.Checked, "1", "0"), "断油断电")
+        Dim mode As EnumCmdCutMode = If(RadioButtonCutOff.Checked, EnumCmdCutMode.切断, EnumCmdCutMode.恢复)
+        SendToCheckedVehicles(Function(csn, tid, vno) ModuleTerminalCommand.GetCmdCut(csn, tid, mode, vno), "断油断电")
     End Sub
 
     Private Sub btnModifyMsgOKClick()
@@ -32,35 +52,40 @@ Partial Public Class FrmVehicleCtrl
     End Sub
 
     Private Sub ButtonModifyIDClick()
-        SendToCheckedVehicles("cmdmodifyid", Trim(TextBoxNewID.Text), "修改ID")
+        SendToCheckedVehicles(Function(csn, tid, vno) ModuleTerminalCommand.GetCmdModifyId(csn, tid, Trim(TextBoxNewID.Text), vno), "修改ID")
     End Sub
 
     Private Sub btnModifyIPOKClick()
-        SendToCheckedVehicles("cmdmodifyip", Trim(TextBoxModifyIP.Text) & "," & Trim(MaskedTextBoxModifyPort.Text), "修改IP")
+        SendToCheckedVehicles(Function(csn, tid, vno) ModuleTerminalCommand.GetCmdModifyIp(csn, tid, Trim(TextBoxModifyIP.Text), vno, CInt(Val(MaskedTextBoxModifyPort.Text))), "修改IP")
     End Sub
 
     Private Sub ButtonCancelAlertClick()
-        SendToCheckedVehicles("cmdcancelalert", "", "解除报警")
+        SendToCheckedVehicles(Function(csn, tid, vno) ModuleTerminalCommand.GetCmdCancelAlert(csn, tid), "解除报警")
     End Sub
 
     Private Sub ButtonStopAlertClick()
-        SendToCheckedVehicles("cmdstopalert", Trim(TextBoxStopTime.Text) & "," & CStr(ComboBoxLongTimeStop.SelectedIndex), "屏蔽报警")
+        ' The choices 查询, 设置, 取消 are EnumSetModePara's values in order.
+        SendToCheckedVehicles(Function(csn, tid, vno) ModuleTerminalCommand.GetCmdStopLongTimeAlert(csn, tid, CInt(Val(TextBoxStopTime.Text)), ComboBoxLongTimeStop.SelectedIndex), "屏蔽报警")
     End Sub
 
     Private Sub ButtonSleepClick()
-        SendToCheckedVehicles("cmdsleep", If(RadioButtonEnterSleep.Checked, "1", "0"), "休眠")
+        Dim mode As EnumSleepMode = If(RadioButtonEnterSleep.Checked, EnumSleepMode.休眠, EnumSleepMode.唤醒)
+        SendToCheckedVehicles(Function(csn, tid, vno) ModuleTerminalCommand.GetCmdSleep(csn, tid, mode), "休眠")
     End Sub
 
     Private Sub ButtonListenClick()
-        SendToCheckedVehicles("cmdlisten", GetListenPara(), "监听")
+        Dim mode As EnumListenType = GetListenType()
+        SendToCheckedVehicles(Function(csn, tid, vno) ModuleTerminalCommand.GetCmdListen(csn, tid, Trim(MaskedTextBoxListenNo.Text), mode, vno), "监听")
     End Sub
 
     Private Sub ButtonResetClick()
-        SendToCheckedVehicles("cmdreset", "", "重启")
+        SendToCheckedVehicles(Function(csn, tid, vno) ModuleTerminalCommand.GetCmdReset(csn, tid), "重启")
     End Sub
 
     Private Sub ButtonTakePhotoClick()
-        SendToCheckedVehicles("cmdtakephoto", CStr(ComboBoxCamera.SelectedIndex + 1) & "," & GetPhotoQuality(), "拍照")
+        ' The photo type is left to the terminal (无), as the alert box's photo command does.
+        Dim resolution As EnumPhotoResolution = GetPhotoResolution(RadioButtonBest, RadioButtonBetter, RadioButtonNormal)
+        SendToCheckedVehicles(Function(csn, tid, vno) ModuleTerminalCommand.GetCmdTakePhoto(csn, tid, EnumMultiMediaEnCodeType2.无, resolution, CByte(ComboBoxCamera.SelectedIndex + 1)), "拍照")
     End Sub
 
     Private Sub ButtonReadPhotoClick()
@@ -88,19 +113,23 @@ Partial Public Class FrmVehicleCtrl
     End Sub
 
     Private Sub ButtonPositionClick()
-        SendToCheckedVehicles("cmdposition", "", "实时上传坐标")
+        SendToCheckedVehicles(Function(csn, tid, vno) ModuleTerminalCommand.GetCmdPosition(csn, tid), "实时上传坐标")
     End Sub
 
     Private Sub ButtonCompressOkClick()
-        SendToCheckedVehicles("cmdcompress", If(RadioButtonPress.Checked, "1", "0"), "设置压缩方式")
+        Dim mode As EnumCompressMode = If(RadioButtonPress.Checked, EnumCompressMode.压缩, EnumCompressMode.非压缩)
+        SendToCheckedVehicles(Function(csn, tid, vno) ModuleTerminalCommand.GetCmdCompress(csn, tid, mode), "设置压缩方式")
     End Sub
 
     Private Sub ButtonMsgClick()
-        SendToCheckedVehicles("cmdmsg", If(RadioButtonOpenMsg.Checked, "1", "0"), "短信设置")
+        SendToCheckedVehicles(Function(csn, tid, vno) ModuleTerminalCommand.GetCmdMsg(csn, tid, RadioButtonOpenMsg.Checked), "短信设置")
     End Sub
 
     Private Sub ButtonAutoTakeOkClick()
-        SendToCheckedVehicles("cmdatpset", GetAutoTakePara(), "设置自动拍照")
+        ' 开始 sets, 停止 cancels, 查询 asks; the interval and the period go with each.
+        Dim mode As EnumSetModePara = If(RadioButtonAutoTakeStart.Checked, EnumSetModePara.设置或打开, If(RadioButtonAutoTakeEnd.Checked, EnumSetModePara.取消或清零或关闭, EnumSetModePara.查询))
+        Dim resolution As EnumPhotoResolution = GetPhotoResolution(RadioButtonAutoTake1, RadioButtonAutoTake2, RadioButtonAutoTake3)
+        SendToCheckedVehicles(Function(csn, tid, vno) ModuleTerminalCommand.GetCmdAtpOpen(csn, tid, mode, DateTimePickerAutoTakeStart.Value, DateTimePickerAutoTakeEnd.Value, CByte(ComboBoxCamera.SelectedIndex + 1), CByte(Val(TextBoxAutoTakeInterval.Text)), resolution), "设置自动拍照")
     End Sub
 
     Private Sub ButtonTTSClick()
@@ -108,23 +137,27 @@ Partial Public Class FrmVehicleCtrl
     End Sub
 
     Private Sub ButtonACCAlertClick()
-        SendToCheckedVehicles("cmdaccalert", If(RadioButtonACCAlertOpen.Checked, "1", "0"), "设置断电报警")
+        SendToCheckedVehicles(Function(csn, tid, vno) ModuleTerminalCommand.GetCmdAccAlert(csn, tid, RadioButtonACCAlertOpen.Checked), "设置断电报警")
     End Sub
 
     Private Sub ButtonTransModeOkClick()
-        SendToCheckedVehicles("cmdmodeselect", CStr(ComboBoxTransMode.SelectedIndex) & "," & CStr(NumericUpDownModeSelect.Value), "设置透传模式")
+        ' The modes 一 to 四 are 1 to 4, as the device models are counted from 1.
+        SendToCheckedVehicles(Function(csn, tid, vno) ModuleTerminalCommand.GetCmdModeSelect(csn, tid, CByte(ComboBoxTransMode.SelectedIndex + 1), CByte(NumericUpDownModeSelect.Value)), "设置透传模式")
     End Sub
 
     Private Sub ButtonDistanceOkClick()
-        SendToCheckedVehicles("cmddistance", GetDistancePara(), "设置行驶补偿")
+        Dim mode As EnumDistanceMode = If(RadioButtonDisSet.Checked, EnumDistanceMode.设置, If(RadioButtonDisClear.Checked, EnumDistanceMode.清零, EnumDistanceMode.查询))
+        SendToCheckedVehicles(Function(csn, tid, vno) ModuleTerminalCommand.GetCmdDistance(csn, tid, mode, CInt(Val(TextBoxDisSet.Text))), "设置行驶补偿")
     End Sub
 
     Private Sub ButtonUpdateClick()
-        SendToCheckedVehicles("cmdupdate", "", "升级车台程序")
+        SendToCheckedVehicles(Function(csn, tid, vno) ModuleTerminalCommand.GetCmdUpdate(csn, tid), "升级车台程序")
     End Sub
 
     Private Sub ButtonPhoneSetOkClick()
-        SendToCheckedVehicles("cmdphoneset", CStr(ComboBoxPhoneSet.SelectedIndex) & "," & CStr(NumericUpDownStorePos.Value) & "," & Trim(TextBoxPhoneNum.Text), "电话设置")
+        ' The gate reads the store position, the mode (打开, 关闭, 查询) and the number.
+        Dim modes() As EnumSetModePara = {EnumSetModePara.设置或打开, EnumSetModePara.取消或清零或关闭, EnumSetModePara.查询}
+        SendToCheckedVehicles(Function(csn, tid, vno) String.Join(",", "cmdphoneset", csn, tid, CInt(NumericUpDownStorePos.Value), CByte(modes(ComboBoxPhoneSet.SelectedIndex)), Trim(TextBoxPhoneNum.Text)) & ";", "电话设置")
     End Sub
 
     Private Sub ButtonChannelAlertClick()
@@ -132,35 +165,39 @@ Partial Public Class FrmVehicleCtrl
     End Sub
 
     Private Sub ButtonOilAlertClick()
-        SendToCheckedVehicles("cmdoilalert", String.Join(",", CStr(ComboBoxOprMode.SelectedIndex), CStr(NumericUpDownOilAlertValue.Value), Trim(TextBoxOilContinueTime.Text)), "设置油量报警")
+        ' The gate reads the alert value, the time it lasts and the mode (查询, 取消, 开启).
+        Dim modes() As EnumSetModePara = {EnumSetModePara.查询, EnumSetModePara.取消或清零或关闭, EnumSetModePara.设置或打开}
+        SendToCheckedVehicles(Function(csn, tid, vno) String.Join(",", "cmdoilalert", csn, tid, CInt(NumericUpDownOilAlertValue.Value), Trim(TextBoxOilContinueTime.Text), CByte(modes(ComboBoxOprMode.SelectedIndex))) & ";", "设置油量报警")
     End Sub
 
     Private Sub ButtonAreaAlertClick()
-        SendToCheckedVehicles("cmdjzarea", Trim(TextBoxAreaAlert.Text), "设置地理围栏报警")
+        SendToCheckedVehicles(Function(csn, tid, vno) ModuleTerminalCommand.GetCmdWeiYiAlert(csn, tid, CInt(Val(TextBoxAreaAlert.Text))), "设置地理围栏报警")
     End Sub
 
     Private Sub ButtonDriveLongTimeClick()
-        SendToCheckedVehicles("cmddrivelongtime", GetDriveLongTimePara(), "设置连续驾驶")
+        Dim mode As EnumDriveLongTimeAlertOprMode = If(RadioButtonDriveLongTimeQuery.Checked, EnumDriveLongTimeAlertOprMode.查询, If(RadioButtonDriveLongTimeCancel.Checked, EnumDriveLongTimeAlertOprMode.取消, EnumDriveLongTimeAlertOprMode.设置))
+        SendToCheckedVehicles(Function(csn, tid, vno) ModuleTerminalCommand.GetCmdDriveLongTimeAlert(csn, tid, mode, CInt(Val(MaskedTextBoxDriveLongTime.Text)), CInt(Val(MaskedTextBoxDriveLongTimeRest.Text))), "设置连续驾驶")
     End Sub
 
     Private Sub ButtonLowSpeedAlertClick()
-        SendToCheckedVehicles("cmdlowspeedalert", CStr(ComboBoxLowSpeedAlert.SelectedIndex) & "," & Trim(MaskedTextBoxLowSpeed.Text), "设置低速报警")
+        ' The choices 查询, 设置, 取消 are EnumSetModePara's values in order.
+        SendToCheckedVehicles(Function(csn, tid, vno) ModuleTerminalCommand.GetCmdLowSpdAlert(csn, tid, CInt(Val(MaskedTextBoxLowSpeed.Text)), ComboBoxLowSpeedAlert.SelectedIndex), "设置低速报警")
     End Sub
 
     Private Sub ButtonSetDistanceOkClick()
-        SendToCheckedVehicles("cmdsetdistance", String.Join(",", Trim(MaskedTextBoxSetDistance.Text), Trim(MaskedTextBoxDistanceDriverNotLogin.Text), Trim(MaskedTextBoxDistanceSleep.Text), Trim(MaskedTextBoxDistanceEmergency.Text)), "设置定距上传")
+        SendToCheckedVehicles(Function(csn, tid, vno) ModuleTerminalCommand.GetCmdSetDis(csn, tid, CInt(Val(MaskedTextBoxSetDistance.Text)), vno, CInt(Val(MaskedTextBoxDistanceDriverNotLogin.Text)), CInt(Val(MaskedTextBoxDistanceSleep.Text)), CInt(Val(MaskedTextBoxDistanceEmergency.Text))), "设置定距上传")
     End Sub
 
     Private Sub ButtonComControlClick()
-        SendToCheckedVehicles("cmdcomcontrol", CStr(ComboBoxComControl.SelectedIndex) & "," & If(CheckBoxComCtrlCancel.Checked, "1", "0"), "串口控制")
+        SendToCheckedVehicles("cmdcomctrl", CStr(ComboBoxComControl.SelectedIndex) & "," & If(CheckBoxComCtrlCancel.Checked, "1", "0"), "串口控制")
     End Sub
 
     Private Sub ButtonTaxiMsgOkClick()
-        SendToCheckedVehicles("cmdtaximsg", String.Join("*", Trim(TextBoxTaxiPhoneNo.Text), Trim(TextBoxTaxiUserName.Text), CStr(ComboBoxTaxiMsgSex.SelectedIndex), Trim(TextBoxTaxiMsgStart.Text), Trim(TextBoxTaxiMsgEnd.Text), Trim(TextBoxDepartLng.Text), Trim(TextBoxDepartLat.Text), Trim(TextBoxDstLng.Text), Trim(TextBoxDstLat.Text), If(CheckBoxTaxiMsgYuYue.Checked, DateTimePickerTaxiMsg.Value.ToString("yyyy-MM-dd HH:mm:ss"), "")), "发送出租车信息")
+        SendToCheckedVehicles("cmdtmsg", String.Join("*", Trim(TextBoxTaxiPhoneNo.Text), Trim(TextBoxTaxiUserName.Text), CStr(ComboBoxTaxiMsgSex.SelectedIndex), Trim(TextBoxTaxiMsgStart.Text), Trim(TextBoxTaxiMsgEnd.Text), Trim(TextBoxDepartLng.Text), Trim(TextBoxDepartLat.Text), Trim(TextBoxDstLng.Text), Trim(TextBoxDstLat.Text), If(CheckBoxTaxiMsgYuYue.Checked, DateTimePickerTaxiMsg.Value.ToString("yyyy-MM-dd HH:mm:ss"), "")), "发送出租车信息")
     End Sub
 
     Private Sub ButtonGuaiDianClick()
-        SendToCheckedVehicles("cmdguaidian", CStr(ComboBoxGuaiDian.SelectedItem), "设置拐点补传")
+        SendToCheckedVehicles(Function(csn, tid, vno) ModuleTerminalCommand.GetCmdGDian(csn, tid, CShort(ComboBoxGuaiDian.SelectedItem)), "设置拐点补传")
     End Sub
 
     Private Sub ButtonSendSmsClick()
@@ -186,42 +223,20 @@ Partial Public Class FrmVehicleCtrl
         SendToCheckedVehicles("cmdledalert", "", "可视电台报警")
     End Sub
 
-    ''' <summary>Listen page: 1 listen, 2 talk, 3 set the number, 4 query it, 5 backup center; then the number.</summary>
-    Private Function GetListenPara() As String
-        Dim mode As Integer = 1
-        If RadioButtonTalk.Checked Then mode = 2
-        If RadioButtonSetNo.Checked Then mode = 3
-        If RadioButtonQueryNo.Checked Then mode = 4
-        If RadioButtonBackUpCenter.Checked Then mode = 5
-        Return mode & "," & Trim(MaskedTextBoxListenNo.Text)
+    ''' <summary>Listen page: query or set the listening number, listen directly (直接监听号码) or talk (通话).</summary>
+    Private Function GetListenType() As EnumListenType
+        If RadioButtonQueryNo.Checked Then Return EnumListenType.查询监听号码
+        If RadioButtonSetNo.Checked Then Return EnumListenType.设置监听号码
+        If RadioButtonTalk.Checked Then Return EnumListenType.直接通话
+        Return EnumListenType.设置直接监听
     End Function
 
-    ''' <summary>Photo quality: 1 best to 4 bad.</summary>
-    Private Function GetPhotoQuality() As String
-        If RadioButtonBest.Checked Then Return "1"
-        If RadioButtonBetter.Checked Then Return "2"
-        If RadioButtonNormal.Checked Then Return "3"
-        Return "4"
-    End Function
-
-    ''' <summary>Auto photo: start/end/ask, the interval and the period.</summary>
-    Private Function GetAutoTakePara() As String
-        Dim mode As String = If(RadioButtonAutoTakeStart.Checked, "1", If(RadioButtonAutoTakeEnd.Checked, "0", "2"))
-        Return String.Join(",", mode, CStr(ComboBoxCamera.SelectedIndex + 1), Trim(TextBoxAutoTakeInterval.Text), DateTimePickerAutoTakeStart.Value.ToString("HH:mm:ss"), DateTimePickerAutoTakeEnd.Value.ToString("HH:mm:ss"))
-    End Function
-
-    ''' <summary>Distance compensation: 1 set (with the value), 2 query, 3 clear.</summary>
-    Private Function GetDistancePara() As String
-        If RadioButtonDisQuery.Checked Then Return "2"
-        If RadioButtonDisClear.Checked Then Return "3"
-        Return "1," & Trim(TextBoxDisSet.Text)
-    End Function
-
-    ''' <summary>Continuous driving: 1 set (driving and rest minutes), 2 query, 3 cancel.</summary>
-    Private Function GetDriveLongTimePara() As String
-        If RadioButtonDriveLongTimeQuery.Checked Then Return "2"
-        If RadioButtonDriveLongTimeCancel.Checked Then Return "3"
-        Return "1," & Trim(MaskedTextBoxDriveLongTime.Text) & "," & Trim(MaskedTextBoxDriveLongTimeRest.Text)
+    ''' <summary>Photo quality, best to bad, as the resolution from 1024x768 down to 320x240.</summary>
+    Private Function GetPhotoResolution(ByVal best As RadioButton, ByVal better As RadioButton, ByVal normal As RadioButton) As EnumPhotoResolution
+        If best.Checked Then Return EnumPhotoResolution.R1024_768
+        If better.Checked Then Return EnumPhotoResolution.R800_600
+        If normal.Checked Then Return EnumPhotoResolution.R640_480
+        Return EnumPhotoResolution.R320_240
     End Function
     ''' <summary>
     ''' Fills the taxi message page with a call taken by FormTaxiCall: departure address and

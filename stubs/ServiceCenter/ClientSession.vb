@@ -7,7 +7,7 @@
 
 Imports System.Net.Sockets
 
-Public Class ClientSession
+Partial Public Class ClientSession
     Private ReadOnly client As TcpClient
     Private ReadOnly stream As NetworkStream
     Private ReadOnly data As CenterData
@@ -195,17 +195,6 @@ Public Class ClientSession
                 Dim p = data.LastLivePosition(v("TID"))
                 If p Is Nothing Then p = data.HistoryOf(v("TID")).LastOrDefault()
                 If p IsNot Nothing Then Send(PositionMessage(p))
-            Case "cmdquery", "cmdinterval", "cmdoverspeed", "cmdsendmsg"
-                ' "cmd,center,terminal,...": the terminal got the command.
-                Dim v = data.FindVehicle(user, parts(2))
-                If v Is Nothing Then
-                    Send("cmdpositionterminaloffline," & parts(2))
-                Else
-                    Send(parts(0).ToLower() & "ok," & v("TID"))
-                End If
-            Case "cmdtakephoto"
-                Dim v = data.FindVehicle(user, parts(2))
-                If v IsNot Nothing Then Send("cmdtakephoto," & v("TID"))
             Case "cmdvreginfo", "cmdvehicle"
                 CmdVehicle(parts)
             Case "cmduser"
@@ -243,7 +232,7 @@ Public Class ClientSession
                     data.Center.Save()
                 End SyncLock
             Case Else
-                Console.WriteLine("no answer for " & parts(0))
+                If Not TerminalCommand(parts) Then Console.WriteLine("no answer for " & parts(0))
         End Select
     End Sub
 

@@ -201,16 +201,26 @@ Public Class CenterJobTests
     <Fact>
     Public Sub C5_AVehicleQueryIsAcknowledged()
         run.EnsureLoggedIn()
-        run.ClickMenu(Function(m) m.参数查询ToolStripMenuItem)
-        Dim ctrl = run.WaitForm(Of Pelnera.FrmVehicleCtrl)()
-        run.OnUi(Sub()
-                     For Each n In AllNodes(ctrl.TreeViewVehicleControl.Nodes)
-                         n.Checked = n.Text.Contains("京A00002")
-                     Next
-                     ctrl.CheckBoxGprs.Checked = True
-                     ctrl.ButtonParaQuery.PerformClick()
-                 End Sub)
+        ' The command window's page is chosen (its radio button), the vehicle ticked and 确定 pressed.
+        Dim send = Sub(choose As Action(Of Pelnera.FrmVehicleCtrl))
+                       run.ClickMenu(Function(m) m.参数查询ToolStripMenuItem)
+                       Dim ctrl = run.WaitForm(Of Pelnera.FrmVehicleCtrl)()
+                       run.OnUi(Sub()
+                                    For Each n In AllNodes(ctrl.TreeViewVehicleControl.Nodes)
+                                        n.Checked = n.Text.Contains("京A00002")
+                                    Next
+                                    choose(ctrl)
+                                    ctrl.ButtonParaQuery.PerformClick()
+                                End Sub)
+                   End Sub
+        send(Sub(ctrl) ctrl.CheckBoxGprs.Checked = True)
         Assert.True(run.WaitUntil(Function() run.CommandLog().Any(Function(l) l.Contains("车辆京A00002查询命令已发送"))), String.Join("|", run.CommandLog()))
+        ' 断油断电 and 点名 are answered too; the roll call is answered as sent, then by the terminal.
+        send(Sub(ctrl) ctrl.RadioButtonCut.PerformClick())
+        send(Sub(ctrl) ctrl.RadioButtonPosition.PerformClick())
+        For Each answer In {"车辆京A00002下发断电或通电命令已发送", "车辆京A00002点名命令已发送", "车辆京A00002点名信息已收到"}
+            Assert.True(run.WaitUntil(Function() run.CommandLog().Any(Function(l) l.Contains(answer))), answer & ": " & String.Join("|", run.CommandLog()))
+        Next
     End Sub
 
     <Fact>

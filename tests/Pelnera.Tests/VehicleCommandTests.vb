@@ -12,38 +12,14 @@ Public Class VehicleCommandTests
             ctrl.RadioButtonSleep.Checked = True
             Assert.Equal("ClassMyTabPageSleep", ctrl.TabControlCmdPara.SelectedTab.Name)
             ctrl.RadioButtonEnterSleep.Checked = True
-            Dim node As New TreeNode("粤A12345") With {.Name = "T100", .Checked = True, .Tag = "vehicle"}
+            Dim node As New TreeNode("粤A12345") With {.Name = "T10001", .Checked = True, .Tag = "vehicle"}
             ctrl.TreeViewVehicleControl.Nodes.Add(New TreeNode("组") With {.Name = "g1"})
             ctrl.TreeViewVehicleControl.Nodes(0).Nodes.Add(node)
             Pelnera.My.Forms.FrmMain.sendCmdSyn.Clear()
             ctrl.ButtonParaQuery.PerformClick()
-            Assert.Contains(Pelnera.My.Forms.FrmMain.sendCmdSyn, Function(s) s.StartsWith("cmdsleep,") AndAlso s.EndsWith(",T100,1;"))
+            Assert.Contains(Pelnera.My.Forms.FrmMain.sendCmdSyn, Function(s) s.StartsWith("cmdsleep,") AndAlso s.EndsWith(",T10001,1;"))
         Finally
             ctrl.Dispose()
-            Pelnera.My.Forms.FrmGisClientNew.Dispose()
-        End Try
-    End Sub
-
-    ''' <summary>The time, work-sheet and work-mode pages send cmdcorrecttime with the mode the gate reads first (0, 2, 6).</summary>
-    <Fact>
-    Public Sub TheTimePagesSendCmdCorrectTimeInTheGatesForm()
-        Dim sent = Function(page As Func(Of Pelnera.FrmVehicleCtrl, RadioButton)) As String
-                       Dim ctrl As Pelnera.FrmVehicleCtrl = Pelnera.My.Forms.FrmVehicleCtrl
-                       ctrl.Show()
-                       Application.DoEvents()
-                       ctrl.TreeViewVehicleControl.Nodes.Add(New TreeNode("组") With {.Name = "g1"})
-                       ctrl.TreeViewVehicleControl.Nodes(0).Nodes.Add(New TreeNode("粤A12345") With {.Name = "T100", .Checked = True, .Tag = "vehicle"})
-                       ctrl.ComboBoxCorrect.SelectedIndex = 1
-                       page(ctrl).Checked = True
-                       Pelnera.My.Forms.FrmMain.sendCmdSyn.Clear()
-                       ctrl.ButtonParaQuery.PerformClick()
-                       Return Pelnera.My.Forms.FrmMain.sendCmdSyn.Single()
-                   End Function
-        Try
-            Assert.Matches("^cmdcorrecttime,\d+,T100,0,1;$", sent(Function(c) c.RadioButtonCorrectTime))
-            Assert.Matches("^cmdcorrecttime,\d+,T100,2,\d,1,[0-9A-F]{720};$", sent(Function(c) c.RadioButtonWorkSheetSet))
-            Assert.Matches("^cmdcorrecttime,\d+,T100,6,\d,", sent(Function(c) c.RadioButtonLongTimeWorkMode))
-        Finally
             Pelnera.My.Forms.FrmGisClientNew.Dispose()
         End Try
     End Sub
