@@ -831,7 +831,7 @@ Partial Public Class FrmGisClientNew
         End Try
     End Sub
 
-    ''' <summary>A whole address answer goes, on the form's thread, to who asked it: the manual locate (定位), the report window or the pass-here report.</summary>
+    ''' <summary>A whole address answer goes, on the form's thread, to who asked it: the manual locate (定位), the report window, the track playback or the pass-here report.</summary>
     Private Sub addrManager_RecEntireData(ByVal sender As Object, ByVal recBytes() As Byte, ByVal itcp As TITCP) Handles addrManager.RecEntireData
         If Me.InvokeRequired Then
             Me.BeginInvoke(New Action(Of Object, Byte(), TITCP)(AddressOf addrManager_RecEntireData), sender, recBytes, itcp)
@@ -843,6 +843,8 @@ Partial Public Class FrmGisClientNew
             LabelRetAddr.Text = addrRsp.Addr
         ElseIf addrRsp.CmdSrc = EnumAddrReqCmdSrc.统计报表 Then
             FormMutiReport.SetAddr(CType(addrRsp.IndexID, EnumReportSrcAddr), addrRsp)
+        ElseIf addrRsp.CmdSrc = EnumAddrReqCmdSrc.轨迹回放 Then
+            FrmTrack.trackAddrManager.Remove(addrRsp)
         ElseIf FrmPassHere.Visible Then
             FrmPassHere.SetAddr(addrRsp)
         End If

@@ -124,7 +124,7 @@ Partial Public Class FrmTrack
     ''' Same WithEvents rule. The instance is created with the form, so its handlers are live from
     ''' construction.
     ''' </summary>
-    Private WithEvents trackAddrManager As New ClassTrackAddrManager
+    Friend WithEvents trackAddrManager As New ClassTrackAddrManager
 
     ''' <summary>
     ''' Created up front so reads of this field before any download do not hit Nothing.

@@ -10,8 +10,9 @@ Imports WindowsControlLibrary
 Partial Public Class FrmTrack
 
     ''' <summary>
-    ''' Takes the downloaded points: lists them in the track grid, draws the track line with its
-    ''' start and end pins and fits the map to it, then allows the next download and playback.
+    ''' Takes the downloaded points: lists them in the track grid and has trackAddrManager ask their places,
+    ''' draws the track line with its start and end pins and fits the map to it, then allows the next
+    ''' download and playback.
     ''' </summary>
     Public Sub TrackAdd(ByVal points As List(Of ClassSendMsg))
         Try
@@ -31,11 +32,14 @@ Partial Public Class FrmTrack
                     .Cells("angle").Value = sm.MyRecAngel
                     .Cells("ColumnFangXiang").Value = GetFangXiang(sm.MyRecAngel)
                     .Cells("currentTime").Value = sm.MyRecDate
-                    .Cells("colIsValide").Value = GetValideStr(sm.IsValideGpsInfo)
+                    .Cells("IsValide").Value = GetValideStr(sm.IsValideGpsInfo)
+                    .Cells("colIsValide").Value = Functions.GetPowerOnStr(sm.IsPowerOn)
                     .Cells("ColumnOil").Value = sm.CurrentOilStr
                     .Cells("ColumnDistance").Value = sm.CurrentDistanceStr
                 End With
+                trackAddrManager.Add(sm.MyRecLongtitude, sm.MyRecLatitude, r, 0)
             Next
+            trackAddrManager.Start()
             Me.totalDistance = CSng(trackRoute.Distance)
             If trackRoute.Points.Count > 0 Then
                 myTrackLineLyr.Routes.Add(trackRoute)

@@ -196,6 +196,14 @@ Public Class CenterJobTests
         ' The stand-in holds eleven positions of 京A00001 from 08:00 to 08:10 that day; the one at a standstill (08:00)
         ' is left out, as the zero-speed box is not ticked.
         Assert.True(run.WaitUntil(Function() track.DataGridViewTrack.Rows.Count = 10 AndAlso track.btnTrackPlay.Enabled), "track rows: " & run.OnUi(Function() track.DataGridViewTrack.Rows.Count))
+        ' The positions are valid fixes with ignition on; the places are asked on the address link, and the stand-in's place
+        ' nearest to the first position (116.4168, 39.9126) is 王府井.
+        Dim first = run.OnUi(Function() track.DataGridViewTrack.Rows(0))
+        Assert.Equal(Pelnera.Functions.GetValideStr(CommonDll.EnumIsValideGps.有效), run.OnUi(Function() first.Cells("IsValide").Value))
+        Assert.Equal(Pelnera.Functions.GetPowerOnStr(CommonDll.EnumIsPowerOn.点火), run.OnUi(Function() first.Cells("colIsValide").Value))
+        Assert.True(run.WaitUntil(Function() track.DataGridViewTrack.Rows.Cast(Of DataGridViewRow).All(Function(r) Not String.IsNullOrEmpty(CStr(r.Cells("ColAreaName").Value)))),
+                    run.OnUi(Function() String.Join("|", track.DataGridViewTrack.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("ColAreaName").Value)))))
+        Assert.Equal("北京市东城区王府井", run.OnUi(Function() first.Cells("ColAreaName").Value))
     End Sub
 
     <Fact>
