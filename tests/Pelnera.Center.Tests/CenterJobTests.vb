@@ -207,6 +207,9 @@ Public Class CenterJobTests
         Dim send = Sub(choose As Action(Of Pelnera.FrmVehicleCtrl))
                        run.ClickMenu(Function(m) m.参数查询ToolStripMenuItem)
                        Dim ctrl = run.WaitForm(Of Pelnera.FrmVehicleCtrl)()
+                       ' 确定 shows in the window as it opens: inside its panel and the window's client area.
+                       Assert.True(run.OnUi(Function() ctrl.Panel1.ClientRectangle.Contains(ctrl.ButtonParaQuery.Bounds) AndAlso ctrl.ClientRectangle.Contains(ctrl.RectangleToClient(ctrl.ButtonParaQuery.RectangleToScreen(ctrl.ButtonParaQuery.ClientRectangle)))),
+                                   run.OnUi(Function() ctrl.ButtonParaQuery.Bounds.ToString() & " in " & ctrl.Panel1.ClientSize.ToString() & ", window " & ctrl.ClientSize.ToString()))
                        run.OnUi(Sub()
                                     For Each n In AllNodes(ctrl.TreeViewVehicleControl.Nodes)
                                         n.Checked = n.Text.Contains("京A00002")
