@@ -14,10 +14,13 @@ Public Class TaxiCallTipsTests
     Public Sub New(run As PelneraRun)
         Me.run = run
         PointAt(GetType(ClassGaoDeTipsApi), "appGaoDeApiAddr")
-        ' The search radius and count as the program ships them (Mono's user.config of another run may hold them empty).
+        ' The search radius and count as the program ships them (their defaults), through the save and reload of the
+        ' settings that the program's exit and next start make.
         For Each name In {"appSearchRadiusMin", "appSearchRadiusMax", "appSearchMinVehicleCount"}
-            Pelnera.My.Settings(name) = Pelnera.My.Settings.Properties(name).DefaultValue
+            Pelnera.My.Settings.PropertyValues(name).SerializedValue = Nothing
         Next
+        Pelnera.My.Settings.Save()
+        Pelnera.My.Settings.Reload()
     End Sub
 
     Private Shared Function TipNames(box As ComboBox) As List(Of String)

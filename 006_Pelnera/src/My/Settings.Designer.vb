@@ -27,6 +27,14 @@ Namespace My
 #End If
 #End Region
         
+        'Each setting is written as its value, its default too (Mono writes a setting that holds its default as an empty
+        'value, which the next start reads as "" or Color.Empty in place of the default).
+        Private Sub MySettings_SettingsSaving(sender As Object, e As Global.System.ComponentModel.CancelEventArgs) Handles Me.SettingsSaving
+            For Each value As Global.System.Configuration.SettingsPropertyValue In Me.PropertyValues
+                value.PropertyValue = value.PropertyValue
+            Next
+        End Sub
+        
         Public Shared ReadOnly Property [Default]() As MySettings
             Get
                 
