@@ -198,10 +198,9 @@ Partial Public Class FrmMain
                         Case "end"
                             ' An empty batch is never queued.
                             If alertMsgList.Count <> 0 Then
-                                ' The worker receives this same list instance, not a copy. The
-                                ' list must not be cleared by a following "begin" until the worker
-                                ' is done with it.
-                                ThreadPool.QueueUserWorkItem(AddressOf FrmGisClientNew.AddAlertMsgListDoInvoke, alertMsgList)
+                                ' The worker gets the rows of this batch: the next vehicle's
+                                ' "begin" clears alertMsgList before it runs.
+                                ThreadPool.QueueUserWorkItem(AddressOf FrmGisClientNew.AddAlertMsgListDoInvoke, New List(Of ClassAlertMsg)(alertMsgList))
                             End If
                             FrmGisClientNew.CmdLogWrite("完成下载数据:" & vehicleVNO)
                     End Select

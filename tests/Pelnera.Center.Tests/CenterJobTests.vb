@@ -58,6 +58,11 @@ Public Class CenterJobTests
         ' 京A00001's fourth stored position raises an overspeed alert.
         Assert.True(run.WaitUntil(Function() gis.DataGridViewAlertMsg.Rows.Cast(Of DataGridViewRow).Any(Function(r) CStr(r.Cells(0).Value) = "京A00001" AndAlso CStr(r.Cells(1).Value).Contains("超速")), 30),
                     "alerts: " & run.OnUi(Function() String.Join("|", gis.DataGridViewAlertMsg.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0).Value & "/" & r.Cells(1).Value))))
+        ' The three vehicles' sixteenth stored positions raise their alerts in one replay cycle: each is listed.
+        Dim cycleAlerts = {("京A00001", 116.383), ("京A00002", 116.306), ("京A00003", 116.446)}
+        Dim listed = Function() gis.DataGridViewAlertMsg.Rows.Cast(Of DataGridViewRow).Select(Function(r) (CStr(r.Cells(0).Value), CDbl(r.Cells(3).Value))).ToList()
+        Assert.True(run.WaitUntil(Function() cycleAlerts.All(Function(a) listed().Any(Function(r) r.Item1 = a.Item1 AndAlso Math.Abs(r.Item2 - a.Item2) < 0.001)), 30),
+                    "alerts: " & String.Join("|", run.OnUi(listed)))
         ' The docked tree and lists are not hidden under the auto-hide strip (it lies behind every docked window).
         Assert.True(run.OnUi(Function() run.Main.DockPanelMain.Controls.OfType(Of WeifenLuo.WinFormsUI.Docking.AutoHideStripBase)().
                                  All(Function(strip) run.Main.DockPanelMain.Controls.GetChildIndex(strip) = run.Main.DockPanelMain.Controls.Count - 1)))
