@@ -3,8 +3,9 @@ Imports GMap.NET.MapProviders
 
 ''' <summary>
 ''' The map menus and map tools of the monitor window: each map item shows its provider
-''' (Functions.ResetMap, as the GaoDe items do), the tool items and buttons zoom, pan, select,
-''' show the whole map, save the view, search a rectangle, and the view list goes to a saved view.
+''' (Functions.ResetMap, as the GaoDe items do), the tool items and buttons zoom (with a zoom tool on,
+''' each click on the map zooms), pan, select, show the whole map, save the view, search a rectangle,
+''' and the view list goes to a saved view.
 ''' </summary>
 Partial Public Class FrmGisClientNew
 
@@ -90,6 +91,17 @@ Partial Public Class FrmGisClientNew
 
     Private Sub ToolStripMenuItemZoomOut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemZoomOut.Click
         ZoomOut(GMapMain)
+    End Sub
+
+    ''' <summary>
+    ''' While the zoom-in or zoom-out tool is on (the cursor LoadCurSor tags), a left click on the map centres it on
+    ''' the clicked place and zooms it one step.
+    ''' </summary>
+    Private Sub GMapMain_MouseClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles GMapMain.MouseClick
+        Dim tool As String = CStr(GMapMain.Cursor.Tag)
+        If e.Button <> MouseButtons.Left OrElse (tool <> "zoomin" AndAlso tool <> "zoomout") Then Exit Sub
+        GMapMain.Position = GMapMain.FromLocalToLatLng(e.X, e.Y)
+        If tool = "zoomin" Then ZoomIn(GMapMain) Else ZoomOut(GMapMain)
     End Sub
 
     Private Sub ToolStripMenuItemPan_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemPan.Click

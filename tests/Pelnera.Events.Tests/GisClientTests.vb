@@ -30,9 +30,21 @@ Public Class GisClientTests
     End Sub
 
     <Fact>
-    Public Sub ThePanToolDragsWithTheLeftButtonAndTheArrowGivesItBack()
+    Public Sub TheZoomToolsZoomAtTheClickedPlaceThePanToolDragsWithTheLeftButtonAndTheArrowGivesItBack()
         Dim f = Open()
         Try
+            Dim clickMap = Sub() GetType(Control).GetMethod("OnMouseClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                                     Invoke(f.GMapMain, {New MouseEventArgs(MouseButtons.Left, 1, 30, 40, 0)})
+            f.GMapMain.Zoom = 10
+            Dim place = f.GMapMain.FromLocalToLatLng(30, 40)
+            f.ToolStripButtonZoomIn.PerformClick()
+            clickMap()
+            Assert.Equal(11.0, f.GMapMain.Zoom)
+            Assert.Equal(place, f.GMapMain.Position)
+            f.ToolStripButtonZoomOut.PerformClick()
+            clickMap()
+            Assert.Equal(10.0, f.GMapMain.Zoom)
+
             f.ToolStripMenuItemPan.PerformClick()
             Assert.Equal(MouseButtons.Left, f.GMapMain.DragButton)
             f.ToolStripMenuItemArrow.PerformClick()
