@@ -27,7 +27,7 @@ Partial Public Class FrmMain
     Public Sub InitTaxiCall()
         Try
             With FormTaxiCall
-                If Not .IsHandleCreated Then .ShowHint = WeifenLuo.WinFormsUI.Docking.DockState.DockRightAutoHide : .Show(DockPanelMain)
+                If Not .IsHandleCreated Then .ShowHint = WeifenLuo.WinFormsUI.Docking.DockState.DockRight : .Show(DockPanelMain)
                 .userInfo = UserInfo
             End With
 

@@ -45,10 +45,7 @@ Public Class TaxiCallTipsTests
         run.ClickMenu(Function(m) m.出租叫车管理ToolStripMenuItem)
         Assert.True(run.WaitUntil(Function() Pelnera.My.Forms.FormTaxiCall.DockPanel IsNot Nothing), "FormTaxiCall did not open")
         Dim taxi = run.OnUi(Function() Pelnera.My.Forms.FormTaxiCall)
-        ' The window opens auto-hidden on the right; the user pins it there (its pin button) and types the address.
-        ' (Under Mono a multi-column list box laid out narrower than its border throws while the panel grows;
-        ' the program logs that and goes on.)
-        taxi.BeginInvoke(Sub() taxi.DockState = WeifenLuo.WinFormsUI.Docking.DockState.DockRight)
+        ' The window opens docked on the right, where the user types the address.
         Assert.True(run.WaitUntil(Function() taxi.YnButtonSearch.CanSelect), "the taxi-call window is not out")
         run.OnUi(Sub()
                      taxi.ComboBoxAddr.Text = "广场"
