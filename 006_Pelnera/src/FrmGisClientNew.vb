@@ -231,7 +231,7 @@ Partial Public Class FrmGisClientNew
     ''' PointLatLng is a structure, so an element read from this list is a copy. Changing its Lat or
     ''' Lng does not change the list unless it is written back by index.
     ''' </summary>
-    Dim tempPts As List(Of PointLatLng)
+    Dim tempPts As New List(Of PointLatLng)
     Dim gRecPolyGon As GMapPolygon
     ''' <summary>
     ''' This holds a GMarkerGoogleType value, one of the library's built-in marker icons, not a

@@ -25,6 +25,11 @@ Partial Public Class FrmTrack
         DisDistance(GMapControlTrack)
     End Sub
 
+    ''' <summary>With the distance tool on, a click on the map adds a point to the measured line; its end marker shows the length.</summary>
+    Private Sub GMapControlTrack_MouseClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles GMapControlTrack.MouseClick
+        DoMapMouseClick(GMapControlTrack, e, lyrTemp, tempPts, "")
+    End Sub
+
     ''' <summary>Fits the map to the track line (or its points when there is no line).</summary>
     Private Sub ToolStripButtonCenter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonCenter.Click
         If trackRoute IsNot Nothing AndAlso trackRoute.Points.Count > 0 Then

@@ -30,11 +30,12 @@ Public Class GisClientTests
     End Sub
 
     <Fact>
-    Public Sub TheZoomToolsZoomAtTheClickedPlaceThePanToolDragsWithTheLeftButtonAndTheArrowGivesItBack()
+    Public Sub TheMapToolsZoomAndMeasureAtTheClickedPlacesThePanToolDragsWithTheLeftButtonAndTheArrowGivesItBack()
         Dim f = Open()
         Try
-            Dim clickMap = Sub() GetType(Control).GetMethod("OnMouseClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
-                                     Invoke(f.GMapMain, {New MouseEventArgs(MouseButtons.Left, 1, 30, 40, 0)})
+            Dim clickAt = Sub(x As Integer) GetType(Control).GetMethod("OnMouseClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                                     Invoke(f.GMapMain, {New MouseEventArgs(MouseButtons.Left, 1, x, 40, 0)})
+            Dim clickMap = Sub() clickAt(30)
             f.GMapMain.Zoom = 10
             Dim place = f.GMapMain.FromLocalToLatLng(30, 40)
             f.ToolStripButtonZoomIn.PerformClick()
@@ -44,6 +45,11 @@ Public Class GisClientTests
             f.ToolStripButtonZoomOut.PerformClick()
             clickMap()
             Assert.Equal(10.0, f.GMapMain.Zoom)
+            ' The distance tool measures the line through the clicked places: 100 pixels at zoom 10 are some 15 km.
+            f.ToolStripButtonDistance.PerformClick()
+            clickMap()
+            clickAt(130)
+            Assert.InRange(Val(f.ToolStripStatusLabelDistance.Text.Substring(3)), 10, 20)
 
             f.ToolStripMenuItemPan.PerformClick()
             Assert.Equal(MouseButtons.Left, f.GMapMain.DragButton)
