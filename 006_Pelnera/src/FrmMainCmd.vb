@@ -120,10 +120,31 @@ Partial Public Class FrmMain
 
     ''' <summary>
     ''' "cmddriver,&lt;action&gt;,&lt;ok|fail&gt;": the answer to a driver command of FormDriverManager;
-    ''' the answer is logged and the driver list shown again.
+    ''' the answer is logged and the driver list shown again. The list (刷新司机) comes as
+    ''' "cmddriver,list,begin|list|end": each list row is "&lt;DriverID&gt;,&lt;vehicle serial&gt;," and a
+    ''' ClassDriver.FromTxtLine line (the licence in the column it passes over), kept in DriverManager;
+    ''' end shows them.
     ''' </summary>
     Public Sub CmdDriver(ByVal mySplit() As String)
         Try
+            If mySplit(1) = "list" Then
+                Select Case mySplit(2)
+                    Case "begin"
+                        DriverManager.Clear()
+                    Case "list"
+                        Dim cd As New ClassDriver
+                        If cd.FromTxtLine(String.Join(",", mySplit, 5, mySplit.Length - 5)) Then
+                            cd.DriverID = CInt(mySplit(3))
+                            cd.Vehiclesn = CInt(mySplit(4))
+                            cd.DriverZhengShu = mySplit(10)
+                            cd.CenterSN = UserInfo.CenterSN
+                            DriverManager.Add(cd)
+                        End If
+                    Case "end"
+                        If FormDriverManager.IsHandleCreated Then FormDriverManager.ShowDriver()
+                End Select
+                Exit Sub
+            End If
             FrmGisClientNew.CmdLogWrite("司机" & String.Join(",", mySplit, 1, mySplit.Length - 1))
             If FormDriverManager.IsHandleCreated Then FormDriverManager.ShowDriver()
         Catch ex As Exception

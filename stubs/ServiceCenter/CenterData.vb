@@ -1,6 +1,6 @@
 ' Stand-in for the service center that Pelnera connects to (stubs/ServiceCenter), not the real center.
-' The center's data: its own fields, users, groups, vehicles, the history of positions and the places
-' the address link names, read from
+' The center's data: its own fields, users, groups, vehicles, drivers, the history of positions and the
+' places the address link names, read from
 ' the files in the data folder. Changes made by clients are written back to those files. Positions
 ' sent while the stand-in runs are kept in memory beside the history, so a track asked for the
 ' current day finds what the client saw.
@@ -13,6 +13,7 @@ Public Class CenterData
     Public ReadOnly Users As TextTable
     Public ReadOnly Groups As TextTable
     Public ReadOnly Vehicles As TextTable
+    Public ReadOnly Drivers As TextTable
     Public ReadOnly Positions As TextTable
     Public ReadOnly Places As TextTable
     Private ReadOnly livePositions As New List(Of Dictionary(Of String, String))
@@ -22,6 +23,7 @@ Public Class CenterData
         Users = New TextTable(Path.Combine(dataDir, "users.txt"))
         Groups = New TextTable(Path.Combine(dataDir, "groups.txt"))
         Vehicles = New TextTable(Path.Combine(dataDir, "vehicles.txt"))
+        Drivers = New TextTable(Path.Combine(dataDir, "drivers.txt"))
         Positions = New TextTable(Path.Combine(dataDir, "positions.txt"))
         Places = New TextTable(Path.Combine(dataDir, "places.txt"))
     End Sub

@@ -7,7 +7,7 @@
 
 Imports System.Net.Sockets
 
-Public Class ClientSession
+Partial Public Class ClientSession
     Private ReadOnly client As TcpClient
     Private ReadOnly stream As NetworkStream
     Private ReadOnly data As CenterData
@@ -208,6 +208,16 @@ Public Class ClientSession
                 If v IsNot Nothing Then Send("cmdtakephoto," & v("TID"))
             Case "cmdvreginfo", "cmdvehicle"
                 CmdVehicle(parts)
+            Case "cmduvlist"
+                UserVehicleList()
+            Case "cmddriver"
+                DriverList(parts)
+            Case "cmdnormalalertmsg"
+                AlertReport(parts)
+            Case "cmdofflinedownload"
+                OfflineRecords(parts)
+            Case "cmdofflinebatch"
+                OfflineVehicles(parts)
             Case "cmduser"
                 ' "cmduser,chanpwd,center,user record": the new password travels in the address field.
                 ' The answer is "cmduser,chanpwd,ok,new password" or "cmduser,chanpwd,fail".

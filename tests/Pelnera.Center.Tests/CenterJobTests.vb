@@ -233,4 +233,63 @@ Public Class CenterJobTests
         form.BeginInvoke(Sub() form.Close())
     End Sub
 
+    ''' <summary>
+    ''' Waits until the grid's rows, each the named columns joined by "/", sorted, are the expected ones,
+    ''' then closes the screen as its close box does (also when they are not: a modal screen left open
+    ''' would hold the next tests).
+    ''' </summary>
+    Private Sub AssertRowsThenClose(form As Form, grid As DataGridView, columns As String(), expected As String())
+        Dim rows = Function() grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).
+                       Select(Function(r) String.Join("/", columns.Select(Function(c) CStr(r.Cells(c).Value)))).OrderBy(Function(t) t, StringComparer.Ordinal).ToList()
+        Try
+            Assert.True(run.WaitUntil(Function() rows().SequenceEqual(expected)), String.Join("|", run.OnUi(rows)))
+        Finally
+            form.BeginInvoke(Sub() form.Close())
+            run.WaitUntil(Function() Not form.Visible, 10)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub D1_TheUserManagerListsTheUsersUnderAdminWithTheirVehicles()
+        run.EnsureLoggedIn()
+        run.ClickMenu(Function(m) m.ToolStripMenuItemUserManager)
+        Dim form = run.WaitForm(Of Pelnera.FormUserManager)()
+        ' admin with its three vehicles and the users under it: demo with its one vehicle, stopped with none.
+        AssertRowsThenClose(form, form.DataGridViewUser, {"ColumnUserName", "ColumnVehicleCount"}, {"admin/3", "demo/1", "stopped/0"})
+    End Sub
+
+    <Fact>
+    Public Sub D2_RefreshingTheDriverManagerListsTheCentersDrivers()
+        run.EnsureLoggedIn()
+        run.ClickMenu(Function(m) m.司机管理ToolStripMenuItem)
+        Dim form = run.WaitForm(Of Pelnera.FormDriverManager)()
+        run.OnUi(Sub() form.ToolStripButton1.PerformClick())
+        ' The drivers of admin's center, each with the vehicle it drives; demo's driver is not among them.
+        AssertRowsThenClose(form, form.ClassDriverDataGridView, {"VehicleNo", "DriverName"}, {"京A00001/郑一", "京A00002/郑二", "京A00003/郑三"})
+    End Sub
+
+    <Fact>
+    Public Sub D3_TheOfflineDownloadListsWhenEachVehicleFellSilent()
+        run.EnsureLoggedIn()
+        Dim gis = run.OnUi(Function() Pelnera.My.Forms.FrmGisClientNew)
+        run.OnUi(Sub()
+                     gis.Activate()
+                     gis.TabControlBottom.SelectedTab = gis.ClassMyTabPageOffLine
+                     gis.UserControlDateTimePickerOffLine.StartTime = #2024-06-02 00:00:00#
+                     gis.UserControlDateTimePickerOffLine.EndTime = #2024-06-02 23:59:00#
+                     gis.ButtonDownLoad.PerformClick()
+                 End Sub)
+        Dim chooser = run.WaitForm(Of Pelnera.FrmPosition)()
+        run.OnUi(Sub()
+                     For Each n In AllNodes(chooser.TreeViewVehicleList.Nodes)
+                         n.Checked = n.Text.Contains("京A00001") OrElse n.Text.Contains("京A00003")
+                     Next
+                     chooser.ButtonDownLoad.PerformClick()
+                 End Sub)
+        ' The stand-in holds no position of that day: each vehicle has been offline since its last stored one, 08:23 the day before.
+        Dim rows = Function() gis.DataGridViewOffline.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).
+                       Select(Function(r) CStr(r.Cells(0).Value) & " " & CDate(r.Cells(2).Value).ToString("yyyy-MM-dd HH:mm")).OrderBy(Function(t) t, StringComparer.Ordinal).ToList()
+        Assert.True(run.WaitUntil(Function() rows().SequenceEqual({"京A00001 2024-06-01 08:23", "京A00003 2024-06-01 08:23"})), String.Join("|", run.OnUi(rows)))
+    End Sub
+
 End Class

@@ -1,0 +1,141 @@
+' Stand-in for the service center that Pelnera connects to (stubs/ServiceCenter), not the real center.
+' The lists and report downloads of one connected client, computed from the center's data: the users
+' under the logged-in user with their vehicles (帐户管理), the drivers (司机管理), the alerts the stored
+' positions hold (报警信息 下载) and the vehicles that sent no position in a period (离线 下载, 离线统计).
+
+Partial Public Class ClientSession
+
+    ''' <summary>Bit 16 of a user's rights lets the user handle offline vehicles; offline records then carry the handling fields.</summary>
+    Private Const BatchOfflineBit As Integer = 16
+
+    ''' <summary>
+    ''' A list answer: its first line, each group of rows, its last line; a pause before each group
+    ''' and before the last line keeps them in their order (see Pause).
+    ''' </summary>
+    Private Sub SendList(first As String, last As String, ParamArray groups() As IEnumerable(Of String))
+        Send(first)
+        For Each g In groups
+            Pause()
+            For Each r In g
+                Send(r)
+            Next
+        Next
+        Pause()
+        Send(last)
+    End Sub
+
+    ''' <summary>
+    ''' "cmduvlist,center,": the users whose superior is the logged-in user's center, as
+    ''' "cmduvlist,user,superior,user record" (no password), then their vehicles as
+    ''' "cmduvlist,vehicle,user's center,user name,vehicle record", between begin and end. A vehicle
+    ''' row finds its user in the client's list, so the users go first. The client lists the
+    ''' logged-in user with its own vehicles itself.
+    ''' </summary>
+    Private Sub UserVehicleList()
+        Dim center As String = user("CenterSN")
+        Dim users As List(Of Dictionary(Of String, String))
+        SyncLock data.SyncRoot
+            users = data.Users.Rows.Where(Function(u) u("BelongsTo") = center AndAlso u("CenterSN") <> center).ToList()
+        End SyncLock
+        SendList("cmduvlist,begin", "cmduvlist,end",
+                 users.Select(Function(u)
+                                  Dim shown As New Dictionary(Of String, String)(u)
+                                  shown("UserPwd") = ""
+                                  Return "cmduvlist,user," & center & "," & WireFormat.Join(shown, WireFormat.UserFields)
+                              End Function),
+                 users.SelectMany(Function(u) data.VehiclesOf(u).Select(Function(v) String.Format("cmduvlist,vehicle,{0},{1},{2}", u("CenterSN"), u("UserName"), WireFormat.Join(v, WireFormat.VehicleSendFields)))))
+    End Sub
+
+    ''' <summary>
+    ''' "cmddriver,center,list" (刷新司机): the drivers of the user's center as
+    ''' "cmddriver,list,list,driver id,vehicle serial," and the eleven columns of the client's
+    ''' ClassDriver.FromTxtLine (name, address, mobile, years of driving, IC card, licence, ID card,
+    ''' other, center, end date, plate), between "cmddriver,list,begin" and "cmddriver,list,end".
+    ''' </summary>
+    Private Sub DriverList(parts As String())
+        If parts.Length < 3 OrElse parts(2) <> "list" Then
+            Console.WriteLine("no answer for cmddriver," & If(parts.Length > 2, parts(2), ""))
+            Return
+        End If
+        Dim drivers As List(Of Dictionary(Of String, String))
+        SyncLock data.SyncRoot
+            drivers = data.Drivers.Find("Centersn", user("CenterSN"))
+        End SyncLock
+        SendList("cmddriver,list,begin", "cmddriver,list,end", drivers.Select(
+            Function(d)
+                Dim v = data.FindVehicle(user, d("Vsn"))
+                Return String.Join(",", "cmddriver,list,list", d("DriverID"), d("Vsn"), d("DriverName"), d("DriverAddress"), d("DriverMobileTelephone"),
+                                   d("DriverPhone"), d("DriverICCard"), d("DriverZhengShu"), d("DriverCardId"), d("Other"), d("Centersn"), d("EndDate"),
+                                   If(v Is Nothing, "", v("VehicleNO")))
+            End Function))
+    End Sub
+
+    ''' <summary>
+    ''' "cmdnormalalertmsg,center,vsn,start,end" (the monitor window's 报警信息 下载): the alerts of the
+    ''' vehicle's positions in the period, as the live alerts go ("cmdalert,normal,begin|list|end").
+    ''' </summary>
+    Private Sub AlertReport(parts As String())
+        Dim v = data.FindVehicle(user, parts(2))
+        If v Is Nothing Then Return
+        Dim withBatchRight As Boolean = WireFormat.HasBatchAlertRight(user)
+        SendList("cmdalert,normal,begin," & v("Vsn"), "cmdalert,normal,end," & v("Vsn"),
+                 data.PositionsBetween(v("TID"), CenterData.ParseDate(parts(3)), CenterData.ParseDate(parts(4))).Where(Function(p) p("Alert").Length > 0).
+                     Select(Function(p) "cmdalert,normal,list," & WireFormat.AlertRow(v("Vsn"), CenterData.ParseDate(p("Time")), p("Alert"), p("Lng"), p("Lat"), withBatchRight)))
+    End Sub
+
+    ''' <summary>
+    ''' A vehicle is offline in a period in which it sent no position; it went offline at its last
+    ''' position before the period. Nothing when it sent one in the period, or none before it.
+    ''' </summary>
+    Private Function OfflineSince(tid As String, startTime As Date, endTime As Date) As Dictionary(Of String, String)
+        If data.PositionsBetween(tid, startTime, endTime).Count > 0 Then Return Nothing
+        Return data.PositionsBetween(tid, Date.MinValue, startTime).LastOrDefault()
+    End Function
+
+    ''' <summary>
+    ''' "cmdofflinedownload,center,vsn,start,end,handled" (the monitor window's 离线 下载): the vehicle's
+    ''' offline record of the period between "cmdoffdl,begin,plate" and "cmdoffdl,end,plate":
+    ''' "cmdoffdl,list,vsn,offline time" and, with the right to handle offline vehicles, the handling
+    ''' fields (why, handled, user, handling time, details, handler). The stand-in's records are never
+    ''' handled, so a request for handled ones gets none.
+    ''' </summary>
+    Private Sub OfflineRecords(parts As String())
+        Dim v = data.FindVehicle(user, parts(2))
+        If v Is Nothing Then Return
+        Dim last = OfflineSince(v("TID"), CenterData.ParseDate(parts(3)), CenterData.ParseDate(parts(4)))
+        Dim rows As New List(Of String)
+        If last IsNot Nothing AndAlso (parts.Length < 6 OrElse parts(5) <> "1") Then
+            Dim since As String = CenterData.ParseDate(last("Time")).ToString(WireFormat.DateFormat)
+            Dim rights As ULong
+            ULong.TryParse(user("RightExt"), rights)
+            If ((rights >> BatchOfflineBit) And 1UL) = 1UL Then
+                rows.Add(String.Join(",", "cmdoffdl,list", v("Vsn"), since, "", "False", "", since, "", ""))
+            Else
+                rows.Add(String.Join(",", "cmdoffdl,list", v("Vsn"), since))
+            End If
+        End If
+        SendList("cmdoffdl,begin," & v("VehicleNO"), "cmdoffdl,end," & v("VehicleNO"), rows)
+    End Sub
+
+    ''' <summary>
+    ''' "cmdofflinebatch,center,start,end" (the monitor window's 离线统计): the user's vehicles offline in
+    ''' the period, each with its last position, as "cmdoflc,list,center,count,position record" between
+    ''' "cmdoflc,begin,center,count" and "cmdoflc,end,center,count". The client keeps one row per remote
+    ''' port; the stand-in's terminals have no connection of their own, so each row carries the
+    ''' vehicle serial there.
+    ''' </summary>
+    Private Sub OfflineVehicles(parts As String())
+        Dim startTime As Date = CenterData.ParseDate(parts(2))
+        Dim endTime As Date = CenterData.ParseDate(parts(3))
+        Dim records As New List(Of String)
+        For Each v In data.VehiclesOf(user)
+            Dim last = OfflineSince(v("TID"), startTime, endTime)
+            If last Is Nothing Then Continue For
+            Dim fields() As String = PositionRecord(last).Split(","c)
+            fields(Array.IndexOf(WireFormat.PositionFields, "RemotePort")) = v("Vsn")
+            records.Add(String.Join(",", fields))
+        Next
+        Dim head As String = user("CenterSN") & "," & records.Count
+        SendList("cmdoflc,begin," & head, "cmdoflc,end," & head, records.Select(Function(r) "cmdoflc,list," & head & "," & r))
+    End Sub
+End Class
