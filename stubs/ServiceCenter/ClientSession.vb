@@ -197,6 +197,16 @@ Partial Public Class ClientSession
                 If p IsNot Nothing Then Send(PositionMessage(p))
             Case "cmdvreginfo", "cmdvehicle"
                 CmdVehicle(parts)
+            Case "cmduvlist"
+                UserVehicleList()
+            Case "cmddriver"
+                DriverList(parts)
+            Case "cmdnormalalertmsg"
+                AlertReport(parts)
+            Case "cmdofflinedownload"
+                OfflineRecords(parts)
+            Case "cmdofflinebatch"
+                OfflineVehicles(parts)
             Case "cmduser"
                 ' "cmduser,chanpwd,center,user record": the new password travels in the address field.
                 ' The answer is "cmduser,chanpwd,ok,new password" or "cmduser,chanpwd,fail".
