@@ -113,6 +113,14 @@ Public Class ClassDriver
         Return False
     End Function
 
+    ''' <summary>
+    ''' The text line FromTxtLine reads, with DriverZhengShu and CenterSN in the two columns it skips,
+    ''' then DriverID and Vehiclesn, which it ignores. FormDriverManager sends it to the center.
+    ''' </summary>
+    Public Overrides Function ToString() As String
+        Return String.Join(",", DriverName, DriverAddress, DriverMobileTelephone, DriverPhone, DriverICCard, DriverZhengShu, DriverCardId, Other, CenterSN, endDate, VehicleNo, DriverID, Vehiclesn)
+    End Function
+
 
     Private zhengShuOrgValue As String = ""
     Public Property zhengShuOrg() As String

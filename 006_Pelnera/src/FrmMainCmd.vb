@@ -123,23 +123,23 @@ Partial Public Class FrmMain
     ''' the answer is logged and the driver list shown again. The list (刷新司机) comes as
     ''' "cmddriver,list,begin|list|end": each list row is "&lt;DriverID&gt;,&lt;vehicle serial&gt;," and a
     ''' ClassDriver.FromTxtLine line (the licence in the column it passes over), kept in DriverManager;
-    ''' end shows them.
+    ''' end shows them. An ok answer carries the driver the same way after "ok": DriverManager takes
+    ''' it (add, update, updatedv) or drops it (delete, deletedb).
     ''' </summary>
     Public Sub CmdDriver(ByVal mySplit() As String)
         Try
+            Dim cd As New ClassDriver
+            If (mySplit(2) = "list" OrElse mySplit(2) = "ok") AndAlso cd.FromTxtLine(String.Join(",", mySplit, 5, mySplit.Length - 5)) Then
+                cd.DriverID = CInt(mySplit(3))
+                cd.Vehiclesn = CInt(mySplit(4))
+                cd.DriverZhengShu = mySplit(10)
+                cd.CenterSN = UserInfo.CenterSN
+                If mySplit(1).StartsWith("delete") Then DriverManager.Remove(cd) Else DriverManager.Add(cd)
+            End If
             If mySplit(1) = "list" Then
                 Select Case mySplit(2)
                     Case "begin"
                         DriverManager.Clear()
-                    Case "list"
-                        Dim cd As New ClassDriver
-                        If cd.FromTxtLine(String.Join(",", mySplit, 5, mySplit.Length - 5)) Then
-                            cd.DriverID = CInt(mySplit(3))
-                            cd.Vehiclesn = CInt(mySplit(4))
-                            cd.DriverZhengShu = mySplit(10)
-                            cd.CenterSN = UserInfo.CenterSN
-                            DriverManager.Add(cd)
-                        End If
                     Case "end"
                         If FormDriverManager.IsHandleCreated Then FormDriverManager.ShowDriver()
                 End Select

@@ -1,7 +1,8 @@
 ' Stand-in for the service center that Pelnera connects to (stubs/ServiceCenter), not the real center.
 ' The lists and report downloads of one connected client, computed from the center's data: the users
-' under the logged-in user with their vehicles (帐户管理), the drivers (司机管理), the alerts the stored
-' positions hold (报警信息 下载) and the vehicles that sent no position in a period (离线 下载, 离线统计).
+' under the logged-in user with their vehicles (帐户管理), the drivers (司机管理, with its changes to them),
+' the alerts the stored positions hold (报警信息 下载) and the vehicles that sent no position in a period
+' (离线 下载, 离线统计).
 
 Partial Public Class ClientSession
 
@@ -47,12 +48,37 @@ Partial Public Class ClientSession
     End Sub
 
     ''' <summary>
+    ''' The columns of a driver line as the client's ClassDriver writes it (ToString) and reads it
+    ''' (FromTxtLine: name, address, mobile, years of driving, IC card, licence, ID card, other,
+    ''' center, end date, plate; it passes over the licence and the center), then the driver id and
+    ''' the vehicle serial, which ToString adds.
+    ''' </summary>
+    Private Shared ReadOnly DriverLineFields As String() = {
+        "DriverName", "DriverAddress", "DriverMobileTelephone", "DriverPhone", "DriverICCard", "DriverZhengShu", "DriverCardId",
+        "Other", "Centersn", "EndDate", "VehicleNO", "DriverID", "Vsn"}
+
+    ''' <summary>
+    ''' A driver as the client reads a row of the list: "driver id,vehicle serial," and the eleven
+    ''' columns FromTxtLine reads, the plate that of the driver's vehicle.
+    ''' </summary>
+    Private Function DriverRow(d As Dictionary(Of String, String)) As String
+        Dim v = data.FindVehicle(user, d("Vsn"))
+        Dim line As New Dictionary(Of String, String)(d)
+        line("VehicleNO") = If(v Is Nothing, "", v("VehicleNO"))
+        Return d("DriverID") & "," & d("Vsn") & "," & WireFormat.Join(line, DriverLineFields.Take(11).ToArray())
+    End Function
+
+    ''' <summary>
     ''' "cmddriver,center,list" (刷新司机): the drivers of the user's center as
-    ''' "cmddriver,list,list,driver id,vehicle serial," and the eleven columns of the client's
-    ''' ClassDriver.FromTxtLine (name, address, mobile, years of driving, IC card, licence, ID card,
-    ''' other, center, end date, plate), between "cmddriver,list,begin" and "cmddriver,list,end".
+    ''' "cmddriver,list,list,driver row", between "cmddriver,list,begin" and "cmddriver,list,end".
+    ''' The window's changes, "cmddriver,center,add|update|updatedv|delete|deletedb,driver line",
+    ''' go to DriverChange.
     ''' </summary>
     Private Sub DriverList(parts As String())
+        If parts.Length > 3 Then
+            DriverChange(parts)
+            Return
+        End If
         If parts.Length < 3 OrElse parts(2) <> "list" Then
             Console.WriteLine("no answer for cmddriver," & If(parts.Length > 2, parts(2), ""))
             Return
@@ -61,13 +87,47 @@ Partial Public Class ClientSession
         SyncLock data.SyncRoot
             drivers = data.Drivers.Find("Centersn", user("CenterSN"))
         End SyncLock
-        SendList("cmddriver,list,begin", "cmddriver,list,end", drivers.Select(
-            Function(d)
-                Dim v = data.FindVehicle(user, d("Vsn"))
-                Return String.Join(",", "cmddriver,list,list", d("DriverID"), d("Vsn"), d("DriverName"), d("DriverAddress"), d("DriverMobileTelephone"),
-                                   d("DriverPhone"), d("DriverICCard"), d("DriverZhengShu"), d("DriverCardId"), d("Other"), d("Centersn"), d("EndDate"),
-                                   If(v Is Nothing, "", v("VehicleNO")))
-            End Function))
+        SendList("cmddriver,list,begin", "cmddriver,list,end", drivers.Select(Function(d) "cmddriver,list,list," & DriverRow(d)))
+    End Sub
+
+    ''' <summary>
+    ''' A change from the driver window: add makes a driver of the user's center with the next id;
+    ''' update and updatedv (绑定, with the chosen vehicle) write the sent fields over the driver of
+    ''' that id in the user's center and keep its end date (the window sends ClassDriver's default,
+    ''' the time it made the record); delete and deletedb remove it. The answer is
+    ''' "cmddriver,op,ok,driver row" with the driver as it now stands (or as it stood, when removed),
+    ''' or "cmddriver,op,fail" when the id is none of the center's drivers.
+    ''' </summary>
+    Private Sub DriverChange(parts As String())
+        Dim op As String = parts(2)
+        Dim sent = WireFormat.Split(parts, 3, DriverLineFields)
+        Dim driver As Dictionary(Of String, String)
+        SyncLock data.SyncRoot
+            driver = data.Drivers.Find("DriverID", sent("DriverID")).FirstOrDefault(Function(d) d("Centersn") = user("CenterSN"))
+            Select Case op
+                Case "add"
+                    driver = data.Drivers.NewRow()
+                    driver("DriverID") = CStr(data.Drivers.MaxOf("DriverID") + 1)
+                    driver("Centersn") = user("CenterSN")
+                    driver("EndDate") = CenterData.ParseDate(sent("EndDate")).ToString(WireFormat.DateFormat)
+                    data.Drivers.Rows.Add(driver)
+                Case "update", "updatedv", "delete", "deletedb"
+                Case Else
+                    Console.WriteLine("no answer for cmddriver," & op)
+                    Return
+            End Select
+            If driver IsNot Nothing Then
+                If op.StartsWith("delete") Then
+                    data.Drivers.Rows.Remove(driver)
+                Else
+                    For Each f In {"DriverName", "DriverAddress", "DriverMobileTelephone", "DriverPhone", "DriverICCard", "DriverZhengShu", "DriverCardId", "Other", "Vsn"}
+                        driver(f) = sent(f)
+                    Next
+                End If
+                data.Drivers.Save()
+            End If
+        End SyncLock
+        Send("cmddriver," & op & If(driver Is Nothing, ",fail", ",ok," & DriverRow(driver)))
     End Sub
 
     ''' <summary>

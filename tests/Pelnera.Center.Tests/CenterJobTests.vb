@@ -287,11 +287,27 @@ Public Class CenterJobTests
     End Sub
 
     <Fact>
-    Public Sub D2_RefreshingTheDriverManagerListsTheCentersDrivers()
+    Public Sub D2_TheDriverManagerListsTheCentersDriversAndAddsAndDeletesOne()
         run.EnsureLoggedIn()
         run.ClickMenu(Function(m) m.司机管理ToolStripMenuItem)
         Dim form = run.WaitForm(Of Pelnera.FormDriverManager)()
         run.OnUi(Sub() form.ToolStripButton1.PerformClick())
+        Dim drivers = Function() String.Join("|", form.ClassDriverDataGridView.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("DriverName").Value & "/" & r.Cells("DriverICCard").Value))
+        Assert.True(run.WaitUntil(Function() drivers().Contains("郑三")), run.OnUi(drivers))
+        ' 添加, the name and card typed, 确定: the center's answer lists the new driver.
+        run.OnUi(Sub()
+                     form.ToolStripButtonAdd.PerformClick()
+                     form.ComboBoxDriverName.Text = "郑五"
+                     form.DriverCardTextBox.Text = "IC00000005"
+                     form.ToolStripButtonAdd.PerformClick()
+                 End Sub)
+        Assert.True(run.WaitUntil(Function() drivers().Contains("郑五/IC00000005")), run.OnUi(drivers))
+        ' Chosen in the list and 删除: the center removes it, and the list is the center's drivers again.
+        run.OnUi(Sub()
+                     Dim added = form.ClassDriverDataGridView.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("DriverName").Value) = "郑五")
+                     form.ClassDriverDataGridView.CurrentCell = added.Cells("DriverName")
+                     form.ToolStripButtonDelete.PerformClick()
+                 End Sub)
         ' The drivers of admin's center, each with the vehicle it drives; demo's driver is not among them.
         AssertRowsThenClose(form, form.ClassDriverDataGridView, {"VehicleNo", "DriverName"}, {"京A00001/郑一", "京A00002/郑二", "京A00003/郑三"})
     End Sub
