@@ -29,8 +29,8 @@ Module ModuleVehicle
                     Dim ll As New List(Of ClassGroup)
                     ' Keeps only groups from the user's own center. When isContainsAllGroup is
                     ' False, groups with a negative groupID are also left out.
-                    For Each G In GroupManager.GroupList
-                        If G.Centersn = UserInfo.CenterSN Then
+                    For Each G In FrmMain.GroupManager.GroupList
+                        If G.Centersn = FrmMain.UserInfo.CenterSN Then
                             If isContainsAllGroup Then
                                 ll.Add(G)
                             Else
@@ -44,7 +44,7 @@ Module ModuleVehicle
                 Else
                     ' Binds the shared GroupManager.GroupList directly, with no center or groupID
                     ' filter.
-                    .DataSource = GroupManager.GroupList
+                    .DataSource = FrmMain.GroupManager.GroupList
                 End If
                 ' This must match a ClassGroup property name, or the items show their ToString
                 ' text.

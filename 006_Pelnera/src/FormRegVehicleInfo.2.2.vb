@@ -22,31 +22,7 @@ Partial Public Class FormRegVehicleInfo
 
     Private Sub FrmRegVehicle_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
-
-            ' The combo boxes hold enum names, not numeric values.
-            Dim Names As String()
-            Names = [Enum].GetNames(GetType(WindowsControlLibrary.EnumCarColor))
-            With ComboBoxCarColor.Items
-                .Clear()
-                .AddRange(Names)
-            End With
-            Names = [Enum].GetNames(GetType(WindowsControlLibrary.GBPlatform.EnumGBVehicleType))
-            With ComboBoxCarModel.Items
-                .Clear()
-                .AddRange(Names)
-            End With
-            Names = [Enum].GetNames(GetType(NetLibrary.EnumCarTypeCn))
-            With ComboBoxVehicleType.Items
-                .Clear()
-                .AddRange(Names)
-            End With
-
-            Names = [Enum].GetNames(GetType(NetLibrary.EnumSex))
-            With ComboBoxSex.Items
-                .Clear()
-                .AddRange(Names)
-            End With
-
+            FillEnumNameLists(ComboBoxCarColor, ComboBoxCarModel, ComboBoxVehicleType, ComboBoxSex)
             InitBtnState()
             DataGridViewList.AllowUserToOrderColumns = False
             btnRegNew.Text = "添加"
@@ -57,6 +33,36 @@ Partial Public Class FormRegVehicleInfo
         Catch ex As Exception
             MsgBox(ex.Message + "Load")
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Fills the lists of car colour, car model, vehicle type and sex of a vehicle form (this one and
+    ''' FrmRegVehicle, whose lists have the same names).
+    ''' </summary>
+    Friend Shared Sub FillEnumNameLists(ComboBoxCarColor As ComboBox, ComboBoxCarModel As ComboBox, ComboBoxVehicleType As ComboBox, ComboBoxSex As ComboBox)
+        ' The combo boxes hold enum names, not numeric values.
+        Dim Names As String()
+        Names = [Enum].GetNames(GetType(WindowsControlLibrary.EnumCarColor))
+        With ComboBoxCarColor.Items
+            .Clear()
+            .AddRange(Names)
+        End With
+        Names = [Enum].GetNames(GetType(WindowsControlLibrary.GBPlatform.EnumGBVehicleType))
+        With ComboBoxCarModel.Items
+            .Clear()
+            .AddRange(Names)
+        End With
+        Names = [Enum].GetNames(GetType(NetLibrary.EnumCarTypeCn))
+        With ComboBoxVehicleType.Items
+            .Clear()
+            .AddRange(Names)
+        End With
+
+        Names = [Enum].GetNames(GetType(NetLibrary.EnumSex))
+        With ComboBoxSex.Items
+            .Clear()
+            .AddRange(Names)
+        End With
     End Sub
 
 
@@ -164,6 +170,23 @@ Partial Public Class FormRegVehicleInfo
     End Function
 
     ''' <summary>
+    ''' The record a new vehicle starts from, in this form and in FrmRegVehicle.
+    ''' </summary>
+    Friend Shared Function NewVehicleInfo() As ClassVehicleInfo
+        Dim info As WindowsControlLibrary.ClassVehicleInfo = New WindowsControlLibrary.ClassVehicleInfo
+        info.RegisterTime = Now()
+        ' The service period defaults to one year from now, e.g. registered on 10 March,
+        ' it ends on 10 March the following year.
+        info.endSerVerTime = DateAdd(DateInterval.Year, 1, Now())
+        info.Sex = EnumSex.男
+        info.VehicleType = EnumCarTypeCn.轿车
+        info.CarModel = 20
+        ' CarColor holds the enum name, matching the names loaded into ComboBoxCarColor.
+        info.CarColor = [Enum].GetName(GetType(WindowsControlLibrary.EnumCarColor), EnumCarColor.白)
+        Return info
+    End Function
+
+    ''' <summary>
     ''' btnRegNew.Text is the form's mode flag: "添加" starts entry of a new record and "确定" submits
     ''' it. The literals here, in Load and in CellMouseDown must match exactly.
     ''' </summary>
@@ -172,18 +195,7 @@ Partial Public Class FormRegVehicleInfo
             Dim per As String = btnRegNew.Text
 
             If per = "添加" Then
-                Dim info As WindowsControlLibrary.ClassVehicleInfo = New WindowsControlLibrary.ClassVehicleInfo
-                info.RegisterTime = Now()
-                ' The service period defaults to one year from now, e.g. registered on 10 March,
-                ' it ends on 10 March the following year.
-                info.endSerVerTime = DateAdd(DateInterval.Year, 1, Now())
-                info.Sex = EnumSex.男
-                info.VehicleType = EnumCarTypeCn.轿车
-                info.CarModel = 20
-                ' CarColor holds the enum name, matching the names loaded into ComboBoxCarColor.
-                info.CarColor = [Enum].GetName(GetType(WindowsControlLibrary.EnumCarColor), EnumCarColor.白)
-
-                DisplayInTextBox(info)
+                DisplayInTextBox(NewVehicleInfo())
                 btnRegNew.Text = "确定"
                 ' The grid and the modify and delete buttons are locked until the new record is
                 ' confirmed.

@@ -6,7 +6,7 @@ Partial Public Class FormRegVehicleInfo
     ''' The record travels as comma-separated fields ended by ";" (FormatVehicleInfoToStr), so a
     ''' comma or semicolon typed in a text field is replaced by its full-width form before it is sent.
     ''' </summary>
-    Private Sub ReplaceStrInVehicleInfo(ByVal v As ClassVehicleInfo)
+    Friend Shared Sub ReplaceStrInVehicleInfo(ByVal v As ClassVehicleInfo)
         For Each p As Reflection.PropertyInfo In GetType(ClassVehicleInfo).GetProperties()
             If p.PropertyType Is GetType(String) AndAlso p.CanRead AndAlso p.CanWrite AndAlso p.GetIndexParameters().Length = 0 Then
                 Dim s As String = CStr(p.GetValue(v, Nothing))

@@ -170,7 +170,8 @@ Public Class ClientSession
     End Sub
 
     Private Sub SendVehicleList()
-        Dim vehicles = data.VehiclesOf(user)
+        ' The client keys these by terminal id: a vehicle registered without a terminal is not among them.
+        Dim vehicles = data.VehiclesOf(user).Where(Function(v) v("TID").Length > 0).ToList()
         Send("vehiclelist,begin," & vehicles.Count)
         Pause()
         For i As Integer = 0 To vehicles.Count - 1
@@ -319,7 +320,9 @@ Public Class ClientSession
 
     ''' <summary>
     ''' "cmdvreginfo|cmdvehicle,op,center,..." registers, changes or removes a vehicle of the user's center
-    ''' and answers "cmd,op,result,center,vehicle record".
+    ''' and answers "cmd,op,result,center,vehicle record". cmdvehicle (车辆注册管理) sends the whole record
+    ''' with its terminal id and group; cmdvreginfo (车辆信息管理) has neither: it adds a vehicle without a
+    ''' terminal, and a change keeps the vehicle's terminal and group.
     ''' </summary>
     Private Sub CmdVehicle(parts As String())
         Dim cmd As String = parts(0).ToLower()
@@ -361,11 +364,12 @@ Public Class ClientSession
         Dim result As String = "fail"
         Dim answer As Dictionary(Of String, String) = sent
         SyncLock data.SyncRoot
-            Dim mine = data.Vehicles.Rows.FirstOrDefault(Function(v) v("Centersn") = center AndAlso (v("TID") = sent("TID") OrElse v("Vsn") = sent("Vsn")))
+            Dim hasTid As Boolean = sent("TID").Length > 0
+            Dim mine = data.Vehicles.Rows.FirstOrDefault(Function(v) v("Centersn") = center AndAlso ((hasTid AndAlso v("TID") = sent("TID")) OrElse v("Vsn") = sent("Vsn")))
             Select Case op
                 Case "add", "addexist"
-                    If sent("TID").Length > 0 AndAlso sent("VehicleNO").Length > 0 AndAlso
-                        Not data.Vehicles.Rows.Any(Function(v) v("TID") = sent("TID") OrElse v("VehicleNO") = sent("VehicleNO")) Then
+                    If (hasTid OrElse cmd = "cmdvreginfo") AndAlso sent("VehicleNO").Length > 0 AndAlso
+                        Not data.Vehicles.Rows.Any(Function(v) (hasTid AndAlso v("TID") = sent("TID")) OrElse v("VehicleNO") = sent("VehicleNO")) Then
                         Dim v = data.Vehicles.NewRow()
                         CopyVehicle(sent, v)
                         v("Vsn") = CStr(data.Vehicles.MaxOf("Vsn") + 1)
@@ -377,6 +381,10 @@ Public Class ClientSession
                 Case "update"
                     If mine IsNot Nothing Then
                         Dim vsn As String = mine("Vsn")
+                        If cmd = "cmdvreginfo" Then
+                            sent("TID") = mine("TID")
+                            sent("groupName") = mine("groupName")
+                        End If
                         CopyVehicle(sent, mine)
                         mine("Vsn") = vsn
                         answer = mine

@@ -76,6 +76,52 @@ Public Class CenterJobTests
         Dim plates = Function() form.DataGridViewList.Rows.Cast(Of DataGridViewRow).
                          SelectMany(Function(r) r.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.FormattedValue))).ToList()
         Assert.True(run.WaitUntil(Function() {"京A00001", "京A00002", "京A00003"}.All(Function(p) plates().Contains(p))), String.Join("|", run.OnUi(plates)))
+        ' A change of 京A00001's memo, from the form's fields, keeps its terminal id.
+        ' (The center's list, asked again as the window opens, may be coming in: the vehicle is missing meanwhile.)
+        Dim registered = Function() CType(run.Main.vehicleRegInfolist(1), ClassVehicleInfo)
+        Assert.True(run.WaitUntil(Function()
+                                      form.GetDataGridViewRowByVehicleNo("京A00001").Selected = True
+                                      Return form.txtVehicleNO.Text = "京A00001"
+                                  End Function), "京A00001 is not shown")
+        run.OnUi(Sub()
+                     form.TextBoxMemo.Text = "C7"
+                     form.btnModify.PerformClick()
+                 End Sub)
+        Assert.True(run.WaitUntil(Function() registered() IsNot Nothing AndAlso registered().MemoInfo = "C7"), run.OnUi(Function() registered()?.MemoInfo))
+        Assert.Equal("13800000001", run.OnUi(Function() registered().TId))
+        run.WaitUntil(Function() form.btnModify.CanSelect)
+        form.BeginInvoke(Sub() form.Close())
+        run.WaitUntil(Function() Not form.Visible, 10)
+    End Sub
+
+    <Fact>
+    Public Sub C9_VehicleRegistrationAddsAVehicleWithItsTerminalAndDeletesIt()
+        run.EnsureLoggedIn()
+        run.ClickMenu(Function(m) m.ToolStripMenuItemRegVehicle)
+        Dim form = run.WaitForm(Of Pelnera.FrmRegVehicle)()
+        Dim terminals = Function() GridColumn(form.DataGridViewList, "ColumnTerminalID")
+        Assert.True(run.WaitUntil(Function() terminals().Count = 3), String.Join("|", run.OnUi(terminals)))
+        run.OnUi(Sub()
+                     form.btnRegNew.PerformClick()
+                     form.txtTerminalID.Text = "13800000009"
+                     form.txtVehicleNO.Text = "京A00009"
+                     form.txtSimNO.Text = "13800000009"
+                     form.txtQueryPWD.Text = "123456"
+                     form.ComboBoxGroupName.Text = "第二车队"
+                     form.btnRegNew.PerformClick()
+                 End Sub)
+        Dim added = Function() CType(run.Main.vehiclelist("13800000009"), ClassVehicleInfo)
+        Assert.True(run.WaitUntil(Function() added() IsNot Nothing AndAlso terminals().Contains("13800000009")), String.Join("|", run.OnUi(terminals)))
+        Assert.Equal("第二车队", run.OnUi(Function() added().groupName))
+
+        ' The window takes clicks again once the center's answer has been shown (its message box answered).
+        Assert.True(run.WaitUntil(Function() form.btnDelete.CanSelect), "删除 is not to be clicked")
+        form.BeginInvoke(Sub()
+                             form.GetDataGridViewRowByVehicleNo("京A00009").Selected = True
+                             form.btnDelete.PerformClick()
+                         End Sub)
+        Assert.True(run.WaitUntil(Function() Not run.Main.vehiclelist.ContainsKey("13800000009") AndAlso terminals().Count = 3), String.Join("|", run.OnUi(terminals)))
+        run.WaitUntil(Function() form.btnDelete.CanSelect)
         form.BeginInvoke(Sub() form.Close())
         run.WaitUntil(Function() Not form.Visible, 10)
     End Sub

@@ -1,7 +1,7 @@
 Imports WindowsControlLibrary
 Imports WindowsControlLibrary.ModulePublicFunction
 
-Partial Public Class FormRegVehicleInfo
+Partial Public Class FrmRegVehicle
     Inherits WindowsControlLibrary.MyControls.YWinForm
 
     ''' <summary>
@@ -52,7 +52,7 @@ Partial Public Class FormRegVehicleInfo
             If vehicleExist = True Then
                 Exit Sub
             End If
-            Dim vInfo As ClassVehicleInfo = ModuleFuctions.GetVehicleInfoByVno(vstr, FrmMain.vehicleRegInfolist)
+            Dim vInfo As ClassVehicleInfo = GetVehicleInfoByVno(vstr, FrmMain.vehiclelist)
             ' Only applies when the button reads "确定". The existing record is shown and the button
             ' goes back to "添加", which ends the add.
             If Not vInfo Is Nothing And btnRegNew.Text = "确定" Then
@@ -64,7 +64,7 @@ Partial Public Class FormRegVehicleInfo
             End If
             ' If the plate is not in the local list, or the form is not adding, the plate is sent
             ' to the server to check.
-            FrmMain.SendMsgToComm("cmdvreginfo,verifyno", vstr)
+            FrmMain.SendMsgToComm("cmdvehicle,verifyno", vstr)
         Catch ex As Exception
             MsgBox(ex.Message & "txtVehicleNO", MsgBoxStyle.Critical)
         End Try
@@ -73,7 +73,8 @@ Partial Public Class FormRegVehicleInfo
     'delete vehicle registrator information
     Private Sub btnDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelete.Click
         Try
-            Dim tcp As String = "delete"
+            ' 彻底删除 removes the vehicle from the center's database as well.
+            Dim tcp As String = If(CheckBoxDeleteFromDB.Checked, "deletedb", "delete")
 
             If MsgBox("确认要删除吗？", MsgBoxStyle.YesNo, My.Resources.strAppTitle) = MsgBoxResult.No Then
                 Exit Sub
@@ -83,12 +84,12 @@ Partial Public Class FormRegVehicleInfo
 
             ' The lookup uses the untrimmed box text. If the plate is not in the local list,
             ' nothing is sent and no log is written.
-            Dim vinfo As ClassVehicleInfo = ModuleFuctions.GetVehicleInfoByVno(txtVehicleNO.Text, FrmMain.vehicleRegInfolist)
+            Dim vinfo As ClassVehicleInfo = GetVehicleInfoByVno(txtVehicleNO.Text, FrmMain.vehiclelist)
 
             If Not vinfo Is Nothing Then
                 ' The whole formatted record is sent, not just the plate.
                 strInfo = FormatVehicleInfoToStr(vinfo)
-                FrmMain.SendMsgToComm("cmdvreginfo," & tcp, strInfo)
+                FrmMain.SendMsgToComm("cmdvehicle," & tcp, strInfo)
                 FrmGisClientNew.SystemLogWrite("删除车辆" & txtVehicleNO.Text)
             Else
                 MsgBox("删除失败")
@@ -110,7 +111,6 @@ Partial Public Class FormRegVehicleInfo
         DisplayDatagridViewHeader(DataGridViewList)
     End Sub
 
-    Delegate Sub DelegateDataGridViewListAdd(ByVal v As ClassVehicleInfo)
     Sub DataGridViewListAdd(ByVal v As ClassVehicleInfo)
         Try
 
@@ -181,6 +181,8 @@ Partial Public Class FormRegVehicleInfo
                 .Cells.Item("ColumnCarColor").Value = vi.CarColor
                 .Cells.Item("ColumnCarModel").Value = vi.CarModel
                 .Cells.Item("ColumnMemoInfo").Value = vi.MemoInfo
+                .Cells.Item("ColGroupName").Value = vi.groupName
+                .Cells.Item("ColumnTerminalID").Value = vi.TId
                 ' DateDiff counts day boundaries from now. An end time ten days ahead shows "10天",
                 ' and a past end time shows a negative number.
                 .Cells.Item("ColumnValideDate").Value = DateDiff(DateInterval.Day, Now, vi.endSerVerTime) & "天"
@@ -236,7 +238,7 @@ Partial Public Class FormRegVehicleInfo
     Private Sub Labelvehiclename_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LabelVehicleName.Click
         With LabelVehicleName
             GetComboxDisplayName(LabelVehicleName)
-            ComboxVehicleRefresh(ConvertHashtableToList(FrmMain.vehicleRegInfolist), ComboBoxVehicle, CType(.Tag, PublicClass.ComboxDisplayTypeCn))
+            ComboxVehicleRefresh(ConvertHashtableToList(FrmMain.vehiclelist), ComboBoxVehicle, CType(.Tag, PublicClass.ComboxDisplayTypeCn))
         End With
     End Sub
 
@@ -246,6 +248,8 @@ Partial Public Class FormRegVehicleInfo
     Public Sub DisplayInTextBox(ByVal v As ClassVehicleInfo)
         Try
             With Me
+                .ComboBoxGroupName.Text = v.groupName
+                .txtTerminalID.Text = v.TId
                 .txtGongSi.Text = v.GongSi
                 .txtSimNO.Text = v.SimNo
                 .txtVehicleNO.Text = v.VehicleNO
@@ -288,6 +292,8 @@ Partial Public Class FormRegVehicleInfo
         Try
             Dim s As New ClassVehicleInfo
             With s
+                .groupName = ComboBoxGroupName.Text
+                .TId = Trim(txtTerminalID.Text)
                 .GongSi = Trim(txtGongSi.Text)
                 .SimNo = Trim(txtSimNO.Text)
                 .VehicleNO = Trim(txtVehicleNO.Text)
@@ -345,7 +351,7 @@ Partial Public Class FormRegVehicleInfo
                 .OwnerPhone1 = CByte(.Sex) & "*" & .Email & "*" & .Yzbm & "*" & .FirstUserName & "*" & .FirstUserPhone & "*" & .SecondUserName & "*" & .SecondUserPhone
                 .Vsn = CInt(TextBoxVsn.Text)
             End With
-            ReplaceStrInVehicleInfo(s)
+            FormRegVehicleInfo.ReplaceStrInVehicleInfo(s)
             Return s
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical)
@@ -354,19 +360,21 @@ Partial Public Class FormRegVehicleInfo
     End Function
 
     ''' <summary>
-    ''' Changes the record it is given, setting groupName and OwnerPhone1. The result is a String,
-    ''' returned as Object.
+    ''' Changes the record it is given, setting OwnerPhone1 and a missing groupName. The result is a
+    ''' String, returned as Object.
     ''' </summary>
     Public Function FormatVehicleInfoToStr(ByVal v As ClassVehicleInfo)
         Dim pars As String = String.Empty
         With v
-            Dim r As DataGridViewRow = ModuleFuctions.GetDisplayingRow(DataGridViewList, .VehicleNO)
-            If r Is Nothing Then
-                ' Records with no displayed row get this fixed group name.
-                .groupName = "PelneRa"
-            Else
-                ' The group name is read from the first grid column of the vehicle's row.
-                .groupName = CStr(r.Cells.Item(0).Value)
+            ' A record without a group (none chosen in ComboBoxGroupName) takes the group of the
+            ' vehicle's row (the first grid column), or the fixed name PelneRa when it has no row.
+            If String.IsNullOrEmpty(.groupName) Then
+                Dim r As DataGridViewRow = GetDataGridViewRowByVehicleNo(.VehicleNO)
+                If r Is Nothing Then
+                    .groupName = "PelneRa"
+                Else
+                    .groupName = CStr(r.Cells.Item(0).Value)
+                End If
             End If
 
             Dim tmpMoreInfo As String
@@ -406,7 +414,7 @@ Partial Public Class FormRegVehicleInfo
     End Sub
 
     Private Sub ComboBoxVehicle_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxVehicle.SelectedIndexChanged
-        SelectChange(LabelVehicleName, ComboBoxVehicle, DataGridViewList, FrmGisClientNew.GMapMain, ConvertHashtableToList(FrmMain.vehicleRegInfolist), ComboBoxSearchVehicle, False)
+        SelectChange(LabelVehicleName, ComboBoxVehicle, DataGridViewList, FrmGisClientNew.GMapMain, ConvertHashtableToList(FrmMain.vehiclelist), ComboBoxSearchVehicle, False)
     End Sub
 #End Region
 

@@ -6,12 +6,8 @@ Imports GMap.NET.WindowsForms.Markers
 Imports WindowsControlLibrary
 Imports WeifenLuo.WinFormsUI.Docking
 
-Partial Public Class FormRegVehicleInfo
+Partial Public Class FrmRegVehicle
     Inherits WindowsControlLibrary.MyControls.YWinForm
-
-    Private Delegate Sub DelegateDataGridViewListAdd(ByVal vi As ClassVehicleInfo)
-
-    Private Delegate Sub DelegateFrmRegVehicleListInvoke()
 
     Private Sub ComboBoxSearchVehicle_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles ComboBoxSearchVehicle.SelectedIndexChanged
         Try
@@ -19,7 +15,7 @@ Partial Public Class FormRegVehicleInfo
                 If .Items.Count > 0 Then
                     Dim strVehicleNo As String = Trim(.Text)
                     Dim CoboxType As PublicClass.ComboxDisplayTypeCn = CType(LabelVehicleName.Tag, PublicClass.ComboxDisplayTypeCn)
-                    Dim ComboxList As List(Of ClassVehicleInfo) = GetComboxVehicleRefresh(ConvertHashtableToList(My.Forms.FrmMain.vehicleRegInfolist), strVehicleNo, LabelVehicleName)
+                    Dim ComboxList As List(Of ClassVehicleInfo) = GetComboxVehicleRefresh(ConvertHashtableToList(My.Forms.FrmMain.vehiclelist), strVehicleNo, LabelVehicleName)
                     If ComboxList IsNot Nothing AndAlso ComboxList.Count > 0 Then
                         ' Only the first matching vehicle is located. Other matches are ignored.
                         Dim dgrowIndex As DataGridViewRow = GetDataGridViewRowByVehicleNo(ComboxList(0).VehicleNO)
