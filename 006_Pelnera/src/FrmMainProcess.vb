@@ -48,7 +48,7 @@ Partial Public Class FrmMain
             ' is already open does nothing.
             With FormPhotoReport
                 If Not .IsHandleCreated Then
-                    .ShowHint = DockState.DockRightAutoHide
+                    .ShowHint = DockState.DockRight
                     .Show(DockPanelMain)
                 End If
             End With

@@ -1,6 +1,6 @@
 ' Stand-in for the service center that Pelnera connects to (stubs/ServiceCenter), not the real center.
-' The center's data: its own fields, users, groups, vehicles, drivers, the history of positions and the
-' places the address link names, read from
+' The center's data: its own fields, users, groups, vehicles, drivers, the history of positions, the
+' photos the terminals took and the places the address link names, read from
 ' the files in the data folder. Changes made by clients are written back to those files. Positions
 ' sent while the stand-in runs are kept in memory beside the history, so a track asked for the
 ' current day finds what the client saw.
@@ -16,6 +16,7 @@ Public Class CenterData
     Public ReadOnly Drivers As TextTable
     Public ReadOnly Positions As TextTable
     Public ReadOnly Places As TextTable
+    Public ReadOnly Photos As TextTable
     Private ReadOnly livePositions As New List(Of Dictionary(Of String, String))
 
     Public Sub New(dataDir As String)
@@ -26,6 +27,7 @@ Public Class CenterData
         Drivers = New TextTable(Path.Combine(dataDir, "drivers.txt"))
         Positions = New TextTable(Path.Combine(dataDir, "positions.txt"))
         Places = New TextTable(Path.Combine(dataDir, "places.txt"))
+        Photos = New TextTable(Path.Combine(dataDir, "photos.txt"))
     End Sub
 
     Public Function FindUser(userName As String) As Dictionary(Of String, String)

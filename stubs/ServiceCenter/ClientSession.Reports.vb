@@ -1,8 +1,8 @@
 ' Stand-in for the service center that Pelnera connects to (stubs/ServiceCenter), not the real center.
 ' The lists and report downloads of one connected client, computed from the center's data: the users
 ' under the logged-in user with their vehicles (帐户管理), the drivers (司机管理, with its changes to them),
-' the alerts the stored positions hold (报警信息 下载) and the vehicles that sent no position in a period
-' (离线 下载, 离线统计).
+' the alerts the stored positions hold (报警信息 下载), the vehicles that sent no position in a period
+' (离线 下载, 离线统计) and the photos each vehicle took in a period (图片统计).
 
 Partial Public Class ClientSession
 
@@ -197,5 +197,24 @@ Partial Public Class ClientSession
         Next
         Dim head As String = user("CenterSN") & "," & records.Count
         SendList("cmdoflc,begin," & head, "cmdoflc,end," & head, records.Select(Function(r) "cmdoflc,list," & head & "," & r))
+    End Sub
+
+    ''' <summary>
+    ''' "get_report,center,start,end" (图片统计's 查询): for each of the user's vehicles the photos its
+    ''' terminal took in the period (Data/photos.txt), as "cmdphorpt,list,vsn*count", the client's
+    ''' ClassPhotoReport, between "cmdphorpt,begin" and "cmdphorpt,end".
+    ''' </summary>
+    Private Sub PhotoReport(parts As String())
+        Dim startTime As Date = CenterData.ParseDate(parts(2))
+        Dim endTime As Date = CenterData.ParseDate(parts(3))
+        Dim rows As New List(Of String)
+        SyncLock data.SyncRoot
+            For Each v In data.VehiclesOf(user)
+                Dim taken = data.Photos.Find("TID", v("TID")).Where(Function(p) CenterData.ParseDate(p("Time")) >= startTime AndAlso CenterData.ParseDate(p("Time")) <= endTime)
+                Dim report As New WindowsControlLibrary.ClassPhotoReport With {.Vsn = CInt(v("Vsn")), .PhotoCount = taken.Count()}
+                rows.Add("cmdphorpt,list," & report.ToString())
+            Next
+        End SyncLock
+        SendList("cmdphorpt,begin", "cmdphorpt,end", rows)
     End Sub
 End Class

@@ -208,6 +208,8 @@ Partial Public Class ClientSession
                 OfflineRecords(parts)
             Case "cmdofflinebatch"
                 OfflineVehicles(parts)
+            Case "get_report"
+                PhotoReport(parts)
             Case "cmduser"
                 ' "cmduser,chanpwd,center,user record": the new password travels in the address field.
                 ' The answer is "cmduser,chanpwd,ok,new password" or "cmduser,chanpwd,fail".

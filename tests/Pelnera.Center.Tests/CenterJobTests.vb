@@ -382,4 +382,22 @@ Public Class CenterJobTests
         Assert.True(run.WaitUntil(Function() rows().SequenceEqual({"京A00001 2024-06-01 08:23", "京A00003 2024-06-01 08:23"})), String.Join("|", run.OnUi(rows)))
     End Sub
 
+    <Fact>
+    Public Sub D4_ThePhotoReportCountsEachVehiclesPhotosOfThePeriod()
+        run.EnsureLoggedIn()
+        run.ClickMenu(Function(m) m.图片统计ToolStripMenuItem)
+        Assert.True(run.WaitUntil(Function() Pelnera.My.Forms.FormPhotoReport.DockPanel IsNot Nothing), "FormPhotoReport did not open")
+        Dim report = run.OnUi(Function() Pelnera.My.Forms.FormPhotoReport)
+        Assert.True(run.WaitUntil(Function() report.ButtonRefresh.CanSelect), "the photo report is not out")
+        run.OnUi(Sub()
+                     report.UserControlDateTimePicker1.StartTime = #2024-06-01 08:00:00#
+                     report.UserControlDateTimePicker1.EndTime = #2024-06-01 08:15:00#
+                     report.ButtonRefresh.PerformClick()
+                 End Sub)
+        ' photos.txt: 京A00001 took two photos in that quarter hour (a third later), 京A00002 one (a second later), 京A00003 none.
+        Dim rows = Function() GridColumn(report.DataGridViewPhotoReport, "车牌号").Zip(GridColumn(report.DataGridViewPhotoReport, "数量"), Function(n, c) n & "/" & c).
+                       OrderBy(Function(t) t, StringComparer.Ordinal).ToList()
+        Assert.True(run.WaitUntil(Function() rows().SequenceEqual({"京A00001/2", "京A00002/1", "京A00003/0"})), String.Join("|", run.OnUi(rows)))
+    End Sub
+
 End Class
