@@ -106,7 +106,8 @@ Partial Public Class ClientSession
     ''' <summary>
     ''' The client handles each message on its own thread-pool thread, so the lines of a multi-row
     ''' answer could be handled out of order; a short pause after the first line and before the last
-    ''' keeps begin, rows and end in their order.
+    ''' keeps begin, rows and end in their order, and one after the last keeps a vehicle's alert batch
+    ''' apart from the next vehicle's (whose begin empties the client's list of the batch).
     ''' </summary>
     Private Sub Pause()
         Thread.Sleep(100)
@@ -502,6 +503,7 @@ Partial Public Class ClientSession
                     Send("cmdalert,normal,list," & WireFormat.AlertRow(v("Vsn"), Now, p("Alert"), p("Lng"), p("Lat"), withBatchRight))
                     Pause()
                     Send("cmdalert,normal,end," & v("Vsn"))
+                    Pause()
                 End If
             Next
         Loop
