@@ -540,26 +540,6 @@ Partial Public Class FrmMain
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "详细信息报表ToolStripMenuItem_Click")
         End Try
     End Sub
-    ''' <summary>
-    ''' userInfo is assigned on every call, so an already open taxi-call window also gets the
-    ''' current user.
-    ''' </summary>
-    Public Sub InitTaxiCall()
-        Try
-            With FormTaxiCall
-                If Not .IsHandleCreated Then .ShowHint = WeifenLuo.WinFormsUI.Docking.DockState.DockRightAutoHide : .Show(DockPanelMain)
-                .userInfo = UserInfo
-            End With
-
-        Catch ex As Exception
-
-            ClassMyLog.WriteException(ex, TraceEventType.Critical, "InitTaxiCall")
-        End Try
-    End Sub
-
-    Private Sub 出租叫车管理ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 出租叫车管理ToolStripMenuItem.Click
-        InitTaxiCall()
-    End Sub
 #End Region
 
 
