@@ -25,6 +25,10 @@ Partial Class FormVehicleDistanceReport
         Me.DataGridViewDistance = New WindowsControlLibrary.MyControls.YDataGridView()
         Me.StatusStrip1 = New System.Windows.Forms.StatusStrip()
         Me.ToolStripStatusLabel1 = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.PanelDownLoad = New WindowsControlLibrary.MyControls.YPanel()
+        Me.UserControlDateTimePickerReport = New WindowsControlLibrary.UserControlDateTimePicker()
+        Me.ButtonDownLoad = New WindowsControlLibrary.MyControls.YNButton()
+        Me.PanelDownLoad.SuspendLayout()
         Me.SuspendLayout()
         '
         'DataGridViewDistance
@@ -48,18 +52,47 @@ Partial Class FormVehicleDistanceReport
         Me.ToolStripStatusLabel1.Text = ""
         Me.ToolStripStatusLabel1.Name = "ToolStripStatusLabel1"
         '
+        'PanelDownLoad
+        '
+        Me.PanelDownLoad.Controls.Add(Me.ButtonDownLoad)
+        Me.PanelDownLoad.Controls.Add(Me.UserControlDateTimePickerReport)
+        Me.PanelDownLoad.Dock = System.Windows.Forms.DockStyle.Top
+        Me.PanelDownLoad.Name = "PanelDownLoad"
+        Me.PanelDownLoad.Size = New System.Drawing.Size(800, 32)
+        Me.PanelDownLoad.TabIndex = 2
+        '
+        'UserControlDateTimePickerReport
+        '
+        Me.UserControlDateTimePickerReport.Location = New System.Drawing.Point(0, 1)
+        Me.UserControlDateTimePickerReport.Margin = New System.Windows.Forms.Padding(1)
+        Me.UserControlDateTimePickerReport.Name = "UserControlDateTimePickerReport"
+        Me.UserControlDateTimePickerReport.Size = New System.Drawing.Size(458, 32)
+        Me.UserControlDateTimePickerReport.TabIndex = 0
+        '
+        'ButtonDownLoad
+        '
+        Me.ButtonDownLoad.Location = New System.Drawing.Point(462, 2)
+        Me.ButtonDownLoad.Name = "ButtonDownLoad"
+        Me.ButtonDownLoad.Size = New System.Drawing.Size(68, 24)
+        Me.ButtonDownLoad.TabIndex = 1
+        Me.ButtonDownLoad.Text = "下载数据"
+        Me.ButtonDownLoad.UseVisualStyleBackColor = False
+        '
         'FormVehicleDistanceReport
         '
-        Me.AutoScaleDimensions = New System.Drawing.SizeF(8.0!, 15.0!)
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(800, 480)
+        Me.Font = New System.Drawing.Font("宋体", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
         Me.Controls.Add(Me.DataGridViewDistance)
+        Me.Controls.Add(Me.PanelDownLoad)
         Me.Controls.Add(Me.StatusStrip1)
         Me.StatusStrip1.Items.Add(Me.ToolStripStatusLabel1)
         Me.Icon = My.Resources.Resources.gpsico
         Me.Name = "FormVehicleDistanceReport"
         Me.TabText = "车辆里程报表"
         Me.Text = "车辆里程报表"
+        Me.PanelDownLoad.ResumeLayout(False)
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
@@ -67,4 +100,7 @@ Partial Class FormVehicleDistanceReport
     Friend WithEvents DataGridViewDistance As WindowsControlLibrary.MyControls.YDataGridView
     Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
     Friend WithEvents ToolStripStatusLabel1 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents PanelDownLoad As WindowsControlLibrary.MyControls.YPanel
+    Friend WithEvents UserControlDateTimePickerReport As WindowsControlLibrary.UserControlDateTimePicker
+    Friend WithEvents ButtonDownLoad As WindowsControlLibrary.MyControls.YNButton
 End Class

@@ -1,6 +1,7 @@
 ''' <summary>
-''' The vehicle mileage report document: the rows of a "cmdvehdisrep" download, each a vehicle,
-''' its period and its distance, handed over by FrmMain.CmdVehicleDistanceReport.
+''' The vehicle mileage report document: 下载数据 asks FrmPosition for the vehicles and sends
+''' "cmdvehdisrep" with the period for each; FrmMain.CmdVehicleDistanceReport adds the answers'
+''' rows, each a vehicle, its period and its distance.
 ''' </summary>
 Public Class FormVehicleDistanceReport
     Private Delegate Sub DelegateAddRow(ByVal row() As String)
@@ -21,12 +22,15 @@ Public Class FormVehicleDistanceReport
         End With
     End Sub
 
-    Public Sub ClearRows()
-        If Me.InvokeRequired Then
-            Me.BeginInvoke(New MethodInvoker(AddressOf ClearRows))
-            Exit Sub
-        End If
-        Me.DataGridViewDistance.Rows.Clear()
+    '下载数据
+    Private Sub ButtonDownLoad_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonDownLoad.Click
+        Try
+            ' Each vehicle's answer adds its row, so the grid is emptied once, here.
+            Me.DataGridViewDistance.Rows.Clear()
+            FrmPosition.ShowReportDownload(WindowsControlLibrary.EnumCommCmd.cmdvehdisrep, Me.UserControlDateTimePickerReport)
+        Catch ex As Exception
+            My.Application.Log.WriteException(ex, TraceEventType.Critical, "ButtonDownLoad_Click")
+        End Try
     End Sub
 
     Public Sub AddRow(ByVal row() As String)

@@ -318,13 +318,13 @@ Partial Public Class FrmMain
 
     ''' <summary>
     ''' "cmdvehdisrep,begin|list|end,&lt;vno&gt;,&lt;start&gt;,&lt;end&gt;,&lt;distance&gt;": mileage rows for
-    ''' FormVehicleDistanceReport.
+    ''' FormVehicleDistanceReport, one answer for each vehicle of its download (the form empties its grid as
+    ''' the download starts).
     ''' </summary>
     Public Sub CmdVehicleDistanceReport(ByVal mySplit() As String)
         Try
             Select Case mySplit(1)
                 Case "begin"
-                    FormVehicleDistanceReport.ClearRows()
                     FormVehicleDistanceReport.DisplayStatus("开始下载")
                 Case "list"
                     FormVehicleDistanceReport.AddRow(New String() {mySplit(2), mySplit(3), mySplit(4), mySplit(5)})

@@ -25,6 +25,18 @@ Public Class FrmPosition
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Shows the chooser for a report of the period the report form's picker holds: 下载 then sends
+    ''' cmd for each checked vehicle.
+    ''' </summary>
+    Public Sub ShowReportDownload(ByVal cmd As EnumCommCmd, ByVal period As UserControlDateTimePicker)
+        Me.Text = "报表数据下载"
+        Me.CmdType = cmd
+        Me.StartTime = period.StartTime
+        Me.EndTime = period.EndTime
+        Me.Show(FrmMain)
+    End Sub
+
     ''' <summary>The vehicles checked in the tree.</summary>
     Public Function GetCheckedVehicles() As List(Of ClassVehicleInfo)
         Dim vl As New List(Of ClassVehicleInfo)
