@@ -17,9 +17,12 @@ Public Class CenterData
     Public ReadOnly Positions As TextTable
     Public ReadOnly Places As TextTable
     Public ReadOnly Photos As TextTable
+    ''' <summary>The data folder; the pictures of photos.txt are in its photos folder.</summary>
+    Public ReadOnly DataDir As String
     Private ReadOnly livePositions As New List(Of Dictionary(Of String, String))
 
     Public Sub New(dataDir As String)
+        Me.DataDir = dataDir
         Center = New TextTable(Path.Combine(dataDir, "center.txt"))
         Users = New TextTable(Path.Combine(dataDir, "users.txt"))
         Groups = New TextTable(Path.Combine(dataDir, "groups.txt"))

@@ -211,6 +211,8 @@ Partial Public Class ClientSession
                 OfflineVehicles(parts)
             Case "get_report"
                 PhotoReport(parts)
+            Case "频道图片_查询"
+                LookPhotos(parts)
             Case "cmduser"
                 ' "cmduser,chanpwd,center,user record": the new password travels in the address field.
                 ' The answer is "cmduser,chanpwd,ok,new password" or "cmduser,chanpwd,fail".
