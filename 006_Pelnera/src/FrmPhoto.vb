@@ -202,7 +202,8 @@ Public Class FrmPhoto
             ListViewPhoto.Items.Clear()
             ' Columns are added on every call, so this runs right after the list is cleared.
             InitListViewPhoto()
-            fileColl = My.Computer.FileSystem.GetFiles(tempFile)
+            ' ShowPhoto saves each photo in its vehicle's folder under tempFile (GetMyDir).
+            fileColl = My.Computer.FileSystem.GetFiles(tempFile, FileIO.SearchOption.SearchAllSubDirectories)
             Dim itemIndex As Integer = 0
             While i < fileColl.Count
                 myFile = fileColl(i)
@@ -522,7 +523,8 @@ Public Class FrmPhoto
         '2016073000153603780002-icu-1.jpg
         Try
 
-            strings1 = filename.Split("\")
+            ' Under Mono the folders of a listed file are separated by "/".
+            strings1 = filename.Split("\"c, "/"c)
             length = strings1.Length
             strings1 = strings1(length - 1).Split("-")
             length = strings1.Length

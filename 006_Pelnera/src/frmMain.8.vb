@@ -396,6 +396,8 @@ Partial Public Class FrmMain
         If frm.IsHandleCreated = False Then
             frm.ShowHint = DockState.Document
             frm.Show(DockPanelMain)
+        Else
+            frm.Activate()
         End If
     End Sub
 
