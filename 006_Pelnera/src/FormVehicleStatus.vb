@@ -8,7 +8,21 @@ Public Class FormVehicleStatus
     Private Sub FormVehicleStatus_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         With TreeViewVSList
             .Nodes.Clear()
+            ' The groups ModiStatusOnlineDo sorts the vehicles into, by these keys.
+            With .Nodes.Add("online", "在线")
+                .Nodes.Add("run", "行驶(0)")
+                .Nodes.Add("stop", "停止(0)")
+            End With
+            With .Nodes.Add("offline", "离线")
+                .Nodes.Add("bfkeyon", "点火前(0)")
+                .Nodes.Add("afkeyon", "点火后(0)")
+            End With
+            .ExpandAll()
         End With
+        ' The vehicles of the monitor grid as they stand; FrmGisClientNew.SetRowValues hands on each change.
+        For Each row As DataGridViewRow In FrmGisClientNew.DataGridViewDisp.Rows
+            ModiStatusOnlineDo(row)
+        Next
     End Sub
 
     Public Sub ModiStatusOnlineDo(dataRow As DataGridViewRow)

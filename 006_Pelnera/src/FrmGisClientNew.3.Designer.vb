@@ -619,6 +619,22 @@ Partial Class FrmGisClientNew
         Me.DataGridViewOfflineReport.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.DataGridViewOfflineReport.Size = New System.Drawing.Size(1115, 127)
         Me.DataGridViewOfflineReport.TabIndex = 2
+        Me.DataGridViewOfflineReport.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.ColumnOfflineReportVno, Me.ColumnOfflineReportContent, Me.ColumnOfflineReportDate})
+        '
+        'ColumnOfflineReportVno
+        '
+        Me.ColumnOfflineReportVno.HeaderText = "车牌号"
+        Me.ColumnOfflineReportVno.Name = "ColumnOfflineReportVno"
+        '
+        'ColumnOfflineReportContent
+        '
+        Me.ColumnOfflineReportContent.HeaderText = "状态"
+        Me.ColumnOfflineReportContent.Name = "ColumnOfflineReportContent"
+        '
+        'ColumnOfflineReportDate
+        '
+        Me.ColumnOfflineReportDate.HeaderText = "离线日期"
+        Me.ColumnOfflineReportDate.Name = "ColumnOfflineReportDate"
         '
         'ClassMyTabPageManualPos
         '

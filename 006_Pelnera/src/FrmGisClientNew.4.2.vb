@@ -524,7 +524,7 @@ Partial Public Class FrmGisClientNew
         FrmMain.SendMsgToComm(EnumCommCmd.CmdOprlogNew, EnumSubCmdType.Empty, UserControlDateTimePickerCmdOpr.StartTime.ToString("yyyy-MM-dd HH:mm:ss") & "," & UserControlDateTimePickerCmdOpr.EndTime.ToString("yyyy-MM-dd HH:mm:ss"))
     End Sub
 
-    ''' <summary>The vehicles offline in the period ("cmdoflc" rows come back into the offline list).</summary>
+    ''' <summary>The vehicles offline in the period ("cmdoflc" rows come back into this page's grid).</summary>
     Private Sub ButtonOfflineReport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOfflineReport.Click
         Me.DataGridViewOfflineReport.Rows.Clear()
         FrmMain.SendMsgToComm(EnumCommCmd.CmdOfflineBatch, EnumSubCmdType.Empty, UserControlDateTimePickerOfflineReport.StartTime.ToString("yyyy-MM-dd HH:mm:ss") & "," & UserControlDateTimePickerOfflineReport.EndTime.ToString("yyyy-MM-dd HH:mm:ss"))
@@ -740,6 +740,9 @@ Partial Public Class FrmGisClientNew
         If String.IsNullOrEmpty(ToolStripMenuVehicleName) Then Exit Sub
         With Form3GView
             .Text = ToolStripMenuVehicleName
+            ' The vehicle's 3G id, typed in its 邮政编码, or else its plate ends the address (as 参数设置's 3G调用 says).
+            Dim v As ClassVehicleInfo = GetMenuVehicle()
+            .SetNavi(My.Settings.app3GCall & If(v Is Nothing OrElse String.IsNullOrEmpty(v.Yzbm), ToolStripMenuVehicleName, v.Yzbm))
             .Show(FrmMain)
         End With
     End Sub

@@ -20,6 +20,9 @@ Partial Class FrmGisClientNew
     Friend WithEvents ColumnOfflineVno As DataGridViewTextBoxColumn
     Friend WithEvents ColumnOfflineContent As DataGridViewTextBoxColumn
     Friend WithEvents ColumnOfflineDate As DataGridViewTextBoxColumn
+    Friend WithEvents ColumnOfflineReportVno As DataGridViewTextBoxColumn
+    Friend WithEvents ColumnOfflineReportContent As DataGridViewTextBoxColumn
+    Friend WithEvents ColumnOfflineReportDate As DataGridViewTextBoxColumn
     Friend WithEvents ColumnWhyOffline As DataGridViewTextBoxColumn
     Friend WithEvents ColumnIsBatched As DataGridViewCheckBoxColumn
     Friend WithEvents ColumnCsn As DataGridViewTextBoxColumn

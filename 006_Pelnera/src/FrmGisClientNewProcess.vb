@@ -124,16 +124,16 @@ Partial Public Class FrmGisClientNew
         End Try
     End Sub
 
-    ''' <summary>Lists the vehicles offline at the center ("cmdoflc") in the offline grid.</summary>
+    ''' <summary>Lists the vehicles offline in the period of 离线统计 (the center's "cmdoflc") in its grid.</summary>
     Public Sub AddOfflineCar(ByVal cars As Dictionary(Of Int32, ClassSendMsg))
         If Me.InvokeRequired Then
             Me.BeginInvoke(New DelegateObjectInvoke(Sub(o) AddOfflineCar(CType(o, Dictionary(Of Int32, ClassSendMsg)))), New Object() {New Dictionary(Of Int32, ClassSendMsg)(cars)})
             Exit Sub
         End If
-        Me.DataGridViewOffline.Rows.Clear()
+        Me.DataGridViewOfflineReport.Rows.Clear()
         For Each sm As ClassSendMsg In cars.Values
             Dim v As ClassVehicleInfo = GetVehicleInfoByTId(sm.MyTerminalID, vehiclelist)
-            Me.DataGridViewOffline.Rows.Add(If(v Is Nothing, sm.MyTerminalID, v.VehicleNO), "离线", sm.MyRecDate)
+            Me.DataGridViewOfflineReport.Rows.Add(If(v Is Nothing, sm.MyTerminalID, v.VehicleNO), "离线", sm.MyRecDate)
         Next
     End Sub
 
@@ -199,6 +199,8 @@ Partial Public Class FrmGisClientNew
             If tid IsNot Nothing Then .Cells("ColumnTerminalID").Value = tid
             If memo IsNot Nothing Then .Cells("ColumnMemo").Value = memo
         End With
+        ' The status list (状态列表), once open, follows the row.
+        If FormVehicleStatus.IsHandleCreated Then FormVehicleStatus.ModiStatusOnlineDo(row)
     End Sub
 
     ''' <summary>The last position in a terminal's row of the monitor grid, when the message has none.</summary>
@@ -297,7 +299,8 @@ Partial Public Class FrmGisClientNew
             Dim v As ClassVehicleInfo = GetVehicleInfoByTId(sm.MyTerminalID, vehiclelist)
             If v Is Nothing Then Exit Sub
             sm.Vno = v.VehicleNO
-            sm.Tag = v.VehicleNO
+            ' Tag is the position's address, the grid's 所在地 (as 001's reports keep it): the center's position carries none.
+            sm.Tag = String.Empty
             Select Case CType(kind, AckInfo)
                 Case AckInfo.RecMessage
                     CmdRecMsg(sm)

@@ -383,6 +383,9 @@ Partial Public Class FrmMain
                                         End If
                                         With FrmGisClientNew
                                             GetComboxDisplayName(.LabelVehicle)
+                                            ' The group filter lists the groups of the user's vehicles, none chosen: the vehicle list stays whole.
+                                            .ComboBoxGroup.Items.Clear()
+                                            .ComboBoxGroup.Items.AddRange(GetGroupNameListFromVehiclelist(ConvertHashtableToList(vehiclelist), True).ToArray())
                                             ComboxVehicleRefresh(ConvertHashtableToList(vehiclelist), .ComboBoxVehicleList, .LabelVehicle.Tag)
                                             FrmGisClientNew.ResetOnlineVehicleCount()
                                             .ScrollDisplay()

@@ -496,6 +496,7 @@ Partial Public Class FrmMain
     End Sub
     Private Sub ToolStripMenuItemMonitor_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItemMonitor.Click
         If FrmGisClientNew.IsHandleCreated Then
+            FrmGisClientNew.Activate()
         End If
     End Sub
 
