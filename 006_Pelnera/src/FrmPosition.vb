@@ -25,6 +25,11 @@ Public Class FrmPosition
         End Try
     End Sub
 
+    Private Sub TreeViewVehicleList_AfterCheck(ByVal sender As Object, ByVal e As TreeViewEventArgs) Handles TreeViewVehicleList.AfterCheck
+        ' A user's check of a group (or of 所有分组) goes down to its vehicles; the checks set here raise no more.
+        If e.Action <> TreeViewAction.Unknown Then ModuleGroupTree.TreeViewAfterCheck(e.Node)
+    End Sub
+
     ''' <summary>The vehicles checked in the tree.</summary>
     Public Function GetCheckedVehicles() As List(Of ClassVehicleInfo)
         Dim vl As New List(Of ClassVehicleInfo)
