@@ -393,13 +393,16 @@ Partial Public Class FrmVehicleCtrl
         SetListenNoEnabled()
     End Sub
 
-    ''' <summary>The number goes with listening, talking, setting the number and the backup center; a query of the number sends none.</summary>
+    ''' <summary>The number goes with listening, talking, setting the number and the backup center (its box and label show then); a query of the number sends none.</summary>
     Private Sub SetListenNoEnabled()
         MaskedTextBoxListenNo.Enabled = Not RadioButtonQueryNo.Checked
+        MaskedTextBoxListenNo.Visible = MaskedTextBoxListenNo.Enabled
+        LabelListenNo.Visible = MaskedTextBoxListenNo.Enabled
     End Sub
 
     Private Sub RadioButtonDisSet_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonDisSet.CheckedChanged
         TextBoxDisSet.Enabled = RadioButtonDisSet.Checked
+        TextBoxDisSet.Visible = RadioButtonDisSet.Checked
     End Sub
 
     Private Sub CheckBoxBatch_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles CheckBoxBatch.CheckedChanged
