@@ -223,7 +223,8 @@ Partial Public Class FrmMain
 
     Private Sub ToolStripMenuItemOnlineUpdate_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItemOnlineUpdate.Click
         Try
-            System.Diagnostics.Process.Start("AutoUpdate.exe")
+            ' AutoUpdate.exe sits beside the exe (Mono looks for a bare name in the working directory only).
+            System.Diagnostics.Process.Start(GetCurrentRunningDir() & "AutoUpdate.exe")
         Catch ex As Exception
             MsgBox("升级过程有错误！", MsgBoxStyle.Critical, GetDisplayTitle())
         End Try
