@@ -411,6 +411,7 @@ Partial Public Class FrmGisClientNew
                 myAddLineColor = d.UColor
 
                 ModuleCursor.SetCursor(Me.GMapMain, EnumCursorType.AddLine)
+                Exit Sub
             Else
                 Exit Sub
             End If

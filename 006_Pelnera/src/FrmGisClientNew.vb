@@ -197,7 +197,7 @@ Partial Public Class FrmGisClientNew
     ''' <summary>
     ''' Holds PointLatLng structures, so the same copy rule as tempPts applies.
     ''' </summary>
-    Dim MMapPointsValue As List(Of GMap.NET.PointLatLng)
+    Dim MMapPointsValue As New List(Of GMap.NET.PointLatLng)
 
     Dim myAddLineName As String
     ''' <summary>

@@ -167,7 +167,7 @@ Partial Public Class FrmMain
     Private Sub ToolStripMenuItem3_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem3.Click
         With FormNavigation
             If Not .IsHandleCreated Then
-                .ShowHint = DockState.DockRightAutoHide
+                .ShowHint = DockState.DockRight
                 .Show(DockPanelMain)
             End If
         End With

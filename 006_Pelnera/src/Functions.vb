@@ -2361,8 +2361,10 @@ Partial Module Functions
 
                 '##########################################################################################################################################################################
                 With .SplitContainer2
-                    ' Same guard for a 340 px bottom panel.
-                    If .Height > 340 Then
+                    ' Same guard for a 340 px bottom panel. It is set only when it is off by more
+                    ' than the pixel Mono's layout may take from it: setting it raises SplitterMoved,
+                    ' whose handler runs this again.
+                    If .Height > 340 AndAlso Math.Abs(.SplitterDistance - (.Height - 340)) > 1 Then
                         .SplitterDistance = .Height - 340
                     End If
                 End With
