@@ -42,6 +42,7 @@ Partial Public Class FrmMain
                             Dim pMapPoint As New MMapPoint
                             Dim postoke As Boolean = pMapPoint.FromStr(myStr, 3)
                             If postoke Then
+                                mySavedPnts(pMapPoint.LineSn) = pMapPoint
                                 plzManager.SavePointToXmlFile(pMapPoint)
                             End If
                         Case EnumACKResult.Fail '保存失败
@@ -164,6 +165,7 @@ Partial Public Class FrmMain
                             Dim pMapLine As New MMLine
                             Dim isok As Boolean = pMapLine.FromStrForTrans(mystr, 3)
                             If isok Then
+                                mySavedLns(pMapLine.sn) = pMapLine
                                 plzManager.SaveLineToXmlFile(pMapLine, infoName, EnumMapxObjectType.Line)
                             End If
                         Case EnumACKResult.Fail

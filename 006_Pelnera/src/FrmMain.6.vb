@@ -33,6 +33,7 @@ Partial Public Class FrmMain
                             FrmGisClientNew.SystemLogWrite("区域保存成功" + url)
                             Dim linesaved As New MMLine
                             If linesaved.FromStrForTrans(mystr, 3) Then
+                                mySavedZones(linesaved.sn) = linesaved
                                 plzManager.SaveLineToXmlFile(linesaved, "", EnumMapxObjectType.miMapxZone)
                             End If
                         Case EnumACKResult._1

@@ -305,10 +305,12 @@ Partial Public Class FrmMain
 
     ''' <summary>
     ''' "cmdvmassql,&lt;ok|fail&gt;": the answer to saving the vehicles' map alert settings; it is
-    ''' written to the map object log.
+    ''' written to the map object log. "cmdvmassql,list,&lt;setting&gt;" (the answer to the request
+    ''' after the zone download) is a vehicle's alert setting of a point, line or zone.
     ''' </summary>
     Public Sub CmdVmassql(ByVal mySplit() As String)
         Try
+            If mySplit.Length > 3 Then plzManager.Add(mySplit, ConvertHashtableToList(vehiclelist)) : Exit Sub
             Dim result As String = If(mySplit.Length > 1, mySplit(1), "")
             FrmGisClientNew.CmdLogWrite("车辆报警设置保存" & If(result = "ok", "成功", "失败"))
         Catch ex As Exception
@@ -337,18 +339,23 @@ Partial Public Class FrmMain
         End Try
     End Sub
 #Region "点线区域保存"
-    ''' <summary>Thread-pool entry: writes the downloaded points to the point xml file.</summary>
+    ''' <summary>
+    ''' Thread-pool entry: writes the downloaded points to the point xml file, on the form's thread,
+    ''' where the point list and the monitor map are redrawn from the file (plzManagerValue's events).
+    ''' </summary>
     Public Sub SavePointToXmlFileInvoke(ByVal pts As Object)
         Try
+            If InvokeRequired Then BeginInvoke(New Action(Of Object)(AddressOf SavePointToXmlFileInvoke), New Object() {pts}) : Exit Sub
             plzManagerValue.SavePointToXmlFile(CType(pts, List(Of NetLibrary.Mapx.MMapPoint)))
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "SavePointToXmlFileInvoke")
         End Try
     End Sub
 
-    ''' <summary>Writes downloaded lines; the argument is {list of lines, object type}.</summary>
+    ''' <summary>Writes downloaded lines; the argument is {list of lines, object type}. As for points, on the form's thread.</summary>
     Public Sub SaveLineToXmlFileInvoke(ByVal o As Object)
         Try
+            If InvokeRequired Then BeginInvoke(New Action(Of Object)(AddressOf SaveLineToXmlFileInvoke), New Object() {o}) : Exit Sub
             plzManagerValue.SaveLineToXmlFile(o)
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "SaveLineToXmlFileInvoke")

@@ -233,7 +233,7 @@ Namespace Mapx
         Private pointStrValue As String = ""
         Public Property pointStr() As String
             Get
-                Return pointStrValue
+                Return pointsValue
             End Get
             Set(ByVal value As String)
                 ' pointStr is the serialised form of points, which JSON and XML ignore; assigning
