@@ -1,6 +1,7 @@
 ' Stand-in for the GMap.NET WinForms control and its overlays, markers, routes and polygons.
 ' It holds what the client hands it and answers position/pixel conversions with Web Mercator,
-' drawing only a blank background with the routes, polygons and markers as plain shapes.
+' drawing only a blank background with the routes, polygons and markers as plain shapes; a drag with
+' its DragButton moves its position.
 Imports System.Drawing.Drawing2D
 Imports GMap.NET
 Imports GMap.NET.MapProviders
@@ -119,6 +120,32 @@ Namespace GMap.NET.WindowsForms
         Public Property ForceDoubleBuffer As Boolean
         Public Property IgnoreMarkerOnMouseWheel As Boolean
         Public Property MouseWheelZoomType As MouseWheelZoomType = MouseWheelZoomType.MousePositionAndCenter
+
+        ''' <summary>Where a drag with DragButton began on the control, and the position the view had then.</summary>
+        Private dragStart As Point?
+        Private dragFrom As PointLatLng
+
+        Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
+            If CanDragMap AndAlso e.Button = DragButton Then
+                dragStart = e.Location
+                dragFrom = positionValue
+            End If
+            MyBase.OnMouseDown(e)
+        End Sub
+
+        ''' <summary>A drag moves the view with the mouse: the place under the pointer stays under it.</summary>
+        Protected Overrides Sub OnMouseMove(e As MouseEventArgs)
+            If dragStart.HasValue Then
+                Dim c As PointF = MercatorProjection.FromLatLngToPixel(dragFrom.Lat, dragFrom.Lng, zoomValue)
+                Position = MercatorProjection.FromPixelToLatLng(c.X - (e.X - dragStart.Value.X), c.Y - (e.Y - dragStart.Value.Y), zoomValue)
+            End If
+            MyBase.OnMouseMove(e)
+        End Sub
+
+        Protected Overrides Sub OnMouseUp(e As MouseEventArgs)
+            If e.Button = DragButton Then dragStart = Nothing
+            MyBase.OnMouseUp(e)
+        End Sub
 
         ''' <summary>Pixel of the view centre in the world bitmap of the current zoom.</summary>
         Private Function CenterPixel() As PointF
