@@ -17,6 +17,8 @@ Public Class CenterData
     Public ReadOnly Positions As TextTable
     Public ReadOnly Places As TextTable
     Public ReadOnly Photos As TextTable
+    Public ReadOnly MapObjects As TextTable
+    Public ReadOnly MapAlerts As TextTable
     Private ReadOnly livePositions As New List(Of Dictionary(Of String, String))
 
     Public Sub New(dataDir As String)
@@ -28,6 +30,8 @@ Public Class CenterData
         Positions = New TextTable(Path.Combine(dataDir, "positions.txt"))
         Places = New TextTable(Path.Combine(dataDir, "places.txt"))
         Photos = New TextTable(Path.Combine(dataDir, "photos.txt"))
+        MapObjects = New TextTable(Path.Combine(dataDir, "mapobjects.txt"))
+        MapAlerts = New TextTable(Path.Combine(dataDir, "mapalerts.txt"))
     End Sub
 
     Public Function FindUser(userName As String) As Dictionary(Of String, String)

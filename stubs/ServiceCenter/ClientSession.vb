@@ -211,6 +211,12 @@ Partial Public Class ClientSession
                 OfflineVehicles(parts)
             Case "get_report"
                 PhotoReport(parts)
+            Case "map_point", "map_line", "map_zone"
+                MapObject(parts)
+            Case "cmdzonealertlist", "cmdptsql", "cmdlnsql", "cmdvmassql", "cmdlnsqlz", "cmdlnsqlsn", "cmdlnsqls"
+                MapObjectList(parts)
+            Case "view_alert_set", "view_alert_del", "view_alert_finished"
+                MapAlert(parts)
             Case "cmduser"
                 ' "cmduser,chanpwd,center,user record": the new password travels in the address field.
                 ' The answer is "cmduser,chanpwd,ok,new password" or "cmduser,chanpwd,fail".
