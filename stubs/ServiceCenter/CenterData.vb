@@ -19,6 +19,8 @@ Public Class CenterData
     Public ReadOnly Photos As TextTable
     ''' <summary>The data folder; the pictures of photos.txt are in its photos folder.</summary>
     Public ReadOnly DataDir As String
+    Public ReadOnly MapObjects As TextTable
+    Public ReadOnly MapAlerts As TextTable
     Private ReadOnly livePositions As New List(Of Dictionary(Of String, String))
 
     Public Sub New(dataDir As String)
@@ -31,6 +33,8 @@ Public Class CenterData
         Positions = New TextTable(Path.Combine(dataDir, "positions.txt"))
         Places = New TextTable(Path.Combine(dataDir, "places.txt"))
         Photos = New TextTable(Path.Combine(dataDir, "photos.txt"))
+        MapObjects = New TextTable(Path.Combine(dataDir, "mapobjects.txt"))
+        MapAlerts = New TextTable(Path.Combine(dataDir, "mapalerts.txt"))
     End Sub
 
     Public Function FindUser(userName As String) As Dictionary(Of String, String)

@@ -217,6 +217,12 @@ Partial Public Class ClientSession
                 VehicleDistanceReport(parts)
             Case "频道图片_查询"
                 LookPhotos(parts)
+            Case "map_point", "map_line", "map_zone"
+                MapObject(parts)
+            Case "cmdzonealertlist", "cmdptsql", "cmdlnsql", "cmdvmassql", "cmdlnsqlz", "cmdlnsqlsn", "cmdlnsqls"
+                MapObjectList(parts)
+            Case "view_alert_set", "view_alert_del", "view_alert_finished"
+                MapAlert(parts)
             Case "cmduser"
                 ' "cmduser,chanpwd,center,user record": the new password travels in the address field.
                 ' The answer is "cmduser,chanpwd,ok,new password" or "cmduser,chanpwd,fail".
