@@ -124,7 +124,7 @@ Partial Public Class FrmMain
                             '本地删除点
                             FrmGisClientNew.SystemLogWrite("点删除成功" & infoName)
                             ' Local deletion is by name, taken from field 3 of the reply.
-                            plzManager.Delete(infoName, EnumMapxObjectType.Station)
+                            plzManager.Delete(infoName, EnumMapxObjectType.Point)
                         Case EnumACKResult.Fail
                             MsgBox("删除失败" & infoName, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, GetDisplayTitle)
                     End Select

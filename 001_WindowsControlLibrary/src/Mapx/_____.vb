@@ -70,7 +70,7 @@ Namespace Mapx
         miObjectTypeRegion = Region
         miObjectTypeRect = Region
         miPregion = Region
-        Station = Point
+        Station = 4
         objBuffer = 5
         objFeature = 6
         objLabel = 7
