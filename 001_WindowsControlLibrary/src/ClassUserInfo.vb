@@ -165,7 +165,7 @@ Public Class ClassUserInfo
     Property OrgCode As String
     ''' <summary>
     ''' The value is not stored. The getter rebuilds it from the flags on every read, and the setter
-    ''' overwrites the twenty-one mapped flags. A round trip keeps only the bits that both
+    ''' overwrites the twenty-five mapped flags. A round trip keeps only the bits that both
     ''' conversions map.
     ''' </summary>
     Property RightExt As ULong
@@ -293,6 +293,19 @@ Public Class ClassUserInfo
 
         rightIndex += 1
         szRight = (rights >> rightIndex) And 1
+        ExtendReport = ConvertByteToBoolean(szRight)
+
+        rightIndex += 1
+        szRight = (rights >> rightIndex) And 1
+        MultiReport = ConvertByteToBoolean(szRight)
+
+        rightIndex += 1
+        szRight = (rights >> rightIndex) And 1
+        OilReport = ConvertByteToBoolean(szRight)
+
+        rightIndex += 1
+        szRight = (rights >> rightIndex) And 1
+        TerminalDistanceReport = ConvertByteToBoolean(szRight)
 
         Return True
     End Function
@@ -307,7 +320,8 @@ Public Class ClassUserInfo
         ConvertRightsToUint64 =
             ConvertBooleanToByte(AddUser) * 2 ^ GetRightIndex(EnumUserRightsList.创建子帐户) + ConvertBooleanToByte(ModifyUser) * 2 ^ GetRightIndex(EnumUserRightsList.修改子帐户) + ConvertBooleanToByte(DeleteUser) * 2 ^ GetRightIndex(EnumUserRightsList.删除子帐户) + ConvertBooleanToByte(AddVehicle) * 2 ^ GetRightIndex(EnumUserRightsList.添加设备) + ConvertBooleanToByte(ArrVehicle) * 2 ^ GetRightIndex(EnumUserRightsList.分配设备) + ConvertBooleanToByte(DelVehicle) * 2 ^ GetRightIndex(EnumUserRightsList.删除设备) + ConvertBooleanToByte(SetInterval) * 2 ^ GetRightIndex(EnumUserRightsList.短间隔定位) + ConvertBooleanToByte(AllowCut) * 2 ^ GetRightIndex(EnumUserRightsList.断油断电) + ConvertBooleanToByte(AllowListen) * 2 ^ GetRightIndex(EnumUserRightsList.监听) + ConvertBooleanToByte(ModifyId) * 2 ^ GetRightIndex(EnumUserRightsList.修改ID) +
             ConvertBooleanToByte(ModifyIP) * 2 ^ GetRightIndex(EnumUserRightsList.修改IP) + ConvertBooleanToByte(ModifyEndVehicleServerDate) * 2 ^ GetRightIndex(EnumUserRightsList.修改设备到期时间) + ConvertBooleanToByte(ModifyEndServerDate) * 2 ^ GetRightIndex(EnumUserRightsList.修改帐号到期时间) + ConvertBooleanToByte(ModifyVehicle) * 2 ^ GetRightIndex(EnumUserRightsList.修改设备) +
-            ConvertBooleanToByte(SetOilOM) * 2 ^ GetRightIndex(EnumUserRightsList.设置采样值) + ConvertBooleanToByte(SetDistanceTip) * 2 ^ GetRightIndex(EnumUserRightsList.设置里程提醒) + ConvertBooleanToByte(BatchGpsLiXian) * 2 ^ GetRightIndex(EnumUserRightsList.处理GPS离线) + ConvertBooleanToByte(BatchAlert) * 2 ^ GetRightIndex(EnumUserRightsList.处理报警信息) + ConvertBooleanToByte(ManualTakePhoto) * 2 ^ GetRightIndex(EnumUserRightsList.手动拍照) + ConvertBooleanToByte(AutoTakePhoto) * 2 ^ GetRightIndex(EnumUserRightsList.自动拍照) + ConvertBooleanToByte(NormalReport) * 2 ^ GetRightIndex(EnumUserRightsList.通用统计)
+            ConvertBooleanToByte(SetOilOM) * 2 ^ GetRightIndex(EnumUserRightsList.设置采样值) + ConvertBooleanToByte(SetDistanceTip) * 2 ^ GetRightIndex(EnumUserRightsList.设置里程提醒) + ConvertBooleanToByte(BatchGpsLiXian) * 2 ^ GetRightIndex(EnumUserRightsList.处理GPS离线) + ConvertBooleanToByte(BatchAlert) * 2 ^ GetRightIndex(EnumUserRightsList.处理报警信息) + ConvertBooleanToByte(ManualTakePhoto) * 2 ^ GetRightIndex(EnumUserRightsList.手动拍照) + ConvertBooleanToByte(AutoTakePhoto) * 2 ^ GetRightIndex(EnumUserRightsList.自动拍照) + ConvertBooleanToByte(NormalReport) * 2 ^ GetRightIndex(EnumUserRightsList.通用统计) +
+            ConvertBooleanToByte(ExtendReport) * 2 ^ GetRightIndex(EnumUserRightsList.ExtendReport) + ConvertBooleanToByte(MultiReport) * 2 ^ GetRightIndex(EnumUserRightsList.MultiReport) + ConvertBooleanToByte(OilReport) * 2 ^ GetRightIndex(EnumUserRightsList.OilReport) + ConvertBooleanToByte(TerminalDistanceReport) * 2 ^ GetRightIndex(EnumUserRightsList.TerminalDistanceReport)
     End Function
 
     ''' <summary>
@@ -344,7 +358,7 @@ Public Class ClassUserInfo
                 UpdateDate = Nothing
                 UserName = Nothing
                 UserPwd = Nothing
-                ' Goes through the setter with 0, which clears all twenty-one mapped permission
+                ' Goes through the setter with 0, which clears all twenty-five mapped permission
                 ' flags.
                 RightExt = Nothing
                 WeiXin = Nothing
