@@ -78,14 +78,81 @@ Partial Public Class FrmMain
         Return False
     End Function
 
-    ''' <summary>"cmdoilreportok": the rows are complete; late rows are refused and the oil report gets them.</summary>
+    ''' <summary>
+    ''' "cmdoilreportok": one vehicle's rows are complete; late rows are refused and the rows go, in
+    ''' time order, to the report that asked for them: 综合统计's download (停车报表) to
+    ''' BatchMultiReport, else the oil report, with the vehicle they are of.
+    ''' </summary>
     Public Sub BatchOilReport()
         Try
             oilRecOver = True
+            Dim rows As List(Of ClassSendMsg) = extendInfo.OrderBy(Function(s) s.SystemTime).ToList()
+            If FrmPosition.CmdType = EnumCommCmd.停车报表 Then
+                BatchMultiReport(rows)
+                Exit Sub
+            End If
+            Dim v As ClassVehicleInfo = If(rows.Count > 0, ModuleOther.GetVehicleInfoByVno(rows(0).Vno, vehiclelist), Nothing)
+            If v IsNot Nothing Then
+                FormOilReport.VInfo = v
+                FormOilReport.SetVno(v.VehicleNO)
+            End If
             FormOilReport.ProgressBarDownload.Value = 100
-            FormOilReport.SetExtendInfo = New List(Of ClassSendMsg)(extendInfo)
+            FormOilReport.SetExtendInfo = rows
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "BatchOilReport")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' One vehicle's rows of 综合统计's download: its oil, speed, load and ignition reports, worked out
+    ''' with the thresholds of pelnera.ini (the oil ones a share of the vehicle's tank, as the oil report
+    ''' takes them), are added to FrmMain's report managers, which 下载数据 empties, and FormMutiReport's
+    ''' lists show them, for the vehicles chosen in FrmPosition.
+    ''' </summary>
+    Public Sub BatchMultiReport(ByVal rows As List(Of ClassSendMsg))
+        Try
+            If rows.Count = 0 Then Exit Sub
+            Dim v As ClassVehicleInfo = ModuleOther.GetVehicleInfoByVno(rows(0).Vno, vehiclelist)
+            Dim tank As Double = If(v Is Nothing, 0, Convert.ToDouble(v.fullCostOil))
+            Dim oil As New ClassOilReportManager
+            oil.BatchOilReport(rows, tank * Val(iniManager.ReadIniValue(ClassIniManager.EnumINI.oilAddValue)) / 100, tank * Val(iniManager.ReadIniValue(ClassIniManager.EnumINI.oilSubValue)) / 100, My.Settings.appFilterCount)
+            oilReportManager.oilAddNormalList.AddRange(oil.oilAddNormalList)
+            oilReportManager.oilSubNormalList.AddRange(oil.oilSubNormalList)
+            oilReportManager.oilAddUnNormalList.AddRange(oil.oilAddUnNormalList)
+            oilReportManager.oilSubUnNormalList.AddRange(oil.oilSubUnNormalList)
+            Dim speed As New ClassSpeedReportManager
+            speed.BatchExtendInfoForSpeedChange(rows, Val(iniManager.ReadIniValue(ClassIniManager.EnumINI.overSpeedValue)), Val(iniManager.ReadIniValue(ClassIniManager.EnumINI.lowSpeedValue)))
+            SpeedReportManager.overSpeedList.AddRange(speed.overSpeedList)
+            SpeedReportManager.lowSpeedList.AddRange(speed.lowSpeedList)
+            SpeedReportManager.normalRunList.AddRange(speed.normalRunList)
+            SpeedReportManager.RunList.AddRange(speed.RunList)
+            SpeedReportManager.stopList.AddRange(speed.stopList)
+            Dim loadOn As New ClassLoadOnReportManager(True)
+            loadOn.BatchLoadOn(rows)
+            LoadOnReportManager.LoadOnList.AddRange(loadOn.LoadOnList)
+            LoadOnReportManager.LoadOnOrphantList.AddRange(loadOn.LoadOnOrphantList)
+            Dim acc As New ClassACCReportManager(True)
+            acc.BatchACC(rows)
+            accReportManager.ACCList.AddRange(acc.ACCList)
+            With FormMutiReport
+                .OilAddNormalList = oilReportManager.oilAddNormalList
+                .OilSubNormalList = oilReportManager.oilSubNormalList
+                .OilAddUnNormalList = oilReportManager.oilAddUnNormalList
+                .OilSubUnNormalList = oilReportManager.oilSubUnNormalList
+                .OverSpeedList = SpeedReportManager.overSpeedList
+                .LowSpeedList = SpeedReportManager.lowSpeedList
+                .NormalRunList = SpeedReportManager.normalRunList
+                .RunList = SpeedReportManager.RunList
+                .StopList = SpeedReportManager.stopList
+                .LoadOnList = LoadOnReportManager.LoadOnList
+                .LoadOnOrphantList = LoadOnReportManager.LoadOnOrphantList
+                .AccPowerOnList = accReportManager.ACCList.Where(Function(r) r.PreExtendInfo.IsPowerOn = CommonDll.EnumIsPowerOn.点火).ToList()
+                .AccPowerOffList = accReportManager.ACCList.Where(Function(r) r.PreExtendInfo.IsPowerOn <> CommonDll.EnumIsPowerOn.点火).ToList()
+                .VnoList = FrmPosition.GetCheckedVehicles().Select(Function(c) c.VehicleNO).ToList()
+                .LabelProgress.Text = rows(0).Vno & "统计完毕"
+            End With
+        Catch ex As Exception
+            My.Application.Log.WriteException(ex, TraceEventType.Critical, "BatchMultiReport")
         End Try
     End Sub
 #End Region

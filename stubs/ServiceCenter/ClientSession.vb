@@ -211,6 +211,12 @@ Partial Public Class ClientSession
                 OfflineVehicles(parts)
             Case "get_report"
                 PhotoReport(parts)
+            Case "cmdtrackvplayback"
+                DailyReport(parts)
+            Case "vehicletrackall"
+                DailyReportAll(parts)
+            Case "batchoil", "停车报表"
+                ExtendInfoReport(parts)
             Case "cmduser"
                 ' "cmduser,chanpwd,center,user record": the new password travels in the address field.
                 ' The answer is "cmduser,chanpwd,ok,new password" or "cmduser,chanpwd,fail".
