@@ -223,6 +223,12 @@ Partial Public Class ClientSession
                 MapObjectList(parts)
             Case "view_alert_set", "view_alert_del", "view_alert_finished"
                 MapAlert(parts)
+            Case "cmdtrackvplayback"
+                DailyReport(parts)
+            Case "vehicletrackall"
+                DailyReportAll(parts)
+            Case "batchoil", "停车报表"
+                ExtendInfoReport(parts)
             Case "cmduser"
                 ' "cmduser,chanpwd,center,user record": the new password travels in the address field.
                 ' The answer is "cmduser,chanpwd,ok,new password" or "cmduser,chanpwd,fail".
