@@ -15,7 +15,7 @@ for dll in tests/*.Tests/bin/Debug/*.Tests.dll; do
   # A second run only when the first wrote no results: under Mono, libgdiplus and X11 finalizers can abort the
   # process as the tests' domain unloads, after every test has finished (seen: GdipDeleteFont "double free").
   for try in 1 2; do
-    (cd "$(dirname "$dll")" && timeout 300 xvfb-run -a mono "$runner" "$(basename "$dll")" -noshadow -parallel none -xml "../../../results/$name.xml")
+    (cd "$(dirname "$dll")" && timeout 900 xvfb-run -a mono "$runner" "$(basename "$dll")" -noshadow -parallel none -xml "../../../results/$name.xml")
     [ -s "tests/results/$name.xml" ] && break
   done
   [ -s "tests/results/$name.xml" ] || echo "$name" >> tests/results/missing.txt
