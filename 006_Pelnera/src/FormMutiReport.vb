@@ -48,6 +48,8 @@ Public Class FormMutiReport
     Private Sub FormReport_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             Me.ButtonLoadOn.Text = My.Settings.appLoadOnHeader
+            ' The period box, laid out wider under Mono, lies over 下载数据: the button stays on top, where it is clicked.
+            Me.ButtonDownLoad.BringToFront()
             ' Drops the nine designer columns, so the grid shows only the columns of whichever
             ' table is bound later.
             Me.DataGridViewTotal.Columns.Clear()
