@@ -66,10 +66,19 @@ Public Class MapToolTests
                  End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Waits until the map takes the tool's clicks: the tool is set once its dialog's ShowDialog has
+    ''' returned, and a click handled while the dialog is still closing would find no tool.
+    ''' </summary>
+    Private Sub WaitForTool(tool As EnumCursorType)
+        Assert.True(run.WaitUntil(Function() ModulePublicFunction.GetCursorTypeFromStr(gis.GMapMain.Cursor.Tag) = tool), "no " & tool.ToString() & " tool")
+    End Sub
+
     ''' <summary>增加线 or 增加区域: its name, a click on each corner and a double click on the last.</summary>
-    Private Sub DrawLine(button As Func(Of ToolStripItem), name As String, ParamArray corners() As PointLatLng)
+    Private Sub DrawLine(button As Func(Of ToolStripItem), tool As EnumCursorType, name As String, ParamArray corners() As PointLatLng)
         Press(button)
         AnswerLineDialog(name)
+        WaitForTool(tool)
         For Each p In corners
             ClickMap(p)
         Next
@@ -86,9 +95,10 @@ Public Class MapToolTests
         Dim point = "测试点" & stamp, line = "测试线" & stamp, zone = "测试区" & stamp
         Press(Function() gis.ToolStripButtonAddPoint)
         AnswerInputBox(point)
+        WaitForTool(EnumCursorType.AddPoint)
         ClickMap(New PointLatLng(39.93, 116.36))
-        DrawLine(Function() gis.ToolStripButtonAddLine, line, New PointLatLng(39.92, 116.3), New PointLatLng(39.96, 116.35), New PointLatLng(39.94, 116.4))
-        DrawLine(Function() gis.ToolStripButtonAddZone, zone, New PointLatLng(39.99, 116.42), New PointLatLng(39.99, 116.46), New PointLatLng(39.97, 116.46))
+        DrawLine(Function() gis.ToolStripButtonAddLine, EnumCursorType.AddLine, line, New PointLatLng(39.92, 116.3), New PointLatLng(39.96, 116.35), New PointLatLng(39.94, 116.4))
+        DrawLine(Function() gis.ToolStripButtonAddZone, EnumCursorType.AddZone, zone, New PointLatLng(39.99, 116.42), New PointLatLng(39.99, 116.46), New PointLatLng(39.97, 116.46))
         run.ClickMenu(Function(m) m.点管理ToolStripMenuItem)
         run.ClickMenu(Function(m) m.线管理ToolStripMenuItem)
         run.ClickMenu(Function(m) m.区域管理ToolStripMenuItem)
@@ -137,6 +147,8 @@ Public Class MapToolTests
                      For Each m In managers
                          m().Hide()
                      Next
+                     ' The documents' pane shows the tab before the hidden ones: the monitor window is put in front again.
+                     gis.Activate()
                  End Sub)
     End Sub
 
@@ -244,6 +256,9 @@ Public Class MapToolTests
             Assert.InRange(run.OnUi(Function() manager().SplitContainer2.Height - manager().SplitContainer2.SplitterDistance), 340, 341)
             run.OnUi(Sub() manager().Hide())
         Next
-        run.OnUi(Sub() run.Main.Size = size)
+        run.OnUi(Sub()
+                     run.Main.Size = size
+                     gis.Activate()
+                 End Sub)
     End Sub
 End Class
