@@ -63,6 +63,7 @@ Public Class StandInServer
 
     Public Sub Start()
         Data.Load(DataDir)
+        WxOpen.DataDir = DataDir
         listener.Start()
         worker = New Thread(AddressOf Listen) With {.IsBackground = True, .Name = "WebServices stand-in"}
         worker.Start()
@@ -134,6 +135,7 @@ Public Class StandInServer
             Case p = "/station/mobile/serverapi.action" : Return DataExchanges.ChinaMobileAndTalk(req)
             Case p.StartsWith("/api/") : Return DataExchanges.YktBalance(req)
             Case p = "/m/pn12/weather.htm" : Return DataExchanges.Weather(req)
+            Case p.StartsWith("/ws/wxopen/") : Return WxOpen.Answer(req)
         End Select
         Return New StandInResponse("no such service on the stand-in: " & req.Path, "text/plain") With {.Status = 404}
     End Function
