@@ -117,9 +117,10 @@ Public Class ClassMVCCallInterface(Of T)
             Dim mel As New List(Of String)
 
             ' Only public properties are visited, in reflection order, which sets the field order
-            ' in the body.
+            ' in the body. A String or Integer sent alone has no fields to send (its Chars and Length
+            ' are skipped); any other type sends every property.
             For Each si In t.GetType().GetProperties
-                If si.ReflectedType.Name.ToLower <> "string" AndAlso si.ReflectedType.Name.ToLower <> "integer" OrElse
+                If si.ReflectedType.Name.ToLower = "string" OrElse si.ReflectedType.Name.ToLower = "integer" OrElse
                    si.ReflectedType.Name.ToLower = "int32" Then
                     Continue For
                 End If
@@ -215,6 +216,11 @@ Public Class ClassMVCCallInterface(Of T)
     ''' <remarks></remarks>
     Public Sub BatchMvcCall(ByVal url As String, ByVal postdata() As Byte)
         '框架下调用，以post为主
+        ' Mono's HttpWebRequest hands its own steps to the caller's SynchronizationContext: started on a
+        ' window's thread, which ClassMVCCall then blocks waiting for the answer, the request stalled until
+        ' that wait ran out (three minutes). It is started outside the window's context.
+        Dim callerContext = System.Threading.SynchronizationContext.Current
+        System.Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
         Try
             url = url.Replace("//", "/").Replace(":/", "://")
             Dim s As Net.HttpWebRequest = HttpWebRequest.Create(url)
@@ -253,6 +259,8 @@ Public Class ClassMVCCallInterface(Of T)
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, String.Format("BatchMvcCall,{0}", url))
             RaiseEvent recErrorData(ex, ex.Message, False)
+        Finally
+            System.Threading.SynchronizationContext.SetSynchronizationContext(callerContext)
         End Try
     End Sub
     ''' <summary>

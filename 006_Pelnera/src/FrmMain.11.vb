@@ -26,7 +26,12 @@ Partial Public Class FrmMain
     ''' </summary>
     Public Sub InitTaxiCall()
         Try
+            ' The taxi-call window and its black list and denied vehicle windows read publicModule's user and vehicles.
+            publicModule.UserInfo = UserInfo
+            publicModule.vehiclelist = vehiclelist
             With FormTaxiCall
+                ' Under Mono the dock splitters don't drag: the right pane gets the window's own width, or its 查询 lies out of reach.
+                If Not .IsHandleCreated Then DockPanelMain.DockRightPortion = .Width
                 If Not .IsHandleCreated Then .ShowHint = WeifenLuo.WinFormsUI.Docking.DockState.DockRight : .Show(DockPanelMain)
                 .userInfo = UserInfo
             End With
