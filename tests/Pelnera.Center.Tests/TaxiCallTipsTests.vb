@@ -14,6 +14,8 @@ Public Class TaxiCallTipsTests
     Public Sub New(run As PelneraRun)
         Me.run = run
         PointAt(GetType(ClassGaoDeTipsApi), "appGaoDeApiAddr")
+        ' The program's own Web API (appDomain, read as the program starts) too: the window opens with no error box over it.
+        Pelnera.publicModule.serverUrl = Base
         ' The search radius and count as the program ships them (their defaults), through the save and reload of the
         ' settings that the program's exit and next start make.
         For Each name In {"appSearchRadiusMin", "appSearchRadiusMax", "appSearchMinVehicleCount"}
