@@ -188,6 +188,8 @@ Partial Public Class ClientSession
                 CmdGroup(parts)
             Case "vehicletrack"
                 VehicleTrack(parts)
+            Case "cmdpass"
+                PassHere(parts)
             Case "cmd_track_trip_summary"
                 TripSummary(parts)
             Case "cmdlastpos"
