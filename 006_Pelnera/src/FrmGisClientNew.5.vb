@@ -458,6 +458,12 @@ Partial Public Class FrmGisClientNew
     End Sub
 
     Private Sub ToolStripButtonDistance_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonDistance.Click
+        Distance()
+    End Sub
+
+    ''' <summary>测距: the last measured line and its length are cleared, and the next click starts a new line.</summary>
+    Public Sub Distance()
+        ToolStripStatusLabelDistance.Text = DoDistanceCal(GMapMain, tempPts, lyrTemp)
         DisDistance(GMapMain)
     End Sub
 

@@ -17,7 +17,7 @@ Partial Public Class FrmMain
     End Sub
 
     Private Sub 测距ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 测距ToolStripMenuItem.Click
-        DisDistance(FrmGisClientNew.GMapMain)
+        FrmGisClientNew.Distance()
     End Sub
 
     Private Sub 加文字ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 加文字ToolStripMenuItem.Click

@@ -22,6 +22,7 @@ Partial Public Class FrmTrack
     End Sub
 
     Private Sub ToolStripButtonDistance_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonDistance.Click
+        DoDistanceCal(GMapControlTrack, tempPts, lyrTemp)
         DisDistance(GMapControlTrack)
     End Sub
 

@@ -406,8 +406,8 @@ Partial Module Functions
                     Try
                         Dim pos As PointLatLng
                         pos = g.FromLocalToLatLng(e.X, e.Y)
-                        ' Points accumulate across clicks until DoDistanceCal clears tempPts, and
-                        ' the route is rebuilt from all of them each time.
+                        ' Points accumulate across clicks until 测距 is chosen again (DoDistanceCal
+                        ' clears tempPts), and the route is rebuilt from all of them each time.
                         tempPts.Add(pos)
 
                         lyr.Routes.Clear()
