@@ -125,7 +125,8 @@ Partial Public Class FrmVehicleCtrl
         End Select
 
         ' This runs for every page, including after a permission refusal or a failed range check,
-        ' so the dialog closes either way.
+        ' so the dialog closes with OK either way.
+        DialogResult = DialogResult.OK
         Me.Close()
     End Sub
     ''' <summary>
