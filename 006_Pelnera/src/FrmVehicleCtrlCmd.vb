@@ -193,7 +193,9 @@ Partial Public Class FrmVehicleCtrl
     End Sub
 
     Private Sub ButtonTaxiMsgOkClick()
-        SendToCheckedVehicles("cmdtmsg", String.Join("*", Trim(TextBoxTaxiPhoneNo.Text), Trim(TextBoxTaxiUserName.Text), CStr(ComboBoxTaxiMsgSex.SelectedIndex), Trim(TextBoxTaxiMsgStart.Text), Trim(TextBoxTaxiMsgEnd.Text), Trim(TextBoxDepartLng.Text), Trim(TextBoxDepartLat.Text), Trim(TextBoxDstLng.Text), Trim(TextBoxDstLat.Text), If(CheckBoxTaxiMsgYuYue.Checked, DateTimePickerTaxiMsg.Value.ToString("yyyy-MM-dd HH:mm:ss"), "")), "发送出租车信息")
+        ' The call's number (the page's Tag from SetDepartAddr; none when the page is opened by itself) ends
+        ' the values: its cancel and its recording name the call by it.
+        SendToCheckedVehicles("cmdtmsg", String.Join("*", Trim(TextBoxTaxiPhoneNo.Text), Trim(TextBoxTaxiUserName.Text), CStr(ComboBoxTaxiMsgSex.SelectedIndex), Trim(TextBoxTaxiMsgStart.Text), Trim(TextBoxTaxiMsgEnd.Text), Trim(TextBoxDepartLng.Text), Trim(TextBoxDepartLat.Text), Trim(TextBoxDstLng.Text), Trim(TextBoxDstLat.Text), If(CheckBoxTaxiMsgYuYue.Checked, DateTimePickerTaxiMsg.Value.ToString("yyyy-MM-dd HH:mm:ss"), ""), If(ClassMyTabPageTaxiMsg.Tag, {""})(0)), "发送出租车信息")
     End Sub
 
     Private Sub ButtonGuaiDianClick()

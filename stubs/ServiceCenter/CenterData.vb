@@ -21,10 +21,13 @@ Public Class CenterData
     Public ReadOnly DataDir As String
     Public ReadOnly MapObjects As TextTable
     Public ReadOnly MapAlerts As TextTable
+    ''' <summary>The folder of each center's calls (&lt;center&gt;\calls.json), the WebServices stand-in's data\wxopen.</summary>
+    Public ReadOnly CallsDir As String
     Private ReadOnly livePositions As New List(Of Dictionary(Of String, String))
 
-    Public Sub New(dataDir As String)
+    Public Sub New(dataDir As String, callsDir As String)
         Me.DataDir = dataDir
+        Me.CallsDir = callsDir
         Center = New TextTable(Path.Combine(dataDir, "center.txt"))
         Users = New TextTable(Path.Combine(dataDir, "users.txt"))
         Groups = New TextTable(Path.Combine(dataDir, "groups.txt"))

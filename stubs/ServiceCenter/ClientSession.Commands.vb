@@ -3,7 +3,9 @@
 ' the center's gate to the terminals, and answered with what the client's DoRecStr logs for the
 ' acknowledgement (AckInfo) the gate gives it. A terminal that is not one of the user's vehicles is
 ' reported offline; a command the gate drops, or acknowledges with nothing the client logs, gets no answer.
+' A taxi call (cmdtmsg) is recorded among the center's calls.
 
+Imports Newtonsoft.Json.Linq
 Imports WindowsControlLibrary
 
 Partial Public Class ClientSession
@@ -60,4 +62,30 @@ Partial Public Class ClientSession
         End Select
         Return True
     End Function
+
+    ''' <summary>
+    ''' "cmdtmsg,center,terminal,phone*name*sex*start*end*lng*lat*dstLng*dstLat*booked time*number" (出租叫车管理's
+    ''' 叫车, sent to each chosen vehicle): the call is kept in the center's calls.json under data.CallsDir, where the
+    ''' WebServices stand-in serves it; the same number and phone sent to another vehicle adds that vehicle to it.
+    ''' </summary>
+    Private Sub RecordCall(parts As String())
+        Dim v = data.FindVehicle(user, parts(2))
+        Dim f = parts(3).Split("*"c)
+        If v Is Nothing OrElse f.Length < 11 Then Return
+        Dim file = Path.Combine(data.CallsDir, user("CenterSN"), "calls.json")
+        SyncLock data.SyncRoot
+            Dim calls = If(IO.File.Exists(file), JArray.Parse(IO.File.ReadAllText(file)), New JArray)
+            Dim c = calls.Cast(Of JObject).FirstOrDefault(Function(x) CStr(x("TaxiMsgNo")) = f(10) AndAlso CStr(x("Phone")) = f(0))
+            If c Is Nothing Then
+                c = New JObject From {{"id", calls.Select(Function(x) CInt(x("id"))).DefaultIfEmpty().Max() + 1}, {"TaxiMsgNo", f(10)}, {"Phone", f(0)},
+                                      {"StartPos", f(3)}, {"SendDate", Now.ToString(WireFormat.DateFormat)}, {"VnoList", ""}, {"TidList", ""},
+                                      {"departLng", Val(f(5))}, {"departLat", Val(f(6))}}
+                calls.Add(c)
+            End If
+            c("VnoList") = String.Join("*", CStr(c("VnoList")).Split({"*"c}, StringSplitOptions.RemoveEmptyEntries).Union({v("VehicleNO")}))
+            c("TidList") = String.Join("*", CStr(c("TidList")).Split({"*"c}, StringSplitOptions.RemoveEmptyEntries).Union({v("TID")}))
+            Directory.CreateDirectory(Path.GetDirectoryName(file))
+            IO.File.WriteAllText(file, calls.ToString())
+        End SyncLock
+    End Sub
 End Class

@@ -190,6 +190,8 @@ Partial Public Class ClientSession
                 VehicleTrack(parts)
             Case "cmd_track_trip_summary"
                 TripSummary(parts)
+            Case "cmdtmsg"
+                RecordCall(parts)
             Case "cmdlastpos"
                 ' "cmdlastpos,center,vsn": the vehicle's latest position.
                 Dim v = data.FindVehicle(user, parts(2))

@@ -2,7 +2,8 @@
 ' through NetLibrary's ClassMVCCall: the phone black list, the denied vehicles, the call records with their
 ' acceptance report, and the calls' voice files. Not the real server. Each center's lists are kept in
 ' data\wxopen\<centersn>\ (blackphones.json, denied.json, calls.json, uploaded files under <fileType>\);
-' every change is written back there. Answers are a WeixinOpenResult (ErrorCode 0 on success) whose GResult
+' every change is written back there; the service center stand-in adds to calls.json each call it is sent (cmdtmsg),
+' given this folder. Answers are a WeixinOpenResult (ErrorCode 0 on success) whose GResult
 ' holds the list as the client's JsonDeserializerUzip reads it: the DataContract JSON, deflated behind its
 ' byte count, Base64, URL-encoded.
 Imports System.IO.Compression

@@ -1,11 +1,13 @@
 ''' <summary>
 ''' Runs the service center stand-in (stubs/ServiceCenter) as its own process on a free port of this
-''' machine, on a copy of its data, so the tests never change the shipped files.
+''' machine, on a copy of its data, so the tests never change the shipped files. The calls it is sent
+''' go to a copy of the Web API stand-in's data (stubs/WebServices), which the tests serve from.
 ''' </summary>
 Public Class StandInCenter
     Implements IDisposable
     Public ReadOnly Port As Integer
     Public ReadOnly DataDir As String
+    Public ReadOnly WebDataDir As String
     Private center As Process
 
     Public Sub New()
@@ -14,6 +16,13 @@ Public Class StandInCenter
         Directory.CreateDirectory(DataDir)
         For Each f In Directory.GetFiles(Path.Combine(here, "Data"))
             File.Copy(f, Path.Combine(DataDir, Path.GetFileName(f)))
+        Next
+        WebDataDir = Path.Combine(DataDir, "web")
+        Dim shipped = Path.Combine(here, "data")
+        For Each source In Directory.GetFiles(shipped, "*", SearchOption.AllDirectories)
+            Dim target = WebDataDir & source.Substring(shipped.Length)
+            Directory.CreateDirectory(Path.GetDirectoryName(target))
+            File.Copy(source, target)
         Next
         Dim probe As New TcpListener(IPAddress.Loopback, 0)
         probe.Start()
@@ -26,7 +35,7 @@ Public Class StandInCenter
     ''' Starts the stand-in, positions every second, and waits until it accepts connections.
     ''' </summary>
     Public Sub Start()
-        Dim info As New ProcessStartInfo("mono", String.Format("ServiceCenter.exe {0} ""{1}"" 1", Port, DataDir)) With {
+        Dim info As New ProcessStartInfo("mono", String.Format("ServiceCenter.exe {0} ""{1}"" 1 ""{2}""", Port, DataDir, Path.Combine(WebDataDir, "wxopen"))) With {
             .UseShellExecute = False, .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory,
             .RedirectStandardOutput = True}
         center = Process.Start(info)

@@ -15,17 +15,10 @@ Public Class TaxiCallWebApiTests
     Public Sub New(run As PelneraRun)
         Me.run = run
         ' The tips of the address box come from the stand-in started for the whole test process; the Web API's own
-        ' stand-in, started after it, keeps its lists in a copy of the shipped data.
+        ' stand-in, started after it, keeps its lists in the copy of the shipped data where the center records its calls.
         PointAt(GetType(NetLibrary.GaoDe.ClassGaoDeTipsApi), "appGaoDeApiAddr")
         If webApi Is Nothing Then
-            Dim dir = Path.Combine(Path.GetTempPath(), "wxopen-" & Guid.NewGuid().ToString("N"))
-            Dim shipped = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data")
-            For Each source In Directory.GetFiles(shipped, "*", SearchOption.AllDirectories)
-                Dim target = dir & source.Substring(shipped.Length)
-                Directory.CreateDirectory(Path.GetDirectoryName(target))
-                File.Copy(source, target)
-            Next
-            webApi = New StandInServer(StandInServer.FreePort(), dir)
+            webApi = New StandInServer(StandInServer.FreePort(), PelneraRun.Center.WebDataDir)
             webApi.Start()
         End If
         ' The user's appDomain (read by the program as it starts) points at the stand-in.
@@ -103,13 +96,13 @@ Public Class TaxiCallWebApiTests
         End Try
     End Sub
 
-    ''' <summary>叫车记录 of the period, by the calling phone or by the accepting vehicle.</summary>
-    Private Function QueryCalls(type As String, pick As Action(Of Pelnera.FormTaxiCall)) As List(Of String)
+    ''' <summary>叫车记录 of the period (2024-06-01 and 02 unless given), by the calling phone or by the accepting vehicle.</summary>
+    Private Function QueryCalls(type As String, pick As Action(Of Pelnera.FormTaxiCall), Optional day As Date = #2024-06-01#, Optional days As Integer = 2) As List(Of String)
         Dim t = Taxi()
         run.OnUi(Sub()
                      t.YTabControlLogDetails.SelectedTab = t.TabPageCallLog
-                     t.UserControlDateTimePickerCallLog.StartTime = New Date(2024, 6, 1)
-                     t.UserControlDateTimePickerCallLog.EndTime = New Date(2024, 6, 2, 23, 59, 59)
+                     t.UserControlDateTimePickerCallLog.StartTime = day
+                     t.UserControlDateTimePickerCallLog.EndTime = day.AddDays(days).AddSeconds(-1)
                      t.ComboBoxQueryLogType.SelectedItem = type
                      pick(t)
                      t.ButtonQuery.PerformClick()
@@ -187,5 +180,21 @@ Public Class TaxiCallWebApiTests
         Finally
             run.OnUi(Sub() run.Main.Size = size)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub D2_ACallSentToTheNearVehiclesIsLoggedAndListedByItsPhone()
+        Dim t = Taxi()
+        run.OnUi(Sub() t.TextBoxPhoneNum.Text = "13911112222")
+        t.BeginInvoke(Sub() t.YnButtonSendCall.PerformClick())
+        Dim ctrl = run.WaitForm(Of Pelnera.FrmVehicleCtrl)()
+        ctrl.BeginInvoke(Sub() ctrl.ButtonParaQuery.PerformClick())
+        Dim sent = Function() Text.RegularExpressions.Regex.Match(t.RichTextBoxLogs.Text, "电话13911112222叫车编号(\d+)的信息已发送").Groups(1).Value
+        Assert.True(run.WaitUntil(Function() sent() <> ""), run.OnUi(Function() t.RichTextBoxLogs.Text))
+        ' The center records the call as each vehicle's cmdtmsg reaches it; the Web API lists it by the phone.
+        Dim listed = {run.OnUi(sent) & "  "}
+        Assert.True(run.WaitUntil(Function() QueryCalls("叫车电话", Sub(x) x.TextBoxQueryLogContent.Text = "13911112222", Today, 1).SequenceEqual(listed) AndAlso
+                                      Column(t.YDataGridViewLog, "乘车地点", "已发送车辆").SequenceEqual({"北京市东城区天安门 京A00001*京A00002*京A00003"})),
+                    String.Join("|", Column(t.YDataGridViewLog, "出租信息编号", "乘车地点", "已发送车辆")))
     End Sub
 End Class
