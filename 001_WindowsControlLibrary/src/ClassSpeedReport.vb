@@ -30,19 +30,18 @@ Public Class ClassSpeedReport
         Try
             Dim i As Integer = 0
             Dim pre_i_State As EnumSpeedChangeType = EnumSpeedChangeType.停止状态
-            ' The start markers begin as fresh records rather than Nothing, so an event raised
-            ' before its marker was set still gets a non-null PreExtendInfo.
-            Dim stopStartSm As New ClassSendMsg
+            ' The start markers begin at the first record, where the first segment starts.
+            Dim stopStartSm As ClassSendMsg = extendInfoList(0)
 
-            Dim lowSpeedStartSm As New ClassSendMsg
-            Dim overSpeedStartSm As New ClassSendMsg
-            Dim runStartSm As New ClassSendMsg
-            Dim normalRunStartSm As New ClassSendMsg
+            Dim lowSpeedStartSm As ClassSendMsg = extendInfoList(0)
+            Dim overSpeedStartSm As ClassSendMsg = extendInfoList(0)
+            Dim runStartSm As ClassSendMsg = extendInfoList(0)
+            Dim normalRunStartSm As ClassSendMsg = extendInfoList(0)
 
 
             While i < extendInfoList.Count
-                ' Record 0 is never classified. It only serves as extendInfoList(i - 1) for record
-                ' 1.
+                ' Record 0 is never classified. It serves as extendInfoList(i - 1) for record 1 and
+                ' as the start of the first segment.
                 If i < 1 Then
                 Else
                     ' Case order matters here. 0 is tested first, so a zero speed counts as
@@ -131,10 +130,10 @@ Public Class ClassSpeedReport
                             End Select
 
                             pre_i_State = EnumSpeedChangeType.正常状态 '更新前一次状态
-                        ' This branch has no i = 1 reset. Since the previous state starts as
-                        ' stopped, a record 1 above osg raises Batch_Stop_Event with the fresh
-                        ' initial runStartSm.
                         Case Is > osg
+                            If i = 1 Then
+                                pre_i_State = EnumSpeedChangeType.超速状态
+                            End If
                             '如果前一次的状态是停止，则发生离开停止事件，更新超速开始时间数据
                             '如果前一次的状态是怠速，则发生离开怠速事件，更新超速开始时间数据
                             '如果前一次的状态是运行，则更新超速开始时间数据

@@ -243,9 +243,9 @@ Public Module ModuleExcel
                 lineMsg = String.Empty
                 For Each dc As DataGridViewCell In dr.Cells
                     If dc.Visible Then
-                        ' A Nothing value writes no field at all. An empty string is written as
-                        ' "无" padded to the column width.
-                        Dim cellv As String = dc.Value
+                        ' A Nothing value writes no field at all. An empty string or DBNull is
+                        ' written as "无" padded to the column width.
+                        Dim cellv As String = If(IsDBNull(dc.Value), "", dc.Value)
                         If cellv IsNot Nothing Then
                             If cellv.Length = 0 Then
                                 cellv = "无"

@@ -66,10 +66,26 @@ Public Class ReportJobsTests
         Dim run = Assert.Single(m.RunList)
         Assert.Same(t(2), run.PreExtendInfo)
         Assert.Same(t(7), run.CurExtendInfo)
-        ' a second batch starts from empty lists
-        m.BatchExtendInfoForSpeedChange(Track(New Date(2024, 5, 7), 1, {0, 0, 0}), 80, 5)
+        ' a second batch starts from empty lists, its first segment from the track's first record
+        Dim t2 = Track(New Date(2024, 5, 7), 1, {50, 50, 0})
+        m.BatchExtendInfoForSpeedChange(t2, 80, 5)
         Assert.Empty(m.overSpeedList)
-        Assert.Empty(m.RunList)
+        Assert.Same(t2(0), Assert.Single(m.normalRunList).PreExtendInfo)
+    End Sub
+
+    <Fact>
+    Public Sub TxtExport_WritesADBNullCellAsAnEmptyOne()
+        ' as 综合统计's summary row: bound to a table, its other cells DBNull
+        Dim table As New Data.DataTable
+        table.Columns.Add("车牌号")
+        table.Columns.Add("总时间")
+        table.Rows.Add("浙A1", "60")
+        table.Rows.Add(DBNull.Value, "00:01:00")
+        Using dg As New Windows.Forms.DataGridView With {.AllowUserToAddRows = False, .BindingContext = New Windows.Forms.BindingContext, .DataSource = table}
+            Dim lines = IO.File.ReadAllLines(ModuleExcel.ExportDataGridViewToTxtFile(dg, "测试"), Text.Encoding.Default)
+            Assert.Equal(4, lines.Length)
+            Assert.StartsWith("无", lines(3))
+        End Using
     End Sub
 
     <Fact>
