@@ -71,7 +71,6 @@ Public Class ClassSpeedReport
                                     Batch_Run_Event(stopStartSm, extendInfoList(i - 1))
                                 Case EnumSpeedChangeType.正常状态
                                     '如果前一次是正常状态，离开时还要发生离开正常状态的事件
-                                    Batch_Stop_Event(runStartSm, extendInfoList(i - 1))
                                     runStartSm = extendInfoList(i)
                                     Batch_Run_Event(stopStartSm, extendInfoList(i - 1))
                                     Batch_NormalRun_Event(normalRunStartSm, extendInfoList(i - 1))

@@ -66,6 +66,7 @@ Public Class ReportJobsTests
         Dim run = Assert.Single(m.RunList)
         Assert.Same(t(2), run.PreExtendInfo)
         Assert.Same(t(7), run.CurExtendInfo)
+        Assert.Equal({t(0), t(8)}, m.stopList.Select(Function(s) s.PreExtendInfo))
         ' a second batch starts from empty lists, its first segment from the track's first record
         Dim t2 = Track(New Date(2024, 5, 7), 1, {50, 50, 0})
         m.BatchExtendInfoForSpeedChange(t2, 80, 5)
