@@ -61,9 +61,9 @@ Partial Public Class FrmRegVehicle
                 txtTerminalID.Enabled = True
                 Return
             End If
-            InitBtnState()
             Dim info As ClassVehicleInfo = GetVehicleInfoFromTextBox()
             If VerifyRecord() Then
+                InitBtnState()
                 FrmMain.SendMsgToComm(If(vehicleExist, "cmdvehicle,addexist", "cmdvehicle,add"), FormatVehicleInfoToStr(info))
                 FrmGisClientNew.SystemLogWrite("添加车辆" + txtVehicleNO.Text)
                 btnRegNew.Text = "添加"

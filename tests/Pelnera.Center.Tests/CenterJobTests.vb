@@ -102,19 +102,25 @@ Public Class CenterJobTests
     End Sub
 
     <Fact>
-    Public Sub C9_VehicleRegistrationAddsAVehicleWithItsTerminalAndDeletesIt()
+    Public Sub C9_VehicleRegistrationAddsAVehicleWithItsTerminalAfterARefusedOneAndDeletesIt()
         run.EnsureLoggedIn()
         run.ClickMenu(Function(m) m.ToolStripMenuItemRegVehicle)
         Dim form = run.WaitForm(Of Pelnera.FrmRegVehicle)()
         Dim terminals = Function() GridColumn(form.DataGridViewList, "ColumnTerminalID")
         Assert.True(run.WaitUntil(Function() terminals().Count = 3), String.Join("|", run.OnUi(terminals)))
+        ' A query password of three characters is refused: the form stays in add mode, its terminal id still to be typed.
         run.OnUi(Sub()
                      form.btnRegNew.PerformClick()
-                     form.txtTerminalID.Text = "13800000009"
                      form.txtVehicleNO.Text = "京A00009"
                      form.txtSimNO.Text = "13800000009"
-                     form.txtQueryPWD.Text = "123456"
+                     form.txtQueryPWD.Text = "123"
                      form.ComboBoxGroupName.Text = "第二车队"
+                     form.btnRegNew.PerformClick()
+                 End Sub)
+        Assert.True(run.OnUi(Function() form.txtTerminalID.Enabled AndAlso form.btnRegNew.Text = "确定"), "the refused add left the add mode")
+        run.OnUi(Sub()
+                     form.txtTerminalID.Text = "13800000009"
+                     form.txtQueryPWD.Text = "123456"
                      form.btnRegNew.PerformClick()
                  End Sub)
         Dim added = Function() CType(run.Main.vehiclelist("13800000009"), ClassVehicleInfo)
