@@ -51,6 +51,18 @@ Public Module Client
         Return True
     End Function
 
+    ''' <summary>Waits until the program's writer has closed the file (a slow save held it open past a fixed wait).</summary>
+    Public Function WaitForClosed(ByVal file As String) As Boolean
+        Return WaitFor(Function()
+                           Try
+                               IO.File.Open(file, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.None).Dispose()
+                               Return True
+                           Catch ex As IO.IOException
+                               Return False
+                           End Try
+                       End Function, 30)
+    End Function
+
     ''' <summary>
     ''' Answers the next modal dialog the UI thread opens (an input box, a file dialog): types text into its
     ''' text or file-name box and presses its accept button, as the user does.

@@ -209,15 +209,7 @@ Public Class TimerAndLinkTests
                                            written = IO.Directory.GetFiles(dir, "DataGridViewAlertMsg*.xlsx").Except(before).FirstOrDefault()
                                            Return written IsNot Nothing
                                        End Function, 30))
-            ' The book is read once its writer has closed it (a slow save held it open past a fixed wait).
-            Assert.True(Client.WaitFor(Function()
-                                           Try
-                                               IO.File.Open(written, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.None).Dispose()
-                                               Return True
-                                           Catch ex As IO.IOException
-                                               Return False
-                                           End Try
-                                       End Function, 30))
+            Assert.True(Client.WaitForClosed(written))
             Using wb As New ClosedXML.Excel.XLWorkbook(written)
                 Dim sheet = wb.Worksheet(1)
                 Assert.Equal("DataGridViewAlertMsg", sheet.Cell(1, 1).GetString())

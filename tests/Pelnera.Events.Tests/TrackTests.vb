@@ -168,7 +168,7 @@ Public Class TrackTests
                                            written = IO.Directory.GetFiles(dir, "轨迹*.xlsx").Except(before).FirstOrDefault()
                                            Return written IsNot Nothing
                                        End Function, 30))
-            Threading.Thread.Sleep(500)
+            Assert.True(Client.WaitForClosed(written))
             Using wb As New ClosedXML.Excel.XLWorkbook(written)
                 Dim sheet = wb.Worksheet(1)
                 Assert.Equal("轨迹", sheet.Cell(1, 1).GetString())
