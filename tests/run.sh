@@ -8,6 +8,9 @@ bash tests/start-servers.sh
 dotnet build Pelnera.slnx -nologo -v q -clp:ErrorsOnly || { echo "0 passed, 1 failed"; exit 1; }
 runner=$(ls -d ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48)/xunit.console.exe
 rm -rf tests/results; mkdir -p tests/results
+# Mono's file dialog opens the folder it last recorded in ~/.mono/mwf_config; a folder since removed (an earlier
+# checkout's) sends it to ~/Desktop, and a missing Desktop stops it on a message box that no test answers.
+rm -f ~/.mono/mwf_config
 # The README's LANG for the programs: zh-CN culture and UTF-8 text on the service link (.ci/run makes the locale).
 export LANG=zh_CN.UTF-8
 for dll in tests/*.Tests/bin/Debug/*.Tests.dll; do
