@@ -95,15 +95,16 @@ Partial Public Class FrmGisClientNew
 
     ''' <summary>
     ''' While the zoom-in or zoom-out tool is on (the cursor LoadCurSor tags), a left click on the map centres it on
-    ''' the clicked place and zooms it one step; with the distance tool on, the click adds a point to the measured
+    ''' the clicked place and zooms it one step; with the distance tool on, a left click adds a point to the measured
     ''' line (DoMapMouseClick) and the status line shows its length.
     ''' </summary>
     Private Sub GMapMain_MouseClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles GMapMain.MouseClick
+        If e.Button <> MouseButtons.Left Then Exit Sub
         Dim distance As String = ToolStripStatusLabelDistance.Text
         DoMapMouseClick(GMapMain, e, lyrTemp, tempPts, distance)
         ToolStripStatusLabelDistance.Text = distance
         Dim tool As String = CStr(GMapMain.Cursor.Tag)
-        If e.Button <> MouseButtons.Left OrElse (tool <> "zoomin" AndAlso tool <> "zoomout") Then Exit Sub
+        If tool <> "zoomin" AndAlso tool <> "zoomout" Then Exit Sub
         GMapMain.Position = GMapMain.FromLocalToLatLng(e.X, e.Y)
         If tool = "zoomin" Then ZoomIn(GMapMain) Else ZoomOut(GMapMain)
     End Sub

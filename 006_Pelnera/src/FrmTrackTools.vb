@@ -26,9 +26,9 @@ Partial Public Class FrmTrack
         DisDistance(GMapControlTrack)
     End Sub
 
-    ''' <summary>With the distance tool on, a click on the map adds a point to the measured line; its end marker shows the length.</summary>
+    ''' <summary>With the distance tool on, a left click on the map adds a point to the measured line; its end marker shows the length.</summary>
     Private Sub GMapControlTrack_MouseClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles GMapControlTrack.MouseClick
-        DoMapMouseClick(GMapControlTrack, e, lyrTemp, tempPts, "")
+        If e.Button = MouseButtons.Left Then DoMapMouseClick(GMapControlTrack, e, lyrTemp, tempPts, "")
     End Sub
 
     ''' <summary>Fits the map to the track line (or its points when there is no line).</summary>

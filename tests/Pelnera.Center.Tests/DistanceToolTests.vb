@@ -3,8 +3,8 @@ Imports GMap.NET
 Imports GMap.NET.WindowsForms
 ''' <summary>
 ''' 测距 in the monitor window and in 轨迹回放 (each joins the tool in its own handlers): a line of three clicks,
-''' then 测距 chosen again and two clicks. The second measure starts afresh: the old line is gone and the
-''' length is that of the new line alone.
+''' then 测距 chosen again and two clicks, each measure ended by a right click (the map's menu/drag button). The second
+''' measure starts afresh: the old line is gone and the length is that of the new line alone; the right click adds no point.
 ''' </summary>
 <TestCaseOrderer("Pelnera.Center.Tests.ByNameOrderer", "Pelnera.Center.Tests")>
 Public Class DistanceToolTests
@@ -18,15 +18,15 @@ Public Class DistanceToolTests
         run.EnsureLoggedIn()
     End Sub
 
-    ''' <summary>The tool chosen, then a left click at each place (down, up and the click, as the map gets them from the mouse); the distance layer.</summary>
+    ''' <summary>The tool chosen, then a left click at each place and a right click at the centre (down, up and the click, as the map gets them from the mouse); the distance layer.</summary>
     Private Function Measure(map As GMapControl, tool As ToolStripItem, places As PointLatLng()) As GMapOverlay
         Return run.OnUi(Function()
                             map.Zoom = 11
                             map.Position = New PointLatLng(39.93, 116.36)
                             tool.PerformClick()
-                            For Each p In places
+                            For Each p In places.Append(map.Position)
                                 Dim l = map.FromLatLngToLocal(p)
-                                Dim e As New MouseEventArgs(MouseButtons.Left, 1, CInt(l.X), CInt(l.Y), 0)
+                                Dim e As New MouseEventArgs(If(places.Contains(p), MouseButtons.Left, MouseButtons.Right), 1, CInt(l.X), CInt(l.Y), 0)
                                 For Each name In {"OnMouseDown", "OnMouseUp", "OnMouseClick"}
                                     GetType(Control).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {GetType(MouseEventArgs)}, Nothing).Invoke(map, {e})
                                 Next
