@@ -1,7 +1,7 @@
 ' Stand-in for the GMap.NET WinForms control and its overlays, markers, routes and polygons.
 ' It holds what the client hands it and answers position/pixel conversions with Web Mercator,
-' drawing only a blank background with the routes, polygons and markers as plain shapes; a drag with
-' its DragButton moves its position.
+' drawing only a blank background with the routes, polygons and markers as plain shapes, and over them
+' the tooltips whose ToolTipMode is Always as text in a box; a drag with its DragButton moves its position.
 Imports System.Drawing.Drawing2D
 Imports GMap.NET
 Imports GMap.NET.MapProviders
@@ -245,7 +245,7 @@ Namespace GMap.NET.WindowsForms
             Return New Point(CInt(Math.Max(Integer.MinValue / 2, Math.Min(Integer.MaxValue / 2, l.X))), CInt(Math.Max(Integer.MinValue / 2, Math.Min(Integer.MaxValue / 2, l.Y))))
         End Function
 
-        ''' <summary>Blank background, then each visible overlay's polygons, routes and markers.</summary>
+        ''' <summary>Blank background, then each visible overlay's polygons, routes and markers, then the markers' Always tooltips.</summary>
         Private Sub DrawMap(g As Graphics)
             g.Clear(If(EmptyTileColor.A = 0, Color.WhiteSmoke, EmptyTileColor))
             For Each o As GMapOverlay In Overlays.ToList()
@@ -274,6 +274,14 @@ Namespace GMap.NET.WindowsForms
                     Next
                 End If
             Next
+            If MarkersEnabled Then
+                For Each o As GMapOverlay In Overlays.ToList()
+                    If Not o.IsVisibile Then Continue For
+                    For Each m As GMapMarker In o.Markers.ToList()
+                        If m.IsVisible AndAlso m.ToolTipMode = MarkerTooltipMode.Always AndAlso Not String.IsNullOrEmpty(m.ToolTipText) Then m.ToolTip.OnRender(g)
+                    Next
+                Next
+            End If
         End Sub
     End Class
 
@@ -473,6 +481,15 @@ Namespace GMap.NET.WindowsForms.ToolTips
 
         Public Sub New(marker As GMapMarker)
             Me.Marker = marker
+        End Sub
+
+        ''' <summary>Draws the marker's text in a box at its local position plus Offset: Fill, a Stroke border, Foreground text in Font, TextPadding around it.</summary>
+        Public Overridable Sub OnRender(g As Graphics)
+            Dim s As SizeF = g.MeasureString(Marker.ToolTipText, Font)
+            Dim r As New Rectangle(Marker.LocalPosition.X + Offset.X, Marker.LocalPosition.Y + Offset.Y, CInt(Math.Ceiling(s.Width)) + TextPadding.Width * 2, CInt(Math.Ceiling(s.Height)) + TextPadding.Height * 2)
+            g.FillRectangle(Fill, r)
+            g.DrawRectangle(Stroke, r)
+            g.DrawString(Marker.ToolTipText, Font, Foreground, r.X + TextPadding.Width, r.Y + TextPadding.Height)
         End Sub
     End Class
 
