@@ -151,7 +151,7 @@ Namespace GMap.NET
 
         Public ReadOnly Property [To] As PointLatLng?
             Get
-                If Points.Count > 0 Then Return Points(Points.Count - 1)
+                If Points.Count > 1 Then Return Points(Points.Count - 1)
                 Return Nothing
             End Get
         End Property

@@ -5,6 +5,7 @@ Imports GMap.NET.WindowsForms
 ''' 测距 in the monitor window and in 轨迹回放 (each joins the tool in its own handlers): a line of three clicks,
 ''' then 测距 chosen again and two clicks, each measure ended by a right click (the map's menu/drag button). The second
 ''' measure starts afresh: the old line is gone and the length is that of the new line alone; the right click adds no point.
+''' The first click of a measure shows no marker.
 ''' </summary>
 <TestCaseOrderer("Pelnera.Center.Tests.ByNameOrderer", "Pelnera.Center.Tests")>
 Public Class DistanceToolTests
@@ -30,6 +31,7 @@ Public Class DistanceToolTests
                                 For Each name In {"OnMouseDown", "OnMouseUp", "OnMouseClick"}
                                     GetType(Control).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {GetType(MouseEventArgs)}, Nothing).Invoke(map, {e})
                                 Next
+                                If p.Equals(places(0)) Then Assert.Empty(map.Overlays.First(Function(o) o.Id = "distancelyr").Markers)   ' one point: no 起点/终点 yet
                             Next
                             Return map.Overlays.First(Function(o) o.Id = "distancelyr")
                         End Function)
