@@ -5,8 +5,8 @@ Namespace Ali
 <Serializable()>
 Public Class ClassAliSmsAsync
     ''' <summary>
-    ''' Raised once for each request that Send managed to start, from the response callback rather
-    ''' than the caller's thread. On failure code is "1" and the third argument is the exception
+    ''' Raised once for each call to Send, from the response callback, or on the caller's thread
+    ''' when the request cannot be started. On failure code is "1" and the third argument is the exception
     ''' message, not the caller's object.
     ''' </summary>
     Public Event sendOver(ByVal sender As Object, ByVal sendResult As Result, ByVal sendObj As Object)
@@ -24,6 +24,7 @@ Public Class ClassAliSmsAsync
             req.BeginGetResponse(AddressOf BatchGetSms, New Object() {req, o})
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassAliSmsAsync_send")
+            RaiseEvent sendOver(Me, New Result() With {.Message = ex.Message, .code = "1"}, ex.Message)
         End Try
 
         Return Nothing

@@ -48,6 +48,7 @@ End Class
 
             Catch ex As System.Exception
                 ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassObsetSmsAsync_send")
+                RaiseEvent sendOver(Me, ex.Message, o)
             End Try
         Catch ex As System.Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassObsetSmsAsync_Send1")

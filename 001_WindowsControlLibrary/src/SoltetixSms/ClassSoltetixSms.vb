@@ -89,6 +89,7 @@ Public Class ClassSoltetixSmsAsync
                 request.BeginGetResponse(AddressOf BatchGetSms, New Object() {request, o})
             Catch ex As Exception
                 CommonDll.ClassMyLog.WriteException(ex, System.Diagnostics.TraceEventType.Critical, "ClassSoltetixSmsAsync_send")
+                RaiseEvent sendOver(Me, New ClassSoltetixReturnsms With {.message = ex.Message}, o)
             End Try
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, System.Diagnostics.TraceEventType.Critical, "ClassSoltetixSmsAsync_Send1")
@@ -106,6 +107,7 @@ Public Class ClassSoltetixSmsAsync
                 request.BeginGetResponse(AddressOf BatchGetSms, New Object() {request, o})
             Catch ex As Exception
                 CommonDll.ClassMyLog.WriteException(ex, System.Diagnostics.TraceEventType.Critical, "ClassSoltetixSmsAsync_send")
+                RaiseEvent sendOver(Me, New ClassSoltetixReturnsms With {.message = ex.Message}, o)
             End Try
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, System.Diagnostics.TraceEventType.Critical, "ClassSoltetixSmsAsync_Send1")

@@ -8,8 +8,8 @@ Public Class ClassObsetSmsAsync
     Public Event sendOver(sender As Object, sendResult As String, sendObj As Object)
 
     ''' <summary>
-    ''' Always returns Nothing. The reply arrives through sendOver on a pool thread. If an exception
-    ''' occurs, sendOver is not raised.
+    ''' Always returns Nothing. The reply arrives through sendOver on a pool thread. If the request
+    ''' cannot be started, sendOver is raised at once with the exception message.
     ''' </summary>
     Public Function Send(userID As String, account As String, password As String, mobileList As String, content As String, o As Object) As String
         Try
@@ -30,6 +30,7 @@ Public Class ClassObsetSmsAsync
                 End With
             Catch ex As Exception
                 ClassMyLog.WriteException(ex, TraceEventType.Critical, NameOf(ClassObsetSmsAsync) & "_send")
+                RaiseEvent sendOver(Me, ex.Message, o)
             End Try
 
         Catch ex As Exception
