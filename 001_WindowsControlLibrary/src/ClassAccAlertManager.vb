@@ -26,10 +26,9 @@ Public Class ClassAccAlertManager
         Dim aas As List(Of ClassAccAlert) = GetAccAlertSet(dbStr)
         If aas IsNot Nothing Then
             For Each aa As ClassAccAlert In aas
-                ' Hashtable.Add throws when a terminal is already held or appears twice in the
-                ' list. The exception leaves ReadConfig and the rest of the list is not loaded.
-                ' Calling ReadConfig twice without removing the entries fails this way.
-                accAlertSetHash.Add(aa.Terminalid, aa)
+                ' An entry already held, or a terminal that appears twice in the list, is
+                ' replaced by the later setting.
+                accAlertSetHash(aa.Terminalid) = aa
             Next
         End If
     End Sub
@@ -58,7 +57,7 @@ Public Class ClassAccAlertManager
             ' An entry for the same terminal is replaced, so this method also serves to update a
             ' setting.
             If accAlertSetHash.ContainsKey(aa.Terminalid) = False Then
-                accAlertSetHash.Add(aa.Terminalid, aa)
+                accAlertSetHash(aa.Terminalid) = aa
             Else
                 accAlertSetHash(aa.Terminalid) = aa
             End If
@@ -149,13 +148,14 @@ Public Class ClassAccAlertManager
             Using sqlCon As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
                 sqlCon.Open()
                 ' The connection is opened here and disposed when the inner call returns. If
-                ' opening fails, this overload returns the Integer default 0, while the connection
-                ' overload returns -1 on failure.
+                ' opening fails, this overload returns -1, as the connection overload does on
+                ' failure.
                 Return DeleteAccAlertSetTmp(sqlCon)
             End Using
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "DeleteAccAlertSetTmp")
         End Try
+        Return -1
     End Function
 
     ''' <summary>
@@ -233,13 +233,13 @@ Public Class ClassAccAlertManager
         Try
             Using sqlCon As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
                 sqlCon.Open()
-                ' As with DeleteAccAlertSetTmp, a failure to open the connection returns 0, not
-                ' -1.
+                ' As with DeleteAccAlertSetTmp, a failure to open the connection returns -1.
                 Return DeleteAccAlertSetByVehiclesn(sqlCon, aa)
             End Using
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "DeleteAccAlertSetByVehiclesn")
         End Try
+        Return -1
     End Function
 
     ''' <summary>
@@ -271,12 +271,13 @@ Public Class ClassAccAlertManager
         Try
             Using sqlCon As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
                 sqlCon.Open()
-                ' A failure to open the connection returns 0, not -1.
+                ' A failure to open the connection returns -1.
                 Return UpdateAccAlertSetByVehicleSn(sqlCon, aa)
             End Using
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "UpdateAccAlertSetByVehicleSn")
         End Try
+        Return -1
     End Function
 
     ''' <summary>
@@ -288,15 +289,16 @@ Public Class ClassAccAlertManager
     ''' <remarks></remarks>
     Public Function UpdateAccAlertSetByVehicleSn(ByVal sqlCon As IDbConnection, ByVal aa As ClassAccAlert) As Integer
         Try
-            ' The dates are turned into text in the current culture's format, so the database must
-            ' accept that format.
-            Dim insertDevSql As String = "UPDATE AccAlertSet SET startDate ='" & aa.StartDate & "', endDate ='" & aa.endDate _
-                & "', denyTime =@denyTime, isEnabled ='" & aa.isEnabled _
+            ' The dates are passed as parameters, so no culture-specific text format is involved.
+            Dim insertDevSql As String = "UPDATE AccAlertSet SET startDate =@startDate, endDate =@endDate" _
+                & ", denyTime =@denyTime, isEnabled ='" & aa.isEnabled _
                 & "', centersn =" & aa.centersn & ", accOnAlert ='" & aa.accOnAlert _
                 & "', accOffAlert ='" & aa.accOffAlert _
                 & "' where vehiclesn=" & aa.Vehiclesn
             Using cmd As IDbCommand = sqlCon.CreateCommand()
                 cmd.CommandText = insertDevSql
+                AddParameter(cmd, "@startDate", aa.StartDate)
+                AddParameter(cmd, "@endDate", aa.endDate)
                 ' A Nothing DenyTime is written as an empty string.
                 AddParameter(cmd, "@denyTime", If(aa.DenyTime, ""))
                 Return cmd.ExecuteNonQuery()
@@ -348,14 +350,16 @@ Public Class ClassAccAlertManager
                 End If
 
                 Dim insertDevSql As String = "INSERT INTO AccAlertSet (vehiclesn, startDate, endDate, denyTime, isEnabled, centersn, accOnAlert, accOffAlert)" _
-                                   & "VALUES (" & .Vehiclesn & ",'" & .StartDate & "','" & .endDate _
-                                   & "',@denyTime" _
+                                   & "VALUES (" & .Vehiclesn & ",@startDate,@endDate" _
+                                   & ",@denyTime" _
                                    & ",'" & .isEnabled _
                                    & "'," & .centersn _
                                    & ",'" & .accOnAlert _
                                    & "','" & .accOffAlert & "')"
                 Using cmd As IDbCommand = sqlCon.CreateCommand()
                     cmd.CommandText = insertDevSql
+                    AddParameter(cmd, "@startDate", .StartDate)
+                    AddParameter(cmd, "@endDate", .endDate)
                     AddParameter(cmd, "@denyTime", If(.DenyTime, ""))
                     Return cmd.ExecuteNonQuery()
                 End Using
