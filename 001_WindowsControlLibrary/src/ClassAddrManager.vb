@@ -152,8 +152,8 @@ Public Class ClassAddrManager
     ''' </summary>
     Public Function GetAddrExact(lng As Double, lat As Double, sqlCon As IDbConnection) As ClassAddr
         Try
-            lng = Int(lng * 1000) / 1000
-            lat = Int(lat * 1000) / 1000
+            lng = Int(CDec(lng) * 1000) / 1000
+            lat = Int(CDec(lat) * 1000) / 1000
             Dim llkey As New KeyValuePair(Of Decimal, Decimal)(lng, lat)
             Dim temp As ClassAddr = addrHash(llkey)
             If temp IsNot Nothing Then Return temp
@@ -215,14 +215,15 @@ Public Class ClassAddrManager
     ''' </summary>
     Public Function GetAddrExact(lng As Double, lat As Double, dbStr As String) As ClassAddr
         Try
-            lng = Int(lng * 1000) / 1000
-            lat = Int(lat * 1000) / 1000
+            lng = Int(CDec(lng) * 1000) / 1000
+            lat = Int(CDec(lat) * 1000) / 1000
 
             Using sqlCon As IDbConnection = GetIDbConntion(dbStr)
                 sqlCon.Open()
                 Return GetAddrExact(lng, lat, sqlCon)
             End Using
         Catch ex As Exception
+            ClassMyLog.WriteException(ex, "GetAddrExact")
         End Try
         Return Nothing
     End Function
