@@ -117,7 +117,7 @@ Public Class ClassAlertMsg
                 Me.WhoBatch = myRecStr(startIndexTemp)
                 startIndexTemp += 1
                 Me.MsgContent = myRecStr(startIndexTemp)
-                If startIndexTemp < myRecStr.Length Then
+                If startIndexTemp + 1 < myRecStr.Length Then
                     startIndexTemp += 1
                     Me.Longtitude = myRecStr(startIndexTemp)
                     startIndexTemp += 1
@@ -174,7 +174,7 @@ Public Class ClassAlertMsg
             Me.WhoBatch = myRecStr(startIndexTemp)
             startIndexTemp += 1
             Me.MsgContent = myRecStr(startIndexTemp)
-            If startIndexTemp < myRecStr.Length Then
+            If startIndexTemp + 1 < myRecStr.Length Then
                 startIndexTemp += 1
                 Me.Longtitude = myRecStr(startIndexTemp)
                 startIndexTemp += 1
