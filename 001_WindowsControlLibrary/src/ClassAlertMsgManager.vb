@@ -151,16 +151,21 @@ Public Class ClassAlertMsgManager
                 ' Quotes are doubled so the zone name stays inside its LIKE literal. An empty zone
                 ' name turns into '%%' and matches every non-null message.
                 Dim safeZoneName = Replace(zoneName, "'", "''")
-                ' Only the month table limits the rows here; startTime and endTime pick which
-                ' tables are read but add no date condition. Each month yields at most the latest
+                ' Each month's piece of the range limits the rows here, with both bounds
+                ' exclusive. Each month yields at most the latest
                 ' matching alert per terminal, so a range across two months can give two rows for
                 ' one vehicle.
-                Dim sqlTxt = "with tmp as  (select terminalid,max(date) as alertTime from " & tableName & " as b where message like '%" + alertTypeStr + "%' and message like '%" & safeZoneName & "%'  group by terminalid) select * ,c.vehicleno,c.vehiclesn from " & tableName & " as a,tmp as b, vehicle as c  where a.terminalid=b.terminalid and b.terminalid=c.terminalid  and a.date=b.alerttime and message like '%" + alertTypeStr + "%' and message like '%" & safeZoneName & "%'  order by a.terminalid asc"
-                Using reader = SqlGetReader(sqlCon, sqlTxt, "GetAllVehiclesLastestAlertListByType")
-                    While reader.Read()
-                        Dim ama = GetAlertClassFromDataReaderWithVnoVsn(reader)
-                        If Not ama Is Nothing Then res.Add(ama)
-                    End While
+                Dim sqlTxt = "with tmp as  (select terminalid,max(date) as alertTime from " & tableName & " as b where ( b.date > @startdate and  b.date < @enddate ) and message like '%" + alertTypeStr + "%' and message like '%" & safeZoneName & "%'  group by terminalid) select * ,c.vehicleno,c.vehiclesn from " & tableName & " as a,tmp as b, vehicle as c  where a.terminalid=b.terminalid and b.terminalid=c.terminalid  and a.date=b.alerttime and message like '%" + alertTypeStr + "%' and message like '%" & safeZoneName & "%'  order by a.terminalid asc"
+                Using cmd As IDbCommand = sqlCon.CreateCommand()
+                    cmd.CommandText = FormatCmdStr(sqlTxt)
+                    AddIdbSQLParameter("@startdate", m.StartDate, cmd)
+                    AddIdbSQLParameter("@enddate", m.EndDate, cmd)
+                    Using reader = cmd.ExecuteReader()
+                        While reader.Read()
+                            Dim ama = GetAlertClassFromDataReaderWithVnoVsn(reader)
+                            If Not ama Is Nothing Then res.Add(ama)
+                        End While
+                    End Using
                 End Using
             Next
             Return res
@@ -229,7 +234,7 @@ Public Class ClassAlertMsgManager
                 ' whole call returns Nothing.
                 For Each a As Short In al
                     Dim alertTypeName = [Enum].GetName(GetType(EnumGBAlarm), a)
-                    alertList.Add(alertTypeName)
+                    If Not alertTypeName Is Nothing Then alertList.Add(alertTypeName)
                 Next
             End If
             If alertList.Count > 0 Then
