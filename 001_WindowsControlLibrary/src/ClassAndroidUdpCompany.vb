@@ -89,7 +89,9 @@ Public Class ClassAndroidUdpCompany
             ccm.startTime = startDate
             ' Marking the call acked keeps it from being reported as timed out and from being
             ' removed by the timer.
-            ccm.isAcked = EnumTaxiCallAckResult.已应答_成功确认
+            SyncLock ccm
+                ccm.isAcked = EnumTaxiCallAckResult.已应答_成功确认
+            End SyncLock
         End If
     End Sub
     ''' <summary>
@@ -250,9 +252,17 @@ Public Class ClassAndroidUdpCompany
             For Each key As UInt16 In needSendTimeOutCall
                 Dim cm = callIndexHash.GetValue(key)
                 If cm IsNot Nothing Then
-                    cm.isAcked = EnumTaxiCallAckResult.超时无应答
-                    callIndexHash.Add(key, cm, 0)
-                    RaiseEvent NeedSendTimeOut(sender, cm, companyId)
+                    Dim timedOut As Boolean = False
+                    SyncLock cm
+                        If cm.isAcked = EnumTaxiCallAckResult.未知_失败 Then
+                            cm.isAcked = EnumTaxiCallAckResult.超时无应答
+                            timedOut = True
+                        End If
+                    End SyncLock
+                    If timedOut Then
+                        callIndexHash.Add(key, cm, 0)
+                        RaiseEvent NeedSendTimeOut(sender, cm, companyId)
+                    End If
                 End If
             Next
 
