@@ -43,12 +43,12 @@ Public Class ClassAndroidUdpCompanyManager
                 If existCom Is Nothing Then
                     existCom = New ClassAndroidUdpCompany With {.companyId = companyID}
                     comanyHash.Add(companyID, existCom, 0)
-
-                    ' Removing before adding keeps exactly one subscription, so a timeout is
-                    ' forwarded once.
-                    RemoveHandler existCom.NeedSendTimeOut, AddressOf NeedSendTimeOut
-                    AddHandler existCom.NeedSendTimeOut, AddressOf NeedSendTimeOut
                 End If
+
+                ' Removing before adding keeps exactly one subscription, so a timeout is
+                ' forwarded once.
+                RemoveHandler existCom.NeedSendTimeOut, AddressOf NeedSendTimeOut
+                AddHandler existCom.NeedSendTimeOut, AddressOf NeedSendTimeOut
                 Return existCom
             End If
         Catch ex As Exception
