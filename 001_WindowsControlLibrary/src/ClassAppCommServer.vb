@@ -16,15 +16,18 @@ Public Class ClassAppCommServer
 
 
     Dim _serialNo As Integer = 0
+    Private ReadOnly serialLock As New Object
 
 
     Public Function GetSerialNo() As UInt16
-        If _serialNo > 65530 Then
-            _serialNo = 0
-        Else
-            Threading.Interlocked.Add(_serialNo, 1)
-        End If
-        Return _serialNo
+        SyncLock serialLock
+            If _serialNo > 65530 Then
+                _serialNo = 0
+            Else
+                _serialNo += 1
+            End If
+            Return _serialNo
+        End SyncLock
     End Function
 
     Public Sub BatchRec(ByVal recBytes() As Byte, ByVal ar As UdpClientStateObject)
@@ -359,6 +362,7 @@ Public Class ClassAppCommServer
         Try
             Dim sendSerialNo As UInt16
             Dim entirePacket() As Byte = Escape(tid, content, cmd, clientType, userType, sendSerialNo)
+            SyncLock sendCmdList.SyncRoot
             If sendCmdList.ContainsKey(tid) Then
                 Dim terCmdList As Hashtable = CType(sendCmdList(tid), Hashtable)
                 If terCmdList.ContainsKey(sendSerialNo) = False Then
@@ -369,6 +373,7 @@ Public Class ClassAppCommServer
                 newCmdList.Add(sendSerialNo, entirePacket)
                 sendCmdList.Add(tid, newCmdList)
             End If
+            End SyncLock
             Dim tinfo As ClassTerminalLoginInfo = tm.IsContainsTerminal(tid)
             If tinfo IsNot Nothing Then
                 RaiseEvent NeedSendToTerminal(entirePacket, tinfo.tIP, tinfo.tPort, entirePacket)
