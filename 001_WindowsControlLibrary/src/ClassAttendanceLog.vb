@@ -1,6 +1,7 @@
 Imports System.Data.SqlClient
 Imports NetLibrary.ModuleSql
 Imports CommonDll.ClassMyLog
+Imports System.Globalization
 ''' <summary>
 ''' Reads and writes attendanceLog rows. Failures are logged and reported as -1 or Nothing rather
 ''' than thrown.
@@ -128,12 +129,12 @@ Public Class ClassAttendanceLogManager
             End If
             ' The date filter applies only when beginDate and endDate differ. Equal values, even
             ' at the same instant, mean no date filter. Otherwise both ends widen to whole days:
-            ' begin 15:30 becomes 00:00:01 on that day, end 08:00 becomes 23:59:59 on its day. The
-            ' bounds are written with the current culture's DateTime format.
+            ' begin 15:30 becomes 00:00:00 on that day, end 08:00 becomes the midnight that starts
+            ' the next day, which is excluded. The bounds are written in an invariant ISO 8601 format.
             If beginDate <> endDate Then
-                Dim d As New DateTime(beginDate.Year, beginDate.Month, beginDate.Day, 0, 0, 1)
-                Dim h As New DateTime(endDate.Year, endDate.Month, endDate.Day, 23, 59, 59)
-                strList.Add(String.Format(" createDate>='{0}' and createDate<='{1}' ", d, h))
+                Dim d As New DateTime(beginDate.Year, beginDate.Month, beginDate.Day, 0, 0, 0)
+                Dim h As DateTime = New DateTime(endDate.Year, endDate.Month, endDate.Day, 0, 0, 0).AddDays(1)
+                strList.Add(String.Format(" createDate>='{0}' and createDate<'{1}' ", d.ToString("yyyy-MM-dd'T'HH:mm:ss", CultureInfo.InvariantCulture), h.ToString("yyyy-MM-dd'T'HH:mm:ss", CultureInfo.InvariantCulture)))
             End If
             ' With no filters the query returns every row in attendanceLog.
             If strList.Count > 0 Then
@@ -188,7 +189,7 @@ Public Class ClassAttendanceLogManager
                " VALUES ('{0}','{1}','{2}',{3},{4},'{5}')",
                     Replace(Trim(.workCardID), "'", "''"),
                     Replace(Trim(.humanName), "'", "''"),
-                     Now,
+                     Now.ToString("yyyy-MM-dd'T'HH:mm:ss", CultureInfo.InvariantCulture),
                     w,
                     c,
               Replace(Trim(.memo), "'", "''"))
@@ -224,7 +225,7 @@ Public Class ClassAttendanceLogManager
                 Dim sqlStr As String = String.Format("UPDATE attendanceLog  SET workCardID ='{0}', humanName ='{1}', createDate ='{2}', workType ={3}, attendanceStatus ={4}, memo ='{5}' where sn={6}",
                     Replace(Trim(.workCardID), "'", "''"),
                     Replace(Trim(.humanName), "'", "''"),
-                    Now,
+                    Now.ToString("yyyy-MM-dd'T'HH:mm:ss", CultureInfo.InvariantCulture),
                     w,
                     c,
                     Replace(Trim(.memo), "'", "''"),
