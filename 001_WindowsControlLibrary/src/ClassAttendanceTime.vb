@@ -279,8 +279,8 @@ Public Class ClassAttendanceTimeManager
             End Using
 
             ' GetAttendanceStatus needs this order for its first, last and neighbouring shifts.
-            ' The comparison uses the full stored value, date included.
-            returnValue.Sort(Function(a As ClassAttendanceTime, b As ClassAttendanceTime) a.workBegin.CompareTo(b.workBegin))
+            ' The comparison uses only the time of day of workBegin.
+            returnValue.Sort(Function(a As ClassAttendanceTime, b As ClassAttendanceTime) a.workBegin.TimeOfDay.CompareTo(b.workBegin.TimeOfDay))
             Return returnValue
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassAttendanceTimeManager_ GetListByOrgCode")
