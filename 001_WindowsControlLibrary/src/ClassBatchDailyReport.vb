@@ -25,9 +25,9 @@ Public Class ClassBatchDailyReport
     Public Sub BatchDailyReport(d As Date)
         Try
             CommonDll.ClassMyLog.WriteEntry("正在执行" & d)
-            ' The window runs from 00:00:01 to 23:59:59, so a record stamped exactly 00:00:00
-            ' falls outside every daily window.
-            Dim rSdate As New Date(d.Year, d.Month, d.Day, 0, 0, 1)
+            ' The window runs from 00:00:00 to 23:59:59 of day d; GetPlanetDataByVehicleSn
+            ' includes a record stamped at its start, so a record at midnight counts for day d.
+            Dim rSdate As New Date(d.Year, d.Month, d.Day, 0, 0, 0)
             Dim rEdate As New Date(d.Year, d.Month, d.Day, 23, 59, 59)
             For Each vi In vehicleList
                 Dim para = {vi, rSdate, rEdate}
@@ -43,7 +43,9 @@ Public Class ClassBatchDailyReport
     Private WithEvents batchTimer As New System.Timers.Timer
     Dim batchIndex As Integer = 0
     Dim isBatching As Boolean
+    Private ReadOnly batchLock As New Object
     Public Function BatchDailyReportMulti(startTime As Date, endTime As Date) As String
+        SyncLock batchLock
         Try
             ' Only one range run at a time. A second call returns at once without queuing.
             If isBatching Then
@@ -76,11 +78,14 @@ Public Class ClassBatchDailyReport
             batchIndex += 1
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "excuteDailyReportOnDate_BatchDailyReportMulti")
+            isBatching = False
         End Try
+        End SyncLock
         Return "操作在执行"
     End Function
 
     Private Sub batchTimer_Elapsed(sender As Object, e As System.Timers.ElapsedEventArgs) Handles batchTimer.Elapsed
+        SyncLock batchLock
         If batchIndex < batchList.Count Then
             Dim d As Date = batchList.Item(batchIndex)
             BatchDailyReport(d)
@@ -92,6 +97,7 @@ Public Class ClassBatchDailyReport
             batchTimer.Stop()
             batchIndex = 0
         End If
+        End SyncLock
     End Sub
 
     Public Sub BatchDailyReportSingle(o As Object)

@@ -533,9 +533,9 @@ FROM         {1} INNER JOIN
         Try
             Dim tableName As String = GetTableName(dm.StartDate, (NetLibrary.ModuleEnum.EnumTableName.planetData), tableStoreType)
             If CheckIsTableExist(tableName, dbConn) = False Then Return Nothing
-            Dim sqlStr = "SELECT " & tableName & ".*, Vehicle.VehicleNO, Vehicle.TerminalID FROM  " & tableName & " INNER JOIN  Vehicle ON " & tableName & ".VehicleSN = Vehicle.VehicleSN WHERE     (" & tableName & ".VehicleSN = " & vsn & ") and ((" & tableName & ".systemtime> '" & dm.StartDate & "' and " & tableName & ".systemtime<'" & dm.EndDate & "')) and " & tableName & ".speed<>0 "
+            Dim sqlStr = "SELECT " & tableName & ".*, Vehicle.VehicleNO, Vehicle.TerminalID FROM  " & tableName & " INNER JOIN  Vehicle ON " & tableName & ".VehicleSN = Vehicle.VehicleSN WHERE     (" & tableName & ".VehicleSN = " & vsn & ") and ((" & tableName & ".systemtime>= '" & dm.StartDate & "' and " & tableName & ".systemtime<'" & dm.EndDate & "')) and " & tableName & ".speed<>0 "
             If downZero Then
-                sqlStr = "SELECT " & tableName & ".*, Vehicle.VehicleNO, Vehicle.TerminalID FROM  " & tableName & " INNER JOIN  Vehicle ON " & tableName & ".VehicleSN = Vehicle.VehicleSN WHERE     (" & tableName & ".VehicleSN = " & vsn & ") and ((" & tableName & ".systemtime> '" & dm.StartDate & "' and " & tableName & ".systemtime<'" & dm.EndDate & "'))  "
+                sqlStr = "SELECT " & tableName & ".*, Vehicle.VehicleNO, Vehicle.TerminalID FROM  " & tableName & " INNER JOIN  Vehicle ON " & tableName & ".VehicleSN = Vehicle.VehicleSN WHERE     (" & tableName & ".VehicleSN = " & vsn & ") and ((" & tableName & ".systemtime>= '" & dm.StartDate & "' and " & tableName & ".systemtime<'" & dm.EndDate & "'))  "
             End If
             If isContainsInvalid = False Then
                 sqlStr += " and " & tableName & ".IsNavigation <> 0 "
