@@ -45,9 +45,10 @@ Public Class ClassBatchEntirePacket
             ' For example, a 2-byte header at 0 with length 20 gives startIndex 4 and endIndex 19,
             ' which is a 20-byte packet.
             Dim endIndex As Integer = startIndex + len - 1 - 4
+            If endIndex < myIndex Then Exit Sub
             Dim entirePacket(endIndex - myIndex) As Byte
             ' When the buffer is shorter than the declared packet, this copy throws and the catch
-            ' discards the packet silently.
+            ' logs and discards the packet.
             Array.Copy(packet, myIndex, entirePacket, 0, entirePacket.Length)
 
 
@@ -59,7 +60,7 @@ Public Class ClassBatchEntirePacket
             End If
 
         Catch ex As Exception
-
+            ClassMyLog.WriteException(ex, TraceEventType.Critical, "BatchEntirePacketForMC8000 " & BitConverter.ToString(packet))
         End Try
     End Sub
     Public Sub BatchEntirePacketForQJLed(packet As Byte(), ByVal itcp As TITCP, isWriteLog As Boolean)

@@ -27,7 +27,7 @@ Public Class ClassBatchEntirePacket
     ''' <summary>
     ''' A 2-byte big-endian length follows the header. The packet spans header length + len - 2
     ''' bytes: with a 2-byte header, len 20 gives bytes 0-19. Errors, including a packet cut short,
-    ''' are swallowed and nothing is raised for it.
+    ''' are logged and nothing is raised for it; a length of 0 ends the buffer.
     ''' </summary>
     Public Sub BatchEntirePacketForMC8000(ByVal packet As Byte(), ByVal itcp As TITCP)
         Try
@@ -41,6 +41,7 @@ Public Class ClassBatchEntirePacket
             len += packet(indexTemp)
             indexTemp += 1
             Dim eiindex As Integer = indexTemp + len - 1 - 4
+            If eiindex < phIndex Then Exit Sub
             Dim entirePakcet(0 To eiindex - phIndex) As Byte
             Array.Copy(packet, phIndex, entirePakcet, 0, entirePakcet.Length)
             RaiseEvent RecEntirePacket(itcp, entirePakcet)
@@ -51,6 +52,7 @@ Public Class ClassBatchEntirePacket
                 BatchEntirePacketForMC8000(temp, itcp)
             End If
         Catch ex As Exception
+            CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "BatchEntirePacketForMC8000 " + BitConverter.ToString(packet))
         End Try
     End Sub
     ''' <summary>
