@@ -47,10 +47,10 @@ Public Class ClassBatchSpeedChange
                 End If
                 i += 1
             End While
-            ' The tail becomes a run when the last report was a stop. Otherwise it becomes a stop
-            ' if it is long enough.
+            ' The tail becomes a run when the last report was a stop or its last record is moving.
+            ' Otherwise it becomes a stop if it is long enough.
             If preChangeIndex <> i Then
-                If hasStop = False Then
+                If hasStop = False AndAlso smList(i).MyRecSpeed = 0 Then
                     If preChangeIndex = -1 Then
                         preChangeIndex = 0
                     End If
@@ -108,9 +108,9 @@ Public Class ClassBatchSpeedChange
                             For x = nextSpeedIndex To nextZeroSpeedIndex - 1
                                 smList(x).MyRecSpeed = 0
                             Next
-                            i = nextZeroSpeedIndex
+                            i = nextZeroSpeedIndex - 1
                         Else
-                            i = nextZeroSpeedIndex
+                            i = nextZeroSpeedIndex - 1
                         End If
                     Else
                         i = nextSpeedIndex
