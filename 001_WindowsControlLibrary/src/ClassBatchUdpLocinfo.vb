@@ -57,7 +57,7 @@ Public Class ClassBatchUdpLocinfo
             i = CType(i + allLength, Integer)
             BatchEntirePacket(fbs, ip, port)
             Dim lbs As Byte() = New Byte(recBytes.Length - fbs.Length - 1) {}
-            Array.Copy(recBytes, allLength, lbs, 0, lbs.Length)
+            Array.Copy(recBytes, fbs.Length, lbs, 0, lbs.Length)
             If lbs.Length > 0 Then
               recBytes = lbs
               Continue Do
