@@ -73,12 +73,12 @@ Public Class ClassBatchWeight
 
                 ' The check is strictly greater, so with minContinueTime 300, a slow record 300 s
                 ' after the start resets the start, while one 301 s after keeps it. Once a stretch
-                ' qualifies, beginPos is kept. Every later slow record then has a longer elapsed
-                ' time and moves endPos forward, and the scan always runs to the end of the list.
+                ' qualifies, the scan stops at that slow record, which becomes endPos.
                 If DateDiff(DateInterval.Second, beginSm.MyRecDate, curSm.MyRecDate) > minContinueTime Then
                     ' A fast run that is still going at the end of the list never gets an end, so
                     ' it is not reported.
                     endPos = i
+                    Exit While
                 Else
                     beginPos = -1
                 End If
@@ -152,6 +152,7 @@ Public Class ClassBatchWeight
 
                 If DateDiff(DateInterval.Second, beginSm.MyRecDate, curSm.MyRecDate) > minContinueTime Then
                     endPos = i
+                    Exit While
                 Else
                     beginPos = -1
                 End If
