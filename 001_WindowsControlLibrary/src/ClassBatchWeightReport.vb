@@ -305,10 +305,10 @@ Public Class ClassBatchWeightReport
                             smList(j).MyRecSpeed = 0
                         Next
                         ' Changing i inside a For loop is allowed in VB. Next then resumes
-                        ' just after the zero-speed record that closed the stretch.
-                        i = haveZeroSpeedIndex
+                        ' at the zero-speed record that closed the stretch.
+                        i = haveZeroSpeedIndex - 1
                     Else
-                        i = haveZeroSpeedIndex
+                        i = haveZeroSpeedIndex - 1
                     End If
 
                 Else
@@ -440,10 +440,10 @@ Public Class ClassBatchWeightReport
             ' After a completed For loop, i is one past the last value visited, here
             ' smList.Count - 1. On an empty list the loop never runs and i stays 0. The
             ' trailing stretch is reported by the kind of the last transition. With no
-            ' transitions at all, isRunOver is False and the whole list is reported as one
-            ' stop.
+            ' transitions at all, the whole list is reported as one stop, or as one run when
+            ' its last record is moving.
             If lastIndex <> i Then
-                If isRunOver = False Then
+                If isRunOver = False AndAlso smList(i).MyRecSpeed = 0 Then
                     RaiseEvent StopOverEvent(smList, lastIndex, i, isEnableNiHe, niHeNum, vi, transLogList)
                 Else
                     RaiseEvent RunOverEvent(smList, lastIndex, i, isEnableNiHe, niHeNum, vi, transLogList, valideRunValue, lastValideRunIndex)
@@ -842,13 +842,13 @@ Public Class ClassBatchWeightReport
                     .lng = stoppingSmList(fstValideIndex).MyRecLongtitude
                     .lat = stoppingSmList(fstValideIndex).MyRecLatitude
                 End If
+                .endZoneName = ""
+                .endLng = last.MyRecLongtitude
+                .endLat = last.MyRecLatitude
                 If lstValideIndex <> -1 Then
                     .endLng = stoppingSmList(lstValideIndex).MyRecLongtitude
                     .endLat = stoppingSmList(lstValideIndex).MyRecLatitude
                 End If
-                .endZoneName = ""
-                .endLng = last.MyRecLongtitude
-                .endLat = last.MyRecLatitude
                 .distance = GetDistance(stoppingSmList)
                 Dim dSecond As Long = DateDiff(DateInterval.Second, fst.MyRecDate, last.MyRecDate)
                 ' zoneName carries the stop length as readable text, and the log copies it to
@@ -856,7 +856,8 @@ Public Class ClassBatchWeightReport
                 .zoneName = String.Format("{0}", ConvertSecondToHourStrChinese(dSecond))
 
             End With
-            With New ClassTransLog
+            Dim tlg As New ClassTransLog
+            With tlg
                 .inIndex = preChangeIndex
                 .outIndex = curIndex
                 .createDate = Now
@@ -880,6 +881,7 @@ Public Class ClassBatchWeightReport
                 .weight = ((From ldt As ClassTransLogDetails In .logDetails Select ldt.inWeight).Max / 1000).ToString("f2")
                 .distance = 0
             End With
+            transLogList.Add(tlg)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassBatchWeightReport_StopOverReport")
         End Try
@@ -931,13 +933,13 @@ Public Class ClassBatchWeightReport
                     .lng = stoppingSmList(fstValideIndex).MyRecLongtitude
                     .lat = stoppingSmList(fstValideIndex).MyRecLatitude
                 End If
+                .endZoneName = ""
+                .endLng = last.MyRecLongtitude
+                .endLat = last.MyRecLatitude
                 If lstValideIndex <> -1 Then
                     .endLng = stoppingSmList(lstValideIndex).MyRecLongtitude
                     .endLat = stoppingSmList(lstValideIndex).MyRecLatitude
                 End If
-                .endZoneName = ""
-                .endLng = last.MyRecLongtitude
-                .endLat = last.MyRecLatitude
                 .distance = GetDistance(stoppingSmList)
                 Dim dSecond As Long = DateDiff(DateInterval.Second, fst.MyRecDate, last.MyRecDate)
                 .zoneName = String.Format("{0}", ConvertSecondToHourStrChinese(dSecond))
@@ -971,6 +973,7 @@ Public Class ClassBatchWeightReport
                 .distance = ld.distance.ToString("f2")
                 .logType = EnumTransLogLogType.异常报警点
             End With
+            transLogList.Add(tlg)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassBatchWeightReport_WeightDownAlert")
         End Try
