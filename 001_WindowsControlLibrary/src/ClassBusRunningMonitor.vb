@@ -133,19 +133,19 @@ Public Class ClassBusRunningMonitor
                     Dim vi As ClassVehicleInfo = viManager.GetVehicleInfoByVsn(brv.vehicleSn, conn, False, False, -1)
                     If vi Is Nothing Then
                         ClassMyLog.WriteEntry($"公交 vi Is Nothing，{brv.vehicleSn}")
-                        Exit Sub
+                        Continue For
                     End If
                     runningVehicleList.Add(vi.TerminalID, vi, 0)
                     ClassMyLog.WriteEntry($"添加公交运行,线路{brv.roadSn}的 {vi.TerminalID}")
                     Dim br = busRoadManager.GetClassById(conn, brv.roadSn)
                     If br Is Nothing Then
                         ClassMyLog.WriteEntry($"公交 road Is Nothing，{brv.roadSn},{vi.TerminalID}")
-                        Exit Sub
+                        Continue For
                     End If
                     Dim busStationList As List(Of ClassBusStation) = busStationManager.GetListByFlag(conn, brv.roadSn)
                     If busStationList Is Nothing Then
                         ClassMyLog.WriteEntry($"公交 stationList Is Nothing，{brv.roadSn},{vi.TerminalID}")
-                        Exit Sub
+                        Continue For
                     End If
                     For Each bs In busStationList
                         If busStationSortedList.ContainsKey(bs.sn) = False Then
@@ -195,7 +195,8 @@ Public Class ClassBusRunningMonitor
             Dim removeStationSnList As New List(Of String)
             For Each one In tmp.GetKeys
 
-                Dim bs As ClassBusStation = busStationSortedList(one)
+                Dim bs As ClassBusStation = Nothing
+                busStationSortedList.TryGetValue(one, bs)
                 If bs Is Nothing Then
                     ClassMyLog.WriteEntry($"{vi.VehicleNO}属于公交，busStationSortedList中的{one}为空")
                     Continue For
