@@ -334,13 +334,13 @@ Public Class ClassBusStationVehicleManager
         Return ModuleSql.GetClassFromDataReader(Of ClassBusStationVehicle)(r, "ClassBusStationVehicleManager_ GetClassFromReader")
     End Function
     Public Function GetListByBusStation(sqlCon As IDbConnection, busStation As Integer) As List(Of ClassBusStationVehicle) Implements InterfaceSqlCommonNew(Of ClassBusStationVehicle).GetListByFlag
-        Dim cmdTxt = String.Format("'Select Case Vehicle.TerminalID, busStation.lng, busStation.lat
-'FROM      busRoadVehicle INNER JOIN
-'                Vehicle ON busRoadVehicle.vehicleSn = Vehicle.VehicleSN INNER JOIN
-'                busRoad ON busRoadVehicle.roadSn = busRoad.sn INNER JOIN
-'                busRoadStation ON busRoad.sn = busRoadStation.roadSn INNER JOIN
-'                busStation ON busRoadStation.stationSn = busStation.sn
-'where busRoadStation.stationSn={0}", busStation)
+        Dim cmdTxt = String.Format("SELECT   Vehicle.TerminalID, busStation.lng, busStation.lat
+FROM      busRoadVehicle INNER JOIN
+                Vehicle ON busRoadVehicle.vehicleSn = Vehicle.VehicleSN INNER JOIN
+                busRoad ON busRoadVehicle.roadSn = busRoad.sn INNER JOIN
+                busRoadStation ON busRoad.sn = busRoadStation.roadSn INNER JOIN
+                busStation ON busRoadStation.stationSn = busStation.sn
+where busRoadStation.stationSn={0}", busStation)
         Return GetListFromReader(sqlCon, cmdTxt, "ClassBusStationVehicleManager_ GetListByBusStation")
     End Function
 End Class
