@@ -34,7 +34,7 @@ Public Class ClassCAR_APPLY_FLOWManager
         Try
             ' FLOW_ID is matched as given, without the Trim that Insert and DeleteByFLOW_ID apply.
             Dim sql As String = "delete from CAR_APPLY_FLOW where FLOW_ID='" & EscapeSql(t.FLOW_ID) & "'"
-            Return ModuleSql.SqlExecuteNonQuery(sql, "ClassCAR_APPLY_FLOWManager_Delete")
+            Return ModuleSql.SqlExecuteNonQuery(sqlCon, sql)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassCAR_APPLY_FLOWManager_Delete")
         End Try
@@ -49,16 +49,18 @@ Public Class ClassCAR_APPLY_FLOWManager
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassCAR_APPLY_FLOWManager_DeleteByFLOW_ID")
         End Try
+        Return -1
     End Function
 
     Public Function DeleteByFLOW_ID(ByVal sqlCon As IDbConnection, ByVal flag As String) As Integer
         Try
             ' The key is trimmed the same way Insert trims FLOW_ID before storing it.
             Dim sql As String = "delete from CAR_APPLY_FLOW where FLOW_ID='" & EscapeSql(Trim(flag)) & "'"
-            Return ModuleSql.SqlExecuteNonQuery(sql, "ClassCAR_APPLY_FLOWManager_Delete")
+            Return ModuleSql.SqlExecuteNonQuery(sqlCon, sql)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassCAR_APPLY_FLOWManager_DeleteByFLOW_ID")
         End Try
+        Return -1
     End Function
 
     Public Function DeleteByFlag(ByVal dbStr As String, ByVal flag As Integer) As Integer Implements InterfaceSqlCommon(Of ClassCAR_APPLY_FLOW).DeleteByFlag
@@ -258,10 +260,10 @@ Public Class ClassCAR_APPLY_FLOWManager
     Public Function Update(ByVal sqlCon As IDbConnection, ByVal t As ClassCAR_APPLY_FLOW) As Integer Implements InterfaceSqlCommon(Of ClassCAR_APPLY_FLOW).Update
         Try
             Dim v As ClassCAR_APPLY_FLOW = t
-            ' Every column except FLOW_ID is overwritten. CREATE_TIME is reset to Now(), so after
-            ' an update it holds the time of the last update, not the creation time. The row is
+            ' Every column except FLOW_ID and CREATE_TIME is overwritten. CREATE_TIME keeps the
+            ' value Insert wrote, so it still holds the creation time. The row is
             ' found by trimmed FLOW_ID, the same form Insert stores.
-            Dim strSql As String = "UPDATE    CAR_APPLY_FLOW  SET FLOW_NAME ='" & EscapeSql(Trim(v.FLOW_NAME)) & "', LEADER_ORG_CODE ='" & EscapeSql(Trim(v.LEADER_ORG_CODE)) & "', LEADER_ORG_NAME ='" & EscapeSql(Trim(v.LEADER_ORG_NAME)) & "', LIMIT_DAYS =" & v.LIMIT_DAYS & ", CREATE_TIME ='" & Now() & "', DESCRIPTION ='" & EscapeSql(Trim(v.DESCRIPTION)) & "' WHERE     (FLOW_ID = '" & EscapeSql(Trim(v.FLOW_ID)) & "')"
+            Dim strSql As String = "UPDATE    CAR_APPLY_FLOW  SET FLOW_NAME ='" & EscapeSql(Trim(v.FLOW_NAME)) & "', LEADER_ORG_CODE ='" & EscapeSql(Trim(v.LEADER_ORG_CODE)) & "', LEADER_ORG_NAME ='" & EscapeSql(Trim(v.LEADER_ORG_NAME)) & "', LIMIT_DAYS =" & v.LIMIT_DAYS & ", DESCRIPTION ='" & EscapeSql(Trim(v.DESCRIPTION)) & "' WHERE     (FLOW_ID = '" & EscapeSql(Trim(v.FLOW_ID)) & "')"
             Return ModuleSql.SqlExecuteNonQuery(sqlCon, strSql)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassCAR_APPLY_FLOWManager_Update")
@@ -363,8 +365,8 @@ Public Class ClassCAR_APPLY_FLOW
     ''' </summary>
     Public Property CREATE_TIME() As String
         Get
-            ' Held as text. Insert and Update write the clock time into the column, never this
-            ' value.
+            ' Held as text. Insert writes the clock time into the column and Update leaves it,
+            ' so neither writes this value.
             Return Me.CREATE_TIMEValue
         End Get
         Set(ByVal value As String)
