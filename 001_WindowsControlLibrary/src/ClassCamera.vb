@@ -273,6 +273,8 @@ Public Class ClassCamera
                     ' is moved to the D9, and k+1 bytes are copied. With FF at index 5, 7 bytes
                     ' are kept and anything after D9 is dropped.
                     Dim k As Integer = GetEndFlagIndex(ttt)
+                    ' Without an end marker in this packet, the whole packet is kept.
+                    If k < 0 Then k = ttt.Length - 2
                     k += 1
                     Dim len = tmp.Length
                     Array.Resize(tmp, k + 1 + tmp.Length)
@@ -341,7 +343,7 @@ Public Class ClassCamera
     ''' </summary>
     Public Function GetMaxPhotoNum() As Integer
         Dim lst As List(Of Integer) = GetPhotoNumList()
-        If lst Is Nothing Then Return -1
+        If lst Is Nothing OrElse lst.Count = 0 Then Return -1
         ' The last key is the largest because the dictionary is sorted.
         Return lst(lst.Count - 1)
     End Function
@@ -353,9 +355,11 @@ Public Class ClassCamera
         Try
             Dim lst As List(Of Integer) = New List(Of Integer)
             If photoListValue IsNot Nothing Then
-                For Each kvp As KeyValuePair(Of Integer, ClassPhoto) In photoListValue
-                    lst.Add(kvp.Key)
-                Next
+                SyncLock photoListLock
+                    For Each kvp As KeyValuePair(Of Integer, ClassPhoto) In photoListValue
+                        lst.Add(kvp.Key)
+                    Next
+                End SyncLock
                 Return lst
             End If
             ' Nothing only after disposal. An empty collection gives an empty list.
