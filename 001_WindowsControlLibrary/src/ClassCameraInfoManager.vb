@@ -109,7 +109,7 @@ Public Class ClassCameraInfoManager
 
             ' Database writes start only after every sheet has been parsed. Each row is its own
             ' Insert or Update call, so a later failure does not undo earlier rows. The returned
-            ' text lists read errors only; results of Insert and Update are not added to it.
+            ' text lists read errors and rows whose Insert or Update returned -1.
             If lst IsNot Nothing AndAlso lst.Count > 0 Then
                 For Each t In lst
                     ' The sheet has no center column; every row is stored under the caller's
@@ -120,22 +120,26 @@ Public Class ClassCameraInfoManager
                     ' center is updated and moved to this centersn. An sn with no row is inserted,
                     ' and because the INSERT leaves out sn, the new row does not keep the sheet's
                     ' number.
+                    Dim nRet As Integer
                     If t.sn = -1 Then
-                        Insert(sqlCon, t)
+                        nRet = Insert(sqlCon, t)
                     Else
                         Dim ts As ClassCameraInfo = GetClassBySn(sqlCon, t.sn)
                         If ts Is Nothing Then
-                            Insert(sqlCon, t)
+                            nRet = Insert(sqlCon, t)
                         Else
-                            Update(sqlCon, t)
+                            nRet = Update(sqlCon, t)
                         End If
+                    End If
+                    If nRet = -1 Then
+                        sbret.AppendFormat("{0},{1}", t.cameraName, "保存失败")
                     End If
 
                 Next
             End If
 
 
-            ' An empty string means every row was read. Otherwise the text starts with "存在错误："
+            ' An empty string means every row was read and saved. Otherwise the text starts with "存在错误："
             ' followed by the row messages.
             Dim sRet As String = sbret.ToString
             If sRet.Length > 0 Then
@@ -241,9 +245,9 @@ Public Class ClassCameraInfoManager
 
             rowIndex = rowIndex + 1
 
-            ' If the query fails, lst is Nothing and the sheet holds only the header and the note
-            ' row.
+            ' If the query fails, lst is Nothing and "" is returned without saving a file.
             Dim lst As List(Of ClassCameraInfo) = GetListBy(sqlCon, cameraName, cameraIp, installPos, memo, centersn)
+            If lst Is Nothing Then Return ""
 
             If lst IsNot Nothing Then
                 For Each t As ClassCameraInfo In lst
@@ -318,30 +322,33 @@ Public Class ClassCameraInfoManager
     Public Sub InitHash(dbStr As String)
 
         Try
-            ' GetList returns Nothing when its query fails. The For Each below then throws into
-            ' the Catch, which leaves both hashes empty and cameraInfoList Nothing. The field is
-            ' replaced, not refilled, so a list taken earlier from GetCameraInfoList keeps the old
-            ' rows.
-            cameraInfoList = GetList(dbStr)
-            ' Each Hashtable call is synchronized, but Clear and the refill are separate calls, so
-            ' a lookup made while InitHash runs can return Nothing.
-            cameraInfoHashByCameraName.Clear()
-            cameraInfoHashByTerminalID.Clear()
-            For Each t As ClassCameraInfo In cameraInfoList
+            ' GetList returns Nothing when its query fails; the old list and hashes are then kept.
+            ' The field is replaced, not refilled, so a list taken earlier from GetCameraInfoList
+            ' keeps the old rows.
+            Dim newList As List(Of ClassCameraInfo) = GetList(dbStr)
+            If newList Is Nothing Then Return
+            ' New hashes are filled aside and swapped in at the end, so a lookup made while
+            ' InitHash runs sees either the old or the new entries.
+            Dim byName As Hashtable = Hashtable.Synchronized(New Hashtable)
+            Dim byTerminal As Hashtable = Hashtable.Synchronized(New Hashtable)
+            For Each t As ClassCameraInfo In newList
                 If t.cameraName.Length > 0 Then
                     ' GetList reads every center, so when a name or terminal number appears more
                     ' than once the first row read wins. Blank values get no entry.
-                    If Not cameraInfoHashByCameraName.ContainsKey(t.cameraName) Then
-                        cameraInfoHashByCameraName.Add(t.cameraName, t)
+                    If Not byName.ContainsKey(t.cameraName) Then
+                        byName.Add(t.cameraName, t)
                     End If
                 End If
                 If t.terminalID.Length > 0 Then
-                    If Not cameraInfoHashByTerminalID.ContainsKey(t.terminalID) Then
-                        cameraInfoHashByTerminalID.Add(t.terminalID, t)
+                    If Not byTerminal.ContainsKey(t.terminalID) Then
+                        byTerminal.Add(t.terminalID, t)
                     End If
                 End If
 
             Next
+            cameraInfoList = newList
+            cameraInfoHashByCameraName = byName
+            cameraInfoHashByTerminalID = byTerminal
         Catch ex As Exception
             WriteException(ex, TraceEventType.Critical, "InitHash")
         End Try
