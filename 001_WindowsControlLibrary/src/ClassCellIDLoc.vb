@@ -21,7 +21,11 @@ Public Class ClassCellIDLoc
         Try
 
             Dim oneRec As New KeyValuePair(Of String, String)(lac, cell)
-            If Not notFoundList.Contains(oneRec) Then
+            Dim isKnown As Boolean
+            SyncLock notFoundList
+                isKnown = notFoundList.Contains(oneRec)
+            End SyncLock
+            If Not isKnown Then
                 ' The state array order must stay request, lac, cell, matching indexes 0 to 2 read
                 ' in GetLocAsync.
                 Dim req As Net.HttpWebRequest = Net.WebRequest.Create(String.Format(My.Settings.appCellIdApiAddr & "/cellid.php?lac={0}&cell_id={1}&token={2}", lac, cell, token))
@@ -66,7 +70,9 @@ Public Class ClassCellIDLoc
                             ' raised and may be retried.
                             If oClassCellIDLocJson.SrvError = EnumClassCellIdLoc.未查询到结果 Then      '## 此服务器找不到
                                 Dim oneRec As New KeyValuePair(Of String, String)(lac, cell)
-                                notFoundList.Add(oneRec)
+                                SyncLock notFoundList
+                                    notFoundList.Add(oneRec)
+                                End SyncLock
 
                             End If
                             RaiseEvent RecLacCell(recStr, oClassCellIDLocJson)
@@ -88,7 +94,9 @@ Public Class ClassCellIDLoc
             Dim oClassCellIDLocJson As New ClassCellIDLocJson
             oClassCellIDLocJson.SrvError = EnumClassCellIdLoc.未查询到结果
             Dim oneRec As New KeyValuePair(Of String, String)(lac, cell)
-            notFoundList.Add(oneRec)
+            SyncLock notFoundList
+                notFoundList.Add(oneRec)
+            End SyncLock
             RaiseEvent RecLacCell("", oClassCellIDLocJson)
 
         End Try

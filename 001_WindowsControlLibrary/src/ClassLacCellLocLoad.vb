@@ -29,7 +29,11 @@ Public Class ClassCellLocationLoc
     Public Sub GetLoc(lac As String, cell As String, mnc As EnumChinaTelcom, Optional mcc As Integer = 460)
         Try
             Dim kvp As New KeyValuePair(Of String, String)(lac, cell)
-            If Not notFoundList.Contains(kvp) Then '没有发生过
+            Dim isKnown As Boolean
+            SyncLock notFoundList
+                isKnown = notFoundList.Contains(kvp)
+            End SyncLock
+            If Not isKnown Then '没有发生过
                 ' Cast to Byte so the URL gets the numeric code rather than the enum member name.
                 Dim mncStr As Byte = CType(mnc, Byte) '网络提供商代码
                 Dim req As HttpWebRequest = DirectCast( _
@@ -63,7 +67,9 @@ Public Class ClassCellLocationLoc
                             ' The pair is recorded before the CUInt conversions below, so it stays
                             ' recorded even if they throw and no event is raised.
                             Dim kvp As KeyValuePair(Of String, String) = New KeyValuePair(Of String, String)(lac, cell)
-                            notFoundList.Add(kvp)
+                            SyncLock notFoundList
+                                notFoundList.Add(kvp)
+                            End SyncLock
                         End If
                         ' A non-numeric or negative code throws here. The inner catch logs it and
                         ' no event is raised.
