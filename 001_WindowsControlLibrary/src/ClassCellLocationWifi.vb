@@ -13,7 +13,11 @@ Public Class ClassCellLocationWifi
         Try
             ' Contains is an exact, case-sensitive match, so the same MAC in a different case is
             ' queried again.
-            If Not notFoundList.Contains(mac) Then
+            Dim found As Boolean
+            SyncLock notFoundList
+                found = notFoundList.Contains(mac)
+            End SyncLock
+            If Not found Then
                 Dim request As HttpWebRequest = CType(WebRequest.Create(String.Format(My.Settings.appCellocationApiAddr & "/wifi/?mac={0}&output=json", mac)), HttpWebRequest)
                 ' The state array order, request then mac, must match how GetWifiAsync unpacks it.
                 request.BeginGetResponse(New AsyncCallback(AddressOf GetWifiAsync), New Object() {request, mac})
@@ -39,12 +43,14 @@ Public Class ClassCellLocationWifi
                     Dim lacCellJson As ClassCellLocationLocJson = Newtonsoft.Json.JsonConvert.DeserializeObject(Of ClassCellLocationLocJson)(recStr, jsetings)
                     If lacCellJson IsNot Nothing Then
                         ' Both checks can add the same MAC twice, which does not affect Contains.
-                        If lacCellJson.errcode = EnumClassCellIdLoc.未查询到结果 Then '向列表插入 未查询到结果的
-                            notFoundList.Add(mac)
-                        End If
-                        If lacCellJson.lon = 0 Or lacCellJson.lat = 0 Then
-                            notFoundList.Add(mac)
-                        End If
+                        SyncLock notFoundList
+                            If lacCellJson.errcode = EnumClassCellIdLoc.未查询到结果 Then '向列表插入 未查询到结果的
+                                notFoundList.Add(mac)
+                            End If
+                            If lacCellJson.lon = 0 Or lacCellJson.lat = 0 Then
+                                notFoundList.Add(mac)
+                            End If
+                        End SyncLock
                         lacCellJson.mac = mac
                         ' Raised for every parsed reply, including not-found ones. The sender
                         ' argument is the raw JSON text.
