@@ -198,12 +198,14 @@ Public Class ClassClientManager
             ' The client's list is updated first. An exception after this leaves the subscription
             ' under centerSN in place. Emptied terminal entries are kept.
             client.RemoveVInfo(tid)
-            If tidClientList.ContainsKey(tid) Then
-                Dim list As Dictionary(Of Int32, KeyValuePair(Of Int32, TITCP)) = tidClientList.Item(tid)
-                If list.ContainsKey(client.centerSN) Then
-                    list.Remove(client.centerSN)
+            SyncLock tidClientList.SyncRoot
+                If tidClientList.ContainsKey(tid) Then
+                    Dim list As Dictionary(Of Int32, KeyValuePair(Of Int32, TITCP)) = tidClientList.Item(tid)
+                    If list.ContainsKey(client.centerSN) Then
+                        list.Remove(client.centerSN)
+                    End If
                 End If
-            End If
+            End SyncLock
         Catch ex As Exception
 
         End Try
@@ -216,20 +218,22 @@ Public Class ClassClientManager
             ' one.
             client.AddVInfo(tid, vi)
             With tidClientList
-                If .ContainsKey(tid) Then
-                    Dim list As Dictionary(Of Int32, KeyValuePair(Of Int32, TITCP)) = tidClientList.Item(tid)
-                    Dim sp As KeyValuePair(Of Int32, TITCP) = New KeyValuePair(Of Int32, TITCP)(client.centerSN, client.Itcp)
-                    If Not list.ContainsKey(client.centerSN) Then
-                        list.Add(client.centerSN, sp)
+                SyncLock .SyncRoot
+                    If .ContainsKey(tid) Then
+                        Dim list As Dictionary(Of Int32, KeyValuePair(Of Int32, TITCP)) = tidClientList.Item(tid)
+                        Dim sp As KeyValuePair(Of Int32, TITCP) = New KeyValuePair(Of Int32, TITCP)(client.centerSN, client.Itcp)
+                        If Not list.ContainsKey(client.centerSN) Then
+                            list.Add(client.centerSN, sp)
+                        Else
+                            list.Item(client.centerSN) = sp
+                        End If
                     Else
-                        list.Item(client.centerSN) = sp
+                        Dim list As Dictionary(Of Int32, KeyValuePair(Of Int32, TITCP)) = New Dictionary(Of Int32, KeyValuePair(Of Int32, TITCP))
+                        Dim sp As KeyValuePair(Of Int32, TITCP) = New KeyValuePair(Of Int32, TITCP)(client.centerSN, client.Itcp)
+                        list.Add(client.centerSN, sp)
+                        .Add(tid, list)
                     End If
-                Else
-                    Dim list As Dictionary(Of Int32, KeyValuePair(Of Int32, TITCP)) = New Dictionary(Of Int32, KeyValuePair(Of Int32, TITCP))
-                    Dim sp As KeyValuePair(Of Int32, TITCP) = New KeyValuePair(Of Int32, TITCP)(client.centerSN, client.Itcp)
-                    list.Add(client.centerSN, sp)
-                    .Add(tid, list)
-                End If
+                End SyncLock
             End With
 
         Catch ex As Exception
