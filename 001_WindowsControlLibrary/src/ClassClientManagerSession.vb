@@ -76,12 +76,14 @@ Public Class ClassClientManagerSession
                     If (vInfoList IsNot Nothing) Then
                         ' Drops this session from each terminal it followed. Terminal entries stay
                         ' even when emptied, so IsNeedSendTid keeps returning True for them.
-                        For Each vi As ClassVehicleInfo In vInfoList
-                            Dim vClientList As Dictionary(Of String, KeyValuePair(Of String, Object)) = tidClientList.Item(vi.TerminalID)
-                            If vClientList IsNot Nothing Then
-                                vClientList.Remove(sessionID)
-                            End If
-                        Next
+                        SyncLock tidClientList.SyncRoot
+                            For Each vi As ClassVehicleInfo In vInfoList
+                                Dim vClientList As Dictionary(Of String, KeyValuePair(Of String, Object)) = tidClientList.Item(vi.TerminalID)
+                                If vClientList IsNot Nothing Then
+                                    vClientList.Remove(sessionID)
+                                End If
+                            Next
+                        End SyncLock
                     End If
                 End If
             End SyncLock
@@ -169,12 +171,14 @@ Public Class ClassClientManagerSession
             ' The client's own list is updated first. An exception after this leaves the
             ' terminal's subscriber entry in place.
             client.RemoveVInfo(tid)
-            If tidClientList.ContainsKey(tid) Then
-                Dim list As Dictionary(Of String, KeyValuePair(Of String, Object)) = tidClientList.Item(tid)
-                If list.ContainsKey(client.sessionID) Then
-                    list.Remove(client.sessionID)
+            SyncLock tidClientList.SyncRoot
+                If tidClientList.ContainsKey(tid) Then
+                    Dim list As Dictionary(Of String, KeyValuePair(Of String, Object)) = tidClientList.Item(tid)
+                    If list.ContainsKey(client.sessionID) Then
+                        list.Remove(client.sessionID)
+                    End If
                 End If
-            End If
+            End SyncLock
         Catch ex As Exception
 
         End Try
@@ -185,22 +189,24 @@ Public Class ClassClientManagerSession
             ' The client records the vehicle before the terminal lists the session. Subscribing
             ' again replaces the stored session object.
             client.AddVInfo(tid, vi)
-            With tidClientList
-                If .ContainsKey(tid) Then
-                    Dim list As Dictionary(Of String, KeyValuePair(Of String, Object)) = tidClientList.Item(tid)
-                    Dim sp As KeyValuePair(Of String, Object) = New KeyValuePair(Of String, Object)(client.sessionID, session)
-                    If Not list.ContainsKey(client.sessionID) Then
-                        list.Add(client.sessionID, sp)
+            SyncLock tidClientList.SyncRoot
+                With tidClientList
+                    If .ContainsKey(tid) Then
+                        Dim list As Dictionary(Of String, KeyValuePair(Of String, Object)) = tidClientList.Item(tid)
+                        Dim sp As KeyValuePair(Of String, Object) = New KeyValuePair(Of String, Object)(client.sessionID, session)
+                        If Not list.ContainsKey(client.sessionID) Then
+                            list.Add(client.sessionID, sp)
+                        Else
+                            list.Item(client.sessionID) = sp
+                        End If
                     Else
-                        list.Item(client.sessionID) = sp
+                        Dim list As Dictionary(Of String, KeyValuePair(Of String, Object)) = New Dictionary(Of String, KeyValuePair(Of String, Object))
+                        Dim sp As KeyValuePair(Of String, Object) = New KeyValuePair(Of String, Object)(client.sessionID, session)
+                        list.Add(client.sessionID, sp)
+                        .Add(tid, list)
                     End If
-                Else
-                    Dim list As Dictionary(Of String, KeyValuePair(Of String, Object)) = New Dictionary(Of String, KeyValuePair(Of String, Object))
-                    Dim sp As KeyValuePair(Of String, Object) = New KeyValuePair(Of String, Object)(client.sessionID, session)
-                    list.Add(client.sessionID, sp)
-                    .Add(tid, list)
-                End If
-            End With
+                End With
+            End SyncLock
 
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "AddVInfo")
