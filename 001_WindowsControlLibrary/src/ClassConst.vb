@@ -19,26 +19,28 @@ Public Class ClassVirtualDeviceManager
     End Function
     Public Sub ReInit(ByVal dbStr As String)
         Try
-            ' GetList returns Nothing on any failure. The list then becomes empty while the hash
-            ' keeps whatever it held before.
-            virtualDeviceList = GetList(dbStr)
-            If virtualDeviceList Is Nothing Then
-                virtualDeviceList = New List(Of ClassVirtualDevice)
+            ' GetList returns Nothing on any failure. The list and the hash then keep what they
+            ' held before.
+            Dim newList As List(Of ClassVirtualDevice) = GetList(dbStr)
+            If newList Is Nothing Then
+                Return
             End If
-            For Each item In virtualDeviceList
+            Dim newHash As Hashtable = Hashtable.Synchronized(New Hashtable())
+            For Each item In newList
                 ' A later row with the same vehicle number overwrites an earlier one. Rows sn 3
                 ' and sn 7 both for "A1" leave the sn 7 record in the hash if it is read second.
-                ' Entries are added or overwritten here but never removed, so the hash keeps keys
-                ' from earlier loads.
-                If virtualDeviceHash(item.vehicleNo) IsNot Nothing Then
-                    virtualDeviceHash(item.vehicleNo) = item
+                ' The hash is rebuilt on each load, so keys from earlier loads are dropped.
+                If newHash(item.vehicleNo) IsNot Nothing Then
+                    newHash(item.vehicleNo) = item
                 Else
-                    virtualDeviceHash.Add(item.vehicleNo, item)
+                    newHash.Add(item.vehicleNo, item)
                 End If
             Next
+            virtualDeviceList = newList
+            virtualDeviceHash = newHash
         Catch ex As Exception
-            ' A throw in the loop, such as a Nothing vehicle number used as a key, leaves the hash
-            ' partly refreshed.
+            ' A throw in the loop, such as a Nothing vehicle number used as a key, leaves the list
+            ' and the hash from the previous load in place.
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassVirtualDeviceManager_ Init")
         End Try
     End Sub
