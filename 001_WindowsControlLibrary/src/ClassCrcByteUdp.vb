@@ -19,6 +19,7 @@ Public Class ClassCrcByteUdp
     ''' Starts at 1, and the Elapsed handler resends while it is below 4, so three resends.
     ''' </summary>
     Private reTryCOuntValue As Integer = 1
+    Private timerDisposed As Boolean = False
 
     Public Sub New(ByVal serialNo As Integer, ByVal cmdArr As Byte(), ByVal rip As String, ByVal rport As Integer)
         Try
@@ -40,6 +41,7 @@ Public Class ClassCrcByteUdp
             myTimerValue.Stop()
             myTimerValue.Close()
             myTimerValue.Dispose()
+            timerDisposed = True
             MyBase.Finalize()
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "CRCDispose")
@@ -92,6 +94,10 @@ Public Class ClassCrcByteUdp
     Public Sub ReSend()
         Try
             reTryCOuntValue = 1
+            If timerDisposed Then
+                myTimerValue = New Timers.Timer(reSendTime)
+                timerDisposed = False
+            End If
             If Not (myTimerValue Is Nothing) Then
 
                 myTimerValue.Start()
