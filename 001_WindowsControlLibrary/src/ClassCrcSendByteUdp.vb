@@ -28,13 +28,13 @@ Public Class ClassCrcSendByteUdp
             ' Serial numbers run 1 to 65537, then 0, then 1 again. After 65538 additions, an old
             ' entry can share a number with a new one, and GetCrcBySerialNo returns the first
             ' match.
-            If serialNo > 65536 Then
-                serialNo = 0
-            Else
-                serialNo += 1
-            End If
-            Dim crcNew As New ClassCrcByteUdp(serialNo, cmd, rip, rport)
             SyncLock syncObj
+                If serialNo > 65536 Then
+                    serialNo = 0
+                Else
+                    serialNo += 1
+                End If
+                Dim crcNew As New ClassCrcByteUdp(serialNo, cmd, rip, rport)
                 ' Slots set to Nothing are reused before the list grows.
                 For i As Integer = 0 To crcList.Count - 1
                     If (crcList.Item(i) Is Nothing) Then
@@ -94,17 +94,19 @@ Public Class ClassCrcSendByteUdp
     ''' </summary>
     Public Function GetCrcByIpPortContent(ByVal rip As String, ByVal rport As Integer, ByVal sendBytes As Array) As ClassCrcByteUdp
         Try
-            For i As Integer = 0 To crcList.Count - 1
-                If Not (crcList(i) Is Nothing) Then
-                    With crcList.Item(i)
-                        If (.IP = rip And .Port = rport) Then
-                            If (IsArrayEqual(DirectCast(.SendCmd, Byte()), DirectCast(sendBytes, Byte()))) Then
-                                Return crcList(i)
+            SyncLock syncObj
+                For i As Integer = 0 To crcList.Count - 1
+                    If Not (crcList(i) Is Nothing) Then
+                        With crcList.Item(i)
+                            If (.IP = rip And .Port = rport) Then
+                                If (IsArrayEqual(DirectCast(.SendCmd, Byte()), DirectCast(sendBytes, Byte()))) Then
+                                    Return crcList(i)
+                                End If
                             End If
-                        End If
-                    End With
-                End If
-            Next
+                        End With
+                    End If
+                Next
+            End SyncLock
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "GetCrcBySerialNo")
         End Try
@@ -153,11 +155,13 @@ Public Class ClassCrcSendByteUdp
     ''' </summary>
     Public Function GetCrcBySerialNo(ByVal sno As Integer) As ClassCrcByteUdp
         Try
-            For i As Integer = 0 To crcList.Count - 1
-                If Not (crcList(i) Is Nothing) Then
-                    If (crcList(i).Sno = sno) Then Return crcList(i)
-                End If
-            Next
+            SyncLock syncObj
+                For i As Integer = 0 To crcList.Count - 1
+                    If Not (crcList(i) Is Nothing) Then
+                        If (crcList(i).Sno = sno) Then Return crcList(i)
+                    End If
+                Next
+            End SyncLock
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "GetCrcBySerialNo")
         End Try
