@@ -18,6 +18,7 @@ End Class
 Public Class ClassDataTransitManagerSingleServer
     Dim queueHashFile As String = AppDomain.CurrentDomain.BaseDirectory & "\sendQueue.mem"
     Dim sendQueqe As New Queue(Of KeyValuePair(Of String, String)) '未发送队列
+    Private ReadOnly queueLock As New Object
     Private _tcpClient As NetLibrary.ClassTcpClientAsync
     Dim _writeLog As Boolean '是否写日志
     Public Sub New(writeLog As Boolean)
@@ -72,8 +73,13 @@ Public Class ClassDataTransitManagerSingleServer
     ''' </summary>
     Private Sub sendTimer_Elapsed(sender As Object, e As Timers.ElapsedEventArgs) Handles sendTimer.Elapsed
         Try
-            If sendQueqe.Count > 0 Then
-                Dim data = sendQueqe.Dequeue
+            Dim data As KeyValuePair(Of String, String)
+            Dim hasData As Boolean
+            SyncLock queueLock
+                hasData = sendQueqe.Count > 0
+                If hasData Then data = sendQueqe.Dequeue
+            End SyncLock
+            If hasData Then
                 SendData(data.Key, data.Value)
             Else
                 sendTimer.Stop()
@@ -95,10 +101,12 @@ Public Class ClassDataTransitManagerSingleServer
             Else
                 ' Over the cap, the oldest entry is dropped before the new one is added, so the
                 ' queue never exceeds 100001 entries.
-                If sendQueqe.Count > 100000 Then
-                    sendQueqe.Dequeue()
-                End If
-                sendQueqe.Enqueue(New KeyValuePair(Of String, String)(tid, smStr))
+                SyncLock queueLock
+                    If sendQueqe.Count > 100000 Then
+                        sendQueqe.Dequeue()
+                    End If
+                    sendQueqe.Enqueue(New KeyValuePair(Of String, String)(tid, smStr))
+                End SyncLock
                 ClassMyLog.WriteEntry($"{tid}未发送,smStr:{smStr}")
             End If
         Catch ex As Exception
