@@ -66,7 +66,7 @@ Public Class ClassDataTransitManager
                 sqlCon.Open()
                 Init(sqlCon, dbStr, isEnableSyncTimer)
             End Using
-            If isEnableSyncTimer Then
+            If isEnableSyncTimer AndAlso syncTimer Is Nothing Then
                 syncTimer = New ClassExcuteOnHours(timeList, Nothing)
             End If
 
@@ -78,8 +78,9 @@ Public Class ClassDataTransitManager
     Dim timeList As New List(Of Integer)
     Private WithEvents sendTimer As New Timers.Timer(1000)
     Public sendQueqe As New Queue(Of KeyValuePair(Of String, Byte()))
+    Private ReadOnly sendQueueLock As New Object
     Public Sub Init(sqlCon As IDbConnection, dbStr As String, isEnableSyncTimer As Boolean)
-        If isEnableSyncTimer Then
+        If isEnableSyncTimer AndAlso syncTimer Is Nothing Then
             syncTimer = New ClassExcuteOnHours(timeList, Nothing)
         End If
 
@@ -89,8 +90,9 @@ Public Class ClassDataTransitManager
             Dim l = GetListByUserNameLike(sqlCon, "", -1)
             If l Is Nothing Then Exit Sub
             ' The three hashtables are replaced only after the query has returned a list, so a
-            ' failed query leaves the previous routing in place. transitTidList is not
-            ' replaced and keeps tids from earlier loads.
+            ' failed query leaves the previous routing in place. transitTidList is rebuilt
+            ' from the loaded channels and replaced once they have all been read.
+            Dim newTidList As New SortedSet(Of String)
             DataTransitHash = Hashtable.Synchronized(New Hashtable())
             tidSocketHash = Hashtable.Synchronized(New Hashtable())
             ipPortHash = Hashtable.Synchronized(New Hashtable())
@@ -123,8 +125,8 @@ Public Class ClassDataTransitManager
                                             ipPortHash.Add(v, dt)
                                         End If
                                         For Each t In tl
-                                            If Not transitTidList.Contains(t) Then
-                                                transitTidList.Add(t)
+                                            If Not newTidList.Contains(t) Then
+                                                newTidList.Add(t)
                                             End If
                                             ' A tid listed in several channels stays routed to
                                             ' the first channel read.
@@ -153,8 +155,8 @@ Public Class ClassDataTransitManager
                                         ' and port key stored in ipPortHash above.
                                         talk.Connect(.ip, .port, True)
                                         For Each t In tl
-                                            If Not transitTidList.Contains(t) Then
-                                                transitTidList.Add(t)
+                                            If Not newTidList.Contains(t) Then
+                                                newTidList.Add(t)
                                             End If
                                             If Not DataTransitHash.ContainsKey(t) Then
                                                 DataTransitHash.Add(t, dt)
@@ -170,6 +172,7 @@ Public Class ClassDataTransitManager
                     End Try
                 End If
             Next
+            transitTidList = newTidList
 
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassDataTransitManager_ Init")
@@ -290,15 +293,17 @@ Public Class ClassDataTransitManager
     ''' </summary>
     Private Sub sendTimer_Elapsed(sender As Object, e As Timers.ElapsedEventArgs) Handles sendTimer.Elapsed
         Try
-            If sendQueqe.Count > 0 Then
-                Dim kvp = sendQueqe.Dequeue
-                ' If the tid still has no connected socket, SendData puts the message back at
-                ' the tail. It then cycles behind newer entries instead of holding the head of
-                ' the queue.
-                SendData(kvp.Key, kvp.Value)
-            Else
-                sendTimer.Stop()
-            End If
+            SyncLock sendQueueLock
+                If sendQueqe.Count > 0 Then
+                    Dim kvp = sendQueqe.Dequeue
+                    ' If the tid still has no connected socket, SendData puts the message back at
+                    ' the tail. It then cycles behind newer entries instead of holding the head of
+                    ' the queue.
+                    SendData(kvp.Key, kvp.Value)
+                Else
+                    sendTimer.Stop()
+                End If
+            End SyncLock
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassDataTransitManager_ sendTimer_Elapsed")
         End Try
@@ -325,18 +330,22 @@ Public Class ClassDataTransitManager
                     Else
                         ClassMyLog.WriteEntry(String.Format("{0}未发送1", tid))
                         '重新加入序列
-                        If sendQueqe.Count > 100000 Then
-                            sendQueqe.Dequeue()
-                        End If
-                        sendQueqe.Enqueue(New KeyValuePair(Of String, Byte())(tid, smStr))
+                        SyncLock sendQueueLock
+                            If sendQueqe.Count > 100000 Then
+                                sendQueqe.Dequeue()
+                            End If
+                            sendQueqe.Enqueue(New KeyValuePair(Of String, Byte())(tid, smStr))
+                        End SyncLock
                     End If
                 Else
                     '已下线
                     '重新加入序列
-                    If sendQueqe.Count > 100000 Then
-                        sendQueqe.Dequeue()
-                    End If
-                    sendQueqe.Enqueue(New KeyValuePair(Of String, Byte())(tid, smStr))
+                    SyncLock sendQueueLock
+                        If sendQueqe.Count > 100000 Then
+                            sendQueqe.Dequeue()
+                        End If
+                        sendQueqe.Enqueue(New KeyValuePair(Of String, Byte())(tid, smStr))
+                    End SyncLock
                     ClassMyLog.WriteEntry(String.Format("{0}未发送", tid))
                 End If
             End If
