@@ -11,6 +11,7 @@ Public Class ClassDoorDeviceSettingManager
     Private ddsTableList As New List(Of ClassDoorDeviceSetting)
     Private _dbStr As String = ""
     Private _orgCode As String = ""
+    Private _syncTime As Integer = 30
     Private WithEvents syncTimer As System.Timers.Timer
     ''' <summary>
     ''' Returns the live cached list, not a copy, so caller changes affect lookups until the next
@@ -27,6 +28,7 @@ Public Class ClassDoorDeviceSettingManager
     Public Sub Init(dbStr As String, orgCode As String, Optional syncTime As Integer = 30)
         _dbStr = dbStr
         _orgCode = orgCode
+        _syncTime = syncTime
         ' Disposing the previous timer keeps repeated Init calls from leaving several timers
         ' refreshing at once.
         If syncTimer IsNot Nothing Then
@@ -48,11 +50,11 @@ Public Class ClassDoorDeviceSettingManager
 
 
     ''' <summary>
-    ''' Runs on a thread-pool thread. Init is called without syncTime, so after the first refresh
-    ''' the interval falls back to 30 minutes, and each refresh replaces the timer.
+    ''' Runs on a thread-pool thread. Init is called with the stored syncTime, so the interval is
+    ''' kept across refreshes, and each refresh replaces the timer.
     ''' </summary>
     Private Sub syncTimer_Elapsed(sender As Object, e As System.Timers.ElapsedEventArgs) Handles syncTimer.Elapsed
-        Init(_dbStr, _orgCode)
+        Init(_dbStr, _orgCode, _syncTime)
     End Sub
 
 
@@ -101,7 +103,7 @@ Public Class ClassDoorDeviceSettingManager
     End Function
 
     ''' <summary>
-    ''' An exception here yields 0, the same as no matching row; only the dbStr overload returns -1.
+    ''' An exception here yields -1, the same as the dbStr overload.
     ''' </summary>
     Public Function Delete(sqlCon As IDbConnection, t As ClassDoorDeviceSetting) As Integer Implements InterfaceSqlCommon(Of ClassDoorDeviceSetting).Delete
         Try
@@ -111,6 +113,7 @@ Public Class ClassDoorDeviceSettingManager
         Catch ex As Exception
             WriteException(ex, , "ClassDoorDeviceSettingManager_ Delete")
         End Try
+        Return -1
     End Function
 
     Public Function DeleteByFlag(dbStr As String, sn As Integer) As Integer Implements InterfaceSqlCommon(Of ClassDoorDeviceSetting).DeleteByFlag
@@ -134,6 +137,7 @@ Public Class ClassDoorDeviceSettingManager
         Catch ex As Exception
             WriteException(ex, , "ClassDoorDeviceSettingManager_ DeleteBySn")
         End Try
+        Return -1
     End Function
 
     ''' <summary>
@@ -364,7 +368,7 @@ Public Class ClassDoorDeviceSettingManager
                     Trim(.ip).Replace("'", "''"),
                     .port,
                     Trim(.orgCode).Replace("'", "''"),
-                    Now)
+                    Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
                 Return NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, sqlStr)
             End With
         Catch ex As Exception
@@ -406,7 +410,7 @@ Public Class ClassDoorDeviceSettingManager
                     Trim(.ip).Replace("'", "''"),
                     .port,
                     Trim(.orgCode).Replace("'", "''"),
-                    Now,
+                    Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture),
                     .sn)
                 Return NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, sqlStr)
             End With

@@ -81,6 +81,7 @@ Public Class ClassToolsTableManager
 
     Private _dbStr As String = ""
     Private _orgCode As String = ""
+    Private _syncTime As Integer = 30
 
 #Region "每30秒更新toolsTableHash和toolsTableHashByToolsSN "
     ''' <summary>
@@ -92,6 +93,7 @@ Public Class ClassToolsTableManager
     Public Sub Init(dbStr As String, orgCode As String, Optional syncTime As Integer = 30)
         _dbStr = dbStr
         _orgCode = orgCode
+        _syncTime = syncTime
         If syncTimer IsNot Nothing Then syncTimer.Dispose()
         syncTimer = New Timers.Timer
         Dim t = syncTimer
@@ -131,10 +133,10 @@ Public Class ClassToolsTableManager
         Return toolsTableHashByToolsSN(sn)
     End Function
     Private Sub syncTimer_Elapsed(sender As Object, e As Timers.ElapsedEventArgs) Handles syncTimer.Elapsed
-        ' Init is called here with its default, so after the first tick the interval is always 30
-        ' seconds, whatever syncTime the caller gave. Elapsed runs on a thread-pool thread, which
-        ' is why both indexes are synchronized hashtables.
-        Init(_dbStr, _orgCode)
+        ' Init is called here with the caller's syncTime, so the interval is kept across ticks.
+        ' Elapsed runs on a thread-pool thread, which is why both indexes are synchronized
+        ' hashtables.
+        Init(_dbStr, _orgCode, _syncTime)
     End Sub
 
 #End Region
