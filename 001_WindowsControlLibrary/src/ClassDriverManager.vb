@@ -40,8 +40,9 @@ Public Class ClassDriverManager
             Dim driverList As New List(Of ClassDriver)
             For Each sheet As IXLWorksheet In wb.Worksheets
                 sheet.ColumnCount()
-                Dim rowIndex As Integer = 1
+                Dim rowIndex As Integer = 0
                 For Each row As IXLRow In sheet.Rows
+                    rowIndex = rowIndex + 1
                     Dim colIndex As Integer = 1
                     ' Row 1 is taken as the header and skipped on every worksheet. All worksheets
                     ' in the workbook are read with the same column layout.
@@ -110,7 +111,6 @@ Public Class ClassDriverManager
                             sb.AppendFormat("第{0}行,{1}", rowIndex, ex.Message)
                         End Try
                     End If
-                    rowIndex = rowIndex + 1
                 Next
             Next
             If driverList IsNot Nothing AndAlso driverList.Count > 0 Then
@@ -118,12 +118,12 @@ Public Class ClassDriverManager
                 ' Rows are upserted by DriverID. An ID of -1, or one with no stored driver, is
                 ' inserted and the database assigns the key because the insert lists no DriverID.
                 ' Any other ID overwrites that driver, CenterSN included. Each driver is written
-                ' by its own statement, so drivers written before a failure stay written.
+                ' by its own statements, so drivers written before a failure stay written.
                 For Each item In driverList
                     If GetDriverByDriverid(item.DriverID, sqlCon) Is Nothing Then
-                        insertDriverNew(item, sqlCon)
+                        If insertDriverNew(item, sqlCon) = -1 Then sb.AppendFormat("司机{0}保存失败", item.DriverName)
                     Else
-                        UpdateDriver(item, sqlCon)
+                        If UpdateDriver(item, sqlCon) = -1 OrElse UpdateByColumn(sqlCon, "DriverCardId", item.DriverCardId, item.DriverID) = -1 Then sb.AppendFormat("司机{0}保存失败", item.DriverName)
                     End If
                 Next
             End If
@@ -384,15 +384,20 @@ Public Class ClassDriverManager
 
     ''' <summary>
     ''' Applies each changed driver–vehicle row to the terminal cache. The driver is re-read through
-    ''' the Driver–DriverVehicle–Vehicle join, and a row whose pair no longer resolves through that
-    ''' join is skipped. One exception stops processing of the rest of the list.
+    ''' the Driver–DriverVehicle–Vehicle join. A deleted pair that no longer resolves through that
+    ''' join is removed from the cache by DriverID and VehicleSN; other unresolved rows are skipped.
+    ''' One exception stops processing of the rest of the list.
     ''' </summary>
     Private Sub driverVehicleTableMonitor_driverVehicleTableChanged(ByVal sender As Object, ByVal e As System.Data.SqlClient.SqlNotificationEventArgs, ByVal driverVehicleList As System.Collections.Generic.List(Of ClassDriverVehicle)) Handles driverVehicleTableMonitor.driverVehicleTableChanged
         Try
             For Each DriverVehicle As ClassDriverVehicle In driverVehicleList
                 Dim cd As ClassDriver = GetSingleDriverFromVehicle(_dbStr, DriverVehicle.DriverID, DriverVehicle.vehiclesn)
+                If cd Is Nothing AndAlso DriverVehicle.OprState = EnumDatabaseOprState.删除 Then
+                    RemoveCachedLink(DriverVehicle.DriverID, DriverVehicle.vehiclesn)
+                End If
 
                 If cd IsNot Nothing Then
+                    SyncLock driverListHash.SyncRoot
                     Dim tmpList As List(Of ClassDriver) = driverListHash(cd.TerminalID)
                     Select Case DriverVehicle.OprState
                         ' Replaces the first cached entry with the same DriverID, or adds it, so
@@ -432,11 +437,30 @@ Public Class ClassDriverManager
                                 driverListHash.Add(cd.TerminalID, tmpList)
                             End If
                     End Select
+                    End SyncLock
                 End If
             Next
         Catch ex As Exception
             ClassMyLog.WriteException(ex, System.Diagnostics.TraceEventType.Critical, "driverVehicleTableMonitor_driverVehicleTableChanged")
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Removes the first cached entry with this DriverID and VehicleSN from any terminal list, and
+    ''' drops the terminal key once its list is empty.
+    ''' </summary>
+    Private Sub RemoveCachedLink(driverID As Integer, vehiclesn As Integer)
+        SyncLock driverListHash.SyncRoot
+            For Each key As Object In New ArrayList(driverListHash.Keys)
+                Dim tmpList As List(Of ClassDriver) = driverListHash(key)
+                Dim iExist As Integer = tmpList.FindIndex(Function(item) item.DriverID = driverID AndAlso item.Vehiclesn = vehiclesn)
+                If iExist <> -1 Then
+                    tmpList.RemoveAt(iExist)
+                    If tmpList.Count = 0 Then driverListHash.Remove(key)
+                    Exit For
+                End If
+            Next
+        End SyncLock
     End Sub
 
     ''' <summary>
@@ -447,13 +471,15 @@ Public Class ClassDriverManager
     Public Function GetDriverNames(terminalID As String) As String
         Dim rtStr As String = ""
         If driverListHash IsNot Nothing Then
-            Dim driverList As List(Of ClassDriver) = driverListHash(terminalID)
-            If driverList IsNot Nothing Then
-                For Each item As ClassDriver In driverList
-                    rtStr += "," & item.DriverName
-                Next
-                If rtStr.Length > 0 Then rtStr = Mid(rtStr, 2)
-            End If
+            SyncLock driverListHash.SyncRoot
+                Dim driverList As List(Of ClassDriver) = driverListHash(terminalID)
+                If driverList IsNot Nothing Then
+                    For Each item As ClassDriver In driverList
+                        rtStr += "," & item.DriverName
+                    Next
+                    If rtStr.Length > 0 Then rtStr = Mid(rtStr, 2)
+                End If
+            End SyncLock
         End If
         Return rtStr
     End Function
@@ -625,7 +651,7 @@ Public Class ClassDriverManager
         Try
             Using sqlCon As IDbConnection = GetIDbConntion(dbStr)
                 sqlCon.Open()
-                Return insertDriverVehicle(cd, sqlCon)
+                Return insertDriverVehicle(cd, sqlCon) > 0
             End Using
         Catch ex As Exception
             ClassMyLog.WriteException(ex, System.Diagnostics.TraceEventType.Critical, "insertDriverVehicle")
@@ -779,7 +805,7 @@ Public Class ClassDriverManager
         Try
             Using sqlCon As IDbConnection = GetIDbConntion(dbStr)
                 sqlCon.Open()
-                Return insertDriverNew(cd, sqlCon)
+                Return insertDriverNew(cd, sqlCon, errorMsg)
             End Using
         Catch ex As Exception
             ClassMyLog.WriteException(ex, System.Diagnostics.TraceEventType.Critical, "insertDriver")
@@ -789,9 +815,8 @@ Public Class ClassDriverManager
 
 
     ''' <summary>
-    ''' Inserts the basic fields only. DriverID is left to the database, and DriverCardId is not
-    ''' among the written columns. errorMsg receives the exception message and stack trace on
-    ''' failure.
+    ''' Inserts the basic fields and DriverCardId. DriverID is left to the database. errorMsg
+    ''' receives the exception message and stack trace on failure.
     ''' </summary>
     Public Function insertDriverNew(cd As ClassDriver, sqlCon As IDbConnection, Optional ByRef errorMsg As String = "") As Integer
         Try
@@ -799,9 +824,9 @@ Public Class ClassDriverManager
             ' be able to parse that text under its own date settings.
             Dim sqlStr As String = String.Format("INSERT INTO Driver
                                 (CenterSN,  DriverName, DriverAddress, DriverMobileTelephone, DriverPhone, DriverICCard, 
-                                 endDate,Other )
+                                 endDate,Other,DriverCardId )
                 VALUES   ({0},'{1}','{2}','{3}','{4}','{5}',
-                '{6}','{7}')", cd.CenterSN, SqlQuote(Trim(cd.DriverName)), SqlQuote(Trim(cd.DriverAddress)), SqlQuote(Trim(cd.DriverMobileTelephone)), SqlQuote(Trim(cd.DriverPhone)), SqlQuote(Trim(cd.DriverICCard)), cd.endDate, SqlQuote(Trim(cd.Other)))
+                '{6}','{7}','{8}')", cd.CenterSN, SqlQuote(Trim(cd.DriverName)), SqlQuote(Trim(cd.DriverAddress)), SqlQuote(Trim(cd.DriverMobileTelephone)), SqlQuote(Trim(cd.DriverPhone)), SqlQuote(Trim(cd.DriverICCard)), cd.endDate, SqlQuote(Trim(cd.Other)), SqlQuote(Trim(cd.DriverCardId)))
             Return SqlExecuteNonQuery(sqlCon, sqlStr)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, System.Diagnostics.TraceEventType.Critical, "insertDriver1")
@@ -865,7 +890,7 @@ Public Class ClassDriverManager
         Try
             Using sqlCon As IDbConnection = GetIDbConntion(dbStr)
                 sqlCon.Open()
-                Return DeleteDriverByDriverID(driverID, sqlCon)
+                Return DeleteDriverByDriverID(driverID, sqlCon) > 0
             End Using
         Catch ex As Exception
             ClassMyLog.WriteException(ex, System.Diagnostics.TraceEventType.Critical, "DeleteDriverByDriverID")
@@ -1331,8 +1356,8 @@ WHERE (DriverVehicle.VehicleSN = {0})", vsn)
                 Dim drList As New List(Of ClassDriver)
                 While r.Read
                     Dim cd As ClassDriver = GetClassDriverFromReader(r, True, True, False)
-                    cd.Vehiclesn = vsn
                     If cd IsNot Nothing Then
+                        cd.Vehiclesn = vsn
                         drList.Add(cd)
                     End If
                 End While
@@ -1371,8 +1396,8 @@ FROM  DriverVehicle INNER JOIN
                 Dim drList As New List(Of ClassDriver)
                 While r.Read
                     Dim cd As ClassDriver = GetClassDriverFromReader(r, True, True, False)
-                    cd.Vehiclesn = vsn
                     If cd IsNot Nothing Then
+                        cd.Vehiclesn = vsn
                         drList.Add(cd)
                     End If
                 End While
@@ -1592,6 +1617,10 @@ WHERE     (Driver.CenterSN = {0})", csn)
 
                 If containsVno Then
                     .VehicleNo = CType(r("VehicleNo"), String)
+                End If
+
+                If containsTid Then
+                    .TerminalID = ModuleIsDBNull.isStrDbNull(r, "TerminalID")
                 End If
             End With
             Return cd

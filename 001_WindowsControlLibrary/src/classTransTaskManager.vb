@@ -26,8 +26,9 @@ Public Class ClassTransTaskManager
             Dim lst = New List(Of ClassTransTask)
             For Each sheet In reader.Worksheets
                 Dim col = sheet.ColumnCount
-                Dim indexRow = 1
+                Dim indexRow = 0
                 For Each r In sheet.Rows
+                    indexRow += 1
                     Dim cols = sheet.RowCount
                     Dim c = 1
                     ' Row 1 holds the headers and is never imported.
@@ -249,7 +250,6 @@ Public Class ClassTransTaskManager
                             sBuider.AppendFormat("第{0}行,{1}", indexRow, ex.Message)
                         End Try
                     End If
-                    indexRow += 1
                 Next
             Next
             ' Nothing is written until every sheet has been parsed. Rows are then saved one at a
@@ -267,16 +267,15 @@ Public Class ClassTransTaskManager
                     ' non-numeric AN cell has already become sn -1.
                     If GetClassBySn(sqlCon, m.sn) Is Nothing Then
                         m.taskNo = String.Format("{0}{1}", Now.ToString("yyyyMMdd"), indexLst.ToString("d10"))
-                        ' Insert and Update report failure only through their return value, which
-                        ' is not checked here. A row that fails to save adds no message to the
-                        ' result.
-                        Insert(sqlCon, m)
+                        ' Insert and Update report failure only through their return value; a row
+                        ' that fails to save adds a message to the result.
+                        If Insert(sqlCon, m) < 0 Then sBuider.AppendFormat("{0},{1}", m.taskNo, "保存失败")
                     Else
                         ' The full update overwrites every column it lists from the imported
                         ' object. That includes vehicleSn, the coordinates, workStatus and other
                         ' fields the sheet never fills, which keep whatever a new ClassTransTask
                         ' starts with.
-                        Update(sqlCon, m, EnumTransTaskUpdateMode.全部更新)
+                        If Update(sqlCon, m, EnumTransTaskUpdateMode.全部更新) < 0 Then sBuider.AppendFormat("{0},{1}", m.taskNo, "保存失败")
                     End If
                     indexLst += 1
                 Next
