@@ -132,20 +132,20 @@ photo2 ='{Trim(.photo2).Replace("'", "''")}',photo3 ='{Trim(.photo3).Replace("'"
 
     End Function
     Public Function GetEndServiceList(sqlCon As IDbConnection, centerSn As Integer, endDays As Integer) As List(Of ClassCardId)
-        ' Includes records where valideDate + endDays >= now. With endDays 7, a card that expired
-        ' 5 days ago is included and one that expired 8 days ago is not. Future dates always pass
-        ' when endDays >= 0.
+        ' Includes records whose valideDate lies between now and endDays days after now. With
+        ' endDays 7, a card that expires in 5 days is included; one that has expired, or that
+        ' expires in 8 days, is not.
         Dim cmdTxt As String = $"SELECT   UserInfo.company,cardId.*
 FROM      cardId INNER JOIN
                 UserInfo ON cardId.creator = UserInfo.Centersn
- where DATEADD(day,{endDays},cardId.valideDate) >=getdate()"
+ where cardId.valideDate >=getdate() and cardId.valideDate <= DATEADD(day,{endDays},getdate())"
         ' A centerSn of -1 returns all centres; any other value returns only records created by
         ' that centre.
         If centerSn <> -1 Then
             cmdTxt = $"SELECT   UserInfo.company,cardId.*
 FROM      cardId INNER JOIN
                 UserInfo ON cardId.creator = UserInfo.Centersn
- where UserInfo.Centersn={centerSn} and DATEADD(day,{endDays},cardId.valideDate) >=getdate()"
+ where UserInfo.Centersn={centerSn} and cardId.valideDate >=getdate() and cardId.valideDate <= DATEADD(day,{endDays},getdate())"
         End If
 
         GetEndServiceList = GetListFromReader(sqlCon, cmdTxt, "ClassCardIdManager_ GetEndServiceList")

@@ -285,22 +285,21 @@ Public Class ClassDriverRoadTransCardManager
     ''' <returns>司机车辆模型列表</returns>
     ''' <remarks></remarks>
     Public Function GetEndServiceList(ByVal sqlCon As System.Data.IDbConnection, ByVal centerSn As Integer, ByVal endDays As Integer) As List(Of ClassDriverRoadTransCard)
-        ' DATEADD(day, endDays, valideDate) >= getdate() means valideDate is no earlier than
-        ' endDays days before the server's clock. With endDays = 30, this keeps cards that expired
-        ' up to 30 days ago plus every card not yet expired.
+        ' valideDate must lie between the server's clock and endDays days after it. With
+        ' endDays = 30, this keeps cards not yet expired that expire within the next 30 days.
         Dim cmd As String = _
             String.Format("SELECT   driverRoadTransCard.*,UserInfo.company " & vbCrLf & _
             "FROM      driverRoadTransCard INNER JOIN" & vbCrLf & _
             "                Vehicle ON driverRoadTransCard.vehiclesn = Vehicle.VehicleSN INNER JOIN" & vbCrLf & _
             "                UserInfo ON Vehicle.srcCentersn = UserInfo.Centersn" & vbCrLf & _
-            " where DATEADD(day,{0},driverRoadTransCard.valideDate) >=getdate()", endDays)
+            " where driverRoadTransCard.valideDate >=getdate() and driverRoadTransCard.valideDate <= DATEADD(day,{0},getdate())", endDays)
         If centerSn <> -1 Then
             ' With centerSn = -1, the unit filter is left off.
             cmd = String.Format("SELECT   driverRoadTransCard.*,UserInfo.company " & vbCrLf & _
             "FROM      driverRoadTransCard INNER JOIN" & vbCrLf & _
             "                Vehicle ON driverRoadTransCard.vehiclesn = Vehicle.VehicleSN INNER JOIN" & vbCrLf & _
             "                UserInfo ON Vehicle.srcCentersn = UserInfo.Centersn" & vbCrLf & _
-            " where DATEADD(day,{0},driverRoadTransCard.valideDate) >=getdate() and UserInfo.Centersn={1}", endDays, centerSn)
+            " where driverRoadTransCard.valideDate >=getdate() and driverRoadTransCard.valideDate <= DATEADD(day,{0},getdate()) and UserInfo.Centersn={1}", endDays, centerSn)
         End If
         Return GetListFromReader(sqlCon, cmd, "ClassDriverRoadTransCardManager_ " & "GetEndServiceList")
     End Function

@@ -128,19 +128,19 @@ valideDate='{.valideDate}',driverId={.driverId}  where sn={.sn}"
 
     End Function
     Public Function GetEndServiceList(sqlCon As IDbConnection, centerSn As Integer, endDays As Integer) As List(Of ClassDriverLicense)
-        ' Keeps records whose valideDate plus endDays is not before now. With endDays 30, a
-        ' licence that expired 10 days ago is listed and one that expired 40 days ago is not. The
-        ' join matches creator to a centre sn and adds that centre's company.
+        ' Keeps records whose valideDate lies between now and endDays days after now. With endDays
+        ' 30, a licence that expires in 10 days is listed; one that has expired, or that expires
+        ' in 40 days, is not. The join matches creator to a centre sn and adds that centre's company.
         Dim cmdTxt As String = $"SELECT   UserInfo.company,driverLicense.*
 FROM      driverLicense INNER JOIN
                 UserInfo ON driverLicense.creator = UserInfo.Centersn
- where DATEADD(day,{endDays},driverLicense.valideDate) >=getdate()"
+ where driverLicense.valideDate >=getdate() and driverLicense.valideDate <= DATEADD(day,{endDays},getdate())"
         ' -1 means every centre.
         If centerSn <> -1 Then
             cmdTxt = $"SELECT   UserInfo.company,driverLicense.*
 FROM      driverLicense INNER JOIN
                 UserInfo ON driverLicense.creator = UserInfo.Centersn
- where UserInfo.Centersn={centerSn} and DATEADD(day,{endDays},driverLicense.valideDate) >=getdate()"
+ where UserInfo.Centersn={centerSn} and driverLicense.valideDate >=getdate() and driverLicense.valideDate <= DATEADD(day,{endDays},getdate())"
         End If
 
         GetEndServiceList = GetListFromReader(sqlCon, cmdTxt, "ClassdriverLicenseManager_ GetEndServiceList")

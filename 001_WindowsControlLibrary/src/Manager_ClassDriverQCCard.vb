@@ -205,19 +205,19 @@ photo2='{9}',driverId={10}  where sn={11}", _
     ''' 获取到期服务的人员资料列表
     ''' </summary>
     Public Function GetEndServiceList(sqlCon As IDbConnection, centerSn As Integer, endDays As Integer) As List(Of ClassDriverQCCard)
-        ' Keeps cards whose valideDate plus endDays is not before now. With endDays = 30, a card
-        ' that lapsed 10 days ago is still listed. creator holds a centre sn, which is what the
-        ' join relies on.
+        ' Keeps cards whose valideDate lies between now and endDays days after now. With endDays
+        ' = 30, a card that expires in 10 days is listed and one that has lapsed is not. creator
+        ' holds a centre sn, which is what the join relies on.
         Dim sql As String = String.Format("SELECT   UserInfo.company,driverQCCard.*
 FROM      driverQCCard INNER JOIN
                 UserInfo ON driverQCCard.creator = UserInfo.Centersn
- where DATEADD(day,{0},driverQCCard.valideDate) >=getdate()", endDays)
+ where driverQCCard.valideDate >=getdate() and driverQCCard.valideDate <= DATEADD(day,{0},getdate())", endDays)
         ' -1 means all centres; any other value restricts the list to that centre.
         If centerSn <> -1 Then
             sql = String.Format("SELECT   UserInfo.company,driverQCCard.*
 FROM      driverQCCard INNER JOIN
                 UserInfo ON driverQCCard.creator = UserInfo.Centersn
- where UserInfo.Centersn={0} and DATEADD(day,{1},driverQCCard.valideDate) >=getdate()", centerSn, endDays)
+ where UserInfo.Centersn={0} and driverQCCard.valideDate >=getdate() and driverQCCard.valideDate <= DATEADD(day,{1},getdate())", centerSn, endDays)
         End If
         Return GetListFromReader(sqlCon, sql, "ClassDriverQCCardManager_ GetEndServiceList")
     End Function
