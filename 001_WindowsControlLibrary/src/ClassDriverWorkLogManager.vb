@@ -96,7 +96,7 @@ Public Class ClassDriverWorkLogManager
 
             ' A new row is skipped only when the latest record up to endDate already has the state
             ' wd and that state is not 其它, so repeated 其它 events are each stored.
-            If (Not dwl Is Nothing) AndAlso dwl.workState <> EnumDriverWorkState.其它 And dwl.workState = wd Then Return EnumDatabaseOprFaultResult.已存在
+            If (Not dwl Is Nothing) AndAlso dwl.workState <> EnumDriverWorkState.其它 AndAlso dwl.workState = wd Then Return EnumDatabaseOprFaultResult.已存在
 
             Dim drlog As New ClassDriverWorkLog
             With drlog
@@ -174,7 +174,7 @@ Public Class ClassDriverWorkLogManager
 
             ' Same rule as the other overload: the event is stored unless the latest record up to
             ' endDate already has the state wd and that state is not 其它.
-            If (Not dwl Is Nothing) AndAlso dwl.workState <> EnumDriverWorkState.其它 And dwl.workState = wd Then Return EnumDatabaseOprFaultResult.已存在
+            If (Not dwl Is Nothing) AndAlso dwl.workState <> EnumDriverWorkState.其它 AndAlso dwl.workState = wd Then Return EnumDatabaseOprFaultResult.已存在
 
             Dim drlog As New ClassDriverWorkLog
             With drlog
