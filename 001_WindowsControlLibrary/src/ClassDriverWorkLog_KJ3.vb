@@ -5,10 +5,10 @@ Public Class ClassDriverWorkReport
     Public Property CurDriverWorkLog As New ClassDriverWorkLog
     Public ReadOnly Property WorkTime As Long
         Get
-            ' Cur is subtracted from Pre, so the result is positive only when the Pre log is
-            ' later. DateDiff counts minute boundaries crossed, so Cur 08:00 and Pre 10:30 give
+            ' Pre is subtracted from Cur, so the result is positive only when the Cur log is
+            ' later. DateDiff counts minute boundaries crossed, so Pre 08:00 and Cur 10:30 give
             ' 150.
-            Return DateDiff(DateInterval.Minute, CurDriverWorkLog.createDate, PreDriverWorkLog.createDate)
+            Return DateDiff(DateInterval.Minute, PreDriverWorkLog.createDate, CurDriverWorkLog.createDate)
         End Get
     End Property
     Public Overrides Function ToString() As String
