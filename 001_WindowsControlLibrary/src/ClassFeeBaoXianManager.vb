@@ -132,24 +132,25 @@ Public Class ClassFeeBaoXianManager
             Next sheet
 
             ' Saving starts only after every sheet has been parsed, so a bad row never stops valid
-            ' rows from being saved. The results of Insert and Update are not checked; their
-            ' failures are only logged and do not appear in the returned text.
+            ' rows from being saved. A row whose Insert or Update fails is reported in the returned
+            ' text by its vehicle number.
             If lst IsNot Nothing AndAlso lst.Count > 0 Then
                 For Each fee In lst
-                    ' GetClassBySn returns Nothing both when no record has this sn and when the
-                    ' lookup throws, and either case leads to Insert. A row read with sn -1 is
-                    ' inserted unless a stored record has sn -1.
-                    If GetClassBySn(sqlCon, fee.sn) Is Nothing Then
-                        Insert(sqlCon, fee)
-                    Else
-                        Update(sqlCon, fee)
+                    ' Update is tried first; only when it changes no record is the row inserted. A
+                    ' row read with sn -1 is inserted unless a stored record has sn -1.
+                    Dim affected As Integer = Update(sqlCon, fee)
+                    If affected = 0 Then
+                        affected = Insert(sqlCon, fee)
+                    End If
+                    If affected <= 0 Then
+                        sberror.AppendFormat("{0},{1}", fee.vehicleNo, "保存失败")
                     End If
                 Next
             End If
 
-            ' An empty string means every non-blank row was parsed. Otherwise the text lists each
-            ' failed row as a row number plus its reason, with the entries run together without
-            ' separators.
+            ' An empty string means every non-blank row was parsed and saved. Otherwise the text
+            ' lists each failed row as a row number or vehicle number plus its reason, with the
+            ' entries run together without separators.
             ret = sberror.ToString
             If ret.Length > 0 Then
                 ret = "存在错误：" & ret

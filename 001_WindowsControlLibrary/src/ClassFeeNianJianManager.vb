@@ -107,8 +107,8 @@ Public Class ClassFeeNianJianManager
             If Not (infoplist Is Nothing) Then
                 If infoplist.Count > 0 Then
                     ' Nothing is written until every sheet has been read. Insert and Update catch
-                    ' and log their own failures and their return counts are not checked here, so
-                    ' a failed write does not appear in the returned message.
+                    ' and log their own failures and return -1, and such a row is named in the
+                    ' returned message.
                     For Each m As ClassFeeNianJian In infoplist
                         ' Serials that were blank or non-numeric became -1 above, so this lookup
                         ' finds no row (unless a row has sn -1) and the record is inserted as new.
@@ -116,9 +116,9 @@ Public Class ClassFeeNianJianManager
                         ' column of that row with the sheet's values.
                         Dim m0 As ClassFeeNianJian = GetClassBySn(sqlCon, m.sn)
                         If m0 Is Nothing Then
-                            Insert(sqlCon, m)
+                            If Insert(sqlCon, m) < 0 Then sb.AppendFormat("{0},{1}", m.vehicleNo, "保存失败")
                         Else
-                            Update(sqlCon, m)
+                            If Update(sqlCon, m) < 0 Then sb.AppendFormat("{0},{1}", m.vehicleNo, "保存失败")
                         End If
                     Next
 
