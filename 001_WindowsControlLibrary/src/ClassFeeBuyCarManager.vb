@@ -88,9 +88,11 @@ Public Class ClassFeeBuyCarManager : Implements InterfaceSqlCommon(Of ClassFeeBu
                     ' vehicle appears twice in the workbook, the first row is inserted and the
                     ' second goes through Update. Failures in Insert or Update are only logged and
                     ' do not appear in the returned text.
-                    If GetClassByVehicleSn(sqlCon, m.vehicleSn) Is Nothing Then
+                    Dim existing As ClassFeeBuyCar = GetClassByVehicleSn(sqlCon, m.vehicleSn)
+                    If existing Is Nothing Then
                         Me.Insert(sqlCon, m)
                     Else
+                        m.sn = existing.sn
                         Me.Update(sqlCon, m)
                     End If
                 Next
