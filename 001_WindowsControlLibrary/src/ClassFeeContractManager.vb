@@ -42,7 +42,7 @@ Public Class ClassFeeContractManager
                                 .createMan = centersn
                                 .contractNo = Trim(row.Cell(j).Value)
                                 ' A row with an empty first cell is skipped without an error.
-                                If (.contractNo.Length = 0) Then Continue For
+                                If (.contractNo.Length = 0) Then rownum = rownum + 1 : Continue For
                                 j = j + 1
                                 .contractName = Trim(row.Cell(j).Value)
                                 ' An empty name falls back to the contract number.
@@ -94,15 +94,19 @@ Public Class ClassFeeContractManager
                 For Each mClass As ClassFeeContract In classs
                     ' sn decides between insert and update. If no stored row has that sn, a new
                     ' contract is inserted and the database supplies its sn. Otherwise the stored
-                    ' row is overwritten, including createMan. The lookup is by sn alone and is
-                    ' not restricted to centersn.
-                    If GetClassBySn(sqlCon, mClass.sn) Is Nothing Then
-                        ' The Insert and Update return values are not inspected. A failure there
-                        ' is logged inside those methods and does not reach the returned text.
-                        Insert(sqlCon, mClass)
-                    Else
-                        Update(sqlCon, mClass)
+                    ' row is overwritten, keeping its createDate and contractPhoto, but only when
+                    ' it already belongs to centersn.
+                    Dim oldClass As ClassFeeContract = GetClassBySn(sqlCon, mClass.sn)
+                    Dim nRet As Integer = -1
+                    If oldClass Is Nothing Then
+                        ' A failed Insert or Update is added to the returned text.
+                        nRet = Insert(sqlCon, mClass)
+                    ElseIf oldClass.createMan = centersn Then
+                        mClass.createDate = oldClass.createDate
+                        mClass.contractPhoto = oldClass.contractPhoto
+                        nRet = Update(sqlCon, mClass)
                     End If
+                    If nRet < 0 Then sErr.AppendFormat("合同编号{0},保存失败;", mClass.contractNo)
 
                 Next
             End If
@@ -471,10 +475,11 @@ FROM      feeContract WHERE   ( createMan= {0})", centersn)
             If beginDate < endDate Then
                 sTemp.Add(String.Format(" ((startDate between '{0}' and '{1}') or (enddate between '{0}' and '{1}')) ", beginDate, endDate))
             End If
-            ' Trim turns Nothing into an empty string, so a missing name or number means no filter
-            ' on it.
+            ' Trim turns Nothing into an empty string, so a missing name, number or partner means
+            ' no filter on it.
             contractName = Trim(contractName)
             contractNo = Trim(contractNo)
+            partner = Trim(partner)
             ' -1 means all centres.
             If centersn <> -1 Then
                 sTemp.Add(String.Format(" createMan={0} ", centersn))
@@ -486,6 +491,9 @@ FROM      feeContract WHERE   ( createMan= {0})", centersn)
             End If
             If contractNo.Length > 0 Then
                 sTemp.Add(String.Format(" contractNo like '%{0}%' ", Replace(contractNo, "'", "''")))
+            End If
+            If partner.Length > 0 Then
+                sTemp.Add(String.Format(" partner like '%{0}%' ", Replace(partner, "'", "''")))
             End If
             ' With no conditions the query returns the whole table.
             Dim ss As String = String.Join(" and ", sTemp)
@@ -614,6 +622,9 @@ FROM      feeContract WHERE   (feeContract.sn = {0} )", sn)
             ' months ago. A negative value also takes contracts ending within that many months
             ' ahead.
             Dim s As String = String.Format(" select * from feeContract where endDate<='{0}'", DateAndTime.DateAdd(DateInterval.Month, 0 - lastMonth, Now))
+            If centersn <> -1 Then
+                s = String.Format("{0} and createMan={1}", s, centersn)
+            End If
             Dim classs As New List(Of ClassFeeContract)
             Using r As IDataReader = ModuleSql.SqlGetReader(sqlCon, s, "ClassFeeContractManager_  GetEndServiceList")
                 Dim oclass As ClassFeeContract
