@@ -103,14 +103,13 @@ Partial Public Class ClassFeeDriverCardReviewManager
                 Next
             Next
             ' Saving starts only after every worksheet has been read. Insert and Update return -1
-            ' on failure and the result is not checked here, so a row that fails to save is logged
-            ' by them but not named in the returned text.
+            ' on failure, and such a row is named in the returned text.
             If lst IsNot Nothing AndAlso lst.Count > 0 Then
                 For Each item In lst
                     If GetClassBySn(sqlCon, item.sn) Is Nothing Then
-                        Insert(sqlCon, item)
+                        If Insert(sqlCon, item) < 0 Then stb.AppendFormat("{0},{1}", item.driverName, "保存失败")
                     Else
-                        Update(sqlCon, item)
+                        If Update(sqlCon, item) < 0 Then stb.AppendFormat("{0},{1}", item.driverName, "保存失败")
                     End If
                 Next
             End If

@@ -15,8 +15,8 @@ Partial Public Class ClassFeeDriverManager
         Try
             Dim managerDriver As New ClassDriverManager()
             Dim errStr As New StringBuilder
-            Dim wb = New XLWorkbook(sr)
             Dim lst As New List(Of ClassFeeDriver)
+            Using wb = New XLWorkbook(sr)
 
             For Each ws In wb.Worksheets '对于每一个工作表
                 ws.ColumnCount()
@@ -123,17 +123,21 @@ Partial Public Class ClassFeeDriverManager
                     rowIndex += 1
                 Next
             Next
+            End Using
             ' Writes start only after every sheet is parsed. Insert and Update log their own
-            ' failures and return -1. That value is ignored here, so failed writes never appear in
-            ' the returned message.
+            ' failures and return -1. Such a failed write is added to the returned message.
             If Not lst Is Nothing AndAlso lst.Count > 0 Then
                 For Each t In lst
                     ' Insert never uses the sheet sn. Any sn that matches no joined record,
                     ' including -1, therefore adds a new record rather than changing one.
+                    Dim ret As Integer
                     If GetClassBySn(sqlCon, t.sn) Is Nothing Then
-                        Insert(sqlCon, t)
+                        ret = Insert(sqlCon, t)
                     Else
-                        Update(sqlCon, t)
+                        ret = Update(sqlCon, t)
+                    End If
+                    If ret <= 0 Then
+                        errStr.AppendFormat("{0}({1})保存失败", t.driverName, t.feeDate)
                     End If
                 Next
             End If
@@ -169,7 +173,7 @@ Partial Public Class ClassFeeDriverManager
     ''' </summary>
     Public Function ExportToExcel(sqlCon As IDbConnection, pageHeader As String, dirSaveTo As String, fileName As String, centersn As Integer, BeginDate As DateTime, EndDate As DateTime, driverName As String, orgCode As String) As String
         Try
-            Dim wb = New XLWorkbook()
+            Using wb = New XLWorkbook()
             Dim ws As IXLWorksheet
             ws = wb.Worksheets.Add(pageHeader)
             ws.Name = pageHeader
@@ -285,6 +289,7 @@ Partial Public Class ClassFeeDriverManager
             Dim savName As String = dirSaveTo & "\" & fileName
             wb.SaveAs(savName)
             Return savName
+            End Using
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassFeeDriverManager_  ExportToExcel")
         End Try
