@@ -43,8 +43,9 @@ Public Class ClassFeeFuelAddManager
             For Each wk As IXLWorksheet In xlWorkbook.Worksheets
                 Dim colCount = wk.ColumnCount
                 '总行数不可靠
-                Dim rowIndex = 1
+                Dim rowIndex = 0
                 For Each thisRow As IXLRow In wk.Rows()
+                    rowIndex += 1
                     Dim colIndex = 1
 
                     ' Row 1 is the header row written by ExportToExcel and is not imported.
@@ -52,6 +53,7 @@ Public Class ClassFeeFuelAddManager
                         Try
                             Dim thisClass = New ClassFeeFuelAdd
                             With thisClass
+                                .createMan = centersn
                                 ' Column 1 must be a vehicle number that already exists. Only its
                                 ' vehiclesn is kept on the record.
                                 Dim vehicleNO As String = Trim(thisRow.Cell(colIndex).Value())
@@ -152,7 +154,6 @@ Public Class ClassFeeFuelAddManager
                             outErrorString.AppendFormat("第{0}行,{1}", rowIndex, ex.Message)
                         End Try
                     End If
-                    rowIndex += 1
 
                 Next
             Next
