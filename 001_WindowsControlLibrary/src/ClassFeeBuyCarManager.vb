@@ -86,14 +86,14 @@ Public Class ClassFeeBuyCarManager : Implements InterfaceSqlCommon(Of ClassFeeBu
                 For Each m As ClassFeeBuyCar In l
                     ' Each vehicle is checked against the database at write time. If the same
                     ' vehicle appears twice in the workbook, the first row is inserted and the
-                    ' second goes through Update. Failures in Insert or Update are only logged and
-                    ' do not appear in the returned text.
+                    ' second goes through Update. A failed Insert or Update is named in the
+                    ' returned text by its vehicle.
                     Dim existing As ClassFeeBuyCar = GetClassByVehicleSn(sqlCon, m.vehicleSn)
                     If existing Is Nothing Then
-                        Me.Insert(sqlCon, m)
+                        If Me.Insert(sqlCon, m) < 0 Then sb.AppendFormat("{0},{1}", m.vehicleNo, "保存失败")
                     Else
                         m.sn = existing.sn
-                        Me.Update(sqlCon, m)
+                        If Me.Update(sqlCon, m) < 0 Then sb.AppendFormat("{0},{1}", m.vehicleNo, "保存失败")
                     End If
                 Next
             End If

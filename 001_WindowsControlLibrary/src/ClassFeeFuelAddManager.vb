@@ -159,8 +159,8 @@ Public Class ClassFeeFuelAddManager
             Next
 
             ' Database writes start only after every sheet has been parsed. Rows that parsed are
-            ' written even when other rows failed, and the return values of Insert and Update are
-            ' not checked, so a failed write shows only in the log and never in the returned text.
+            ' written even when other rows failed; a failed Insert or Update is named in the
+            ' returned text by its vehicle.
             If allLst IsNot Nothing AndAlso allLst.Count > 0 Then
                 For Each w In allLst
                     ' Rows are matched on sn alone. Update rewrites every column of that record,
@@ -168,10 +168,10 @@ Public Class ClassFeeFuelAddManager
                     ' the record's creation time.
                     If Me.GetClassBySn(sqlCon, w.sn) Is Nothing Then
                         '' insert the record
-                        Me.Insert(sqlCon, w)
+                        If Me.Insert(sqlCon, w) < 0 Then outErrorString.AppendFormat("{0},{1}", w.vehicleNo, "保存失败")
                     Else
                         '' update the record
-                        Me.Update(sqlCon, w)
+                        If Me.Update(sqlCon, w) < 0 Then outErrorString.AppendFormat("{0},{1}", w.vehicleNo, "保存失败")
                     End If
                 Next
             End If

@@ -14,8 +14,8 @@ Public Class ClassFeeOtherManager
         Try
             Dim vehicleInfoManager As New ClassVehicleInfoManager
             Dim strAppend As New Text.StringBuilder
-            Dim b As New ClosedXML.Excel.XLWorkbook(sr)
             Dim classFeeInfoCollect As New List(Of ClassFeeOther)
+            Using b As New ClosedXML.Excel.XLWorkbook(sr)
             For Each ws As ClosedXML.Excel.IXLWorksheet In b.Worksheets
                 Dim columncount As Integer = ws.ColumnCount()
                 Dim count As Integer = 1
@@ -102,9 +102,9 @@ Public Class ClassFeeOtherManager
                     count += 1
                 Next
             Next
-            ' Rows are written only after every sheet has been parsed. The results of Insert and
-            ' Update are not added to the returned message, so a failed write shows up only in the
-            ' log.
+            End Using
+            ' Rows are written only after every sheet has been parsed. A failed Insert or Update
+            ' adds a message to the returned text.
             If classFeeInfoCollect IsNot Nothing Then
                 If classFeeInfoCollect.Count > 0 Then
                     For Each l In classFeeInfoCollect
@@ -112,9 +112,9 @@ Public Class ClassFeeOtherManager
                         ' typed-in sn that matches no record still produces a new record rather
                         ' than one with that number.
                         If GetClassBySn(sqlCon, l.sn) Is Nothing Then
-                            Insert(sqlCon, l)
+                            If Insert(sqlCon, l) < 0 Then strAppend.AppendFormat("费用日期{0},{1}", l.feeDate, "保存失败")
                         Else
-                            Update(sqlCon, l)
+                            If Update(sqlCon, l) < 0 Then strAppend.AppendFormat("费用日期{0},{1}", l.feeDate, "保存失败")
                         End If
 
                     Next
@@ -163,7 +163,7 @@ Public Class ClassFeeOtherManager
                                   ) As String
         Try
             Dim dateCreated As Date = Now
-            Dim workbook As New XLWorkbook
+            Using workbook As New XLWorkbook
 
             Dim worksheet As IXLWorksheet = workbook.Worksheets.Add(pageHeader)
 
@@ -263,6 +263,7 @@ Public Class ClassFeeOtherManager
             ' empty string signals failure.
             workbook.SaveAs(filename1)
             Return filename1
+            End Using
         Catch ex As Exception
             WriteException(ex, TraceEventType.Critical, "ClassFeeOtherManager_  ExportToExcel")
         End Try
@@ -572,7 +573,7 @@ FROM      feeOther INNER JOIN
 
             ' The date filter is added only when beginDate is strictly earlier than endDate. Equal
             ' or reversed dates mean no date filter at all.
-            If beginDate < endDate Then list1.Add(String.Format(" feeOther.feeDate between '{0}' and '{1}' ", beginDate, endDate))
+            If beginDate < endDate Then list1.Add(String.Format(Globalization.CultureInfo.InvariantCulture, " feeOther.feeDate between '{0:s}' and '{1:s}' ", beginDate, endDate))
 
             feeAddr = Trim(feeAddr)
             vehicleNO = Trim(vehicleNO)

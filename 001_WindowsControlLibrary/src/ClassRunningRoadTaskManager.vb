@@ -151,8 +151,7 @@ Public Class ClassRunningRoadTaskManager
             ' errors are lost.
             If ls IsNot Nothing AndAlso ls.Count > 0 Then
                 For Each s In ls
-                    ' The value Insert returns is not checked.
-                    Insert(sqlCon, s)
+                    If Insert(sqlCon, s) < 0 Then sbError.AppendFormat("{0},{1}", s.vehicleNo, "保存失败")
                 Next
             End If
             Dim b = sbError.ToString

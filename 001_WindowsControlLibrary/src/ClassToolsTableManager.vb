@@ -427,12 +427,12 @@ Public Class ClassToolsTableManager
                 Next
             Next
 
-            ' Nothing is inserted until every sheet has been read. A row whose Insert fails is not
-            ' listed in the returned text. No existing records are looked up, so importing the
+            ' Nothing is inserted until every sheet has been read. A row whose Insert fails is
+            ' listed in the returned text by its name. No existing records are looked up, so importing the
             ' same file twice adds the rows twice.
             If toolsTableList IsNot Nothing AndAlso toolsTableList.Count > 0 Then
                 For Each toolsTableTmp As ClassToolsTable In toolsTableList
-                    Insert(sqlCon, toolsTableTmp)
+                    If Insert(sqlCon, toolsTableTmp) < 0 Then returnError.AppendFormat("{0},{1}", toolsTableTmp.toolName, "保存失败")
                 Next
             End If
             Dim returnString As String = returnError.ToString
