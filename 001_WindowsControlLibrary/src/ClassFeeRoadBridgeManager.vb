@@ -135,19 +135,23 @@ Partial Public Class ClassFeeRoadBridgeManager
             If instancelist IsNot Nothing AndAlso instancelist.Count > 0 Then
                 ' Nothing is written until every sheet has been parsed. A row that failed parsing
                 ' never reaches the database, while the valid rows of the same workbook still do.
-                ' The counts returned by Insert and Update are not checked; those methods log
-                ' their own failures and return -1, which adds nothing to the returned error text.
+                ' Insert and Update log their own failures and return -1; such a row is added to
+                ' the returned error text by driver name and fee date.
                 For Each item In instancelist
                     ' Rows with a blank or non-numeric sn carry -1 here, and when no stored record
                     ' has that sn the row is inserted and the database assigns a new sn. The
                     ' lookup uses the same inner joins as the list queries, so a record whose
                     ' driver, vehicle or grouping row is missing is not found, and the row is
                     ' inserted rather than updated.
-                    If GetClassBySn(sqlCon, item.sn) Is Nothing Then
-                        Me.Insert(sqlCon, item)
+                    Dim existing = GetClassBySn(sqlCon, item.sn)
+                    Dim saveRes As Integer
+                    If existing Is Nothing Then
+                        saveRes = Me.Insert(sqlCon, item)
                     Else
-                        Me.Update(sqlCon, item)
+                        item.createMan = existing.createMan
+                        saveRes = Me.Update(sqlCon, item)
                     End If
+                    If saveRes = -1 Then sbError.AppendFormat("{0} {1},{2}", item.driverName, item.feeDate, "保存失败")
                 Next
             End If
             Dim okRes = sbError.ToString
