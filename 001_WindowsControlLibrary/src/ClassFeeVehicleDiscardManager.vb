@@ -117,16 +117,20 @@ Public Class ClassFeeVehicleDiscardManager
             Next
             ' Rows are written only after every sheet has been read, one statement each and
             ' without a transaction, so a failure part way leaves the earlier rows written. Insert
-            ' and Update log their own errors and return -1, and that result is not added to the
+            ' and Update log their own errors and return -1, and such a row is added to the
             ' returned messages.
             If lstDiscard IsNot Nothing AndAlso lstDiscard.Count > 0 Then
                 For Each r As ClassFeeVehicleDiscard In lstDiscard
                     ' GetClassBySn returns Nothing in three cases: a missing row, a row that
                     ' cannot be mapped, or a query error. All three take the insert path.
+                    Dim result As Integer
                     If GetClassBySn(sqlCon, r.sn) Is Nothing Then
-                        Insert(sqlCon, r)
+                        result = Insert(sqlCon, r)
                     Else
-                        Update(sqlCon, r)
+                        result = Update(sqlCon, r)
+                    End If
+                    If result < 0 Then
+                        fback.AppendFormat("车辆{0},{1}", r.vehicleSn, "保存失败")
                     End If
                 Next
             End If

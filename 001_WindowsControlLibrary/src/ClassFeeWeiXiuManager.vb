@@ -136,18 +136,20 @@ Public Class ClassFeeWeiXiuManager
                 Next
             Next
             ' Rows are written one at a time. A failure part way through leaves the earlier rows
-            ' saved. Insert and Update log their own errors and return -1, and that result is not
-            ' added to the returned message.
+            ' saved. Insert and Update log their own errors and return -1, and such a row is added
+            ' to the returned message by its vehicle's sn.
             If (cwd IsNot Nothing AndAlso cwd.Count > 0) Then
                 For Each xx As ClassFeeWeiXiu In cwd
                     ' GetClassBySn joins Vehicle, so a record whose vehicle row no longer exists
                     ' is not found and is inserted instead of updated. A lookup that fails also
                     ' returns Nothing, which likewise leads to Insert.
+                    Dim ret As Integer
                     If GetClassBySn(sqlCon, xx.sn) Is Nothing Then
-                        Insert(sqlCon, xx)
+                        ret = Insert(sqlCon, xx)
                     Else
-                        Update(sqlCon, xx)
+                        ret = Update(sqlCon, xx)
                     End If
+                    If ret = -1 Then sb.AppendFormat("车辆{0},{1}", xx.vehicleSn, "保存失败")
                 Next
             End If
             ' An empty string means every row was accepted. Otherwise the text lists each rejected

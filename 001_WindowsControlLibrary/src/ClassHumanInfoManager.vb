@@ -229,8 +229,9 @@ Public Class ClassHumanInfoManager
 
     ''' <summary>
     ''' Reads every worksheet and treats its first row as a header. Rows are collected first and
-    ''' inserted afterwards. Returns "" on success, "存在错误：" followed by the failed row numbers, or
-    ''' the exception message when the workbook itself cannot be read.
+    ''' inserted afterwards. Returns "" on success, "存在错误：" followed by the failed row numbers and
+    ''' the names of rows that failed to save, or the exception message when the workbook itself
+    ''' cannot be read.
     ''' </summary>
     Public Function ImportFromExcel(ByVal sr As IO.MemoryStream, ByVal sqlCon As IDbConnection, ByVal orgCode As String, ByVal userInfo As ClassUserInfo) As String
         Try
@@ -322,10 +323,10 @@ Public Class ClassHumanInfoManager
             Next
             If infoList IsNot Nothing AndAlso infoList.Count > 0 Then
                 ' Each row is inserted on its own and nothing checks for an existing cardId.
-                ' Insert results are not examined, so a row that fails to insert is not listed in
-                ' the returned message. Rows inserted before a failure stay in the database.
+                ' A row that fails to insert is listed in the returned message by its name. Rows
+                ' inserted before a failure stay in the database.
                 For Each itmInfo As ClassHumanInfo In infoList
-                    Insert(sqlCon, itmInfo)
+                    If Insert(sqlCon, itmInfo) = -1 Then errInfo.AppendFormat("{0},{1}", itmInfo.humanName, "保存失败")
                 Next
             End If
 
