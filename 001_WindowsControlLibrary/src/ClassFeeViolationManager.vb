@@ -37,7 +37,7 @@ Partial Public Class ClassFeeViolationManager
             vehicleManager = New ClassVehicleInfoManager()
 
 
-            Dim xls As XLWorkbook = New XLWorkbook(sr)
+            Using xls As XLWorkbook = New XLWorkbook(sr)
 
             Dim ColsTotal As Integer = 0 '总列数
 
@@ -174,8 +174,7 @@ Partial Public Class ClassFeeViolationManager
                 Next
             Next
 
-            ' A failed Insert or Update returns -1 and is only logged; it adds nothing to the
-            ' returned text.
+            ' A failed Insert or Update returns -1; it is logged and added to the returned text.
             If Not ImportErrors Is Nothing AndAlso ImportErrors.Count > 0 Then
                 For Each importError In ImportErrors
                     ' Each parsed row is matched by its sn. An existing record is updated.
@@ -183,9 +182,13 @@ Partial Public Class ClassFeeViolationManager
                     ' cells. The lookup uses the same inner joins as the lists, so a stored record
                     ' whose vehicle has no _Grouping row is not found here and is inserted again.
                     If Me.GetClassBySn(sqlCon, importError.sn) Is Nothing Then
-                        Me.Insert(sqlCon, importError)
+                        If Me.Insert(sqlCon, importError) = -1 Then
+                            errstr.AppendFormat("{0},{1}", importError.driverName, "保存失败")
+                        End If
                     Else
-                        Me.Update(sqlCon, importError)
+                        If Me.Update(sqlCon, importError) = -1 Then
+                            errstr.AppendFormat("{0},{1}", importError.driverName, "保存失败")
+                        End If
                     End If
 
                 Next
@@ -200,6 +203,7 @@ Partial Public Class ClassFeeViolationManager
             End If
 
             Return Err
+            End Using
         Catch ex As Exception
 
             Return ex.Message
@@ -232,7 +236,7 @@ Partial Public Class ClassFeeViolationManager
         Try
             Dim t_now = Now()
 
-            Dim xleReport = New XLWorkbook()
+            Using xleReport = New XLWorkbook()
             Dim xleSheet = xleReport.Worksheets.Add(pageHeader)
             xleSheet.Name = pageHeader
             Dim intCol = 0
@@ -382,6 +386,7 @@ Partial Public Class ClassFeeViolationManager
             xleReport.SaveAs(fullName)
 
             Return fullName
+            End Using
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassFeeViolationManager_  ExportToExcel")
         End Try
@@ -502,7 +507,8 @@ violationActType)
     End Function
 
     ''' <summary>
-    ''' Overwrites every column of the record with the matching sn. It returns 0 when no record has
+    ''' Overwrites every column except createMan and createDate of the record with the matching
+    ''' sn. It returns 0 when no record has
     ''' that sn and -1 after a logged failure.
     ''' </summary>
     Public Overloads Function Update(sqlCon As IDbConnection, t As ClassFeeViolation) As Integer Implements InterfaceSqlCommon(Of ClassFeeViolation).Update
@@ -513,7 +519,7 @@ violationActType)
             strSql = "UPDATE  feeViolation 
 SET         driverID =@driverID, vehicleSn =@vehicleSn, violationDate =@violationDate, violationType =@violationType, violationAddr =@violationAddr, 
 dockPoints =@dockPoints, fineFee =@fineFee, otherFee =@otherFee, finePhoto =@finePhoto, currentTask =@currentTask, 
-bxNo =@bxNo, batchMan =@batchMan, createMan =@createMan, memo =@memo, createDate =@createDate, violationActType =@violationActType where sn=@sn"
+bxNo =@bxNo, batchMan =@batchMan, memo =@memo, violationActType =@violationActType where sn=@sn"
 
             Using cmd As IDbCommand = sqlCon.CreateCommand()
                 cmd.CommandText = strSql
@@ -529,14 +535,8 @@ bxNo =@bxNo, batchMan =@batchMan, createMan =@createMan, memo =@memo, createDate
                 AddParameter(cmd, "@currentTask", Trim(temp.currentTask))
                 AddParameter(cmd, "@bxNo", Trim(temp.bxNo))
                 AddParameter(cmd, "@batchMan", Trim(temp.batchMan))
-                ' createMan is overwritten from t. Records built by ImportFromExcel never assign
-                ' it, so an update from an import writes its default value here.
-                AddParameter(cmd, "@createMan", temp.createMan)
+                ' createMan and createDate keep their stored values; only insert sets them.
                 AddParameter(cmd, "@memo", Trim(temp.memo))
-                ' createDate is reset on every update, as on insert. So GetLastBydriverID, which
-                ' sorts by newest createDate, returns the most recently inserted or updated
-                ' record, not the first one created.
-                AddParameter(cmd, "@createDate", Now())
                 AddParameter(cmd, "@violationActType", intViolationActType)
                 AddParameter(cmd, "@sn", temp.sn)
                 Return cmd.ExecuteNonQuery()
