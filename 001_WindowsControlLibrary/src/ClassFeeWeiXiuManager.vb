@@ -759,9 +759,9 @@ WHERE   (feeWeiXiu.sn = {0}) ", sn)
     End Function
     Public Function GetEndServiceListByCentersn(sqlCon As IDbConnection, centerSn As Integer) As List(Of ClassFeeWeiXiu)
         Try
-            ' The subquery takes each vehicle's latest wxDate across all types, and wxType=2 is
-            ' tested only afterwards. A vehicle whose latest record has another type is therefore
-            ' not listed at all. Two records that share the latest date are both returned.
+            ' The subquery takes each vehicle's latest wxDate among its wxType=2 records, so
+            ' later records of other types do not hide it. Two records that share the latest
+            ' date are both returned.
             Dim cmdStr As String = String.Format("SELECT   A.*, Vehicle.VehicleNO,vehicle.maintenancePeriod  
  FROM      feeWeiXiu AS A INNER JOIN
                 _Grouping ON A.vehiclesn = _Grouping.VehicleSN INNER JOIN
@@ -769,7 +769,7 @@ WHERE   (feeWeiXiu.sn = {0}) ", sn)
  WHERE   (A.wxDate =
                     (SELECT   MAX(wxDate) 
                      FROM      feeWeiXiu AS B
-                     WHERE   (A.vehiclesn = vehiclesn)) and _Grouping.CenterSN={0}) and wxType=2 ", centerSn)
+                     WHERE   (A.vehiclesn = vehiclesn) and wxType=2) and _Grouping.CenterSN={0}) and wxType=2 ", centerSn)
             Dim arrReturn As New List(Of ClassFeeWeiXiu)
             Using r As IDataReader = SqlGetReader(sqlCon, cmdStr, "ClassFeeWeiXiuManager_ GetEndServiceListByCentersn")
                 While r.Read
