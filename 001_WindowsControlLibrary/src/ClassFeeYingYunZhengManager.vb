@@ -91,22 +91,27 @@ Partial Public Class ClassFeeYingYunZhengManager
             Next
 
             ' Saving starts only after every sheet is parsed. Rows that failed are left out, but
-            ' the valid rows are still saved, and the results of Insert and Update are not
-            ' checked.
+            ' the valid rows are still saved, and a failed Insert or Update is reported with its
+            ' plate.
             If Not infoList Is Nothing AndAlso infoList.Count > 0 Then
                 For Each info In infoList
                     ' An sn of -1 is looked up like any other. When no record has that sn, or the
                     ' lookup itself fails and yields Nothing, the row is inserted rather than
                     ' updated.
+                    Dim ret As Integer
                     If GetClassBySn(sqlCon, info.sn) Is Nothing Then
-                        Insert(sqlCon, info)
+                        ret = Insert(sqlCon, info)
                     Else
-                        Update(sqlCon, info)
+                        ret = Update(sqlCon, info)
+                    End If
+                    If ret = -1 Then
+                        errStr.AppendFormat("{0},{1}", info.vehicleNo, "保存失败")
                     End If
                 Next
             End If
             ' An empty string means every row was accepted. Otherwise the row messages, each
-            ' starting with its sheet row number, follow the prefix. A failure outside the row
+            ' starting with its sheet row number or, for a failed save, its plate, follow the
+            ' prefix. A failure outside the row
             ' loop returns the bare exception message.
             Dim err As String = errStr.ToString
             If err.Length > 0 Then
