@@ -48,7 +48,6 @@ Public Class ClassFtpToServer
             ' GetLastDate returns Nothing (DateTime.MinValue) on any failure.
             If lastDate = Nothing Then Return False
             If lastDownDate = lastDate Then Return True
-            lastDownDate = lastDate
             Dim request As FtpWebRequest = WebRequest.Create(New Uri(ftpFileUri))
             With request
                 .Method = WebRequestMethods.Ftp.DownloadFile '下载文件
@@ -85,9 +84,12 @@ Public Class ClassFtpToServer
                     End While
                     fs.Flush()
                     fs.Close()
+                    lastDownDate = lastDate
                     Return True
                 Catch ex As Exception
                     My.Application.Log.WriteException(ex, TraceEventType.Critical, "DownloadFile1")
+                Finally
+                    fs.Close()
                 End Try
                 Return False
             End Using

@@ -19,8 +19,8 @@ Public Class ClassFtpToServer
 #End Region
     ''' <summary>
     ''' This holds the server timestamp of the last download made by this instance; Nothing
-    ''' equals DateTime.MinValue. It is recorded before the transfer, so a transfer that fails
-    ''' afterwards is not tried again until the server timestamp changes.
+    ''' equals DateTime.MinValue. It is recorded only after a transfer completes, so a failed
+    ''' transfer is tried again on the next call.
     ''' </summary>
     Private lastDownDate As DateTime = Nothing
     ''' <summary>
@@ -91,7 +91,6 @@ Public Class ClassFtpToServer
                 Return True
 
             End If
-            lastDownDate = lastDate
             Dim reqftp As FtpWebRequest = CType(WebRequest.Create(New Uri(ftpFileUri)), FtpWebRequest)
             With reqftp
                 .Method = WebRequestMethods.Ftp.DownloadFile
@@ -134,9 +133,12 @@ Public Class ClassFtpToServer
                     ' The file is flushed and closed before True is returned.
                     oFile.Flush()
                     oFile.Close()
+                    lastDownDate = lastDate
                     Return True
                 Catch ex As Exception
                     ClassMyLog.WriteException(ex, TraceEventType.Critical, "DownloadFile1")
+                Finally
+                    oFile.Close()
                 End Try
                 Return False
             End Using
