@@ -29,7 +29,15 @@ Public Class ClassGetHttpImageBasic
         Try
             Dim HttpWRQ As System.Net.HttpWebRequest = CType(ir.AsyncState(0), System.Net.HttpWebRequest)
             Dim str As String = CType(ir.AsyncState(1), String)
-            Dim img = System.Drawing.Image.FromStream(HttpWRQ.GetResponse().GetResponseStream())
+            Dim img As System.Drawing.Image
+            Using resp As System.Net.WebResponse = HttpWRQ.EndGetResponse(ir)
+                Using rs As System.IO.Stream = resp.GetResponseStream()
+                    Dim ms As New System.IO.MemoryStream()
+                    rs.CopyTo(ms)
+                    ms.Position = 0
+                    img = System.Drawing.Image.FromStream(ms)
+                End Using
+            End Using
             RaiseEvent recGaoDeTips(ir, img)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "GetHttpImage1")

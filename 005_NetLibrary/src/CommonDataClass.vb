@@ -276,7 +276,7 @@ Public Class ClassMVCCallInterface(Of T)
         Try
 
             Console.WriteLine(System.Text.Encoding.UTF8.GetString(postdata))
-            Using MyStream As System.IO.StreamReader = New System.IO.StreamReader(s.GetResponse().GetResponseStream())
+            Using MyStream As System.IO.StreamReader = New System.IO.StreamReader(s.EndGetResponse(ir).GetResponseStream())
                 Dim jj As New JavaScriptSerializer
                 Dim sCharSet As String = MyStream.ReadToEnd
 

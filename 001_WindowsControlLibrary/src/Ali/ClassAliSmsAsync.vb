@@ -35,7 +35,7 @@ Public Class ClassAliSmsAsync
         Try
             Dim req As System.Net.HttpWebRequest = ir.AsyncState(0)
             o = ir.AsyncState(1)
-            Using sr As StreamReader = New StreamReader(req.GetResponse().GetResponseStream())
+            Using sr As StreamReader = New StreamReader(req.EndGetResponse(ir).GetResponseStream())
                 ' The reply body is read as XML into Result; a body that cannot be mapped ends in
                 ' the catch branch.
                 Dim oXS As System.Xml.Serialization.XmlSerializer = New System.Xml.Serialization.XmlSerializer(GetType(Result))

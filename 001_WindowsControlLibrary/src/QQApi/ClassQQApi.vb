@@ -71,7 +71,7 @@ Namespace QQApi
                 Dim myRequest = DirectCast(ir.AsyncState(0), HttpWebRequest)
                 Dim lng As Double = CDbl(ir.AsyncState(1))
                 Dim lat As Double = CDbl(ir.AsyncState(2))
-                Dim s = myRequest.GetResponse()
+                Dim s = myRequest.EndGetResponse(ir)
                 Using reader As New StreamReader(s.GetResponseStream)
                     Dim re As String = reader.ReadToEnd()
                     Dim qqAddr = Newtonsoft.Json.JsonConvert.DeserializeObject(Of qqAddrResult)(re)

@@ -49,7 +49,7 @@ Public Class ClassSogouApi
             Dim lngMark As Double = CType(ir.AsyncState(1), Double)
             Dim latMark As Double = CType(ir.AsyncState(2), Double)
 
-            Using sr As New IO.StreamReader(r.GetResponse().GetResponseStream(), System.Text.Encoding.GetEncoding("GBK"))
+            Using sr As New IO.StreamReader(r.EndGetResponse(ir).GetResponseStream(), System.Text.Encoding.GetEncoding("GBK"))
                 Dim sogouResult As SogouAddrResult = Newtonsoft.Json.JsonConvert.DeserializeObject(Of SogouAddrResult)(sr.ReadToEnd)
                 ' Stays empty unless status is "ok"; then it joins the first data entry's fields.
                 Dim recommandStr As String = ""

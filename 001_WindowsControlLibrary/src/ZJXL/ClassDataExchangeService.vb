@@ -59,7 +59,7 @@ Public Class ClassDataExchangeService
             Dim HttpWRQ As HttpWebRequest = CType(ir.AsyncState(0), HttpWebRequest)
             Dim str As String = CType(ir.AsyncState(1), String)
             With HttpWRQ
-                Using sw As StreamReader = New StreamReader(.GetResponse().GetResponseStream())
+                Using sw As StreamReader = New StreamReader(.EndGetResponse(ir).GetResponseStream())
                     Dim setting As New JsonSerializerSettings
                     setting.NullValueHandling = NullValueHandling.Ignore
                     result = sw.ReadToEnd()

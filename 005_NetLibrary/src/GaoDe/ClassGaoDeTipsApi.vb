@@ -58,7 +58,7 @@ Namespace GaoDe
                 Dim httpRequest As System.Net.HttpWebRequest = CType(ir.AsyncState(0), System.Net.HttpWebRequest)
                 Dim keyWords As String = CType(ir.AsyncState(1), String)
                 With httpRequest
-                    Using st As System.IO.StreamReader = New System.IO.StreamReader(.GetResponse().GetResponseStream(), True)
+                    Using st As System.IO.StreamReader = New System.IO.StreamReader(.EndGetResponse(ir).GetResponseStream(), True)
                         Dim str As String = st.ReadToEnd()
                         Dim res As ClassGaoDeTipsResult
                         ' Every empty array literal in the body becomes an empty string literal,
