@@ -19,6 +19,9 @@ Public Class ClassGetHttpImageSync
     ''' <remarks></remarks>
     Public Function GetTips(ByVal httpReqStr As String) As Image
         Try
+            hasRecResult = False
+            img = Nothing
+            sp.Reset()
             imgReq.GetHttpImage(httpReqStr)
             sp.WaitOne(10000)
             If hasRecResult Then
