@@ -16,6 +16,7 @@ Public Class ClassGpsPointTcManager
 
     Private WithEvents recConfigTimer As New System.Timers.Timer
     Private databaseConnectStr As String = String.Empty
+    Private ReadOnly listLock As New Object
     ''' <summary>
     ''' This returns the live list, which a reload empties and refills in place.
     ''' </summary>
@@ -37,6 +38,7 @@ Public Class ClassGpsPointTcManager
 
     End Sub
     Sub SaveCurrentStatus(fileName As String)
+        SyncLock listLock
         Try
             Dim sb As New System.Text.StringBuilder
             For Each tcb As ClassGpsPointTcForBatch In gpsPointTcListForBatch
@@ -47,9 +49,11 @@ Public Class ClassGpsPointTcManager
         Catch ex As Exception
             WriteException(ex, TraceEventType.Critical, "SaveCurrentStatus")
         End Try
+        End SyncLock
     End Sub
 
     Sub ReadCurrentStatus(fileName As String)
+        SyncLock listLock
         Try
             Dim fc = ""
             If FileIO.FileSystem.FileExists(fileName) = True Then
@@ -84,6 +88,7 @@ Public Class ClassGpsPointTcManager
         Catch ex As Exception
             WriteException(ex, TraceEventType.Critical, "ReadCurrentStatus")
         End Try
+        End SyncLock
     End Sub
     Function GetGpsPointTcLogByDate(vno As String, ByVal st As Date, ByVal et As Date, ByVal dbstr As String) As List(Of ClassGpsPointTcLog)
         Try
@@ -175,6 +180,7 @@ Public Class ClassGpsPointTcManager
         Return Nothing
     End Function
     Sub BatchTc(ByVal sm As ClassSendMsg, ByVal dbStr As String)
+        SyncLock listLock
         Try
             '先判断数据是否是有效数据 过滤无效的gps消息
             If sm.IsValideGpsInfo <> EnumIsValideGps.IsValide Then
@@ -217,6 +223,7 @@ Public Class ClassGpsPointTcManager
         Catch ex As Exception
             WriteException(ex, TraceEventType.Critical, "BatchTc")
         End Try
+        End SyncLock
     End Sub
     Private Sub JudgeForCurrentTc(ByVal tcb As ClassGpsPointTcForBatch, ByVal sm As ClassSendMsg, ByVal dbstr As String)
         Try
@@ -384,6 +391,8 @@ Public Class ClassGpsPointTcManager
                     With gpsPointTcListForBatch(tmp)
                         .Tid = tc.TerminalID
                         .GpsPointTcList = GetTCConfigListByTid(tc.TerminalID)
+                        ' The trip under way keeps its state but follows the reloaded config.
+                        If .CurrentTc IsNot Nothing AndAlso .CurrentTc.TerminalID = tc.TerminalID AndAlso .CurrentTc.Sn = tc.Sn Then .CurrentTc = tc
                     End With
                 End If
             Next
@@ -437,9 +446,9 @@ Public Class ClassGpsPointTcManager
                     End If
                 Loop
             End Using
-            ' This clears and rebuilds the tracking list, so every in-progress status is lost on
-            ' each reload unless ReadCurrentStatus is run afterwards.
-            InitGpsPointTcForBatch(True)
+            ' This updates the tracking list in place, so in-progress status is kept across
+            ' reloads.
+            InitGpsPointTcForBatch(False)
         Catch ex As Exception
             WriteException(ex, TraceEventType.Critical, "readGpsPointTc_Init")
         End Try
@@ -458,7 +467,7 @@ Public Class ClassGpsPointTcManager
                 sqlCmd.CommandType = CommandType.StoredProcedure
                 sqlCmd.CommandText = "GetGpsPointTCByCentersn"
                 AddIdbSQLParameter("@csn", csn, sqlCmd)
-                Dim myreader = sqlCmd.ExecuteReader()
+                Using myreader = sqlCmd.ExecuteReader()
                 Dim tmpList As New List(Of ClassGpsPointTC)
                 While myreader.Read()
                     Dim tmpv = GetGPSPointTcFromReader(myreader)
@@ -467,6 +476,7 @@ Public Class ClassGpsPointTcManager
                     End If
                 End While
                 Return tmpList
+                End Using
             End Using
         Catch ex As Exception
             WriteException(ex, TraceEventType.Critical, "GetGpsPointTcByCentersn")
@@ -506,7 +516,9 @@ Public Class ClassGpsPointTcManager
     ''' reads, using the string stored by InitGpsPointTc(dbStr).
     ''' </summary>
     Private Sub recConfigTimer_Elapsed(sender As Object, e As ElapsedEventArgs) Handles recConfigTimer.Elapsed
+        SyncLock listLock
         InitGpsPointTc(databaseConnectStr)
         InitGpsPointTcForBatch(False)
+        End SyncLock
     End Sub
 End Class
