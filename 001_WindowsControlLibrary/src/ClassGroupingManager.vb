@@ -27,7 +27,7 @@ Public Class ClassGroupingManager
         If glist IsNot Nothing Then
             ' The table is replaced only when the read returned a list. If the database read
             ' failed (Nothing), the previous day's lookup stays in use.
-            groupingHash = New CommonDll.ClassHashtableHelper(Of List(Of Integer))
+            Dim newHash As New CommonDll.ClassHashtableHelper(Of List(Of Integer))
             ' Example: rows (vehicle 5, center 1), (5, 2), (7, 1) give "5" -> [1, 2] and "7" ->
             ' [1]. Centers are not de-duplicated, so duplicate rows give repeated center numbers.
             Dim vsnList = (From gi In glist Select gi.VehicleSN).Distinct.ToList
@@ -37,9 +37,10 @@ Public Class ClassGroupingManager
                 If centerSnList IsNot Nothing Then
                     ' The key is the vehicle number as a string. GetCenterListByVehiclesn must
                     ' build the key the same way with CStr.
-                    groupingHash.Add(CStr(item), centerSnList, 0)
+                    newHash.Add(CStr(item), centerSnList, 0)
                 End If
             Next
+            groupingHash = newHash
             CommonDll.ClassMyLog.WriteEntry($"初始化成功，glist共{glist.Count}个")
         Else
             CommonDll.ClassMyLog.WriteEntry($"初始化成功，glist is nothing")
@@ -153,6 +154,7 @@ Public Class ClassGroupingManager
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "InsertGrouping")
         End Try
+        Return -1
     End Function
 
     Public Function UpdateGrouping(vsn As Integer, centerSn As Integer, oGid As Integer, nGid As Integer, sqlCon As IDbConnection) As Integer
