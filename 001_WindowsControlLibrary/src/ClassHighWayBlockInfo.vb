@@ -24,7 +24,7 @@ Public Class ClassHighWayBlockInfo
             Me.center_coordValue = value
             ' Expects "lng lat" separated by one space; for example, "116.4 39.9" gives lng 116.4
             ' and lat 39.9. Any other part count leaves lat and lng unchanged.
-            If value.Length > 0 Then
+            If value IsNot Nothing AndAlso value.Length > 0 Then
                 Dim coord As String() = value.Split(CType(Chr(32), Char))
                 If coord.Length = 2 Then
                     Me.lng = CType(coord(0), Double)
