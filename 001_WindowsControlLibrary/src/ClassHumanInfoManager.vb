@@ -27,6 +27,7 @@ Public Class ClassHumanInfoManager
     End Function
     Dim _dbStr As String = ""
     Dim _orgCode As String = ""
+    Dim _syncTime As Integer = 30
     WithEvents syncTimer As System.Timers.Timer
 
     ''' <summary>
@@ -44,6 +45,10 @@ Public Class ClassHumanInfoManager
     Public Sub Init(ByVal dbStr As String, ByVal orgCode As String, Optional syncTime As Integer = 30)
         _dbStr = dbStr
         _orgCode = orgCode
+        _syncTime = syncTime
+        If syncTimer IsNot Nothing Then
+            syncTimer.Dispose()
+        End If
         syncTimer = New Timers.Timer()
         With syncTimer
             ' Converts minutes to milliseconds, e.g. 30 gives 1,800,000 ms.
@@ -64,9 +69,7 @@ Public Class ClassHumanInfoManager
     End Sub
 
     Private Sub syncTimer_Elapsed(sender As Object, e As Timers.ElapsedEventArgs) Handles syncTimer.Elapsed
-        ' Calls Init without syncTime, so every refresh after the first runs at the default 30
-        ' minutes.
-        Init(_dbStr, _orgCode)
+        Init(_dbStr, _orgCode, _syncTime)
     End Sub
     Public Function ExportToExcel(ByVal dbStr As String, ByVal pageHeader As String, ByVal dirSaveTo As String, ByVal fileName As String, ByVal reportList As List(Of ClassHumanInfo), ByVal userInfo As ClassUserInfo) As String
         Try
@@ -252,6 +255,7 @@ Public Class ClassHumanInfoManager
                                 ' A row whose first cell is empty is skipped without being
                                 ' reported.
                                 If row.Cell(colIndex).Value.ToString.Length = 0 Then
+                                    rowIndex += 1
                                     Continue For
                                 End If
                                 ' A non-numeric first cell throws here, so the whole row is logged
