@@ -38,16 +38,30 @@ Public Class ClassI2Manager
         Return findindex
     End Function
 
+    Private Function GetPayloadSplitterIndex(ByVal recStr As String, ByVal recBytes() As Byte) As Integer
+        Dim c As Integer = recStr.IndexOf(",")
+        While c > 0
+            Dim p As Integer = GetPreSplitterIndex(recStr, c)
+            Dim n As Integer
+            If p > 0 AndAlso Integer.TryParse(recStr.Substring(p + 1, c - p - 1), n) AndAlso n >= 0 AndAlso c + 1 + n <= recBytes.Length AndAlso Array.IndexOf(recBytes, CByte(&H2C), c + 1 + n) < 0 Then
+                Return c
+            End If
+            c = recStr.IndexOf(",", c + 1)
+        End While
+        Return recStr.LastIndexOf(",")
+    End Function
+
     ''' <summary>
-    ''' The text between the last two commas is the payload length, and the payload starts right
-    ''' after the last comma. Example: for "...,4,ABCD" the field "4" copies the 4 bytes after that
+    ''' The field before the payload comma is the payload length, and the payload starts right
+    ''' after that comma. The payload comma is the first one whose length field covers every later
+    ''' comma byte. Example: for "...,4,ABCD" the field "4" copies the 4 bytes after that
     ''' comma. Byte offsets come from recStr positions, so recStr must hold one character per byte
     ''' up to that comma. A parse or copy failure is logged and no event is raised.
     ''' </summary>
     Public Sub BatchRecI2(ByVal recStr As String, ByVal recBytes() As Byte, ByVal tcp As TITCP)
         Try
             Dim tid As String = recStr.Split(",")(1)
-            Dim startIndex As Integer = recStr.LastIndexOf(",")
+            Dim startIndex As Integer = GetPayloadSplitterIndex(recStr, recBytes)
             Dim valueLen As Integer
             Dim i As Integer = GetPreSplitterIndex(recStr, startIndex) + 1
             ' Mid is 1-based, so i + 1 starts at the character just after the previous comma.
