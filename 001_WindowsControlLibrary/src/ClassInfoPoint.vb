@@ -1,3 +1,5 @@
+Imports System.Globalization
+
 Public Class ClassInfoPoint
     Public Sub New()
         Me.addr = ""
@@ -292,20 +294,20 @@ Public Class ClassInfoPoint
         ' This writes 24 comma-separated fields, with Lng before Lat. FromStr reads them back by
         ' position, so any change to the order or count must be made in both places. The free-text
         ' fields get full-width "，" and "；" so their content does not add separators.
-        Return $"{TerminalID},{Lng},{Lat},{Sn},{CreateDate},{jingBianHao},{jingLeiBie},{jingGaiXingHao},{addr.Replace(",", "，").Replace(";", "；")},{guanWangNo},{jingShen},{baoJingShen},{jingKouDiMianGaoCheng},{jingKouGuanDiGaoCheng},{chuanGanQiShen},{contactCompany.Replace(",", "，").Replace(";", "；")},{contactMan.Replace(",", "，").Replace(";", "；")},{phone},{collectMan.Replace(",", "，").Replace(";", "；")},{collectDate},{memoInfo.Replace(",", "，").Replace(";", "；")},{alertPhone},{nextJings},{extInfo}"
+        Return $"{TerminalID},{Lng.ToString(CultureInfo.InvariantCulture)},{Lat.ToString(CultureInfo.InvariantCulture)},{Sn},{CreateDate},{jingBianHao},{jingLeiBie},{jingGaiXingHao},{addr.Replace(",", "，").Replace(";", "；")},{guanWangNo},{jingShen.ToString(CultureInfo.InvariantCulture)},{baoJingShen.ToString(CultureInfo.InvariantCulture)},{jingKouDiMianGaoCheng.ToString(CultureInfo.InvariantCulture)},{jingKouGuanDiGaoCheng.ToString(CultureInfo.InvariantCulture)},{chuanGanQiShen.ToString(CultureInfo.InvariantCulture)},{contactCompany.Replace(",", "，").Replace(";", "；")},{contactMan.Replace(",", "，").Replace(";", "；")},{phone},{collectMan.Replace(",", "，").Replace(";", "；")},{collectDate},{memoInfo.Replace(",", "，").Replace(";", "；")},{alertPhone},{nextJings},{extInfo}"
     End Function
     Public Function FromStr(ByVal recStr As String()) As Boolean
         Dim curIndex As Integer = 0
-        ' With fewer than 21 fields it returns False before any property is changed.
-        If recStr.Length < 21 Then
+        ' With fewer than 24 fields it returns False before any property is changed.
+        If recStr.Length < 24 Then
             Return False
         End If
         Me.TerminalID = recStr(curIndex)
         curIndex = curIndex + 1
         ' Lng comes before Lat here, matching the order in ToString.
-        Me.Lng = recStr(curIndex)
+        Me.Lng = Double.Parse(recStr(curIndex), CultureInfo.InvariantCulture)
         curIndex = curIndex + 1
-        Me.Lat = recStr(curIndex)
+        Me.Lat = Double.Parse(recStr(curIndex), CultureInfo.InvariantCulture)
 
         curIndex = curIndex + 1
         ' Text is converted implicitly in the current culture. A non-numeric or non-date entry
@@ -327,15 +329,15 @@ Public Class ClassInfoPoint
         curIndex = curIndex + 1
         Me.guanWangNo = recStr(curIndex)
         curIndex = curIndex + 1
-        Me.jingShen = recStr(curIndex)
+        Me.jingShen = Decimal.Parse(recStr(curIndex), CultureInfo.InvariantCulture)
         curIndex = curIndex + 1
-        Me.baoJingShen = recStr(curIndex)
+        Me.baoJingShen = Decimal.Parse(recStr(curIndex), CultureInfo.InvariantCulture)
         curIndex = curIndex + 1
-        Me.jingKouDiMianGaoCheng = recStr(curIndex)
+        Me.jingKouDiMianGaoCheng = Decimal.Parse(recStr(curIndex), CultureInfo.InvariantCulture)
         curIndex = curIndex + 1
-        Me.jingKouGuanDiGaoCheng = recStr(curIndex)
+        Me.jingKouGuanDiGaoCheng = Decimal.Parse(recStr(curIndex), CultureInfo.InvariantCulture)
         curIndex = curIndex + 1
-        Me.chuanGanQiShen = recStr(curIndex)
+        Me.chuanGanQiShen = Decimal.Parse(recStr(curIndex), CultureInfo.InvariantCulture)
         curIndex = curIndex + 1
         Me.contactCompany = recStr(curIndex)
         curIndex = curIndex + 1
