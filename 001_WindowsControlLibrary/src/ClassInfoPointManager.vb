@@ -22,7 +22,10 @@ Public Class ClassInfoPointManager
                 ipList = _ipList
             Else
                 ' The copy is a snapshot, so later cache changes do not affect this pass.
-                infoPointList.Values.CopyTo(ipList, 0)
+                SyncLock infoPointList.SyncRoot
+                    ReDim ipList(infoPointList.Count - 1)
+                    infoPointList.Values.CopyTo(ipList, 0)
+                End SyncLock
             End If
 
             ' A network number of Nothing makes Length throw below, which ends the whole call with
@@ -169,7 +172,8 @@ Public Class ClassInfoPointManager
 
     '返回一个列表，只取第一个作参考
     Private Function GetUpInfoPoint(jingBianHao As String, ipList As List(Of ClassInfoPoint)) As List(Of ClassInfoPoint)
-        Return ipList.Select(Function(ip) ip).Where(Function(ip) ip.nextJings.Contains(jingBianHao)).ToList
+        ' The nextJings setter stores "," as "，", so both marks separate the numbers.
+        Return ipList.Select(Function(ip) ip).Where(Function(ip) ip.nextJings.Split({","c, "，"c}).Select(Function(j) Trim(j)).Contains(jingBianHao)).ToList
     End Function
 
 
@@ -181,21 +185,21 @@ Public Class ClassInfoPointManager
     Public Function SelectInfoPointByTid(tid As String, dbStr As String, isForceDb As Boolean) As ClassInfoPoint
         Try
             If isForceDb = False Then
-                If infoPointList.ContainsKey(tid) Then
-                    Dim p As ClassInfoPoint = infoPointList.Item(tid)
+                If infoPointList.ContainsKey(Trim(tid)) Then
+                    Dim p As ClassInfoPoint = infoPointList.Item(Trim(tid))
                     Return p
                 Else
                     If SelectInfoPointByTid(tid, dbStr) Then
                         ' The Hashtable indexer returns Nothing for a missing key rather than
                         ' throwing.
-                        Dim p As ClassInfoPoint = infoPointList.Item(tid)
+                        Dim p As ClassInfoPoint = infoPointList.Item(Trim(tid))
                         Return p
                     Else
                         Return Nothing
                     End If
                 End If
             ElseIf SelectInfoPointByTid(tid, dbStr) Then
-                Dim p As ClassInfoPoint = infoPointList.Item(tid)
+                Dim p As ClassInfoPoint = infoPointList.Item(Trim(tid))
                 Return p
             Else
                 Return Nothing
@@ -216,19 +220,19 @@ Public Class ClassInfoPointManager
 
         Try
             If isForceDb = False Then
-                If infoPointList.ContainsKey(tid) Then
-                    Dim p As ClassInfoPoint = infoPointList.Item(tid)
+                If infoPointList.ContainsKey(Trim(tid)) Then
+                    Dim p As ClassInfoPoint = infoPointList.Item(Trim(tid))
                     Return p
                 Else
                     If SelectInfoPointByTid(tid, sqlCon) Then
-                        Dim p As ClassInfoPoint = infoPointList.Item(tid)
+                        Dim p As ClassInfoPoint = infoPointList.Item(Trim(tid))
                         Return p
                     Else
                         Return Nothing
                     End If
                 End If
             ElseIf SelectInfoPointByTid(tid, sqlCon) Then
-                Dim p As ClassInfoPoint = infoPointList.Item(tid)
+                Dim p As ClassInfoPoint = infoPointList.Item(Trim(tid))
                 Return p
             Else
                 Return Nothing
@@ -440,7 +444,7 @@ Public Class ClassInfoPointManager
                                 WriteEntry(String.Format("从数据库查询：{0},刷新缓存,{1}", tid, ip.ToString))
                             Else
                                 ' The cache key is the trimmed TerminalID read from the row.
-                                infoPointList.Add(ip.TerminalID, ip)
+                                infoPointList.Item(ip.TerminalID) = ip
                                 WriteEntry(String.Format("从数据库查询：{0},添加缓存{1}", tid, ip.ToString))
                             End If
                             Return True
@@ -488,7 +492,7 @@ Public Class ClassInfoPointManager
                         If (ip Is Nothing) = False Then
                             ' If several rows share a TerminalID, the last one read wins.
                             If Not infoPointList.ContainsKey(ip.TerminalID) Then
-                                infoPointList.Add(ip.TerminalID, ip)
+                                infoPointList.Item(ip.TerminalID) = ip
                             Else
                                 infoPointList.Item(ip.TerminalID) = ip
                             End If
