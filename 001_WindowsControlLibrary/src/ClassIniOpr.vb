@@ -111,7 +111,7 @@ Public Class ClassIniOpr
     Public Function ReadINIW(Section As String) As String
         Try
             Dim lpApplicationName As String = ProgramName ' 段落名
-            Dim strFileName As String = ProgramName & ".ini"
+            Dim strFileName As String = My.Application.Info.DirectoryPath & "\" & ProgramName & ".ini"
             Dim ascii As Encoding = Encoding.Default
             Dim cc() As Char = New Char(2048) {}
             Dim result As String
@@ -133,7 +133,7 @@ Public Class ClassIniOpr
     End Function
     Public Function WriteINIW(Section As String, lpDefault As String) As Long
         Dim lpApplicationName As String = ProgramName
-        Dim strFileName As String = ProgramName & ".ini"
+        Dim strFileName As String = My.Application.Info.DirectoryPath & "\" & ProgramName & ".ini"
         Dim lReturn As Long
         Try
 
