@@ -46,9 +46,9 @@ Public Class ClassKuaiDiInfoManager : Implements InterfaceSqlCommon(Of ClassKuai
             ' GetKdResult the body reads param=...&customer=...&sign=...
             For Each key In parameters.Keys
                 If i > 0 Then
-                    buffer.AppendFormat("&{0}={1}", key, parameters(key))
+                    buffer.AppendFormat("&{0}={1}", key, Uri.EscapeDataString(parameters(key)))
                 Else
-                    buffer.AppendFormat("{0}={1}", key, parameters(key))
+                    buffer.AppendFormat("{0}={1}", key, Uri.EscapeDataString(parameters(key)))
                 End If
                 i += 1
             Next
@@ -240,7 +240,9 @@ Public Class ClassKuaiDiInfoManager : Implements InterfaceSqlCommon(Of ClassKuai
                 '_isInitDic使用缓存的_isInitDic值，不用缓存值，，如果有读写锁使用，直接调用_isInitDic也没有影响，如果缓存了，在多线程时可能有问题，所以还是用缓存值
                 If Not _isInitDic Then
                     InitDic()
-                    kaiDiInfoDemo.comName = GetKuaiDiName(kaiDiInfoDemo.comCode)
+                    For Each item In lst
+                        item.comName = GetKuaiDiName(item.comCode)
+                    Next
                 End If
 
 
@@ -295,9 +297,11 @@ Public Class ClassKuaiDiInfoManager : Implements InterfaceSqlCommon(Of ClassKuai
                 Dim name = items(1)
                 ' Existing codes are skipped rather than added again, so repeated InitDic calls
                 ' and duplicate codes do not make Add throw.
-                If kuaiDiDic(code) Is Nothing Then
-                    kuaiDiDic.Add(code, name)
-                End If
+                SyncLock kuaiDiDic.SyncRoot
+                    If kuaiDiDic(code) Is Nothing Then
+                        kuaiDiDic.Add(code, name)
+                    End If
+                End SyncLock
             End If
         Next
     End Sub
