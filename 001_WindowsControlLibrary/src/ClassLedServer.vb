@@ -240,6 +240,7 @@ Public Class ClassLedServerManager
                 Dim v As ClassVehicleInfo = ls.GetTerminalByTid(tid)
                 If Not v Is Nothing Then
                     SendBytesToLedServer(Me.ledServerList, ledXmlManager.CreateCHANGEOFSTATE_INFO(v.TerminalID, isOnLine), writeFile, tid, trackTid)
+                    Exit For
                 End If
             Next
         Catch ex As Exception
@@ -252,6 +253,7 @@ Public Class ClassLedServerManager
                 Dim v As ClassVehicleInfo = ls.GetTerminalByTid(tid)
                 If Not v Is Nothing Then
                     SendBytesToLedServer(Me.ledServerList, ledXmlManager.CreateCHANGEOFSTATE_INFOEx(v, isOnLine), writeFile, tid, trackTid)
+                    Exit For
                 End If
             Next
         Catch ex As Exception
@@ -265,6 +267,7 @@ Public Class ClassLedServerManager
                 Dim v As ClassVehicleInfo = ls.GetTerminalByTid(tid)
                 If Not v Is Nothing Then
                     SendBytesToLedServer(Me.ledServerList, ledXmlManager.CreateLedDownLoadDataToLedServer(v.TerminalID, b), writeFile, tid, trackTid)
+                    Exit For
                 End If
             Next
         Catch ex As Exception
@@ -283,8 +286,12 @@ Public Class ClassLedServerManager
 
                 If writeLog And tid = trackTid Then ClassMyLog.WriteEntry(String.Format("准备{1}send data to LED发布:{0}", BitConverter.ToString(b), tid))
                 If Not lsl.GetTerminalByTid(tid) Is Nothing Then
-                    lsl.ItcpLed.Send(b)
-                    If writeLog And tid = trackTid Then ClassMyLog.WriteEntry(String.Format("{1}send data to LED发布:{0}", BitConverter.ToString(b), tid))
+                    Try
+                        lsl.ItcpLed.Send(b)
+                        If writeLog And tid = trackTid Then ClassMyLog.WriteEntry(String.Format("{1}send data to LED发布:{0}", BitConverter.ToString(b), tid))
+                    Catch sendEx As Exception
+                        ClassMyLog.WriteException(sendEx, TraceEventType.Critical, "SendBytesToLedServer4")
+                    End Try
                 End If
             Next
 
