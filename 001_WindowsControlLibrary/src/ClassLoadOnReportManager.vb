@@ -15,7 +15,9 @@ Public Class ClassLoadOnReportManager
     Dim rObj = CommonDll.ModuleMem.ReadMemFile2Hashtable(Of Hashtable)(fn)
     If Not rObj Is Nothing Then
       Me.lastStateHash = rObj
+      Return True
     End If
+    Return False
   End Function
 
 
