@@ -52,7 +52,8 @@ Public Class ClassLocInfo
             ' LocOpr at 24, Tid length at 25, Tid from 26, then 4 bytes of MCC and 1 byte of mnc.
             ' With a 5-character Tid: 24 + 5 + 1 + 4 + 1 + 1 = 36 bytes. The -1 is there because a
             ' VB array bound is the upper index.
-            Dim bt(24 + Tid.Length + 1 + 4 + 1 + 1 - 1) As Byte
+            Dim tidBytes As Byte() = Encoding.UTF8.GetBytes(Tid)
+            Dim bt(24 + tidBytes.Length + 1 + 4 + 1 + 1 - 1) As Byte
             Dim temp As Byte() = BitConverter.GetBytes(ILocSub)
             Array.Copy(temp, 0, bt, index, temp.Length)
             index += temp.Length
@@ -73,9 +74,9 @@ Public Class ClassLocInfo
 
             bt(index) = CByte(LocOpr)
             index += 1
-            ' A Tid over 255 characters throws here. The exception is logged and Nothing is
+            ' A Tid over 255 UTF-8 bytes throws here. The exception is logged and Nothing is
             ' returned.
-            bt(index) = CByte(Tid.Length)
+            bt(index) = CByte(tidBytes.Length)
             index += 1
             temp = Encoding.UTF8.GetBytes(Tid)
             Array.Copy(temp, 0, bt, index, temp.Length)

@@ -42,11 +42,12 @@ Public Class ClassWifiInfo
         Try
             Dim index As Integer = 0
             Dim bAddr As Byte() = Encoding.UTF8.GetBytes(addr)
+            Dim bTid As Byte() = Encoding.UTF8.GetBytes(Tid)
             ' Layout: 4-byte "wifi" tag, wifi length byte, wifi, lng, lat (4 bytes each), Tid
             ' length byte, Tid, addr length byte, addr UTF-8 bytes, LocOpr. The size is 16 plus
             ' the three text lengths, so a 17-character wifi with empty Tid and addr gives 33
             ' bytes.
-            Dim bt(4 + wifi.Length + 4 + 4 + 1 + Tid.Length + 1 + bAddr.Length + 1 - 1 + 1) As Byte
+            Dim bt(4 + wifi.Length + 4 + 4 + 1 + bTid.Length + 1 + bAddr.Length + 1 - 1 + 1) As Byte
             Dim temp As Byte() = Encoding.UTF8.GetBytes("wifi")
             Array.Copy(temp, 0, bt, index, temp.Length)
             index += temp.Length
@@ -62,9 +63,9 @@ Public Class ClassWifiInfo
             temp = BitConverter.GetBytes(lat)
             Array.Copy(temp, 0, bt, index, temp.Length)
             index += temp.Length
-            bt(index) = CByte(Tid.Length)
+            bt(index) = CByte(bTid.Length)
             index += 1
-            temp = Encoding.UTF8.GetBytes(Tid)
+            temp = bTid
             Array.Copy(temp, 0, bt, index, temp.Length)
             index += temp.Length
 
