@@ -186,9 +186,11 @@ Public Class ClassLocInfoManagerClient
             New KeyValuePair(Of UInt32, UInt32)(iLocCell, ilocSub)
         ' Only the first message stored for a key is kept; later ones are ignored until Remove is
         ' called.
-        If Not locSmList.ContainsKey(mKvp) Then
-            locSmList.Add(mKvp, sm)
-        End If
+        SyncLock locSmList.SyncRoot
+            If Not locSmList.ContainsKey(mKvp) Then
+                locSmList.Add(mKvp, sm)
+            End If
+        End SyncLock
     End Sub
 
     Function GetExist(ByVal iLocCell As UInt32, ByVal iLocSub As UInt32) As ClassSendMsg
@@ -322,7 +324,7 @@ Public Class ClassLocinfoServerManager
         Try
             Dim li As ClassLocinfoServer = IsMemContainsLocInfo(ilocCell, ilocSub, mcc, mnc)
             If li Is Nothing Then
-                Return GetLocInfoFromDB(ilocCell, ilocSub, mcc, mnc, _dbStr)
+                Return GetLocInfoFromDB(ilocCell, ilocSub, mcc, mnc, dbStr)
             End If
             Return li
         Catch ex As Exception
