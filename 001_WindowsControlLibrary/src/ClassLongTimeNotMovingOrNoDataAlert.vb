@@ -67,7 +67,7 @@ Public Class ClassLongTimeNotMovingOrNoDataAlert
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function SaveMemFileLastState(ByVal fn As String) As Boolean
-        ModuleMem.SaveMemFileFromHashtable(Of Hashtable)(fn, Me.firstStopSmHash, "SaveMemFileLastState", IO.FileMode.Create)
+        Return ModuleMem.SaveMemFileFromHashtable(Of Hashtable)(fn, Me.firstStopSmHash, "SaveMemFileLastState", IO.FileMode.Create)
 
     End Function
 
