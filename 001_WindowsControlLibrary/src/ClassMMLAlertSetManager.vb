@@ -270,7 +270,7 @@ Public Class ClassMMLAlertSetManager
         ' returns Nothing.
         Dim cmdTxt = $"SELECT ZoneAlertSet.*, Zone.ZoneName, Zone.csn, Zone.ZoneSN  
 FROM  Zone INNER JOIN   ZoneAlertSet ON Zone.ZoneSN = ZoneAlertSet.ZoneSn 
- WHERE  vsn ={vsn} AND zonesn = {ptSn}"
+ WHERE  ZoneAlertSet.vsn ={vsn} AND ZoneAlertSet.zonesn = {ptSn}"
         Return GetZoneAlertSetListBasic(sqlCon, cmdTxt, False)
     End Function
 
