@@ -153,8 +153,9 @@ Public Class ClassMMLManager
     Sub InitPointsList(sqlCon As IDbConnection)
         Try
             ' A csn of -1 loads point zones for all centres. GetListBy returns Nothing on failure,
-            ' and that Nothing replaces the cache.
-            pointHashList = GetListBy(-1, sqlCon, EnumMapxObjectType.Point, EnumZoneType.所有)
+            ' and then the cache keeps its current contents.
+            Dim loaded = GetListBy(-1, sqlCon, EnumMapxObjectType.Point, EnumZoneType.所有)
+            If loaded IsNot Nothing Then pointHashList = loaded
         Catch ex As Exception
             ClassMyLog.WriteException(ex, , "InitPointsList")
         End Try
