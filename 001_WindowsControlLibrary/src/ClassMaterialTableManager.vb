@@ -14,6 +14,7 @@ Public Class ClassMaterialTableManager
     Private toolsTableHash As Hashtable = Hashtable.Synchronized(New Hashtable)
     Private _dbStr As String = ""
     Private _orgCode As String = ""
+    Private _syncTime As Integer = 30
     Private WithEvents syncTimer As System.Timers.Timer
     ''' <summary>
     ''' syncTime is in minutes. Interval = 1000 * 60 * syncTime ms, so the default 30 gives
@@ -23,6 +24,11 @@ Public Class ClassMaterialTableManager
     Public Sub Init(ByVal dbStr As String, ByVal orgCode As String, Optional ByVal syncTime As Integer = 30)
         _dbStr = dbStr
         _orgCode = orgCode
+        _syncTime = syncTime
+        If syncTimer IsNot Nothing Then
+            syncTimer.Stop()
+            syncTimer.Dispose()
+        End If
         ' Assigning a new timer to the WithEvents field moves the Elapsed handler to this timer.
         syncTimer = New System.Timers.Timer
         With syncTimer
@@ -47,8 +53,8 @@ Public Class ClassMaterialTableManager
 
     End Sub
     Private Sub syncTimer_Elapsed(sender As Object, e As System.Timers.ElapsedEventArgs) Handles syncTimer.Elapsed
-        ' Each reload uses 30 minutes, whatever syncTime the first Init call passed.
-        Init(_dbStr, _orgCode, 30)
+        ' Each reload uses the syncTime that the last Init call passed.
+        Init(_dbStr, _orgCode, _syncTime)
     End Sub
 
     ''' <summary>
@@ -71,9 +77,12 @@ Public Class ClassMaterialTableManager
     ''' can change it without touching the cache.
     ''' </summary>
     Public Function GetToolsByType(ByVal toolType As String) As List(Of ClassMaterialTable)
-        Dim tmpL As List(Of ClassMaterialTable) = (From obj In toolsTableHash.Values
-                                                   Select tl = CType(obj, ClassMaterialTable)
-                                                   Select tl Where tl.materialType = toolType).ToList
+        Dim tmpL As List(Of ClassMaterialTable)
+        SyncLock toolsTableHash.SyncRoot
+            tmpL = (From obj In toolsTableHash.Values
+                    Select tl = CType(obj, ClassMaterialTable)
+                    Select tl Where tl.materialType = toolType).ToList
+        End SyncLock
 
         Return tmpL
 
@@ -101,7 +110,7 @@ Public Class ClassMaterialTableManager
                                   ByVal dirSaveTo As String, ByVal fileName As String, ByVal reportList As List(Of ClassMaterialTable)) As String
         Try
             Dim tmpNowTime As DateTime = Now
-            Dim wb As XLWorkbook = New XLWorkbook
+            Using wb As XLWorkbook = New XLWorkbook
             Dim sheet1 As IXLWorksheet
             ' pageHeader is also the sheet name, so Excel's sheet-name rules apply: at most 31
             ' characters and none of [ ] : * ? / \. A breach throws, and the method returns an
@@ -217,10 +226,11 @@ Public Class ClassMaterialTableManager
             sheet1.RangeUsed.Style.Border.InsideBorder = XLBorderStyleValues.Thin
             ExcelSetCellBackGroundESheet(sheet1, 1, 1, 1, columnCount, XLColor.Orange)
             ' Data rows run from 2 to Count + 1; with 5 records that is rows 2 to 6.
-            NetLibrary.ModuleExcel.ExcelSetCellsFont(sheet1, 2, 1, reportList.Count + 1, columnCount, 10, "宋体", True, XLAlignmentHorizontalValues.Left)
+            If Not reportList Is Nothing Then NetLibrary.ModuleExcel.ExcelSetCellsFont(sheet1, 2, 1, reportList.Count + 1, columnCount, 10, "宋体", True, XLAlignmentHorizontalValues.Left)
             Dim tmpFn As String = dirSaveTo & "\" & fileName
             wb.SaveAs(tmpFn)
             Return tmpFn
+            End Using
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassMaterialTableManager_ ExportToExcel")
         End Try
@@ -234,7 +244,7 @@ Public Class ClassMaterialTableManager
     Public Function ImportFromExcel(ByVal sr As System.IO.MemoryStream, ByVal sqlCon As IDbConnection, ByVal orgCode As String) As String
         Try
             Dim sbErr As Text.StringBuilder = New Text.StringBuilder
-            Dim wb As XLWorkbook = New XLWorkbook(sr)
+            Using wb As XLWorkbook = New XLWorkbook(sr)
 
 
             Dim lst As List(Of ClassMaterialTable) = New List(Of ClassMaterialTable)
@@ -254,6 +264,7 @@ Public Class ClassMaterialTableManager
                             With tmp
                                 ' A row with an empty first cell is taken as blank and skipped.
                                 If rowData.Cell(tmpRowId).Value.ToString.Length = 0 Then
+                                    row += 1
                                     Continue For
                                 End If
 
@@ -307,10 +318,11 @@ Public Class ClassMaterialTableManager
 
             If Not lst Is Nothing AndAlso lst.Count > 0 Then
                 For Each tmp As ClassMaterialTable In lst
-                    ' The Insert result is not checked. A failed insert is logged there with -1
-                    ' and does not appear in the returned text. cardIds are not checked against
-                    ' existing rows.
-                    Insert(sqlCon, tmp)
+                    ' A failed insert is logged there with -1 and its cardId is added to the
+                    ' returned text. cardIds are not checked against existing rows.
+                    If Insert(sqlCon, tmp) <= 0 Then
+                        sbErr.AppendFormat("条码{0}", tmp.cardId)
+                    End If
                 Next
             End If
             Dim res As String = sbErr.ToString
@@ -319,6 +331,7 @@ Public Class ClassMaterialTableManager
             Else
                 Return res
             End If
+            End Using
 
 
         Catch ex As Exception
