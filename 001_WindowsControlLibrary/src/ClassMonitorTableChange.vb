@@ -414,6 +414,7 @@ Public Class ClassMonitorTableChange
                 ' so remove the existing one so the 
                 ' new data can be reloaded.
                 RemoveHandler dep.OnChange, AddressOf dep_OnChange
+                SyncLock SqlConn
 
 
                 ' Only row changes reach the outer class. Other causes, such as Truncate, an
@@ -430,6 +431,7 @@ Public Class ClassMonitorTableChange
                 ' synchronous, so anything the handlers write to the watched table while it is
                 ' raised happens before the new subscription exists.
                 Register(CmdTxt, SqlConn)
+                End SyncLock
 
                 ' Every notification is logged, including those that raise no event. This line
                 ' does not depend on the isWriteLog flag.
@@ -457,6 +459,7 @@ Public Class ClassMonitorTableChange
                 End If
 
                 ' Setup the command
+                SyncLock SqlConn
                 Dim cmd As SqlCommand = New SqlCommand(CmdTxt, SqlConn)
 
                 Try
@@ -474,6 +477,7 @@ Public Class ClassMonitorTableChange
                     ' Dispose the command
                     If cmd IsNot Nothing Then cmd.Dispose()
                 End Try
+                End SyncLock
                 Return True
 
             Catch ex As Exception

@@ -35,8 +35,10 @@ Public Class ClassSubMonitorTableChange
 
             Dim dep As SqlDependency = DirectCast(sender, SqlDependency)
             RemoveHandler dep.OnChange, New OnChangeEventHandler(AddressOf dep_OnChange)
-            RaiseEvent TableChangeEvent(sender, e, sqlCon)
-            RegisterInterval()
+            SyncLock sqlCon
+                RaiseEvent TableChangeEvent(sender, e, sqlCon)
+                RegisterInterval()
+            End SyncLock
         Catch ex As Exception
             ClassMyLog.WriteException(ex, System.Diagnostics.TraceEventType.Critical, "dep_OnChange")
         End Try
@@ -93,19 +95,21 @@ Public Class ClassSubMonitorTableChange
                 ClassMyLog.WriteEntry("SqlDependcy没有权限")
                 Return False
             End If
-            Using cmd As SqlCommand = New SqlCommand(CmdTxt, sqlCon)
-                cmd.Notification = Nothing
-                Dim dep As SqlDependency = New SqlDependency(cmd)
+            SyncLock sqlCon
+                Using cmd As SqlCommand = New SqlCommand(CmdTxt, sqlCon)
+                    cmd.Notification = Nothing
+                    Dim dep As SqlDependency = New SqlDependency(cmd)
 
-                If (sqlCon.State <> ConnectionState.Open) Then
-                    sqlCon.Open()
-                End If
+                    If (sqlCon.State <> ConnectionState.Open) Then
+                        sqlCon.Open()
+                    End If
 
-                RemoveHandler dep.OnChange, New OnChangeEventHandler(AddressOf dep_OnChange)
-                AddHandler dep.OnChange, New OnChangeEventHandler(AddressOf dep_OnChange)
-                cmd.ExecuteNonQuery()
+                    RemoveHandler dep.OnChange, New OnChangeEventHandler(AddressOf dep_OnChange)
+                    AddHandler dep.OnChange, New OnChangeEventHandler(AddressOf dep_OnChange)
+                    cmd.ExecuteNonQuery()
 
-            End Using
+                End Using
+            End SyncLock
             Return True
         Catch ex As Exception
 
