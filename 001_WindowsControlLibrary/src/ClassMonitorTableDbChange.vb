@@ -254,7 +254,7 @@ Public Class ClassMonitorTableDbChange
             End If
 
             If isWriteLog Then
-                WriteEntry($"DeleteOilOmFromDBTmp:{i},oilOmTmpList.Count:{oilOmTmpList.Count}")
+                WriteEntry($"DeleteOilOmFromDBTmp:{i},oilOmTmpList.Count:{If(oilOmTmpList Is Nothing, -1, oilOmTmpList.Count)}")
             End If
         Catch ex As Exception
             WriteException(ex, TraceEventType.Critical, "oilOmTableChange_TableChanged")
@@ -303,7 +303,7 @@ Public Class ClassMonitorTableDbChange
             End If
             If isWriteLog Then
 
-                WriteEntry($"DeleteVehicleInfoTmp:{i},vehicleList.Count:{vehicleList.Count}")
+                WriteEntry($"DeleteVehicleInfoTmp:{i},vehicleList.Count:{If(vehicleList Is Nothing, -1, vehicleList.Count)}")
             End If
         Catch ex As Exception
             WriteException(ex, TraceEventType.Critical, "vehicleTableChange_TableChanged")
@@ -323,7 +323,7 @@ Public Class ClassMonitorTableDbChange
 
             End If
             If isWriteLog Then
-                WriteEntry($"DeleteWebCommandsTmp:{i},webCmdList.Count:{webCmdList.Count}")
+                WriteEntry($"DeleteWebCommandsTmp:{i},webCmdList.Count:{If(webCmdList Is Nothing, -1, webCmdList.Count)}")
             End If
         Catch ex As Exception
             WriteException(ex, TraceEventType.Critical, "webCommandsTableChange_TableChanged")
@@ -343,7 +343,7 @@ Public Class ClassMonitorTableDbChange
 
             End If
             If isWriteLog Then
-                WriteEntry($"DeleteAccAlertSetTmp:{i},accAlertList.Count:{accAlertList.Count}")
+                WriteEntry($"DeleteAccAlertSetTmp:{i},accAlertList.Count:{If(accAlertList Is Nothing, -1, accAlertList.Count)}")
             End If
         Catch ex As Exception
             WriteException(ex, TraceEventType.Critical, "AccAlertSetTableChange_TableChanged")
@@ -365,7 +365,7 @@ Public Class ClassMonitorTableDbChange
 
             End If
             If isWriteLog Then
-                WriteEntry($"DeleteDistanceTipsLogTmp:{i},dtLogList.Count:{dtLogList.Count}")
+                WriteEntry($"DeleteDistanceTipsLogTmp:{i},dtLogList.Count:{If(dtLogList Is Nothing, -1, dtLogList.Count)}")
             End If
 
 
@@ -387,7 +387,7 @@ Public Class ClassMonitorTableDbChange
 
             End If
             If isWriteLog Then
-                WriteEntry($"DeleteDistanceTipsTmp:{i},dtList.Count:{dtList.Count}")
+                WriteEntry($"DeleteDistanceTipsTmp:{i},dtList.Count:{If(dtList Is Nothing, -1, dtList.Count)}")
             End If
 
 
@@ -412,7 +412,7 @@ Public Class ClassMonitorTableDbChange
 
             End If
             If isWriteLog Then
-                WriteEntry($"Delete oprLog i:{i},logCount:{oprLogList.Count}")
+                WriteEntry($"Delete oprLog i:{i},logCount:{If(oprLogList Is Nothing, -1, oprLogList.Count)}")
             End If
 
 
