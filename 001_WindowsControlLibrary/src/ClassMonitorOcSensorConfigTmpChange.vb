@@ -48,7 +48,6 @@ Public Class ClassMonitorOcSensorConfigTmpChange
             Me.isWriteLog = isWriteLog
             ' Start has to come before Register, because the registered query depends on the
             ' running listener.
-            Call SqlDependency.Stop(dbStr)
             Call SqlDependency.Start(dbStr)
 
             Dim sqlStr As String = ""

@@ -106,10 +106,8 @@ Public Class ClassMonitorTableChange
         Try
             Me.DbStr = dbStr
             Me.isWriteLog = isWriteLog
-            ' Stop is called before Start so this instance begins with its own listener for this
-            ' connection string. Start must run before any SqlDependency is created with the
-            ' default options, or executing the command fails.
-            SqlDependency.Stop(Me.DbStr) '停止sqlDependency
+            ' Start must run before any SqlDependency is created with the default options, or
+            ' executing the command fails.
             SqlDependency.Start(Me.DbStr)
             ' The same open connection is kept by every sub-monitor and reused for every
             ' re-registration and handler. If it is closed later, Register fails, logs and returns

@@ -112,9 +112,8 @@ Public Class ClassMonitorTableDbChange
 
             Me.DbStr = dbStr
             Me.isWriteLog = isWriteLog
-            ' The listener for this connection string is stopped and then started again. Start has
-            ' to come before the Register calls below so their notifications can be delivered.
-            SqlDependency.Stop(DbStr)
+            ' Start has to come before the Register calls below so their notifications can be
+            ' delivered.
             SqlDependency.Start(DbStr)
 
             ' Query notifications accept only explicit column lists and two-part table names such

@@ -40,8 +40,7 @@ Public Class ClassMonitorTableDriverVehicleChange
             Me.isWriteLog = isWriteLog
 
             ' Register only gets notifications while a listener runs for this connection string,
-            ' so Start must come first. Stop beforehand restarts that listener.
-            SqlDependency.Stop(Me.DbStr)
+            ' so Start must come first.
             SqlDependency.Start(Me.DbStr)
 
             Dim tableSqlStr As String = ""

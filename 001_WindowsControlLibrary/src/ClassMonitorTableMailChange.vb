@@ -39,8 +39,7 @@ Public Class ClassMonitorTableMailChange
             Me.isWriteLog = isWriteLog
 
             ' Register only gets notifications while a listener runs for this connection string,
-            ' so Start must come first. Stop beforehand restarts it.
-            SqlDependency.Stop(Me.DbStr)
+            ' so Start must come first.
             SqlDependency.Start(Me.DbStr)
 
             Dim tableSqlStr As String = ""

@@ -53,11 +53,9 @@ Public Class ClassMonitorTablePLZChange : Implements IDisposable
         Try
             Me.DbStr = dbStr
             Me.isWriteLog = isWriteLog
-            ' Stop before Start drops any listener already opened for this connection string,
-            ' so Start begins from a fresh one; Dispose calls Stop for the same string.
-            System.Data.SqlClient.SqlDependency.Stop(dbStr)
+            ' Dispose calls Stop for the same string.
             System.Data.SqlClient.SqlDependency.Start(dbStr)
-            '使用前必须调用 SqlDependency.Stop(Me.DbStr) 和 SqlDependency.Start(Me.DbStr)
+            '使用前必须调用 SqlDependency.Start(Me.DbStr)
             '实际上这两个静态方法对应着不同的操作：
             'SqlDependency.Start 开启该静态方法表示希望向sql server请求发送表更新的消息
             'SqlDependency.Stop 关闭该静态方法表示希望停止接收关于表更新的消息

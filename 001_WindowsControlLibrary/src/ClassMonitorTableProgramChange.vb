@@ -51,9 +51,7 @@ Public Class ClassMonitorTableProgramChange
             Me.DbStr = dbStr
             Me.isWriteLog = isWriteLog
 
-            ' Start must run before any dependency is registered for this connection string; the
-            ' Stop first balances a listener left by an earlier Start with the same string.
-            SqlDependency.Stop(Me.DbStr)
+            ' Start must run before any dependency is registered for this connection string.
             SqlDependency.Start(Me.DbStr)
 
             Dim monitorTableText As String = ""

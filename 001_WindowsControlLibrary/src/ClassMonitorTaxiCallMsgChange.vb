@@ -23,14 +23,13 @@ Public Class ClassMonitorTaxiCallMsgChange : Implements IDisposable
     Private WithEvents taxiCallMsgTableChange As New ClassSubMonitorTableChange("taxiCallMsgTableChange")
     Private isWriteLog As Boolean
     ''' <summary>
-    ''' Same start-up rules as ClassMonitorTableTaxiChange: the listener restarts before Register,
+    ''' Same start-up rules as ClassMonitorTableTaxiChange: the listener starts before Register,
     ''' and a failure is only logged.
     ''' </summary>
     Public Sub New(ByVal IDbConnection As IDbConnection, ByVal dbStr As String, ByVal isWriteLog As Boolean)
         Try
             Me.DbStr = dbStr
             Me.isWriteLog = isWriteLog
-            Call SqlDependency.Stop(DbStr)
             Call SqlDependency.Start(DbStr)
             Dim sql As String
             sql = ""
