@@ -78,7 +78,7 @@ Public Class ClassMonitorOcSensorConfigTmpChange
             If Me.isWriteLog Then
                 ' recCount stays 0 when no rows were read, because the table is then left
                 ' untouched.
-                ClassMyLog.WriteEntry(String.Format(" OCSensorConfig Tmp change:{0},tcaList.Count:{1}", recCount, tcaList.Count))
+                ClassMyLog.WriteEntry(String.Format(" OCSensorConfig Tmp change:{0},tcaList.Count:{1}", recCount, If(tcaList Is Nothing, 0, tcaList.Count)))
             End If
 
         Catch ex As Exception

@@ -71,7 +71,7 @@ Public Class ClassMonitorTableDriverVehicleChange
             End If
             ' Result stays 0 when no rows were read.
             If (isWriteLog) Then
-                ClassMyLog.WriteEntry(String.Format("Delete driverVehicleTmp :{0},tmpDvList.Count:{1}", Result, tmpDvList.Count))
+                ClassMyLog.WriteEntry(String.Format("Delete driverVehicleTmp :{0},tmpDvList.Count:{1}", Result, If(tmpDvList Is Nothing, 0, tmpDvList.Count)))
             End If
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "driverVehicleTableChange_TableChanged")

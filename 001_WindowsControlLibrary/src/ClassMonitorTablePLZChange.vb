@@ -146,7 +146,7 @@ Public Class ClassMonitorTablePLZChange : Implements IDisposable
 
             End If
             If isWriteLog Then
-                ClassMyLog.WriteEntry($"DeleteVehicleInfoTmp:{deleteCount},vehicleList.Count:{vehicleList.Count}")
+                ClassMyLog.WriteEntry($"DeleteVehicleInfoTmp:{deleteCount},vehicleList.Count:{vehicleList?.Count}")
             End If
 
         Catch ex As System.Exception
@@ -184,7 +184,7 @@ Public Class ClassMonitorTablePLZChange : Implements IDisposable
                 deleteCount = Me.tangCiSetManager.TruncateTmp(sqlCon)
             End If
             If isWriteLog Then
-                ClassMyLog.WriteEntry($" tangCiSetTableChange_TableChanged Delete ZoneAlertSetTmp:{deleteCount},tangCiSetList.Count:{tangCiSetList.Count}")
+                ClassMyLog.WriteEntry($" tangCiSetTableChange_TableChanged Delete ZoneAlertSetTmp:{deleteCount},tangCiSetList.Count:{tangCiSetList?.Count}")
             End If
         Catch ex As System.Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "tangCiSetTableChange_TableChanged")
@@ -211,7 +211,7 @@ Public Class ClassMonitorTablePLZChange : Implements IDisposable
                 deleteCount = Me.zoneAlertSetManager.DeleteZoneAlertSetTmp(sqlCon)
             End If
             If isWriteLog Then
-                ClassMyLog.WriteEntry($" zoneAlertSetTableChange_TableInsertEvent Delete ZoneAlertSetTmp:{deleteCount},zoneAlertSetList.Count:{zoneAlertSetList.Count}")
+                ClassMyLog.WriteEntry($" zoneAlertSetTableChange_TableInsertEvent Delete ZoneAlertSetTmp:{deleteCount},zoneAlertSetList.Count:{zoneAlertSetList?.Count}")
             End If
         Catch ex As System.Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "zoneAlertSetTableChange_TableInsertEvent")
@@ -238,7 +238,7 @@ Public Class ClassMonitorTablePLZChange : Implements IDisposable
                 deleteCount = Me.zoneManager.CmdDeleteZoneListOldFromZoneTmp(sqlCon)
             End If
             If isWriteLog Then
-                ClassMyLog.WriteEntry($"TableInsertEvent CmdDeleteZoneListOldFromZoneTmp:{deleteCount},zoneList.Count:{zoneList.Count}")
+                ClassMyLog.WriteEntry($"TableInsertEvent CmdDeleteZoneListOldFromZoneTmp:{deleteCount},zoneList.Count:{zoneList?.Count}")
             End If
         Catch ex As System.Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "zoneTableChange_TableInsertEvent")
@@ -273,7 +273,7 @@ Public Class ClassMonitorTablePLZChange : Implements IDisposable
                 deleteCount = roadOrdersManager.TruncateTmp(sqlCon)
             End If
             If isWriteLog Then
-                ClassMyLog.WriteEntry($"roadOrdersTableChange_TableChangeEvent TruncateTmp:{deleteCount},croList.Count:{croList.Count}")
+                ClassMyLog.WriteEntry($"roadOrdersTableChange_TableChangeEvent TruncateTmp:{deleteCount},croList.Count:{croList?.Count}")
             End If
         Catch ex As System.Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "roadOrdersTableChange_TableChangeEvent")
@@ -303,7 +303,7 @@ Public Class ClassMonitorTablePLZChange : Implements IDisposable
                 deleteCount = transOrdersManager.TruncateTmp(sqlCon)
             End If
             If isWriteLog Then
-                ClassMyLog.WriteEntry($"transOrdersTableChange_TableChangeEvent TruncateTmp:{deleteCount},croList.Count:{transOrdersList.Count}")
+                ClassMyLog.WriteEntry($"transOrdersTableChange_TableChangeEvent TruncateTmp:{deleteCount},croList.Count:{transOrdersList?.Count}")
             End If
         Catch ex As System.Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "transOrdersTableChange_TableChangeEvent")
