@@ -108,7 +108,7 @@ Public Class ClassMonitorTableProgramChange
             End If
 
             If isWriteLog = True Then
-                WriteEntry(String.Format("programModelTableChange_ TableChangeEvent TruncateTmp:{0},croList.Count:{1}", deleteNumber, croList.Count))
+                WriteEntry(String.Format("programModelTableChange_ TableChangeEvent TruncateTmp:{0},croList.Count:{1}", deleteNumber, If(croList Is Nothing, 0, croList.Count)))
             End If
         Catch ex As Exception
             WriteException(ex, TraceEventType.Critical, "programModelTableChange_ TableChangeEvent")
@@ -139,7 +139,7 @@ Public Class ClassMonitorTableProgramChange
             End If
 
             If isWriteLog = True Then
-                WriteEntry(String.Format("programVehicleTableChange_ TableChangeEvent TruncateTmp:{0},croList.Count:{1}", deleteNumber, croList.Count))
+                WriteEntry(String.Format("programVehicleTableChange_ TableChangeEvent TruncateTmp:{0},croList.Count:{1}", deleteNumber, If(croList Is Nothing, 0, croList.Count)))
             End If
         Catch ex As Exception
             WriteException(ex, TraceEventType.Critical, "programVehicleTableChange_ TableChangeEvent")
