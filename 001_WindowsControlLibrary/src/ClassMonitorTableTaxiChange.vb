@@ -40,10 +40,8 @@ Public Class ClassMonitorTableTaxiChange : Implements IDisposable
         Try
             Me.DbStr = dbStr
             Me.isWriteLog = isWriteLog
-            ' Stop runs first so a listener already started for this connection string is ended
-            ' before a new one starts. Start must run before any Register, or the queries cannot
+            ' Start must run before any Register, or the queries cannot
             ' subscribe.
-            Call SqlDependency.Stop(DbStr)
             Call SqlDependency.Start(DbStr)
             Dim sql As String
             sql = ""
@@ -137,7 +135,7 @@ Public Class ClassMonitorTableTaxiChange : Implements IDisposable
                 deleteRecordCount = zoneManager.CmdDeleteZoneListOldFromZoneTmp(sqlCon)
             End If
             If isWriteLog Then
-                ClassMyLog.WriteEntry(String.Format("TableInsertEvent CmdDeleteZoneListOldFromZoneTmp:{0},zoneList.Count:{1}", deleteRecordCount, zoneList.Count))
+                ClassMyLog.WriteEntry(String.Format("TableInsertEvent CmdDeleteZoneListOldFromZoneTmp:{0},zoneList.Count:{1}", deleteRecordCount, If(zoneList Is Nothing, 0, zoneList.Count)))
             End If
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "zoneTableChange_TableInsertEvent")
