@@ -1,3 +1,4 @@
+<Serializable()>
 Public Class ClassMultiLog
     Public Property isRead As Boolean
     ''' <summary>

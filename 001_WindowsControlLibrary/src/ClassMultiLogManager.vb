@@ -31,7 +31,7 @@ Public Class ClassMultiLogManager
     Public Function Delete(ByVal sqlCon As IDbConnection, ByVal t As ClassMultiLog) As Integer Implements InterfaceSqlCommon(Of ClassMultiLog).Delete
         Try
             Dim dr As ClassMultiLog = t
-            Dim tableName As String = GetTableName(Now, EnumTableName.多媒体传输表, EnumTableStoreType.数据表)
+            Dim tableName As String = GetTableName(dr.createDate, EnumTableName.多媒体传输表, EnumTableStoreType.数据表)
             Dim cmdtxt As String = "delete from " & tableName & " where SN=" & dr.sn
             Return SqlExecuteNonQuery(sqlCon, cmdtxt)
         Catch ex As Exception
@@ -503,8 +503,8 @@ msgReceiver, msgType, msgReceiverName, createDate, subMsgType, tag)  VALUES
             Dim messageType As Integer = msgType
             Dim tableName As String = GetTableName(Now, EnumTableName.多媒体传输表, EnumTableStoreType.数据表)
             Dim cmdtxt As String = String.Format("INSERT INTO {10}  (msgSender, sendDeviceNum, msgContent, rcvDeviceNum, msgReceiver,
-                  msgType, msgReceiverName, createDate, subMsgType, tag)  VALUES     ('{0}','{1}','{2}','{3}','{4}',
-                  {5},'{6}','{7}',{8},'{9}')", SqlEscape(Trim(sender)), senderCentersn, SqlEscape(Trim(content)), msgReceiverCentersn, SqlEscape(msgReceiverName), messageType, SqlEscape(msgReceiverName), Now, ConvertBooleanToByte(isRead), SqlEscape(Trim(tag)), tableName)
+                  msgType, msgReceiverName, createDate, subMsgType, tag, isRead)  VALUES     ('{0}','{1}','{2}','{3}','{4}',
+                  {5},'{6}','{7}',{8},'{9}','{11}')", SqlEscape(Trim(sender)), senderCentersn, SqlEscape(Trim(content)), msgReceiverCentersn, SqlEscape(msgReceiverName), messageType, SqlEscape(msgReceiverName), Now, ConvertBooleanToByte(isRead), SqlEscape(Trim(tag)), tableName, ConvertBooleanToByte(isRead))
             Return SqlExecuteNonQuery(sqlCon, cmdtxt)
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassMultiLogManager_ InsertTongZhi")
@@ -639,6 +639,7 @@ msgReceiver, msgType, msgReceiverName, createDate, subMsgType, tag)  VALUES
         Return -1
     End Function
     Dim mainCache As Hashtable = Hashtable.Synchronized(New Hashtable)
+    Private ReadOnly cacheLock As New Object
     Private WithEvents checkTimer As New Timers.Timer
     Public Function GetFailFile() As String
         Dim dt As Date = Now
@@ -657,7 +658,7 @@ msgReceiver, msgType, msgReceiverName, createDate, subMsgType, tag)  VALUES
     Public Sub Add(ByVal sm As ClassMultiLog)
         Try
             If sm IsNot Nothing Then
-                SyncLock mainCache.SyncRoot
+                SyncLock cacheLock
                     Dim cl = CType(mainCache(sm.msgSender), List(Of ClassMultiLog))
                     If cl Is Nothing Then
                         cl = New List(Of ClassMultiLog)
@@ -686,7 +687,7 @@ msgReceiver, msgType, msgReceiverName, createDate, subMsgType, tag)  VALUES
                 Return
             End If
             Dim oldCache As Hashtable = Hashtable.Synchronized(New Hashtable)
-            SyncLock mainCache.SyncRoot
+            SyncLock cacheLock
                 oldCache = mainCache
                 mainCache = Hashtable.Synchronized(New Hashtable)
             End SyncLock
@@ -719,7 +720,11 @@ msgReceiver, msgType, msgReceiverName, createDate, subMsgType, tag)  VALUES
             End While
             ie = uniClassDict.GetEnumerator
             dt = GetInitTable()
-            BeginWriteTri(ie, dt, SqlBulkCopyOptions.FireTriggers, "trig")
+            If Not BeginWriteTri(ie, dt, SqlBulkCopyOptions.FireTriggers, "trig") Then
+                For Each kv As KeyValuePair(Of String, ClassMultiLog) In uniClassDict
+                    failCache(kv.Key) = kv.Value
+                Next
+            End If
             If failCache.Count > 0 Then
                 SaveMemFileFromHashtable(GetFailFile, failCache, "BatchalertMultiDataStore1", FileMode.Append)
                 failCache.Clear()
@@ -727,7 +732,9 @@ msgReceiver, msgType, msgReceiverName, createDate, subMsgType, tag)  VALUES
             ie.Reset()
             ie = slassNameDict.GetEnumerator
             dt = GetInitTable()
-            BeginWrite(ie, dt, SqlBulkCopyOptions.Default, "default")
+            If Not BeginWrite(ie, dt, SqlBulkCopyOptions.Default, "default") Then
+                SaveMemFileFromHashtable(GetFailFile, slassNameDict, "BatchalertMultiDataStore2", FileMode.Append)
+            End If
             slassNameDict = Nothing
             uniClassDict = Nothing
             oldCache = Nothing
