@@ -265,9 +265,9 @@ Public Class ClassMultiMediaRecordManager
 
 
         Try
-            ' tid is compared against terminalid. The statement is the same as the one in
-            ' GetListByTerminalidDate.
-            Dim strSQL As String = "select * from multiMediaRecord where terminalid='" & Replace(Trim(tid), "'", "''") & "' and recDate>='" & startTime & "' and recDate<='" & endTime & "'"
+            ' tid is compared against dstObjectID. Apart from that column, the statement is
+            ' the same as the one in GetListByTerminalidDate.
+            Dim strSQL As String = "select * from multiMediaRecord where dstObjectID='" & Replace(Trim(tid), "'", "''") & "' and recDate>='" & startTime & "' and recDate<='" & endTime & "'"
             Using reader = NetLibrary.ModuleSql.SqlGetReader(sqlCon, strSQL, NameOf(GetListByDstObjectIDDate))
 
                 Dim lst As New List(Of ClassMultiMediaRecord)
@@ -316,12 +316,12 @@ Public Class ClassMultiMediaRecordManager
                 ' the column list. CUInt rounds to the nearest even number, so speed 12.5 is
                 ' stored as 12 and 13.5 as 14. A negative value, or a value above the type's
                 ' range, throws in CUInt or CByte. The catch below then turns that into -1.
-                ' lng, lat, voltage and recDate go in through the current culture's text
-                ' format, so the database must accept that format.
+                ' lng, lat and voltage go in with the invariant number format. recDate goes in
+                ' through the current culture's text format, so the database must accept that format.
                 Dim strSQL As String = "INSERT INTO multiMediaRecord (terminalid, createDate, lng, lat, speed, altitude, isvalid, angle, loadOn, voltage, " _
                                    & " multiMediaType, multiMediaDir, dstObjectID, dstObjectType, userType, deviceType, " _
                                    & " recDate,srcObjectID ,srcObjectType )  VALUES (" _
-                                   & "'" & Replace(Trim(.terminalid), "'", "''") & "','" & Trim(Now) & "'," & .lng & "," & .lat & "," & CUInt(.speed) & "," & CUInt(.altitude) & "," & CByte(.isvalid) & "," & CUInt(.angle) & "," & CByte(.loadOn) & "," & .voltage & "," _
+                                   & "'" & Replace(Trim(.terminalid), "'", "''") & "','" & Trim(Now) & "'," & Convert.ToString(.lng, System.Globalization.CultureInfo.InvariantCulture) & "," & Convert.ToString(.lat, System.Globalization.CultureInfo.InvariantCulture) & "," & CUInt(.speed) & "," & CUInt(.altitude) & "," & CByte(.isvalid) & "," & CUInt(.angle) & "," & CByte(.loadOn) & "," & Convert.ToString(.voltage, System.Globalization.CultureInfo.InvariantCulture) & "," _
                                    & "" & CByte(.multiMediaType) & ",'" & Replace(Trim(.multiMediaDir), "'", "''") & "','" & Replace(Trim(.dstObjectID), "'", "''") & "'," & CByte(.dstObjectType) & "," & Trim(CByte(.userType)) & "," & Trim(CByte(.deviceType)) & "," _
                                    & "'" & Trim(.recDate) & "','" & Replace(Trim(.srcObjectID), "'", "''") & "'," & CByte(.srcObjectType) & ")"
                 Return NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, strSQL)
@@ -356,9 +356,9 @@ Public Class ClassMultiMediaRecordManager
                 ' chosen by t.sn alone. If no row has that sn, the statement affects 0 rows
                 ' and no error is raised.
                 Dim strSQL As String = "UPDATE    multiMediaRecord " _
-                                       & " SET  terminalid ='" & Replace(Trim(.terminalid), "'", "''") & "', createDate ='" & Now & "', lng =" & .lng & ", lat =" & .lat & "," _
+                                       & " SET  terminalid ='" & Replace(Trim(.terminalid), "'", "''") & "', createDate ='" & Now & "', lng =" & Convert.ToString(.lng, System.Globalization.CultureInfo.InvariantCulture) & ", lat =" & Convert.ToString(.lat, System.Globalization.CultureInfo.InvariantCulture) & "," _
                                        & " speed =" & CUInt(.speed) & ", altitude =" & CUInt(.altitude) & ", isvalid =" & CByte(.isvalid) & ", angle =" & CUInt(.angle) & ", loadOn =" & CType(.loadOn, Byte) & "," _
-                                       & " voltage =" & .voltage & ", multiMediaType =" & CType(.multiMediaType, Byte) & ", multiMediaDir ='" & Replace(Trim(.multiMediaDir), "'", "''") & "', dstObjectID ='" & Replace(Trim(.dstObjectID), "'", "''") & "', dstObjectType =" & CType(.dstObjectType, Byte) & "," _
+                                       & " voltage =" & Convert.ToString(.voltage, System.Globalization.CultureInfo.InvariantCulture) & ", multiMediaType =" & CType(.multiMediaType, Byte) & ", multiMediaDir ='" & Replace(Trim(.multiMediaDir), "'", "''") & "', dstObjectID ='" & Replace(Trim(.dstObjectID), "'", "''") & "', dstObjectType =" & CType(.dstObjectType, Byte) & "," _
                                        & "  userType =" & CType(.userType, Byte) & ", deviceType =" & CType(.deviceType, Byte) & ", recDate ='" & .recDate & "',srcObjectID='" & Replace(.srcObjectID, "'", "''") & "' , srcObjectType=" & CType(.srcObjectType, Byte) & " where sn=" & t.sn
 
                 Return NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, strSQL)
