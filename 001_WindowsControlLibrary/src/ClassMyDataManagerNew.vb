@@ -20,12 +20,16 @@ Public Class ClassMyDataManagerNew
     ''' <returns></returns>
     Public Function GetPacketSn() As Integer
 
-        If packetSn < Integer.MaxValue Then
-            Threading.Interlocked.Add(packetSn, 1)
-        Else
-            packetSn = 0
-        End If
-        Return packetSn
+        Dim oldSn, newSn As Integer
+        Do
+            oldSn = packetSn
+            If oldSn < Integer.MaxValue Then
+                newSn = oldSn + 1
+            Else
+                newSn = 0
+            End If
+        Loop While Threading.Interlocked.CompareExchange(packetSn, newSn, oldSn) <> oldSn
+        Return newSn
     End Function
     Public Function EscapPacket(ByVal cmd As AckInfo, ByVal dataBody As Byte()) As Byte()
         Dim pBytes(pHeadBytes.Length + 4 + 4 + 4 + dataBody.Length + pEndBytes.Length - 1) As Byte
@@ -126,6 +130,11 @@ Public Class ClassMyDataManagerNew
             Dim packetLen As Integer = GetInt32FromByteArray(data, i)
             i += 4
 
+            If packetLen < pHeadBytes.Length + 4 + 4 + 4 + pEndBytes.Length Then
+                BatchRecData(data, itcp, head + 1, srcData, remainData)
+                Return
+            End If
+
             If data.Length < packetLen Then
                 remainData = data
                 Return
@@ -137,8 +146,8 @@ Public Class ClassMyDataManagerNew
             End If
             Dim pEndIndex = GetFlagIndex(data, pEndBytes, head + packetLen - pEndBytes.Length)
             '尾部不对，则继续分析
-            If pEndIndex = -1 Then
-                BatchRecData(data, itcp, head + pHeadBytes.Length + 1, srcData, remainData)
+            If pEndIndex <> head + packetLen - pEndBytes.Length Then
+                BatchRecData(data, itcp, head + 1, srcData, remainData)
 
             Else
                 Dim entirePacketData(packetLen - 1) As Byte
