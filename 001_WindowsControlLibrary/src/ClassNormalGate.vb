@@ -182,7 +182,7 @@ Public Class ClassNormalGate
                     ifNeedSend = True
                 End If
                 '原msgNo已存在，则Update
-                ifNeedSend = taxiMsgList.Update(tm.TaxiMsgNo, tm)
+                taxiMsgList.Update(tm.TaxiMsgNo, tm)
                 ClassMyLog.WriteEntry(String.Format("已有，更新，taxiMsgList,tm.TaxiMsgNo:{0}, tm.Phone:{1}", tm.TaxiMsgNo, tm.Phone))
             End If
             taxiMsgListByPhoneNum.Add(tm.Phone, tm, 0)
@@ -235,11 +235,14 @@ Public Class ClassNormalGate
                     taxiMsgListByPhoneNum.Update(phone, tm)
                 End If
             End If
-            ' The message-number index keeps its own count and is updated independently of the
-            ' phone index above.
+            ' The message-number index keeps its own count unless it holds the same request as
+            ' the phone index above, in which case that ack is already counted.
+            Dim phoneTm As ClassTaxiMsg = tm
             tm = taxiMsgList.GetValue(msgNo)
             If Not tm Is Nothing Then
-                tm.recAckCount += 1
+                If Not tm Is phoneTm Then
+                    tm.recAckCount += 1
+                End If
                 If tm.recAckCount >= tm.useCarNum Then
                     '所有车都收到，移除信息
                     taxiMsgList.Remove(msgNo)
@@ -386,7 +389,7 @@ Public Class ClassNormalGate
                         ' This ack is set for every mode value, including ones that match no Case.
                         ack = AckInfo.AckCommTerSetInfoOK
                     Case EnumCommCmd.cmdoilom
-                        Dim add As String = str(4)
+                        Dim add As String = If(str.Length > 4, str(4), String.Empty)
                         Dim startIndex As Integer = 3
                         If Not ti Is Nothing Then
                             ' Example: "cmdoilom,7,T1,a,b,c" passes "a,b,c" to the event.
