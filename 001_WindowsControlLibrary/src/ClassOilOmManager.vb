@@ -12,8 +12,7 @@ Public Class ClassOilOmManager
         oilOm = Hashtable.Synchronized(New Hashtable)
     End Sub
     ''' <summary>
-    ''' On failure this returns the Integer default 0 rather than -1, so a failure reads the same as
-    ''' no rows deleted.
+    ''' On failure this returns -1, so a failure is told apart from no rows deleted.
     ''' </summary>
     Public Function DeleteOilType(ByVal dbStr As String, ByVal ot As ClassOilOm) As Integer
         Try
@@ -26,6 +25,7 @@ Public Class ClassOilOmManager
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "DeleteOilType")
         End Try
+        Return -1
     End Function
     Public Function DeleteOilType(ByVal sqlCon As IDbConnection, ByVal ot As ClassOilOm) As Integer
         Try
@@ -33,11 +33,11 @@ Public Class ClassOilOmManager
             Dim cmdText As String
 
             cmdText = "delete from  OilOmType  where  vehicleType ='" & Replace(Trim(ot.VehicleType), "'", "''") & "'"
-            DeleteOilType = ModuleSql.SqlExecuteNonQuery(sqlCon, cmdText)
+            Return ModuleSql.SqlExecuteNonQuery(sqlCon, cmdText)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "DeleteOilType")
         End Try
-
+        Return -1
     End Function
     Public Function UpdateOilType(ByVal dbStr As String, ByVal ot As ClassOilOm) As Integer
         Try
@@ -56,8 +56,8 @@ Public Class ClassOilOmManager
             If ot.VehicleType.Length = 0 Then Return -1
             If ot.OilOmStr.Length = 0 Then Return -1
             Dim cmdText As String
-            ' oilOm is trimmed but oilOm1 is written untrimmed. InsertOilType trims both.
-            cmdText = "UPDATE OilOmType SET oilOm ='" & Replace(Trim(ot.OilOmStr), "'", "''") & "', oilOm1 ='" & Replace(ot.OilOmStr, "'", "''") & "' where  vehicleType ='" & Replace(Trim(ot.VehicleType), "'", "''") & "'"
+            ' oilOm and oilOm1 are both trimmed, as InsertOilType does.
+            cmdText = "UPDATE OilOmType SET oilOm ='" & Replace(Trim(ot.OilOmStr), "'", "''") & "', oilOm1 ='" & Replace(Trim(ot.OilOmStr), "'", "''") & "' where  vehicleType ='" & Replace(Trim(ot.VehicleType), "'", "''") & "'"
 
             Return ModuleSql.SqlExecuteNonQuery(sqlCon, cmdText)
         Catch ex As Exception
@@ -626,12 +626,12 @@ Public Class ClassOilOmManager
             ' Same key shape as the lookups. The sensor type is stored as a Byte, and KeyValuePair
             ' compares its fields, so equal pairs find the same entry.
             Dim k As New KeyValuePair(Of Integer, Byte)(vsn, SensorType)
-            ' An existing table is replaced whole, never merged. ContainsKey and Add are separate
-            ' synchronized calls.
+            ' An existing table is replaced whole, never merged. The synchronized Item setter adds
+            ' or replaces in one call.
             If oilOm.ContainsKey(k) Then
                 oilOm.Item(k) = oo
             Else
-                oilOm.Add(k, oo)
+                oilOm.Item(k) = oo
             End If
 
         Catch ex As Exception
