@@ -248,8 +248,8 @@ End Property
 		Dim j As Integer = 0
 		Dim reList As List(Of ClassSendMsg) = New List(Of ClassSendMsg)
 		' Thresholds are fractions of maxValue, with floors of 5% for rises and 2% for falls.
-		If oag / maxValue < 0.05 Then oag = 0.05
-		If osg / maxValue < 0.02 Then osg = 0.02
+		If oag / maxValue < 0.05 Then oag = 0.05 Else oag = oag / maxValue
+		If osg / maxValue < 0.02 Then osg = 0.02 Else osg = osg / maxValue
 		While j < extendInfoList.Count
 			If j > 0 Then
 				If j < extendInfoList.Count - 1 Then
