@@ -92,7 +92,7 @@ Public Class ClassOilReportFilterByAcc
                     RaiseEvent NormalOilAdd(extList, eir)
                 Case 0.001 To oilAddGate
                     eir.OilState = EnumOilState.正常
-                    RaiseEvent UnNormalOilAdd(extList, eir)
+                    RaiseEvent NormalOilAdd(extList, eir)
                 Case Is >= oilAddGate
                     eir.OilState = EnumOilState.正常增加
                     RaiseEvent NormalOilAdd(extList, eir)
@@ -131,7 +131,7 @@ Public Class ClassOilReportFilterByAcc
         Try
             Dim ei As ClassSendMsg = extList(startIndex)
             Dim st As Date = ei.SystemTime
-            Dim index As Integer = startIndex
+            Dim index As Integer = startIndex + 1
             While index < endIndex
                 ' A reading becomes the new reference when its Oil differs. The first repeat of
                 ' the reference is taken as stable.
@@ -160,7 +160,7 @@ Public Class ClassOilReportFilterByAcc
             Dim ei As ClassSendMsg = extList(startIndex)
             Dim st As Date = ei.SystemTime
             'startIndex当前的相同状态的数据下标
-            Dim index As Integer = startIndex
+            Dim index As Integer = Math.Min(startIndex + 1, extList.Count - 1)
             While True
                 '后面的3分钟内的相同状态是否有不一样的OIL
                 If index + 1 < extList.Count Then
@@ -192,7 +192,7 @@ Public Class ClassOilReportFilterByAcc
             Dim ei As ClassSendMsg = extList(startIndex)
             Dim st As Date = ei.SystemTime
             'startIndex当前的相同状态的数据下标
-            Dim index As Integer = startIndex
+            Dim index As Integer = Math.Max(startIndex - 1, 0)
             While True
                 If index >= 0 Then
                     If DateDiff(DateInterval.Minute, extList(index).SystemTime, st) < 3 Then
@@ -203,7 +203,7 @@ Public Class ClassOilReportFilterByAcc
                         End If
                     Else : Return index
                     End If
-                Else : Return index
+                Else : Return 0
                 End If
                 index -= 1
             End While
