@@ -80,7 +80,9 @@ Public Class ClassOprEventLogManager
                 Dim list As New List(Of ClassOprLog)
                 While sqlReader.Read
                     Dim ck As ClassOprLog = GetClassOprlogTmpFromReader(sqlReader)
-                    list.Add(ck)
+                    If ck IsNot Nothing Then
+                        list.Add(ck)
+                    End If
                 End While
                 Return list
             End Using
