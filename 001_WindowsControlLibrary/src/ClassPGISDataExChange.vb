@@ -36,6 +36,7 @@ Public Class ClassPGISDataExChange
 
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassPGISDataExChange_New")
+            Throw
         End Try
 
 
@@ -89,6 +90,12 @@ Public Class ClassPGISDataExChange
             ' re-arms it.
             updateTimer.Enabled = False
             xmlCmdList = Me.ReadFromFile()
+            ' ReadFromFile logs a failed read (the writer may still hold the file) and returns
+            ' Nothing; the timer then reads again a second later.
+            If xmlCmdList Is Nothing Then
+                updateTimer.Enabled = True
+                Return
+            End If
             ' Runs on a timer thread with the timer as sender. Handlers that touch UI must marshal
             ' to the UI thread.
             RaiseEvent recXmlCommand(sender, xmlCmdList)
