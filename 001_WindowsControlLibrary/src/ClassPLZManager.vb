@@ -210,7 +210,8 @@ Public Class ClassPLZManager
         Try
             If tid.Length = 0 Then
                 For Each info In vmaList
-                    Return info.IsContainsTypeName(ptname, type)
+                    Dim found = info.IsContainsTypeName(ptname, type)
+                    If found IsNot Nothing Then Return found
                 Next
             Else
                 Return GetVMAPByTid(tid).IsContainsTypeName(ptname, type)
