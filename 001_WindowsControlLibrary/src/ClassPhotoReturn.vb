@@ -47,13 +47,15 @@ Public Class ClassPhotoReturn
             '增加包序号
             Me.PackNo = BitConverter.ToUInt16(recBytes, pos)
             pos += 2
-            Dim len As UInt16 = BitConverter.ToUInt16(recBytes, pos)
+            Dim len As Integer = BitConverter.ToUInt16(recBytes, pos)
             pos += 2
             If Me.PackNo = 0 Then
                 ' Only the first packet is checked. A leading 0x3B that is not followed by 0xD8 is
                 ' replaced with the JPEG start marker FF D8, which makes the array one byte
                 ' longer.
+                Dim lengthBeforeHead As Integer = recBytes.Length
                 recBytes = ReplaceHead(recBytes, pos)
+                If recBytes.Length > lengthBeforeHead Then len += 1
             End If
             ' The data is followed by 18 fixed bytes: longitude 4, latitude 4, speed 2 and time 8.
             ' With len 1000 at offset 20, at least 1038 bytes are needed.
