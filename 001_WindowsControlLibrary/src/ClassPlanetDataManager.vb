@@ -99,7 +99,7 @@ WHERE (Vehicle.VehicleSN NOT IN
     Public Function GetAllVehiclesPlanetdataCountInByCentersn(sqlCon As IDbConnection, month As Integer, userName As String, tableStoreType As NetLibrary.ModuleEnum.EnumTableStoreType) As List(Of ClassSendMsg)
         Try
             Dim classSendMsgs As New List(Of ClassSendMsg)
-            Dim tableName As String = GetTableName(New DateTime(Now.Year, month, Now.Day), NetLibrary.ModuleEnum.EnumTableName.planetData, tableStoreType)
+            Dim tableName As String = GetTableName(New DateTime(Now.Year, month, Math.Min(Now.Day, Date.DaysInMonth(Now.Year, month))), NetLibrary.ModuleEnum.EnumTableName.planetData, tableStoreType)
             If CheckIsTableExist(tableName, sqlCon) = False Then Return Nothing
             userName = Replace(userName, "'", "''")
             Dim sqlStr = "SELECT    Vehicle.VehicleNO,vehicle.TerminalID, Vehicle.SimNO,COUNT(vehicle.vehicleno) as planetdataCount  FROM  " & tableName & " INNER JOIN  _Grouping ON " & tableName & ".VehicleSN = _Grouping.VehicleSN INNER JOIN  Vehicle ON _Grouping.VehicleSN = Vehicle.VehicleSN INNER JOIN  UserInfo ON _Grouping.CenterSN = UserInfo.Centersn  WHERE     (UserInfo.UserName = '" & userName & "') group by vehicle.VehicleNO,vehicle.SimNO, vehicle.TerminalID "
@@ -627,9 +627,11 @@ FROM         {1} INNER JOIN
             Using r As IDataReader = SqlGetReader(sqlCon, sqlStr, "GetLastPlanetdataByTid")
                 Do While r.Read
                     Dim info As ClassSendMsg = GetPlanetDataFromReader(r, r("TerminalID"), False, isCorrect)
-                    info.Vno = r("vehicleNo")
-                    info.Oil = r("tanksize") * info.Oil
-                    Return info
+                    If info IsNot Nothing Then
+                        info.Vno = r("vehicleNo")
+                        info.Oil = r("tanksize") * info.Oil
+                        Return info
+                    End If
                 Loop
             End Using
         Catch ex As Exception
@@ -701,24 +703,28 @@ FROM         {1} INNER JOIN
                     End Using
                 Case NetLibrary.ModuleEnum.EnumTableStoreType.day
                     Dim d = baseTime.Day
+                    Dim sms = New List(Of ClassSendMsg)
                     Do While d > 0
                         Dim tableName As String = GetTableName(DateAdd(DateInterval.Day, d - baseTime.Day, baseTime), NetLibrary.ModuleEnum.EnumTableName.planetData, tableStoreType)
-                        If CheckIsTableExist(tableName, sqlCon) = False Then Return Nothing
+                        If CheckIsTableExist(tableName, sqlCon) = False Then
+                            If d = baseTime.Day Then Return Nothing
+                            Exit Do
+                        End If
                         Dim sqlStr = "SELECT  top " & lastTopNum & "  " & tableName & ".*, Vehicle.VehicleNO, Vehicle.TerminalID FROM  " & tableName & " INNER JOIN  Vehicle ON " & tableName & ".VehicleSN = Vehicle.VehicleSN WHERE     (Vehicle.TerminalID = '" & tid & "') and SystemTime <'" & baseTime & "' order by systemtime desc "
                         If isHasSpeed Then
                             sqlStr = "SELECT  top " & lastTopNum & "  " & tableName & ".*, Vehicle.VehicleNO, Vehicle.TerminalID FROM  " & tableName & " INNER JOIN  Vehicle ON " & tableName & ".VehicleSN = Vehicle.VehicleSN WHERE     (Vehicle.TerminalID = '" & tid & "') and SystemTime <'" & baseTime & "' and " & tableName & ".speed >10 order by systemtime desc "
                         End If
                         err = sqlStr
                         Using r As IDataReader = SqlGetReader(sqlCon, sqlStr, "GetLastTopPlanetDataByTerminalid")
-                            Dim sms = New List(Of ClassSendMsg)
                             Do While r.Read
                                 Dim sm = GetPlanetDataFromReader(r, r("TerminalID"), True, isCorrect)
-                                If sm IsNot Nothing Then sms.Add(sm)
+                                If sm IsNot Nothing AndAlso sms.Count < lastTopNum Then sms.Add(sm)
                             Loop
-                            Return sms
+                            If sms.Count >= lastTopNum Then Return sms
                         End Using
                         d = d - 1
                     Loop
+                    Return sms
             End Select
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "GetLastTopPlanetDataByTerminalid")
@@ -766,7 +772,7 @@ FROM         {1} INNER JOIN
                         d = Date.DaysInMonth(baseTime.Year, baseTime.Month)
                     End If
                     Dim i As Integer = d
-                    Do While i > baseTime.Day
+                    Do While i >= baseTime.Day
                         Dim tableName As String = GetTableName(DateAdd(DateInterval.Day, i - d, baseTime), NetLibrary.ModuleEnum.EnumTableName.planetData, tableStoreType)
                         If CheckIsTableExist(tableName, sqlCon) = False Then Return Nothing
                         Dim sqlStr = "SELECT  top " & TopNum & "  " & tableName & ".*, Vehicle.VehicleNO, Vehicle.TerminalID FROM  " & tableName & " INNER JOIN  Vehicle ON " & tableName & ".VehicleSN = Vehicle.VehicleSN WHERE     (Vehicle.TerminalID = '" & tid & "') and SystemTime >'" & baseTime & "' order by systemtime asc "
@@ -913,7 +919,7 @@ FROM         {1} INNER JOIN
     Public Function GetLastPlanetDataByTerminalid(tid As String, sqlCon As IDbConnection, ByRef err As String, isCorrect As Boolean) As ClassSendMsg
         Try
             tid = Replace(tid, "'", "''")
-            Dim sqlStr = "SELECT   planetdata.*, Vehicle.VehicleNO, Vehicle.TerminalID FROM  planetdata INNER JOIN  Vehicle ON planetdata.VehicleSN = Vehicle.VehicleSN WHERE     (Vehicle.TerminalID like '%" & tid & "%') order by systemtime desc "
+            Dim sqlStr = "SELECT   planetdata.*, Vehicle.VehicleNO, Vehicle.TerminalID FROM  planetdata INNER JOIN  Vehicle ON planetdata.VehicleSN = Vehicle.VehicleSN WHERE     (Vehicle.TerminalID = '" & tid & "') order by systemtime desc "
             err = sqlStr
             Using r As IDataReader = SqlGetReader(sqlCon, sqlStr, "GetLastPlanetDataByTerminalid")
                 Do While r.Read
@@ -1111,6 +1117,7 @@ FROM         {1} INNER JOIN
                 Return UpdateLastPlanetdataByVsn(dbConn, lng, lat, vsn)
             End Using
         Catch ex As Exception
+            ClassMyLog.WriteException(ex, TraceEventType.Critical, "UpdateLastPlanetdataByVsn")
         End Try
         Return -1
     End Function
@@ -1119,6 +1126,7 @@ FROM         {1} INNER JOIN
             Dim sqlStr As String = String.Format("update planetdata set Longitude={0},Latitude={1},BigLatitude={1},BigLongitude={0} where vehiclesn={2}", lng, lat, vsn)
             Return SqlExecuteNonQuery(sqlCon, sqlStr)
         Catch ex As Exception
+            ClassMyLog.WriteException(ex, TraceEventType.Critical, "UpdateLastPlanetdataByVsn")
         End Try
         Return -1
     End Function
