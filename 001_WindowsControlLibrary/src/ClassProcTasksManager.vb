@@ -16,7 +16,7 @@ Imports System.IO
 Public Class ClassProcTasksManager
     Implements InterfaceSqlCommon(Of ClassProcTasks)
     ''' <summary>
-    ''' Cache keyed by taskNo, filled only by GetTasksByTaskNo. No method here replaces or removes
+    ''' Cache keyed by taskNo, filled only by GetTasksByTaskNo. No method here refreshes or removes
     ''' an entry, so a cached task keeps the values from its first read even after Update or Delete.
     ''' </summary>
     Dim tasksHash As Hashtable = Hashtable.Synchronized(New Hashtable)
@@ -43,7 +43,7 @@ Public Class ClassProcTasksManager
             ' A missing task is not cached, so the next call for the same taskNo queries the
             ' database again.
             If t IsNot Nothing Then
-                tasksHash.Add(taskNo, t)
+                tasksHash(taskNo) = t
             End If
             Return t
         Else
@@ -52,7 +52,7 @@ Public Class ClassProcTasksManager
     End Function
     ''' <summary>
     ''' Reads the first sheet of the front file and fills the ByRef outputs by finding label cells
-    ''' and reading the cell a fixed offset to their right. Any exception ends the parse silently,
+    ''' and reading the cell a fixed offset to their right. Any exception ends the parse and is rethrown,
     ''' and outputs not yet reached keep the values the caller passed in.
     ''' </summary>
     Public Sub ImportFromExcelZhengMian(memStream As System.IO.MemoryStream, ByVal sqlCon As IDbConnection, ByRef taskName As String, ByRef personCount As Integer, ByRef taskNo As String, ByRef manager As String, ByRef planTime As String, ByRef resource As String)
@@ -127,6 +127,7 @@ Public Class ClassProcTasksManager
             Loop
 
         Catch ex As Exception
+            Throw
         End Try
 
     End Sub
@@ -159,8 +160,8 @@ Public Class ClassProcTasksManager
     ''' Collects the crew from the back sheet. It reads the third existing cell of every row after
     ''' the row whose first cell contains 序号, and stops at the row whose first cell contains 签认.
     ''' Neither of those two rows is included. The names are comma-joined, so rows naming A and B
-    ''' give "A,B". Any exception, such as a data row with fewer than three cells, returns "" for
-    ''' the whole sheet.
+    ''' give "A,B". Any exception, such as a data row with fewer than three cells, is rethrown to
+    ''' the caller.
     ''' </summary>
     Public Function ImportFromExcelBeiMian(memStream As System.IO.MemoryStream) As String
         Try
@@ -188,6 +189,7 @@ Public Class ClassProcTasksManager
             End While
             Return String.Join(",", personSplitlist)
         Catch ex As Exception
+            Throw
         End Try
 
         Return ""
@@ -257,9 +259,9 @@ Public Class ClassProcTasksManager
                     End If
                 End If
             ElseIf fileName.Contains(beiMian) Then
-                ' Finds the front task by removing the back marker from the name and taking the
-                ' first row whose zhengMianFileName contains the result.
-                Dim task = Me.GetClassByZhengMianFileName(sqlCon, fileName.Replace(beiMian, ""))
+                ' Finds the front task by replacing the back marker in the name with the front
+                ' marker and taking the first row whose zhengMianFileName contains the result.
+                Dim task = Me.GetClassByZhengMianFileName(sqlCon, fileName.Replace(beiMian, zhengMian))
                 If task Is Nothing Then
                     Return "需要先导入正面"
                 Else
