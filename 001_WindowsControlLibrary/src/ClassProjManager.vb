@@ -133,8 +133,9 @@ Public Class ClassProjManager
         ' The zone is read from the millions of the easting. X 20345678 gives zone 20, and with
         ' zoneWide 6 the central meridian is (20 - 1) * 6 + 3 = 117.
         Dim iCodeNum As Integer = CInt(Fix(CDbl(sourPt.X) / 1000000))
-        ' With zoneWide 3 the half width is 1.5, so zone 39 gives 115.5.
+        ' With zoneWide 3 the central meridian is zone * 3, so zone 39 gives 117.
         Dim dCenter_Meridian As Decimal = (iCodeNum - 1) * zoneWide + zoneWide / 2
+        If zoneWide = 3 Then dCenter_Meridian = iCodeNum * 3
         Try
             Dim dProjCS As IProjectedCoordinateSystem = TryCast(CoordinateSystemWktReader.Parse(String.Format("PROJCS[""Xian 1980"",GEOGCS[""Xian 1980"",DATUM[""Xian_1980"", SPHEROID[""IAG 1975"", 6378140.0, 298.257]],PRIMEM[""Greenwich"", 0.0],UNIT[""Degree"", 0.0174532925199433]],PROJECTION[""Transverse Mercator""],PARAMETER[""False_Easting"", {0}500000.0],PARAMETER[""False_Northing"", 0.0],PARAMETER[""Central_Meridian"", {1} ],PARAMETER[""Scale_Factor"", 1],PARAMETER[""Latitude_Of_Origin"", 0],UNIT[""Meter"", 1]];", iCodeNum, dCenter_Meridian)), IProjectedCoordinateSystem)
             Dim dGeoCS As GeographicCoordinateSystem = DirectCast(dProjCS.GeographicCoordinateSystem, GeographicCoordinateSystem)
@@ -160,12 +161,15 @@ Public Class ClassProjManager
     ''' <remarks></remarks>
     Public Shared Sub GeoToXA1980Prj(ByVal zoneWide As Integer, ByVal sourPt As MMapPoint, ByRef destPt As MMapPoint)
         destPt = New MMapPoint(0, 0)
-        ' The zone is counted in 6-degree steps from the longitude whatever zoneWide is. 116.4
-        ' gives 19 + 1 = 20. A longitude of exactly 114 gives 19, because the remainder is 0.
+        ' The zone is counted in 6-degree steps from the longitude: 116.4 gives 19 + 1 = 20, and
+        ' exactly 114 gives 19, because the remainder is 0. With zoneWide 3 it is the nearest
+        ' multiple of 3 divided by 3, so 116.4 gives 39.
         Dim iCodeNum As Integer = CLng(Fix(sourPt.X)) \ 6L + IIf(sourPt.X Mod 6 > 0, 1, 0)
+        If zoneWide = 3 Then iCodeNum = CInt(Fix((CDbl(sourPt.X) + 1.5) / 3))
         ' Zone 20 with zoneWide 6 gives central meridian 117. The same zone number is then written
         ' as the easting prefix, e.g. 20500000.0.
         Dim dCenter_Meridian As Decimal = (iCodeNum - 1) * zoneWide + zoneWide / 2
+        If zoneWide = 3 Then dCenter_Meridian = iCodeNum * 3
         Try
             Dim dProjCS As IProjectedCoordinateSystem = TryCast(CoordinateSystemWktReader.Parse(String.Format("PROJCS[""Xian 1980"",GEOGCS[""Xian 1980"",DATUM[""Xian_1980"", SPHEROID[""IAG 1975"", 6378140.0, 298.257]],PRIMEM[""Greenwich"", 0.0],UNIT[""Degree"", 0.0174532925199433]],PROJECTION[""Transverse Mercator""],PARAMETER[""False_Easting"", {0}500000.0],PARAMETER[""False_Northing"", 0.0],PARAMETER[""Central_Meridian"", {1} ],PARAMETER[""Scale_Factor"", 1],PARAMETER[""Latitude_Of_Origin"", 0],UNIT[""Meter"", 1]];", iCodeNum, dCenter_Meridian)), IProjectedCoordinateSystem)
             Dim dGeoCS As GeographicCoordinateSystem = DirectCast(dProjCS.GeographicCoordinateSystem, GeographicCoordinateSystem)
