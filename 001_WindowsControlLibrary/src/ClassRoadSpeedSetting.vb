@@ -107,17 +107,17 @@ where roadPoint.roadSn={0}", roadSn)
             Dim sl As New SortedList(Of Integer, List(Of ClassRoadSpeedSetting))
             For Each cls As ClassRoadSpeedSetting In alldata
                 Try
+                    ' stCPoint must be set before roadSn is read below, because roadSn comes from
+                    ' stCPoint. A setting whose point sn is not in roadPointList gets Nothing here
+                    ' and is grouped under road -1.
+                    cls.etCPoint = Me.GetRoadPoint(cls.etPoint, roadPointList)
+                    cls.stCPoint = Me.GetRoadPoint(cls.stPoint, roadPointList)
                     Dim li As New List(Of ClassRoadSpeedSetting)
                     If Not sl.ContainsKey(cls.roadSn) Then
                         li = New List(Of ClassRoadSpeedSetting)
                     Else
                         li = sl(cls.roadSn)
                     End If
-                    ' stCPoint must be set before roadSn is read below, because roadSn comes from
-                    ' stCPoint. A setting whose point sn is not in roadPointList gets Nothing here
-                    ' and is grouped under road -1.
-                    cls.etCPoint = Me.GetRoadPoint(cls.etPoint, roadPointList)
-                    cls.stCPoint = Me.GetRoadPoint(cls.stPoint, roadPointList)
                     li.Add(cls)
                     If Not sl.ContainsKey(cls.roadSn) Then
                         sl.Add(cls.roadSn, li)
@@ -155,7 +155,7 @@ Public Class ClassRoadSpeedSetting
     Dim stCPointValue As New ClassRoadPoint
     ''' <summary>
     ''' Cuts the part of line that lies between the two road points' pointIndex values, including
-    ''' both ends. Returns Nothing when both indexes are -1 or when either one is past the end of
+    ''' both ends. Returns Nothing when either index is -1 or when either one is past the end of
     ''' line.pts.
     ''' </summary>
     Function FromLine(ByVal line As MMLine) As MMLine
@@ -163,7 +163,7 @@ Public Class ClassRoadSpeedSetting
         Dim etIndex As Integer = etCPoint.pointIndex
         Dim stpName As String = stCPoint.pointName
         Dim edpName As String = etCPoint.pointName
-        If stIndex = -1 AndAlso etIndex = -1 Then
+        If stIndex = -1 OrElse etIndex = -1 Then
             Return Nothing
         End If
         Dim ptarray As MMapPoint() = line.pts
