@@ -25,10 +25,10 @@ Public Class ClassRoadTransReportManager
         For i1 As Integer = 0 To rtr.SingleLineTotalList.Count - 1
             Dim sld As ClassRoadTransSingleLineDaily = rtr.SingleLineTotalList(i1)
             For i2 As Integer = 0 To sld.SingleLineList.Count - 1
-                ' Each line receives the stationary time for the whole startTime to endTime
-                ' window. Every line of the report therefore carries the same value, and the query
-                ' runs once per line.
-                sld.SingleLineList(i2).OnlineStayTime = workStateManager.GetWorkStateTimeByTid(sqlCon, terminalid, startTime, endTime, EnumCarRunState.静止)
+                ' Each line receives the stationary time between leaving its start point and
+                ' arriving at its destination, so the query runs once per line for that line's span.
+                Dim sl As ClassRoadTransSingleLine = sld.SingleLineList(i2)
+                sl.OnlineStayTime = workStateManager.GetWorkStateTimeByTid(sqlCon, terminalid, sl.BeginRegion.LeaveTime, sl.DstRegion.ArriveTime, EnumCarRunState.静止)
             Next
         Next
         Return rtr
@@ -45,7 +45,7 @@ Public Class ClassRoadTransReportManager
             Dim tstr As String = ""
 
             Dim workbook As New XLWorkbook
-            Dim worksheet As IXLWorksheet = workbook.Worksheets.Add(pageHeader)
+            Dim worksheet As IXLWorksheet = workbook.Worksheets.Add(Now.ToString("yyyy年MM月dd日"))
             ' If the date-prefixed name is rejected, for example for going over Excel's
             ' 31-character limit for sheet names, the sheet falls back to the date alone.
             Try
@@ -278,9 +278,10 @@ Public Class ClassRoadTransReportManager
         Try
             Dim zoneLogList As List(Of ClassZoneAlertLog) = zoneAlertLogManager.GetAlertLogList(sqlCon, terminalid, startTime, endTime)
             Dim resultList As New List(Of ClassRoadTransPoint)
-            ' The upper bound is Count - 2 so log2 always exists, and it is computed once when the
-            ' loop starts. With fewer than two logs the loop does not run.
-            For i1 As Integer = 0 To zoneLogList.Count - 2
+            ' The upper bound is Count - 3 so log2 always exists and the final pair is left to the
+            ' check after the loop; it is computed once when the loop starts. With fewer than three
+            ' logs the loop does not run.
+            For i1 As Integer = 0 To zoneLogList.Count - 3
                 Dim log1 As ClassZoneAlertLog = zoneLogList(i1)
                 Dim log2 As ClassZoneAlertLog = zoneLogList(i1 + 1)
                 If log1.zoneName = log2.zoneName Then
