@@ -174,7 +174,7 @@ FROM      runningRoad INNER JOIN
 FROM      runningRoadOrder INNER JOIN
                 runningRoad ON runningRoadOrder.runningRoadSn = runningRoad.sn INNER JOIN
                 runningRoadCache ON runningRoadOrder.logisticsCode = runningRoadCache.logisticsCode
-where  runningRoadCache.dstCentersnStr like '%{0}%'", SqlQuote(Convert.ToString(ui.CenterSN)))
+where  ('#' + runningRoadCache.dstCentersnStr + '#') like '%[^0-9]{0}[^0-9]%'", SqlQuote(Convert.ToString(ui.CenterSN)))
                     Case EnumUserRoleType.系统角色, EnumUserRoleType.管理人员角色, EnumUserRoleType.审核角色
                         sqlStr = String.Format("SELECT  distinct   runningRoad.* 
 FROM      runningRoad INNER JOIN

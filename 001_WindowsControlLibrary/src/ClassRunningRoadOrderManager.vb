@@ -318,7 +318,7 @@ SET         status={1} where logisticsCode='{0}'",
                                         "SELECT   runningRoadOrder.* " & vbCrLf &
                                         "FROM      runningRoadOrder INNER JOIN" & vbCrLf &
                                         "                runningRoadCache ON runningRoadOrder.logisticsCode = runningRoadCache.logisticsCode" & vbCrLf &
-                                        "where runningRoadCache.dstCentersnStr like '%{0}%'", centersn
+                                        "where ('#' + runningRoadCache.dstCentersnStr + '#') like '%[^0-9]{0}[^0-9]%'", centersn
                                     )
                             Case EnumRunningRoadCacheStatus.未结束
 
@@ -327,7 +327,7 @@ SET         status={1} where logisticsCode='{0}'",
                                         "SELECT   runningRoadOrder.* " & vbCrLf &
                                         "FROM      runningRoadOrder INNER JOIN" & vbCrLf &
                                         "                runningRoadCache ON runningRoadOrder.logisticsCode = runningRoadCache.logisticsCode" & vbCrLf &
-                                        "where runningRoadCache.dstCentersnStr like '%{0}%' and runningRoadCache.status<>3",
+                                        "where ('#' + runningRoadCache.dstCentersnStr + '#') like '%[^0-9]{0}[^0-9]%' and runningRoadCache.status<>3",
                                         centersn
                                     )
                             Case Else
@@ -336,7 +336,7 @@ SET         status={1} where logisticsCode='{0}'",
                                         "SELECT   runningRoadOrder.* " & vbCrLf &
                                         "FROM      runningRoadOrder INNER JOIN" & vbCrLf &
                                         "                runningRoadCache ON runningRoadOrder.logisticsCode = runningRoadCache.logisticsCode" & vbCrLf &
-                                        "where runningRoadCache.dstCentersnStr like '%{0}%' and runningRoadCache.status={1}",
+                                        "where ('#' + runningRoadCache.dstCentersnStr + '#') like '%[^0-9]{0}[^0-9]%' and runningRoadCache.status={1}",
                                         centersn, int_status
                                     )
                         End Select
