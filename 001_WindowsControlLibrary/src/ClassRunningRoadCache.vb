@@ -257,9 +257,9 @@ FROM      runningRoadCache INNER JOIN
                 Case EnumRunningRoadCacheStatus.所有
 
                 Case EnumRunningRoadCacheStatus.未结束
-                    sqlorList.Add(String.Format(" runningRoadOrder.status<>{0}", CInt(EnumRunningRoadCacheStatus.结束)))
+                    sqlorList.Add(String.Format(" runningRoadCache.status<>{0}", CInt(EnumRunningRoadCacheStatus.结束)))
                 Case Else
-                    sqlorList.Add(String.Format(" runningRoadOrder.status={0}", tempstatus))
+                    sqlorList.Add(String.Format(" runningRoadCache.status={0}", tempstatus))
             End Select
 
 
