@@ -194,7 +194,7 @@ SET         cacheSn ={0}, receiver ={1}, subCacheSn ={2}  where sn={3}", tmpCach
 
     Public Function GetLast(sqlCon As System.Data.IDbConnection, centersn As Integer) As WindowsControlLibrary.ClassRunningRoadCacheLink Implements NetLibrary.InterfaceSqlCommonNew(Of ClassRunningRoadCacheLink).GetLast
         ' Only the row with the latest createDate is read.
-        Dim cmtTxt As String = "select top 1 * from RunningRoadCacheLink  order by createDate desc"
+        Dim cmtTxt As String = String.Format("select top 1 * from RunningRoadCacheLink where receiver={0} order by createDate desc", centersn)
         Return GetClassFromReader(sqlCon, cmtTxt, "ClassRunningRoadCacheLinkManager_ GetLast")
     End Function
 
