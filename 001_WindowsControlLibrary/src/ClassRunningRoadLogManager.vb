@@ -205,14 +205,14 @@ ORDER BY runCount DESC", startTime, endTime, centersn)
     End Function
     Public Function GetCountByDateLogisticsCode(ByVal sqlCon As IDbConnection, ByVal startTime As Date, ByVal endTime As Date, ByVal centersn As Integer, ByVal logisticsCode As String, ByVal wtConsign As String) As List(Of ClassRunningRoadActivityReport)
         Try
-            Dim cmdText As String = String.Format("SELECT   runningRoadLog.vehicleNo, COUNT(*) AS runCount, GroupInfo.GroupName, runningRoad.roadName
+            Dim cmdText As String = String.Format("SELECT   runningRoadLog.vehicleNo, COUNT(DISTINCT runningRoadLog.sn) AS runCount, GroupInfo.GroupName, runningRoad.roadName
 FROM      _Grouping INNER JOIN
                 GroupInfo ON _Grouping.GroupID = GroupInfo.GroupID INNER JOIN
                 runningRoadLog INNER JOIN
                 runningRoadTask ON runningRoadLog.taskNo = runningRoadTask.taskNo ON 
                 _Grouping.VehicleSN = runningRoadTask.vehicleSn INNER JOIN
-                runningRoad ON runningRoadTask.roadSn = runningRoad.sn CROSS JOIN
-                runningRoadOrder
+                runningRoad ON runningRoadTask.roadSn = runningRoad.sn LEFT OUTER JOIN
+                runningRoadOrder ON runningRoadOrder.logisticsCode = runningRoadTask.logisticsCode
 WHERE     (runningRoadLog.roadSn <> - 1) AND (runningRoadLog.runningStatus = 3) AND (runningRoadLog.departTime > '{0}') AND 
                       (runningRoadLog.arriveTime < '{1}')  and  GroupInfo.CenterSN={2}",
                                                   startTime, endTime, centersn)
