@@ -68,6 +68,7 @@ Public Class ClassRunningRoadMonitorWithCache
     ''' </summary>
     ''' <remarks></remarks>
     Private roadTaskHash As Hashtable = Hashtable.Synchronized(New Hashtable)
+    Private terminalZoneHash As Hashtable = Hashtable.Synchronized(New Hashtable) '终端最近进入的作业/考勤区域
     Public Function GetRoadTask(ByVal terminalId As String) As ClassRunningRoadTask
         Return roadTaskHash.Item(terminalId)
     End Function
@@ -525,6 +526,7 @@ Public Class ClassRunningRoadMonitorWithCache
                             If runStatus <> EnumRunningRoadStatus.在作业区域 Then
                                 RaiseEvent vehicleRunningEvent(Me, sm, EnumRunningRoadStatus.在作业区域, z, roadTask, runStatus)
                                 terminalRunStatusHash.Update(sm.MyTerminalID, EnumRunningRoadStatus.在作业区域)
+                                terminalZoneHash.Item(sm.MyTerminalID) = z
                                 roadTask.runningStatus = terminalRunStatusHash.GetValue(sm.MyTerminalID)
                                 roadTask.taskLog.runningStatus = terminalRunStatusHash.GetValue(sm.MyTerminalID)
                                 roadTask.taskLog.arriveTime = Now
@@ -546,6 +548,7 @@ Public Class ClassRunningRoadMonitorWithCache
                             If runStatus <> EnumRunningRoadStatus.在考勤区域 Then
                                 RaiseEvent vehicleRunningEvent(Me, sm, EnumRunningRoadStatus.在考勤区域, z, roadTask, runStatus)
                                 terminalRunStatusHash.Update(sm.MyTerminalID, EnumRunningRoadStatus.在考勤区域)
+                                terminalZoneHash.Item(sm.MyTerminalID) = z
                                 roadTask.runningStatus = terminalRunStatusHash.GetValue(sm.MyTerminalID)
                                 roadTask.taskLog.runningStatus = terminalRunStatusHash.GetValue(sm.MyTerminalID)
                                 roadTask.taskLog.arriveTime = Now
@@ -592,9 +595,9 @@ Public Class ClassRunningRoadMonitorWithCache
                                     Case EnumRunningRoadStatus.未知
                                         RaiseEvent vehicleRunningEvent(Me, sm, EnumRunningRoadStatus.离开出发区域, departZoneInfo, roadTask, runStatus)
                                     Case EnumRunningRoadStatus.在作业区域
-                                        RaiseEvent vehicleRunningEvent(Me, sm, EnumRunningRoadStatus.离开作业区域, departZoneInfo, roadTask, runStatus)
+                                        RaiseEvent vehicleRunningEvent(Me, sm, EnumRunningRoadStatus.离开作业区域, CType(terminalZoneHash.Item(sm.MyTerminalID), Mapx.MMLine), roadTask, runStatus)
                                     Case EnumRunningRoadStatus.在考勤区域
-                                        RaiseEvent vehicleRunningEvent(Me, sm, EnumRunningRoadStatus.离开考勤区域, departZoneInfo, roadTask, runStatus)
+                                        RaiseEvent vehicleRunningEvent(Me, sm, EnumRunningRoadStatus.离开考勤区域, CType(terminalZoneHash.Item(sm.MyTerminalID), Mapx.MMLine), roadTask, runStatus)
                                 End Select
 
                                 terminalRunStatusHash.Update(sm.MyTerminalID, EnumRunningRoadStatus.在途)

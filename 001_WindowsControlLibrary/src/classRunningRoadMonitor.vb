@@ -39,6 +39,7 @@ Public Class ClassRunningRoadMonitor
     Return Nothing
   End Function
   Private roadTaskHash As Hashtable = Hashtable.Synchronized(New Hashtable)
+  Private terminalZoneHash As Hashtable = Hashtable.Synchronized(New Hashtable) '终端最近进入的作业区域
   Public Sub BatchRec(sm As ClassSendMsg)
     Dim ct As ClassRunningRoadTask
     Dim b As Boolean
@@ -158,6 +159,7 @@ Public Class ClassRunningRoadMonitor
                   RaiseEvent vehicleRunningEvent(Me, sm, EnumRunningRoadStatus.在作业区域, v, ct, terminalRunStatusHash(sm.MyTerminalID))
               End Select
               terminalRunStatusHash(sm.MyTerminalID) = EnumRunningRoadStatus.在作业区域
+              terminalZoneHash(sm.MyTerminalID) = v
               ct.runningStatus = CType(terminalRunStatusHash(sm.MyTerminalID), EnumRunningRoadStatus)
               ct.taskLog.runningStatus = CType(terminalRunStatusHash(sm.MyTerminalID), EnumRunningRoadStatus)
               ' Entering a work zone also stamps arriveTime.
@@ -191,7 +193,7 @@ Public Class ClassRunningRoadMonitor
                 Case EnumRunningRoadStatus.未知
                   RaiseEvent vehicleRunningEvent(Me, sm, EnumRunningRoadStatus.离开出发区域, Me.departZoneInfo, ct, CType(terminalRunStatusHash(sm.MyTerminalID), EnumRunningRoadStatus))
                 Case EnumRunningRoadStatus.在作业区域
-                  RaiseEvent vehicleRunningEvent(Me, sm, EnumRunningRoadStatus.离开作业区域, Me.departZoneInfo, ct, CType(terminalRunStatusHash(sm.MyTerminalID), EnumRunningRoadStatus))
+                  RaiseEvent vehicleRunningEvent(Me, sm, EnumRunningRoadStatus.离开作业区域, CType(terminalZoneHash(sm.MyTerminalID), Mapx.MMLine), ct, CType(terminalRunStatusHash(sm.MyTerminalID), EnumRunningRoadStatus))
               End Select
 
               terminalRunStatusHash(sm.MyTerminalID) = EnumRunningRoadStatus.在途
