@@ -57,19 +57,19 @@ Public Class ClassRunningRoadOrderManager ' 短驳道路单
             ' Select. 未结束 excludes status 3, and 所有 drops the status test.
             Select Case status
                 Case EnumRunningRoadCacheStatus.未结束
-                    cmdTxt = String.Format("select distinct {0} from runningRoadorder where status <>3  order by {1}",
+                    cmdTxt = String.Format("select distinct {0} as logisticsCode from runningRoadorder where status <>3  order by logisticsCode",
                                            colName, colName)
                 Case EnumRunningRoadCacheStatus.所有
-                    cmdTxt = String.Format("select distinct {0} from runningRoadorder  order by {1}",
+                    cmdTxt = String.Format("select distinct {0} as logisticsCode from runningRoadorder  order by logisticsCode",
                                            colName, colName)
                 Case Else
-                    cmdTxt = String.Format("select distinct {0} from runningRoadorder where status ={1}  order by {2}",
+                    cmdTxt = String.Format("select distinct {0} as logisticsCode from runningRoadorder where status ={1}  order by logisticsCode",
                                            colName, int_status, colName)
             End Select
             Dim tmplist = GetListFromDataReader(Of ClassRunningRoadOrder)(sqlCon, cmdTxt,
                             "ClassRunningRoadTaskManager GetColNameList")
-            ' Rows are read as ClassRunningRoadOrder and only logisticsCode is taken from
-            ' each.
+            ' The requested column is selected under the name logisticsCode, so rows are read
+            ' as ClassRunningRoadOrder and only logisticsCode is taken from each.
             Return tmplist.Select(Function(rro) rro.logisticsCode).ToList
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassRunningRoadTaskManager " &
@@ -521,9 +521,11 @@ SET         status={1} where logisticsCode='{0}'",
             If wtConsignNo.Length > 0 Then
                 filterList.Add(String.Format(" wtConsignNo like '%{0}%' ", SqlQuote(wtConsignNo)))
             End If
-            ' Only 所有 removes the status test. Unlike the role-based overload, 未结束 is not
-            ' turned into "status<>3" here; it is compared as its own number.
-            If status <> EnumRunningRoadCacheStatus.所有 Then
+            ' Only 所有 removes the status test. As in the role-based overload, 未结束 is
+            ' turned into "status<>3" here.
+            If status = EnumRunningRoadCacheStatus.未结束 Then
+                filterList.Add(" status<>3")
+            ElseIf status <> EnumRunningRoadCacheStatus.所有 Then
                 Dim statusNum As Integer = status
                 filterList.Add(String.Format(" status={0}", statusNum))
 
@@ -787,9 +789,8 @@ VALUES   ('{0}', '{1}', {2}, '{3}',
         Try
             With t
                 Dim int_status As Integer = .status
-                ' createDate is set to Now instead of t.createDate, so every update moves the
-                ' order's creation time. That changes which date ranges in GetListBy include
-                ' it.
+                ' createDate is written back from t.createDate, so an update keeps the
+                ' order's creation time and its place in the date ranges of GetListBy.
                 Dim cmdTxt As String = String.Format("UPDATE runningRoadOrder
 SET  goodsName ='{0}', goodsWeight ={1}, 
 goodsWeightUnit ='{2}', platformClientOrgCode ='{3}', clientOrgName ='{4}', 
@@ -821,7 +822,7 @@ wtCargo='{39}',wtCreateTime='{40}' where sn={41}",
                                                SqlQuote(Trim(.unloadingAddress)),
                                                SqlQuote(Trim(.routeCode)), SqlQuote(Trim(.routeName)),
                                                SqlQuote(Trim(.ownerOrgCode)), SqlQuote(Trim(.ownerOrgName)),
-                                               Now, int_status,
+                                               Trim(.createDate), int_status,
                                                Trim(.beginDate), Trim(.endDate), SqlQuote(Trim(.memo)),
                                                SqlQuote(Trim(.clientOrgCode)), SqlQuote(Trim(.carrierOrgCode)), SqlQuote(Trim(.carrierOrgName)),
                                                .runningRoadSn,
