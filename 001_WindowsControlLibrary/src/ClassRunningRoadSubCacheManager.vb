@@ -223,7 +223,7 @@ FROM      runningRoadSubCache INNER JOIN
             End If
             ' When status is 所有, no status condition is added.
             If status <> EnumRunningRoadReviewStatus.所有 Then
-                where.Add(String.Format(" runningRoadSubCache.status={0}", sCode))
+                where.Add(String.Format(" runningRoadSubCache.reviewStatus={0}", sCode))
             End If
 
 
@@ -270,7 +270,7 @@ FROM      runningRoadSubCache INNER JOIN
                 where.Add(String.Format(" runningRoadSubCache.creator='{0}'", creator))
             End If
             If status <> EnumRunningRoadReviewStatus.所有 Then
-                where.Add(String.Format(" runningRoadSubCache.status={0}", sCode))
+                where.Add(String.Format(" runningRoadSubCache.reviewStatus={0}", sCode))
             End If
 
 
