@@ -116,4 +116,23 @@ Public Class ReportJobsTests
         ' the caller gets the list back rounded and without negative weights
         Assert.All(t, Sub(sm) Assert.True(sm.weight >= 0 AndAlso sm.weight = Math.Round(sm.weight, 2)))
     End Sub
+
+    <Fact>
+    Public Sub WeightReport_ZeroesEachShortCreepBetweenStops()
+        Dim t = Track(New Date(2024, 5, 6, 8, 0, 0), 1, {0, 3, 0, 3, 0})
+        Call New ClassBatchWeightReport("", Nothing).BatchFilterLowSpeed(t)
+        Assert.All(t, Sub(sm) Assert.Equal(0F, sm.MyRecSpeed))
+    End Sub
+
+    <Fact>
+    Public Sub SpeedChange_ReportsATrackThatMovesThroughoutAsOneRun()
+        Dim t = Track(New Date(2024, 5, 6, 8, 0, 0), 1, {40, 45, 50, 50, 45, 40, 40, 45})
+        Dim c As New ClassBatchSpeedChange
+        Dim runs As New List(Of Integer()), stops As New List(Of Integer())
+        AddHandler c.RunOverEvent, Sub(s, a, b, vi) runs.Add({a, b})
+        AddHandler c.StopOverEvent, Sub(s, a, b, vi) stops.Add({a, b})
+        c.BatchSpeedChange(t, New ClassVehicleInfo)
+        Assert.Empty(stops)
+        Assert.Equal({0, 4}, Assert.Single(runs))
+    End Sub
 End Class

@@ -167,4 +167,31 @@ Public Class TableManagerTests
         End Using
         Assert.True(errors.Count = 0, String.Join(vbLf, errors))
     End Sub
+
+    <Fact>
+    Public Sub BusMonitor_PassesOverARoadVehicleWhoseVehicleIsGone_AndLoadsTheNext()
+        Dim dbStr As String = OpenDatabase(ModuleSql.EnumDatabaseType.postGreSql)
+        Dim key As String = New Random().Next(100000, 900000).ToString
+        Using con As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
+            con.Open()
+            Dim roadSn As Integer
+            Try
+                ModuleSql.SqlExecuteNonQuery(con, "insert into vehicle (terminalid, vehicleno) values ('138" & key & "', '浙c" & key & "')")
+                Dim vsn As Integer = FirstSn(con, "select vehiclesn from vehicle where terminalid='138" & key & "'")
+                Assert.Equal(1, New ClassBusRoadManager().Insert(con, New ClassBusRoad With {.name = "m" & key}))
+                roadSn = FirstSn(con, "select sn from busroad where name='m" & key & "'")
+                ' the first road vehicle names a vehicle that no longer exists
+                Assert.Equal(1, New ClassBusRoadVehicleManager().Insert(con, New ClassBusRoadVehicle With {.vehicleSn = -vsn, .roadSn = roadSn}))
+                Assert.Equal(1, New ClassBusRoadVehicleManager().Insert(con, New ClassBusRoadVehicle With {.vehicleSn = vsn, .roadSn = roadSn}))
+                Dim m As New ClassBusRunningMonitor(dbStr, 300)
+                m.init()
+                Assert.True(m.GetRunningRoadByTerminalID("138" & key) IsNot Nothing)
+                Assert.Equal("m" & key, m.GetRunningRoadByTerminalID("138" & key).name)
+            Finally
+                ModuleSql.SqlExecuteNonQuery(con, "delete from busroadvehicle where roadsn=" & roadSn)
+                ModuleSql.SqlExecuteNonQuery(con, "delete from busroad where sn=" & roadSn)
+                ModuleSql.SqlExecuteNonQuery(con, "delete from vehicle where terminalid='138" & key & "'")
+            End Try
+        End Using
+    End Sub
 End Class
