@@ -50,4 +50,28 @@ Public Class DataTransitManagerTests
             Assert.Empty(db.Errors)
         End Using
     End Sub
+
+    <Theory>
+    <InlineData(ModuleSql.EnumDatabaseType.postGreSql)>
+    <InlineData(ModuleSql.EnumDatabaseType.mySql)>
+    Public Sub AChannelDisabledBeforeAReload_NoLongerQueuesItsTerminalsData(type As ModuleSql.EnumDatabaseType)
+        Using db As New TaxiDatabase(type)
+            Dim closed = New TcpListener(IPAddress.Loopback, 0)     ' a gateway that is down: nothing connects
+            closed.Start()
+            Dim port = CType(closed.LocalEndpoint, IPEndPoint).Port
+            closed.Stop()
+            db.Execute("DELETE FROM dataTransit WHERE centersn=@p0", Center + 1)
+            db.Execute("INSERT INTO dataTransit (userName, ip, port, tidList, isEnable, protocolType, centersn) VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6)",
+                       "down", "127.0.0.1", port, "R40", True, CInt(EnumDataTransitProtocolType.平台标准协议), Center + 1)
+
+            Dim manager As New ClassDataTransitManager
+            manager.Init(db.DbStr, False)
+            manager.SendData("R40", {1})            ' its channel is down: queued
+            Assert.Equal(1, manager.sendQueqe.Where(Function(kv) kv.Key = "R40").Count())
+            db.Execute("UPDATE dataTransit SET isEnable=@p0 WHERE centersn=@p1", False, Center + 1)
+            manager.Init(db.DbStr, False)
+            manager.SendData("R40", {2})            ' no channel names it any more: dropped
+            Assert.Equal(1, manager.sendQueqe.Where(Function(kv) kv.Key = "R40").Count())
+        End Using
+    End Sub
 End Class

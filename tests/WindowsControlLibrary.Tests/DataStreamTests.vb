@@ -18,4 +18,13 @@ Public Class DataStreamTests
         Assert.Equal(New String() {"cmdgps,1,2,3", "cmdx,9", "cmdy,8"}, cmds.ToArray())
         Assert.Equal(New String() {"cmdhrt,77;"}, hearts.ToArray())
     End Sub
+
+    <Fact>
+    Public Sub Camera_JoinsThePhotoPackets_KeepingAWholeLastPacketThatHasNoEndMarker()
+        Using c As New ClassCamera
+            c.BatchPhotoPack(0, New Byte() {&HFF, &HD8, 1, 2})
+            c.BatchPhotoPack(1, New Byte() {3, 4, 5, 6})
+            Assert.Equal(New Byte() {&HFF, &HD8, 1, 2, 3, 4, 5, 6}, c.GetEntirePhotoData())
+        End Using
+    End Sub
 End Class
