@@ -3,7 +3,8 @@ Imports System.Net.Sockets
 Imports WindowsControlLibrary
 
 ''' <summary>
-''' The heartbeat to the service center, the speed report and the weight report over a day's records.
+''' The heartbeat to the service center, the speed report and the weight report over a day's records, and a driver's
+''' work time between two work logs.
 ''' </summary>
 Public Class ReportJobsTests
 
@@ -134,5 +135,13 @@ Public Class ReportJobsTests
         c.BatchSpeedChange(t, New ClassVehicleInfo)
         Assert.Empty(stops)
         Assert.Equal({0, 4}, Assert.Single(runs))
+    End Sub
+
+    <Fact>
+    Public Sub DriverWorkReport_WorkTimeIsTheMinutesFromThePreviousLogToTheCurrentOne()
+        Dim report As New ClassDriverWorkReport With {
+            .PreDriverWorkLog = New ClassDriverWorkLog With {.createDate = New Date(2024, 5, 6, 8, 0, 0)},
+            .CurDriverWorkLog = New ClassDriverWorkLog With {.createDate = New Date(2024, 5, 6, 10, 30, 0)}}
+        Assert.Equal(150L, report.WorkTime)
     End Sub
 End Class

@@ -194,4 +194,21 @@ Public Class TableManagerTests
             End Try
         End Using
     End Sub
+
+    <Fact>
+    Public Sub DriverImport_NamesTheSheetRowOfEachRejectedRow()
+        Dim sr As New IO.MemoryStream
+        Using wb As New ClosedXML.Excel.XLWorkbook
+            Dim ws = wb.Worksheets.Add("司机")
+            ws.Cell(1, 1).Value = "姓名"
+            ws.Cell(1, 2).Value = "地址"
+            ' row 2 has no name, row 3 no ID card: neither reaches the database
+            ws.Cell(2, 2).Value = "杭州"
+            ws.Cell(3, 1).Value = "张三"
+            ws.Cell(3, 2).Value = "宁波"
+            wb.SaveAs(sr)
+        End Using
+        sr.Position = 0
+        Assert.Equal("存在错误：第2行姓名不能为空第3行身份证不能为空", New ClassDriverManager().ImportFromExcel(sr, Nothing, 1))
+    End Sub
 End Class
