@@ -250,4 +250,30 @@ Partial Public Class WindowsControlLibraryWebServicesTests
         Assert.True(Wait(done))
         Assert.Equal("上海市 上海市 黄浦区 人民大道人民广场", text)
     End Sub
+
+    <Fact>
+    Public Sub HttpImageSync_GivesTheServedPicture_AndNothingOnceTheAddressNoLongerAnswers()
+        Dim png As Byte()
+        Using bmp As New Drawing.Bitmap(3, 2), ms As New IO.MemoryStream()
+            bmp.Save(ms, Drawing.Imaging.ImageFormat.Png)
+            png = ms.ToArray()
+        End Using
+        Dim url = $"http://127.0.0.1:{StandInServer.FreePort()}/"
+        Dim sync As New ClassGetHttpImageSync
+        Using listener As New Net.HttpListener()
+            listener.Prefixes.Add(url)
+            listener.Start()
+            Dim serving = Threading.Tasks.Task.Run(Sub()
+                                                       Dim ctx = listener.GetContext()
+                                                       ctx.Response.ContentType = "image/png"
+                                                       ctx.Response.OutputStream.Write(png, 0, png.Length)
+                                                       ctx.Response.Close()
+                                                   End Sub)
+            Dim img = sync.GetTips(url & "tile.png")
+            Assert.NotNull(img)
+            Assert.Equal(3, img.Width)
+            serving.Wait(5000)
+        End Using
+        Assert.Null(sync.GetTips(url & "tile.png"))
+    End Sub
 End Class

@@ -27,4 +27,14 @@ Public Class DataStreamTests
             Assert.Equal(New Byte() {&HFF, &HD8, 1, 2, 3, 4, 5, 6}, c.GetEntirePhotoData())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub I2Manager_HandsOnAPayloadThatHoldsAComma_Whole()
+        Dim m As New ClassI2Manager
+        Dim got As Byte() = Nothing
+        AddHandler m.recI2TransMitData, Sub(o, tid, content) got = content
+        Dim frame = Encoding.ASCII.GetBytes("*HQ,1234,I2,120000,T5,1,3,A,B#")
+        m.BatchRecI2(Encoding.ASCII.GetString(frame), frame, Nothing)
+        Assert.Equal(Encoding.ASCII.GetBytes("A,B"), got)
+    End Sub
 End Class
