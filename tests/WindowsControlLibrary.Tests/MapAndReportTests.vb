@@ -76,6 +76,17 @@ Public Class MapAndReportTests
         Assert.Equal(pos(pos.Length - 1), smooth(pos.Length - 1))
         Assert.InRange(smooth(25), 3.0, 7.0)
     End Sub
+
+    <Fact>
+    Public Sub InfoPoints_NetworkOrder_TakesOnlyTheWholeNumbersOfNextJingsAsUpstream()
+        Dim pt = Function(gw As String, no As String, nextNo As String) New ClassInfoPoint With {.guanWangNo = gw, .jingBianHao = no, .nextJings = nextNo}
+        ' G: 7 flows into 10, not into 1. H: 20 flows into 21 and 30, its list kept with "，".
+        Dim nets = New ClassInfoPointManager().GetGuanWangRoadListFromMemory({
+            pt("G", "1", "3"), pt("G", "3", ""), pt("G", "7", "10"), pt("G", "10", ""),
+            pt("H", "21", "22"), pt("H", "22", ""), pt("H", "20", "21,30")})
+        Assert.Equal({"1", "3"}, nets("G").Take(2).Select(Function(p) p.jingBianHao).ToArray())
+        Assert.Equal({"20", "21", "22"}, nets("H").Select(Function(p) p.jingBianHao).ToArray())
+    End Sub
 End Class
 
 Public Class ZoneStateTests
