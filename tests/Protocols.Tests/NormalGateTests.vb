@@ -38,4 +38,29 @@ Public Class NormalGateTests
         Assert.Equal(before, acks.Count)
         Assert.Equal(80, speed)
     End Sub
+
+    <Fact>
+    Public Sub OilModeCommand_WithOneArgument_RaisesItsEventAndAnAck()
+        Dim gate As New ClassNormalGate
+        Dim tm As New ClassTerminalLoginInfoManager(10)
+        Dim acks As New List(Of AckInfo)
+        AddHandler gate.RecCommCmdAck, Sub(o, sm) acks.Add(sm.MyProtocolNo)
+        Dim oilOm As String = Nothing
+        AddHandler gate.RecCommCmdOilOm, Sub(o, ti, s) oilOm = s
+
+        gate.BatchCommStr("cmdoilom,21," & Tid & ",2;", 12, True, tm)
+        Assert.Equal("2", oilOm)
+        Assert.Equal(AckInfo.cmdoilom, acks.Last)
+    End Sub
+
+    <Fact>
+    Public Sub CallRequest_StaysUntilEveryVehicleHasAcked()
+        Dim gate As New ClassNormalGate
+        gate.AddTaxiMsg(New ClassTaxiMsg With {.TaxiMsgNo = "M1", .Phone = "13800000001", .useCarNum = 2})
+
+        gate.RemoveTaxiMsgNew("13800000001", "M1", "test")
+        Assert.NotNull(gate.GetTaxiMsg("M1"))
+        gate.RemoveTaxiMsgNew("13800000001", "M1", "test")
+        Assert.Null(gate.GetTaxiMsg("M1"))
+    End Sub
 End Class
