@@ -37,4 +37,27 @@ Public Class DataStreamTests
         m.BatchRecI2(Encoding.ASCII.GetString(frame), frame, Nothing)
         Assert.Equal(Encoding.ASCII.GetBytes("A,B"), got)
     End Sub
+
+    <Fact>
+    Public Sub PhotoReturn_FirstPacketWith3BHead_KeepsItsLastByteAndReadsTheFieldsAfterIt()
+        Dim time As New DateTime(2024, 3, 1, 9, 30, 0)
+        Dim packet As New List(Of Byte)
+        packet.AddRange(Encoding.Default.GetBytes("13800000001"))
+        packet.AddRange(New Byte(3) {})
+        packet.AddRange({1, 2})
+        packet.AddRange(BitConverter.GetBytes(CUShort(0)))
+        packet.AddRange(BitConverter.GetBytes(CUShort(4)))
+        packet.AddRange({&H3B, &HE0, &H0, &H10})
+        packet.AddRange(BitConverter.GetBytes(120.5F))
+        packet.AddRange(BitConverter.GetBytes(30.25F))
+        packet.AddRange(BitConverter.GetBytes(CUShort(60)))
+        packet.AddRange(BitConverter.GetBytes(time.ToBinary()))
+        Dim pr As New ClassPhotoReturn
+        Assert.True(pr.GetUnCodePhotoClass(packet.ToArray()))
+        Assert.Equal(New Byte() {&HFF, &HD8, &HE0, &H0, &H10}, pr.PackData)
+        Assert.Equal(120.5D, pr.Lng)
+        Assert.Equal(30.25D, pr.Lat)
+        Assert.Equal(60, CInt(pr.Speed))
+        Assert.Equal(time, pr.SystemTime)
+    End Sub
 End Class

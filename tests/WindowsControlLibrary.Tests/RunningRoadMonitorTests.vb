@@ -162,4 +162,34 @@ Public Class RunningRoadMonitorTests
         End Using
         Assert.True(errors.Count = 0, String.Join(vbLf, errors))
     End Sub
+
+    <Theory>
+    <InlineData(ModuleSql.EnumDatabaseType.postGreSql)>
+    <InlineData(ModuleSql.EnumDatabaseType.mySql)>
+    Public Sub SubCacheGetListBy_FiltersOnTheReviewStatus_AndOrderUpdate_KeepsTheCreateDate(type As ModuleSql.EnumDatabaseType)
+        Dim dbStr As String = TableManagerTests.OpenDatabase(type)
+        Using con As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
+            con.Open()
+            Try
+                WritePool(con)
+                Dim subCaches As New ClassRunningRoadSubCacheManager
+                Dim reviewed = Assert.Single(subCaches.GetListBy(con, Code, EnumRunningRoadReviewStatus.已审核, "", Nothing, Nothing))
+                Assert.Contains(key & "1", reviewed.reviewedVehicleList)
+                Assert.Empty(subCaches.GetListBy(con, Code, EnumRunningRoadReviewStatus.驳回, "", Nothing, Nothing))
+
+                Dim created As New Date(2024, 3, 1, 9, 30, 0)
+                ModuleSql.SqlExecuteNonQuery(con, String.Format("update runningroadorder set createdate='{0}' where logisticscode='{1}'", created, Code))
+                Dim orders As New ClassRunningRoadOrderManager
+                Dim order = orders.GetClassByFlag(con, Code)
+                order.status = EnumRunningRoadCacheStatus.暂停
+                Assert.Equal(1, orders.Update(con, order))
+                Dim stored = orders.GetClassByFlag(con, Code)
+                Assert.Equal(EnumRunningRoadCacheStatus.暂停, stored.status)
+                Assert.Equal(created, stored.createDate)
+            Finally
+                DeletePool(con)
+            End Try
+        End Using
+        Assert.True(errors.Count = 0, String.Join(vbLf, errors))
+    End Sub
 End Class
