@@ -86,12 +86,14 @@ Public Class ClassFeeBuyCarManager : Implements InterfaceSqlCommon(Of ClassFeeBu
                 For Each m As ClassFeeBuyCar In l
                     ' Each vehicle is checked against the database at write time. If the same
                     ' vehicle appears twice in the workbook, the first row is inserted and the
-                    ' second goes through Update. Failures in Insert or Update are only logged and
-                    ' do not appear in the returned text.
-                    If GetClassByVehicleSn(sqlCon, m.vehicleSn) Is Nothing Then
-                        Me.Insert(sqlCon, m)
+                    ' second goes through Update. A failed Insert or Update is named in the
+                    ' returned text by its vehicle.
+                    Dim existing As ClassFeeBuyCar = GetClassByVehicleSn(sqlCon, m.vehicleSn)
+                    If existing Is Nothing Then
+                        If Me.Insert(sqlCon, m) < 0 Then sb.AppendFormat("{0},{1}", m.vehicleNo, "保存失败")
                     Else
-                        Me.Update(sqlCon, m)
+                        m.sn = existing.sn
+                        If Me.Update(sqlCon, m) < 0 Then sb.AppendFormat("{0},{1}", m.vehicleNo, "保存失败")
                     End If
                 Next
             End If

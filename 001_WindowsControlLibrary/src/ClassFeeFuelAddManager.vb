@@ -43,8 +43,9 @@ Public Class ClassFeeFuelAddManager
             For Each wk As IXLWorksheet In xlWorkbook.Worksheets
                 Dim colCount = wk.ColumnCount
                 '总行数不可靠
-                Dim rowIndex = 1
+                Dim rowIndex = 0
                 For Each thisRow As IXLRow In wk.Rows()
+                    rowIndex += 1
                     Dim colIndex = 1
 
                     ' Row 1 is the header row written by ExportToExcel and is not imported.
@@ -52,6 +53,7 @@ Public Class ClassFeeFuelAddManager
                         Try
                             Dim thisClass = New ClassFeeFuelAdd
                             With thisClass
+                                .createMan = centersn
                                 ' Column 1 must be a vehicle number that already exists. Only its
                                 ' vehiclesn is kept on the record.
                                 Dim vehicleNO As String = Trim(thisRow.Cell(colIndex).Value())
@@ -152,14 +154,13 @@ Public Class ClassFeeFuelAddManager
                             outErrorString.AppendFormat("第{0}行,{1}", rowIndex, ex.Message)
                         End Try
                     End If
-                    rowIndex += 1
 
                 Next
             Next
 
             ' Database writes start only after every sheet has been parsed. Rows that parsed are
-            ' written even when other rows failed, and the return values of Insert and Update are
-            ' not checked, so a failed write shows only in the log and never in the returned text.
+            ' written even when other rows failed; a failed Insert or Update is named in the
+            ' returned text by its vehicle.
             If allLst IsNot Nothing AndAlso allLst.Count > 0 Then
                 For Each w In allLst
                     ' Rows are matched on sn alone. Update rewrites every column of that record,
@@ -167,10 +168,10 @@ Public Class ClassFeeFuelAddManager
                     ' the record's creation time.
                     If Me.GetClassBySn(sqlCon, w.sn) Is Nothing Then
                         '' insert the record
-                        Me.Insert(sqlCon, w)
+                        If Me.Insert(sqlCon, w) < 0 Then outErrorString.AppendFormat("{0},{1}", w.vehicleNo, "保存失败")
                     Else
                         '' update the record
-                        Me.Update(sqlCon, w)
+                        If Me.Update(sqlCon, w) < 0 Then outErrorString.AppendFormat("{0},{1}", w.vehicleNo, "保存失败")
                     End If
                 Next
             End If

@@ -136,18 +136,20 @@ Public Class ClassFeeWeiXiuManager
                 Next
             Next
             ' Rows are written one at a time. A failure part way through leaves the earlier rows
-            ' saved. Insert and Update log their own errors and return -1, and that result is not
-            ' added to the returned message.
+            ' saved. Insert and Update log their own errors and return -1, and such a row is added
+            ' to the returned message by its vehicle's sn.
             If (cwd IsNot Nothing AndAlso cwd.Count > 0) Then
                 For Each xx As ClassFeeWeiXiu In cwd
                     ' GetClassBySn joins Vehicle, so a record whose vehicle row no longer exists
                     ' is not found and is inserted instead of updated. A lookup that fails also
                     ' returns Nothing, which likewise leads to Insert.
+                    Dim ret As Integer
                     If GetClassBySn(sqlCon, xx.sn) Is Nothing Then
-                        Insert(sqlCon, xx)
+                        ret = Insert(sqlCon, xx)
                     Else
-                        Update(sqlCon, xx)
+                        ret = Update(sqlCon, xx)
                     End If
+                    If ret = -1 Then sb.AppendFormat("车辆{0},{1}", xx.vehicleSn, "保存失败")
                 Next
             End If
             ' An empty string means every row was accepted. Otherwise the text lists each rejected
@@ -757,9 +759,9 @@ WHERE   (feeWeiXiu.sn = {0}) ", sn)
     End Function
     Public Function GetEndServiceListByCentersn(sqlCon As IDbConnection, centerSn As Integer) As List(Of ClassFeeWeiXiu)
         Try
-            ' The subquery takes each vehicle's latest wxDate across all types, and wxType=2 is
-            ' tested only afterwards. A vehicle whose latest record has another type is therefore
-            ' not listed at all. Two records that share the latest date are both returned.
+            ' The subquery takes each vehicle's latest wxDate among its wxType=2 records, so
+            ' later records of other types do not hide it. Two records that share the latest
+            ' date are both returned.
             Dim cmdStr As String = String.Format("SELECT   A.*, Vehicle.VehicleNO,vehicle.maintenancePeriod  
  FROM      feeWeiXiu AS A INNER JOIN
                 _Grouping ON A.vehiclesn = _Grouping.VehicleSN INNER JOIN
@@ -767,7 +769,7 @@ WHERE   (feeWeiXiu.sn = {0}) ", sn)
  WHERE   (A.wxDate =
                     (SELECT   MAX(wxDate) 
                      FROM      feeWeiXiu AS B
-                     WHERE   (A.vehiclesn = vehiclesn)) and _Grouping.CenterSN={0}) and wxType=2 ", centerSn)
+                     WHERE   (A.vehiclesn = vehiclesn) and wxType=2) and _Grouping.CenterSN={0}) and wxType=2 ", centerSn)
             Dim arrReturn As New List(Of ClassFeeWeiXiu)
             Using r As IDataReader = SqlGetReader(sqlCon, cmdStr, "ClassFeeWeiXiuManager_ GetEndServiceListByCentersn")
                 While r.Read

@@ -27,6 +27,7 @@ Public Class ClassHumanInfoManager
     End Function
     Dim _dbStr As String = ""
     Dim _orgCode As String = ""
+    Dim _syncTime As Integer = 30
     WithEvents syncTimer As System.Timers.Timer
 
     ''' <summary>
@@ -44,6 +45,10 @@ Public Class ClassHumanInfoManager
     Public Sub Init(ByVal dbStr As String, ByVal orgCode As String, Optional syncTime As Integer = 30)
         _dbStr = dbStr
         _orgCode = orgCode
+        _syncTime = syncTime
+        If syncTimer IsNot Nothing Then
+            syncTimer.Dispose()
+        End If
         syncTimer = New Timers.Timer()
         With syncTimer
             ' Converts minutes to milliseconds, e.g. 30 gives 1,800,000 ms.
@@ -64,9 +69,7 @@ Public Class ClassHumanInfoManager
     End Sub
 
     Private Sub syncTimer_Elapsed(sender As Object, e As Timers.ElapsedEventArgs) Handles syncTimer.Elapsed
-        ' Calls Init without syncTime, so every refresh after the first runs at the default 30
-        ' minutes.
-        Init(_dbStr, _orgCode)
+        Init(_dbStr, _orgCode, _syncTime)
     End Sub
     Public Function ExportToExcel(ByVal dbStr As String, ByVal pageHeader As String, ByVal dirSaveTo As String, ByVal fileName As String, ByVal reportList As List(Of ClassHumanInfo), ByVal userInfo As ClassUserInfo) As String
         Try
@@ -229,8 +232,9 @@ Public Class ClassHumanInfoManager
 
     ''' <summary>
     ''' Reads every worksheet and treats its first row as a header. Rows are collected first and
-    ''' inserted afterwards. Returns "" on success, "存在错误：" followed by the failed row numbers, or
-    ''' the exception message when the workbook itself cannot be read.
+    ''' inserted afterwards. Returns "" on success, "存在错误：" followed by the failed row numbers and
+    ''' the names of rows that failed to save, or the exception message when the workbook itself
+    ''' cannot be read.
     ''' </summary>
     Public Function ImportFromExcel(ByVal sr As IO.MemoryStream, ByVal sqlCon As IDbConnection, ByVal orgCode As String, ByVal userInfo As ClassUserInfo) As String
         Try
@@ -251,6 +255,7 @@ Public Class ClassHumanInfoManager
                                 ' A row whose first cell is empty is skipped without being
                                 ' reported.
                                 If row.Cell(colIndex).Value.ToString.Length = 0 Then
+                                    rowIndex += 1
                                     Continue For
                                 End If
                                 ' A non-numeric first cell throws here, so the whole row is logged
@@ -322,10 +327,10 @@ Public Class ClassHumanInfoManager
             Next
             If infoList IsNot Nothing AndAlso infoList.Count > 0 Then
                 ' Each row is inserted on its own and nothing checks for an existing cardId.
-                ' Insert results are not examined, so a row that fails to insert is not listed in
-                ' the returned message. Rows inserted before a failure stay in the database.
+                ' A row that fails to insert is listed in the returned message by its name. Rows
+                ' inserted before a failure stay in the database.
                 For Each itmInfo As ClassHumanInfo In infoList
-                    Insert(sqlCon, itmInfo)
+                    If Insert(sqlCon, itmInfo) = -1 Then errInfo.AppendFormat("{0},{1}", itmInfo.humanName, "保存失败")
                 Next
             End If
 

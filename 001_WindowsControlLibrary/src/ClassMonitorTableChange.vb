@@ -106,10 +106,8 @@ Public Class ClassMonitorTableChange
         Try
             Me.DbStr = dbStr
             Me.isWriteLog = isWriteLog
-            ' Stop is called before Start so this instance begins with its own listener for this
-            ' connection string. Start must run before any SqlDependency is created with the
-            ' default options, or executing the command fails.
-            SqlDependency.Stop(Me.DbStr) '停止sqlDependency
+            ' Start must run before any SqlDependency is created with the default options, or
+            ' executing the command fails.
             SqlDependency.Start(Me.DbStr)
             ' The same open connection is kept by every sub-monitor and reused for every
             ' re-registration and handler. If it is closed later, Register fails, logs and returns
@@ -414,6 +412,7 @@ Public Class ClassMonitorTableChange
                 ' so remove the existing one so the 
                 ' new data can be reloaded.
                 RemoveHandler dep.OnChange, AddressOf dep_OnChange
+                SyncLock SqlConn
 
 
                 ' Only row changes reach the outer class. Other causes, such as Truncate, an
@@ -430,6 +429,7 @@ Public Class ClassMonitorTableChange
                 ' synchronous, so anything the handlers write to the watched table while it is
                 ' raised happens before the new subscription exists.
                 Register(CmdTxt, SqlConn)
+                End SyncLock
 
                 ' Every notification is logged, including those that raise no event. This line
                 ' does not depend on the isWriteLog flag.
@@ -457,6 +457,7 @@ Public Class ClassMonitorTableChange
                 End If
 
                 ' Setup the command
+                SyncLock SqlConn
                 Dim cmd As SqlCommand = New SqlCommand(CmdTxt, SqlConn)
 
                 Try
@@ -474,6 +475,7 @@ Public Class ClassMonitorTableChange
                     ' Dispose the command
                     If cmd IsNot Nothing Then cmd.Dispose()
                 End Try
+                End SyncLock
                 Return True
 
             Catch ex As Exception

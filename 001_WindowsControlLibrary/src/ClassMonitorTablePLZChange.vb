@@ -53,11 +53,9 @@ Public Class ClassMonitorTablePLZChange : Implements IDisposable
         Try
             Me.DbStr = dbStr
             Me.isWriteLog = isWriteLog
-            ' Stop before Start drops any listener already opened for this connection string,
-            ' so Start begins from a fresh one; Dispose calls Stop for the same string.
-            System.Data.SqlClient.SqlDependency.Stop(dbStr)
+            ' Dispose calls Stop for the same string.
             System.Data.SqlClient.SqlDependency.Start(dbStr)
-            '使用前必须调用 SqlDependency.Stop(Me.DbStr) 和 SqlDependency.Start(Me.DbStr)
+            '使用前必须调用 SqlDependency.Start(Me.DbStr)
             '实际上这两个静态方法对应着不同的操作：
             'SqlDependency.Start 开启该静态方法表示希望向sql server请求发送表更新的消息
             'SqlDependency.Stop 关闭该静态方法表示希望停止接收关于表更新的消息
@@ -148,7 +146,7 @@ Public Class ClassMonitorTablePLZChange : Implements IDisposable
 
             End If
             If isWriteLog Then
-                ClassMyLog.WriteEntry($"DeleteVehicleInfoTmp:{deleteCount},vehicleList.Count:{vehicleList.Count}")
+                ClassMyLog.WriteEntry($"DeleteVehicleInfoTmp:{deleteCount},vehicleList.Count:{vehicleList?.Count}")
             End If
 
         Catch ex As System.Exception
@@ -186,7 +184,7 @@ Public Class ClassMonitorTablePLZChange : Implements IDisposable
                 deleteCount = Me.tangCiSetManager.TruncateTmp(sqlCon)
             End If
             If isWriteLog Then
-                ClassMyLog.WriteEntry($" tangCiSetTableChange_TableChanged Delete ZoneAlertSetTmp:{deleteCount},tangCiSetList.Count:{tangCiSetList.Count}")
+                ClassMyLog.WriteEntry($" tangCiSetTableChange_TableChanged Delete ZoneAlertSetTmp:{deleteCount},tangCiSetList.Count:{tangCiSetList?.Count}")
             End If
         Catch ex As System.Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "tangCiSetTableChange_TableChanged")
@@ -213,7 +211,7 @@ Public Class ClassMonitorTablePLZChange : Implements IDisposable
                 deleteCount = Me.zoneAlertSetManager.DeleteZoneAlertSetTmp(sqlCon)
             End If
             If isWriteLog Then
-                ClassMyLog.WriteEntry($" zoneAlertSetTableChange_TableInsertEvent Delete ZoneAlertSetTmp:{deleteCount},zoneAlertSetList.Count:{zoneAlertSetList.Count}")
+                ClassMyLog.WriteEntry($" zoneAlertSetTableChange_TableInsertEvent Delete ZoneAlertSetTmp:{deleteCount},zoneAlertSetList.Count:{zoneAlertSetList?.Count}")
             End If
         Catch ex As System.Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "zoneAlertSetTableChange_TableInsertEvent")
@@ -240,7 +238,7 @@ Public Class ClassMonitorTablePLZChange : Implements IDisposable
                 deleteCount = Me.zoneManager.CmdDeleteZoneListOldFromZoneTmp(sqlCon)
             End If
             If isWriteLog Then
-                ClassMyLog.WriteEntry($"TableInsertEvent CmdDeleteZoneListOldFromZoneTmp:{deleteCount},zoneList.Count:{zoneList.Count}")
+                ClassMyLog.WriteEntry($"TableInsertEvent CmdDeleteZoneListOldFromZoneTmp:{deleteCount},zoneList.Count:{zoneList?.Count}")
             End If
         Catch ex As System.Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "zoneTableChange_TableInsertEvent")
@@ -275,7 +273,7 @@ Public Class ClassMonitorTablePLZChange : Implements IDisposable
                 deleteCount = roadOrdersManager.TruncateTmp(sqlCon)
             End If
             If isWriteLog Then
-                ClassMyLog.WriteEntry($"roadOrdersTableChange_TableChangeEvent TruncateTmp:{deleteCount},croList.Count:{croList.Count}")
+                ClassMyLog.WriteEntry($"roadOrdersTableChange_TableChangeEvent TruncateTmp:{deleteCount},croList.Count:{croList?.Count}")
             End If
         Catch ex As System.Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "roadOrdersTableChange_TableChangeEvent")
@@ -305,7 +303,7 @@ Public Class ClassMonitorTablePLZChange : Implements IDisposable
                 deleteCount = transOrdersManager.TruncateTmp(sqlCon)
             End If
             If isWriteLog Then
-                ClassMyLog.WriteEntry($"transOrdersTableChange_TableChangeEvent TruncateTmp:{deleteCount},croList.Count:{transOrdersList.Count}")
+                ClassMyLog.WriteEntry($"transOrdersTableChange_TableChangeEvent TruncateTmp:{deleteCount},croList.Count:{transOrdersList?.Count}")
             End If
         Catch ex As System.Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "transOrdersTableChange_TableChangeEvent")

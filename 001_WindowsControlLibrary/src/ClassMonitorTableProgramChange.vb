@@ -51,9 +51,7 @@ Public Class ClassMonitorTableProgramChange
             Me.DbStr = dbStr
             Me.isWriteLog = isWriteLog
 
-            ' Start must run before any dependency is registered for this connection string; the
-            ' Stop first balances a listener left by an earlier Start with the same string.
-            SqlDependency.Stop(Me.DbStr)
+            ' Start must run before any dependency is registered for this connection string.
             SqlDependency.Start(Me.DbStr)
 
             Dim monitorTableText As String = ""
@@ -110,7 +108,7 @@ Public Class ClassMonitorTableProgramChange
             End If
 
             If isWriteLog = True Then
-                WriteEntry(String.Format("programModelTableChange_ TableChangeEvent TruncateTmp:{0},croList.Count:{1}", deleteNumber, croList.Count))
+                WriteEntry(String.Format("programModelTableChange_ TableChangeEvent TruncateTmp:{0},croList.Count:{1}", deleteNumber, If(croList Is Nothing, 0, croList.Count)))
             End If
         Catch ex As Exception
             WriteException(ex, TraceEventType.Critical, "programModelTableChange_ TableChangeEvent")
@@ -141,7 +139,7 @@ Public Class ClassMonitorTableProgramChange
             End If
 
             If isWriteLog = True Then
-                WriteEntry(String.Format("programVehicleTableChange_ TableChangeEvent TruncateTmp:{0},croList.Count:{1}", deleteNumber, croList.Count))
+                WriteEntry(String.Format("programVehicleTableChange_ TableChangeEvent TruncateTmp:{0},croList.Count:{1}", deleteNumber, If(croList Is Nothing, 0, croList.Count)))
             End If
         Catch ex As Exception
             WriteException(ex, TraceEventType.Critical, "programVehicleTableChange_ TableChangeEvent")

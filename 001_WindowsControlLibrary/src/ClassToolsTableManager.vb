@@ -81,6 +81,7 @@ Public Class ClassToolsTableManager
 
     Private _dbStr As String = ""
     Private _orgCode As String = ""
+    Private _syncTime As Integer = 30
 
 #Region "每30秒更新toolsTableHash和toolsTableHashByToolsSN "
     ''' <summary>
@@ -92,6 +93,7 @@ Public Class ClassToolsTableManager
     Public Sub Init(dbStr As String, orgCode As String, Optional syncTime As Integer = 30)
         _dbStr = dbStr
         _orgCode = orgCode
+        _syncTime = syncTime
         If syncTimer IsNot Nothing Then syncTimer.Dispose()
         syncTimer = New Timers.Timer
         Dim t = syncTimer
@@ -131,10 +133,10 @@ Public Class ClassToolsTableManager
         Return toolsTableHashByToolsSN(sn)
     End Function
     Private Sub syncTimer_Elapsed(sender As Object, e As Timers.ElapsedEventArgs) Handles syncTimer.Elapsed
-        ' Init is called here with its default, so after the first tick the interval is always 30
-        ' seconds, whatever syncTime the caller gave. Elapsed runs on a thread-pool thread, which
-        ' is why both indexes are synchronized hashtables.
-        Init(_dbStr, _orgCode)
+        ' Init is called here with the caller's syncTime, so the interval is kept across ticks.
+        ' Elapsed runs on a thread-pool thread, which is why both indexes are synchronized
+        ' hashtables.
+        Init(_dbStr, _orgCode, _syncTime)
     End Sub
 
 #End Region
@@ -425,12 +427,12 @@ Public Class ClassToolsTableManager
                 Next
             Next
 
-            ' Nothing is inserted until every sheet has been read. A row whose Insert fails is not
-            ' listed in the returned text. No existing records are looked up, so importing the
+            ' Nothing is inserted until every sheet has been read. A row whose Insert fails is
+            ' listed in the returned text by its name. No existing records are looked up, so importing the
             ' same file twice adds the rows twice.
             If toolsTableList IsNot Nothing AndAlso toolsTableList.Count > 0 Then
                 For Each toolsTableTmp As ClassToolsTable In toolsTableList
-                    Insert(sqlCon, toolsTableTmp)
+                    If Insert(sqlCon, toolsTableTmp) < 0 Then returnError.AppendFormat("{0},{1}", toolsTableTmp.toolName, "保存失败")
                 Next
             End If
             Dim returnString As String = returnError.ToString

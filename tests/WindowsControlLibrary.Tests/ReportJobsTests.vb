@@ -3,7 +3,8 @@ Imports System.Net.Sockets
 Imports WindowsControlLibrary
 
 ''' <summary>
-''' The heartbeat to the service center, the speed report and the weight report over a day's records.
+''' The heartbeat to the service center, the speed report and the weight report over a day's records, and a driver's
+''' work time between two work logs.
 ''' </summary>
 Public Class ReportJobsTests
 
@@ -115,5 +116,32 @@ Public Class ReportJobsTests
         Assert.Equal(EnumTransLogLogType.异常报警点, r(1).logType)
         ' the caller gets the list back rounded and without negative weights
         Assert.All(t, Sub(sm) Assert.True(sm.weight >= 0 AndAlso sm.weight = Math.Round(sm.weight, 2)))
+    End Sub
+
+    <Fact>
+    Public Sub WeightReport_ZeroesEachShortCreepBetweenStops()
+        Dim t = Track(New Date(2024, 5, 6, 8, 0, 0), 1, {0, 3, 0, 3, 0})
+        Call New ClassBatchWeightReport("", Nothing).BatchFilterLowSpeed(t)
+        Assert.All(t, Sub(sm) Assert.Equal(0F, sm.MyRecSpeed))
+    End Sub
+
+    <Fact>
+    Public Sub SpeedChange_ReportsATrackThatMovesThroughoutAsOneRun()
+        Dim t = Track(New Date(2024, 5, 6, 8, 0, 0), 1, {40, 45, 50, 50, 45, 40, 40, 45})
+        Dim c As New ClassBatchSpeedChange
+        Dim runs As New List(Of Integer()), stops As New List(Of Integer())
+        AddHandler c.RunOverEvent, Sub(s, a, b, vi) runs.Add({a, b})
+        AddHandler c.StopOverEvent, Sub(s, a, b, vi) stops.Add({a, b})
+        c.BatchSpeedChange(t, New ClassVehicleInfo)
+        Assert.Empty(stops)
+        Assert.Equal({0, 4}, Assert.Single(runs))
+    End Sub
+
+    <Fact>
+    Public Sub DriverWorkReport_WorkTimeIsTheMinutesFromThePreviousLogToTheCurrentOne()
+        Dim report As New ClassDriverWorkReport With {
+            .PreDriverWorkLog = New ClassDriverWorkLog With {.createDate = New Date(2024, 5, 6, 8, 0, 0)},
+            .CurDriverWorkLog = New ClassDriverWorkLog With {.createDate = New Date(2024, 5, 6, 10, 30, 0)}}
+        Assert.Equal(150L, report.WorkTime)
     End Sub
 End Class

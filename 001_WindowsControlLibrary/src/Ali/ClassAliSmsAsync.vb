@@ -5,8 +5,8 @@ Namespace Ali
 <Serializable()>
 Public Class ClassAliSmsAsync
     ''' <summary>
-    ''' Raised once for each request that Send managed to start, from the response callback rather
-    ''' than the caller's thread. On failure code is "1" and the third argument is the exception
+    ''' Raised once for each call to Send, from the response callback, or on the caller's thread
+    ''' when the request cannot be started. On failure code is "1" and the third argument is the exception
     ''' message, not the caller's object.
     ''' </summary>
     Public Event sendOver(ByVal sender As Object, ByVal sendResult As Result, ByVal sendObj As Object)
@@ -24,6 +24,7 @@ Public Class ClassAliSmsAsync
             req.BeginGetResponse(AddressOf BatchGetSms, New Object() {req, o})
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassAliSmsAsync_send")
+            RaiseEvent sendOver(Me, New Result() With {.Message = ex.Message, .code = "1"}, ex.Message)
         End Try
 
         Return Nothing
@@ -34,7 +35,7 @@ Public Class ClassAliSmsAsync
         Try
             Dim req As System.Net.HttpWebRequest = ir.AsyncState(0)
             o = ir.AsyncState(1)
-            Using sr As StreamReader = New StreamReader(req.GetResponse().GetResponseStream())
+            Using sr As StreamReader = New StreamReader(req.EndGetResponse(ir).GetResponseStream())
                 ' The reply body is read as XML into Result; a body that cannot be mapped ends in
                 ' the catch branch.
                 Dim oXS As System.Xml.Serialization.XmlSerializer = New System.Xml.Serialization.XmlSerializer(GetType(Result))
