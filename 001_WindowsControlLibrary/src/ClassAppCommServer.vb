@@ -363,16 +363,16 @@ Public Class ClassAppCommServer
             Dim sendSerialNo As UInt16
             Dim entirePacket() As Byte = Escape(tid, content, cmd, clientType, userType, sendSerialNo)
             SyncLock sendCmdList.SyncRoot
-            If sendCmdList.ContainsKey(tid) Then
-                Dim terCmdList As Hashtable = CType(sendCmdList(tid), Hashtable)
-                If terCmdList.ContainsKey(sendSerialNo) = False Then
-                    terCmdList.Add(sendSerialNo, entirePacket)
+                If sendCmdList.ContainsKey(tid) Then
+                    Dim terCmdList As Hashtable = CType(sendCmdList(tid), Hashtable)
+                    If terCmdList.ContainsKey(sendSerialNo) = False Then
+                        terCmdList.Add(sendSerialNo, entirePacket)
+                    End If
+                Else
+                    Dim newCmdList As Hashtable = Collections.Hashtable.Synchronized(New Hashtable)
+                    newCmdList.Add(sendSerialNo, entirePacket)
+                    sendCmdList.Add(tid, newCmdList)
                 End If
-            Else
-                Dim newCmdList As Hashtable = Collections.Hashtable.Synchronized(New Hashtable)
-                newCmdList.Add(sendSerialNo, entirePacket)
-                sendCmdList.Add(tid, newCmdList)
-            End If
             End SyncLock
             Dim tinfo As ClassTerminalLoginInfo = tm.IsContainsTerminal(tid)
             If tinfo IsNot Nothing Then

@@ -46,57 +46,57 @@ Public Class ClassBatchDailyReport
     Private ReadOnly batchLock As New Object
     Public Function BatchDailyReportMulti(startTime As Date, endTime As Date) As String
         SyncLock batchLock
-        Try
-            ' Only one range run at a time. A second call returns at once without queuing.
-            If isBatching Then
-                CommonDll.ClassMyLog.WriteEntry("正在执行中,退出")
-                Return "正在执行中，退出"
-            Else
-                CommonDll.ClassMyLog.WriteEntry("可以执行")
-            End If
-            Dim start As Integer = 0
-            ' The range includes both ends. A two-day difference gives three entries.
-            Dim end1 As Integer = DateDiff(DateInterval.Day, startTime, endTime)
-            batchList.Clear()
-            batchIndex = 0
-            isBatching = True
-            While start <= end1
-                Dim newItem As Date = DateAdd(DateInterval.Day, start, startTime)
-                batchList.Add(newItem)
-                start += 1
-            End While
-            vehicleList = vehicleManager.GetVehicleListByTidLike(_dbStr, "")
-            With batchTimer
-                ' One day is dispatched every 180000 ms (3 minutes). The first day is dispatched
-                ' right away. A tick after the last day clears isBatching, so N days keep the
-                ' batch busy for about N*3 minutes.
-                .Interval = 60000 * 3
-                .Start()
-            End With
-            Dim d As Date = batchList.Item(batchIndex)
-            BatchDailyReport(d)
-            batchIndex += 1
-        Catch ex As Exception
-            CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "excuteDailyReportOnDate_BatchDailyReportMulti")
-            isBatching = False
-        End Try
+            Try
+                ' Only one range run at a time. A second call returns at once without queuing.
+                If isBatching Then
+                    CommonDll.ClassMyLog.WriteEntry("正在执行中,退出")
+                    Return "正在执行中，退出"
+                Else
+                    CommonDll.ClassMyLog.WriteEntry("可以执行")
+                End If
+                Dim start As Integer = 0
+                ' The range includes both ends. A two-day difference gives three entries.
+                Dim end1 As Integer = DateDiff(DateInterval.Day, startTime, endTime)
+                batchList.Clear()
+                batchIndex = 0
+                isBatching = True
+                While start <= end1
+                    Dim newItem As Date = DateAdd(DateInterval.Day, start, startTime)
+                    batchList.Add(newItem)
+                    start += 1
+                End While
+                vehicleList = vehicleManager.GetVehicleListByTidLike(_dbStr, "")
+                With batchTimer
+                    ' One day is dispatched every 180000 ms (3 minutes). The first day is dispatched
+                    ' right away. A tick after the last day clears isBatching, so N days keep the
+                    ' batch busy for about N*3 minutes.
+                    .Interval = 60000 * 3
+                    .Start()
+                End With
+                Dim d As Date = batchList.Item(batchIndex)
+                BatchDailyReport(d)
+                batchIndex += 1
+            Catch ex As Exception
+                CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "excuteDailyReportOnDate_BatchDailyReportMulti")
+                isBatching = False
+            End Try
         End SyncLock
         Return "操作在执行"
     End Function
 
     Private Sub batchTimer_Elapsed(sender As Object, e As System.Timers.ElapsedEventArgs) Handles batchTimer.Elapsed
         SyncLock batchLock
-        If batchIndex < batchList.Count Then
-            Dim d As Date = batchList.Item(batchIndex)
-            BatchDailyReport(d)
-            batchIndex += 1
-        Else
-            CommonDll.ClassMyLog.WriteEntry("执行完成")
-            isBatching = False
-            batchList.Clear()
-            batchTimer.Stop()
-            batchIndex = 0
-        End If
+            If batchIndex < batchList.Count Then
+                Dim d As Date = batchList.Item(batchIndex)
+                BatchDailyReport(d)
+                batchIndex += 1
+            Else
+                CommonDll.ClassMyLog.WriteEntry("执行完成")
+                isBatching = False
+                batchList.Clear()
+                batchTimer.Stop()
+                batchIndex = 0
+            End If
         End SyncLock
     End Sub
 

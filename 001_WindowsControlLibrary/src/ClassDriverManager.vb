@@ -398,45 +398,45 @@ Public Class ClassDriverManager
 
                 If cd IsNot Nothing Then
                     SyncLock driverListHash.SyncRoot
-                    Dim tmpList As List(Of ClassDriver) = driverListHash(cd.TerminalID)
-                    Select Case DriverVehicle.OprState
-                        ' Replaces the first cached entry with the same DriverID, or adds it, so
-                        ' the list keeps one entry per DriverID for this case.
-                        Case EnumDatabaseOprState.更新
-                            If tmpList IsNot Nothing Then
-                                Dim iExist As Integer = IsContainsCDByDriverID(cd.DriverID, tmpList)
-                                If iExist <> -1 Then tmpList.RemoveAt(iExist)
-                                tmpList.Add(cd)
-                                driverListHash(cd.TerminalID) = tmpList
-                            Else
-                                tmpList = New List(Of ClassDriver)
-                                tmpList.Add(cd)
-                                driverListHash.Add(cd.TerminalID, tmpList)
-                            End If
-                        ' Removes the first entry with that DriverID and drops the terminal key
-                        ' once its list is empty, so GetDriverNames then returns "".
-                        Case EnumDatabaseOprState.删除
-                            If tmpList IsNot Nothing AndAlso tmpList.Count > 0 Then
-                                Dim iExist As Integer = IsContainsCDByDriverID(cd.DriverID, tmpList)
-                                If iExist <> -1 Then tmpList.RemoveAt(iExist)
-                                If tmpList.Count > 0 Then
+                        Dim tmpList As List(Of ClassDriver) = driverListHash(cd.TerminalID)
+                        Select Case DriverVehicle.OprState
+                            ' Replaces the first cached entry with the same DriverID, or adds it, so
+                            ' the list keeps one entry per DriverID for this case.
+                            Case EnumDatabaseOprState.更新
+                                If tmpList IsNot Nothing Then
+                                    Dim iExist As Integer = IsContainsCDByDriverID(cd.DriverID, tmpList)
+                                    If iExist <> -1 Then tmpList.RemoveAt(iExist)
+                                    tmpList.Add(cd)
                                     driverListHash(cd.TerminalID) = tmpList
                                 Else
-                                    driverListHash.Remove(cd.TerminalID)
+                                    tmpList = New List(Of ClassDriver)
+                                    tmpList.Add(cd)
+                                    driverListHash.Add(cd.TerminalID, tmpList)
                                 End If
+                            ' Removes the first entry with that DriverID and drops the terminal key
+                            ' once its list is empty, so GetDriverNames then returns "".
+                            Case EnumDatabaseOprState.删除
+                                If tmpList IsNot Nothing AndAlso tmpList.Count > 0 Then
+                                    Dim iExist As Integer = IsContainsCDByDriverID(cd.DriverID, tmpList)
+                                    If iExist <> -1 Then tmpList.RemoveAt(iExist)
+                                    If tmpList.Count > 0 Then
+                                        driverListHash(cd.TerminalID) = tmpList
+                                    Else
+                                        driverListHash.Remove(cd.TerminalID)
+                                    End If
 
-                            End If
-                        ' Appends without checking for an existing entry with the same DriverID.
-                        Case EnumDatabaseOprState.添加
-                            If tmpList IsNot Nothing Then
-                                tmpList.Add(cd)
-                                driverListHash(cd.TerminalID) = tmpList
-                            Else
-                                tmpList = New List(Of ClassDriver)
-                                tmpList.Add(cd)
-                                driverListHash.Add(cd.TerminalID, tmpList)
-                            End If
-                    End Select
+                                End If
+                            ' Appends without checking for an existing entry with the same DriverID.
+                            Case EnumDatabaseOprState.添加
+                                If tmpList IsNot Nothing Then
+                                    tmpList.Add(cd)
+                                    driverListHash(cd.TerminalID) = tmpList
+                                Else
+                                    tmpList = New List(Of ClassDriver)
+                                    tmpList.Add(cd)
+                                    driverListHash.Add(cd.TerminalID, tmpList)
+                                End If
+                        End Select
                     End SyncLock
                 End If
             Next

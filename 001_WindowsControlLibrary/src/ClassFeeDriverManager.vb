@@ -18,111 +18,111 @@ Partial Public Class ClassFeeDriverManager
             Dim lst As New List(Of ClassFeeDriver)
             Using wb = New XLWorkbook(sr)
 
-            For Each ws In wb.Worksheets '对于每一个工作表
-                ws.ColumnCount()
-                Dim rowIndex = 1
-                For Each row In ws.Rows '对于工作表的每一行
-                    Dim columnIndex = 1
-                    If rowIndex > 1 Then
-                        Try
-                            Dim nt As ClassFeeDriver = New ClassFeeDriver()
-                            With nt
-                                ' Columns must follow the ExportToExcel layout: name, licence, fee
-                                ' date, six fee columns, creator, memo, sn.
-                                .driverName = Trim(row.Cell(columnIndex).Value)
-                                If .driverName.Length = 0 Then
-                                    errStr.AppendFormat("第{0}行姓名不能为空", rowIndex)
-                                    ' Continue For skips the increment at the loop end, so every
-                                    ' early exit advances rowIndex itself. Without it, each later
-                                    ' error message would name the wrong row.
-                                    rowIndex += 1
-                                    Continue For
-                                End If
-                                columnIndex += 1
-
-                                Dim driverZS = Trim(row.Cell(columnIndex).Value)
-                                If driverZS.Length = 0 Then
-                                    errStr.AppendFormat("第{0}行驾驶证不能为空", rowIndex)
-                                    rowIndex += 1
-                                    Continue For
-                                End If
-                                ' The licence must belong to an existing driver. The record is
-                                ' linked by that driver's ID, not by the name in column 1.
-                                Dim tmpDriver = managerDriver.GetDriverByDriverZhengShu(driverZS, sqlCon)
-                                If tmpDriver Is Nothing Then
-                                    errStr.AppendFormat("第{0}行驾驶证不存在", rowIndex)
-                                    rowIndex += 1
-                                    Continue For
-                                End If
-                                .driverID = tmpDriver.DriverID
-                                columnIndex += 1
-
-
-                                Dim strFeeDate As String = Trim(row.Cell(columnIndex).Value)
-                                If strFeeDate.Length = 0 Then
-                                    errStr.AppendFormat("第{0}行日期不能为空", rowIndex)
-                                    rowIndex += 1
-                                    Continue For
-                                End If
-                                If Not IsDate(strFeeDate) Then
-                                    errStr.AppendFormat("第{0}行日期格式不对", rowIndex)
-                                    rowIndex += 1
-                                    Continue For
-                                End If
-                                .feeDate = strFeeDate
-                                columnIndex += 1
-
-                                .salary = Trim(row.Cell(columnIndex).Value)
-                                columnIndex += 1
-
-                                .travelFee = Trim(row.Cell(columnIndex).Value)
-                                columnIndex += 1
-
-                                .phoneFee = Trim(row.Cell(columnIndex).Value)
-                                columnIndex += 1
-
-                                .bxFee = Trim(row.Cell(columnIndex).Value)
-                                columnIndex += 1
-
-                                .bonus = Trim(row.Cell(columnIndex).Value)
-                                columnIndex += 1
-
-                                .otherFee = Trim(row.Cell(columnIndex).Value)
-                                columnIndex += 1
-
-                                ' The creator column of the sheet is never read, and the importing
-                                ' centersn replaces it. The column is still stepped over so that
-                                ' memo and sn stay in columns 11 and 12.
-                                .createMan = centersn
-                                columnIndex += 1
-
-                                .memo = Trim(row.Cell(columnIndex).Value)
-                                columnIndex += 1
-
-                                ' An empty or non-numeric sn becomes -1. GetClassBySn then finds
-                                ' no record, so the row is inserted as a new record.
-                                Dim strSn As String = Trim(row.Cell(columnIndex).Value)
-                                If strSn.Length = 0 Then
-                                    .sn = -1
-                                Else
-                                    If IsNumeric(strSn) Then
-                                        .sn = strSn
-                                    Else
-                                        .sn = -1
+                For Each ws In wb.Worksheets '对于每一个工作表
+                    ws.ColumnCount()
+                    Dim rowIndex = 1
+                    For Each row In ws.Rows '对于工作表的每一行
+                        Dim columnIndex = 1
+                        If rowIndex > 1 Then
+                            Try
+                                Dim nt As ClassFeeDriver = New ClassFeeDriver()
+                                With nt
+                                    ' Columns must follow the ExportToExcel layout: name, licence, fee
+                                    ' date, six fee columns, creator, memo, sn.
+                                    .driverName = Trim(row.Cell(columnIndex).Value)
+                                    If .driverName.Length = 0 Then
+                                        errStr.AppendFormat("第{0}行姓名不能为空", rowIndex)
+                                        ' Continue For skips the increment at the loop end, so every
+                                        ' early exit advances rowIndex itself. Without it, each later
+                                        ' error message would name the wrong row.
+                                        rowIndex += 1
+                                        Continue For
                                     End If
-                                End If
-                                columnIndex += 1
+                                    columnIndex += 1
 
-                            End With
-                            lst.Add(nt)
-                        Catch ex As Exception
-                            CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassFeeDriverManager_  ImportFromExcel")
-                            errStr.AppendFormat("第{0}行,{1}", rowIndex, ex.Message)
-                        End Try
-                    End If
-                    rowIndex += 1
+                                    Dim driverZS = Trim(row.Cell(columnIndex).Value)
+                                    If driverZS.Length = 0 Then
+                                        errStr.AppendFormat("第{0}行驾驶证不能为空", rowIndex)
+                                        rowIndex += 1
+                                        Continue For
+                                    End If
+                                    ' The licence must belong to an existing driver. The record is
+                                    ' linked by that driver's ID, not by the name in column 1.
+                                    Dim tmpDriver = managerDriver.GetDriverByDriverZhengShu(driverZS, sqlCon)
+                                    If tmpDriver Is Nothing Then
+                                        errStr.AppendFormat("第{0}行驾驶证不存在", rowIndex)
+                                        rowIndex += 1
+                                        Continue For
+                                    End If
+                                    .driverID = tmpDriver.DriverID
+                                    columnIndex += 1
+
+
+                                    Dim strFeeDate As String = Trim(row.Cell(columnIndex).Value)
+                                    If strFeeDate.Length = 0 Then
+                                        errStr.AppendFormat("第{0}行日期不能为空", rowIndex)
+                                        rowIndex += 1
+                                        Continue For
+                                    End If
+                                    If Not IsDate(strFeeDate) Then
+                                        errStr.AppendFormat("第{0}行日期格式不对", rowIndex)
+                                        rowIndex += 1
+                                        Continue For
+                                    End If
+                                    .feeDate = strFeeDate
+                                    columnIndex += 1
+
+                                    .salary = Trim(row.Cell(columnIndex).Value)
+                                    columnIndex += 1
+
+                                    .travelFee = Trim(row.Cell(columnIndex).Value)
+                                    columnIndex += 1
+
+                                    .phoneFee = Trim(row.Cell(columnIndex).Value)
+                                    columnIndex += 1
+
+                                    .bxFee = Trim(row.Cell(columnIndex).Value)
+                                    columnIndex += 1
+
+                                    .bonus = Trim(row.Cell(columnIndex).Value)
+                                    columnIndex += 1
+
+                                    .otherFee = Trim(row.Cell(columnIndex).Value)
+                                    columnIndex += 1
+
+                                    ' The creator column of the sheet is never read, and the importing
+                                    ' centersn replaces it. The column is still stepped over so that
+                                    ' memo and sn stay in columns 11 and 12.
+                                    .createMan = centersn
+                                    columnIndex += 1
+
+                                    .memo = Trim(row.Cell(columnIndex).Value)
+                                    columnIndex += 1
+
+                                    ' An empty or non-numeric sn becomes -1. GetClassBySn then finds
+                                    ' no record, so the row is inserted as a new record.
+                                    Dim strSn As String = Trim(row.Cell(columnIndex).Value)
+                                    If strSn.Length = 0 Then
+                                        .sn = -1
+                                    Else
+                                        If IsNumeric(strSn) Then
+                                            .sn = strSn
+                                        Else
+                                            .sn = -1
+                                        End If
+                                    End If
+                                    columnIndex += 1
+
+                                End With
+                                lst.Add(nt)
+                            Catch ex As Exception
+                                CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassFeeDriverManager_  ImportFromExcel")
+                                errStr.AppendFormat("第{0}行,{1}", rowIndex, ex.Message)
+                            End Try
+                        End If
+                        rowIndex += 1
+                    Next
                 Next
-            Next
             End Using
             ' Writes start only after every sheet is parsed. Insert and Update log their own
             ' failures and return -1. Such a failed write is added to the returned message.
@@ -174,121 +174,121 @@ Partial Public Class ClassFeeDriverManager
     Public Function ExportToExcel(sqlCon As IDbConnection, pageHeader As String, dirSaveTo As String, fileName As String, centersn As Integer, BeginDate As DateTime, EndDate As DateTime, driverName As String, orgCode As String) As String
         Try
             Using wb = New XLWorkbook()
-            Dim ws As IXLWorksheet
-            ws = wb.Worksheets.Add(pageHeader)
-            ws.Name = pageHeader
-            Dim columnIndex As Integer = 0
-            Dim RowIndex As Integer = 1
-            '构建表头
-            columnIndex = 1
-            ExcelMergeESheet(ws, RowIndex, columnIndex, RowIndex, columnIndex, "姓名", 10)
-            columnIndex += 1
-            ExcelMergeESheet(ws, RowIndex, columnIndex, RowIndex, columnIndex, "驾驶证", 10)
-            columnIndex += 1
+                Dim ws As IXLWorksheet
+                ws = wb.Worksheets.Add(pageHeader)
+                ws.Name = pageHeader
+                Dim columnIndex As Integer = 0
+                Dim RowIndex As Integer = 1
+                '构建表头
+                columnIndex = 1
+                ExcelMergeESheet(ws, RowIndex, columnIndex, RowIndex, columnIndex, "姓名", 10)
+                columnIndex += 1
+                ExcelMergeESheet(ws, RowIndex, columnIndex, RowIndex, columnIndex, "驾驶证", 10)
+                columnIndex += 1
 
-            ExcelMergeESheet(ws, RowIndex, columnIndex, RowIndex, columnIndex, "费用日期", 10)
-            columnIndex += 1
+                ExcelMergeESheet(ws, RowIndex, columnIndex, RowIndex, columnIndex, "费用日期", 10)
+                columnIndex += 1
 
-            ExcelMergeESheet(ws, RowIndex, columnIndex, RowIndex, columnIndex, "工资", 10)
-            columnIndex += 1
+                ExcelMergeESheet(ws, RowIndex, columnIndex, RowIndex, columnIndex, "工资", 10)
+                columnIndex += 1
 
-            ExcelMergeESheet(ws, RowIndex, columnIndex, RowIndex, columnIndex, "出差补助", 10)
-            columnIndex += 1
-            ExcelMergeESheet(ws, RowIndex, columnIndex, RowIndex, columnIndex, "通信补助", 10)
-            columnIndex += 1
-            ExcelMergeESheet(ws, RowIndex, columnIndex, RowIndex, columnIndex, "保险", 10)
-            columnIndex += 1
-            ExcelMergeESheet(ws, RowIndex, columnIndex, RowIndex, columnIndex, "奖金", 10)
-            columnIndex += 1
-            ExcelMergeESheet(ws, RowIndex, columnIndex, RowIndex, columnIndex, "其它费用", 10)
-            columnIndex += 1
-            ExcelMergeESheet(ws, RowIndex, columnIndex, RowIndex, columnIndex, "创建人", 10)
-            columnIndex += 1
+                ExcelMergeESheet(ws, RowIndex, columnIndex, RowIndex, columnIndex, "出差补助", 10)
+                columnIndex += 1
+                ExcelMergeESheet(ws, RowIndex, columnIndex, RowIndex, columnIndex, "通信补助", 10)
+                columnIndex += 1
+                ExcelMergeESheet(ws, RowIndex, columnIndex, RowIndex, columnIndex, "保险", 10)
+                columnIndex += 1
+                ExcelMergeESheet(ws, RowIndex, columnIndex, RowIndex, columnIndex, "奖金", 10)
+                columnIndex += 1
+                ExcelMergeESheet(ws, RowIndex, columnIndex, RowIndex, columnIndex, "其它费用", 10)
+                columnIndex += 1
+                ExcelMergeESheet(ws, RowIndex, columnIndex, RowIndex, columnIndex, "创建人", 10)
+                columnIndex += 1
 
-            ExcelMergeESheet(ws, RowIndex, columnIndex, RowIndex, columnIndex, "备注", 10)
-            columnIndex += 1
+                ExcelMergeESheet(ws, RowIndex, columnIndex, RowIndex, columnIndex, "备注", 10)
+                columnIndex += 1
 
-            ExcelMergeESheet(ws, RowIndex, columnIndex, RowIndex, columnIndex, "存储序号", 10)
-            columnIndex += 1
+                ExcelMergeESheet(ws, RowIndex, columnIndex, RowIndex, columnIndex, "存储序号", 10)
+                columnIndex += 1
 
-            columnIndex = 1
-            ws.Columns(columnIndex, columnIndex).Width = 20
-            columnIndex += 1
-            ws.Columns(columnIndex, columnIndex).Width = 20
-            columnIndex += 1
-            ws.Columns(columnIndex, columnIndex).Width = 20
-            columnIndex += 1
-            ws.Columns(columnIndex, columnIndex).Width = 20
-            columnIndex += 1
-            ws.Columns(columnIndex, columnIndex).Width = 20
-            columnIndex += 1
-            ws.Columns(columnIndex, columnIndex).Width = 20
-            columnIndex += 1
-            ws.Columns(columnIndex, columnIndex).Width = 20
-            columnIndex += 1
-            ws.Columns(columnIndex, columnIndex).Width = 20
-            columnIndex += 1
-            ws.Columns(columnIndex, columnIndex).Width = 20
-            columnIndex += 1
-            ws.Columns(columnIndex, columnIndex).Width = 20
-            columnIndex += 1
-            ws.Columns(columnIndex, columnIndex).Width = 20
-            columnIndex += 1
-            ws.Columns(columnIndex, columnIndex).Width = 20
-            columnIndex += 1
+                columnIndex = 1
+                ws.Columns(columnIndex, columnIndex).Width = 20
+                columnIndex += 1
+                ws.Columns(columnIndex, columnIndex).Width = 20
+                columnIndex += 1
+                ws.Columns(columnIndex, columnIndex).Width = 20
+                columnIndex += 1
+                ws.Columns(columnIndex, columnIndex).Width = 20
+                columnIndex += 1
+                ws.Columns(columnIndex, columnIndex).Width = 20
+                columnIndex += 1
+                ws.Columns(columnIndex, columnIndex).Width = 20
+                columnIndex += 1
+                ws.Columns(columnIndex, columnIndex).Width = 20
+                columnIndex += 1
+                ws.Columns(columnIndex, columnIndex).Width = 20
+                columnIndex += 1
+                ws.Columns(columnIndex, columnIndex).Width = 20
+                columnIndex += 1
+                ws.Columns(columnIndex, columnIndex).Width = 20
+                columnIndex += 1
+                ws.Columns(columnIndex, columnIndex).Width = 20
+                columnIndex += 1
+                ws.Columns(columnIndex, columnIndex).Width = 20
+                columnIndex += 1
 
-            ' Data starts on row 2, matching the import that skips row 1.
-            RowIndex += 1
-            '/////////构建数据表
-            Dim lst = GetListBy(sqlCon, centersn, BeginDate, EndDate, driverName, orgCode)
-            If Not lst Is Nothing Then
-                For Each t In lst
-                    columnIndex = 1
+                ' Data starts on row 2, matching the import that skips row 1.
+                RowIndex += 1
+                '/////////构建数据表
+                Dim lst = GetListBy(sqlCon, centersn, BeginDate, EndDate, driverName, orgCode)
+                If Not lst Is Nothing Then
+                    For Each t In lst
+                        columnIndex = 1
 
-                    ws.Cell(RowIndex, columnIndex).Value = Trim(t.driverName)
-                    columnIndex += 1
-                    ws.Cell(RowIndex, columnIndex).Value = Trim(t.driverZhengShu)
-                    columnIndex += 1
-                    ws.Cell(RowIndex, columnIndex).Value = Trim(t.feeDate)
-                    columnIndex += 1
-                    ws.Cell(RowIndex, columnIndex).Value = "'" & Trim(t.salary)
-                    columnIndex += 1
-                    ws.Cell(RowIndex, columnIndex).Value = "'" & Trim(t.travelFee)
-                    columnIndex += 1
-                    ws.Cell(RowIndex, columnIndex).Value = "'" & Trim(t.phoneFee)
-                    columnIndex += 1
-                    ws.Cell(RowIndex, columnIndex).Value = "'" & Trim(t.bxFee)
-                    columnIndex += 1
-                    ws.Cell(RowIndex, columnIndex).Value = "'" & Trim(t.bonus)
-                    columnIndex += 1
-                    ws.Cell(RowIndex, columnIndex).Value = "'" & Trim(t.otherFee)
-                    columnIndex += 1
-                    ws.Cell(RowIndex, columnIndex).Value = Trim(t.createMan)
-                    columnIndex += 1
-                    ws.Cell(RowIndex, columnIndex).Value = Trim(t.memo)
-                    columnIndex += 1
+                        ws.Cell(RowIndex, columnIndex).Value = Trim(t.driverName)
+                        columnIndex += 1
+                        ws.Cell(RowIndex, columnIndex).Value = Trim(t.driverZhengShu)
+                        columnIndex += 1
+                        ws.Cell(RowIndex, columnIndex).Value = Trim(t.feeDate)
+                        columnIndex += 1
+                        ws.Cell(RowIndex, columnIndex).Value = "'" & Trim(t.salary)
+                        columnIndex += 1
+                        ws.Cell(RowIndex, columnIndex).Value = "'" & Trim(t.travelFee)
+                        columnIndex += 1
+                        ws.Cell(RowIndex, columnIndex).Value = "'" & Trim(t.phoneFee)
+                        columnIndex += 1
+                        ws.Cell(RowIndex, columnIndex).Value = "'" & Trim(t.bxFee)
+                        columnIndex += 1
+                        ws.Cell(RowIndex, columnIndex).Value = "'" & Trim(t.bonus)
+                        columnIndex += 1
+                        ws.Cell(RowIndex, columnIndex).Value = "'" & Trim(t.otherFee)
+                        columnIndex += 1
+                        ws.Cell(RowIndex, columnIndex).Value = Trim(t.createMan)
+                        columnIndex += 1
+                        ws.Cell(RowIndex, columnIndex).Value = Trim(t.memo)
+                        columnIndex += 1
 
-                    ws.Cell(RowIndex, columnIndex).Value = "'" & Trim(t.sn)
+                        ws.Cell(RowIndex, columnIndex).Value = "'" & Trim(t.sn)
 
-                    columnIndex += 1
+                        columnIndex += 1
 
-                    RowIndex += 1
-                Next
-            End If
+                        RowIndex += 1
+                    Next
+                End If
 
-            ' The note row sits directly under the last data row. If it is left in at import, its
-            ' second column is empty, so it is reported as a missing licence and skipped.
-            ws.Cell(RowIndex, 1).Value = "注意：存储序号不可以随意改动；当修改时，需要保留原有存储序号；当增加时，此处留空;导入时删除此行"
+                ' The note row sits directly under the last data row. If it is left in at import, its
+                ' second column is empty, so it is reported as a missing licence and skipped.
+                ws.Cell(RowIndex, 1).Value = "注意：存储序号不可以随意改动；当修改时，需要保留原有存储序号；当增加时，此处留空;导入时删除此行"
 
-            ws.RangeUsed.Style.Border.OutsideBorder = XLBorderStyleValues.Thick
-            ws.RangeUsed.Style.Border.InsideBorder = XLBorderStyleValues.Thin
+                ws.RangeUsed.Style.Border.OutsideBorder = XLBorderStyleValues.Thick
+                ws.RangeUsed.Style.Border.InsideBorder = XLBorderStyleValues.Thin
 
-            ExcelSetCellBackGroundESheet(ws, 1, 1, 1, 2, XLColor.Periwinkle)
+                ExcelSetCellBackGroundESheet(ws, 1, 1, 1, 2, XLColor.Periwinkle)
 
 
-            Dim savName As String = dirSaveTo & "\" & fileName
-            wb.SaveAs(savName)
-            Return savName
+                Dim savName As String = dirSaveTo & "\" & fileName
+                wb.SaveAs(savName)
+                Return savName
             End Using
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassFeeDriverManager_  ExportToExcel")

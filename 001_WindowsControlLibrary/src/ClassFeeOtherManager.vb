@@ -16,92 +16,92 @@ Public Class ClassFeeOtherManager
             Dim strAppend As New Text.StringBuilder
             Dim classFeeInfoCollect As New List(Of ClassFeeOther)
             Using b As New ClosedXML.Excel.XLWorkbook(sr)
-            For Each ws As ClosedXML.Excel.IXLWorksheet In b.Worksheets
-                Dim columncount As Integer = ws.ColumnCount()
-                Dim count As Integer = 1
-                For Each r As ClosedXML.Excel.IXLRow In ws.Rows
-                    Dim index As Integer = 1
-                    ' Row 1 of every worksheet is taken as the header and skipped. Count restarts
-                    ' at 1 for each sheet, so the row numbers in the error text are per sheet and
-                    ' do not name the sheet.
-                    If count > 1 Then
-                        Try
-                            Dim feeItem As New ClassFeeOther
+                For Each ws As ClosedXML.Excel.IXLWorksheet In b.Worksheets
+                    Dim columncount As Integer = ws.ColumnCount()
+                    Dim count As Integer = 1
+                    For Each r As ClosedXML.Excel.IXLRow In ws.Rows
+                        Dim index As Integer = 1
+                        ' Row 1 of every worksheet is taken as the header and skipped. Count restarts
+                        ' at 1 for each sheet, so the row numbers in the error text are per sheet and
+                        ' do not name the sheet.
+                        If count > 1 Then
+                            Try
+                                Dim feeItem As New ClassFeeOther
 
-                            With feeItem
-                                ' Columns are read by position in the same order that
-                                ' ExportToExcel writes them: vehicle number, date, place, content,
-                                ' fee, receipt, task, handler, memo, sn. Inserting or moving a
-                                ' column on one side requires the same change on the other.
-                                Dim vehicleNo As String = Trim(r.Cell(index).Value)
-                                If vehicleNo.Length = 0 Then
-                                    strAppend.AppendFormat("第{0}行,{1}", count, vehicleNo & "长度不够")
-                                    ' Continue For skips the count increment at the end of the
-                                    ' loop, so the counter is advanced here to keep later row
-                                    ' numbers in the error text correct.
-                                    count += 1
-                                    Continue For
-                                End If
-                                Dim vehicleInfo = vehicleInfoManager.GetVehicleInfoByVno(vehicleNo, sqlCon, False, False, -1)
-                                If vehicleInfo Is Nothing Then
-                                    strAppend.AppendFormat("第{0}行,{1}", count, vehicleNo & "不存在")
-                                    count += 1
-                                    Continue For
-                                End If
+                                With feeItem
+                                    ' Columns are read by position in the same order that
+                                    ' ExportToExcel writes them: vehicle number, date, place, content,
+                                    ' fee, receipt, task, handler, memo, sn. Inserting or moving a
+                                    ' column on one side requires the same change on the other.
+                                    Dim vehicleNo As String = Trim(r.Cell(index).Value)
+                                    If vehicleNo.Length = 0 Then
+                                        strAppend.AppendFormat("第{0}行,{1}", count, vehicleNo & "长度不够")
+                                        ' Continue For skips the count increment at the end of the
+                                        ' loop, so the counter is advanced here to keep later row
+                                        ' numbers in the error text correct.
+                                        count += 1
+                                        Continue For
+                                    End If
+                                    Dim vehicleInfo = vehicleInfoManager.GetVehicleInfoByVno(vehicleNo, sqlCon, False, False, -1)
+                                    If vehicleInfo Is Nothing Then
+                                        strAppend.AppendFormat("第{0}行,{1}", count, vehicleNo & "不存在")
+                                        count += 1
+                                        Continue For
+                                    End If
 
-                                .vehicleSn = vehicleInfo.vehiclesn
-                                index += 1
+                                    .vehicleSn = vehicleInfo.vehiclesn
+                                    index += 1
 
-                                ' Any conversion failure from cell text to a property's type in
-                                ' this block is caught below. It drops only this row and adds the
-                                ' message to the error text.
-                                .feeDate = Trim(r.Cell(index).Value)
-                                index += 1
+                                    ' Any conversion failure from cell text to a property's type in
+                                    ' this block is caught below. It drops only this row and adds the
+                                    ' message to the error text.
+                                    .feeDate = Trim(r.Cell(index).Value)
+                                    index += 1
 
-                                .feeAddr = Trim(r.Cell(index).Value)
-                                index += 1
+                                    .feeAddr = Trim(r.Cell(index).Value)
+                                    index += 1
 
-                                .feeContent = Trim(r.Cell(index).Value)
-                                index += 1
+                                    .feeContent = Trim(r.Cell(index).Value)
+                                    index += 1
 
-                                .fee = Trim(r.Cell(index).Value)
-                                index += 1
+                                    .fee = Trim(r.Cell(index).Value)
+                                    index += 1
 
-                                .feePhoto = Trim(r.Cell(index).Value)
-                                index += 1
+                                    .feePhoto = Trim(r.Cell(index).Value)
+                                    index += 1
 
-                                .currentTask = Trim(r.Cell(index).Value)
-                                index += 1
+                                    .currentTask = Trim(r.Cell(index).Value)
+                                    index += 1
 
-                                .batchMan = Trim(r.Cell(index).Value)
-                                index += 1
+                                    .batchMan = Trim(r.Cell(index).Value)
+                                    index += 1
 
-                                .memo = Trim(r.Cell(index).Value)
-                                index += 1
+                                    .memo = Trim(r.Cell(index).Value)
+                                    index += 1
 
-                                ' An empty or non-numeric stored number becomes -1, which
-                                ' GetClassBySn looks up below; when no record has that sn, the row
-                                ' is inserted as a new record. A number that matches an existing
-                                ' record makes the row overwrite that record completely.
-                                Dim sn As String = Trim(r.Cell(index).Value)
-                                If sn.Length = 0 Then
-                                    .sn = -1
-                                ElseIf IsNumeric(sn) Then
-                                    .sn = sn
-                                Else
-                                    .sn = -1
-                                End If
-                                index += 1
-                            End With
-                            classFeeInfoCollect.Add(feeItem)
-                        Catch ex As Exception
-                            WriteException(ex, TraceEventType.Critical, "ClassFeeOtherManager_  ImportFromExcel")
-                            strAppend.AppendFormat("第{0}行,{1}", count, ex.Message)
-                        End Try
-                    End If
-                    count += 1
+                                    ' An empty or non-numeric stored number becomes -1, which
+                                    ' GetClassBySn looks up below; when no record has that sn, the row
+                                    ' is inserted as a new record. A number that matches an existing
+                                    ' record makes the row overwrite that record completely.
+                                    Dim sn As String = Trim(r.Cell(index).Value)
+                                    If sn.Length = 0 Then
+                                        .sn = -1
+                                    ElseIf IsNumeric(sn) Then
+                                        .sn = sn
+                                    Else
+                                        .sn = -1
+                                    End If
+                                    index += 1
+                                End With
+                                classFeeInfoCollect.Add(feeItem)
+                            Catch ex As Exception
+                                WriteException(ex, TraceEventType.Critical, "ClassFeeOtherManager_  ImportFromExcel")
+                                strAppend.AppendFormat("第{0}行,{1}", count, ex.Message)
+                            End Try
+                        End If
+                        count += 1
+                    Next
                 Next
-            Next
             End Using
             ' Rows are written only after every sheet has been parsed. A failed Insert or Update
             ' adds a message to the returned text.
@@ -165,104 +165,104 @@ Public Class ClassFeeOtherManager
             Dim dateCreated As Date = Now
             Using workbook As New XLWorkbook
 
-            Dim worksheet As IXLWorksheet = workbook.Worksheets.Add(pageHeader)
+                Dim worksheet As IXLWorksheet = workbook.Worksheets.Add(pageHeader)
 
-            worksheet.Name = pageHeader
-            Dim colindex As Integer = 0
-            Dim rowIndex As Integer = 1
-            colindex = 1
-            ' These header captions and their order must stay in step with the column positions
-            ' read by ImportFromExcel.
-            ExcelMergeESheet(worksheet, rowIndex, colindex, rowIndex, colindex, "车牌号", 10, True, "")
-            colindex = colindex + 1
-            ExcelMergeESheet(worksheet, rowIndex, colindex, rowIndex, colindex, "费用日期", 10, True, "")
-            colindex = colindex + 1
-            ExcelMergeESheet(worksheet, rowIndex, colindex, rowIndex, colindex, "产生地", 10, True, "")
-            colindex = colindex + 1
-            ExcelMergeESheet(worksheet, rowIndex, colindex, rowIndex, colindex, "费用内容", 10, True, "")
-            colindex = colindex + 1
-            ExcelMergeESheet(worksheet, rowIndex, colindex, rowIndex, colindex, "费用", 10, True, "")
-            colindex = colindex + 1
-            ExcelMergeESheet(worksheet, rowIndex, colindex, rowIndex, colindex, "单据", 10, True, "")
-            colindex = colindex + 1
-            ExcelMergeESheet(worksheet, rowIndex, colindex, rowIndex, colindex, "当前任务", 10, True, "")
-            colindex = colindex + 1
-            ExcelMergeESheet(worksheet, rowIndex, colindex, rowIndex, colindex, "经办人", 10, True, "")
-            colindex = colindex + 1
-            ExcelMergeESheet(worksheet, rowIndex, colindex, rowIndex, colindex, "备注", 10, True, "")
-            colindex = colindex + 1
-            ExcelMergeESheet(worksheet, rowIndex, colindex, rowIndex, colindex, "存储序号", 10, True, "")
-            colindex = colindex + 1
-            colindex = 1
-            ' All ten columns, A to J, are set to width 20.
-            worksheet.Columns(colindex, colindex).Width = 20
-            colindex = colindex + 1
-            worksheet.Columns(colindex, colindex).Width = 20
-            colindex = colindex + 1
-            worksheet.Columns(colindex, colindex).Width = 20
-            colindex = colindex + 1
-            worksheet.Columns(colindex, colindex).Width = 20
-            colindex = colindex + 1
-            worksheet.Columns(colindex, colindex).Width = 20
-            colindex = colindex + 1
-            worksheet.Columns(colindex, colindex).Width = 20
-            colindex = colindex + 1
-            worksheet.Columns(colindex, colindex).Width = 20
-            colindex = colindex + 1
-            worksheet.Columns(colindex, colindex).Width = 20
-            colindex = colindex + 1
-            worksheet.Columns(colindex, colindex).Width = 20
-            colindex = colindex + 1
-            worksheet.Columns(colindex, colindex).Width = 20
-            colindex = colindex + 1
-            ' Data starts on row 2, directly under the single header row that import skips.
-            rowIndex = rowIndex + 1
-            Dim list = GetListBy(sqlCon, centersn, beginDate, endDate, vehicleNO, feeAddr, feeContent, currentTask)
-            If list IsNot Nothing Then
-                For Each l In list
-                    colindex = 1
-                    worksheet.Cell(rowIndex, colindex).Value = Trim(l.vehicleNo)
-                    colindex += 1
-                    worksheet.Cell(rowIndex, colindex).Value = Trim(l.feeDate)
-                    colindex += 1
-                    worksheet.Cell(rowIndex, colindex).Value = Trim(l.feeAddr)
-                    colindex += 1
-                    worksheet.Cell(rowIndex, colindex).Value = Trim(l.feeContent)
-                    colindex += 1
-                    worksheet.Cell(rowIndex, colindex).Value = "'" & Trim(l.fee)
-                    colindex += 1
-                    worksheet.Cell(rowIndex, colindex).Value = Trim(l.feePhoto)
-                    colindex += 1
-                    worksheet.Cell(rowIndex, colindex).Value = Trim(l.currentTask)
-                    colindex += 1
-                    worksheet.Cell(rowIndex, colindex).Value = Trim(l.batchMan)
-                    colindex += 1
-                    worksheet.Cell(rowIndex, colindex).Value = Trim(l.memo)
-                    colindex += 1
-                    ' The sn column is the key that ImportFromExcel uses to tell updates from
-                    ' inserts. The apostrophe is written as part of the string, and
-                    ' ImportFromExcel treats any sn that does not pass IsNumeric as a new record.
-                    worksheet.Cell(rowIndex, colindex).Value = "'" & Trim(l.sn)
-                    colindex += 1
-                    rowIndex += 1
-                Next
-            End If
+                worksheet.Name = pageHeader
+                Dim colindex As Integer = 0
+                Dim rowIndex As Integer = 1
+                colindex = 1
+                ' These header captions and their order must stay in step with the column positions
+                ' read by ImportFromExcel.
+                ExcelMergeESheet(worksheet, rowIndex, colindex, rowIndex, colindex, "车牌号", 10, True, "")
+                colindex = colindex + 1
+                ExcelMergeESheet(worksheet, rowIndex, colindex, rowIndex, colindex, "费用日期", 10, True, "")
+                colindex = colindex + 1
+                ExcelMergeESheet(worksheet, rowIndex, colindex, rowIndex, colindex, "产生地", 10, True, "")
+                colindex = colindex + 1
+                ExcelMergeESheet(worksheet, rowIndex, colindex, rowIndex, colindex, "费用内容", 10, True, "")
+                colindex = colindex + 1
+                ExcelMergeESheet(worksheet, rowIndex, colindex, rowIndex, colindex, "费用", 10, True, "")
+                colindex = colindex + 1
+                ExcelMergeESheet(worksheet, rowIndex, colindex, rowIndex, colindex, "单据", 10, True, "")
+                colindex = colindex + 1
+                ExcelMergeESheet(worksheet, rowIndex, colindex, rowIndex, colindex, "当前任务", 10, True, "")
+                colindex = colindex + 1
+                ExcelMergeESheet(worksheet, rowIndex, colindex, rowIndex, colindex, "经办人", 10, True, "")
+                colindex = colindex + 1
+                ExcelMergeESheet(worksheet, rowIndex, colindex, rowIndex, colindex, "备注", 10, True, "")
+                colindex = colindex + 1
+                ExcelMergeESheet(worksheet, rowIndex, colindex, rowIndex, colindex, "存储序号", 10, True, "")
+                colindex = colindex + 1
+                colindex = 1
+                ' All ten columns, A to J, are set to width 20.
+                worksheet.Columns(colindex, colindex).Width = 20
+                colindex = colindex + 1
+                worksheet.Columns(colindex, colindex).Width = 20
+                colindex = colindex + 1
+                worksheet.Columns(colindex, colindex).Width = 20
+                colindex = colindex + 1
+                worksheet.Columns(colindex, colindex).Width = 20
+                colindex = colindex + 1
+                worksheet.Columns(colindex, colindex).Width = 20
+                colindex = colindex + 1
+                worksheet.Columns(colindex, colindex).Width = 20
+                colindex = colindex + 1
+                worksheet.Columns(colindex, colindex).Width = 20
+                colindex = colindex + 1
+                worksheet.Columns(colindex, colindex).Width = 20
+                colindex = colindex + 1
+                worksheet.Columns(colindex, colindex).Width = 20
+                colindex = colindex + 1
+                worksheet.Columns(colindex, colindex).Width = 20
+                colindex = colindex + 1
+                ' Data starts on row 2, directly under the single header row that import skips.
+                rowIndex = rowIndex + 1
+                Dim list = GetListBy(sqlCon, centersn, beginDate, endDate, vehicleNO, feeAddr, feeContent, currentTask)
+                If list IsNot Nothing Then
+                    For Each l In list
+                        colindex = 1
+                        worksheet.Cell(rowIndex, colindex).Value = Trim(l.vehicleNo)
+                        colindex += 1
+                        worksheet.Cell(rowIndex, colindex).Value = Trim(l.feeDate)
+                        colindex += 1
+                        worksheet.Cell(rowIndex, colindex).Value = Trim(l.feeAddr)
+                        colindex += 1
+                        worksheet.Cell(rowIndex, colindex).Value = Trim(l.feeContent)
+                        colindex += 1
+                        worksheet.Cell(rowIndex, colindex).Value = "'" & Trim(l.fee)
+                        colindex += 1
+                        worksheet.Cell(rowIndex, colindex).Value = Trim(l.feePhoto)
+                        colindex += 1
+                        worksheet.Cell(rowIndex, colindex).Value = Trim(l.currentTask)
+                        colindex += 1
+                        worksheet.Cell(rowIndex, colindex).Value = Trim(l.batchMan)
+                        colindex += 1
+                        worksheet.Cell(rowIndex, colindex).Value = Trim(l.memo)
+                        colindex += 1
+                        ' The sn column is the key that ImportFromExcel uses to tell updates from
+                        ' inserts. The apostrophe is written as part of the string, and
+                        ' ImportFromExcel treats any sn that does not pass IsNumeric as a new record.
+                        worksheet.Cell(rowIndex, colindex).Value = "'" & Trim(l.sn)
+                        colindex += 1
+                        rowIndex += 1
+                    Next
+                End If
 
-            ' This note row goes after the last data row. Import skips only the first row of each
-            ' sheet, so if this row is left in, its text is read as a vehicle number and is
-            ' reported as a row error.
-            worksheet.Cell(rowIndex, 1).Value = "注意：存储序号不可以随意改动；当修改时，需要保留原有存储序号；当增加时，此处留空;导入时删除此行"
-            ' RangeUsed covers the header, the data and the note row, so the note row is bordered
-            ' too.
-            worksheet.RangeUsed.Style.Border.OutsideBorder = XLBorderStyleValues.Thick
-            worksheet.RangeUsed.Style.Border.InsideBorder = XLBorderStyleValues.Thin
-            ' Only the first two header cells, A1 and B1, get the background colour.
-            ExcelSetCellBackGroundESheet(worksheet, 1, 1, 1, 2, XLColor.Periwinkle)
-            Dim filename1 = dirSaveTo & "\" & fileName
-            ' An existing file at this path is overwritten. The full path is returned, and an
-            ' empty string signals failure.
-            workbook.SaveAs(filename1)
-            Return filename1
+                ' This note row goes after the last data row. Import skips only the first row of each
+                ' sheet, so if this row is left in, its text is read as a vehicle number and is
+                ' reported as a row error.
+                worksheet.Cell(rowIndex, 1).Value = "注意：存储序号不可以随意改动；当修改时，需要保留原有存储序号；当增加时，此处留空;导入时删除此行"
+                ' RangeUsed covers the header, the data and the note row, so the note row is bordered
+                ' too.
+                worksheet.RangeUsed.Style.Border.OutsideBorder = XLBorderStyleValues.Thick
+                worksheet.RangeUsed.Style.Border.InsideBorder = XLBorderStyleValues.Thin
+                ' Only the first two header cells, A1 and B1, get the background colour.
+                ExcelSetCellBackGroundESheet(worksheet, 1, 1, 1, 2, XLColor.Periwinkle)
+                Dim filename1 = dirSaveTo & "\" & fileName
+                ' An existing file at this path is overwritten. The full path is returned, and an
+                ' empty string signals failure.
+                workbook.SaveAs(filename1)
+                Return filename1
             End Using
         Catch ex As Exception
             WriteException(ex, TraceEventType.Critical, "ClassFeeOtherManager_  ExportToExcel")

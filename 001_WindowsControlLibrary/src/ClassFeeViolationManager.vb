@@ -39,170 +39,170 @@ Partial Public Class ClassFeeViolationManager
 
             Using xls As XLWorkbook = New XLWorkbook(sr)
 
-            Dim ColsTotal As Integer = 0 '总列数
+                Dim ColsTotal As Integer = 0 '总列数
 
-            ' ImportErrors collects the rows that parsed successfully; failed rows only add text
-            ' to errstr. Nothing is written to the database until every sheet has been read.
-            Dim ImportErrors As List(Of ClassFeeViolation) = New List(Of ClassFeeViolation)
-            Dim importError As ClassFeeViolation
-            For Each sheet As IXLWorksheet In xls.Worksheets
-                ColsTotal = sheet.ColumnCount
-                ' rowIndex restarts at 1 on each sheet, and row 1 is taken as the header. Every
-                ' sheet is read with the same column layout, and the error text gives the row
-                ' number but not the sheet.
-                Dim rowIndex As Integer = 1
-                For Each Row As IXLRow In sheet.Rows
-                    Dim colIndex As Integer = 1
+                ' ImportErrors collects the rows that parsed successfully; failed rows only add text
+                ' to errstr. Nothing is written to the database until every sheet has been read.
+                Dim ImportErrors As List(Of ClassFeeViolation) = New List(Of ClassFeeViolation)
+                Dim importError As ClassFeeViolation
+                For Each sheet As IXLWorksheet In xls.Worksheets
+                    ColsTotal = sheet.ColumnCount
+                    ' rowIndex restarts at 1 on each sheet, and row 1 is taken as the header. Every
+                    ' sheet is read with the same column layout, and the error text gives the row
+                    ' number but not the sheet.
+                    Dim rowIndex As Integer = 1
+                    For Each Row As IXLRow In sheet.Rows
+                        Dim colIndex As Integer = 1
 
-                    If rowIndex > 1 Then
-                        Try
-                            importError = New ClassFeeViolation
+                        If rowIndex > 1 Then
+                            Try
+                                importError = New ClassFeeViolation
 
 
-                            With importError
-                                .driverName = Trim(Row.Cell(colIndex).Value)
-                                If .driverName.Length = 0 Then
-                                    errstr.AppendFormat("第{0}行,{1}", rowIndex, .driverName + "长度不够")
-                                    ' Continue For skips the rowIndex += 1 at the bottom of the
-                                    ' loop. Every early exit must advance rowIndex itself, or
-                                    ' later error messages name the wrong row.
-                                    rowIndex += 1
-                                    Continue For
-                                End If
+                                With importError
+                                    .driverName = Trim(Row.Cell(colIndex).Value)
+                                    If .driverName.Length = 0 Then
+                                        errstr.AppendFormat("第{0}行,{1}", rowIndex, .driverName + "长度不够")
+                                        ' Continue For skips the rowIndex += 1 at the bottom of the
+                                        ' loop. Every early exit must advance rowIndex itself, or
+                                        ' later error messages name the wrong row.
+                                        rowIndex += 1
+                                        Continue For
+                                    End If
 
-                                colIndex += 1
-                                driverZhengShu = Trim(Row.Cell(colIndex).Value)
-                                If driverZhengShu.Length = 0 Then
-                                    errstr.AppendFormat("第{0}行,{1}", rowIndex, driverZhengShu + "长度不够")
-                                    rowIndex += 1
-                                    Continue For
-                                End If
-                                ' The driver is found by licence number. The name column is only
-                                ' checked for being non-empty and is never compared.
-                                Dim driver As ClassDriver = driverManager.GetDriverByDriverZhengShu(driverZhengShu, sqlCon)
-                                If driver Is Nothing Then
-                                    errstr.AppendFormat("第{0}行,{1}", rowIndex, .driverName + "不存在")
-                                    rowIndex += 1
-                                    Continue For
-                                End If
-                                .driverID = driver.DriverID
-                                colIndex += 1
-                                vehicleNo = Trim(Row.Cell(colIndex).Value)
-                                If vehicleNo.Length = 0 Then
-                                    errstr.AppendFormat("第{0}行,{1}", rowIndex, vehicleNo + "长度不够")
-                                    rowIndex += 1
-                                    Continue For
-                                End If
-                                ' The vehicle is matched by its number; its vehicleSn, not the
-                                ' text, is what gets stored.
-                                Dim vehicle As ClassVehicleInfo = vehicleManager.GetVehicleInfoByVno(vehicleNo, sqlCon, False, False, -1)
-                                If vehicle Is Nothing Then
-                                    errstr.AppendFormat("第{0}行,{1}", rowIndex, vehicleNo + "不存在")
-                                    rowIndex += 1
-                                    Continue For
-                                End If
-                                .vehicleSn = vehicle.vehiclesn
-                                colIndex += 1
-                                .violationDate = CDate(Trim(Row.Cell(colIndex).Value))
-                                colIndex += 1
-                                .violationType = Trim(Row.Cell(colIndex).Value)
-                                colIndex += 1
-                                .violationAddr = Trim(Row.Cell(colIndex).Value)
-                                colIndex += 1
-                                .dockPoints = Trim(Row.Cell(colIndex).Value)
-                                colIndex += 1
-                                .fineFee = Trim(Row.Cell(colIndex).Value)
-                                colIndex += 1
-                                .otherFee = Trim(Row.Cell(colIndex).Value)
-                                colIndex += 1
-                                .finePhoto = Trim(Row.Cell(colIndex).Value)
-                                colIndex += 1
-                                .currentTask = Trim(Row.Cell(colIndex).Value)
-                                colIndex += 1
+                                    colIndex += 1
+                                    driverZhengShu = Trim(Row.Cell(colIndex).Value)
+                                    If driverZhengShu.Length = 0 Then
+                                        errstr.AppendFormat("第{0}行,{1}", rowIndex, driverZhengShu + "长度不够")
+                                        rowIndex += 1
+                                        Continue For
+                                    End If
+                                    ' The driver is found by licence number. The name column is only
+                                    ' checked for being non-empty and is never compared.
+                                    Dim driver As ClassDriver = driverManager.GetDriverByDriverZhengShu(driverZhengShu, sqlCon)
+                                    If driver Is Nothing Then
+                                        errstr.AppendFormat("第{0}行,{1}", rowIndex, .driverName + "不存在")
+                                        rowIndex += 1
+                                        Continue For
+                                    End If
+                                    .driverID = driver.DriverID
+                                    colIndex += 1
+                                    vehicleNo = Trim(Row.Cell(colIndex).Value)
+                                    If vehicleNo.Length = 0 Then
+                                        errstr.AppendFormat("第{0}行,{1}", rowIndex, vehicleNo + "长度不够")
+                                        rowIndex += 1
+                                        Continue For
+                                    End If
+                                    ' The vehicle is matched by its number; its vehicleSn, not the
+                                    ' text, is what gets stored.
+                                    Dim vehicle As ClassVehicleInfo = vehicleManager.GetVehicleInfoByVno(vehicleNo, sqlCon, False, False, -1)
+                                    If vehicle Is Nothing Then
+                                        errstr.AppendFormat("第{0}行,{1}", rowIndex, vehicleNo + "不存在")
+                                        rowIndex += 1
+                                        Continue For
+                                    End If
+                                    .vehicleSn = vehicle.vehiclesn
+                                    colIndex += 1
+                                    .violationDate = CDate(Trim(Row.Cell(colIndex).Value))
+                                    colIndex += 1
+                                    .violationType = Trim(Row.Cell(colIndex).Value)
+                                    colIndex += 1
+                                    .violationAddr = Trim(Row.Cell(colIndex).Value)
+                                    colIndex += 1
+                                    .dockPoints = Trim(Row.Cell(colIndex).Value)
+                                    colIndex += 1
+                                    .fineFee = Trim(Row.Cell(colIndex).Value)
+                                    colIndex += 1
+                                    .otherFee = Trim(Row.Cell(colIndex).Value)
+                                    colIndex += 1
+                                    .finePhoto = Trim(Row.Cell(colIndex).Value)
+                                    colIndex += 1
+                                    .currentTask = Trim(Row.Cell(colIndex).Value)
+                                    colIndex += 1
 
-                                ' bxNo is 无 when the vehicle has no insurance record and 已过期 when
-                                ' the latest one is not valid; otherwise it is that record's bxno.
-                                ' Insert recomputes the same value, while Update stores whatever
-                                ' is set here.
-                                If violationActType = EnumViolationActType.事故 Then
-                                    Dim testBaoXian As ClassFeeBaoXian = baoXianManager.GetLastByVehicleSn(sqlCon, .vehicleSn)
-                                    If testBaoXian Is Nothing Then
-                                        .bxNo = "无"
-                                    Else
-                                        If testBaoXian.IsBaoXianValide() Then
-                                            .bxNo = testBaoXian.bxno
+                                    ' bxNo is 无 when the vehicle has no insurance record and 已过期 when
+                                    ' the latest one is not valid; otherwise it is that record's bxno.
+                                    ' Insert recomputes the same value, while Update stores whatever
+                                    ' is set here.
+                                    If violationActType = EnumViolationActType.事故 Then
+                                        Dim testBaoXian As ClassFeeBaoXian = baoXianManager.GetLastByVehicleSn(sqlCon, .vehicleSn)
+                                        If testBaoXian Is Nothing Then
+                                            .bxNo = "无"
                                         Else
-                                            .bxNo = "已过期"
+                                            If testBaoXian.IsBaoXianValide() Then
+                                                .bxNo = testBaoXian.bxno
+                                            Else
+                                                .bxNo = "已过期"
+                                            End If
+                                        End If
+                                        ' The 保险号 column exists only for 事故, matching the export. It
+                                        ' is skipped, not read, because bxNo comes from the vehicle's
+                                        ' latest insurance. Any column added or removed here must be
+                                        ' mirrored in ExportToExcel, or every later field shifts by
+                                        ' one.
+                                        colIndex += 1
+                                    End If
+
+
+                                    .violationActType = violationActType
+                                    .batchMan = Trim(Row.Cell(colIndex).Value)
+                                    colIndex += 1
+                                    .memo = Trim(Row.Cell(colIndex).Value)
+                                    colIndex += 1
+                                    Dim tempSn As String = Trim(Row.Cell(colIndex).Value)
+                                    ' A blank or non-numeric sn gives -1, which sends the row down the
+                                    ' insert path unless a record with sn -1 exists.
+                                    If tempSn.Length = 0 Then
+
+                                        .sn = -1
+                                    Else
+                                        If IsNumeric(tempSn) Then
+                                            .sn = CInt(tempSn)
+                                        Else
+                                            .sn = -1
                                         End If
                                     End If
-                                    ' The 保险号 column exists only for 事故, matching the export. It
-                                    ' is skipped, not read, because bxNo comes from the vehicle's
-                                    ' latest insurance. Any column added or removed here must be
-                                    ' mirrored in ExportToExcel, or every later field shifts by
-                                    ' one.
                                     colIndex += 1
-                                End If
-
-
-                                .violationActType = violationActType
-                                .batchMan = Trim(Row.Cell(colIndex).Value)
-                                colIndex += 1
-                                .memo = Trim(Row.Cell(colIndex).Value)
-                                colIndex += 1
-                                Dim tempSn As String = Trim(Row.Cell(colIndex).Value)
-                                ' A blank or non-numeric sn gives -1, which sends the row down the
-                                ' insert path unless a record with sn -1 exists.
-                                If tempSn.Length = 0 Then
-
-                                    .sn = -1
-                                Else
-                                    If IsNumeric(tempSn) Then
-                                        .sn = CInt(tempSn)
-                                    Else
-                                        .sn = -1
-                                    End If
-                                End If
-                                colIndex += 1
-                            End With
-                            ImportErrors.Add(importError)
-                        Catch ex As Exception
-                            ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassFeeViolationManager_  ImportFromExcel")
-                            errstr.AppendFormat("第{0}行,{1}", rowIndex, ex.Message)
-                        End Try
-                    End If
-                    rowIndex += 1
-                Next
-            Next
-
-            ' A failed Insert or Update returns -1; it is logged and added to the returned text.
-            If Not ImportErrors Is Nothing AndAlso ImportErrors.Count > 0 Then
-                For Each importError In ImportErrors
-                    ' Each parsed row is matched by its sn. An existing record is updated.
-                    ' Anything else is inserted, including the -1 given to blank or non-numeric sn
-                    ' cells. The lookup uses the same inner joins as the lists, so a stored record
-                    ' whose vehicle has no _Grouping row is not found here and is inserted again.
-                    If Me.GetClassBySn(sqlCon, importError.sn) Is Nothing Then
-                        If Me.Insert(sqlCon, importError) = -1 Then
-                            errstr.AppendFormat("{0},{1}", importError.driverName, "保存失败")
+                                End With
+                                ImportErrors.Add(importError)
+                            Catch ex As Exception
+                                ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassFeeViolationManager_  ImportFromExcel")
+                                errstr.AppendFormat("第{0}行,{1}", rowIndex, ex.Message)
+                            End Try
                         End If
-                    Else
-                        If Me.Update(sqlCon, importError) = -1 Then
-                            errstr.AppendFormat("{0},{1}", importError.driverName, "保存失败")
-                        End If
-                    End If
-
+                        rowIndex += 1
+                    Next
                 Next
-            End If
-            ' Returns an empty string when every row parsed; otherwise it returns the row errors
-            ' prefixed with 存在错误. An exception outside the row loop, such as an unreadable
-            ' workbook, returns its bare message.
-            Dim Err As String = errstr.ToString
 
-            If Err.Length > 0 Then
-                Err = "存在错误：" + Err
-            End If
+                ' A failed Insert or Update returns -1; it is logged and added to the returned text.
+                If Not ImportErrors Is Nothing AndAlso ImportErrors.Count > 0 Then
+                    For Each importError In ImportErrors
+                        ' Each parsed row is matched by its sn. An existing record is updated.
+                        ' Anything else is inserted, including the -1 given to blank or non-numeric sn
+                        ' cells. The lookup uses the same inner joins as the lists, so a stored record
+                        ' whose vehicle has no _Grouping row is not found here and is inserted again.
+                        If Me.GetClassBySn(sqlCon, importError.sn) Is Nothing Then
+                            If Me.Insert(sqlCon, importError) = -1 Then
+                                errstr.AppendFormat("{0},{1}", importError.driverName, "保存失败")
+                            End If
+                        Else
+                            If Me.Update(sqlCon, importError) = -1 Then
+                                errstr.AppendFormat("{0},{1}", importError.driverName, "保存失败")
+                            End If
+                        End If
 
-            Return Err
+                    Next
+                End If
+                ' Returns an empty string when every row parsed; otherwise it returns the row errors
+                ' prefixed with 存在错误. An exception outside the row loop, such as an unreadable
+                ' workbook, returns its bare message.
+                Dim Err As String = errstr.ToString
+
+                If Err.Length > 0 Then
+                    Err = "存在错误：" + Err
+                End If
+
+                Return Err
             End Using
         Catch ex As Exception
 
@@ -237,155 +237,155 @@ Partial Public Class ClassFeeViolationManager
             Dim t_now = Now()
 
             Using xleReport = New XLWorkbook()
-            Dim xleSheet = xleReport.Worksheets.Add(pageHeader)
-            xleSheet.Name = pageHeader
-            Dim intCol = 0
-            Dim intRow = 1
+                Dim xleSheet = xleReport.Worksheets.Add(pageHeader)
+                xleSheet.Name = pageHeader
+                Dim intCol = 0
+                Dim intRow = 1
 
-            ' The date, type and place headers are prefixed with the enum member's name, so
-            ' renaming a member changes the exported headers.
-            Dim typeString As String = [Enum].GetName(GetType(EnumViolationActType), violationActType)
-            intCol = 1
-            NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "驾驶员", 10, True, "")
-            intCol += 1
-            NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "驾驶证", 10, True, "")
-            intCol += 1
-            NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "驾驶车辆", 10, True, "")
-            intCol += 1
-
-            NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, typeString + "日期", 10, True, "")
-            intCol += 1
-            NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, typeString + "类型", 10, True, "")
-            intCol += 1
-            NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, typeString + "地点", 10, True, "")
-            intCol += 1
-            NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "扣分", 10, True, "")
-            intCol += 1
-            NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "罚款", 10, True, "")
-            intCol += 1
-            NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "其它费用", 10, True, "")
-            intCol += 1
-            NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "罚款单据", 10, True, "")
-            intCol += 1
-            NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "当前任务", 10, True, "")
-            intCol += 1
-            ' This must stay in step with the import, which skips exactly one column here for 事故.
-            If violationActType = EnumViolationActType.事故 Then
-                NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "保险号", 10, True, "")
+                ' The date, type and place headers are prefixed with the enum member's name, so
+                ' renaming a member changes the exported headers.
+                Dim typeString As String = [Enum].GetName(GetType(EnumViolationActType), violationActType)
+                intCol = 1
+                NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "驾驶员", 10, True, "")
                 intCol += 1
-            End If
+                NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "驾驶证", 10, True, "")
+                intCol += 1
+                NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "驾驶车辆", 10, True, "")
+                intCol += 1
+
+                NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, typeString + "日期", 10, True, "")
+                intCol += 1
+                NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, typeString + "类型", 10, True, "")
+                intCol += 1
+                NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, typeString + "地点", 10, True, "")
+                intCol += 1
+                NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "扣分", 10, True, "")
+                intCol += 1
+                NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "罚款", 10, True, "")
+                intCol += 1
+                NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "其它费用", 10, True, "")
+                intCol += 1
+                NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "罚款单据", 10, True, "")
+                intCol += 1
+                NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "当前任务", 10, True, "")
+                intCol += 1
+                ' This must stay in step with the import, which skips exactly one column here for 事故.
+                If violationActType = EnumViolationActType.事故 Then
+                    NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "保险号", 10, True, "")
+                    intCol += 1
+                End If
 
 
-            NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "经办人", 10, True, "")
-            intCol += 1
-            NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "备注", 10, True, "")
-            intCol += 1
-            NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "存储序号", 10, True, "")
-            intCol += 1
+                NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "经办人", 10, True, "")
+                intCol += 1
+                NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "备注", 10, True, "")
+                intCol += 1
+                NetLibrary.ModuleExcel.ExcelMergeESheet(xleSheet, intRow, intCol, intRow, intCol, "存储序号", 10, True, "")
+                intCol += 1
 
 
-            intCol = 1
-            xleSheet.Columns(intCol, intCol).Width = 20
-            intCol += 1
-            xleSheet.Columns(intCol, intCol).Width = 20
-            intCol += 1
-            xleSheet.Columns(intCol, intCol).Width = 20
-            intCol += 1
-            xleSheet.Columns(intCol, intCol).Width = 20
-            intCol += 1
-            xleSheet.Columns(intCol, intCol).Width = 20
-            intCol += 1
-            xleSheet.Columns(intCol, intCol).Width = 20
-            intCol += 1
-            xleSheet.Columns(intCol, intCol).Width = 20
-            intCol += 1
-            xleSheet.Columns(intCol, intCol).Width = 20
-            intCol += 1
-            xleSheet.Columns(intCol, intCol).Width = 20
-            intCol += 1
-            xleSheet.Columns(intCol, intCol).Width = 20
-            intCol += 1
-            xleSheet.Columns(intCol, intCol).Width = 20
-            intCol += 1
-            If violationActType = EnumViolationActType.事故 Then
+                intCol = 1
                 xleSheet.Columns(intCol, intCol).Width = 20
                 intCol += 1
-            End If
+                xleSheet.Columns(intCol, intCol).Width = 20
+                intCol += 1
+                xleSheet.Columns(intCol, intCol).Width = 20
+                intCol += 1
+                xleSheet.Columns(intCol, intCol).Width = 20
+                intCol += 1
+                xleSheet.Columns(intCol, intCol).Width = 20
+                intCol += 1
+                xleSheet.Columns(intCol, intCol).Width = 20
+                intCol += 1
+                xleSheet.Columns(intCol, intCol).Width = 20
+                intCol += 1
+                xleSheet.Columns(intCol, intCol).Width = 20
+                intCol += 1
+                xleSheet.Columns(intCol, intCol).Width = 20
+                intCol += 1
+                xleSheet.Columns(intCol, intCol).Width = 20
+                intCol += 1
+                xleSheet.Columns(intCol, intCol).Width = 20
+                intCol += 1
+                If violationActType = EnumViolationActType.事故 Then
+                    xleSheet.Columns(intCol, intCol).Width = 20
+                    intCol += 1
+                End If
 
-            xleSheet.Columns(intCol, intCol).Width = 20
-            intCol += 1
-            xleSheet.Columns(intCol, intCol).Width = 20
-            intCol += 1
-            xleSheet.Columns(intCol, intCol).Width = 20
-            intCol += 1
-            xleSheet.Columns(intCol, intCol).Width = 20
-            intCol += 1
+                xleSheet.Columns(intCol, intCol).Width = 20
+                intCol += 1
+                xleSheet.Columns(intCol, intCol).Width = 20
+                intCol += 1
+                xleSheet.Columns(intCol, intCol).Width = 20
+                intCol += 1
+                xleSheet.Columns(intCol, intCol).Width = 20
+                intCol += 1
 
-            ' Data starts in row 2, because the import treats row 1 as the header.
-            intRow += 1
+                ' Data starts in row 2, because the import treats row 1 as the header.
+                intRow += 1
 
-            ' GetListBy returns Nothing on failure, which leaves a file holding only the header
-            ' and the note.
-            Dim ts As List(Of ClassFeeViolation) = GetListBy(sqlCon, centersn, beginDate, endDate, driverName, violationActType, vehicleNO, violationType, violationAddr, currentTask, bxNo)
-            If Not ts Is Nothing Then
-                For Each t As ClassFeeViolation In ts
-                    intCol = 1
-                    xleSheet.Cell(intRow, intCol).Value = Trim(t.driverName)
-                    intCol += 1
-                    xleSheet.Cell(intRow, intCol).Value = Trim(t.driverZhengShu)
-                    intCol += 1
-                    xleSheet.Cell(intRow, intCol).Value = Trim(t.vehicleNo)
-                    intCol += 1
-
-                    xleSheet.Cell(intRow, intCol).Value = Trim(t.violationDate)
-                    intCol += 1
-                    xleSheet.Cell(intRow, intCol).Value = Trim(t.violationType)
-                    intCol += 1
-                    xleSheet.Cell(intRow, intCol).Value = Trim(t.violationAddr)
-                    intCol += 1
-                    xleSheet.Cell(intRow, intCol).Value = "'" + Trim(t.dockPoints)
-                    intCol += 1
-                    xleSheet.Cell(intRow, intCol).Value = "'" + Trim(t.fineFee)
-                    intCol += 1
-                    xleSheet.Cell(intRow, intCol).Value = "'" + Trim(t.otherFee)
-                    intCol += 1
-                    xleSheet.Cell(intRow, intCol).Value = Trim(t.finePhoto)
-                    intCol += 1
-                    xleSheet.Cell(intRow, intCol).Value = Trim(t.currentTask)
-                    intCol += 1
-                    If violationActType = EnumViolationActType.事故 Then
-                        xleSheet.Cell(intRow, intCol).Value = Trim(t.bxNo)
+                ' GetListBy returns Nothing on failure, which leaves a file holding only the header
+                ' and the note.
+                Dim ts As List(Of ClassFeeViolation) = GetListBy(sqlCon, centersn, beginDate, endDate, driverName, violationActType, vehicleNO, violationType, violationAddr, currentTask, bxNo)
+                If Not ts Is Nothing Then
+                    For Each t As ClassFeeViolation In ts
+                        intCol = 1
+                        xleSheet.Cell(intRow, intCol).Value = Trim(t.driverName)
                         intCol += 1
-                    End If
+                        xleSheet.Cell(intRow, intCol).Value = Trim(t.driverZhengShu)
+                        intCol += 1
+                        xleSheet.Cell(intRow, intCol).Value = Trim(t.vehicleNo)
+                        intCol += 1
 
-                    xleSheet.Cell(intRow, intCol).Value = Trim(t.batchMan)
-                    intCol += 1
-                    xleSheet.Cell(intRow, intCol).Value = Trim(t.memo)
-                    intCol += 1
-                    ' sn is exported so that a re-import can match each row to its stored record.
-                    xleSheet.Cell(intRow, intCol).Value = "'" + Trim(t.sn)
-                    intCol += 1
+                        xleSheet.Cell(intRow, intCol).Value = Trim(t.violationDate)
+                        intCol += 1
+                        xleSheet.Cell(intRow, intCol).Value = Trim(t.violationType)
+                        intCol += 1
+                        xleSheet.Cell(intRow, intCol).Value = Trim(t.violationAddr)
+                        intCol += 1
+                        xleSheet.Cell(intRow, intCol).Value = "'" + Trim(t.dockPoints)
+                        intCol += 1
+                        xleSheet.Cell(intRow, intCol).Value = "'" + Trim(t.fineFee)
+                        intCol += 1
+                        xleSheet.Cell(intRow, intCol).Value = "'" + Trim(t.otherFee)
+                        intCol += 1
+                        xleSheet.Cell(intRow, intCol).Value = Trim(t.finePhoto)
+                        intCol += 1
+                        xleSheet.Cell(intRow, intCol).Value = Trim(t.currentTask)
+                        intCol += 1
+                        If violationActType = EnumViolationActType.事故 Then
+                            xleSheet.Cell(intRow, intCol).Value = Trim(t.bxNo)
+                            intCol += 1
+                        End If
+
+                        xleSheet.Cell(intRow, intCol).Value = Trim(t.batchMan)
+                        intCol += 1
+                        xleSheet.Cell(intRow, intCol).Value = Trim(t.memo)
+                        intCol += 1
+                        ' sn is exported so that a re-import can match each row to its stored record.
+                        xleSheet.Cell(intRow, intCol).Value = "'" + Trim(t.sn)
+                        intCol += 1
 
 
-                    intRow += 1
+                        intRow += 1
 
-                Next
-            End If
+                    Next
+                End If
 
-            ' This note goes in the row after the last record. The import reads every row after
-            ' the first as data. If the note is not deleted, it has text in column 1 and nothing
-            ' in column 2, so it is reported as a 长度不够 error for that row.
-            xleSheet.Cell(intRow, 1).Value = "注意：存储序号不可以随意改动；当修改时，需要保留原有存储序号；当增加时，此处留空;导入时删除此行"
+                ' This note goes in the row after the last record. The import reads every row after
+                ' the first as data. If the note is not deleted, it has text in column 1 and nothing
+                ' in column 2, so it is reported as a 长度不够 error for that row.
+                xleSheet.Cell(intRow, 1).Value = "注意：存储序号不可以随意改动；当修改时，需要保留原有存储序号；当增加时，此处留空;导入时删除此行"
 
-            xleSheet.RangeUsed.Style.Border.OutsideBorder = XLBorderStyleValues.Thick
-            xleSheet.RangeUsed.Style.Border.InsideBorder = XLBorderStyleValues.Thin
+                xleSheet.RangeUsed.Style.Border.OutsideBorder = XLBorderStyleValues.Thick
+                xleSheet.RangeUsed.Style.Border.InsideBorder = XLBorderStyleValues.Thin
 
-            NetLibrary.ModuleExcel.ExcelSetCellBackGroundESheet(xleSheet, 1, 1, 1, 2, XLColor.Periwinkle)
+                NetLibrary.ModuleExcel.ExcelSetCellBackGroundESheet(xleSheet, 1, 1, 1, 2, XLColor.Periwinkle)
 
-            Dim fullName As String = dirSaveTo + "\" + fileName
-            xleReport.SaveAs(fullName)
+                Dim fullName As String = dirSaveTo + "\" + fileName
+                xleReport.SaveAs(fullName)
 
-            Return fullName
+                Return fullName
             End Using
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassFeeViolationManager_  ExportToExcel")

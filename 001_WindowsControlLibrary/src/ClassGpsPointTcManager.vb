@@ -39,55 +39,55 @@ Public Class ClassGpsPointTcManager
     End Sub
     Sub SaveCurrentStatus(fileName As String)
         SyncLock listLock
-        Try
-            Dim sb As New System.Text.StringBuilder
-            For Each tcb As ClassGpsPointTcForBatch In gpsPointTcListForBatch
-                sb.Append(tcb.ToString())
-                sb.Append("*")
-            Next
-            FileIO.FileSystem.WriteAllText(fileName, sb.ToString(), False)
-        Catch ex As Exception
-            WriteException(ex, TraceEventType.Critical, "SaveCurrentStatus")
-        End Try
+            Try
+                Dim sb As New System.Text.StringBuilder
+                For Each tcb As ClassGpsPointTcForBatch In gpsPointTcListForBatch
+                    sb.Append(tcb.ToString())
+                    sb.Append("*")
+                Next
+                FileIO.FileSystem.WriteAllText(fileName, sb.ToString(), False)
+            Catch ex As Exception
+                WriteException(ex, TraceEventType.Critical, "SaveCurrentStatus")
+            End Try
         End SyncLock
     End Sub
 
     Sub ReadCurrentStatus(fileName As String)
         SyncLock listLock
-        Try
-            Dim fc = ""
-            If FileIO.FileSystem.FileExists(fileName) = True Then
-                fc = FileIO.FileSystem.ReadAllText(fileName)
-            Else
-                Exit Sub
-            End If
-            ' Records are separated by "*", so each ToString result must survive FromStr. The
-            ' trailing "*" written by SaveCurrentStatus leaves an empty last piece, which is
-            ' skipped.
-            Dim myCustomArr As String() = fc.Split(New [Char]() {"*"c})
-            For Each str As String In myCustomArr
-                If str.Length > 0 Then
-                    Dim tcb As New ClassGpsPointTcForBatch
-                    tcb.FromStr(str)
-                    If tcb.Tid IsNot Nothing AndAlso tcb.Tid.Length > 0 Then
-                        Dim tmpi As Integer = IsGpsPointTcListForBatchContainsTid(tcb.Tid)
-                        ' Only terminals already in the current config are restored, so
-                        ' InitGpsPointTc must run first. GpsPointTcList always keeps the freshly
-                        ' loaded configs.
-                        If tmpi <> -1 Then
-                            With gpsPointTcListForBatch(tmpi)
-                                .CurrentStatus = tcb.CurrentStatus
-                                .CurrentTc = tcb.CurrentTc
-                                .EndSm = tcb.EndSm
-                                .StartSm = tcb.StartSm
-                            End With
+            Try
+                Dim fc = ""
+                If FileIO.FileSystem.FileExists(fileName) = True Then
+                    fc = FileIO.FileSystem.ReadAllText(fileName)
+                Else
+                    Exit Sub
+                End If
+                ' Records are separated by "*", so each ToString result must survive FromStr. The
+                ' trailing "*" written by SaveCurrentStatus leaves an empty last piece, which is
+                ' skipped.
+                Dim myCustomArr As String() = fc.Split(New [Char]() {"*"c})
+                For Each str As String In myCustomArr
+                    If str.Length > 0 Then
+                        Dim tcb As New ClassGpsPointTcForBatch
+                        tcb.FromStr(str)
+                        If tcb.Tid IsNot Nothing AndAlso tcb.Tid.Length > 0 Then
+                            Dim tmpi As Integer = IsGpsPointTcListForBatchContainsTid(tcb.Tid)
+                            ' Only terminals already in the current config are restored, so
+                            ' InitGpsPointTc must run first. GpsPointTcList always keeps the freshly
+                            ' loaded configs.
+                            If tmpi <> -1 Then
+                                With gpsPointTcListForBatch(tmpi)
+                                    .CurrentStatus = tcb.CurrentStatus
+                                    .CurrentTc = tcb.CurrentTc
+                                    .EndSm = tcb.EndSm
+                                    .StartSm = tcb.StartSm
+                                End With
+                            End If
                         End If
                     End If
-                End If
-            Next
-        Catch ex As Exception
-            WriteException(ex, TraceEventType.Critical, "ReadCurrentStatus")
-        End Try
+                Next
+            Catch ex As Exception
+                WriteException(ex, TraceEventType.Critical, "ReadCurrentStatus")
+            End Try
         End SyncLock
     End Sub
     Function GetGpsPointTcLogByDate(vno As String, ByVal st As Date, ByVal et As Date, ByVal dbstr As String) As List(Of ClassGpsPointTcLog)
@@ -181,48 +181,48 @@ Public Class ClassGpsPointTcManager
     End Function
     Sub BatchTc(ByVal sm As ClassSendMsg, ByVal dbStr As String)
         SyncLock listLock
-        Try
-            '先判断数据是否是有效数据 过滤无效的gps消息
-            If sm.IsValideGpsInfo <> EnumIsValideGps.IsValide Then
-                Exit Sub
-            End If
-            '第一步-判断这个消息的TID是否在缓存中
-            Dim tmpi As Integer = IsGpsPointTcListForBatchContainsTid(sm.MyTerminalID)
-            If tmpi = -1 Then Exit Sub
-            Dim tcb As ClassGpsPointTcForBatch = gpsPointTcListForBatch(tmpi)
-
-
-            '判断TCB中的TC是否是这个消息的TC（是否一样）
-            If tcb.CurrentTc.TerminalID <> sm.MyTerminalID Then
-                '不一样
-                '如果只有一个 那么直接判断就行了
-                If tcb.GpsPointTcList.Count = 1 Then
-                    '赋值
-                    tcb.CurrentTc = tcb.GpsPointTcList(0)
-                    '初始状态
-                    tcb.CurrentStatus = EnumIsPointInRadius.无配置
-                    tcb.Tid = tcb.GpsPointTcList(0).TerminalID
-                    JudgeForCurrentTc(gpsPointTcListForBatch(tmpi), sm, dbStr)
-                Else
-                    '如果有多个 那么判断那个符合条件 则进行赋值
-                    '选择是第几个是符合的 没有的话返回-1
-                    tmpi = GetCurrentTcInTcList(gpsPointTcListForBatch(tmpi), sm)
-                    If tmpi = -1 Then Exit Sub
-                    tcb.CurrentTc = tcb.GpsPointTcList(tmpi)
-                    '初始状态
-                    tcb.CurrentStatus = EnumIsPointInRadius.无配置
-                    ' Index 0 gives the same ID as tmpi would, since every entry shares the
-                    ' terminal ID.
-                    tcb.Tid = tcb.GpsPointTcList(0).TerminalID
-                    JudgeForCurrentTc(tcb, sm, dbStr)
+            Try
+                '先判断数据是否是有效数据 过滤无效的gps消息
+                If sm.IsValideGpsInfo <> EnumIsValideGps.IsValide Then
+                    Exit Sub
                 End If
-            Else
-                '是当前的Tc|判断此Tc
-                JudgeForCurrentTc(gpsPointTcListForBatch(tmpi), sm, dbStr)
-            End If
-        Catch ex As Exception
-            WriteException(ex, TraceEventType.Critical, "BatchTc")
-        End Try
+                '第一步-判断这个消息的TID是否在缓存中
+                Dim tmpi As Integer = IsGpsPointTcListForBatchContainsTid(sm.MyTerminalID)
+                If tmpi = -1 Then Exit Sub
+                Dim tcb As ClassGpsPointTcForBatch = gpsPointTcListForBatch(tmpi)
+
+
+                '判断TCB中的TC是否是这个消息的TC（是否一样）
+                If tcb.CurrentTc.TerminalID <> sm.MyTerminalID Then
+                    '不一样
+                    '如果只有一个 那么直接判断就行了
+                    If tcb.GpsPointTcList.Count = 1 Then
+                        '赋值
+                        tcb.CurrentTc = tcb.GpsPointTcList(0)
+                        '初始状态
+                        tcb.CurrentStatus = EnumIsPointInRadius.无配置
+                        tcb.Tid = tcb.GpsPointTcList(0).TerminalID
+                        JudgeForCurrentTc(gpsPointTcListForBatch(tmpi), sm, dbStr)
+                    Else
+                        '如果有多个 那么判断那个符合条件 则进行赋值
+                        '选择是第几个是符合的 没有的话返回-1
+                        tmpi = GetCurrentTcInTcList(gpsPointTcListForBatch(tmpi), sm)
+                        If tmpi = -1 Then Exit Sub
+                        tcb.CurrentTc = tcb.GpsPointTcList(tmpi)
+                        '初始状态
+                        tcb.CurrentStatus = EnumIsPointInRadius.无配置
+                        ' Index 0 gives the same ID as tmpi would, since every entry shares the
+                        ' terminal ID.
+                        tcb.Tid = tcb.GpsPointTcList(0).TerminalID
+                        JudgeForCurrentTc(tcb, sm, dbStr)
+                    End If
+                Else
+                    '是当前的Tc|判断此Tc
+                    JudgeForCurrentTc(gpsPointTcListForBatch(tmpi), sm, dbStr)
+                End If
+            Catch ex As Exception
+                WriteException(ex, TraceEventType.Critical, "BatchTc")
+            End Try
         End SyncLock
     End Sub
     Private Sub JudgeForCurrentTc(ByVal tcb As ClassGpsPointTcForBatch, ByVal sm As ClassSendMsg, ByVal dbstr As String)
@@ -468,14 +468,14 @@ Public Class ClassGpsPointTcManager
                 sqlCmd.CommandText = "GetGpsPointTCByCentersn"
                 AddIdbSQLParameter("@csn", csn, sqlCmd)
                 Using myreader = sqlCmd.ExecuteReader()
-                Dim tmpList As New List(Of ClassGpsPointTC)
-                While myreader.Read()
-                    Dim tmpv = GetGPSPointTcFromReader(myreader)
-                    If tmpv IsNot Nothing Then
-                        tmpList.Add(tmpv)
-                    End If
-                End While
-                Return tmpList
+                    Dim tmpList As New List(Of ClassGpsPointTC)
+                    While myreader.Read()
+                        Dim tmpv = GetGPSPointTcFromReader(myreader)
+                        If tmpv IsNot Nothing Then
+                            tmpList.Add(tmpv)
+                        End If
+                    End While
+                    Return tmpList
                 End Using
             End Using
         Catch ex As Exception
@@ -517,8 +517,8 @@ Public Class ClassGpsPointTcManager
     ''' </summary>
     Private Sub recConfigTimer_Elapsed(sender As Object, e As ElapsedEventArgs) Handles recConfigTimer.Elapsed
         SyncLock listLock
-        InitGpsPointTc(databaseConnectStr)
-        InitGpsPointTcForBatch(False)
+            InitGpsPointTc(databaseConnectStr)
+            InitGpsPointTcForBatch(False)
         End SyncLock
     End Sub
 End Class

@@ -111,125 +111,125 @@ Public Class ClassMaterialTableManager
         Try
             Dim tmpNowTime As DateTime = Now
             Using wb As XLWorkbook = New XLWorkbook
-            Dim sheet1 As IXLWorksheet
-            ' pageHeader is also the sheet name, so Excel's sheet-name rules apply: at most 31
-            ' characters and none of [ ] : * ? / \. A breach throws, and the method returns an
-            ' empty string.
-            sheet1 = wb.Worksheets.Add(pageHeader)
-            sheet1.Name = pageHeader
-            Dim curc As Integer = 0
-            Dim curr As Integer = 1
-            curc = 1
-            ExcelMergeESheet(sheet1, curr, curc, curr, curc, "序号", 10, True, "")
-            curc += 1
-            ExcelMergeESheet(sheet1, curr, curc, curr, curc, "物料名称", 10, True, "")
-            curc += 1
-            ExcelMergeESheet(sheet1, curr, curc, curr, curc, "物料类型", 10, True, "")
-            curc += 1
-            ExcelMergeESheet(sheet1, curr, curc, curr, curc, "入库数量", 10, True, "")
-            curc += 1
-            ExcelMergeESheet(sheet1, curr, curc, curr, curc, "单位", 10, True, "")
-            curc += 1
-            ExcelMergeESheet(sheet1, curr, curc, curr, curc, "放置位置", 10, True, "")
-            curc += 1
-            ExcelMergeESheet(sheet1, curr, curc, curr, curc, "剩余数量", 10, True, "")
-            curc += 1
-            ExcelMergeESheet(sheet1, curr, curc, curr, curc, "条码/编号", 10, True, "")
-            curc += 1
-            ExcelMergeESheet(sheet1, curr, curc, curr, curc, "描述", 10, True, "")
-            curc += 1
-            ExcelMergeESheet(sheet1, curr, curc, curr, curc, "入库日期", 10, True, "")
-            curc += 1
-            ExcelMergeESheet(sheet1, curr, curc, curr, curc, "使用年限", 10, True, "")
-            curc += 1
-            ExcelMergeESheet(sheet1, curr, curc, curr, curc, "是否报废", 10, True, "")
-            curc += 1
-            ExcelMergeESheet(sheet1, curr, curc, curr, curc, "物料编号", 10, True, "")
-            curc += 1
-            ExcelMergeESheet(sheet1, curr, curc, curr, curc, "备注", 10, True, "")
-            ' After the 14 headers curc is 14, and that is the column count used for the header
-            ' fill and the font range.
-            Dim columnCount As Integer = curc
+                Dim sheet1 As IXLWorksheet
+                ' pageHeader is also the sheet name, so Excel's sheet-name rules apply: at most 31
+                ' characters and none of [ ] : * ? / \. A breach throws, and the method returns an
+                ' empty string.
+                sheet1 = wb.Worksheets.Add(pageHeader)
+                sheet1.Name = pageHeader
+                Dim curc As Integer = 0
+                Dim curr As Integer = 1
+                curc = 1
+                ExcelMergeESheet(sheet1, curr, curc, curr, curc, "序号", 10, True, "")
+                curc += 1
+                ExcelMergeESheet(sheet1, curr, curc, curr, curc, "物料名称", 10, True, "")
+                curc += 1
+                ExcelMergeESheet(sheet1, curr, curc, curr, curc, "物料类型", 10, True, "")
+                curc += 1
+                ExcelMergeESheet(sheet1, curr, curc, curr, curc, "入库数量", 10, True, "")
+                curc += 1
+                ExcelMergeESheet(sheet1, curr, curc, curr, curc, "单位", 10, True, "")
+                curc += 1
+                ExcelMergeESheet(sheet1, curr, curc, curr, curc, "放置位置", 10, True, "")
+                curc += 1
+                ExcelMergeESheet(sheet1, curr, curc, curr, curc, "剩余数量", 10, True, "")
+                curc += 1
+                ExcelMergeESheet(sheet1, curr, curc, curr, curc, "条码/编号", 10, True, "")
+                curc += 1
+                ExcelMergeESheet(sheet1, curr, curc, curr, curc, "描述", 10, True, "")
+                curc += 1
+                ExcelMergeESheet(sheet1, curr, curc, curr, curc, "入库日期", 10, True, "")
+                curc += 1
+                ExcelMergeESheet(sheet1, curr, curc, curr, curc, "使用年限", 10, True, "")
+                curc += 1
+                ExcelMergeESheet(sheet1, curr, curc, curr, curc, "是否报废", 10, True, "")
+                curc += 1
+                ExcelMergeESheet(sheet1, curr, curc, curr, curc, "物料编号", 10, True, "")
+                curc += 1
+                ExcelMergeESheet(sheet1, curr, curc, curr, curc, "备注", 10, True, "")
+                ' After the 14 headers curc is 14, and that is the column count used for the header
+                ' fill and the font range.
+                Dim columnCount As Integer = curc
 
-            ' Widths follow the same 14-column order as the headers above.
-            Dim tmpC As Integer = 1
-            sheet1.Columns(tmpC, tmpC).Width = 8.38
-            tmpC += 1
-            sheet1.Columns(tmpC, tmpC).Width = 20
-            tmpC += 1
-            sheet1.Columns(tmpC, tmpC).Width = 20
-            tmpC += 1
-            sheet1.Columns(tmpC, tmpC).Width = 15
-            tmpC += 1
-            sheet1.Columns(tmpC, tmpC).Width = 10
-            tmpC += 1
-            sheet1.Columns(tmpC, tmpC).Width = 30
-            tmpC += 1
-            sheet1.Columns(tmpC, tmpC).Width = 20
-            tmpC += 1
-            sheet1.Columns(tmpC, tmpC).Width = 30
-            tmpC += 1
-            sheet1.Columns(tmpC, tmpC).Width = 50
-            tmpC += 1
-            sheet1.Columns(tmpC, tmpC).Width = 20
-            tmpC += 1
-            sheet1.Columns(tmpC, tmpC).Width = 10
-            tmpC += 1
-            sheet1.Columns(tmpC, tmpC).Width = 30
-            tmpC += 1
-            sheet1.Columns(tmpC, tmpC).Width = 30
-            tmpC += 1
-            sheet1.Columns(tmpC, tmpC).Width = 50
-            tmpC += 1
-            ' Data starts on row 2, under the header row.
-            curr += 1
-            If Not reportList Is Nothing Then
-                Dim cou As Integer = 1
-                For Each k As ClassMaterialTable In reportList
-                    curc = 1
-                    ' Column 1 holds a running number from 1, not sn.
-                    sheet1.Cell(curr, curc).Value = cou
-                    curc += 1
-                    sheet1.Cell(curr, curc).Value = k.materialName
-                    curc += 1
-                    sheet1.Cell(curr, curc).Value = k.materialType
-                    curc += 1
-                    sheet1.Cell(curr, curc).Value = k.inboundCount
-                    curc += 1
-                    sheet1.Cell(curr, curc).Value = k.unit
-                    curc += 1
-                    sheet1.Cell(curr, curc).Value = k.place
-                    curc += 1
-                    sheet1.Cell(curr, curc).Value = k.remainCount
-                    curc += 1
-                    sheet1.Cell(curr, curc).Value = k.cardId
-                    curc += 1
-                    sheet1.Cell(curr, curc).Value = k.details
-                    curc += 1
-                    sheet1.Cell(curr, curc).Value = k.inBoudDate
-                    curc += 1
-                    sheet1.Cell(curr, curc).Value = k.serviceInYear
-                    curc += 1
-                    sheet1.Cell(curr, curc).Value = k.isInvalidate
-                    curc += 1
-                    sheet1.Cell(curr, curc).Value = k.materialID
-                    curc += 1
-                    sheet1.Cell(curr, curc).Value = k.memo
-                    curc += 1
-                    curc += 1
-                    curr += 1
-                    cou += 1
-                Next
-            End If
-            ' RangeUsed spans the header and all data rows, so the borders frame the whole table.
-            sheet1.RangeUsed.Style.Border.OutsideBorder = XLBorderStyleValues.Thick
-            sheet1.RangeUsed.Style.Border.InsideBorder = XLBorderStyleValues.Thin
-            ExcelSetCellBackGroundESheet(sheet1, 1, 1, 1, columnCount, XLColor.Orange)
-            ' Data rows run from 2 to Count + 1; with 5 records that is rows 2 to 6.
-            If Not reportList Is Nothing Then NetLibrary.ModuleExcel.ExcelSetCellsFont(sheet1, 2, 1, reportList.Count + 1, columnCount, 10, "宋体", True, XLAlignmentHorizontalValues.Left)
-            Dim tmpFn As String = dirSaveTo & "\" & fileName
-            wb.SaveAs(tmpFn)
-            Return tmpFn
+                ' Widths follow the same 14-column order as the headers above.
+                Dim tmpC As Integer = 1
+                sheet1.Columns(tmpC, tmpC).Width = 8.38
+                tmpC += 1
+                sheet1.Columns(tmpC, tmpC).Width = 20
+                tmpC += 1
+                sheet1.Columns(tmpC, tmpC).Width = 20
+                tmpC += 1
+                sheet1.Columns(tmpC, tmpC).Width = 15
+                tmpC += 1
+                sheet1.Columns(tmpC, tmpC).Width = 10
+                tmpC += 1
+                sheet1.Columns(tmpC, tmpC).Width = 30
+                tmpC += 1
+                sheet1.Columns(tmpC, tmpC).Width = 20
+                tmpC += 1
+                sheet1.Columns(tmpC, tmpC).Width = 30
+                tmpC += 1
+                sheet1.Columns(tmpC, tmpC).Width = 50
+                tmpC += 1
+                sheet1.Columns(tmpC, tmpC).Width = 20
+                tmpC += 1
+                sheet1.Columns(tmpC, tmpC).Width = 10
+                tmpC += 1
+                sheet1.Columns(tmpC, tmpC).Width = 30
+                tmpC += 1
+                sheet1.Columns(tmpC, tmpC).Width = 30
+                tmpC += 1
+                sheet1.Columns(tmpC, tmpC).Width = 50
+                tmpC += 1
+                ' Data starts on row 2, under the header row.
+                curr += 1
+                If Not reportList Is Nothing Then
+                    Dim cou As Integer = 1
+                    For Each k As ClassMaterialTable In reportList
+                        curc = 1
+                        ' Column 1 holds a running number from 1, not sn.
+                        sheet1.Cell(curr, curc).Value = cou
+                        curc += 1
+                        sheet1.Cell(curr, curc).Value = k.materialName
+                        curc += 1
+                        sheet1.Cell(curr, curc).Value = k.materialType
+                        curc += 1
+                        sheet1.Cell(curr, curc).Value = k.inboundCount
+                        curc += 1
+                        sheet1.Cell(curr, curc).Value = k.unit
+                        curc += 1
+                        sheet1.Cell(curr, curc).Value = k.place
+                        curc += 1
+                        sheet1.Cell(curr, curc).Value = k.remainCount
+                        curc += 1
+                        sheet1.Cell(curr, curc).Value = k.cardId
+                        curc += 1
+                        sheet1.Cell(curr, curc).Value = k.details
+                        curc += 1
+                        sheet1.Cell(curr, curc).Value = k.inBoudDate
+                        curc += 1
+                        sheet1.Cell(curr, curc).Value = k.serviceInYear
+                        curc += 1
+                        sheet1.Cell(curr, curc).Value = k.isInvalidate
+                        curc += 1
+                        sheet1.Cell(curr, curc).Value = k.materialID
+                        curc += 1
+                        sheet1.Cell(curr, curc).Value = k.memo
+                        curc += 1
+                        curc += 1
+                        curr += 1
+                        cou += 1
+                    Next
+                End If
+                ' RangeUsed spans the header and all data rows, so the borders frame the whole table.
+                sheet1.RangeUsed.Style.Border.OutsideBorder = XLBorderStyleValues.Thick
+                sheet1.RangeUsed.Style.Border.InsideBorder = XLBorderStyleValues.Thin
+                ExcelSetCellBackGroundESheet(sheet1, 1, 1, 1, columnCount, XLColor.Orange)
+                ' Data rows run from 2 to Count + 1; with 5 records that is rows 2 to 6.
+                If Not reportList Is Nothing Then NetLibrary.ModuleExcel.ExcelSetCellsFont(sheet1, 2, 1, reportList.Count + 1, columnCount, 10, "宋体", True, XLAlignmentHorizontalValues.Left)
+                Dim tmpFn As String = dirSaveTo & "\" & fileName
+                wb.SaveAs(tmpFn)
+                Return tmpFn
             End Using
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassMaterialTableManager_ ExportToExcel")
@@ -247,90 +247,90 @@ Public Class ClassMaterialTableManager
             Using wb As XLWorkbook = New XLWorkbook(sr)
 
 
-            Dim lst As List(Of ClassMaterialTable) = New List(Of ClassMaterialTable)
-            For Each sheet1 As IXLWorksheet In wb.Worksheets
-                ' This count is not used below; each row is read by fixed column positions 1 to
-                ' 14.
-                Dim coutc As Integer = sheet1.ColumnCount
-                ' The row counter restarts at 1 on every sheet, and the error text does not name
-                ' the sheet.
-                Dim row As Integer = 1 '第一行
-                For Each rowData As IXLRow In sheet1.Rows
-                    ' Despite its name, tmpRowId is the column index within the row.
-                    Dim tmpRowId As Integer = 1
-                    If row > 1 Then '大于1开始才导入数据
-                        Try
-                            Dim tmp As ClassMaterialTable = New ClassMaterialTable
-                            With tmp
-                                ' A row with an empty first cell is taken as blank and skipped.
-                                If rowData.Cell(tmpRowId).Value.ToString.Length = 0 Then
-                                    row += 1
-                                    Continue For
-                                End If
+                Dim lst As List(Of ClassMaterialTable) = New List(Of ClassMaterialTable)
+                For Each sheet1 As IXLWorksheet In wb.Worksheets
+                    ' This count is not used below; each row is read by fixed column positions 1 to
+                    ' 14.
+                    Dim coutc As Integer = sheet1.ColumnCount
+                    ' The row counter restarts at 1 on every sheet, and the error text does not name
+                    ' the sheet.
+                    Dim row As Integer = 1 '第一行
+                    For Each rowData As IXLRow In sheet1.Rows
+                        ' Despite its name, tmpRowId is the column index within the row.
+                        Dim tmpRowId As Integer = 1
+                        If row > 1 Then '大于1开始才导入数据
+                            Try
+                                Dim tmp As ClassMaterialTable = New ClassMaterialTable
+                                With tmp
+                                    ' A row with an empty first cell is taken as blank and skipped.
+                                    If rowData.Cell(tmpRowId).Value.ToString.Length = 0 Then
+                                        row += 1
+                                        Continue For
+                                    End If
 
-                                ' Column 1 fills sn, but Insert does not write sn, so this value
-                                ' is not stored.
-                                .sn = CInt(rowData.Cell(tmpRowId).Value)
-                                tmpRowId += 1
-                                .materialName = Trim(CStr(rowData.Cell(tmpRowId).Value))
-                                tmpRowId += 1
-                                .materialType = Trim(CStr(rowData.Cell(tmpRowId).Value))
-                                tmpRowId += 1
-                                ' CDec, CDate and CBool throw on text they cannot read. That row
-                                ' is then logged and listed, and the other rows still go on.
-                                .inboundCount = CDec(Trim(CStr(rowData.Cell(tmpRowId).Value)))
-                                tmpRowId += 1
-                                .unit = Trim(CStr(rowData.Cell(tmpRowId).Value))
-                                tmpRowId += 1
-                                .place = Trim(CStr(rowData.Cell(tmpRowId).Value))
-                                tmpRowId += 1
-                                .remainCount = CDec(Trim(CStr(rowData.Cell(tmpRowId).Value)))
-                                tmpRowId += 1
-                                .cardId = Trim(CStr(rowData.Cell(tmpRowId).Value))
-                                tmpRowId += 1
-                                .details = Trim(CStr(rowData.Cell(tmpRowId).Value))
-                                tmpRowId += 1
-                                ' CDate reads the text with the current culture's date format.
-                                .inBoudDate = CDate(Trim(CStr(rowData.Cell(tmpRowId).Value)))
-                                tmpRowId += 1
-                                .serviceInYear = CDec(Trim(CStr(rowData.Cell(tmpRowId).Value)))
-                                tmpRowId += 1
-                                .isInvalidate = CBool(Trim(CStr(rowData.Cell(tmpRowId).Value)))
-                                tmpRowId += 1
-                                .materialID = Trim(CStr(rowData.Cell(tmpRowId).Value))
-                                tmpRowId += 1
-                                .memo = Trim(CStr(rowData.Cell(tmpRowId).Value))
-                                tmpRowId += 1
-                                ' Every imported row gets the caller's orgCode, whatever the sheet
-                                ' holds.
-                                .orgCode = orgCode
-                            End With
-                            lst.Add(tmp)
-                        Catch ex As Exception
-                            ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassMaterialTableManager_ ImportFromExcel")
-                            sbErr.AppendFormat("第{0}行", row)
-                        End Try
-                    End If
+                                    ' Column 1 fills sn, but Insert does not write sn, so this value
+                                    ' is not stored.
+                                    .sn = CInt(rowData.Cell(tmpRowId).Value)
+                                    tmpRowId += 1
+                                    .materialName = Trim(CStr(rowData.Cell(tmpRowId).Value))
+                                    tmpRowId += 1
+                                    .materialType = Trim(CStr(rowData.Cell(tmpRowId).Value))
+                                    tmpRowId += 1
+                                    ' CDec, CDate and CBool throw on text they cannot read. That row
+                                    ' is then logged and listed, and the other rows still go on.
+                                    .inboundCount = CDec(Trim(CStr(rowData.Cell(tmpRowId).Value)))
+                                    tmpRowId += 1
+                                    .unit = Trim(CStr(rowData.Cell(tmpRowId).Value))
+                                    tmpRowId += 1
+                                    .place = Trim(CStr(rowData.Cell(tmpRowId).Value))
+                                    tmpRowId += 1
+                                    .remainCount = CDec(Trim(CStr(rowData.Cell(tmpRowId).Value)))
+                                    tmpRowId += 1
+                                    .cardId = Trim(CStr(rowData.Cell(tmpRowId).Value))
+                                    tmpRowId += 1
+                                    .details = Trim(CStr(rowData.Cell(tmpRowId).Value))
+                                    tmpRowId += 1
+                                    ' CDate reads the text with the current culture's date format.
+                                    .inBoudDate = CDate(Trim(CStr(rowData.Cell(tmpRowId).Value)))
+                                    tmpRowId += 1
+                                    .serviceInYear = CDec(Trim(CStr(rowData.Cell(tmpRowId).Value)))
+                                    tmpRowId += 1
+                                    .isInvalidate = CBool(Trim(CStr(rowData.Cell(tmpRowId).Value)))
+                                    tmpRowId += 1
+                                    .materialID = Trim(CStr(rowData.Cell(tmpRowId).Value))
+                                    tmpRowId += 1
+                                    .memo = Trim(CStr(rowData.Cell(tmpRowId).Value))
+                                    tmpRowId += 1
+                                    ' Every imported row gets the caller's orgCode, whatever the sheet
+                                    ' holds.
+                                    .orgCode = orgCode
+                                End With
+                                lst.Add(tmp)
+                            Catch ex As Exception
+                                ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassMaterialTableManager_ ImportFromExcel")
+                                sbErr.AppendFormat("第{0}行", row)
+                            End Try
+                        End If
 
-                    row += 1
+                        row += 1
+                    Next
                 Next
-            Next
 
-            If Not lst Is Nothing AndAlso lst.Count > 0 Then
-                For Each tmp As ClassMaterialTable In lst
-                    ' A failed insert is logged there with -1 and its cardId is added to the
-                    ' returned text. cardIds are not checked against existing rows.
-                    If Insert(sqlCon, tmp) <= 0 Then
-                        sbErr.AppendFormat("条码{0}", tmp.cardId)
-                    End If
-                Next
-            End If
-            Dim res As String = sbErr.ToString
-            If res.Length > 0 Then
-                Return "存在错误：" & res
-            Else
-                Return res
-            End If
+                If Not lst Is Nothing AndAlso lst.Count > 0 Then
+                    For Each tmp As ClassMaterialTable In lst
+                        ' A failed insert is logged there with -1 and its cardId is added to the
+                        ' returned text. cardIds are not checked against existing rows.
+                        If Insert(sqlCon, tmp) <= 0 Then
+                            sbErr.AppendFormat("条码{0}", tmp.cardId)
+                        End If
+                    Next
+                End If
+                Dim res As String = sbErr.ToString
+                If res.Length > 0 Then
+                    Return "存在错误：" & res
+                Else
+                    Return res
+                End If
             End Using
 
 

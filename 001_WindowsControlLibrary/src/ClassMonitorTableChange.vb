@@ -415,20 +415,20 @@ Public Class ClassMonitorTableChange
                 SyncLock SqlConn
 
 
-                ' Only row changes reach the outer class. Other causes, such as Truncate, an
-                ' invalid query or an expired subscription, raise nothing but still fall through
-                ' to re-registration.
-                If e.Info = SqlNotificationInfo.Update Or e.Info = SqlNotificationInfo.Delete _
-                    Or e.Info = SqlNotificationInfo.Insert Then
-                    ' The sender passed up is the SqlDependency, not this object. Every typed
-                    ' event in the outer class receives that dependency as its sender.
-                    RaiseEvent TableChanged(sender, e, SqlConn)
-                End If
+                    ' Only row changes reach the outer class. Other causes, such as Truncate, an
+                    ' invalid query or an expired subscription, raise nothing but still fall through
+                    ' to re-registration.
+                    If e.Info = SqlNotificationInfo.Update Or e.Info = SqlNotificationInfo.Delete _
+                        Or e.Info = SqlNotificationInfo.Insert Then
+                        ' The sender passed up is the SqlDependency, not this object. Every typed
+                        ' event in the outer class receives that dependency as its sender.
+                        RaiseEvent TableChanged(sender, e, SqlConn)
+                    End If
 
-                ' Registration runs only after TableChanged has returned. RaiseEvent is
-                ' synchronous, so anything the handlers write to the watched table while it is
-                ' raised happens before the new subscription exists.
-                Register(CmdTxt, SqlConn)
+                    ' Registration runs only after TableChanged has returned. RaiseEvent is
+                    ' synchronous, so anything the handlers write to the watched table while it is
+                    ' raised happens before the new subscription exists.
+                    Register(CmdTxt, SqlConn)
                 End SyncLock
 
                 ' Every notification is logged, including those that raise no event. This line
@@ -458,23 +458,23 @@ Public Class ClassMonitorTableChange
 
                 ' Setup the command
                 SyncLock SqlConn
-                Dim cmd As SqlCommand = New SqlCommand(CmdTxt, SqlConn)
+                    Dim cmd As SqlCommand = New SqlCommand(CmdTxt, SqlConn)
 
-                Try
-                    ' Start the listener
-                    Dim sqlDep As SqlDependency = New SqlDependency()
-                    ' The dependency must be attached before the command runs, because only
-                    ' commands executed after AddCommandDependency are subscribed.
-                    sqlDep.AddCommandDependency(cmd)
-                    AddHandler sqlDep.OnChange, AddressOf dep_OnChange
+                    Try
+                        ' Start the listener
+                        Dim sqlDep As SqlDependency = New SqlDependency()
+                        ' The dependency must be attached before the command runs, because only
+                        ' commands executed after AddCommandDependency are subscribed.
+                        sqlDep.AddCommandDependency(cmd)
+                        AddHandler sqlDep.OnChange, AddressOf dep_OnChange
 
-                    ' Executing the command is what subscribes the dependency. The returned rows
-                    ' are not used; the handlers load them again when a change arrives.
-                    cmd.ExecuteNonQuery()
-                Finally
-                    ' Dispose the command
-                    If cmd IsNot Nothing Then cmd.Dispose()
-                End Try
+                        ' Executing the command is what subscribes the dependency. The returned rows
+                        ' are not used; the handlers load them again when a change arrives.
+                        cmd.ExecuteNonQuery()
+                    Finally
+                        ' Dispose the command
+                        If cmd IsNot Nothing Then cmd.Dispose()
+                    End Try
                 End SyncLock
                 Return True
 
