@@ -82,6 +82,7 @@ Public Class TaxiCallTipsTests
         ' The single tip is chosen as it arrives; the vehicles near it are listed, all ticked.
         Dim near = Function() taxi.CheckedListBoxSendList.CheckedItems.Cast(Of String).ToList()
         Assert.True(run.WaitUntil(Function() near().Contains("京A00001")), String.Join("|", run.OnUi(near)))
+        Dim ticked = run.OnUi(near)
         run.OnUi(Sub() taxi.TextBoxPhoneNum.Text = "13912345678")
         taxi.BeginInvoke(Sub() taxi.YnButtonSendCall.PerformClick())
         ' The command window opens on its taxi page, filled with the call, the vehicles near it ticked.
@@ -90,9 +91,11 @@ Public Class TaxiCallTipsTests
             Assert.True(run.WaitUntil(Function() ctrl.TextBoxTaxiMsgStart.Text = "北京市东城区天安门" AndAlso ctrl.TextBoxTaxiPhoneNo.Text = "13912345678"),
                         run.OnUi(Function() ctrl.TextBoxTaxiMsgStart.Text & " " & ctrl.TextBoxTaxiPhoneNo.Text))
             ctrl.BeginInvoke(Sub() ctrl.ButtonParaQuery.PerformClick())
-            Assert.True(run.WaitUntil(Function() run.CommandLog().Any(Function(l) l.Contains("京A00001车台,发送出租车信息"))), String.Join("|", run.CommandLog()))
+            ' Every ticked vehicle's call goes out before the window closes, so none reaches the center during a later test.
+            Assert.True(run.WaitUntil(Function() ticked.All(Function(v) run.CommandLog().Any(Function(l) l.Contains(v & "车台,发送出租车信息")))), String.Join("|", run.CommandLog()))
         Finally
-            ctrl.BeginInvoke(Sub() ctrl.Close())
+            ' Once every call is out the window may have closed itself.
+            run.OnUi(Sub() If ctrl.IsHandleCreated Then ctrl.Close())
             run.WaitUntil(Function() Not ctrl.Visible, 10)
         End Try
     End Sub
