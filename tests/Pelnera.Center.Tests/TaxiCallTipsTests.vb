@@ -91,8 +91,10 @@ Public Class TaxiCallTipsTests
             Assert.True(run.WaitUntil(Function() ctrl.TextBoxTaxiMsgStart.Text = "北京市东城区天安门" AndAlso ctrl.TextBoxTaxiPhoneNo.Text = "13912345678"),
                         run.OnUi(Function() ctrl.TextBoxTaxiMsgStart.Text & " " & ctrl.TextBoxTaxiPhoneNo.Text))
             ctrl.BeginInvoke(Sub() ctrl.ButtonParaQuery.PerformClick())
-            ' Every ticked vehicle's call goes out before the window closes, so none reaches the center during a later test.
+            ' Every ticked vehicle's call is queued, and the main window's timer sends the queue one command a second:
+            ' the test waits until the calls have left it, so none reaches the center during a later test.
             Assert.True(run.WaitUntil(Function() ticked.All(Function(v) run.CommandLog().Any(Function(l) l.Contains(v & "车台,发送出租车信息")))), String.Join("|", run.CommandLog()))
+            Assert.True(run.WaitUntil(Function() Not run.Main.sendCmdSyn.Any(Function(c) c.StartsWith("cmdtmsg,")), 60), String.Join("|", run.OnUi(Function() run.Main.sendCmdSyn.ToArray())))
         Finally
             ' Once every call is out the window may have closed itself.
             run.OnUi(Sub() If ctrl.IsHandleCreated Then ctrl.Close())
