@@ -112,7 +112,7 @@ Public Class ClassSaveLine
                     Dim tmpt As String = String.Empty
                     If j = i - 1 Then
                         Dim l = pr.Length Mod 512
-                        If l <> 0 Then tmpt = Mid(pr, index, l)
+                        If l <> 0 Then tmpt = Mid(pr, index, l) Else tmpt = Mid(pr, index, 512)
                     Else
                         tmpt = Mid(pr, index, 512)
                     End If
