@@ -73,7 +73,8 @@ Public Class ClassSendCommand
         End Try
     End Sub
     Sub New(ByVal t As Integer)
-        sendTimer = New Timers.Timer
+        sendTimer = New Timers.Timer(t)
+        sendTimer.Start()
     End Sub
 #Region "dispose pattern"
     ' To detect redundant calls
@@ -88,6 +89,8 @@ Public Class ClassSendCommand
                 ' Assigning Nothing to value-type fields sets their defaults: SendTime becomes
                 ' DateTime.MinValue and the count becomes 0.
                 Me.SendTime = Nothing
+                Me.sendTimer.Stop()
+                Me.sendTimer.Dispose()
                 Me.sendTimer = Nothing
                 Me.tryCountValue = Nothing
             End If
