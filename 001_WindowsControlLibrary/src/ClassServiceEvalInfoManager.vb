@@ -50,7 +50,7 @@ Public Class ClassServiceEvalInfoManager
         ' Filters only when endDate is later than startDate, with both bounds inclusive. Equal
         ' dates or a reversed range leave dates unfiltered.
         If Not startDate = endDate And endDate >= startDate Then
-            whereStr.Add(String.Format("serviceEvalInfo.evalDate>='{0}' and serviceEvalInfo.evalDate<='{1}'", startDate, endDate))
+            whereStr.Add(String.Format("serviceEvalInfo.evalDate>='{0}' and serviceEvalInfo.evalDate<='{1}'", startDate.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), endDate.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)))
         End If
 
         ' 99 means any level.
