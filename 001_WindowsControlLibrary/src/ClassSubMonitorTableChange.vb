@@ -37,7 +37,7 @@ Public Class ClassSubMonitorTableChange
             RemoveHandler dep.OnChange, New OnChangeEventHandler(AddressOf dep_OnChange)
             SyncLock sqlCon
                 RaiseEvent TableChangeEvent(sender, e, sqlCon)
-                RegisterInterval()
+                If e.Type = SqlNotificationType.Change AndAlso e.Info <> SqlNotificationInfo.Error Then RegisterInterval()
             End SyncLock
         Catch ex As Exception
             ClassMyLog.WriteException(ex, System.Diagnostics.TraceEventType.Critical, "dep_OnChange")
@@ -128,7 +128,7 @@ Public Class ClassSubMonitorTableChange
     ''' Stops the notification listener for the stored connection string and closes the connection.
     ''' </summary>
     Public Sub StopDependency()
-        SqlDependency.Stop(_DbStr)
+        If Not String.IsNullOrEmpty(_DbStr) Then SqlDependency.Stop(_DbStr)
         If Me.sqlCon IsNot Nothing Then
             Me.sqlCon.Close()
         End If
@@ -143,7 +143,7 @@ Public Class ClassSubMonitorTableChange
         If Not Me.disposedValue Then
             If disposing Then
                 Me.StopDependency()
-                Me.sqlCon.Dispose()
+                If Me.sqlCon IsNot Nothing Then Me.sqlCon.Dispose()
             End If
         End If
         disposedValue = True
