@@ -213,11 +213,12 @@ Public Class ClassTangCiRoadAutoManager
                 Next
             Else
                 '如果缓存中没有数据，那么就先用起始地匹配 创建一个新的趟次
+                Dim tcaList As New List(Of ClassTangCiRoadAuto)
                 Try
                     ' This path runs only when the terminal has no cached trips or an empty
                     ' list. A point inside both a departure zone and a destination zone goes
-                    ' through both loops, and each matching zone calls runningHash.Add for the
-                    ' same terminal ID.
+                    ' through both loops, and every matching zone adds its trip to one shared
+                    ' list stored under the terminal ID.
                     For Each mml In departMmlList
                         If mml.IsPointInPolyGon(New MMapPoint(Convert.ToSingle(sm.MyRecLongtitude), Convert.ToSingle(sm.MyRecLatitude))) Then
                             Dim tacl As New ClassTangCiRoadAuto
@@ -227,9 +228,12 @@ Public Class ClassTangCiRoadAutoManager
                             tacl.dstMml = Nothing
                             tacl.inDstSm = Nothing
                             tacl.outDstSm = Nothing
-                            Dim tcaList As New List(Of ClassTangCiRoadAuto)
                             tcaList.Add(tacl)
-                            runningHash.Add(sm.MyTerminalID, tcaList, 0)
+                            If tcaList.Count = 1 Then
+                                runningHash.Add(sm.MyTerminalID, tcaList, 0)
+                            Else
+                                runningHash.Update(sm.MyTerminalID, tcaList)
+                            End If
                             RaiseEvent InDepartZoneEvent(Me, tacl, sm)
                         End If
                     Next
@@ -247,9 +251,12 @@ Public Class ClassTangCiRoadAutoManager
                             tacl.departMml = Nothing
                             tacl.inDepartSm = Nothing
                             tacl.outDepartSm = Nothing
-                            Dim tcaList As New List(Of ClassTangCiRoadAuto)
                             tcaList.Add(tacl)
-                            runningHash.Add(sm.MyTerminalID, tcaList, 0)
+                            If tcaList.Count = 1 Then
+                                runningHash.Add(sm.MyTerminalID, tcaList, 0)
+                            Else
+                                runningHash.Update(sm.MyTerminalID, tcaList)
+                            End If
                             ' isArriveIn is False here, for an arrival seen with no tracked
                             ' departure. It is True at the 在途 path, where the trip came out of
                             ' a departure zone.
