@@ -40,11 +40,21 @@ Public Class ClassTangCiSet
 		i = i + 1
 		Me.createDate = GetDateFromUtcMs(vs(i))
 		i = i + 1
-		Me.tcName = vs(i)
+		' tcName is the only free-text field, so any extra fields come from commas in it.
+		If vs.Length > 9 Then
+			Me.tcName = String.Join(",", vs, i, vs.Length - 8)
+			i = vs.Length - 3
+		ElseIf vs.Length > i Then
+			Me.tcName = vs(i)
+		End If
 		i = i + 1
-		Me.tcState = vs(i)
+		If vs.Length > i Then
+			Me.tcState = vs(i)
+		End If
 		i = i + 1
-		Me.isAlwaysEnable = ConvertByteToBoolean(vs(i))
+		If vs.Length > i Then
+			Me.isAlwaysEnable = ConvertByteToBoolean(vs(i))
+		End If
 		Return True
 	End Function
 
