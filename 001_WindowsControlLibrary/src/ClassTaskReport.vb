@@ -73,7 +73,7 @@ Public Class ClassTaskReport
 	Public Overrides Function ToString() As String
 		' Distance is not included in this text. TskDetails must not be set to Nothing, or this
 		' call throws.
-		Return Me.TaskName & "," & Me.Vno & "," & Me.TaskCount & "," & Me.StayTime & "," & Me.ComeBack & "," & Me.TskDetails.ToArray.ToString
+		Return Me.TaskName & "," & Me.Vno & "," & Me.TaskCount & "," & Me.StayTime & "," & Me.ComeBack & "," & String.Join(",", Me.TskDetails.ConvertAll(Function(d) Convert.ToString(d)).ToArray())
 	End Function
 	Private distanceValue As Single
 
