@@ -48,6 +48,8 @@ Public Class ClassTaxiCallMsgInterfaceManager
 
     Function GetResult(ByVal monitorLine As Integer, ByVal callPhone As String) As ClassTaxiCallMsg
         Try
+            hasRecDataResult = False
+            sp.Reset()
             ' Set these before waiting. The change handler reads them to query for the matching
             ' row.
             _rowId = monitorLine
