@@ -183,6 +183,7 @@ Public Class ClassTaxiCallMsgManager
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassTaxiCallMsgManager_ TruncateTmpTable")
         End Try
+        Return -1
     End Function
 
     Public Function Delete(ByVal dbStr As String, ByVal t As ClassTaxiCallMsg) As Integer Implements InterfaceSqlCommon(Of ClassTaxiCallMsg).Delete
@@ -736,16 +737,17 @@ err:
         Dim n As Integer
         Try
             With t
-                ' The numbers and dates are written into the SQL text using the current culture. A
-                ' longitude such as 116.4 must come out with a '.' separator for the statement to
-                ' parse.
-                Dim strSql As String = "UPDATE    taxiCallMsg  SET depAddr =@depAddr, depLng =" & .depLng & ", depLat =" & .depLat & ", destAddr =@destAddr, " & _
-                "callPhone =@callPhone, callContent =@callContent, callType =" & CType(.callType, Integer) & ", callDate ='" & .callDate & "', createDate ='" & .createDate & "', " & _
-                "callSrc =" & CType(.callSrc, Integer) & ", callLng =" & .callLng & ", callLat =" & .callLat & ", xiaoFei =" & .xiaoFei & ", destLat=" & .destLat & ", destLng=" & .destLng & " where  sn=" & t.sn
+                ' The coordinates, fee and dates are passed as parameters, so the current culture
+                ' does not change how they reach the server.
+                Dim strSql As String = "UPDATE    taxiCallMsg  SET depAddr =@depAddr, depLng =@depLng, depLat =@depLat, destAddr =@destAddr, " & _
+                "callPhone =@callPhone, callContent =@callContent, callType =" & CType(.callType, Integer) & ", callDate =@callDate, createDate =@createDate, " & _
+                "callSrc =" & CType(.callSrc, Integer) & ", callLng =@callLng, callLat =@callLat, xiaoFei =@xiaoFei, destLat=@destLat, destLng=@destLng where  sn=" & t.sn
 
-                ' Only the four text fields go through parameters. The values must stay in the
-                ' same order as their names.
-                Using cmd As IDbCommand = GetParamCommand(sqlCon, strSql, "@depAddr", Trim(.depAddr), "@destAddr", Trim(.destAddr), "@callPhone", Trim(.callPhone), "@callContent", Trim(.callContent))
+                ' The text fields, coordinates, fee and dates go through parameters. The values must
+                ' stay in the same order as their names.
+                Using cmd As IDbCommand = GetParamCommand(sqlCon, strSql, "@depAddr", Trim(.depAddr), "@destAddr", Trim(.destAddr), "@callPhone", Trim(.callPhone), "@callContent", Trim(.callContent), _
+                    "@depLng", .depLng, "@depLat", .depLat, "@callDate", .callDate, "@createDate", .createDate, _
+                    "@callLng", .callLng, "@callLat", .callLat, "@xiaoFei", .xiaoFei, "@destLat", .destLat, "@destLng", .destLng)
                     n = cmd.ExecuteNonQuery()
                 End Using
             End With
