@@ -214,6 +214,7 @@ Public Class ClassTaxiCallRecordManager
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassTaxiCallRecordManager_Insert")
         End Try
+        Return -1
     End Function
     Public Function Insert(sqlCon As IDbConnection, t As ClassTaxiCallRecord) As Integer Implements InterfaceSqlCommon(Of ClassTaxiCallRecord).Insert
         Try
@@ -227,6 +228,7 @@ Public Class ClassTaxiCallRecordManager
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassTaxiCallRecordManager_Insert")
         End Try
+        Return -1
     End Function
     Public Function Update(dbStr As String, t As ClassTaxiCallRecord) As Integer Implements InterfaceSqlCommon(Of ClassTaxiCallRecord).Update
         Try
