@@ -174,7 +174,7 @@ Public Class ClassTaxiDriverAckInfoManager
     End Function
     Public Function GetAckInfoCountByCsnDateCallTypeHour(ByVal sqlCon As IDbConnection, ByVal startTime As Date, ByVal endTime As Date, ByVal csn As Integer, tag As Object) As List(Of ClassTaxiCallCountReportTotal)
         Try
-            Dim strGet As String = "SELECT     TaxiDriverAckInfo.*  FROM         _Grouping INNER JOIN  Vehicle ON _Grouping.VehicleSN = Vehicle.VehicleSN INNER JOIN  TaxiDriverAckInfo ON Vehicle.TerminalID = SUBSTRING( TaxiDriverAckInfo.ackTid,LEN(TaxiDriverAckInfo.ackTid)-11,12)  where  TaxiDriverAckInfo.createDate>='" & startTime & "' and TaxiDriverAckInfo.createDate<='" & endTime & "'  and _Grouping.CenterSN in "
+            Dim strGet As String = "SELECT distinct     TaxiDriverAckInfo.*  FROM         _Grouping INNER JOIN  Vehicle ON _Grouping.VehicleSN = Vehicle.VehicleSN INNER JOIN  TaxiDriverAckInfo ON Vehicle.TerminalID = SUBSTRING( TaxiDriverAckInfo.ackTid,LEN(TaxiDriverAckInfo.ackTid)-11,12)  where  TaxiDriverAckInfo.createDate>='" & startTime & "' and TaxiDriverAckInfo.createDate<='" & endTime & "'  and _Grouping.CenterSN in "
             Dim dm As New ClassUserInfoManager
             ' The filter uses the CenterSN of every user info returned for csn. csn itself is
             ' added only if one of those entries carries it.
@@ -188,6 +188,8 @@ Public Class ClassTaxiDriverAckInfoManager
             ' in (3,7)".
             If centerSNList.Length > 0 Then
                 centerSNList = Microsoft.VisualBasic.Left(centerSNList, centerSNList.Length - 1)
+            Else
+                centerSNList = "NULL"
             End If
             strGet = strGet & "(" & centerSNList & ")"
             Dim l_d As New List(Of DateInMonth)
@@ -301,7 +303,7 @@ Public Class ClassTaxiDriverAckInfoManager
         Try
             ' DISTINCT drops rows that differ in nothing. Without it, a reply joined through
             ' several _Grouping rows would be read once per row and counted more than once. The
-            ' hourly query has no DISTINCT.
+            ' hourly query uses DISTINCT too.
             Dim strGet As String = "SELECT distinct     TaxiDriverAckInfo.*  FROM         _Grouping INNER JOIN  Vehicle ON _Grouping.VehicleSN = Vehicle.VehicleSN INNER JOIN  TaxiDriverAckInfo ON Vehicle.TerminalID = SUBSTRING( TaxiDriverAckInfo.ackTid,LEN(TaxiDriverAckInfo.ackTid)-11,12)  where  TaxiDriverAckInfo.createDate>='" & startTime & "' and TaxiDriverAckInfo.createDate<='" & endTime & "'  and _Grouping.CenterSN in "
             Dim dm As New ClassUserInfoManager
             Dim l_userInfo As List(Of ClassUserInfo) = dm.GetAllUserinfoListInCentersn(sqlCon, csn, False)
@@ -312,6 +314,8 @@ Public Class ClassTaxiDriverAckInfoManager
             Next
             If centerSNList.Length > 0 Then
                 centerSNList = Microsoft.VisualBasic.Left(centerSNList, centerSNList.Length - 1)
+            Else
+                centerSNList = "NULL"
             End If
             strGet = strGet & "(" & centerSNList & ")"
             Dim l_d As New List(Of DateInMonth)
