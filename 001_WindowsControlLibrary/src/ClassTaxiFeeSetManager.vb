@@ -150,6 +150,7 @@ Public Class ClassTaxiFeeSetManager
                 fstr = Left(fstr, fstr.Length - 1)
             End If
 
+            If fstr = "" Then Return New List(Of ClassTaxiFeeSetReport)
             Dim sqlstr As String = "select * from TaxiFeeSet where terminalid in(" & fstr & ")"
             Dim myList As New List(Of ClassTaxiFeeSetReport)
             Using r As IDataReader = NetLibrary.ModuleSql.SqlGetReader(sqlCon, sqlstr, "ClassTaxiFeeSetManager_ GetListByTidList")
@@ -223,6 +224,7 @@ Public Class ClassTaxiFeeSetManager
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassTaxiFeeSetManager_ Update")
         End Try
+        Return -1
     End Function
     Public Function Update(ByVal sqlCon As IDbConnection, ByVal t As ClassTaxiFeeSetReport) As Integer Implements InterfaceSqlCommon(Of ClassTaxiFeeSetReport).Update
         Try
@@ -244,6 +246,7 @@ Public Class ClassTaxiFeeSetManager
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassTaxiFeeSetManager_ Update")
         End Try
+        Return -1
     End Function
 
     Public Function UpdateAcked(ByVal dbStr As String, ByVal tid As String, ByVal acked As WindowsControlLibrary.GBPlatform.EnumTiaoJiaResult) As Integer
@@ -257,6 +260,7 @@ Public Class ClassTaxiFeeSetManager
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassTaxiFeeSetManager_ UpdateAcked")
         End Try
+        Return -1
     End Function
     Public Function UpdateAcked(ByVal sqlCon As IDbConnection, ByVal tid As String, ByVal acked As WindowsControlLibrary.GBPlatform.EnumTiaoJiaResult) As Integer
         Try
@@ -272,6 +276,7 @@ Public Class ClassTaxiFeeSetManager
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassTaxiFeeSetManager_ UpdateAcked")
         End Try
+        Return -1
     End Function
 
     '字符串值写入SQL文本前将单引号加倍
