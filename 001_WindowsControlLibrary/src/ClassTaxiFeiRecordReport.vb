@@ -1,6 +1,7 @@
 Imports NetLibrary
 Imports CommonDll
 Imports System.Data
+Imports System.Globalization
 ''' <summary>
 ''' Builds a per-vehicle fee report for one company over a date range.
 ''' </summary>
@@ -30,7 +31,7 @@ Public Class ClassTaxiFeiRecordReportManager
             " INNER JOIN  Vehicle ON TaxiFei.TID = Vehicle.TerminalID " & _
             " WHERE     (TaxiFeiRecord.companyId = '" & Replace(companyId, "'", "''") & "')" & _
             " AND (TaxiFeiRecord.TID IN (" & tidStr & ")) " & _
-            " and TaxiFeiRecord.oprDate>='" & startTime & "' and  TaxiFeiRecord.oprDate<='" & endTime & "' GROUP BY TaxiFeiRecord.TID, TaxiFei.yuE, taxiCompanyInfo.fei , Vehicle.VehicleNO order by  Vehicle.VehicleNO  "
+            " and TaxiFeiRecord.oprDate>='" & startTime.ToString("yyyy-MM-ddTHH:mm:ss", CultureInfo.InvariantCulture) & "' and  TaxiFeiRecord.oprDate<='" & endTime.ToString("yyyy-MM-ddTHH:mm:ss", CultureInfo.InvariantCulture) & "' GROUP BY TaxiFeiRecord.TID, TaxiFei.yuE, taxiCompanyInfo.fei , Vehicle.VehicleNO order by  Vehicle.VehicleNO  "
 
             Dim lr As New List(Of ClassTaxiFeiRecordReport)
             Using r As IDataReader = SqlGetReader(sqlCon, sqlStr, "ClassTaxiFeiRecordReportManager_ GetList")
