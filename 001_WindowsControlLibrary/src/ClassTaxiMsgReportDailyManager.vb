@@ -27,10 +27,10 @@ Public Class ClassTaxiMsgReportDailyManager
     Private Sub syncTimer_TimeArrial(ByVal o As Object, ByVal tag As Object) Handles syncTimer.TimeArrial
         Try
 
-            ' The window is yesterday from 00:00:01 to 23:59:59, and both ends are inclusive in
-            ' the query.
+            ' The window is yesterday from 00:00:00 to the end of 23:59:59, and both ends are
+            ' inclusive in the query.
             Dim lastDay As DateTime = DateAdd(DateInterval.Day, -1, Now())
-            Dim begin As New DateTime(lastDay.Year, lastDay.Month, lastDay.Day, 0, 0, 1)
+            Dim begin As New DateTime(lastDay.Year, lastDay.Month, lastDay.Day, 0, 0, 0)
             Dim endTime As New DateTime(lastDay.Year, lastDay.Month, lastDay.Day, 23, 59, 59)
 
             ' begin and endTime always differ, so GenerateReportByDate applies its date filter. If
@@ -116,9 +116,9 @@ Public Class ClassTaxiMsgReportDailyManager
             ' ackTid are excluded.
             Dim sqlQuery As String = String.Format("SELECT Vehicle.VehicleNO ,COUNT(Vehicle.VehicleNO) as ackCount  FROM TaxiMsg INNER JOIN  Vehicle ON TaxiMsg.ackTid = Vehicle.TerminalID  WHERE     (LEN(TaxiMsg.ackTid) > 0)  ")
             ' When beginDate equals endDate, no date condition is added, so the counts cover every
-            ' message ever acknowledged.
+            ' message ever acknowledged. The upper bound takes in the whole second of endDate.
             If beginDate <> endDate Then
-                sqlQuery = sqlQuery + " and (TaxiMsg.ackDate >= '" & beginDate & "') AND (TaxiMsg.ackDate <= '" & endDate & "') "
+                sqlQuery = sqlQuery + " and (TaxiMsg.ackDate >= '" & beginDate & "') AND (TaxiMsg.ackDate < '" & endDate.AddSeconds(1) & "') "
             End If
             ' Results come back in ascending order of ackCount.
             sqlQuery = sqlQuery + " group by Vehicle.VehicleNO order by ackCount "
