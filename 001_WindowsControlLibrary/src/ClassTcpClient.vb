@@ -107,7 +107,7 @@ Public Class ClassTcpClient
             myLocalIP = localIP
             myBindPort = bindPort
             isTimeOut = timeOut
-            System.Threading.ThreadPool.QueueUserWorkItem(AddressOf ConnectDo)
+            System.Threading.ThreadPool.QueueUserWorkItem(AddressOf ConnectBind)
         Catch ex As Exception
         End Try
     End Sub
@@ -201,6 +201,7 @@ Public Class ClassTcpClient
         Try
             Dim len As Integer
             Try
+                If Client IsNot Nothing Then Client.Dispose()
                 Client = New TITCP("ConnectDo")
                 With Client
                     .NoDelay = True
