@@ -349,7 +349,7 @@ Public Class ClassTempGroupManager
                                "GroupPhone =@GroupPhone, " & _
                                "belongto =@belongto, " & _
                                "isShare =@isShare, " & _
-                               "createDate ='" & Now & "'" & _
+                               "createDate =@createDate" & _
                                " where groupID=@groupID"
                 Using cm As New SqlClient.SqlCommand
                     cm.Connection = sqlCon
@@ -364,6 +364,7 @@ Public Class ClassTempGroupManager
                     AddIdbSQLParameter("@GroupPhone", Trim(.GroupPhone), cm)
                     AddIdbSQLParameter("@belongto", .belongto, cm)
                     AddIdbSQLParameter("@isShare", .IsShare, cm)
+                    AddIdbSQLParameter("@createDate", Now, cm)
                     ' groupID only selects the row to change; it is never itself updated.
                     AddIdbSQLParameter("@groupID", .groupID, cm)
                     ' Gives the rows affected, so 0 means no group had this groupID.
