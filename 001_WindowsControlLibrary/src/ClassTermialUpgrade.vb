@@ -112,6 +112,7 @@ Public Class ClassTermialUpgrade
             key += tempbuf.Length
             ''终端号
             tempbuf = ConvertStringToArrayPrefix(tid, 16)
+            Array.Copy(tempbuf, 0, sendByte, key, tempbuf.Length)
             key += 16
 
             ''消息长度
@@ -197,7 +198,7 @@ Public Class ClassTermialUpgrade
 
             '序列号
             GetInt32FromByteArray(recBytes, index)
-            index += 1
+            index += 4
 
             '电话号码
             Dim tid As String = GetStringFromByteArray(recBytes, 16, index)
