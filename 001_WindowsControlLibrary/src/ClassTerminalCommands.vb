@@ -56,7 +56,17 @@ Public Class ClassTerminalCommands
                         AddHandler csc.NeedResendCmd, AddressOf BatchNeedResendCmd
                         AddHandler csc.SendCmdFailed, AddressOf BatchSendFailedCmd
                     Else
-                        cmdList(cmd) = csc
+                        Dim old As ClassSendCommand = cmdList(cmd)
+                        If Not old Is csc Then
+                            If Not old Is Nothing Then
+                                RemoveHandler old.NeedResendCmd, AddressOf BatchNeedResendCmd
+                                RemoveHandler old.SendCmdFailed, AddressOf BatchSendFailedCmd
+                                old.Dispose()
+                            End If
+                            cmdList(cmd) = csc
+                            AddHandler csc.NeedResendCmd, AddressOf BatchNeedResendCmd
+                            AddHandler csc.SendCmdFailed, AddressOf BatchSendFailedCmd
+                        End If
                     End If
                 End SyncLock
 
@@ -110,6 +120,16 @@ Public Class ClassTerminalCommands
     Protected Overridable Sub Dispose(ByVal disposing As Boolean)
         If Not Me.disposedValue Then
             If disposing Then
+                SyncLock cmdList.SyncRoot
+                    For Each pending As ClassSendCommand In cmdList.Values
+                        If Not pending Is Nothing Then
+                            RemoveHandler pending.NeedResendCmd, AddressOf BatchNeedResendCmd
+                            RemoveHandler pending.SendCmdFailed, AddressOf BatchSendFailedCmd
+                            pending.Dispose()
+                        End If
+                    Next
+                    cmdList.Clear()
+                End SyncLock
             End If
 
             ' After disposal the table is Nothing, so Add and Remove throw inside their Try blocks
