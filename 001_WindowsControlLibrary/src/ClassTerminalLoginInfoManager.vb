@@ -81,6 +81,9 @@ Imports Newtonsoft.Json.Linq
     Private checkInteral As Integer = 60000
     Public Sub New(ByVal chkInteral As Integer, ByVal offlineMinute As Integer)
         checkInteral = chkInteral
+        _terminalOfflineMinute = offlineMinute
+        TimerVehicleIsOnline.Interval = checkInteral
+        TimerVehicleIsOnline.Start()
     End Sub
 
     Private _terminalOfflineMinute As Integer = 10
@@ -278,6 +281,9 @@ Imports Newtonsoft.Json.Linq
                 ' A Nothing connection keeps the previous one, so an update without a socket
                 ' does not unlink the terminal.
                 If itcp IsNot Nothing Then
+                    If info.ITcp IsNot Nothing AndAlso info.ITcp.socketHandle <> itcp.socketHandle AndAlso socketHash.GetValue(info.ITcp.socketHandle) = tid Then
+                        socketHash.Remove(info.ITcp.socketHandle)
+                    End If
                     info.ITcp = itcp
                 End If
                 terminalList.Add(tid, info, 0)
@@ -291,6 +297,7 @@ Imports Newtonsoft.Json.Linq
                 t.tIP = rip
                 t.tPort = rport
                 t.IsValide = isvalide
+                t.LoginMode = loginMode
                 t.Lng = lng
                 t.Lat = lat
 
@@ -326,9 +333,8 @@ Imports Newtonsoft.Json.Linq
             Dim resultList As New List(Of ClassTerminalLoginInfo)
 
             For Each vi In terminalList.GetList
-                ' This is a substring match, not equality. "123" also matches "0012345", and
-                ' the first hit in GetList order is returned.
-                If vi.terminalID.Contains(terminalid) Then
+                ' This is an exact match on the terminal id.
+                If vi.terminalID = terminalid Then
                     Return vi
                 End If
             Next
@@ -410,6 +416,9 @@ Imports Newtonsoft.Json.Linq
                     .LoginMode = loginMode
                 End With
                 If itcp IsNot Nothing Then
+                    If info.ITcp IsNot Nothing AndAlso info.ITcp.socketHandle <> itcp.socketHandle AndAlso socketHash.GetValue(info.ITcp.socketHandle) = tid Then
+                        socketHash.Remove(info.ITcp.socketHandle)
+                    End If
                     info.ITcp = itcp
                 End If
                 terminalList.Add(tid, info, 0)
@@ -423,6 +432,7 @@ Imports Newtonsoft.Json.Linq
                 t.tIP = itcp.RemoteIp
                 t.tPort = itcp.RemotePort
                 t.IsValide = isvalide
+                t.LoginMode = loginMode
                 t.ITcp = itcp
                 terminalList.Add(t.terminalID, t, 0)
                 RaiseEvent TerminalLoginInfo_newLogin(t, t)
@@ -460,6 +470,7 @@ Imports Newtonsoft.Json.Linq
             Next
 
             For Each tt In dropList
+                If DateDiff(DateInterval.Minute, tt.lastEventTime, Now) <= _terminalOfflineMinute Then Continue For
                 ' LogOff is raised before the entry is removed and disposed, so handlers still
                 ' see a registered terminal with intact data.
                 RaiseEvent TerminalLoginInfo_LogOff(tt, tt)
