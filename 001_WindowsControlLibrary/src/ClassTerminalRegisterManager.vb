@@ -45,7 +45,7 @@ Public Class ClassTerminalRegisterManager
                 ' The stored time always comes from Now, and t.createDate is ignored. sn is not
                 ' written at all. Single quotes are doubled so that they stay inside the string
                 ' literal.
-                Dim sS As String = $"INSERT INTO terminalRegister (terminalID, createDate, regType, regMac) VALUES   ('{Replace(Trim(.terminalID), "'", "''")}','{Now}',{v},'{Replace(Trim(.regMac), "'", "''")}')"
+                Dim sS As String = $"INSERT INTO terminalRegister (terminalID, createDate, regType, regMac) VALUES   ('{Replace(Trim(.terminalID), "'", "''")}','{Now.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)}',{v},'{Replace(Trim(.regMac), "'", "''")}')"
                 Return SqlExecuteNonQuery(sqlCon, sS)
             End With
         Catch ex As Exception
