@@ -38,16 +38,17 @@ Partial Public Class ClassToolsBoxManager
         Try
             ' A new table replaces the old one, so boxes deleted from the database drop out of the
             ' cache on each reload.
-            toolsBoxHash = System.Collections.Hashtable.Synchronized(New Hashtable)
+            Dim newHash As Hashtable = System.Collections.Hashtable.Synchronized(New Hashtable)
             ' Nothing here means the load failed, and the cache then stays empty.
             Dim list = GetListByOrgCode(_dbStr, _orgCode)
             If list IsNot Nothing Then
                 For Each c In list
-                    ' Add throws on a repeated controllerID. The catch then leaves only the boxes
-                    ' added before it.
-                    toolsBoxHash.Add(c.controllerID, c)
+                    ' A repeated controllerID overwrites the earlier box, so the last row read
+                    ' is kept.
+                    newHash(c.controllerID) = c
                 Next
             End If
+            toolsBoxHash = newHash
 
         Catch ex As Exception
             ClassMyLog.WriteException(ex, System.Diagnostics.TraceEventType.Critical, "ClassToolsBoxManager_ InitToolsBoxByOrgCode")
@@ -68,13 +69,8 @@ Partial Public Class ClassToolsBoxManager
             If c IsNot Nothing Then
                 ' Another thread may have added the key since the lookup above. Add would then
                 ' throw, so the entry is overwritten instead.
-                If Not toolsBoxHash.ContainsKey(controllerID) Then
-                    toolsBoxHash.Add(controllerID, c)
-                    Return c
-                Else
-                    toolsBoxHash(controllerID) = c
-                    Return c
-                End If
+                toolsBoxHash(controllerID) = c
+                Return c
 
             End If
             Return Nothing
@@ -85,11 +81,14 @@ Partial Public Class ClassToolsBoxManager
     ''' found.
     ''' </summary>
     Public Function IsContainsToolsBoxByToolsBoxSn(toolsBoxSn As Integer) As ClassToolsBox
-        For Each td As ClassToolsBox In toolsBoxHash.Values
-            If td.sn = toolsBoxSn Then
-                Return td
-            End If
-        Next
+        Dim h As Hashtable = toolsBoxHash
+        SyncLock h.SyncRoot
+            For Each td As ClassToolsBox In h.Values
+                If td.sn = toolsBoxSn Then
+                    Return td
+                End If
+            Next
+        End SyncLock
         Return Nothing
     End Function
 
