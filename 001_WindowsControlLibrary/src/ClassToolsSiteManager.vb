@@ -61,15 +61,10 @@ Public Class ClassToolsSiteManager
             '从数据库中查找，这个查找的机器上没有初始化的机器查找
             toolsSiteList = GetListByFlag(_dbStr, toolsBoxSn)
             If toolsSiteList IsNot Nothing Then
-                ' Item can also be Nothing when the key exists but holds Nothing, so the key may
-                ' already be there and is overwritten rather than added.
-                If toolsSiteHash.ContainsKey(toolsBoxSn) = False Then
-                    toolsSiteHash.Add(toolsBoxSn, toolsSiteList)
-                    Return toolsSiteList
-                Else
-                    toolsSiteHash.Item(toolsBoxSn) = toolsSiteList
-                    Return toolsSiteList
-                End If
+                ' Another thread may have cached the cabinet since the lookup above, or the key
+                ' may hold Nothing, so the entry is overwritten rather than added.
+                toolsSiteHash.Item(toolsBoxSn) = toolsSiteList
+                Return toolsSiteList
             Else
                 Return Nothing
             End If
@@ -104,11 +99,11 @@ Public Class ClassToolsSiteManager
             '从数据库中查找
             toolsSiteList = GetListByFlag(_dbStr, toolsBoxSn)
             If toolsSiteList IsNot Nothing Then
-                toolsSiteHash.Add(toolsBoxSn, toolsSiteList)
+                toolsSiteHash.Item(toolsBoxSn) = toolsSiteList
             Else
                 Return Nothing
             End If
-            Return Nothing
+            Return IsContainsToolsSite(toolsSiteList, toolsSiteSn)
         End If
     End Function
     '在站点列表中找站点
@@ -381,7 +376,7 @@ Public Class ClassToolsSiteManager
             '配套刀具
             Dim toolSiteListLockOnly As List(Of ClassToolsSite) = GetListByToolsBoxSnLockOnly(sqlCon, toolsBoxSn)
             If toolSiteListLockOnly IsNot Nothing Then
-                toolSiteList.AddRange(toolSiteListLockOnly)
+                toolSiteList.AddRange(toolSiteListLockOnly.Where(Function(lt As ClassToolsSite) Not toolSiteList.Exists(Function(ts As ClassToolsSite) ts.sn = lt.sn)).ToList)
             End If
             If toolSiteList.Count > 1 Then
                 ' The sort is by siteIndex alone, and List.Sort is unstable, so slots sharing an
@@ -487,7 +482,7 @@ Public Class ClassToolsSiteManager
                 '配套刀具
                 Dim toolSiteListLockOnly As List(Of ClassToolsSite) = GetListByToolsBoxSnLockOnly(sqlCon, toolsBoxSn)
                 If toolSiteListLockOnly IsNot Nothing Then
-                    toolSiteList.AddRange(toolSiteListLockOnly)
+                    toolSiteList.AddRange(toolSiteListLockOnly.Where(Function(lt As ClassToolsSite) Not toolSiteList.Exists(Function(ts As ClassToolsSite) ts.sn = lt.sn)).ToList)
                 End If
             Next
             ' The sort ignores toolsBoxSn, so slots of different cabinets interleave by siteIndex.
