@@ -75,6 +75,12 @@ Public Class ClassTrackTidManager
                 Dim obj As ClassSocketTid = socketHash(itcp.socketHandle)
                 If obj IsNot Nothing Then
                     '更新
+                    For Each oldTid As String In obj.TidList
+                        Dim oldObj As ClassSocketTid = tidHash(oldTid)
+                        If oldObj IsNot Nothing AndAlso oldObj.Itcp Is itcp Then
+                            tidHash.Remove(oldTid)
+                        End If
+                    Next
                     obj.TidListStr = tidListStr
                     obj.ListenTime = Now
                     socketHash.Remove(itcp.socketHandle)
@@ -140,8 +146,8 @@ Public Class ClassTrackTidManager
     End Sub
 
     ''' <summary>
-    ''' Runs when a connection is disposed. It removes that connection's IDs from tidHash even if
-    ''' another connection has since taken an ID over.
+    ''' Runs when a connection is disposed. It removes from tidHash only those of its IDs that are
+    ''' still mapped to that connection.
     ''' </summary>
     Public Sub ClientDispose(ByVal sender As Object, ByVal socketHandle As Integer)
         Try
@@ -149,7 +155,7 @@ Public Class ClassTrackTidManager
             If obj IsNot Nothing Then
                 For Each item As String In obj.TidList
                     Dim obj2 As ClassSocketTid = Me.tidHash(item)
-                    If obj2 IsNot Nothing Then
+                    If obj2 IsNot Nothing AndAlso obj2.Itcp Is obj.Itcp Then
                         tidHash.Remove(item)
                     End If
                 Next
@@ -173,6 +179,7 @@ Public Class ClassTrackTidManager
             Dim disconnectList As New List(Of ClassSocketTid)
             ' Entries are collected here and removed in a second loop, because changing a
             ' Hashtable while enumerating its Values throws.
+            SyncLock Me.socketHash.SyncRoot
             For Each item As ClassSocketTid In Me.socketHash.Values
                 If item IsNot Nothing Then
                     If item.Itcp IsNot Nothing Then
@@ -185,12 +192,13 @@ Public Class ClassTrackTidManager
 
                 End If
             Next
+            End SyncLock
 
             For Each item As ClassSocketTid In disconnectList
                 Try
                     For Each tidItem As String In item.TidList
                         Dim obj2 As ClassSocketTid = Me.tidHash(tidItem)
-                        If obj2 IsNot Nothing Then
+                        If obj2 IsNot Nothing AndAlso obj2.Itcp Is item.Itcp Then
                             tidHash.Remove(tidItem)
                         End If
                     Next
