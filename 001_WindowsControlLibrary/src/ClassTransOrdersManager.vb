@@ -270,7 +270,7 @@ Public Class ClassTransOrdersManager
                "'" & Replace(Trim(.departAddr), "'", "''") & "'," & _
                "'" & Replace(Trim(.destAddr), "'", "''") & "'," & _
                "'" & Replace(Trim(.orderNo), "'", "''") & "'," & _
-           "'" & Now() & "')"
+           "'" & Now().ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "')"
                 Return SqlExecuteNonQuery(sqlCon, sqlStr)
 
             End With
