@@ -98,9 +98,11 @@ Public Class ClassUdpClientManager
             SyncLock clientList.SyncRoot
                 If clientList.ContainsKey(csn) Then
                     Dim client As ClassClient = CType(clientList.Item(csn), ClassClient)
-                    If socketClientList.ContainsKey(client.udpClient.socketHandle) Then
-                        socketClientList.Remove(client.udpClient.socketHandle)
-                    End If
+                    SyncLock socketClientList.SyncRoot
+                        If socketClientList.ContainsKey(client.udpClient.socketHandle) AndAlso socketClientList.Item(client.udpClient.socketHandle) Is client Then
+                            socketClientList.Remove(client.udpClient.socketHandle)
+                        End If
+                    End SyncLock
                     clientList.Remove(csn)
                 End If
             End SyncLock
@@ -110,11 +112,24 @@ Public Class ClassUdpClientManager
     End Sub
 
     Public Function UpdateSocket(ByVal csn As Integer, ByVal u As UdpClientStateObject) As Boolean
-        If clientList.ContainsKey(csn) Then
-            With CType(clientList.Item(csn), ClassClient)
-                .udpClient = u
-            End With
-        End If
+        SyncLock clientList.SyncRoot
+            If clientList.ContainsKey(csn) Then
+                Dim client As ClassClient = CType(clientList.Item(csn), ClassClient)
+                SyncLock socketClientList.SyncRoot
+                    If Not client.udpClient Is Nothing AndAlso socketClientList.ContainsKey(client.udpClient.socketHandle) AndAlso socketClientList.Item(client.udpClient.socketHandle) Is client Then
+                        socketClientList.Remove(client.udpClient.socketHandle)
+                    End If
+                    With client
+                        .udpClient = u
+                    End With
+                    If Not u Is Nothing Then
+                        socketClientList.Item(u.socketHandle) = client
+                    End If
+                End SyncLock
+                Return True
+            End If
+        End SyncLock
+        Return False
     End Function
     Public Function IsContainsTid(ByVal tid As String, ByVal c As ClassClient) As ClassVehicleInfo
         Try
@@ -203,12 +218,14 @@ Public Class ClassUdpClientManager
             With client
                 .RemoveVInfo(tid)
             End With
-            If tidClientList.ContainsKey(tid) Then
-                Dim l As Dictionary(Of Integer, KeyValuePair(Of Integer, UdpClientStateObject)) = CType(tidClientList.Item(tid), Dictionary(Of Integer, KeyValuePair(Of Integer, UdpClientStateObject)))
-                If l.ContainsKey(client.centerSN) Then
-                    l.Remove(client.centerSN)
+            SyncLock tidClientList.SyncRoot
+                If tidClientList.ContainsKey(tid) Then
+                    Dim l As Dictionary(Of Integer, KeyValuePair(Of Integer, UdpClientStateObject)) = CType(tidClientList.Item(tid), Dictionary(Of Integer, KeyValuePair(Of Integer, UdpClientStateObject)))
+                    If l.ContainsKey(client.centerSN) Then
+                        l.Remove(client.centerSN)
+                    End If
                 End If
-            End If
+            End SyncLock
         Catch ex As Exception
 
         End Try
@@ -221,6 +238,7 @@ Public Class ClassUdpClientManager
         Try
             client.AddVInfo(tid, vi)
             With tidClientList
+                SyncLock .SyncRoot
                 If .ContainsKey(tid) Then
                     Dim l As Dictionary(Of Integer, KeyValuePair(Of Integer, UdpClientStateObject)) = CType(.Item(tid), Dictionary(Of Integer, KeyValuePair(Of Integer, UdpClientStateObject)))
                     Dim c As KeyValuePair(Of Integer, UdpClientStateObject) = New KeyValuePair(Of Integer, UdpClientStateObject)(client.centerSN, client.udpClient)
@@ -235,6 +253,7 @@ Public Class ClassUdpClientManager
                     d.Add(client.centerSN, c)
                     .Add(tid, d)
                 End If
+                End SyncLock
             End With
         Catch ex As Exception
 
