@@ -36,12 +36,14 @@ Public Class ClassUserInfoManager
         Dim ulist = GetAllUserinfoListWithRights(dbStr)
 
         If ulist Is Nothing = False Then
-            userInfoHash.Clear()
-            userInfoHashByUserName.Clear()
+            Dim newHash As New ClassHashtableHelper(Of ClassUserInfo)
+            Dim newHashByUserName As New ClassHashtableHelper(Of ClassUserInfo)
             For Each ui In ulist
-                userInfoHash.Add(ui.CenterSN, ui, 0)
-                userInfoHashByUserName.Add(ui.UserName, ui, 0)
+                newHash.Add(ui.CenterSN, ui, 0)
+                newHashByUserName.Add(ui.UserName, ui, 0)
             Next
+            userInfoHash = newHash
+            userInfoHashByUserName = newHashByUserName
         End If
 
     End Sub
@@ -54,6 +56,8 @@ Public Class ClassUserInfoManager
             userInfoHash.Remove(csn)
             If oldUi IsNot Nothing Then userInfoHashByUserName.Remove(oldUi.UserName)
         Else
+            Dim oldUi = userInfoHash.GetValue(ui.CenterSN)
+            If oldUi IsNot Nothing AndAlso oldUi.UserName <> ui.UserName Then userInfoHashByUserName.Remove(oldUi.UserName)
             userInfoHash.Add(ui.CenterSN, ui, 0)
             userInfoHashByUserName.Add(ui.UserName, ui, 0)
         End If
@@ -183,7 +187,7 @@ Public Class ClassUserInfoManager
             If l Is Nothing = False Then
                 For Each ui In l
                     cnt = 1
-                    sheet.Cell(row, cnt).Value = row
+                    sheet.Cell(row, cnt).Value = row - 1
                     cnt += 1
                     sheet.Cell(row, cnt).Value = ui.UserName
                     cnt += 1
@@ -211,7 +215,7 @@ Public Class ClassUserInfoManager
             sheet.RangeUsed().Style.Border.OutsideBorder = XLBorderStyleValues.Thick
             sheet.RangeUsed().Style.Border.InsideBorder = XLBorderStyleValues.Thin
 
-            ExcelSetCellBackGroundESheet(sheet, 1, 1, 1, 9, XLColor.Periwinkle)
+            ExcelSetCellBackGroundESheet(sheet, 1, 1, 1, 10, XLColor.Periwinkle)
 
 
             Dim fileSaveToName = dirSaveTo & "\" & fileName
@@ -298,7 +302,7 @@ Public Class ClassUserInfoManager
                                 If IsNumeric(endDateStr) Then
                                     Dim days As Double = endDateStr
                                     If days > 0 Then
-                                        Dim baseDate As New Date(1900, 1, 1)
+                                        Dim baseDate As New Date(1899, 12, 30)
                                         .EndDate = DateAdd(DateInterval.Day, days, baseDate)
                                     Else
                                         err.AppendFormat("时间{0}不正确", endDateStr)
@@ -443,7 +447,7 @@ select * from temp_users ", oprCentersn)
 select * from userinfo where centersn={0}
 union all
 select  a.* from userinfo A,temp_users B where b.centersn=a.belongsto)
-select * from temp_users ", oprCentersn)
+select * from temp_users as userinfo ", oprCentersn)
             If oprCentersn = -1 Then
                 tempSql = "select * from userinfo"
             End If
@@ -501,21 +505,13 @@ select * from temp_users ", oprCentersn)
                                     FROM      UserInfo AS A CROSS JOIN
                                                     temp_users AS B
                                     WHERE   (b.centersn = A.BelongsTo))
-    SELECT   temp_users_1.*
-    FROM      temp_users AS temp_users_1 INNER JOIN
-                    company ON temp_users_1.orgCode = company.USCC", oprCentersn)
+    SELECT   UserInfo.*
+    FROM      temp_users AS UserInfo INNER JOIN
+                    company ON UserInfo.orgCode = company.USCC", oprCentersn)
             If oprCentersn = -1 Then
                 tempSql = "SELECT   UserInfo.*,company.* 
 FROM      UserInfo INNER JOIN
                 company ON UserInfo.orgCode = company.USCC "
-            End If
-
-            If whereLst.Count > 0 Then
-                whereStr = String.Join(" and ", whereLst)
-            End If
-            tempSql_ = tempSql
-            If whereStr.Length > 0 Then
-                tempSql_ = String.Format(" {0} where {1}", tempSql, whereStr)
             End If
 
             If ContactUser.Length > 0 Then
@@ -534,11 +530,21 @@ FROM      UserInfo INNER JOIN
                 whereLst.Add(String.Format("company.businessPermitNo like '%{0}%'", businessPermitNo))
             End If
 
+            If whereLst.Count > 0 Then
+                whereStr = String.Join(" and ", whereLst)
+            End If
+            tempSql_ = tempSql
+            If whereStr.Length > 0 Then
+                tempSql_ = String.Format(" {0} where {1}", tempSql, whereStr)
+            End If
+
             Dim ret As New List(Of ClassUserInfoReport)
-            Using reader As IDataReader = ModuleSql.SqlGetReader(sqlConn, tempSql, "ClassUserinfoManager_ GetListExtBy")
+            Dim joinedCsns As New HashSet(Of Integer)
+            Using reader As IDataReader = ModuleSql.SqlGetReader(sqlConn, tempSql_, "ClassUserinfoManager_ GetListExtBy")
                 While reader.Read
                     Dim uiReport As New ClassUserInfoReport
                     Dim ui = GetClassFromReader(reader)
+                    If ui IsNot Nothing Then joinedCsns.Add(ui.CenterSN)
                     Dim com = comMng.GetClassFromReader(reader)
                     CopyDataByPropertyName(ui, uiReport)
                     CopyDataByPropertyName(com, uiReport)
@@ -546,7 +552,10 @@ FROM      UserInfo INNER JOIN
                 End While
             End Using
 
+            ' Users without a matching company row are added only when no company-only filter is set.
+            Dim isCompanyFiltered As Boolean = USCC.Length > 0 OrElse companyName.Length > 0 OrElse businessPermitNo.Length > 0
             For Each ui In listBy
+                If isCompanyFiltered OrElse joinedCsns.Contains(ui.CenterSN) Then Continue For
 
                 Dim uiReport As New ClassUserInfoReport
                 CopyDataByPropertyName(ui, uiReport)
