@@ -246,8 +246,8 @@ Public Class ClassUserRightManager
 
                 ' Any other jump, back to a shallower column or more than one column deeper,
                 ' attaches the row under the most recent node one column to its left. If there is
-                ' no such node, it goes under the root. The new node is then passed as the parent
-                ' for the next row.
+                ' no such node, it goes under the root. The node it was attached to is then passed
+                ' as the parent for the next row.
                 Case Else
 
                     Dim ur As New ClassUserRight With {
@@ -263,12 +263,12 @@ Public Class ClassUserRightManager
                         rowIndex += 1
                         colIndex = valueColIdx
                         tmpur.children.Add(ur)
-                        GetCellValue(ws, rowIndex, colIndex, centerSn, ur, maxCol, maxRow, isNextLevel, rootUr, sb)
+                        GetCellValue(ws, rowIndex, colIndex, centerSn, tmpur, maxCol, maxRow, isNextLevel, rootUr, sb)
                     Else
                         rowIndex += 1
                         colIndex = valueColIdx
                         rootUr.children.Add(ur)
-                        GetCellValue(ws, rowIndex, colIndex, centerSn, ur, maxCol, maxRow, isNextLevel, rootUr, sb)
+                        GetCellValue(ws, rowIndex, colIndex, centerSn, rootUr, maxCol, maxRow, isNextLevel, rootUr, sb)
                     End If
             End Select
         Catch ex As Exception
@@ -358,8 +358,10 @@ Public Class ClassUserRightManager
                     BatchExcelDisplayUR(root, rowIndex, esheet, 1)
                 End If
 
-                esheet.RangeUsed.Style.Border.OutsideBorder = XLBorderStyleValues.Thick
-                esheet.RangeUsed.Style.Border.InsideBorder = XLBorderStyleValues.Thin
+                If esheet.RangeUsed IsNot Nothing Then
+                    esheet.RangeUsed.Style.Border.OutsideBorder = XLBorderStyleValues.Thick
+                    esheet.RangeUsed.Style.Border.InsideBorder = XLBorderStyleValues.Thin
+                End If
 
                 Dim fullName = dirSaveTo & "\" & fileName
                 .SaveAs(fullName)
