@@ -299,8 +299,17 @@ Public Class ClassUserRoleManager
         Return roles
     End Function
     Public Function GetListByRoleNameCnLike(sqlCon As IDbConnection, roleNameCn As String) As List(Of ClassUserRole) Implements InterfaceSqlCommonNew(Of ClassUserRole).GetListByFlag
-        Dim cmdtxt = "select * from userRole "
-        Dim roles As List(Of ClassUserRole) = NetLibrary.ModuleSql.GetListFromDataReader(Of ClassUserRole)(sqlCon, cmdtxt, "ClassUserRoleManager_ GetListByRoleNameCnLike")
+        Dim roles As New List(Of ClassUserRole)
+        Using cmd As IDbCommand = sqlCon.CreateCommand()
+            cmd.CommandText = "select * from userRole where roleNameCn like @roleNameCn"
+            NetLibrary.ModuleSql.AddIdbSQLParameter("@roleNameCn", "%" & Trim(roleNameCn) & "%", cmd)
+            Using r As IDataReader = cmd.ExecuteReader()
+                While r.Read()
+                    Dim role = GetClassFromReader(r)
+                    If role IsNot Nothing Then roles.Add(role)
+                End While
+            End Using
+        End Using
         Return roles
     End Function
 End Class
