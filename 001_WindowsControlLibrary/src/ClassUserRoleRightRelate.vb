@@ -226,14 +226,14 @@ Public Class ClassUserRoleRightRelateManager
 
     ''' <summary>
     ''' sn is left to the database, and t.createDate is replaced by the current time. Each
-    ''' Integer is trimmed into quoted text, and Now() is written in the current culture's date
-    ''' format.
+    ''' Integer is trimmed into quoted text, and Now() is written as yyyy-MM-dd HH:mm:ss,
+    ''' whatever the current culture.
     ''' </summary>
     Public Function Insert(ByVal sqlCon As IDbConnection, ByVal t As ClassUserRoleRightRelate) As Integer Implements InterfaceSqlCommonNew(Of ClassUserRoleRightRelate).Insert
 
         Dim cmdTxt As String
 
-        cmdTxt = "INSERT INTO userRoleRightRelate  (roleID, rightID, createDate)  VALUES('" & Trim(t.roleID) & "' ,'" & Trim(t.rightID) & "' ,'" & Now() & "' ) "
+        cmdTxt = "INSERT INTO userRoleRightRelate  (roleID, rightID, createDate)  VALUES('" & Trim(t.roleID) & "' ,'" & Trim(t.rightID) & "' ,'" & Now().ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "' ) "
 
         Return ModuleSql.SqlExecuteNonQuery(sqlCon, cmdTxt)
 
@@ -250,7 +250,7 @@ Public Class ClassUserRoleRightRelateManager
 
         cmdTxt = "UPDATE    userRoleRightRelate  SET  rightID ='" & Trim(t.rightID) & "', " & _
                 "roleID ='" & Trim(t.roleID) & "', " & _
-                "createDate ='" & Now() & "'" & _
+                "createDate ='" & Now().ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'" & _
                 " where sn=" & t.sn
 
         Return ModuleSql.SqlExecuteNonQuery(sqlCon, cmdTxt)
