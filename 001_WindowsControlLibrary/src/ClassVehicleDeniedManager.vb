@@ -1,5 +1,6 @@
 Imports NetLibrary.ModuleSql
 Imports System.Data.SqlClient
+Imports System.Globalization
 Imports CommonDll
 
 ''' <summary>
@@ -284,9 +285,9 @@ Public Class ClassVehicleDeniedManager
         Try
             Dim aClass = t
             ' sn and t.createDate are not written; createDate is set to Now. Dates are formatted
-            ' as text in the current culture, and oprUser is not trimmed.
-            Dim sqlStr As String = String.Format("INSERT INTO vehicleDenied  (vehicleNo, beginDate, endDate, denyReason, oprUser, createDate)  " &
-                                            " VALUES ('{0}','{1}','{2}','{3}','{4}','{5}')",
+            ' as ISO 8601 text in the invariant culture, and oprUser is not trimmed.
+            Dim sqlStr As String = String.Format(CultureInfo.InvariantCulture, "INSERT INTO vehicleDenied  (vehicleNo, beginDate, endDate, denyReason, oprUser, createDate)  " &
+                                            " VALUES ('{0}','{1:yyyy-MM-ddTHH:mm:ss}','{2:yyyy-MM-ddTHH:mm:ss}','{3}','{4}','{5:yyyy-MM-ddTHH:mm:ss}')",
                                             Replace(Trim(aClass.vehicleNo), "'", "''"), aClass.beginDate, aClass.endDate, Replace(Trim(aClass.denyReason), "'", "''"), Replace(aClass.oprUser, "'", "''"), Now)
 
             Return SqlExecuteNonQuery(sqlCon, sqlStr)
@@ -312,7 +313,7 @@ Public Class ClassVehicleDeniedManager
         Try
             Dim aClass = t
             ' vehicleNo is never changed by Update. createDate is reset to Now on every update.
-            Dim sqlStr As String = String.Format("UPDATE vehicleDenied  SET beginDate ='{0}', endDate ='{1}', denyReason ='{2}', oprUser ='{3}', createDate ='{4}' where sn={5}",
+            Dim sqlStr As String = String.Format(CultureInfo.InvariantCulture, "UPDATE vehicleDenied  SET beginDate ='{0:yyyy-MM-ddTHH:mm:ss}', endDate ='{1:yyyy-MM-ddTHH:mm:ss}', denyReason ='{2}', oprUser ='{3}', createDate ='{4:yyyy-MM-ddTHH:mm:ss}' where sn={5}",
                                             aClass.beginDate, aClass.endDate, Replace(Trim(aClass.denyReason), "'", "''"), Replace(aClass.oprUser, "'", "''"), Now, aClass.sn)
 
             Return SqlExecuteNonQuery(sqlCon, sqlStr)
