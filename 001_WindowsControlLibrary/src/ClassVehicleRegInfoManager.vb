@@ -20,11 +20,13 @@ Public Class ClassVehicleRegInfoManager
     Public Function GetVehicleInfoList() As List(Of ClassVehicleInfo)
         Dim reList As New List(Of ClassVehicleInfo)
         Dim oneCarstate As DictionaryEntry
-        Dim i As IDictionaryEnumerator = vehicleInfoList.GetEnumerator()
-        While (i.MoveNext())
-            oneCarstate = i.Current
-            reList.Add(oneCarstate.Value)
-        End While
+        SyncLock vehicleInfoList.SyncRoot
+            Dim i As IDictionaryEnumerator = vehicleInfoList.GetEnumerator()
+            While (i.MoveNext())
+                oneCarstate = i.Current
+                reList.Add(oneCarstate.Value)
+            End While
+        End SyncLock
         Return reList
     End Function
 
@@ -139,11 +141,7 @@ Public Class ClassVehicleRegInfoManager
                 conn.Open()
                 vi = GetVehicleInfoFromDB(conn, vsn, csn)
                 If vi IsNot Nothing Then
-                    If Me.vehicleInfoList.ContainsKey(vi.vehiclesn) = False Then
-                        Me.vehicleInfoList.Add(vi.vehiclesn, vi)
-                    Else
-                        Me.vehicleInfoList(vi.vehiclesn) = vi
-                    End If
+                    Me.vehicleInfoList(vi.vehiclesn) = vi
                     Return vi
                 End If
             End Using
@@ -161,11 +159,7 @@ Public Class ClassVehicleRegInfoManager
             End If
             vi = GetVehicleInfoFromDB(sqlCon, vsn, csn)
             If vi IsNot Nothing Then
-                If Me.vehicleInfoList.ContainsKey(vi.vehiclesn) = False Then
-                    Me.vehicleInfoList.Add(vi.vehiclesn, vi)
-                Else
-                    Me.vehicleInfoList(vi.vehiclesn) = vi
-                End If
+                Me.vehicleInfoList(vi.vehiclesn) = vi
                 Return vi
             End If
 
@@ -183,11 +177,7 @@ Public Class ClassVehicleRegInfoManager
             End If
             vi = GetVehicleInfoFromDBByVno(sqlCon, vno, csn)
             If vi IsNot Nothing Then
-                If Me.vehicleInfoList.ContainsKey(vi.vehiclesn) = False Then
-                    Me.vehicleInfoList.Add(vi.vehiclesn, vi)
-                Else
-                    Me.vehicleInfoList(vi.vehiclesn) = vi
-                End If
+                Me.vehicleInfoList(vi.vehiclesn) = vi
                 Return vi
             End If
 
@@ -207,11 +197,7 @@ Public Class ClassVehicleRegInfoManager
                 conn.Open()
                 vi = GetVehicleInfoFromDBByVno(conn, vno, csn)
                 If vi IsNot Nothing Then
-                    If Me.vehicleInfoList.ContainsKey(vi.vehiclesn) = False Then
-                        Me.vehicleInfoList.Add(vi.vehiclesn, vi)
-                    Else
-                        Me.vehicleInfoList(vi.vehiclesn) = vi
-                    End If
+                    Me.vehicleInfoList(vi.vehiclesn) = vi
                     Return vi
                 End If
             End Using
@@ -414,7 +400,7 @@ Public Class ClassVehicleRegInfoManager
             Dim viList As New List(Of ClassVehicleInfo)
             Dim sqlStr_OrderBy = " order by vehicleno asc "
             Dim sqlStr = "SELECT  * " & _
-               "FROM   VehicleRegInfo  "
+               "FROM   VehicleRegInfo  where centersn=" & centerSn
 
             sqlStr = sqlStr + sqlStr_OrderBy
 
@@ -618,6 +604,7 @@ Public Class ClassVehicleRegInfoManager
         Catch ex As Exception
             WriteException(ex, TraceEventType.Critical, "DeleteVehicleByVsn")
         End Try
+        Return -1
     End Function
 
 
@@ -630,6 +617,7 @@ Public Class ClassVehicleRegInfoManager
         Catch ex As Exception
             WriteException(ex, TraceEventType.Critical, "DeleteVehicleByVsn")
         End Try
+        Return -1
     End Function
 
     Public Function DeleteVehicleByVno(vno As String, sqlCon As IDbConnection) As Integer
@@ -639,6 +627,7 @@ Public Class ClassVehicleRegInfoManager
         Catch ex As Exception
             WriteException(ex, TraceEventType.Critical, "DeleteVehicleByVno")
         End Try
+        Return -1
     End Function
 
 
@@ -653,6 +642,7 @@ Public Class ClassVehicleRegInfoManager
         Catch ex As Exception
             WriteException(ex, TraceEventType.Critical, "DeleteVehicleByVno")
         End Try
+        Return -1
     End Function
 
     Public Function InsertVehicle(vi As ClassVehicleInfo, csn As Integer, sqlCon As IDbConnection) As Integer
@@ -661,7 +651,7 @@ Public Class ClassVehicleRegInfoManager
             With vi
                 sqlStr = "INSERT INTO VehicleRegInfo  (centersn, ProductModel, SimNO, VehicleNO, VehicleType, " & _
                         "VehicleModel, Owner, OwnerAddress, OwnerMobileTelephone, OwnerPhone1, OwnerPhone2, " & _
-                        "GongSi, RegisterTime, EndServerTime, ServerCharge, QueryPWD, EmptyCostOil, HalfCostOil, " & _
+                        "OwnerPhone3, RegisterTime, EndServerTime, ServerCharge, QueryPWD, EmptyCostOil, HalfCostOil, " & _
                         "FullCostOil, VehicleEnableState) " & _
                         "VALUES (" & csn & _
                         ",'" & SqlText(.GongSi) & _
