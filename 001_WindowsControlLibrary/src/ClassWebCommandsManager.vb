@@ -92,16 +92,17 @@ Public Class ClassWebCommandsManager
 
     Public Function InsertWebCommands(ByVal sqlCon As System.Data.IDbConnection, ByVal centersn As Integer, ByVal userName As String, ByVal oprCmd As String, ByVal ipAddr As String, ByVal computerName As String, ByVal cmdSrc As EnumAccessDeviceType) As Integer
         Try
-            ' oprTime is this machine's Now, written in the local culture's date format. Every new
+            ' oprTime is this machine's Now, passed as a date parameter. Every new
             ' command starts with batched False and cmdResult 0; cmdSrc is stored as its numeric
             ' value.
             Dim txt As String = "INSERT INTO WebCommands  " & _
             "(centersn, oprTime, oprCmd, ipAddress, computerName, userName, batched, cmdSrc, cmdResult) " & _
-            " VALUES(" & centersn & " ,'" & Now & "' ,@oprCmd ,@ipAddress ,@computerName ,@userName ,'" & False & "'," & cmdSrc & " ,0 )"
+            " VALUES(" & centersn & " ,@oprTime ,@oprCmd ,@ipAddress ,@computerName ,@userName ,'" & False & "'," & cmdSrc & " ,0 )"
             Using sqlCmd As System.Data.IDbCommand = sqlCon.CreateCommand()
                 sqlCmd.CommandText = txt
                 sqlCmd.Connection = sqlCon
                 sqlCmd.CommandType = System.Data.CommandType.Text
+                AddIdbSQLParameter("@oprTime", Now, sqlCmd)
                 ' Null strings are stored as empty text.
                 AddIdbSQLParameter("@oprCmd", If(oprCmd, String.Empty), sqlCmd)
                 AddIdbSQLParameter("@ipAddress", If(ipAddr, String.Empty), sqlCmd)
