@@ -120,8 +120,8 @@ Public Class ClassWorkStateManager
     End Function
     Public Function Insert(ByVal ws As ClassWorkState, ByVal sqlCon As IDbConnection) As Integer
         Try
-            ' The table is chosen by the current time, not by ws.BeginDate. A period saved after
-            ' its month has ended is stored in the later month's table.
+            ' The table is chosen by the current time, not by ws.BeginDate: it is the month of the
+            ' row's createDate, by which GetWorkStateTimeByTid picks each month's rows.
             Dim b As String = NetLibrary.GetTableName(Now, EnumTableName.ClassWorkState, EnumTableStoreType.分月存储)
             With ws
                 ' Single quotes in Tid are doubled so the value stays one SQL literal. The enums
@@ -192,13 +192,14 @@ Public Class ClassWorkStateManager
             sqlstr.Append(" select  SUM(stateTime) from tmp ")
 
 
-            Dim com As IDbCommand = sqlCon.CreateCommand()
+            Using com As IDbCommand = sqlCon.CreateCommand()
             com.CommandText = sqlstr.ToString
             com.CommandType = CommandType.Text
             com.Connection = sqlCon
             ' With no matching rows SUM returns NULL. Converting that to Integer throws, so the
             ' Catch returns -1.
             Return com.ExecuteScalar()
+            End Using
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "GetWorkStateTimeByTidInMonth")
         End Try
