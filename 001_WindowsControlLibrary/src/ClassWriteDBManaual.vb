@@ -58,6 +58,7 @@ Public Class ClassWriteDBManaual
 
             Dim ie = writeCache.GetEnumerator()
             Dim i As Integer = 0
+            Dim lastTimeByPort As New Dictionary(Of Integer, Date)
             While ie.MoveNext()
                 Dim de As DictionaryEntry = CType(ie.Current, DictionaryEntry)
                 Dim tmpSM = CType(de.Value, ClassSendMsg)
@@ -66,19 +67,22 @@ Public Class ClassWriteDBManaual
                     If vi IsNot Nothing Then
                         tmpSM.vehicleSn = vi.vehiclesn
                         '矫正发送时间和接收时间
-                        If (tmpSM.SystemTime.Year < 1970) Or (tmpSM.SystemTime.Year > 2018) Then
+                        If (tmpSM.SystemTime.Year < 1970) Or (tmpSM.SystemTime.Year > Now.Year) Then
                             tmpSM.SystemTime = New Date(1970, 1, 1)
                         End If
-                        If (tmpSM.MyRecDate.Year < 1970) Or (tmpSM.MyRecDate.Year > 2018) Then
+                        If (tmpSM.MyRecDate.Year < 1970) Or (tmpSM.MyRecDate.Year > Now.Year) Then
                             tmpSM.MyRecDate = New Date(1970, 1, 1)
                         End If
                     End If
                 End If
 
                 Dim lastTimeTmp As Date = Now()
+                If lastTimeByPort.ContainsKey(tmpSM.MyRemotePort) Then
+                    lastTimeTmp = lastTimeByPort(tmpSM.MyRemotePort)
+                End If
                 ' The first message for each MyRemotePort goes only into writeCacheTmpOnly, which
-                ' WriteBySplit writes only when _writeOnly is set. Later messages for the same
-                ' port go to writeCacheTmp.
+                ' WriteBySplit writes with triggers when _writeOnly is set and with Default
+                ' options otherwise. Later messages for the same port go to writeCacheTmp.
                 If writeCacheTmpOnly.Item(tmpSM.MyRemotePort) Is Nothing Then
                     ' A non-numeric Oil is logged and stored as 0. A numeric value outside 0–1 is
                     ' set to 0 without logging.
@@ -92,6 +96,7 @@ Public Class ClassWriteDBManaual
                     End If
                     writeCacheTmpOnly.Add(tmpSM.MyRemotePort, tmpSM)
                     lastTimeTmp = tmpSM.SystemTime
+                    lastTimeByPort(tmpSM.MyRemotePort) = lastTimeTmp
                 Else
                     If Not IsNumeric(tmpSM.Oil) Then
                         ClassMyLog.WriteEntry(String.Format("sm.oil isnot num,oil:{0},sm.tostr:{1}", tmpSM.Oil, tmpSM.ToString()))
@@ -112,6 +117,7 @@ Public Class ClassWriteDBManaual
                             writeCacheTmp.Add(kTmp, tmpSM)
                         End If
                         lastTimeTmp = tmpSM.SystemTime
+                        lastTimeByPort(tmpSM.MyRemotePort) = lastTimeTmp
                     End If
                 End If
 
@@ -162,11 +168,21 @@ Public Class ClassWriteDBManaual
                 ' BeginWrite adds rows to the table it is given, so each write needs a fresh table
                 ' to avoid sending rows twice.
                 dt = GetInitTable()
-                ' The first-per-port set is written with triggers fired, and its return value is
-                ' not checked. The main set below is written with Default options, which do not
+                ' The first-per-port set is written with triggers fired, and unwritten messages
+                ' are logged. The main set below is written with Default options, which do not
                 ' fire triggers.
-                BeginWrite(ie, dt, SqlBulkCopyOptions.FireTriggers, "FireTriggers", -1, Now,
-                           _tableStoreType)
+                If Not BeginWrite(ie, dt, SqlBulkCopyOptions.FireTriggers, "FireTriggers", -1, Now,
+                           _tableStoreType) Then
+                    ClassMyLog.WriteEntry("以下内容未写入------------------------------" & Now)
+                    ie = writeCacheTmpOnly.GetEnumerator()
+                    While ie.MoveNext()
+                        Dim de As DictionaryEntry = CType(ie.Current, DictionaryEntry)
+                        ClassMyLog.WriteEntry(CType(de.Value, ClassSendMsg).ToString)
+                    End While
+                    ClassMyLog.WriteEntry("以上内容未写入-------------------------------" & Now)
+                End If
+            Else
+                BatchWriteData(writeCacheTmpOnly.GetEnumerator(), GetInitTable(), writeCacheTmpOnly, "writeCacheTmpOnly")
             End If
 
             Dim ieT = writeCacheTmp.GetEnumerator()
@@ -259,10 +275,9 @@ Public Class ClassWriteDBManaual
             If dt.Rows.Count > 0 Then
                 Try
                     Using bulkCopy As SqlBulkCopy = New SqlBulkCopy(Me.databaseConStr, copyMode)
-                        ' Uses the current year with writeMonth's month and day. For example, a
-                        ' writeMonth of 31 March in an earlier year still targets that month's
-                        ' table for this year.
-                        Dim tmpTime As New DateTime(Now.Year,
+                        ' Uses writeMonth's year, month and day, so the table for that month of
+                        ' that year is targeted.
+                        Dim tmpTime As New DateTime(writeMonth.Year,
                                                     writeMonth.Month,
                                                     writeMonth.Day)
                         bulkCopy.DestinationTableName = NetLibrary.ModulePublicFunction.GetTableName(
