@@ -21,6 +21,7 @@ Public Class ClassWriteOilDB
     ''' a new one on each flush.
     ''' </summary>
     Private mainCache As Hashtable = Hashtable.Synchronized(New Hashtable())
+    Private ReadOnly mainCacheLock As New Object
     ''' <summary>
     ''' Holds records from failed groups of under 5 records. It is emptied once they are appended to
     ''' the fail file.
@@ -44,7 +45,7 @@ Public Class ClassWriteOilDB
         Try
             ' The result of DeepCopyByReflect is cached, not sm1. A Nothing result is skipped.
             Dim sm As ClassSendMsg = DeepCopyByReflect(Of ClassSendMsg)(sm1, "")
-            SyncLock mainCache.SyncRoot
+            SyncLock mainCacheLock
                 If sm IsNot Nothing Then
                     ' The altitude column is Int16, so values at or above Int16.MaxValue are
                     ' stored as 0.
@@ -91,7 +92,7 @@ Public Class ClassWriteOilDB
         Try
             Dim preCache As Hashtable = Hashtable.Synchronized(New Hashtable())
 
-            SyncLock mainCache.SyncRoot
+            SyncLock mainCacheLock
                 preCache = mainCache
                 mainCache = Hashtable.Synchronized(New Hashtable())
             End SyncLock
