@@ -8,6 +8,7 @@ Imports System.Data.OleDb
 ''' </summary>
 Public Class ClassWritePhotoDB
     Dim mainCache As Hashtable = Hashtable.Synchronized(New Hashtable())
+    Private ReadOnly cacheLock As New Object
     ''' <summary>
     ''' Timers.Timer raises Elapsed on a thread-pool thread, so Add and a write can run at the same
     ''' time.
@@ -35,9 +36,9 @@ Public Class ClassWritePhotoDB
             ' row. If the copy is Nothing, the photo is dropped.
             Dim sm As ClassPhotos = ModulePublic.DeepCopyByReflect(Of ClassPhotos)(sm1, "")
             If sm Is Nothing Then Return
-            ' Holding SyncRoot makes the lookup and the add one step, so two photos for a new
+            ' Holding cacheLock makes the lookup and the add one step, so two photos for a new
             ' terminal cannot both create a list.
-            SyncLock (mainCache.SyncRoot)
+            SyncLock (cacheLock)
                 Dim al As List(Of ClassPhotos) = CType(mainCache(sm.TerminalID), List(Of ClassPhotos))
                 If al Is Nothing Then
                     al = New List(Of ClassPhotos)
@@ -62,8 +63,11 @@ Public Class ClassWritePhotoDB
             If dt Is Nothing Then ClassMyLog.WriteEntry("datatable出错，退出") : Return
             ' New photos go into a fresh table while this batch is written. A failed write is only
             ' logged; the swapped-out photos are not put back in the queue.
-            Dim cloneMainCach As Hashtable = CType(mainCache.Clone, System.Collections.Hashtable)
-            mainCache = Hashtable.Synchronized(New Hashtable())
+            Dim cloneMainCach As Hashtable
+            SyncLock (cacheLock)
+                cloneMainCach = CType(mainCache.Clone, System.Collections.Hashtable)
+                mainCache = Hashtable.Synchronized(New Hashtable())
+            End SyncLock
             Dim en As IEnumerator = cloneMainCach.GetEnumerator
             dt = Me.GetInitTable
 
