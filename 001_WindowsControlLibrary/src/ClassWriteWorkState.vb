@@ -14,6 +14,7 @@ Imports CommonDll.ClassMyLog
 ''' </summary>
 Public Class ClassWriteWorkState
     Private mainCache As Hashtable = Hashtable.Synchronized(New Hashtable())
+    Private ReadOnly cacheLock As New Object()
     Private WithEvents checkTimer As New System.Timers.Timer
     Dim databaseConStr As String
     ''' <summary>
@@ -36,7 +37,7 @@ Public Class ClassWriteWorkState
     Public Sub Add(dr As ClassWorkState)
         Try
             If dr IsNot Nothing Then
-                SyncLock mainCache.SyncRoot
+                SyncLock cacheLock
                     Dim o As ClassWorkState = DirectCast(mainCache.Item(sn), ClassWorkState)
                     If o Is Nothing Then
                         mainCache.Add(sn, dr)
@@ -63,7 +64,7 @@ Public Class ClassWriteWorkState
 
             Dim preCache As Hashtable = Hashtable.Synchronized(New Hashtable())
 
-            SyncLock mainCache.SyncRoot
+            SyncLock cacheLock
                 preCache = mainCache
                 ' sn is reset inside the same lock as the swap, so keys in the new cache start at
                 ' 0.
