@@ -248,6 +248,7 @@ Public Class ClassZipCodeManager
             End With
             Return zc
         Catch ex As Exception
+            ClassMyLog.WriteException(ex, TraceEventType.Warning, "GetClassFromReader")
         End Try
         Return Nothing
     End Function
