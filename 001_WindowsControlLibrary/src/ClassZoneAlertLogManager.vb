@@ -173,11 +173,13 @@ Public Class ClassZoneAlertLogManager
 
     Public Sub Add(ByVal czal As ClassZoneAlertLog)
         Dim k As New KeyValuePair(Of String, Integer)(czal.terminalid, czal.ZoneSN)
-        Dim zal As ClassZoneAlertLog = lastZoneAlertLogHash.Item(k)
-        If zal IsNot Nothing Then
-            lastZoneAlertLogHash.Remove(k)
-        End If
-        lastZoneAlertLogHash.Add(k, czal)
+        SyncLock lastZoneAlertLogHash.SyncRoot
+            Dim zal As ClassZoneAlertLog = lastZoneAlertLogHash.Item(k)
+            If zal IsNot Nothing Then
+                lastZoneAlertLogHash.Remove(k)
+            End If
+            lastZoneAlertLogHash.Add(k, czal)
+        End SyncLock
     End Sub
 
 End Class
