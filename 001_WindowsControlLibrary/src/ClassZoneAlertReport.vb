@@ -125,18 +125,18 @@ Public Class ClassZoneAlertReport
     Public Function FromStr(ByVal recStr As String) As ClassZoneAlertReport
         Try
             Dim strArray() = recStr.Split("|")
-            If strArray.Length < 3 Then
+            If strArray.Length < 4 Then
                 Return Nothing
             End If
 
             Dim index = 0
             Vsn = strArray(index)
             index += 1
-            LastOutZoneAlert = LastOutZoneAlert.FromString(strArray(index))
+            If LastOutZoneAlert.FromString(strArray(index)) Is Nothing Then Return Nothing
             index += 1
-            InZoneAlert = InZoneAlert.FromString(strArray(index))
+            If InZoneAlert.FromString(strArray(index)) Is Nothing Then Return Nothing
             index += 1
-            OutZoneAlert = OutZoneAlert.FromString(strArray(index))
+            If OutZoneAlert.FromString(strArray(index)) Is Nothing Then Return Nothing
             FromStr = Me
         Catch ex As Exception
             FromStr = Nothing
@@ -179,7 +179,7 @@ Public Class ClassZoneAlert
     Public Function FromString(ByVal s As String) As ClassZoneAlert
         Try
             Dim recList = s.Split("*")
-            If recList.Length < 5 Then
+            If recList.Length < 6 Then
                 Return Nothing
             End If
 
