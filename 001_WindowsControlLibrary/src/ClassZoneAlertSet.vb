@@ -82,6 +82,11 @@ Public Class ClassZoneAlertSet
             If myStr.Length > i Then
                 AlertSN = CInt(myStr(i))
             End If
+            i = i + 1
+            ' zoneAlertSetName is optional too and keeps its current value when absent.
+            If myStr.Length > i Then
+                zoneAlertSetName = myStr(i)
+            End If
             Return True
         Catch ex As Exception
             WriteException(ex, TraceEventType.Critical, "ClassZoneAlertSet_FromStr")
@@ -353,7 +358,7 @@ Public Class ClassZoneAlertSet
         Distance = 100
         OverSpeed = 80
         ' These three default to -1. AlertSN stays -1 when FromStr reads a line without its
-        ' last field.
+        ' AlertSN field.
         PtSn = -1
         AlertSN = -1
         Vsn = -1
