@@ -269,9 +269,26 @@ Public Class ClassBatchTangCi
 
                     fstTransDetails = sndTransDetails
                 End If
-                If i = eiList.Count - 1 Then
-                    resultSmList.Add(fstTransDetails)
-
+                If i = eiList.Count - 2 Then
+                    If beginIndex <> -1 Then
+                        Dim lastTransDetails = New ClassTransLogDetails
+                        With lastTransDetails
+                            .inDate = eiList(beginIndex).inDate
+                            .outDate = eiList(i + 1).outDate
+                            .createDate = Now
+                            .inOil = eiList(beginIndex).inOil
+                            .outOil = eiList(i + 1).outOil
+                            .inWeight = (From ld In eiList.GetRange(beginIndex, i + 2 - beginIndex) Select ld.inWeight).Max
+                            .outWeight = eiList(i + 1).inWeight
+                            .runIndex = 0
+                            .transLogIndex = 0
+                            .sn = 0
+                            .zoneName = ""
+                        End With
+                        resultSmList.Add(lastTransDetails)
+                    Else
+                        resultSmList.Add(fstTransDetails)
+                    End If
                 End If
                 i += 1
             End While
@@ -481,6 +498,9 @@ Public Class ClassBatchTangCi
                         i += 1
                     End If
                 End While
+                If smCount > 1 AndAlso smList(smCount - 1).pd1 <= 10000 Then
+                    newSmList.Add(smList(smCount - 1))
+                End If
                 i = 0
                 smList = newSmList
                 If isEnableNiHe Then
@@ -800,34 +820,34 @@ Public Class ClassBatchTangCi
                     i += 1
                 End While
 
-                stopDetailsList = ModulePublicFunction.GetAddr(stopDetailsList, _addrManager, _addrDbStr, zoneList, False)
-                Dim stopTransLog As New ClassTransLog
-                stopTransLog.createDate = Now
-                stopTransLog.distance = 0
-                ' If no stop lasted over 60 s, indexing (0) throws. The inner Catch then returns
-                ' the trips found so far, and the caller's smList keeps the list from the first
-                ' pass instead of the thinned one.
-                stopTransLog.loadDate = stopDetailsList(0).inDate
-                stopTransLog.loadSite = "停车点"
-                stopTransLog.loadLng = stopDetailsList(0).lng
-                stopTransLog.loadLat = stopDetailsList(0).lat
-                With stopTransLog
-                    .logDetails.AddRange(stopDetailsList)
-                    .logType = EnumTransLogLogType.停车点
-                    .materialDensity = 0
-                    .materialName = ""
-                    .sn = resultTransLogList.Count
-                    .totalPrice = 0
-                    .totalSize = 0
-                    ' Spans from the start of the first stop to the end of the last one.
-                    .totalTime = DateDiff(DateInterval.Minute, stopDetailsList(0).inDate, stopDetailsList(stopDetailsList.Count - 1).outDate)
-                    .unloadDate = stopDetailsList(stopDetailsList.Count - 1).outDate
-                    .unLoadSite = stopDetailsList(stopDetailsList.Count - 1).zoneName
-                    .vehicleNo = vi.VehicleNO
-                    .weight = ((From ldt In .logDetails Select ldt.inWeight).Max / 1000).ToString("f2")
-                    .distance = 0
-                End With
-                resultTransLogList.Add(stopTransLog)
+                If stopDetailsList.Count > 0 Then
+                    stopDetailsList = ModulePublicFunction.GetAddr(stopDetailsList, _addrManager, _addrDbStr, zoneList, False)
+                    Dim stopTransLog As New ClassTransLog
+                    stopTransLog.createDate = Now
+                    stopTransLog.distance = 0
+                    ' The stop log is added only when some stop lasted over 60 s.
+                    stopTransLog.loadDate = stopDetailsList(0).inDate
+                    stopTransLog.loadSite = "停车点"
+                    stopTransLog.loadLng = stopDetailsList(0).lng
+                    stopTransLog.loadLat = stopDetailsList(0).lat
+                    With stopTransLog
+                        .logDetails.AddRange(stopDetailsList)
+                        .logType = EnumTransLogLogType.停车点
+                        .materialDensity = 0
+                        .materialName = ""
+                        .sn = resultTransLogList.Count
+                        .totalPrice = 0
+                        .totalSize = 0
+                        ' Spans from the start of the first stop to the end of the last one.
+                        .totalTime = DateDiff(DateInterval.Minute, stopDetailsList(0).inDate, stopDetailsList(stopDetailsList.Count - 1).outDate)
+                        .unloadDate = stopDetailsList(stopDetailsList.Count - 1).outDate
+                        .unLoadSite = stopDetailsList(stopDetailsList.Count - 1).zoneName
+                        .vehicleNo = vi.VehicleNO
+                        .weight = ((From ldt In .logDetails Select ldt.inWeight).Max / 1000).ToString("f2")
+                        .distance = 0
+                    End With
+                    resultTransLogList.Add(stopTransLog)
+                End If
 
                 ' The caller receives the thinned list, filtered again and rounded below.
                 smList = newSmList
@@ -848,7 +868,7 @@ Public Class ClassBatchTangCi
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "BatchZoneAlertNoAlertSet111111: " & ex.StackTrace)
         End Try
-        Return transLogList
+        Return resultTransLogList
     End Function
     ''' <summary>
     ''' Keeps only logs whose load-to-unload span is not inside another log's span. Two logs with
@@ -1558,7 +1578,7 @@ Public Class ClassBatchTangCi
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "BatchZoneAlertNoAlertSet111111: " & ex.StackTrace)
         End Try
-        Return transLogList
+        Return resultTransLogList
     End Function
 
     ''' <summary>
@@ -1627,7 +1647,7 @@ Public Class ClassBatchTangCi
 
             ' The change is relative to the after-exit mean. Example: 30000 before and 29000 after
             ' is 3.4%, so no trip is logged.
-            If (Math.Abs(weightAvg2 - weightAvg) / weightAvg2 < 0.1) Then Return
+            If weightAvg2 = weightAvg OrElse (weightAvg2 <> 0 AndAlso Math.Abs(weightAvg2 - weightAvg) / weightAvg2 < 0.1) Then Return
             Try
                 Dim sb = New Text.StringBuilder()
                 sb.AppendLine(String.Format("判断状态发生了变化,vno:{0},ZoneName:{1}", vi.VehicleNO, zone.infoName))
