@@ -49,8 +49,9 @@ Public Class ClassZoneReportFilter
 
                 End Select
                 ' Unknown alerts are also stored here. The next known alert then raises
-                ' FilterBegin again instead of FilterChange.
-                eState = za.ZoneAlertType
+                ' FilterBegin again instead of FilterChange. A dwell-time alert leaves the state
+                ' as it was, so the exit after it is still reported.
+                If za.ZoneAlertType <> EnumZoneState.停留时间到 Then eState = za.ZoneAlertType
                 za = Nothing
                 i += 1
             End While
