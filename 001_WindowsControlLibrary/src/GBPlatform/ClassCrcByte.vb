@@ -133,6 +133,7 @@ Implements IDisposable
         Try
             reTryCOuntValue = 1
             If myTimerValue IsNot Nothing Then
+                myTimerValue.Interval = reSendTime
                 myTimerValue.Start()
                 ClassMyLog.WriteEntry(String.Format("222重发{0},{1}", Sno, BitConverter.ToString(crcStr)))
                 TITCP.Send(crcStr)
