@@ -157,7 +157,7 @@ Namespace GBPlatform
                     ' One entry can be listed up to three times. Later passes find Nothing, and
                     ' removing a missing key is harmless.
                     For Each cv As ClassCrcByte In crcListHash.Values
-                        If cv.TITCP.Client Is Nothing Then
+                        If cv.TITCP Is Nothing OrElse cv.TITCP.Client Is Nothing Then
                             a.Add(cv.Sno)
                         End If
                         If cv.IsStopped = True Then
