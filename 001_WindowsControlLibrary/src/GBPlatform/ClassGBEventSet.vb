@@ -67,10 +67,10 @@ Public Class ClassGBEventSet
     ''' <param name="EventSetSubContent"></param>
     Public Sub Add(ByVal EventSetType As EnumGBEventSetType, ByVal EventSetSubID As Byte, ByVal EventSetSubContent As String)
         Try
-            Me.EventSetType = EventSetType
             Dim setcontent As New ClassGBEventSetSubContent
             setcontent.EventSetSubID = EventSetSubID
             setcontent.EventSetSubContent = EventSetSubContent
+            Me.EventSetType = EventSetType
             EventSetlist.Add(setcontent)
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassEventSet_Add")
