@@ -202,8 +202,8 @@ Public Class ClassGBExtPositionInfo
                     Dim extBody(len - 1) As Byte
                     Array.Copy(body, startIndex, extBody, 0, extBody.Length)
                     BatchPositionExt(extBody, 0, recBytes, srcCmd, oriData)
-                End If
-                If extID = EnumGBExtInfoIDEnum.F3标准外设 Then
+                    startIndex = startIndex + extBody.Length
+                ElseIf extID = EnumGBExtInfoIDEnum.F3标准外设 Then
                     startIndex = startIndex + 1
                     Dim devCount As Byte = body(startIndex)
                     startIndex = startIndex + 1
@@ -444,10 +444,10 @@ Public Class ClassGBExtPositionInfo
                             sdList.Add("SD1")
                             Dim index = 2
                             Dim e = extBody(index)
-                            If ((e >> 0) And 1) = 0 Then
+                            If ((e >> 0) And 3) = 0 Then
                                 sdList.Add("不存在")
                             End If
-                            If ((e >> 0) And 1) = 1 Then
+                            If ((e >> 0) And 3) = 1 Then
                                 sdList.Add("正常")
                             End If
                             If ((e >> 0) And 3) = 2 Then
@@ -463,7 +463,6 @@ Public Class ClassGBExtPositionInfo
                                 sdList.Add("满")
                             End If
                             If ((e >> 6) And 1) <> 0 Then
-                                sdCardFull = True
                                 sdList.Add("开锁")
                             End If
 
@@ -474,7 +473,6 @@ Public Class ClassGBExtPositionInfo
                                 sdList.Add("不存在")
                             End If
                             If ((e >> 2) And 3) = 1 Then
-                                sdCardFault = True
                                 sdList.Add("正常")
 
                             End If
@@ -492,7 +490,6 @@ Public Class ClassGBExtPositionInfo
                                 sdList.Add("满")
                             End If
                             If ((e >> 7) And 1) <> 0 Then
-                                sdCardFull = True
 
                                 sdList.Add("开锁")
 
@@ -538,7 +535,7 @@ Public Class ClassGBExtPositionInfo
                                     Dim v = ModulePacket.GetShortFromByteArray(extBody, index)
                                     index += 2
 
-                                    Me.Voltage = extBody(index) / 100
+                                    Me.Voltage = v / 100
                             End Select
                         Case EnumGBExtInfoIDEnum.neiDnl基站扩展
                             Dim index = 0
@@ -620,7 +617,7 @@ Public Class ClassGBExtPositionInfo
         a = a And &HFFF
         If IIf((a >> 11 And 1) = 0, 1, -1) < 0 Then
             Dim b As Short
-            b = 4095 - a
+            b = 4096 - a
             a = CShort(-b)
         End If
         Return a / 2048 * 8
