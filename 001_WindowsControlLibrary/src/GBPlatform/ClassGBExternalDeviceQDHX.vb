@@ -111,9 +111,10 @@ Public Class ClassGBExternalDeviceQDHX
             i += 6
 
             ' Hex turns a BCD byte into its decimal digits, e.g. &H15 gives "15", hour 15. The end
-            ' time takes the date of the start time, so a trip past midnight ends on the start
-            ' day.
+            ' time takes the date of the start time, or the next day when it lies before the start
+            ' time.
             Dim commEndT As New Date(ddT.Year, ddT.Month, ddT.Day, Hex(edp.data(i)), Hex(edp.data(i + 1)), 0)
+            If commEndT < ddT Then commEndT = commEndT.AddDays(1)
             i += 2
 
             Dim yy As Decimal = GetBCDStr(edp.data, 2, i) / 100
@@ -169,7 +170,11 @@ Public Class ClassGBExternalDeviceQDHX
             SendTradeACKToDevice(deviceCmd, edp.serialNo, driverCode, VNO, EnumGBExternalDeviceResultQDHX.接收成功, itcp, tid, edp)
 
 
-            RaiseEvent recTaxiRunningInfoUpload(Me, recBytes, tri, deviceCmd)
+            Try
+                RaiseEvent recTaxiRunningInfoUpload(Me, recBytes, tri, deviceCmd)
+            Catch ex As Exception
+                WriteException(ex, TraceEventType.Critical, "recTaxiRunningInfoUpload")
+            End Try
         Catch ex As Exception
             ' A record that fails to parse is still answered with 接收成功, with empty driver code and
             ' vehicle number.
@@ -221,16 +226,21 @@ Public Class ClassGBExternalDeviceQDHX
 
                         Dim hashSm As ClassSendMsg = RunHash.Item(tid)
                         ' The first status from a terminal always raises recTaxiLoadOn. Later ones
-                        ' raise it only when the stored flag differs from the received byte.
+                        ' raise it only when the stored flag differs from bit 0 of the received byte.
                         If hashSm Is Nothing Then
                             ' Only bit 0 is kept: 1 loaded, 0 empty.
                             sm.IsLoadOn = state_flag And &H1
                             RunHash.Add(tid, CommonDll.ModulePublic.DeepCopyByReflect(sm, ""))
                             RaiseEvent recTaxiLoadOn(Me, recBytes, tid)
                         Else
-                            If (hashSm.IsLoadOn <> state_flag) Then
+                            If (hashSm.IsLoadOn <> (state_flag And &H1)) Then
                                 sm.IsLoadOn = state_flag And &H1
-                                RunHash.Item(tid) = CommonDll.ModulePublic.DeepCopyByReflect(sm, "")
+                                If sm.IsLoadOn Then
+                                    RunHash.Item(tid) = CommonDll.ModulePublic.DeepCopyByReflect(sm, "")
+                                Else
+                                    ' Going empty keeps the stored load-on position for the trip start.
+                                    hashSm.IsLoadOn = sm.IsLoadOn
+                                End If
                                 RaiseEvent recTaxiLoadOn(Me, recBytes, tid)
                             End If
                         End If
