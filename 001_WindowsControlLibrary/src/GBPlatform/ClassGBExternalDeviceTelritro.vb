@@ -137,8 +137,9 @@ Public Class ClassGBExternalDeviceTelritro
                 i += 5
 
                 ' Hex turns each BCD byte into its digits, so &H23 becomes hour 23. The end time
-                ' always takes the begin date's day.
+                ' takes the begin date's day, or the next day when it would fall before the begin time.
                 Dim endDate As New Date(beginDate.Year, beginDate.Month, beginDate.Day, Hex(b(i)), Hex(b(i + 1)), 0)
+                If endDate < beginDate Then endDate = endDate.AddDays(1)
                 i += 2
 
                 ' These three BCD bytes are in tenths, so 00 12 34 gives 123.4.
@@ -200,7 +201,11 @@ Public Class ClassGBExternalDeviceTelritro
                 End With
                 ' The ACK echoes the received manual flag, device type and cmd.
                 SendACKToDevice(edp.manualFlag, edp.deviceType, deviceCmd, GetRunOverAck(EnumGBExternalDeviceResult.执行正确), itcp, tid)
-                RaiseEvent recTaxiRunningInfoUpload(Me, recBytes, tri, deviceCmd)
+                Try
+                    RaiseEvent recTaxiRunningInfoUpload(Me, recBytes, tri, deviceCmd)
+                Catch ex As Exception
+                    ClassMyLog.WriteException(ex, TraceEventType.Critical, "recTaxiRunningInfoUpload")
+                End Try
             End With
         Catch ex As Exception
             ' Any parse failure, such as a record shorter than 66 bytes, is answered with an error
