@@ -25,7 +25,7 @@ Public Class ClassGBInfomationDDSet								'信息点播菜单,类型:0x0301
         Try
             Dim i As Int32 = 0
             SetType = body(i) : i += 1
-            i += 1
+            informationListCountValue = body(i) : i += 1
             While i < body.Length
                 Dim ddSubItem As New ClassGBInfomationDDSubItem
                 If ddSubItem.FromBytes(body, i) Then
