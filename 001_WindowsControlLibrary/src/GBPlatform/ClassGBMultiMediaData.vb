@@ -98,14 +98,14 @@ Public Class ClassGBMultiMediaData
                     .MultiMediaData = body
                 End With
                 MultiMediaDataList.Add(mmBase)
-                ' Same completion rule as the header path: with a total of 10, nine distinct
+                ' Same completion rule as the header path: with a total of 10, ten distinct
                 ' packets set IsComplete.
-                If MultiMediaDataList.Count >= (TotalPackCount - 1) Then
+                If MultiMediaDataList.Count >= TotalPackCount Then
                     IsComplete = True
                 End If
                 Return mmBase
             Else '已经存在同样包号数据 '还要更新一些包号进度信息
-                If MultiMediaDataList.Count >= (TotalPackCount - 1) Then
+                If MultiMediaDataList.Count >= TotalPackCount Then
                     IsComplete = True
                 End If
                 ' Nothing means the packet number was already stored. Nothing also comes back
@@ -171,15 +171,15 @@ Public Class ClassGBMultiMediaData
                     .MultiMediaData = mediaData
                 End With
                 MultiMediaDataList.Add(mmBase)
-                ' Completion is count >= TotalPackCount - 1, so a total of 10 is complete after 9
-                ' distinct packets. The subtraction is done as Integer, so a total of 0 marks the
+                ' Completion is count >= TotalPackCount, so a total of 10 is complete after 10
+                ' distinct packets. The comparison is done as Integer, so a total of 0 marks the
                 ' first stored packet complete.
-                If MultiMediaDataList.Count >= (TotalPackCount - 1) Then
+                If MultiMediaDataList.Count >= TotalPackCount Then
                     IsComplete = True
                 End If
                 Return mmBase
             Else '已经存在同样包号数据 '还要更新一些包号进度信息
-                If MultiMediaDataList.Count >= (TotalPackCount - 1) Then
+                If MultiMediaDataList.Count >= TotalPackCount Then
                     IsComplete = True
                 End If
                 Return Nothing
@@ -547,13 +547,13 @@ Public Class ClassMultiMediaSearchACk
                 ' A new item per pass, so Position stays Nothing if the position bytes fail to
                 ' parse.
                 Dim ml As New ClassGBMultiMediaSearchAckBasic(_gbProtocolType)
-                If ml.FromBytes(body, i, simcard, _is24bitLoadOn) Then
+                If ml.FromBytes(body, i, simcard, _is24bitLoadOn) AndAlso ml.Position IsNot Nothing Then
                     SearchList.Add(ml)
                 End If
                 ' Each item advances by its re-serialized length, which is 31 bytes (3 header
-                ' bytes plus a 31-byte buffer). A body with 2 items is 4 + 62 = 66 bytes. If
-                ' Position is Nothing, ToBytes returns Nothing, the length read throws, and the
-                ' loop stops with the items parsed so far.
+                ' bytes plus a 31-byte buffer). A body with 2 items is 4 + 62 = 66 bytes. An
+                ' item whose position fails to parse is not added, and the loop still advances
+                ' by the same length to the next item.
                 i += ml.ToBytes.Length
             End While
         Catch ex As Exception
@@ -672,8 +672,10 @@ Public Class ClassGBMultiMediaSearchAckBasic
             i += 1
             b(i) = ActionType
             i += 1
-            Dim bb() As Byte = Position.ToBytes()
-            Array.Copy(bb, 0, b, i, bb.Length)
+            If Position IsNot Nothing Then
+                Dim bb() As Byte = Position.ToBytes()
+                Array.Copy(bb, 0, b, i, bb.Length)
+            End If
             Return b
         Catch ex As Exception
             WriteException(ex, TraceEventType.Critical, "ClassGBMultiMediaSearchAckBasic_ToBYtes")
