@@ -155,9 +155,9 @@ Public Class ClassGBPlatformBusVehicleInfo : Inherits ClassGBPlatformVehicleStat
             Dim subs = NetLibrary.ModuleString.GetStringFromByteArray(msgData).Split(";"c)
             For Each sub_item As String In subs
                 ' Both ':' and '=' act as separators. Empty parts are dropped, so "VIN:" with no
-                ' value is skipped. A value that itself contains ':' or '=' is cut there:
-                ' "DES_ST:12:30" stores "12".
-                Dim subArgs = sub_item.Split(New Char() {":"c, "="c}, StringSplitOptions.RemoveEmptyEntries)
+                ' value is skipped. Only the first separator splits, so a value may itself contain
+                ' ':' or '=': "DES_ST:12:30" stores "12:30".
+                Dim subArgs = sub_item.Split(New Char() {":"c, "="c}, 2, StringSplitOptions.RemoveEmptyEntries)
                 If subArgs.Length < 2 Then
                     Continue For
                 End If
