@@ -191,7 +191,6 @@ Public Class ClassGBPositionStatus
             index += 1
             Me.GalileoStatus = CByte(pssFlag >> index And 1)
             index += 1
-            Me.电路状态 = CByte(pssFlag >> index And 1)
 
             ' From here the positions are absolute. When is24BitLoadOn is set, bit 24 replaces the
             ' load state decoded from bits 8 and 9.
