@@ -45,6 +45,8 @@ Public Class ClassGBQuestionDownload
                 Dim questionAnswer As New ClassGBQuestionAnswer
                 If questionAnswer.FromBytes(i, body) Then
                     QuestionAnswerList.Add(questionAnswer)
+                Else
+                    Return False
                 End If
             End While
             Return True
@@ -70,6 +72,7 @@ Public Class ClassGBQuestionDownload
             Questions = questionS
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassQuestionDownload_Add")
+            Throw
         End Try
     End Sub
     Public Function IsContainsAnswerId(answerId As Byte) As Int32
