@@ -229,14 +229,14 @@ Namespace GBPlatform
     '区域道路属性
     Public Class ClassRegionRoadProperty
         ''' <summary>
-        ''' Bit map: 0 ByTime, 2 and 3 in-zone alerts, 4 and 5 out-of-zone alerts, 12 OneKeyNavi, 13
-        ''' navigate. Bits 1, 6 to 11, 14 and 15 are not read into any property.
+        ''' Bit map: 0 ByTime, 1 SpeedLimite, 2 and 3 in-zone alerts, 4 and 5 out-of-zone alerts, 12
+        ''' OneKeyNavi, 13 navigate. Bits 6 to 11, 14 and 15 are not read into any property.
         ''' </summary>
         Public Function FromUShort(ByVal rp As UInt16) As Boolean
             Dim i As Integer = 0
             Try
                 Me.ByTime = (rp >> i) And 1 : i += 1
-                i += 1
+                Me.SpeedLimite = (rp >> i) And 1 : i += 1
                 Me.InZoneAlertToDriver = (rp >> i) And 1 : i += 1
                 Me.InZoneAlertToPlatform = (rp >> i) And 1 : i += 1
                 Me.OutRegionAlertToDriver = (rp >> i) And 1 : i += 1
@@ -265,7 +265,7 @@ Namespace GBPlatform
 
             Try
                 b += Me.ByTime * (2 ^ i) : i += 1
-                i += 1
+                b += Me.SpeedLimite * (2 ^ i) : i += 1
 
                 b += Me.InZoneAlertToDriver * (2 ^ i) : i += 1
                 b += Me.InZoneAlertToPlatform * (2 ^ i) : i += 1
@@ -427,7 +427,8 @@ Namespace GBPlatform
                 Dim len As Integer = 0
                 Me.RoadID = NetLibrary.ModulePacket.GetDWordFromByte(body, len)
                 len += 4
-                ' Needs RoadProperty already assigned, as in ToBytes.
+                ' Creates RoadProperty when Add has not assigned it.
+                If Me.RoadProperty Is Nothing Then Me.RoadProperty = New ClassRegionRoadProperty
                 Me.RoadProperty.FromUShort(NetLibrary.ModulePacket.GetWordFromByte(body, len))
                 len += 2
                 Array.Copy(body, len, Me.StartTime, 0, 6) : len += 6
