@@ -54,8 +54,13 @@ Partial Public Class ClassGBTerminalMsgManager
                 Else
                     If i = 1 Then
                         ClassMyLog.WriteEntry(String.Format("发送第一包：simcard:{0},msgID:{1},sendPacket:{2},index:{3}", simCard, msgId, BitConverter.ToString(sendPacket), i))
-                        itcp.Send(sendPacket)
-                        RaiseEvent SendDataToTerminalEvent(Me, sendPacket, ip, port, EnumTerminalLoginMode.tcp, simCard)
+                        If itcp IsNot Nothing Then
+                            itcp.Send(sendPacket)
+                            RaiseEvent SendDataToTerminalEvent(Me, sendPacket, ip, port, EnumTerminalLoginMode.tcp, simCard)
+                        ElseIf udpServer IsNot Nothing Then
+                            udpServer.Send(sendPacket, ip, port)
+                            RaiseEvent SendDataToTerminalEvent(Me, sendPacket, ip, port, EnumTerminalLoginMode.udp, simCard)
+                        End If
                     End If
                     Dim s As String = String.Format("向Cache中添加：simCard{0}, sendPacket{1}, serialNo{2}, msgId{3},index:{4}", simCard, BitConverter.ToString(sendPacket), serialNo, msgId, i)
                     ClassMyLog.WriteEntry(s)
@@ -167,8 +172,16 @@ Partial Public Class ClassGBTerminalMsgManager
                     sendCacheManager.add(simCard, sendPacket, serialNo, msgId)
                     If i = 1 Then
                         ClassMyLog.WriteEntry(String.Format("发送第一包：simcard:{0},msgID:{1},sendPacket:{2},index:{3}", simCard, msgId, BitConverter.ToString(sendPacket), i))
-                        itcp.Send(sendPacket)
-                        RaiseEvent SendDataToTerminalEvent(Me, sendPacket, itcp.RemoteIp, itcp.RemotePort, EnumTerminalLoginMode.tcp, simCard)
+                        If itcp IsNot Nothing Then
+                            itcp.Send(sendPacket)
+                            RaiseEvent SendDataToTerminalEvent(Me, sendPacket, itcp.RemoteIp, itcp.RemotePort, EnumTerminalLoginMode.tcp, simCard)
+                        Else
+                            Dim usco As UdpClientStateObject = mc.Tag
+                            If usco IsNot Nothing Then
+                                usco.Send(sendPacket)
+                                RaiseEvent SendDataToTerminalEvent(Me, sendPacket, usco.RemoteIp, usco.RemotePort, EnumTerminalLoginMode.udp, simCard)
+                            End If
+                        End If
                     End If
                     Dim s As String = String.Format("向Cache中添加：simCard{0}, sendPacket{1}, serialNo{2}, msgId{3},index:{4}", simCard, BitConverter.ToString(sendPacket), serialNo, msgId, i)
                     ClassMyLog.WriteEntry(s)
