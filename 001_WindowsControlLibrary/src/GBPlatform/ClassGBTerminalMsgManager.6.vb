@@ -111,7 +111,7 @@ Partial Public Class ClassGBTerminalMsgManager
 	Private Sub CmdTerminalControlNormal(terminalID As String, cmd As EnumGBTerminalControlCmd, itcp As TITCP, udpServer As ClassUdpServer, ip As String, port As Integer, isNeedAck As EnumGBIsNeedAck)
 		Try
 			Dim b As Byte() = CmdNormal(cmd)
-			BatchSendMsg(EnumGBMsgDefine.终端控制, terminalID, b, itcp, EnumGBIsNeedAck.需要确认, udpServer, ip, port)
+			BatchSendMsg(EnumGBMsgDefine.终端控制, terminalID, b, itcp, isNeedAck, udpServer, ip, port)
 		Catch ex As Exception
 			ClassMyLog.WriteException(ex, TraceEventType.Critical, "CmdTerminalReset")
 		End Try
@@ -418,9 +418,8 @@ Partial Public Class ClassGBTerminalMsgManager
 	End Sub
 
 	Public Sub CmdSendAdvMsgToTerminal(terminalID As String, itcp As TITCP, udpServer As ClassUdpServer, ip As String, port As Integer, ackIndex As Byte, result As EnumACKResult)
-		' Count is taken over all terminals' entries and drops by one with each acknowledged
-		' packet.
-		If ackIndex < voiceAdvMsgHash.Count - 1 Then
+		' Packets remain while this terminal still has an entry for the index after ackIndex.
+		If ackIndex < Byte.MaxValue AndAlso voiceAdvMsgHash.ContainsKey(New KeyValuePair(Of String, Byte)(terminalID, CByte(ackIndex + 1))) Then
 
 			Select Case result
 				Case EnumACKResult.成功_确认
