@@ -47,6 +47,7 @@ Namespace GBPlatform
         Public Sub New(ByVal isLog As Boolean, ByVal gbProtocolType As EnumGbProtocolType)
             isWriteLog = isLog
             _gbProtocolType = gbProtocolType
+            multiMediaManager = New ClassMultiMediaManager(_gbProtocolType)
         End Sub
         Public Sub SetLog(ByVal isLog As Boolean)
             isWriteLog = isLog
@@ -71,7 +72,7 @@ Namespace GBPlatform
         End Function
 
         '' 管理多媒体数据
-        Private WithEvents multiMediaManager As ClassMultiMediaManager = New ClassMultiMediaManager(_gbProtocolType)
+        Private WithEvents multiMediaManager As ClassMultiMediaManager
 
         Private _is24bitLoadOn As Boolean
 
