@@ -37,7 +37,7 @@ Public Class ClassGBTerminalRegister
             End If
             Dim carNoByte As Byte()
             carNoByte = System.Text.Encoding.GetEncoding("GBK").GetBytes(carNoTmp)
-            Dim tmpByte(25 + (carNoByte.Length - 1)) As Byte '新增一个字节存放颜色，上边定义是从0开始，所以实际长度应该再+1
+            Dim tmpByte(37 + (carNoByte.Length - 1)) As Byte '新增一个字节存放颜色，上边定义是从0开始，所以实际长度应该再+1
 
             ' Both IDs are written high byte first.
             tmpByte(myIndex) = (Me.SYID >> 8) And 255
