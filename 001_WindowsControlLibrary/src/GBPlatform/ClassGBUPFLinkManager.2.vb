@@ -484,13 +484,14 @@ terminalModel As String, terminalid As String, simCard As String, pcode As Strin
                                                        ewayBill As String,
                                                        isWriteLog As Boolean)
         Try
-            ' The buffer is four bytes of length plus one byte per character of ewayBill, so "ABC"
-            ' needs 7 bytes. The length field written below is the character count.
-            Dim msgBody(3 + ewayBill.Length) As Byte
+            ' The buffer is four bytes of length plus the converted bytes of ewayBill, so "ABC"
+            ' needs 7 bytes. The length field written below is the converted byte count.
+            Dim ewaybuff() As Byte = ModuleString.ConvertStringToArray(ewayBill)
+            Dim msgBody(3 + ewaybuff.Length) As Byte
             Dim bb() As Byte
             Dim index As Integer = 0
 
-            bb = ConvertInt32ToArray(ewayBill.Length)
+            bb = ConvertInt32ToArray(ewaybuff.Length)
             Array.Copy(bb, 0, msgBody, index, bb.Length)
             index += bb.Length
             bb = ModuleString.ConvertStringToArray(ewayBill)
