@@ -268,9 +268,8 @@ Partial Public Class ClassGBUPFLinkManager
     ''' <remarks></remarks>
     Public Sub Batch_Send_Up_Ctrl_Msg_Take_Photo_ACK(ByVal vno As String, ByVal carColor As EnumPlateColor, ByVal result As EnumGBUpPlatformPhotoRspFlag, ByVal gnssData() As Byte, ByVal LensID As Byte, ByVal resolution As EnumResolution, ByVal photoType As EnumGBMultiMediaFormatCode, ByVal photos() As Byte, ByVal itcp As TITCP)
         ' The body is result, gnssData, lens ID, 4-byte photo length, resolution and format, then
-        ' the photo bytes, so 8 bytes besides gnssData sit ahead of the photos. The buffer
-        ' reserves 44, so a gnssData longer than 36 bytes overruns it and the exception is only
-        ' logged with nothing sent. With a 28-byte block the last 8 bytes of the body stay zero.
+        ' the photo bytes, so 8 bytes besides gnssData sit ahead of the photos. The buffer is
+        ' sized from those 8 bytes, gnssData and the photos, so the body holds exactly these fields.
         Try
             '应答标志	1	byte	0=成功；1=通道不支持
             '位置信息汇报	28	28字节	定位信息的附加数据块
@@ -288,7 +287,7 @@ Partial Public Class ClassGBUPFLinkManager
             '图像格式	1	BYTE	0:JPGE
 
             'byte数组	n	byte	多媒体格式见5.4.3（上划第一个0）
-            Dim arr(44 + photos.Length - 1) As Byte
+            Dim arr(8 + gnssData.Length + photos.Length - 1) As Byte
             Dim idx As Integer = 0
             Dim tarr() As Byte
             arr(idx) = result
