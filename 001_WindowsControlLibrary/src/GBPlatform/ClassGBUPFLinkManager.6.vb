@@ -27,7 +27,7 @@ Partial Public Class ClassGBUPFLinkManager
                     ' slave-link replies, such as the link-test answer, then go out over the main
                     ' link.
                     If Batch_Slave_Rec_Down_Disconnect_Req(mc, slaveLinkTITCP, _upPlatFormLinkVerifyCode) Then
-                        DirectCast(slaveLinkTITCP, System.Net.Sockets.TcpClient).Close()
+                        If slaveLinkTITCP IsNot mainLinkTITCP Then DirectCast(slaveLinkTITCP, System.Net.Sockets.TcpClient).Close()
                         slaveLinkTITCP = mainLinkTITCP
 
                     End If
