@@ -273,7 +273,7 @@ Namespace GBPlatform
         End Function
         Public Sub SendReqToUpPlatform()
             Try
-                Dim msg(28 - 1) As Byte
+                Dim msg(2 + 11 + 64 + 64 - 1) As Byte
                 Dim start As Integer
                 Dim buffer() As Byte = New Byte() {}
                 buffer = ConvertShortToArray(GBUpPlatformSubDataType.Up_Authorize_Msg_Startup_Req_video)
