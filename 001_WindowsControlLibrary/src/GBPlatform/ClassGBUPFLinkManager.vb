@@ -12,7 +12,7 @@ Namespace GBPlatform
         ''' </summary>
         Dim mainLinkTITCP As TITCP
         Dim slaveLinkTITCP As TITCP
-        Dim _upPlatFormLinkVerifyCode As Integer
+        Dim _upPlatFormLinkVerifyCode As UInt32
 
 
         Public Sub SetMainLinkTcp(itcp As TITCP)
@@ -132,7 +132,7 @@ Namespace GBPlatform
                 ' unsent packet still uses up its number. When SendUpSerialNo is passed ByRef,
                 ' Visual Basic copies the property in and writes the new value back through its
                 ' setter after the call.
-                If sendSerialNo < 65536 Then
+                If sendSerialNo < 65535 Then
                     sendSerialNo += 1
                 Else
                     sendSerialNo = 0
@@ -166,7 +166,7 @@ Namespace GBPlatform
                 ' The number is advanced the same way as in the logging overload. The next packet
                 ' built on any link takes the following number, because all send helpers share
                 ' SendUpSerialNo.
-                If sendSerialNo < 65536 Then
+                If sendSerialNo < 65535 Then
                     sendSerialNo += 1
                 Else
                     sendSerialNo = 0
@@ -234,7 +234,7 @@ Namespace GBPlatform
                 tempArray = (ConvertShortToArray(down_Link_Port))
                 Array.Copy(tempArray, 0, packetData, offsetIndex, tempArray.Length)
                 offsetIndex += tempArray.Length
-                BatchSendMsg(GBUpPlatFormDataType.UP_CONNECT_REQ, packetData, ITCP, SendUpSerialNo)
+                BatchSendMsg(GBUpPlatFormDataType.UP_CONNECT_REQ, packetData, ITCP, SendUpSerialNo, "", writeLog)
             Catch ex As Exception
                 ClassMyLog.WriteException(ex, Diagnostics.TraceEventType.Critical, "Batch_UP_Connect_Req")
             End Try
