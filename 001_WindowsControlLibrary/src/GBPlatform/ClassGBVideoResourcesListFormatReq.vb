@@ -150,7 +150,7 @@ Public Class ClassGBVideoResourcesListFormatReq
             index += 6
 
             Dim tempResult = GetLongFromByte(recBytes, index)
-            positionAlertFlag.FromInt((tempResult And &HFFFFFFFFFFFFFFFF))
+            positionAlertFlag.FromInt((tempResult And &HFFFFFFFFUL))
             ' The upper 32 bits carry the video alert flags, matching the packing in ToBytes.
             videoAlertFlag.FromInt32((tempResult >> 32) And &HFFFFFFFF)
             index += 8
@@ -188,7 +188,7 @@ Public Class ClassGBVideoResourcesListFormatReq
             endTime = endTime.Add(TimeZoneInfo.Local.BaseUtcOffset)
 
             Dim tempResult = GetLongFromByte(recBytes, index)
-            positionAlertFlag.FromInt((tempResult And &HFFFFFFFFFFFFFFFF))
+            positionAlertFlag.FromInt((tempResult And &HFFFFFFFFUL))
             videoAlertFlag.FromInt32((tempResult >> 32) And &HFFFFFFFF)
             index += 8
 
