@@ -24,6 +24,7 @@ Namespace GBPlatform
         ''' </summary>
         Public Function GetCount() As String
             Dim cmdsCountStr As String = String.Empty
+            SyncLock gbSendCache.SyncRoot
             Dim myHashtableEnumerator As IEnumerator = gbSendCache.GetEnumerator()
             While myHashtableEnumerator.MoveNext()
                 If myHashtableEnumerator.Current IsNot Nothing Then
@@ -33,6 +34,7 @@ Namespace GBPlatform
                     cmdsCountStr &= String.Format("sim:{0},count:{1};", simCard, sendCache2.GetCount())
                 End If
             End While
+            End SyncLock
             Return cmdsCountStr
         End Function
         Public Overrides Function ToString() As String
@@ -79,7 +81,7 @@ Namespace GBPlatform
                         Dim cmd As Byte() = de.Value
                         cmdsListStr.Append(String.Format("cmd:{0},cmdStr:{1};", de.Key, BitConverter.ToString(cmd)))
                     Else
-                        cmdsListStr.Append(String.Format("cmd:{0},cmdStr:{1},type:{2};", de.Key, de.Value.ToString, de.Value.ToString))
+                        cmdsListStr.Append(String.Format("cmd:{0},cmdStr:{1},type:{2};", de.Key, de.Value.ToString, de.Value.GetType().ToString()))
                     End If
                 End While
                 Return cmdsListStr.ToString()
@@ -96,6 +98,7 @@ Namespace GBPlatform
         ''' </summary>
         Public Sub add(ByVal simCard As String, ByVal sendBytes As Byte(), serialNo As UShort, msgId As UInt32)
             Try
+                SyncLock gbSendCache.SyncRoot
                 With gbSendCache
                     If .ContainsKey(simCard) Then
                         Dim sendCache2 As ClassGBSendCache = DirectCast(gbSendCache(simCard), ClassGBSendCache)
@@ -106,6 +109,7 @@ Namespace GBPlatform
                         .Add(simCard, sendCache2)
                     End If
                 End With
+                End SyncLock
             Catch ex As Exception
                 ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassGBsendCacheManager_add")
             End Try
@@ -229,9 +233,11 @@ Namespace GBPlatform
         Public Function GetHeadCache() As ClassGBSendCacheBase
             Try
                 If sendCache.Count > 0 Then
+                    Dim head As ClassGBSendCacheBase = Nothing
                     For Each v As ClassGBSendCacheBase In sendCache.Values
-                        Return v
+                        If head Is Nothing OrElse v.SendTime < head.SendTime Then head = v
                     Next
+                    Return head
                 End If
             Catch ex As Exception
                 ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassGBSendCache_GetHeadCache")
