@@ -116,8 +116,10 @@ Namespace GBPlatform
                 Dim lendTime As Long = CLng(arr(1))
                 ' A negative or too-large count throws, and the exception is logged. Results have
                 ' Kind Utc, not local time.
-                tsslStartTimeValue = DateTime.FromFileTimeUtc(lStartTime)
-                tsslEndTimeValue = DateTime.FromFileTimeUtc(lendTime)
+                Dim dtStart As DateTime = DateTime.FromFileTimeUtc(lStartTime)
+                Dim dtEnd As DateTime = DateTime.FromFileTimeUtc(lendTime)
+                tsslStartTimeValue = dtStart
+                tsslEndTimeValue = dtEnd
             Catch ex As Exception
                 My.Application.Log.WriteException(ex, TraceEventType.Critical, "SetTssl")
             End Try
