@@ -13,6 +13,7 @@ Public Class ClassLongMsgManager
     Public Function GetLongMsgHashMsg() As String
         Dim sb As New Text.StringBuilder
         sb.AppendLine(String.Format("总计:{0}", longMsgHash.Count))
+        SyncLock longMsgHash.SyncRoot
         For Each obj In longMsgHash.Keys
             Dim tid As String = obj.ToString
             Dim LongMsgByMsgIdPacket As ClassLongMsgByMsgIdPacket = CType(longMsgHash(tid), ClassLongMsgByMsgIdPacket)
@@ -21,6 +22,7 @@ Public Class ClassLongMsgManager
 
             End If
         Next
+        End SyncLock
         Return sb.ToString
     End Function
     ''' <summary>
