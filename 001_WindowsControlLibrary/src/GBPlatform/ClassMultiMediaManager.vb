@@ -41,26 +41,32 @@ Public Class ClassMultiMediaManager
                     Dim ot As New ClassGBMultiMediaData(mc.SimCard, mc.SubPacketTotal, Me._gbProtocolType)
                     Dim p1 As ClassGBMultiMediaBasic
                     p1 = ot.FromBytesHeader(body, 1, mc, _is24bitLoadOn, oriData)
+                    If p1 Is Nothing Then Exit Sub
                     ' A new sub-packet 1 from the same SIM replaces any pending upload, so an
                     ' interrupted transfer restarts and does not merge with old pieces.
-                    Dim tmpIndex As Integer = IsContainsTerminal(mc.SimCard)
-                    If tmpIndex = -1 Then
+                    SyncLock multiMediaDataList
+                        Dim tmpIndex As Integer = IsContainsTerminal(mc.SimCard)
+                        If tmpIndex = -1 Then
 
 
-                        Me.multiMediaDataList.Add(ot)
-                    Else
+                            Me.multiMediaDataList.Add(ot)
+                        Else
 
 
-                        multiMediaDataList(tmpIndex) = ot
-                    End If
+                            multiMediaDataList(tmpIndex) = ot
+                        End If
+                    End SyncLock
                     RaiseEvent recPhotoDataPacket(body, p1, mc, ot.GpsData, ot)
 
 
                 Else
                     'packet is not the first part
-                    Dim tmpIndex As Integer = IsContainsTerminal(mc.SimCard)
-                    If tmpIndex = -1 Then Exit Sub   'you receive the second part, but you don't receive the first part. So you don't own the 1600 bytes.
-                    Dim multiMediaObject As ClassGBMultiMediaData = multiMediaDataList(tmpIndex)
+                    Dim multiMediaObject As ClassGBMultiMediaData = Nothing
+                    SyncLock multiMediaDataList
+                        Dim tmpIndex As Integer = IsContainsTerminal(mc.SimCard)
+                        If tmpIndex = -1 Then Exit Sub   'you receive the second part, but you don't receive the first part. So you don't own the 1600 bytes.
+                        multiMediaObject = multiMediaDataList(tmpIndex)
+                    End SyncLock
                     Dim mmb As ClassGBMultiMediaBasic = multiMediaObject.FromBytesData(body, mc.SubPacketSerialNo)
                     ' Nothing means the piece was not taken. It is logged and dropped without
                     ' asking for a resend.
@@ -76,7 +82,9 @@ Public Class ClassMultiMediaManager
                         Dim resendArray As Byte()
                         RaiseEvent recEntirePacket(body, multiMediaObject)
                         ' Removed after the event so a later upload from this SIM starts fresh.
-                        multiMediaDataList.Remove(multiMediaObject)
+                        SyncLock multiMediaDataList
+                            multiMediaDataList.Remove(multiMediaObject)
+                        End SyncLock
 
                         ' On completion the resend body is only the 4-byte upload ID, with no
                         ' count byte and no packet list.
@@ -115,7 +123,7 @@ Public Class ClassMultiMediaManager
 
             End If
         Catch ex As Exception
-            ClassMyLog.WriteException(ex, TraceEventType.Critical, String.Format("BatchMultimediaDataUpload body:{0} oridata:{1},StackTrace:{2}", BitConverter.ToString(body), BitConverter.ToString(oriData), ex.StackTrace))
+            ClassMyLog.WriteException(ex, TraceEventType.Critical, String.Format("BatchMultimediaDataUpload body:{0} oridata:{1},StackTrace:{2}", BitConverter.ToString(body), If(oriData Is Nothing, "", BitConverter.ToString(oriData)), ex.StackTrace))
         End Try
     End Sub
     ''' <summary>
@@ -213,6 +221,7 @@ Public Class ClassMultiMediaManager
 
 
             Dim needDeleteList As New List(Of ClassGBMultiMediaData)
+            SyncLock multiMediaDataList
             For Each tmpData In multiMediaDataList
 
                 If tmpData Is Nothing = False Then
@@ -235,6 +244,7 @@ Public Class ClassMultiMediaManager
                     Me.multiMediaDataList.Remove(tmpData)
                 End If
             Next
+            End SyncLock
             'every 5 minute 
             If Me.checkTimerCount < 30 Then
                 Me.checkTimerCount += 1
