@@ -114,6 +114,9 @@ Public Class ClassRecMsgUpPlatForm
 
             If crcBytes(0) = tmpBytes(tmpBytes.Length - 1) And crcBytes(1) = tmpBytes(tmpBytes.Length - 2) Then
                 Console.WriteLine("")
+            Else
+                RaiseEvent RecErrorPacket(Me, entirePacket)
+                Return
             End If
             datapos = 0
             Dim entirepacketLen As Integer = GetDWordFromByte(tmpValidBytes, datapos)
