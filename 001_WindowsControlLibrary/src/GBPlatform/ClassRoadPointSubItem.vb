@@ -137,14 +137,18 @@ Public Class ClassRoadPointSubItem
             i += 1
             SubRoadProperty.FromByte(body(i))
             i += 1
-            MaxDriveTime = GetWordFromByte(body, i)
-            i += 2
-            MinDriveTime = GetWordFromByte(body, i)
-            i += 2
-            MaxSpeed = GetWordFromByte(body, i)
-            i += 2
-            OverSpeedContinueTime = body(i)
-            i += 1
+            If SubRoadProperty.DriveTime = PropertyEnable.是 Then
+                MaxDriveTime = GetWordFromByte(body, i)
+                i += 2
+                MinDriveTime = GetWordFromByte(body, i)
+                i += 2
+            End If
+            If SubRoadProperty.SpeedLimite = PropertyEnable.是 Then
+                MaxSpeed = GetWordFromByte(body, i)
+                i += 2
+                OverSpeedContinueTime = body(i)
+                i += 1
+            End If
             Return True
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassRoadPointSubItem_FromBytes")
@@ -195,6 +199,7 @@ Public Class ClassRoadPointSubItem
 
             End If
 
+            ReDim Preserve re(i - 1)
             Return re
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassRoadPointSubItem_ToBytes")
