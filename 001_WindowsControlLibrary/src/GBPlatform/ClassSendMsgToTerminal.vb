@@ -14,9 +14,9 @@ Public Class ClassSendMsgToTerminal
             Dim oldBodyLen As Integer = bodyLen
             Dim i As Integer = 0
             Dim N As UShort = bodyLen \ blockSize
-            If bodyLen Mod blockSize <> 0 And bodyLen > blockSize Then N += 1
+            If bodyLen Mod blockSize <> 0 OrElse bodyLen = 0 Then N += 1
             Dim totalPackageCount As Integer = N
-            For i = 1 To N + 1
+            For i = 1 To N
                 If i * blockSize < bodyLen Then
                     Dim Data(blockSize - 1) As Byte
                     Array.Copy(msgBody, (i - 1) * blockSize, Data, 0, Data.Length)
@@ -40,9 +40,9 @@ Public Class ClassSendMsgToTerminal
             Dim oldBodyLen As Integer = bodyLen
             Dim i As Integer = 0
             Dim N As UShort = bodyLen \ blockSize
-            If bodyLen Mod blockSize <> 0 And bodyLen > blockSize Then N += 1
+            If bodyLen Mod blockSize <> 0 OrElse bodyLen = 0 Then N += 1
             Dim totalPackageCount As Integer = N
-            For i = 1 To N + 1
+            For i = 1 To N
                 If i * blockSize < bodyLen Then
                     Dim Data(blockSize - 1) As Byte
                     Array.Copy(msgBody, (i - 1) * blockSize, Data, 0, Data.Length)
