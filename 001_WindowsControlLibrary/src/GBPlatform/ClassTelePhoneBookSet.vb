@@ -65,7 +65,7 @@ Public Class ClassTelePhoneBookSet
 
             While i < body.Length
                 Dim sub1 As New ClassTelephoneBookSubItem
-                If sub1.FromBytes(i, body) Then ContactUsersList.Add(sub1)
+                If sub1.FromBytes(i, body) Then ContactUsersList.Add(sub1) Else Return False
             End While
             Return True
         Catch ex As Exception
