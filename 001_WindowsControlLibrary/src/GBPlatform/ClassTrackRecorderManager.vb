@@ -171,24 +171,25 @@ Public Class ClassTrackRecorderManager
 
         Try
             Dim Index As Integer = 0
-            ' Six bytes in order: year, month, day, hour, minute, second. Only the low 8 bits of
-            ' the four-digit year are sent.
-            data(Index) = CByte(Now.Year And &HFF)
+            ' Six bytes in order: year, month, day, hour, minute, second. The year is sent as its
+            ' last two digits.
+            Dim t As DateTime = Now
+            data(Index) = CByte(t.Year Mod 100)
             Index += 1
 
-            data(Index) = CByte(Now.Month)
+            data(Index) = CByte(t.Month)
             Index += 1
 
-            data(Index) = CByte(Now.Day)
+            data(Index) = CByte(t.Day)
             Index += 1
 
-            data(Index) = CByte(Now.Hour)
+            data(Index) = CByte(t.Hour)
             Index += 1
 
-            data(Index) = CByte(Now.Minute)
+            data(Index) = CByte(t.Minute)
             Index += 1
 
-            data(Index) = CByte(Now.Second)
+            data(Index) = CByte(t.Second)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "CmdBatchClockData")
         End Try
