@@ -151,7 +151,7 @@ Namespace GBPlatform
             Try
                 Dim id As Integer = 0
 
-                Door = controlFlag >> (id And 7) And &HFF
+                Door = controlFlag >> (id And 7) And 1
                 Return True
             Catch ex As Exception
                 CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassGBVehicleControlFlag_FromByte")
