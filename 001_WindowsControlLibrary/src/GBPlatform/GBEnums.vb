@@ -599,8 +599,8 @@ Namespace GBPlatform
     End Enum
     Public Enum EnumGBAudioSampleBit As Byte
         _8位 = 0
-        _16位 = 0
-        _32位 = 0
+        _16位 = 1
+        _32位 = 2
     End Enum
     ''' <summary>
     ''' The signed Integer base lets 不限制 be -1. Any other non-zero value has no member name.
