@@ -23,8 +23,8 @@ Public Module ModuleUpPlatform
         Return strTemp
     End Function
     ''' <summary>
-    ''' Here vehicleTYpe and carColor go into String.Format as enums without an Integer cast. Format
-    ''' writes the member name, or the number for a value with no name. On any exception the method
+    ''' Here vehicleTYpe and carColor are cast to Integer before String.Format, so their numbers are
+    ''' written, not enum member names. On any exception the method
     ''' logs it and returns an empty string.
     ''' </summary>
     Public Function ConvertVehicleStatusInfoToString(ByVal transType As TransType, ByVal vin As String, _
@@ -38,12 +38,12 @@ Public Module ModuleUpPlatform
             ' TSSL is written as start|end, each a Windows file time in 100-ns ticks since
             ' 1601-01-01 UTC. For example, 2000-01-01 00:00 UTC gives 125911584000000000. A date
             ' before 1601 makes ToFileTimeUtc throw, which also ends in the empty-string return.
-            strTemp = String.Format("TRANS_TYPE:{0};VIN:={1};TRACTION:={2};TRAILER_VIN:={3};VEHICLE_NATIONALITY:={4};VEHICLE_TYPE:={5};RTPN:={6};OWERS_NAME:={7};OWERS_ORIG_ID:={8}" _
+            strTemp = String.Format("TRANS_TYPE:={0};VIN:={1};TRACTION:={2};TRAILER_VIN:={3};VEHICLE_NATIONALITY:={4};VEHICLE_TYPE:={5};RTPN:={6};OWERS_NAME:={7};OWERS_ORIG_ID:={8}" _
                                     & ";OWERS_TEL:={9};RTOLN:={10};VEHICLE_MODE:={11};VEHICLE_COLOR:={12};VEHICLE_ORIG_ID:={13};DRIVER_INFO:={14};GUARDS_INFO:={15};APPROVED_TONNAGE:={16}" _
                                     & ";DG_TYPE:={17};CARGO_NAME:={18};CARGO_TONNAGE:={19};TRANSPORT_ORIGIN:={20};TRANSPORT_DES:={21};TSSL:={22}",
                       NetLibrary.ModuleString.StrDup(transType, 3), _
-                     vin, traction, trailervin, vehicleNationality, vehicleTYpe, RTPN, _
-                     owerSname, owersOrigID, ownerTel, RTOLN, VehicleMode, carColor, vehicleOrigID, driverInfo, guardsInfo, approvedTonnage, NetLibrary.ModuleString.StrDup(dgType, 5), _
+                     vin, traction, trailervin, vehicleNationality, CInt(vehicleTYpe), RTPN, _
+                     owerSname, owersOrigID, ownerTel, RTOLN, VehicleMode, CInt(carColor), vehicleOrigID, driverInfo, guardsInfo, approvedTonnage, NetLibrary.ModuleString.StrDup(dgType, 5), _
                      CARGOnAME, CARGOTONNAGE, TRANSPORTORIGIN, TRANSPORTDES, String.Format("{0}|{1}", TSSLSTARTTIME.ToFileTimeUtc(), TSSLENDTIME.ToFileTimeUtc))
             Return strTemp
         Catch er As Exception
@@ -52,8 +52,8 @@ Public Module ModuleUpPlatform
         Return strTemp
     End Function
     ''' <summary>
-    ''' This overload also passes the enums to String.Format without an Integer cast. It returns an
-    ''' empty string on failure.
+    ''' This overload also casts the enums to Integer before String.Format. It returns an empty
+    ''' string on failure.
     ''' </summary>
     Public Function ConvertVehicleStatusInfoToString(ByVal transType As TransType, ByVal vin As String, _
                                                      ByVal vehicleNationality As String, ByVal vehicleTYpe As EnumGBVehicleType _
@@ -62,11 +62,11 @@ Public Module ModuleUpPlatform
                                                      , ByVal bussinessarea As EnumBussinessArea, ByVal banlinetype As EnumBanLineType, ByVal APPROVEDSEATS As String, ByVal origin As String, ByVal destination As String, ByVal departurest As String, ByVal desst As String) As String
         Dim strTemp As String = String.Empty
         Try
-            strTemp = String.Format("TRANS_TYPE:{0};VIN:={1};VEHICLE_NATIONALITY:={2};VEHICLE_TYPE:={3};RTPN:={4};OWERS_NAME:={5};OWERS_ORIG_ID:={6};OWERS_TEL:={7};RTOLN:={8};VEHICLE_MODE:={9};VEHICLE_COLOR:={10}" _
+            strTemp = String.Format("TRANS_TYPE:={0};VIN:={1};VEHICLE_NATIONALITY:={2};VEHICLE_TYPE:={3};RTPN:={4};OWERS_NAME:={5};OWERS_ORIG_ID:={6};OWERS_TEL:={7};RTOLN:={8};VEHICLE_MODE:={9};VEHICLE_COLOR:={10}" _
                                     & ";VEHICLE_ORIG_ID:={11};DRIVER_INFO:={12};BUSSINESS_AREA:={13};BANLINE_TYPE:={14};APPROVED_SEATS:={15};ORIGIN:={16};DESTINATION:={17};DEPARTURE_ST:={18};DES_ST:={19}",
                       NetLibrary.ModuleString.StrDup(transType, 3), _
-                     vin, vehicleNationality, vehicleTYpe, RTPN, _
-                     owerSname, owersOrigID, ownerTel, RTOLN, VehicleMode, carColor, vehicleOrigID, driverInfo, bussinessarea, banlinetype, APPROVEDSEATS, origin, destination, departurest, desst)
+                     vin, vehicleNationality, CInt(vehicleTYpe), RTPN, _
+                     owerSname, owersOrigID, ownerTel, RTOLN, VehicleMode, CInt(carColor), vehicleOrigID, driverInfo, CInt(bussinessarea), CInt(banlinetype), APPROVEDSEATS, origin, destination, departurest, desst)
 
             Return strTemp
         Catch er As Exception
