@@ -14,11 +14,13 @@ Namespace GaoDe
         Public Delegate Sub recGaoDeAddrRowEventHandler(ByVal o As Object, ByVal GaoDeAddrResult As GaoDeAddrResult, ByVal lng As Double, ByVal lat As Double, ByVal recommandStr As String, ByVal rowIndex As Integer)
         Private GaoDeKey As String = ""
         ''' <summary>
-        ''' The timer is excluded from serialization, while the key and queue are serialized.
+        ''' The timer and row indexes are excluded from serialization, while the key and point queue are serialized.
         ''' </summary>
         <NonSerialized()> _
         Private WithEvents checkTimer As New Timers.Timer
         Private requestCache As New Queue(Of KeyValuePair(Of Double, Double))
+        <NonSerialized()> _
+        Private rowCache As New Queue(Of Integer)
 
         Public Sub New(ByVal key As String)
             GaoDeKey = key
@@ -33,12 +35,15 @@ Namespace GaoDe
                 If lng <= 0 Or lat <= 0 Then
                     Return
                 End If
-                requestCache.Enqueue(New KeyValuePair(Of Double, Double)(lng, lat))
-                ' The timer stops itself once the queue is empty, so each new point must restart
-                ' it.
-                If checkTimer.Enabled = False Then
-                    checkTimer.Enabled = True
-                End If
+                SyncLock requestCache
+                    requestCache.Enqueue(New KeyValuePair(Of Double, Double)(lng, lat))
+                    rowCache.Enqueue(rowindex)
+                    ' The timer stops itself once the queue is empty, so each new point must restart
+                    ' it.
+                    If checkTimer.Enabled = False Then
+                        checkTimer.Enabled = True
+                    End If
+                End SyncLock
             Catch ex As Exception
                 ClassMyLog.WriteException(ex, Diagnostics.TraceEventType.Critical, "GetGaoDeAddr")
             End Try
@@ -63,7 +68,7 @@ Namespace GaoDe
                 Dim request As Net.HttpWebRequest = ir.AsyncState(0)
                 Dim iglng As Double = ir.AsyncState(1)
                 Dim iglat As Double = ir.AsyncState(2)
-                Using sReader As New System.IO.StreamReader(request.GetResponse.GetResponseStream, True)
+                Using sReader As New System.IO.StreamReader(request.EndGetResponse(ir).GetResponseStream, True)
                     Dim recData As String = sReader.ReadToEnd
 
                     ' Every empty array becomes '' first, and then only pois, roads and roadinters
@@ -97,11 +102,28 @@ Namespace GaoDe
                         ' This runs on the thread that completes the web request, not on the
                         ' caller's thread.
                         RaiseEvent recGaoDeAddr(ir, result, iglng, iglat, addstr)
+                        If CType(ir.AsyncState, Object()).Length > 3 Then
+                            RaiseEvent recGaoDeAddrRow(ir, result, iglng, iglat, addstr, ir.AsyncState(3))
+                        End If
                     Catch ex As Exception
                         ' The raw response text is logged so parse failures can be traced.
                         ClassMyLog.WriteException(ex, Diagnostics.TraceEventType.Critical, "GetGaoDeAddr111 " + recData)
+                        RaiseGaoDeAddrFailed(ir)
                     End Try
                 End Using
+            Catch ex As Exception
+                ClassMyLog.WriteException(ex, Diagnostics.TraceEventType.Critical, "GetGaoDeAddr")
+                RaiseGaoDeAddrFailed(ir)
+            End Try
+        End Sub
+
+        Private Sub RaiseGaoDeAddrFailed(ByVal ir As IAsyncResult)
+            Try
+                Dim state As Object() = CType(ir.AsyncState, Object())
+                RaiseEvent recGaoDeAddr(ir, Nothing, state(1), state(2), "")
+                If state.Length > 3 Then
+                    RaiseEvent recGaoDeAddrRow(ir, Nothing, state(1), state(2), "", state(3))
+                End If
             Catch ex As Exception
                 ClassMyLog.WriteException(ex, Diagnostics.TraceEventType.Critical, "GetGaoDeAddr")
             End Try
@@ -113,7 +135,7 @@ Namespace GaoDe
                 Dim iglat As Double = lat
                 Dim request As System.Net.HttpWebRequest = System.Net.WebRequest.Create(String.Format(My.Settings.appGaoDeApiAddr & "/v3/geocode/regeo?location={0},{1}&key={2}&s=rsv3&radius=1000&extensions=all", lng, lat, GaoDeKey))
                 ' Same order as the single request, with rowIndex added at index 3.
-                request.BeginGetResponse(AddressOf GetGaoDeAddrRow, New Object() {request, iglng, iglat, rowIndex})
+                request.BeginGetResponse(AddressOf GetGaoDeAddr, New Object() {request, iglng, iglat, rowIndex})
             Catch ex As Exception
                 ClassMyLog.WriteException(ex, Diagnostics.TraceEventType.Critical, "GetGaoDeAddr")
             End Try
@@ -125,7 +147,7 @@ Namespace GaoDe
                 Dim iglng As Double = ir.AsyncState(1)
                 Dim iglat As Double = ir.AsyncState(2)
                 Dim index As Integer = ir.AsyncState(3)
-                Using sReader As New System.IO.StreamReader(request.GetResponse.GetResponseStream, True)
+                Using sReader As New System.IO.StreamReader(request.EndGetResponse(ir).GetResponseStream, True)
                     Dim recData As String = sReader.ReadToEnd
                     recData = recData.Replace("[]", "''")
                     recData = recData.Replace("pois"":''", "pois"":[]")
@@ -159,13 +181,15 @@ Namespace GaoDe
 
         Private Sub checkTimer_Elapsed(sender As Object, e As ElapsedEventArgs) Handles checkTimer.Elapsed
             Try
-                If requestCache.Count > 0 Then
-                    ' Points are sent in the order they were queued.
-                    Dim par As KeyValuePair(Of Double, Double) = requestCache.Dequeue
-                    BatchGetGaoDeAddr(par.Key, par.Value)
-                Else
-                    checkTimer.Enabled = False
-                End If
+                SyncLock requestCache
+                    If requestCache.Count > 0 Then
+                        ' Points are sent in the order they were queued.
+                        Dim par As KeyValuePair(Of Double, Double) = requestCache.Dequeue
+                        BatchGetGaoDeAddrRow(par.Key, par.Value, rowCache.Dequeue)
+                    Else
+                        checkTimer.Enabled = False
+                    End If
+                End SyncLock
             Catch ex As Exception
                 ClassMyLog.WriteException(ex, Diagnostics.TraceEventType.Critical, "checkTimer_Elapsed")
             End Try
