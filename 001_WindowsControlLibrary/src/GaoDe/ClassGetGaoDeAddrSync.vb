@@ -35,6 +35,9 @@ Namespace GaoDe
     Public Function GetAddr(ByVal key As String, ByVal lng As Double, ByVal lat As Double, ByVal rowIndex As Integer) As GaoDeAddrResult
         Try
             gaoDeApi = New ClassGaoDeApi(key)
+            hasRecResult = False
+            gaoDeResult = New GaoDeAddrResult
+            sp.Reset()
             gaoDeApi.GetGaoDeAddr(lng, lat, rowIndex)
             ' The WaitOne result is ignored. hasRecResult decides what success is set to.
             sp.WaitOne(10000)
@@ -55,13 +58,14 @@ Namespace GaoDe
 
     ''' <summary>
     ''' The flag and the result are stored before Set, so the waiting thread reads them once it
-    ''' wakes.
+    ''' wakes. A failed lookup comes with no result: the flag stays False and the empty result is
+    ''' kept.
     ''' </summary>
     Private Sub gaoDeApi_recGaoDeAddr(o As Object, GaoDeAddrResult As GaoDeAddrResult, lng As Double, lat As Double, recommandStr As String) Handles gaoDeApi.recGaoDeAddr
-        hasRecResult = True
+        hasRecResult = GaoDeAddrResult IsNot Nothing
         ' This replaces the whole result object with the one from the service. GetAddr then sets
         ' success on that object.
-        gaoDeResult = GaoDeAddrResult
+        If hasRecResult Then gaoDeResult = GaoDeAddrResult
         sp.Set()
     End Sub
 
