@@ -516,7 +516,7 @@ Public Class ClassMMLineManager
         Return Nothing
     End Function
     Function CmdGetZoneAlertSetByVsnPtSnOld(ByVal sqlConn As SqlConnection, ByVal vsn As Integer, ByVal ptSn As Integer) As List(Of ClassZoneAlertSet)
-        Dim cmdtxt As String = "Select * FROM  zoneAlertSet WHERE  vsn = " & vsn & " AND zonesn = " & ptSn
+        Dim cmdtxt As String = "SELECT ZoneAlertSet.*, Zone.ZoneName, Zone.csn, Zone.ZoneSN FROM  Zone INNER JOIN  ZoneAlertSet ON Zone.ZoneSN = ZoneAlertSet.ZoneSn WHERE  ZoneAlertSet.vsn = " & vsn & " AND ZoneAlertSet.zonesn = " & ptSn
         Return GetZoneAlertSetListBasic(sqlConn, cmdtxt, False)
     End Function
 
@@ -777,7 +777,7 @@ Public Class ClassMMLineManager
         Return Nothing
     End Function
     Function CmdGetRoadAlertSetByVsnPtSnOld(ByVal sqlConn As SqlConnection, ByVal vsn As Integer, ByVal ptSn As Integer) As List(Of ClassZoneAlertSet)
-        Dim cmdtxt As String = "Select * FROM  roadAlertSet WHERE  vsn = " & vsn & " AND roadsn = " & ptSn
+        Dim cmdtxt As String = "SELECT RoadAlertSet.* , ROAD.RoadName FROM ROAD INNER JOIN RoadAlertSet ON ROAD.RoadSn = RoadAlertSet.RoadSn WHERE  RoadAlertSet.vsn = " & vsn & " AND RoadAlertSet.roadsn = " & ptSn
         Return GetRoadAlertSetListBasic(sqlConn, cmdtxt, False)
     End Function
 
@@ -896,7 +896,7 @@ Public Class ClassMMLineManager
         Return Nothing
     End Function
     Function CmdGetPointAlertSetByVsnPtSnOld(ByVal sqlConn As SqlConnection, ByVal vsn As Integer, ByVal ptSn As Integer) As List(Of ClassZoneAlertSet)
-        Dim cmdtxt As String = "Select * FROM  pointsAlertSet WHERE  vsn = " & vsn & " AND ptsn = " & ptSn
+        Dim cmdtxt As String = "SELECT pointsAlertSet.*, points.ptName FROM  pointsAlertSet INNER JOIN points ON pointsAlertSet.ptsn = points.ptsn WHERE  pointsAlertSet.vsn = " & vsn & " AND pointsAlertSet.ptsn = " & ptSn
         Return GetPointAlertSetListBasic(sqlConn, cmdtxt, False)
     End Function
     Function CmdGetPointAlertSetTmpOld(ByVal dbStr As String) As List(Of ClassZoneAlertSet)
