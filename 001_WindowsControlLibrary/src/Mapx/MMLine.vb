@@ -198,6 +198,7 @@ Namespace Mapx
                 Dim ch2(0) As Char
                 ch2(0) = "/"
                 _pts.Clear()
+                MMSubLineListValue.Clear()
                 For Each onestr As String In roadpointsarray
                     Try
                         roadpointarray = onestr.Split(ch2, StringSplitOptions.RemoveEmptyEntries)
@@ -268,6 +269,7 @@ Namespace Mapx
                     Dim ch2(0) As Char
                     ch2(0) = "/"
                     _pts.Clear()
+                    MMSubLineListValue.Clear()
                     For Each onestr As String In roadpointsarray
                         Try
                             roadpointarray = onestr.Split(ch2, StringSplitOptions.RemoveEmptyEntries)
@@ -474,8 +476,8 @@ Namespace Mapx
         Public Function GetPointFromPointstr() As MMapPoint
             Dim pt As New MMapPoint
             With pt
-                Dim strs() As String = points.Split("/")
-                If strs.Length > 0 Then
+                Dim strs() As String = points.Split(New Char() {"/"c, "*"c}, StringSplitOptions.RemoveEmptyEntries)
+                If strs.Length > 1 Then
                     .X = strs(0)
                     .Y = strs(1)
                     Return pt
@@ -552,9 +554,9 @@ Namespace Mapx
                     If ps.Length = 3 Then
                         Dim pnt As New MMapPoint
                         pnt.MSet(CType(ps(0), Single), CType(ps(2), Single))
-                        ' Points go straight into _pts without sub-lines. A repeated point makes
-                        ' Add throw, and the catch ends the loop, so later points are lost.
-                        _pts.Add(New KeyValuePair(Of Single, Single)(pnt.X, pnt.Y), pnt)
+                        ' Points are added through AddPt, which builds the sub-lines and skips a
+                        ' repeated point.
+                        AddPt(pnt)
                     End If
                 Next
 
@@ -771,6 +773,9 @@ Namespace Mapx
                 End If
             End If
 
+            If (p.X - line.P1.X) * (line.P2.Y - line.P1.Y) <> (p.Y - line.P1.Y) * (line.P2.X - line.P1.X) Then
+                Return False
+            End If
             '判断斜线
             If p.X >= line.P1.X And p.X <= line.P2.X Then
                 If p.Y >= line.P1.Y And p.Y <= line.P2.Y Then
