@@ -24,9 +24,9 @@ Module ModuleGB
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "CmdGetTrackRecorderClock")
         End Try
 
-        ' Any failure, such as too few bytes or an invalid date, returns the current local time.
-        ' Callers cannot tell this from a real clock.
-        Return Now
+        ' Any failure, such as too few bytes or an invalid date, returns DateTime.MinValue.
+        ' Callers can tell this from a real clock.
+        Return DateTime.MinValue
     End Function
 #End Region '9102
 
@@ -43,7 +43,7 @@ Module ModuleGB
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "CmdGetTrackRecorderClock")
         End Try
 
-        Return Now
+        Return DateTime.MinValue
     End Function
 
 
