@@ -142,13 +142,13 @@ Public Module ModuleGroupTree
         End Try
     End Sub
     ''' <summary>
-    ''' Reads the number between the first "(" and the first "/" and moves it by one, never below 0.
-    ''' For example, "车队(3/10)" going online returns "车队(4/10)". A "(" or "/" inside the group name
-    ''' breaks the parse, and CInt then throws.
+    ''' Reads the number between the last "(" and the last "/" and moves it by one, never below 0.
+    ''' For example, "车队(3/10)" going online returns "车队(4/10)". The suffix is found from the end,
+    ''' so a "(" or "/" inside the group name does not affect it.
     ''' </summary>
     Private Function BatchOnlineVehicleCountForVehicleTree(tt As String, isOnline As EnumIsVehicleOnline) As String
-        Dim Index1 = tt.IndexOf("(") + 1
-        Dim Index2 = tt.IndexOf("/")
+        Dim Index1 = tt.LastIndexOf("(") + 1
+        Dim Index2 = tt.LastIndexOf("/")
         Dim oldr = CInt(Mid(tt, Index1 + 1, Index2 - Index1))
         If isOnline = EnumIsVehicleOnline.离线 Then
             If oldr > 0 Then
@@ -163,8 +163,8 @@ Public Module ModuleGroupTree
     Public Sub UpdateGroupTreeCountAndColor(tn As TreeNode, terminalID As String, isOnline As EnumIsVehicleOnline)
         Try
             If tn Is Nothing Then Return
-            ' Only the vehicle's own group label and the root label change. Groups in between keep
-            ' their online count.
+            ' The vehicle's own group label and every group label above it, up to the root,
+            ' change their online count.
             Select Case tn.Tag
                 Case "group"
                     If tn.Nodes.ContainsKey(terminalID) Then
@@ -177,17 +177,22 @@ Public Module ModuleGroupTree
                             '颜色变白减
                             If isOnline = EnumIsVehicleOnline.离线 Then
                                 tmpNode.BackColor = Color.WhiteSmoke
-                                tn.Text = BatchOnlineVehicleCountForVehicleTree(tn.Text, isOnline)
-                                ' tn must belong to a TreeView. Otherwise this throws after the
-                                ' group label has already changed, and the empty catch hides it.
-                                tn.TreeView.Nodes.Item(0).Text = BatchOnlineVehicleCountForVehicleTree(tn.TreeView.Nodes.Item(0).Text, isOnline)
+                                ' Each group from tn up to the root has its online count moved.
+                                Dim pn As TreeNode = tn
+                                Do While pn IsNot Nothing
+                                    pn.Text = BatchOnlineVehicleCountForVehicleTree(pn.Text, isOnline)
+                                    pn = pn.Parent
+                                Loop
                             End If
                         Else
                             '颜色变蓝 加
                             If isOnline = EnumIsVehicleOnline.在线 Then
                                 tmpNode.BackColor = Color.LightBlue
-                                tn.Text = BatchOnlineVehicleCountForVehicleTree(tn.Text, isOnline)
-                                tn.TreeView.Nodes.Item(0).Text = BatchOnlineVehicleCountForVehicleTree(tn.TreeView.Nodes.Item(0).Text, isOnline)
+                                Dim pn As TreeNode = tn
+                                Do While pn IsNot Nothing
+                                    pn.Text = BatchOnlineVehicleCountForVehicleTree(pn.Text, isOnline)
+                                    pn = pn.Parent
+                                Loop
                             End If
                         End If
                     Else
@@ -200,6 +205,7 @@ Public Module ModuleGroupTree
                 Case Else
             End Select
         Catch ex As Exception
+            ClassMyLog.WriteException(ex, TraceEventType.Critical, "UpdateGroupTreeCountAndColor")
         End Try
     End Sub
     ''' <summary>
