@@ -564,7 +564,7 @@ Public Module ModuleOther
         Try
             Dim result As New List(Of ClassVehicleInfo)
             For Each vi As ClassVehicleInfo In vl
-                If vi.VehicleNO.Contains(simNo) Then
+                If vi.SimNo.Contains(simNo) Then
                     result.Add(vi)
                 End If
             Next
@@ -578,7 +578,7 @@ Public Module ModuleOther
         Try
             Dim result As New List(Of ClassVehicleInfo)
             For Each vi As ClassVehicleInfo In vl
-                If vi.CarModel IsNot Nothing AndAlso vi.VehicleNO.Contains(simNo) Then
+                If vi.CarModel IsNot Nothing AndAlso vi.CarModel.Contains(simNo) Then
                     result.Add(vi)
                 End If
             Next
@@ -592,7 +592,7 @@ Public Module ModuleOther
         Try
             Dim result As New List(Of ClassVehicleInfo)
             For Each vi As ClassVehicleInfo In vl
-                If vi.CarColor IsNot Nothing AndAlso vi.VehicleNO.Contains(simNo) Then
+                If vi.CarColor IsNot Nothing AndAlso vi.CarColor.Contains(simNo) Then
                     result.Add(vi)
                 End If
             Next
