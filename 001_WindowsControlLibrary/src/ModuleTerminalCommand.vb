@@ -177,6 +177,7 @@ Public Module ModuleTerminalCommand
 
 
     Public Function GetCmdCut(ByVal csn As Integer, ByVal tid As String, ByVal subCmd As EnumCmdCutMode, ByVal vno As String) As String
+        If IsValidTid(tid) = False Then Return Nothing
         Dim subCmdValue As Integer = subCmd
         Return String.Format("cmdcut,{0},{1},{2},{3};", csn, tid, subCmdValue, vno)
     End Function
@@ -294,9 +295,8 @@ Public Module ModuleTerminalCommand
         ' An alarm type above 255 fails the narrowing to Byte with an OverflowException rather
         ' than being truncated.
         Dim alertTypeValue As Byte = CType(alertType, UInt16)
-        ' ToLower applies to the whole text, so the name goes out as "cmdsinglevaluealertset" and
-        ' any letters in tid are lowercased too.
-        Return String.Format("cmdSingleValueAlertSet,{0},{1},{2},{3};", csn, tid, alertTypeValue, alertValue).ToLower
+        ' The name goes out in lowercase as "cmdsinglevaluealertset", and tid is sent as given.
+        Return String.Format("cmdsinglevaluealertset,{0},{1},{2},{3};", csn, tid, alertTypeValue, alertValue)
     End Function
     Public Function GetCmdAccAlert(ByVal csn As Integer, ByVal tid As String, ByVal Open As Boolean) As String
         If IsValidTid(tid) = False Then Return Nothing
