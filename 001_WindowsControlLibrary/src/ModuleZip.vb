@@ -87,7 +87,7 @@ Public Module ModuleZip
                     ' string.
                     Dim buffer As Byte() = New Byte(msgLength - 1) {}
                     Using gzip As New DeflateStream(memory, CompressionMode.Decompress)
-                        gzip.Read(buffer, 0, buffer.Length)
+                        ReadAll(gzip, buffer)
                     End Using
                     depressed = System.Text.Encoding.UTF8.GetString(buffer)
                 End Using
@@ -112,7 +112,7 @@ Public Module ModuleZip
                     memory.Position = 0
                     Dim buffer As Byte() = New Byte(msgLength - 1) {}
                     Using gzip As New DeflateStream(memory, CompressionMode.Decompress)
-                        gzip.Read(buffer, 0, buffer.Length)
+                        ReadAll(gzip, buffer)
                     End Using
                     depressed = System.Text.Encoding.Unicode.GetString(buffer)
                 End Using
@@ -166,7 +166,7 @@ Public Module ModuleZip
                     memory.Position = 0
                     Dim buffer As Byte() = New Byte(msgLength - 1) {}
                     Using gzip As New GZipStream(memory, CompressionMode.Decompress)
-                        gzip.Read(buffer, 0, msgLength)
+                        ReadAll(gzip, buffer)
                     End Using
                     depressed = Text.Encoding.UTF8.GetString(buffer)
                 End Using
@@ -177,4 +177,13 @@ Public Module ModuleZip
         End Try
         Return depressed
     End Function
+
+    Private Sub ReadAll(ByVal source As Stream, ByVal data As Byte())
+        Dim total As Int32 = 0
+        Do While total < data.Length
+            Dim n As Int32 = source.Read(data, total, data.Length - total)
+            If n = 0 Then Exit Do
+            total += n
+        Loop
+    End Sub
 End Module
