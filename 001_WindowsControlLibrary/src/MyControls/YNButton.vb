@@ -2,8 +2,11 @@ Namespace MyControls
 Public Class YNButton
     Inherits Button
 
+    Private Shared ReadOnly normalImage As Image = My.Resources.normal
+    Private Shared ReadOnly pressImage As Image = My.Resources.press
+
     Public Sub New()
-        Me.BackgroundImage = My.Resources.normal   '按钮背景图片可以在这里设置
+        Me.BackgroundImage = normalImage   '按钮背景图片可以在这里设置
         Me.FlatStyle = Windows.Forms.FlatStyle.Flat
         Me.BackgroundImageLayout = ImageLayout.Stretch
         Me.ForeColor = Color.Black
@@ -22,12 +25,12 @@ Public Class YNButton
 
     Protected Overrides Sub OnMouseEnter(ByVal e As EventArgs)
         MyBase.OnMouseEnter(e)
-        Me.BackgroundImage = My.Resources.press      '鼠标进入的背景,可以用设置好的按钮背景图片
+        Me.BackgroundImage = pressImage      '鼠标进入的背景,可以用设置好的按钮背景图片
     End Sub
 
     Protected Overrides Sub OnMouseLeave(ByVal e As EventArgs)
         MyBase.OnMouseLeave(e)
-        Me.BackgroundImage = My.Resources.normal    '鼠标移开之后的背景，可以设置为原本按钮背景图片
+        Me.BackgroundImage = normalImage    '鼠标移开之后的背景，可以设置为原本按钮背景图片
     End Sub
 
 End Class
