@@ -17,9 +17,11 @@ Namespace ObsetSms
 
     Public Function SendSms(userID As String, account As String, password As String, mobileList As String, content As String, o As Object) As String
 
+        result = ""
+        sp.Reset()
         smsAsync.Send(userID, account, password, mobileList, content, o)
         ' Waits at most 180000 ms (3 minutes). The wait's outcome is not checked, so on timeout
-        ' the previous result is returned ("" on first use).
+        ' an empty result is returned.
         sp.WaitOne(180000)
         Return result
     End Function
@@ -65,7 +67,7 @@ End Class
             Dim OriginaRequest As HttpWebRequest = DirectCast(ir.AsyncState(0), HttpWebRequest)
             Dim o As Object = ir.AsyncState(1)
             Dim request As HttpWebRequest = OriginaRequest
-            Using work = New StreamReader(request.GetResponse.GetResponseStream)
+            Using work = New StreamReader(request.GetResponse.GetResponseStream, System.Text.Encoding.GetEncoding("gbk"))
                 Dim RecBytes As Byte() = work.CurrentEncoding.GetBytes(work.ReadToEnd())
                 ClassMyLog.WriteEntry(String.Format("EncodingName:{0},recBytes():{1}", work.CurrentEncoding.EncodingName, BitConverter.ToString(RecBytes)))
                 ' The body is turned back into bytes with the reader's detected encoding, then
