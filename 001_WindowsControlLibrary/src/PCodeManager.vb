@@ -18,9 +18,9 @@ Public Class PCodeManager
                 Dim oneLine() As String
                 Dim splitParameter() As String = {","}
 
-                Dim tfp As New FileIO.TextFieldParser(currentDir, System.Text.Encoding.Unicode)
-                tfp = FileIO.FileSystem.OpenTextFieldParser(
+                Dim tfp As FileIO.TextFieldParser = FileIO.FileSystem.OpenTextFieldParser(
                 currentDir, splitParameter)
+                Try
                 tfp.TrimWhiteSpace = True
                 Do Until tfp.EndOfData
                     oneLine = tfp.ReadFields
@@ -32,7 +32,9 @@ Public Class PCodeManager
                         End If
                     End If
                 Loop
+                Finally
                 tfp.Close()
+                End Try
             End If
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassTerminalManager_New")
