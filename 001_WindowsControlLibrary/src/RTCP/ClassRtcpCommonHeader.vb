@@ -135,7 +135,7 @@ Namespace RTCP
         ''' before the copy runs.
         ''' </summary>
         Public Property recData() As Byte() = New Byte() {}
-        Public Property dataLen As Byte
+        Public Property dataLen As Integer
         Public Property pt As EnumRTCPType
         Public Property rc As Byte
 
@@ -171,8 +171,7 @@ Namespace RTCP
 
                 tmpIndex += 1
 
-                ' The length field counts 32-bit words, so a value of 6 becomes 24 bytes. A length
-                ' of 64 words or more exceeds 255 and cannot be held in the Byte dataLen.
+                ' The length field counts 32-bit words, so a value of 6 becomes 24 bytes.
                 Me.dataLen = (CType(GetShortFromByteArray(recBytes, tmpIndex), Short) * 4)
                 tmpIndex += 2
                 Array.Resize(Me.recData, dataLen)
