@@ -95,21 +95,29 @@ Public Class ClassRtcpManager
                     Dim mItemList As New List(Of ClassRtcpSdesItem)
                     ' An item is a type byte, a length byte (0–255) and that many UTF-8 bytes. For
                     ' example, 2,4,'w','x','y','z' moves index by 6.
+                    ' rc gives the number of chunks. Each chunk is an SSRC, items up to a zero
+                    ' type byte, then padding to the next 32-bit boundary.
                     For i As Integer = 0 To rtcpBasic.rc - 1
-                        Dim mItem As New ClassRtcpSdesItem
-                        With mItem
-                            .itemType = mData(index)
-                            index += 1
-                            .itemLen = mData(index)
-                            index += 1
-                            .content = System.Text.Encoding.UTF8.GetString(mData, index, .itemLen)
-                            index += .itemLen
-                        End With
-                        mItemList.Add(mItem)
+                        If i > 0 Then
+                            index += 4
+                        End If
+                        Do While mData(index) <> 0
+                            Dim mItem As New ClassRtcpSdesItem
+                            With mItem
+                                .itemType = mData(index)
+                                index += 1
+                                .itemLen = mData(index)
+                                index += 1
+                                .content = System.Text.Encoding.UTF8.GetString(mData, index, .itemLen)
+                                index += .itemLen
+                            End With
+                            mItemList.Add(mItem)
+                        Loop
+                        index += 4 - (index Mod 4)
                     Next
                     Dim mSb As New System.Text.StringBuilder
                     For Each item In mItemList
-                        mSb.AppendFormat(item.ToString)
+                        mSb.Append(item.ToString)
                     Next
                     Console.WriteLine(String.Format("rec RR ,ssrc:{0}, rtcpBasic.rc:{1},reportList:{2}",
                                         mSSRCCSRC, rtcpBasic.rc, mSb.ToString))
