@@ -81,7 +81,7 @@ Public Class ClassRTPGB
 
             Dim recBytesSize As Integer = recBytes.Length
 
-            If recBytesSize < (15 + startIndex) Then
+            If recBytesSize < (16 + startIndex) Then
                 Return EnumProtocolAnalysResult.长度不够
             End If
 
