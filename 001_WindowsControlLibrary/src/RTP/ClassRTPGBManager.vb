@@ -101,6 +101,7 @@ Public Class ClassRTPGBManager
                     If headFlagIndex = -1 Then
                         '头部标识都没有,剩余数据作废
                         remainData = {}
+                        removeIndex = Math.Max(removeIndex, recBytes.Length - frameHeadFlagArr.Length)
                         Exit Do
                     Else
                         Dim rtp As New ClassRTPGB
