@@ -133,9 +133,10 @@ Public Class ClassRtpChannelCache
     Private outPutRTPQueue As Queue(Of ClassRTPGB) = New Queue(Of ClassRTPGB)
     ''' <summary>
     ''' Keyed by packetSeq, so packets leave in ascending numeric order. A batch spanning the wrap,
-    ''' such as 65534, 65535, 0, 1, comes out as 0, 1, 65534, 65535.
+    ''' such as 65534, 65535, 0, 1, is emitted from its first number after the gap, keeping that order.
     ''' </summary>
     Private recRTPList As SortedDictionary(Of UInt16, ClassRTPGB) = New SortedDictionary(Of UInt16, ClassRTPGB)
+    Private ReadOnly rtpLock As New Object
     ''' <summary>
     ''' This is a System.Timers.Timer, so Elapsed runs on a thread-pool thread, not on the thread
     ''' calling Add.
@@ -158,56 +159,73 @@ Public Class ClassRtpChannelCache
     Public Sub Add(ByVal rtp As ClassRTPGB)
         ' A packet whose sequence number is already waiting is dropped and the first one kept.
         ' Once a batch is flushed, the same number is accepted again.
-        If recRTPList.ContainsKey(rtp.packetSeq) = True Then
+        SyncLock rtpLock
+            If recRTPList.ContainsKey(rtp.packetSeq) = True Then
 
-        Else
-            recRTPList.Add(rtp.packetSeq, rtp)
-            ' Restarts the timer, which stops itself when a tick finds nothing pending.
-            If checkTimer.Enabled = False Then checkTimer.Enabled = True
-        End If
+            Else
+                recRTPList.Add(rtp.packetSeq, rtp)
+                ' Restarts the timer, which stops itself when a tick finds nothing pending.
+                If checkTimer.Enabled = False Then checkTimer.Enabled = True
+            End If
+        End SyncLock
     End Sub
     Public Sub Remove(ByVal rtp As ClassRTPGB)
-        If recRTPList.ContainsKey(rtp.packetSeq) = True Then
-            recRTPList.Remove(rtp.packetSeq)
-        End If
+        SyncLock rtpLock
+            If recRTPList.ContainsKey(rtp.packetSeq) = True Then
+                recRTPList.Remove(rtp.packetSeq)
+            End If
+        End SyncLock
     End Sub
     Public Sub Remove(ByVal seq As UInt16)
-        If recRTPList.ContainsKey(seq) = True Then
-            recRTPList.Remove(seq)
-        End If
+        SyncLock rtpLock
+            If recRTPList.ContainsKey(seq) = True Then
+                recRTPList.Remove(seq)
+            End If
+        End SyncLock
     End Sub
     ''' <summary>
     ''' Replaces only the pending dictionary. Packets already moved to outPutRTPQueue stay there.
     ''' </summary>
     Public Sub RemoveAll()
-        recRTPList = New SortedDictionary(Of UInt16, ClassRTPGB)
+        SyncLock rtpLock
+            recRTPList = New SortedDictionary(Of UInt16, ClassRTPGB)
+        End SyncLock
     End Sub
     Private Sub checkTimer_Elapsed(sender As Object, e As Timers.ElapsedEventArgs) Handles checkTimer.Elapsed
         Try
-            If recRTPList.Count = 0 Then
-                checkTimer.Stop()
-            Else
-                Dim objEnum As IEnumerator = recRTPList.GetEnumerator
-                ' Keys are collected first and removed after the loop, because changing a
-                ' SortedDictionary while enumerating it throws.
-                Dim seqList As New List(Of UInt16)
-                Dim kv As KeyValuePair(Of UInt16, ClassRTPGB)
-                Do While objEnum.MoveNext
-                    kv = objEnum.Current
-                    seqList.Add(kv.Key)
-                    ' Nothing in this class dequeues. The same queue instance is raised each time,
-                    ' so it only shrinks when a handler takes packets out.
-                    outPutRTPQueue.Enqueue(kv.Value)
-                Loop
-                For Each seq In seqList
-                    Try
-                        If recRTPList.ContainsKey(seq) = True Then recRTPList.Remove(seq)
-                    Catch ex As Exception
-                        CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "checkTimer_Elapsed_ remove")
-                    End Try
-                Next
-                RaiseEvent recRtpEvent(Me, outPutRTPQueue, simCard, channel, flags)
-            End If
+            SyncLock rtpLock
+                If recRTPList.Count = 0 Then
+                    checkTimer.Stop()
+                Else
+                    Dim objEnum As IEnumerator = recRTPList.GetEnumerator
+                    ' Keys are collected first and removed after the loop, because changing a
+                    ' SortedDictionary while enumerating it throws.
+                    Dim seqList As New List(Of UInt16)
+                    Dim kv As KeyValuePair(Of UInt16, ClassRTPGB)
+                    Do While objEnum.MoveNext
+                        kv = objEnum.Current
+                        seqList.Add(kv.Key)
+                    Loop
+                    ' A batch spanning the 16-bit wrap starts at its first number in the upper half.
+                    Dim startIndex As Integer = 0
+                    If CInt(seqList(seqList.Count - 1)) - CInt(seqList(0)) > 32768 Then
+                        startIndex = seqList.FindIndex(Function(s) s >= 32768)
+                    End If
+                    For i As Integer = 0 To seqList.Count - 1
+                        ' Nothing in this class dequeues. The same queue instance is raised each time,
+                        ' so it only shrinks when a handler takes packets out.
+                        outPutRTPQueue.Enqueue(recRTPList.Item(seqList((startIndex + i) Mod seqList.Count)))
+                    Next
+                    For Each seq In seqList
+                        Try
+                            If recRTPList.ContainsKey(seq) = True Then recRTPList.Remove(seq)
+                        Catch ex As Exception
+                            CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "checkTimer_Elapsed_ remove")
+                        End Try
+                    Next
+                    RaiseEvent recRtpEvent(Me, outPutRTPQueue, simCard, channel, flags)
+                End If
+            End SyncLock
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "checkTimer_Elapsed")
         End Try
