@@ -16,7 +16,7 @@ Public Structure StruLedTransInfo
     Public cmdName As String
 
     Public Overrides Function ToString() As String
-        ' BitConverter.ToString throws ArgumentNullException when data is Nothing.
-        Return Me.tid & "," & Me.vsn & "," & Me.command & "," & Me.subCmd & "," & BitConverter.ToString(Me.data)
+        ' Data that was never set prints as an empty last field.
+        Return Me.tid & "," & Me.vsn & "," & Me.command & "," & Me.subCmd & "," & If(Me.data Is Nothing, "", BitConverter.ToString(Me.data))
     End Function
 End Structure
