@@ -84,7 +84,8 @@ Public Class ClassTerminalWorkSheet
     Public Function FromBytesString(recBytes() As Byte) As Boolean
         Try
             Dim length As Integer = 0
-            _workSheetData = recBytes
+            If recBytes.Length <> _workSheetData.Length Then Return False
+            Array.Copy(recBytes, _workSheetData, _workSheetData.Length)
             Dim workPointIndex As Integer = 0
             While (length < recBytes.Length)
                 Dim w As New ClassTerminalWorkSheetPoint
