@@ -44,11 +44,11 @@ Public Class ClassOCSensorConfigManager
                         ' rather than patching the cache, so a deletion leaves the key with a
                         ' smaller or empty list instead of removing it. If the reload fails,
                         ' Nothing is stored and lookups for that terminal return Nothing.
-                        sensorConfigHash(one.terminalid) = GetListByTid(_dbStr, one.terminalid)
+                        sensorConfigHash(one.terminalid) = ReloadListByExactTid(one.terminalid)
                     Case EnumDatabaseOprState.删除
-                        sensorConfigHash(one.terminalid) = GetListByTid(_dbStr, one.terminalid)
+                        sensorConfigHash(one.terminalid) = ReloadListByExactTid(one.terminalid)
                     Case EnumDatabaseOprState.添加
-                        sensorConfigHash(one.terminalid) = GetListByTid(_dbStr, one.terminalid)
+                        sensorConfigHash(one.terminalid) = ReloadListByExactTid(one.terminalid)
                 End Select
                 ' The log entry is written only after the cache entry is replaced.
                 ClassMyLog.WriteEntry("收到更新：" & ConvertClassToString(one))
@@ -57,6 +57,14 @@ Public Class ClassOCSensorConfigManager
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "dbMonitor_OCSensorConfigChangeEvent")
         End Try
     End Sub
+
+    Private Function ReloadListByExactTid(tid As String) As List(Of ClassOCSensorConfig)
+        Dim l = GetListByTid(_dbStr, tid)
+        If l IsNot Nothing Then
+            l = (From oc In l Where oc.terminalid = tid).ToList
+        End If
+        Return l
+    End Function
 
     Public Sub InitHash(dbStr As String)
         ' The change handler reloads with this connection string, so InitHash must run before
@@ -415,7 +423,7 @@ WHERE   (OcSensorConfig.terminalID LIKE '%{0}%' and Vehicle.VehicleEnableState='
             With CType(t, ClassOCSensorConfig)
                 Dim sql As String = "INSERT INTO OcSensorConfig " & _
                                     " (sensorID, terminalID, displayName, installPos, createDate, sensorType, tag) " & _
-                                    " VALUES(" & .sensorID & ",'" & Replace(Trim(.terminalid), "'", "''") & "' ,'" & Replace(Trim(.displayName), "'", "''") & "' ,'" & Replace(Trim(.installPos), "'", "''") & "' ,'" & .createDate & "'," & CByte(.sensorType) & ",'" & Replace(Trim(.tag), "'", "''") & "')"
+                                    " VALUES(" & .sensorID & ",'" & Replace(Trim(.terminalid), "'", "''") & "' ,'" & Replace(Trim(.displayName), "'", "''") & "' ,'" & Replace(Trim(.installPos), "'", "''") & "' ,'" & .createDate.ToString("yyyy-MM-ddTHH:mm:ss.fff", Globalization.CultureInfo.InvariantCulture) & "'," & CByte(.sensorType) & ",'" & Replace(Trim(.tag), "'", "''") & "')"
                 Return SqlExecuteNonQuery(sqlCon, sql)
             End With
         Catch ex As Exception
@@ -440,7 +448,7 @@ WHERE   (OcSensorConfig.terminalID LIKE '%{0}%' and Vehicle.VehicleEnableState='
         Try
             With CType(t, ClassOCSensorConfig)
                 Dim sql As String = "UPDATE    OcSensorConfig " & _
-                                    " SET sensorID =" & .sensorID & ", terminalID ='" & Replace(Trim(.terminalid), "'", "''") & "', displayName ='" & Replace(Trim(.displayName), "'", "''") & "', installPos ='" & Replace(Trim(.installPos), "'", "''") & "', createDate ='" & Now & "',sensorType=" & CByte(.sensorType) & ",tag='" & Replace(Trim(.tag), "'", "''") & "' where sn=" & t.sn
+                                    " SET sensorID =" & .sensorID & ", terminalID ='" & Replace(Trim(.terminalid), "'", "''") & "', displayName ='" & Replace(Trim(.displayName), "'", "''") & "', installPos ='" & Replace(Trim(.installPos), "'", "''") & "', createDate ='" & Now.ToString("yyyy-MM-ddTHH:mm:ss.fff", Globalization.CultureInfo.InvariantCulture) & "',sensorType=" & CByte(.sensorType) & ",tag='" & Replace(Trim(.tag), "'", "''") & "' where sn=" & t.sn
                 Return SqlExecuteNonQuery(sqlCon, sql)
             End With
         Catch ex As Exception
