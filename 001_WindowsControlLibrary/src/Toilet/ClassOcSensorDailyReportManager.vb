@@ -4,6 +4,7 @@ Imports Newtonsoft.Json
 Imports CommonDll
 Imports NetLibrary
 Imports System.Collections.Generic
+Imports System.Globalization
 
 Namespace Toilet
     Public Class ClassOcSensorDailyReportManager
@@ -145,7 +146,7 @@ Namespace Toilet
                 End If
 
                 If startDate <> endDate Then
-                    conditionList.Add(String.Format(" " & _tableName & ".reportDate >='{0}' and " & _tableName & ".reportDate<='{1}' ", startDate, endDate))
+                    conditionList.Add(String.Format(" " & _tableName & ".reportDate >='{0}' and " & _tableName & ".reportDate<='{1}' ", startDate.ToString("yyyy-MM-ddTHH:mm:ss.fff", CultureInfo.InvariantCulture), endDate.ToString("yyyy-MM-ddTHH:mm:ss.fff", CultureInfo.InvariantCulture)))
                 End If
                 Dim str As String = String.Join(" and ", conditionList)
                 If str.Length > 0 Then sqlstr += $" where {str}"
@@ -239,8 +240,8 @@ Namespace Toilet
                                                           .vocAlertCount,
                                                           .smokeAlertCount,
                                                           .tempAlertCount,
-                                                          .createDate,
-                                                          .reportDate,
+                                                          .createDate.ToString("yyyy-MM-ddTHH:mm:ss.fff", CultureInfo.InvariantCulture),
+                                                          .reportDate.ToString("yyyy-MM-ddTHH:mm:ss.fff", CultureInfo.InvariantCulture),
                                                           If(.dailyDetails, "").Replace("'", "''"))
                     Return SqlExecuteNonQuery(sqlCon, sqlstr)
                 End With
