@@ -144,7 +144,7 @@ Namespace Toilet
 
             Try
                 With req
-                    Using reader As System.IO.StreamReader = New IO.StreamReader(.GetResponse.GetResponseStream)
+                    Using reader As System.IO.StreamReader = New IO.StreamReader(.EndGetResponse(ir).GetResponseStream)
 
                         Dim settings As New JsonSerializerSettings() With {.NullValueHandling = NullValueHandling.Ignore}
 
@@ -309,20 +309,24 @@ Namespace Toilet
             Try
 
                 With req
-                    Using reader As System.IO.StreamReader = New IO.StreamReader(.GetResponse.GetResponseStream)
+                    Using reader As System.IO.StreamReader = New IO.StreamReader(.EndGetResponse(ir).GetResponseStream)
 
                         Dim settings As New JsonSerializerSettings() With {.NullValueHandling = NullValueHandling.Ignore}
 
                         Dim recStr As String = reader.ReadToEnd
                         Dim result As ClassToiletResult = JsonConvert.DeserializeObject(Of ClassToiletResult)(recStr, settings)
 
-                        ' A body of null or empty text deserializes to Nothing, and then no event
-                        ' is raised at all.
+                        ' A body of null or empty text deserializes to Nothing, and then the event
+                        ' is raised with success False.
                         If result IsNot Nothing Then
                             ' Overrides any success value in the reply. True means a parsable
                             ' reply arrived.
                             result.success = True
                             RaiseEvent GetToken(Me, result, tioletID, devID, serverIP, contentBody, requestStr, recStr, devSecret, queryConent)
+                        Else
+                            Dim emptyResult As New ClassToiletResult
+                            emptyResult.success = False
+                            RaiseEvent GetToken(Me, emptyResult, tioletID, devID, serverIP, contentBody, requestStr, recStr, devSecret, queryConent)
                         End If
                     End Using
                 End With
