@@ -61,7 +61,7 @@ Public Class ClassToiletsNearByManager
             If tnbl Is Nothing Then Return
             ' A new table replaces the old one instead of clearing it, so pairs deleted from the
             ' database drop out of the map.
-            currentTidHash = Hashtable.Synchronized(New Hashtable())
+            Dim newHash = Hashtable.Synchronized(New Hashtable())
 
 
             ' Each unit maps to its distinct nearby units. For example, rows (A,B), (A,C), (A,B)
@@ -71,8 +71,9 @@ Public Class ClassToiletsNearByManager
             For Each tid In ctl
                 Dim nearby = (From tnb In tnbl Where tnb.currentTid = tid)
                 Dim ntl = (From tnb In nearby Select tnb.nearByTid).Distinct.ToList
-                currentTidHash.Add(tid, ntl)
+                newHash.Add(tid, ntl)
             Next
+            currentTidHash = newHash
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassToiletsNearByManager_ Init")
         End Try
