@@ -200,11 +200,11 @@ Public Class UserControlComList
             th.Stop()
             ' Local copy, because opening the port again replaces portValue.
             Dim sp As SerialPort = portValue
-            Dim buff(4095) As Byte
+            Dim buff(sp.BytesToRead - 1) As Byte
             ' Read returns only the bytes actually copied, and the resize trims buff to that
-            ' count, so an empty burst yields an empty array. With more than 4096 bytes pending,
-            ' Read throws and the Catch handles it.
-            Dim length As Integer = sp.Read(buff, 0, sp.BytesToRead)
+            ' count, so an empty burst yields an empty array. buff is sized to all pending
+            ' bytes, so the whole burst is read at once.
+            Dim length As Integer = sp.Read(buff, 0, buff.Length)
             Array.Resize(buff, length)
 
             ' This is raised on the timer's thread pool thread, not the UI thread, so handlers
