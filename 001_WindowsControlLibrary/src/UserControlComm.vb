@@ -11,13 +11,14 @@ Public Class UserControlComm
     Private commPortValue As Integer
     Private commAddrValue As String
     ''' <summary>
-    ''' Each TextChanged handler sends the trimmed text back through its property, and the setter
-    ''' writes the box again. That write raises TextChanged once more only when trimming changed the
+    ''' Each string box's TextChanged handler stores the trimmed text in its backing field and leaves
+    ''' the box as typed. The port handlers send the text through their property, and the setter
+    ''' writes the box again. That write raises TextChanged once more only when it changed the
     ''' text. The next pass produces the same string, so the cycle ends there.
     ''' </summary>
     Private Sub TextBoxDBPass_TextChanged(sender As System.Object, e As System.EventArgs) Handles TextBoxDBPass.TextChanged
         Try
-            Me.DBPass = Trim(Me.TextBoxDBPass.Text)
+            dbPassValue = Trim(Me.TextBoxDBPass.Text)
         Catch ex As Exception
             MsgBox(My.Resources.appError, MsgBoxStyle.Critical)
         End Try
@@ -25,7 +26,7 @@ Public Class UserControlComm
 
     Private Sub TextBoxCommAddr_TextChanged(sender As System.Object, e As System.EventArgs) Handles TextBoxCommAddr.TextChanged
         Try
-            Me.CommAddr = Trim(Me.TextBoxCommAddr.Text)
+            commAddrValue = Trim(Me.TextBoxCommAddr.Text)
         Catch ex As Exception
             MsgBox(My.Resources.appError, MsgBoxStyle.Critical)
         End Try
@@ -33,7 +34,7 @@ Public Class UserControlComm
 
     Private Sub TextBoxDBAddr_TextChanged(sender As System.Object, e As System.EventArgs) Handles TextBoxDBAddr.TextChanged
         Try
-            Me.DBAddr = Trim(Me.TextBoxDBAddr.Text)
+            dbAddrValue = Trim(Me.TextBoxDBAddr.Text)
         Catch ex As Exception
             MsgBox(My.Resources.appError, MsgBoxStyle.Critical)
         End Try
@@ -41,7 +42,7 @@ Public Class UserControlComm
 
     Private Sub TextBoxDBUsername_TextChanged(sender As System.Object, e As System.EventArgs) Handles TextBoxDBUsername.TextChanged
         Try
-            Me.DBUsername = Trim(Me.TextBoxDBUsername.Text)
+            dbUsernameValue = Trim(Me.TextBoxDBUsername.Text)
         Catch ex As Exception
             MsgBox(My.Resources.appError, MsgBoxStyle.Critical)
         End Try
@@ -49,12 +50,16 @@ Public Class UserControlComm
 
     ''' <summary>
     ''' Trim returns a String that is converted implicitly to the Integer property, here and for the
-    ''' database port. An empty or non-numeric box makes that conversion throw, and the Catch shows
-    ''' the error message instead.
+    ''' database port. An empty box sets the value to 0. A non-numeric box makes that conversion
+    ''' throw, and the Catch shows the error message instead.
     ''' </summary>
     Private Sub TextBoxCommPort_TextChanged(sender As System.Object, e As System.EventArgs) Handles TextBoxCommPort.TextChanged
         Try
-            Me.CommPort = Trim(Me.TextBoxCommPort.Text)
+            If Trim(Me.TextBoxCommPort.Text) = "" Then
+                commPortValue = 0
+            Else
+                Me.CommPort = Trim(Me.TextBoxCommPort.Text)
+            End If
         Catch ex As Exception
             MsgBox(My.Resources.appError, MsgBoxStyle.Critical)
         End Try
@@ -62,7 +67,11 @@ Public Class UserControlComm
 
     Private Sub TextBoxDBPort_TextChanged(sender As System.Object, e As System.EventArgs) Handles TextBoxDBPort.TextChanged
         Try
-            Me.DBPort = Trim(Me.TextBoxDBPort.Text)
+            If Trim(Me.TextBoxDBPort.Text) = "" Then
+                dbPortValue = 0
+            Else
+                Me.DBPort = Trim(Me.TextBoxDBPort.Text)
+            End If
         Catch ex As Exception
             MsgBox(My.Resources.appError, MsgBoxStyle.Critical)
         End Try
