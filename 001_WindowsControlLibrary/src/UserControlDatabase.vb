@@ -2,12 +2,12 @@ Public Class UserControlDatabase
 
     Public Event valueChanged(sender As Object, e As dbCfg)
     ''' <summary>
-    ''' Writing through the property puts the trimmed text back into the box, so leading and
-    ''' trailing spaces are dropped as they are typed.
+    ''' The trimmed text is kept in the backing field only; the box keeps what was typed, so
+    ''' spaces inside the password can be entered.
     ''' </summary>
     Private Sub TextBoxDBPass_TextChanged(sender As Object, e As EventArgs) Handles TextBoxDBPass.TextChanged
         Try
-            DBPass = Trim(TextBoxDBPass.Text)
+            dbPassValue = Trim(TextBoxDBPass.Text)
         Catch ex As Exception
             MsgBox(My.Resources.appError, MsgBoxStyle.Critical)
         End Try
@@ -23,7 +23,7 @@ Public Class UserControlDatabase
 
     Private Sub TextBoxDBUsername_TextChanged(sender As Object, e As EventArgs) Handles TextBoxDBUsername.TextChanged
         Try
-            DBUsername = Trim(TextBoxDBUsername.Text)
+            dbUsernameValue = Trim(TextBoxDBUsername.Text)
         Catch ex As Exception
             MsgBox(My.Resources.appError, MsgBoxStyle.Critical)
         End Try
@@ -31,9 +31,9 @@ Public Class UserControlDatabase
 
     Private Sub TextBoxDBPort_TextChanged(sender As Object, e As EventArgs) Handles TextBoxDBPort.TextChanged
         Try
-            ' Clearing the field gives empty text, which CInt rejects, so the error box appears
-            ' and DBPort keeps its previous value.
-            DBPort = CInt(Trim(TextBoxDBPort.Text))
+            ' The text is parsed into the backing field without rewriting the box; an empty or
+            ' non-numeric box gives 0 instead of an error box while typing.
+            Integer.TryParse(Trim(TextBoxDBPort.Text), dbPortValue)
         Catch ex As Exception
             MsgBox(My.Resources.appError, MsgBoxStyle.Critical)
         End Try
