@@ -104,7 +104,7 @@ Public Class UserControlDateTimePicker
                     Me.StartTime = GetStartTime(l_datetime)
                     Me.EndTime = GetEndTime(System.DateTime.Now)
                 Case EnumDateSelect.最近一周
-                    Dim l_datetime As DateTime = DateAndTime.DateAdd(DateInterval.Day, -7, DateTime.Now)
+                    Dim l_datetime As DateTime = DateAndTime.DateAdd(DateInterval.Day, -6, DateTime.Now)
                     Me.StartTime = GetStartTime(l_datetime)
                     Me.EndTime = GetEndTime(System.DateTime.Now)
                 Case EnumDateSelect.本月
