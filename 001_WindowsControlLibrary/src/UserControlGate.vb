@@ -127,8 +127,13 @@ Public Class UserControlGate
             Case "确定"
                 ' SetValue raises ValueChanged before the fields are locked again, so handlers see
                 ' them still enabled. The sender passed on is the button.
+                Try
+                    SetValue(sender)
+                Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
+                    RaiseEvent ValueChangedError(sender, ex.Message)
+                    Return
+                End Try
                 Me.ButtonModi.Text = "修改"
-                SetValue(sender)
                 SetModiState(False)
         End Select
     End Sub
