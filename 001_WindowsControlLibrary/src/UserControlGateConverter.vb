@@ -10,6 +10,8 @@ Public Class UserControlGateConverter
             Case "保存"
                 ' Fields are locked before the values are read. UserSaved is raised only from the
                 ' Save branch.
+                Dim p As Integer
+                If Not (Integer.TryParse(MaskedTextBoxListenPort.Text, p) AndAlso Integer.TryParse(MaskedTextBoxTmTransPort.Text, p) AndAlso Integer.TryParse(MaskedTextBoxTransPort.Text, p)) Then Exit Sub
                 SetEnableState(False)
                 ButtonModify.Text = "修改"
                 Dim sv As StruGateConverterValue
