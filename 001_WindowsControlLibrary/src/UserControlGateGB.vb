@@ -503,6 +503,13 @@ Public Class UserControlGateGB
     End Property
     Private AppDatabaseServerAddrValue As String
 
+    Private Sub MaskedTextBoxDatabaseServerPort_TextChanged(sender As Object, e As EventArgs) Handles MaskedTextBoxDatabaseServerPort.TextChanged
+        Try
+            AppDatabaseServerPort = Trim(MaskedTextBoxDatabaseServerPort.Text)
+        Catch ex As Exception
+        End Try
+    End Sub
+
     Private Sub MaskedTextBoxDatabaseServerPort_MaskInputRejected(sender As Object, e As MaskInputRejectedEventArgs) Handles MaskedTextBoxDatabaseServerPort.MaskInputRejected
         Try
             AppDatabaseServerPort = Trim(MaskedTextBoxDatabaseServerPort.Text)
@@ -553,7 +560,8 @@ Public Class UserControlGateGB
             Catch ex As Exception
                 RaiseEvent ValueChangedError(New Object, ex.Message & "网关配置")
             End Try
-            TextBoxDatabaseUsername.Text = (value)
+            ' A box that differs only by outer spaces is left as typed, so inner spaces can be entered.
+            If Trim(TextBoxDatabaseUsername.Text) <> Trim(value) Then TextBoxDatabaseUsername.Text = (value)
         End Set
     End Property
     Private AppDatabaseServerUsernameValue As String
@@ -582,7 +590,8 @@ Public Class UserControlGateGB
             Catch ex As Exception
                 RaiseEvent ValueChangedError(New Object, ex.Message & "网关配置")
             End Try
-            TextBoxDatabasePass.Text = (value)
+            ' A box that differs only by outer spaces is left as typed, so inner spaces can be entered.
+            If Trim(TextBoxDatabasePass.Text) <> Trim(value) Then TextBoxDatabasePass.Text = (value)
         End Set
     End Property
     Private AppDatabaseServerPassValue As String
