@@ -95,11 +95,15 @@ Public Class UserControlIPAddr
                 ' their values.
                 If ipArr.Length = 4 Then
                     ' "d3" pads to fill the three-digit mask, e.g. 7 becomes "007". A non-numeric
-                    ' part throws after earlier boxes are written, leaving a partial address.
-                    MaskedTextBoxFirst.Text = CInt(ipArr(0)).ToString("d3")
-                    MaskedTextBoxSecond.Text = CInt(ipArr(1)).ToString("d3")
-                    MaskedTextBoxThird.Text = CInt(ipArr(2)).ToString("d3")
-                    MaskedTextBoxFourth.Text = CInt(ipArr(3)).ToString("d3")
+                    ' part throws before any box is written, so the boxes keep their values.
+                    Dim sFirst As String = CInt(ipArr(0)).ToString("d3")
+                    Dim sSecond As String = CInt(ipArr(1)).ToString("d3")
+                    Dim sThird As String = CInt(ipArr(2)).ToString("d3")
+                    Dim sFourth As String = CInt(ipArr(3)).ToString("d3")
+                    MaskedTextBoxFirst.Text = sFirst
+                    MaskedTextBoxSecond.Text = sSecond
+                    MaskedTextBoxThird.Text = sThird
+                    MaskedTextBoxFourth.Text = sFourth
                 End If
             End If
         Catch ex As Exception
