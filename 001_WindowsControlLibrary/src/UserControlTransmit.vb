@@ -25,13 +25,14 @@ Public Class UserControlTransmit
     End Function
 
     ''' <summary>
-    ''' Each TextChanged handler stores the trimmed text through its property. The setter writes it
+    ''' Most TextChanged handlers store the trimmed text through their property; the password and
+    ''' port handlers set the backing field only. The setter writes it
     ''' back to the box, so leading and trailing spaces disappear as they are typed ("db1 " becomes
     ''' "db1"). The TextChanged this triggers finds nothing to trim and stops.
     ''' </summary>
     Private Sub TextBoxDBPass_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxDBPass.TextChanged
         Try
-            DBPass = Trim(TextBoxDBPass.Text)
+            dbPassValue = Trim(TextBoxDBPass.Text)
         Catch ex As Exception
             ' On failure the property keeps its previous value and only the generic error text is
             ' shown.
@@ -57,7 +58,7 @@ Public Class UserControlTransmit
 
     Private Sub TextBoxDBUsername_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxDBUsername.TextChanged
         Try
-            DBUsername = Trim(TextBoxDBUsername.Text)
+            dbUsernameValue = Trim(TextBoxDBUsername.Text)
         Catch ex As Exception
             MsgBox(My.Resources.appError, MsgBoxStyle.Critical)
         End Try
@@ -65,10 +66,10 @@ Public Class UserControlTransmit
 
     Private Sub TextBoxCommPort_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxCommPort.TextChanged
         Try
-            ' Trim returns a string that is implicitly converted to Integer. An empty box cannot
-            ' convert, so the catch shows the error and CommPort keeps its last value. The "99999"
+            ' The trimmed text is parsed into the backing field without rewriting the box. An empty
+            ' or non-numeric box gives 0. The "99999"
             ' mask limits input to five digits.
-            CommPort = Trim(TextBoxCommPort.Text)
+            Integer.TryParse(Trim(TextBoxCommPort.Text), commPortValue)
         Catch ex As Exception
             MsgBox(My.Resources.appError, MsgBoxStyle.Critical)
         End Try
@@ -76,7 +77,7 @@ Public Class UserControlTransmit
 
     Private Sub TextBoxDBPort_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxDBPort.TextChanged
         Try
-            DBPort = Trim(TextBoxDBPort.Text)
+            Integer.TryParse(Trim(TextBoxDBPort.Text), dbPortValue)
         Catch ex As Exception
             MsgBox(My.Resources.appError, MsgBoxStyle.Critical)
         End Try
@@ -306,7 +307,7 @@ Public Class UserControlTransmit
 
     Private Sub MaskedTextBoxTransmitServerTCP1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MaskedTextBoxTransmitServerTCP1.TextChanged
         Try
-            TransmitServerTcp1 = Trim(MaskedTextBoxTransmitServerTCP1.Text)
+            Integer.TryParse(Trim(MaskedTextBoxTransmitServerTCP1.Text), transmitServerTcp1Value)
         Catch ex As Exception
             MsgBox(My.Resources.appError, MsgBoxStyle.Critical)
         End Try
@@ -314,7 +315,7 @@ Public Class UserControlTransmit
 
     Private Sub MaskedTextBoxTransmitServerTCP2_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MaskedTextBoxTransmitServerTCP2.TextChanged
         Try
-            TransmitserverTcp2 = Trim(MaskedTextBoxTransmitServerTCP2.Text)
+            Integer.TryParse(Trim(MaskedTextBoxTransmitServerTCP2.Text), transmitserverTcp2Value)
         Catch ex As Exception
             MsgBox(My.Resources.appError, MsgBoxStyle.Critical)
         End Try
@@ -330,7 +331,7 @@ Public Class UserControlTransmit
 
     Private Sub TextBoxClientPass_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxClientPass.TextChanged
         Try
-            ClientPass = Trim(TextBoxClientPass.Text)
+            clientPassValue = Trim(TextBoxClientPass.Text)
         Catch ex As Exception
             MsgBox(My.Resources.appError, MsgBoxStyle.Critical)
         End Try
