@@ -19,9 +19,9 @@ Public Class UserControlTransmitHeNan
 
     Private Sub TextBoxDBPass_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxDBPass.TextChanged
         Try
-            ' Writing the property rewrites the box with the trimmed text, so leading or trailing
-            ' spaces are removed from the box while typing.
-            DBPass = Trim(TextBoxDBPass.Text)
+            ' Only the backing field takes the trimmed text; the box is not rewritten while
+            ' typing, so spaces inside the password can be entered.
+            dbPassValue = Trim(TextBoxDBPass.Text)
         Catch ex As Exception
             MsgBox(My.Resources.appError, MsgBoxStyle.Critical)
         End Try
@@ -49,7 +49,7 @@ Public Class UserControlTransmitHeNan
 
     Private Sub TextBoxDBUsername_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxDBUsername.TextChanged
         Try
-            DBUsername = Trim(TextBoxDBUsername.Text)
+            dbUsernameValue = Trim(TextBoxDBUsername.Text)
         Catch ex As Exception
             MsgBox(My.Resources.appError, MsgBoxStyle.Critical)
 
@@ -59,10 +59,10 @@ Public Class UserControlTransmitHeNan
 
     Private Sub TextBoxCommPort_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxCommPort.TextChanged
         Try
-            ' An empty or blank port box makes CInt throw. That shows the error box and leaves
-            ' CommPort at its last value. The five-digit mask lets any value from 0 to 99999
-            ' through.
-            CommPort = CInt(Trim(TextBoxCommPort.Text))
+            ' The text is parsed into the backing field without rewriting the box; an empty or
+            ' blank port box gives 0 instead of an error box. The five-digit mask lets any value
+            ' from 0 to 99999 through.
+            Integer.TryParse(Trim(TextBoxCommPort.Text), commPortValue)
         Catch ex As Exception
             MsgBox(My.Resources.appError, MsgBoxStyle.Critical)
 
@@ -74,7 +74,7 @@ Public Class UserControlTransmitHeNan
     Private Sub TextBoxDBPort_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxDBPort.TextChanged
 
         Try
-            DBPort = CInt(Trim(TextBoxDBPort.Text))
+            Integer.TryParse(Trim(TextBoxDBPort.Text), dbPortValue)
         Catch ex As Exception
             MsgBox(My.Resources.appError, MsgBoxStyle.Critical)
         End Try
@@ -306,7 +306,7 @@ Public Class UserControlTransmitHeNan
 
     Private Sub MaskedTextBoxTransmitServerTCP1_TextChanged(sender As Object, e As EventArgs) Handles MaskedTextBoxRemoteServerTCP1.TextChanged
         Try
-            RemoteServerPort = CInt(Trim(MaskedTextBoxRemoteServerTCP1.Text))
+            Integer.TryParse(Trim(MaskedTextBoxRemoteServerTCP1.Text), RemoteServerPortValue)
         Catch ex As Exception
             MsgBox(My.Resources.appError, MsgBoxStyle.Critical)
         End Try
@@ -315,7 +315,7 @@ Public Class UserControlTransmitHeNan
 
     Private Sub MaskedTextBoxTransmitServerTCP2_TextChanged(sender As Object, e As EventArgs) Handles MaskedTextBoxLocalServerPort.TextChanged
         Try
-            LocalServerPort = CInt(Trim(MaskedTextBoxLocalServerPort.Text))
+            Integer.TryParse(Trim(MaskedTextBoxLocalServerPort.Text), localServerPortValue)
         Catch ex As Exception
             MsgBox(My.Resources.appError, MsgBoxStyle.Critical)
         End Try
@@ -331,7 +331,7 @@ Public Class UserControlTransmitHeNan
 
     Private Sub TextBoxClientPass_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxClientPass.TextChanged
         Try
-            ClientPass = Trim(TextBoxClientPass.Text)
+            clientPassValue = Trim(TextBoxClientPass.Text)
         Catch ex As Exception
             MsgBox(My.Resources.appError, MsgBoxStyle.Critical)
         End Try
@@ -340,8 +340,8 @@ Public Class UserControlTransmitHeNan
     Private Sub MaskedTextBoxConnCode_TextChanged(sender As Object, e As EventArgs) Handles MaskedTextBoxConnCode.TextChanged
         Try
             ' The eight-digit mask caps the code at 99999999, well inside Int32's 2147483647. An
-            ' empty box throws and keeps the old code, as with the ports.
-            ConnCode = CInt(Trim(MaskedTextBoxConnCode.Text))
+            ' empty box gives 0, as with the ports.
+            Integer.TryParse(Trim(MaskedTextBoxConnCode.Text), connCodeValue)
         Catch ex As Exception
             MsgBox(My.Resources.appError, MsgBoxStyle.Critical)
         End Try
