@@ -123,13 +123,18 @@ Public Class UserControlWorkSheet
             pro.IsWorkSheetEnabled = CType([Enum].Parse(GetType(TerminalWorkSheet.EnumIsWorkSheetEnabled), CStr(ComboBoxIsWorkSheetEnabled.SelectedItem)), TerminalWorkSheet.EnumIsWorkSheetEnabled)
             pro.PowerOffMod = CType([Enum].Parse(GetType(TerminalWorkSheet.EnumPowerOffForWorkSheet), CStr(ComboBoxPowerOffMod.SelectedItem)), TerminalWorkSheet.EnumPowerOffForWorkSheet)
 
+            Dim workTime As UShort
+            If Not UShort.TryParse(MaskedTextBoxWorkTime.Text, workTime) Then
+                MessageBox.Show("运行时间必须为0到65535之间的整数")
+                Exit Sub
+            End If
             With workDayPoint
                 ' Reverses ConvertStartTimeToDG, for example "08:20" becomes "0820".
                 .StartTime = ComboBoxStartTime.SelectedItem.ToString.Replace(":", "")
                 .workProperty = pro
-                ' The mask allows up to 99999, but CUShort accepts only 0 to 65535. A larger or
-                ' blank value throws, so the point is neither stored nor shown.
-                .WorkTime = CUShort(MaskedTextBoxWorkTime.Text)
+                ' The mask allows up to 99999, but WorkTime holds only 0 to 65535. A larger or
+                ' blank value is refused above with a message, so the point is neither stored nor shown.
+                .WorkTime = workTime
                 .PointIndex = workDayPointIndex
             End With
             ' The grid row for a point has the same index as the point, so the grid must already
