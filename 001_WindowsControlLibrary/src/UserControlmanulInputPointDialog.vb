@@ -59,10 +59,13 @@ Public Class UserControlmanulInputPointDialog
 
     Private Sub TextBoxLng_TextChanged(sender As Object, e As EventArgs) Handles TextBoxLng.TextChanged
         Try
-            ' Text that does not convert to Single, including an empty box, throws; the message is
-            ' shown and the last stored value stays.
-            My.Settings.appLng = Trim(TextBoxLng.Text)
-            My.Settings.Save()
+            ' Text that does not convert to Single, including an empty box, is skipped without a
+            ' message and the last stored value stays.
+            Dim lngParsed As Single
+            If Single.TryParse(Trim(TextBoxLng.Text), lngParsed) Then
+                My.Settings.appLng = lngParsed
+                My.Settings.Save()
+            End If
         Catch ex As Exception
             MsgBox(ex.Message + My.Resources.appError)
         End Try
@@ -70,8 +73,11 @@ Public Class UserControlmanulInputPointDialog
 
     Private Sub TextBoxLat_TextChanged(sender As Object, e As EventArgs) Handles TextBoxLat.TextChanged
         Try
-            My.Settings.appLat = Trim(TextBoxLat.Text)
-            My.Settings.Save()
+            Dim latParsed As Single
+            If Single.TryParse(Trim(TextBoxLat.Text), latParsed) Then
+                My.Settings.appLat = latParsed
+                My.Settings.Save()
+            End If
         Catch ex As Exception
             MsgBox(ex.Message + My.Resources.appError)
         End Try
