@@ -49,14 +49,13 @@ Public Class ClassRunningRoadTaskManager
                         Try
                             Dim c = New ClassRunningRoadTask
                             With c
-                                ' The task number is checked against the database only.
-                                ' GetClassByFlag uses inner joins, so a stored task whose vehicle
-                                ' or road row is gone is not found. Two rows with the same number
-                                ' in one file both pass, because nothing is inserted until all
-                                ' sheets are read.
+                                ' The task number is checked against the database and against
+                                ' the rows already read from this file. GetClassByFlag uses inner
+                                ' joins, so a stored task whose vehicle or road row is gone is not
+                                ' found.
                                 .taskNo = Trim(r.Cell(k).Value)
                                 '检查编号是否存在
-                                If GetClassByFlag(sqlCon, .taskNo) IsNot Nothing Then
+                                If GetClassByFlag(sqlCon, .taskNo) IsNot Nothing OrElse ls.Exists(Function(x) x.taskNo = c.taskNo) Then
                                     sbError.AppendLine(String.Format("第{0}第{1}列错误，任务编号已存在", j, k))
                                     ' Continue For goes to the next row and skips the j += 1 at
                                     ' the end of the loop, so every rejected row must advance j
@@ -146,9 +145,9 @@ Public Class ClassRunningRoadTaskManager
                     j += 1
                 Next
             Next
-            ' Inserts run one at a time with no transaction. If one throws, the outer handler
-            ' returns only its message, the rows already inserted stay, and the collected row
-            ' errors are lost.
+            ' Inserts run one at a time with no transaction. Insert does not throw (a failed
+            ' statement returns -1); a failed row is reported with the row errors, and the other
+            ' rows are still inserted.
             If ls IsNot Nothing AndAlso ls.Count > 0 Then
                 For Each s In ls
                     If Insert(sqlCon, s) < 0 Then sbError.AppendFormat("{0},{1}", s.vehicleNo, "保存失败")
@@ -551,10 +550,9 @@ where runningRoadTask.roadSn={0} and runningRoadTask.isOver='{1}' ", roadSn, isO
     Public Function GetDriverNameList(sqlCon As IDbConnection, isContainsOver As Boolean) As List(Of String)
         Try
             Dim bIsOver As Byte = ConvertBooleanToByte(isContainsOver)
-            ' isContainsOver picks one side only. True lists drivers of finished tasks, False
-            ' lists drivers of unfinished ones, and no value lists both. Names come out distinct
-            ' and sorted.
-            Dim cmdTxt = String.Format("select distinct driver from runningRoadTask where isOver ={0} order by driver", bIsOver)
+            ' True lists drivers of all tasks, finished or not, and False lists drivers of
+            ' unfinished ones only. Names come out distinct and sorted.
+            Dim cmdTxt = If(isContainsOver, "select distinct driver from runningRoadTask order by driver", String.Format("select distinct driver from runningRoadTask where isOver ={0} order by driver", bIsOver))
             Dim result As New List(Of String)
             Using sdr As IDataReader = SqlGetReader(sqlCon, cmdTxt, "ClassRunningRoadTaskManager_ GetDriverNameList")
                 Do While sdr.Read
