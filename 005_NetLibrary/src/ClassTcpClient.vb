@@ -105,7 +105,7 @@ Public Class ClassTcpClient
             myLocalIP = localIP
             myBindPort = bindPort
             isTimeOut = timeOut
-            Threading.ThreadPool.QueueUserWorkItem(AddressOf ConnectDo)
+            Threading.ThreadPool.QueueUserWorkItem(AddressOf ConnectBind)
             '连接，等待
 
         Catch ex As Exception
@@ -189,6 +189,7 @@ Public Class ClassTcpClient
     Private Sub ConnectDo()
         Try
             Try
+                If Client IsNot Nothing Then Client.Dispose()
                 Client = New TITCP("ConnectDo")
 
                 With Client
