@@ -415,9 +415,9 @@ Public Class ClassMonitorTableChange
                 SyncLock SqlConn
 
 
-                    ' Only row changes reach the outer class. Other causes, such as Truncate, an
-                    ' invalid query or an expired subscription, raise nothing but still fall through
-                    ' to re-registration.
+                    ' Only row changes reach the outer class. Other changes, such as Truncate or an
+                    ' expired subscription, raise nothing but still re-register; a refused
+                    ' subscription or an error notice does not, so it cannot loop.
                     If e.Info = SqlNotificationInfo.Update Or e.Info = SqlNotificationInfo.Delete _
                         Or e.Info = SqlNotificationInfo.Insert Then
                         ' The sender passed up is the SqlDependency, not this object. Every typed
@@ -428,7 +428,7 @@ Public Class ClassMonitorTableChange
                     ' Registration runs only after TableChanged has returned. RaiseEvent is
                     ' synchronous, so anything the handlers write to the watched table while it is
                     ' raised happens before the new subscription exists.
-                    Register(CmdTxt, SqlConn)
+                    If e.Type = SqlNotificationType.Change AndAlso e.Info <> SqlNotificationInfo.Error Then Register(CmdTxt, SqlConn)
                 End SyncLock
 
                 ' Every notification is logged, including those that raise no event. This line
