@@ -64,3 +64,20 @@ Public Class NormalGateTests
         Assert.Null(gate.GetTaxiMsg("M1"))
     End Sub
 End Class
+
+''' <summary>
+''' The register of logged-in terminals (ClassTerminalLoginInfoManager) that the voice channels keep.
+''' </summary>
+Public Class TerminalLoginInfoManagerTests
+    <Fact>
+    Public Sub FirstLogin_KeepsItsMode_AndASilentTerminalIsDropped()
+        ' Checked every 100 ms, offline after 1 minute without an event.
+        Dim tm As New ClassTerminalLoginInfoManager(100, 1)
+        tm.UpDateVehicle("013912345678", "127.0.0.1", 9000, Nothing, CommonDll.EnumIsValideGps.有效定位, EnumTerminalLoginMode.UDP登录模式)
+        Dim info = tm.IsContainsTerminal("013912345678")
+        Assert.Equal(EnumTerminalLoginMode.UDP登录模式, info.LoginMode)
+
+        info.lastEventTime = Now.AddMinutes(-5)
+        Assert.True(Threading.SpinWait.SpinUntil(Function() tm.IsContainsTerminal("013912345678") Is Nothing, 5000), "the silent terminal was not dropped")
+    End Sub
+End Class

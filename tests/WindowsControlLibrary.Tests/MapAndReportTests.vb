@@ -34,6 +34,33 @@ Public Class MapAndReportTests
     End Sub
 
     <Fact>
+    Public Sub SaveLine_SendsTheLastChunk_WhenTheZippedTextFillsIt()
+        ' The zipped line goes out in 512-character chunks. Random lines are tried until one's
+        ' text is a whole number of chunks; its last chunk must still carry 512 characters.
+        Dim saver As New ClassSaveLine
+        Dim chunks As New List(Of String)
+        AddHandler saver.SaveLineProcess, Sub(o, para) chunks.Add(para.Split(","c)(2))
+        AddHandler saver.GetParse, Sub(o As Object, x As Double, y As Double, ByRef x1 As Double, ByRef y1 As Double)
+                                       x1 = x
+                                       y1 = y
+                                   End Sub
+        Dim rnd As New Random(1)
+        For n = 1 To 3000
+            chunks.Clear()
+            Dim line As New MMLine With {.infoName = "线", .DisplayContent = ""}
+            For k = 0 To 40 + n Mod 40
+                line.AddPt(New MMapPoint(CSng(120 + rnd.NextDouble()), CSng(30 + rnd.NextDouble())))
+            Next
+            saver.BatchSaveSingleLine(line)
+            If chunks.Count > 0 AndAlso (chunks.Last.Length = 0 OrElse chunks.All(Function(c) c.Length = 512)) Then
+                Assert.Equal(512, chunks.Last.Length)
+                Return
+            End If
+        Next
+        Assert.True(False, "no line filled its last chunk")
+    End Sub
+
+    <Fact>
     Public Sub GetAddr_NamesTheZoneThatHoldsEachEnd()
         Dim ld As New ClassTransLogDetails With {.lng = 120.5D, .lat = 30.5D, .endLng = 125D, .endLat = 35D}
         ModulePublicFunction.GetAddr(ld, Nothing, "", New List(Of MMLine) From {Square()}, False)
