@@ -150,7 +150,9 @@ Public Class ClassToolsTableManager
     Public Function GetToolsByType(toolType As String) As List(Of ClassToolsTable)
         ' Answers from the cached index, so results can be up to one refresh interval old.
         ' toolType must match exactly.
-        Return toolsTableHash.Values.Cast(Of ClassToolsTable).Select(Function(tl) tl).Where(Function(tl) tl.toolType = toolType).ToList
+        SyncLock toolsTableHash.SyncRoot
+            Return toolsTableHash.Values.Cast(Of ClassToolsTable).Select(Function(tl) tl).Where(Function(tl) tl.toolType = toolType).ToList
+        End SyncLock
     End Function
 
 #End Region
@@ -175,7 +177,7 @@ Public Class ClassToolsTableManager
     Public Function ExportToExcel(sqlCon As IDbConnection, pageHeader As String, dirSaveTo As String, fileName As String, reportList As List(Of ClassToolsTable)) As String
         Try
             Dim timeNow = Now
-            Dim wk As New ClosedXML.Excel.XLWorkbook
+            Using wk As New ClosedXML.Excel.XLWorkbook
             ' Add a Worksheet
             Dim ws As ClosedXML.Excel.IXLWorksheet = wk.Worksheets.Add(pageHeader)
             ws.Name = pageHeader
@@ -321,6 +323,7 @@ Public Class ClassToolsTableManager
             Dim finalNameDirPath = dirSaveTo & "\" & fileName
             wk.SaveAs(finalNameDirPath)
             Return finalNameDirPath
+            End Using
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassToolsTableManager_ ExportToExcel")
         End Try
@@ -361,7 +364,10 @@ Public Class ClassToolsTableManager
                             With toolsTable
                                 ' A blank first cell marks the row as empty, and it is skipped
                                 ' without an error.
-                                If rowTmp.Cell(indexCol).Value.ToString.Length = 0 Then Continue For
+                                If rowTmp.Cell(indexCol).Value.ToString.Length = 0 Then
+                                    indexRow += 1
+                                    Continue For
+                                End If
 
 
                                 .sn = rowTmp.Cell(indexCol).Value
