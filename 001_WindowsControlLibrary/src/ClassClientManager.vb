@@ -86,9 +86,10 @@ Public Class ClassClientManager
             SyncLock clientList.SyncRoot
                 If clientList.ContainsKey(csn) Then
                     Dim c As ClassClient = clientList.Item(csn)
-                    ' The socket entry is removed before the center entry, both under the
-                    ' clientList lock. Subscriptions in tidClientList are left as they are.
-                    If socketClientList.ContainsKey(c.Itcp.socketHandle) Then
+                    ' The socket entry, if it still holds this client, is removed before the
+                    ' center entry, both under the clientList lock. Subscriptions in
+                    ' tidClientList are left as they are.
+                    If socketClientList.ContainsKey(c.Itcp.socketHandle) AndAlso socketClientList.Item(c.Itcp.socketHandle) Is c Then
                         socketClientList.Remove(c.Itcp.socketHandle)
                     End If
                     clientList.Remove(csn)
