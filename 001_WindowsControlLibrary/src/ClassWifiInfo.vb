@@ -43,18 +43,19 @@ Public Class ClassWifiInfo
             Dim index As Integer = 0
             Dim bAddr As Byte() = Encoding.UTF8.GetBytes(addr)
             Dim bTid As Byte() = Encoding.UTF8.GetBytes(Tid)
+            Dim bWifi As Byte() = Encoding.UTF8.GetBytes(wifi)
             ' Layout: 4-byte "wifi" tag, wifi length byte, wifi, lng, lat (4 bytes each), Tid
             ' length byte, Tid, addr length byte, addr UTF-8 bytes, LocOpr. The size is 16 plus
-            ' the three text lengths, so a 17-character wifi with empty Tid and addr gives 33
-            ' bytes.
-            Dim bt(4 + wifi.Length + 4 + 4 + 1 + bTid.Length + 1 + bAddr.Length + 1 - 1 + 1) As Byte
+            ' the three UTF-8 byte lengths, so a 17-character ASCII wifi with empty Tid and addr
+            ' gives 33 bytes.
+            Dim bt(4 + bWifi.Length + 4 + 4 + 1 + bTid.Length + 1 + bAddr.Length + 1 - 1 + 1) As Byte
             Dim temp As Byte() = Encoding.UTF8.GetBytes("wifi")
             Array.Copy(temp, 0, bt, index, temp.Length)
             index += temp.Length
 
-            bt(index) = CByte(wifi.Length)
+            bt(index) = CByte(bWifi.Length)
             index += 1
-            temp = Encoding.UTF8.GetBytes(wifi)
+            temp = bWifi
             Array.Copy(temp, 0, bt, index, temp.Length)
             index += temp.Length
             temp = BitConverter.GetBytes(lng)
