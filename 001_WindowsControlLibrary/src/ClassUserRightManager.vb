@@ -528,7 +528,7 @@ Public Class ClassUserRightManager
         ' rightID is left to the database. createDate is always the current time, which GetLast
         ' relies on to find the row just inserted.
         Dim sqlStr = String.Format("INSERT INTO userRight  (rightNameCn, rightNameEn, createDate,belongTo) " & vbCrLf _
-                                   & "VALUES('{0}' ,'{1}' ,'{2}',{3} ) ", EscapeSql(Trim(t.rightNameCn)), EscapeSql(Trim(t.rightNameEn)), Now, t.belongTo)
+                                   & "VALUES('{0}' ,'{1}' ,'{2}',{3} ) ", EscapeSql(Trim(t.rightNameCn)), EscapeSql(Trim(t.rightNameEn)), Now.ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture), t.belongTo)
 
         Return SqlExecuteNonQuery(sqlCon, sqlStr)
     End Function
@@ -536,7 +536,7 @@ Public Class ClassUserRightManager
     Public Function Update(sqlCon As IDbConnection, t As ClassUserRight) As Integer Implements InterfaceSqlCommonNew(Of ClassUserRight).Update
         ' Update also resets createDate to the current time.
         Dim sqlStr = String.Format("UPDATE    userRight  SET  rightNameCn ='{0}', " & vbCrLf _
-                                   & "rightNameEn ='{1}', createDate ='{2}',belongTo={3} where rightID={4}", EscapeSql(Trim(t.rightNameCn)), EscapeSql(Trim(t.rightNameEn)), Now, t.belongTo, t.rightID)
+                                   & "rightNameEn ='{1}', createDate ='{2}',belongTo={3} where rightID={4}", EscapeSql(Trim(t.rightNameCn)), EscapeSql(Trim(t.rightNameEn)), Now.ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture), t.belongTo, t.rightID)
 
         Return SqlExecuteNonQuery(sqlCon, sqlStr)
     End Function

@@ -252,11 +252,11 @@ Public Class ClassUserRoleManager
     Public Function Insert(sqlCon As IDbConnection, t As ClassUserRole) As Integer Implements InterfaceSqlCommonNew(Of ClassUserRole).Insert
         ' The names are trimmed and their quotes doubled. The roleType column is always written as
         ' 0, and createDate takes Now rather than t.createDate. roleTypeListStr is built only from
-        ' integers joined by commas, so it holds no quote. Now goes through String.Format, so its
-        ' text follows the current culture.
+        ' integers joined by commas, so it holds no quote. Now is written as yyyy-MM-dd HH:mm:ss,
+        ' whatever the current culture.
         Dim cmdTxt As String = String.Format("INSERT INTO userRole " & vbCrLf &
                                              "                       (roleNameCn, roleNameEn, roleType, createDate,roleTypeListStr) " & vbCrLf &
-                                             "             VALUES('{0}' ,'{1}' ,0,'{2}','{3}' ) ", Trim(t.roleNameCn).Replace("'", "''"), Trim(t.roleNameEn).Replace("'", "''"), Now, t.roleTypeListStr)
+                                             "             VALUES('{0}' ,'{1}' ,0,'{2}','{3}' ) ", Trim(t.roleNameCn).Replace("'", "''"), Trim(t.roleNameEn).Replace("'", "''"), Now.ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture), t.roleTypeListStr)
         Dim val As Integer = NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, cmdTxt)
         Return val
     End Function
@@ -265,7 +265,7 @@ Public Class ClassUserRoleManager
         ' createDate is reset to Now on every update, so after an update it holds the time of the
         ' last change. Rows are matched by t.roleID only.
         Dim cmdTxt As String = String.Format("UPDATE    userRole " & vbCrLf &
-                                             "                 SET  roleNameCn ='{0}', roleNameEn ='{1}', roleTypeListStr ='{2}', createDate ='{3}' where roleID={4}", Trim(t.roleNameCn).Replace("'", "''"), Trim(t.roleNameEn).Replace("'", "''"), t.roleTypeListStr, Now, t.roleID)
+                                             "                 SET  roleNameCn ='{0}', roleNameEn ='{1}', roleTypeListStr ='{2}', createDate ='{3}' where roleID={4}", Trim(t.roleNameCn).Replace("'", "''"), Trim(t.roleNameEn).Replace("'", "''"), t.roleTypeListStr, Now.ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture), t.roleID)
 
 
         Dim val As Integer = NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, cmdTxt)

@@ -665,8 +665,8 @@ Public Class ClassVehicleRegInfoManager
                         "','" & SqlText(.OwnerPhone1) & _
                         "','" & SqlText(.OwnerId) & _
                         "','" & SqlText(.FaDongJiHao) & _
-                        "','" & Now() & _
-                        "','" & DateAdd(DateInterval.Year, 1, Now()) & _
+                        "','" & Now().ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & _
+                        "','" & DateAdd(DateInterval.Year, 1, Now()).ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & _
                         "','" & .SerVerCharge & _
                         "','" & SqlText(.QueryPwd) & _
                         "','" & .emptyCostOil & _
