@@ -33,4 +33,21 @@ Public Class UdpClientManagerTests
             Assert.Throws(Of SocketException)(Function() follower.Receive(Nothing))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AClientWhoseSocketChanges_IsFoundByTheNewSocketOnly()
+        Dim manager As New ClassUdpClientManager
+        Dim states As New List(Of NetLibrary.UdpClientStateObject)
+        For i = 0 To 1
+            Dim u As New NetLibrary.UdpClientStateObject With {.REP = New IPEndPoint(IPAddress.Loopback, 9000 + i)}
+            u.SetProperty()
+            states.Add(u)
+        Next
+        Dim c As New ClassClient With {.centerSN = 100, .udpClient = states(0), .Username = "user0"}
+        manager.Add(c.centerSN, c)
+        Assert.True(manager.UpdateSocket(100, states(1)))
+        Assert.Same(c, manager.GetClientBySocket(states(1).socketHandle))
+        Assert.Null(manager.GetClientBySocket(states(0).socketHandle))
+        Assert.False(manager.UpdateSocket(101, states(0)))
+    End Sub
 End Class

@@ -211,4 +211,20 @@ Public Class TableManagerTests
         sr.Position = 0
         Assert.Equal("存在错误：第2行姓名不能为空第3行身份证不能为空", New ClassDriverManager().ImportFromExcel(sr, Nothing, 1))
     End Sub
+
+    <Fact>
+    Public Sub RightsImport_KeepsSiblingsTogetherAfterAStepBackToAShallowerColumn()
+        Using wb As New ClosedXML.Excel.XLWorkbook
+            Dim ws = wb.Worksheets.Add("权限")
+            ' A, then B under A, C under B, then back to D and E, both under A beside B
+            For Each c In {(1, 1, "A"), (2, 2, "B"), (3, 3, "C"), (4, 2, "D"), (5, 2, "E")}
+                ws.Cell(c.Item1, c.Item2).Value = c.Item3
+            Next
+            Dim root As New ClassUserRight With {.rightNameCn = "root"}
+            Dim rowIndex = 1
+            Call New ClassUserRightManager().GetCellValue(ws, rowIndex, 0, 1, root, ws.Cells.Count(), ws.Rows.Count(), False, root, New Text.StringBuilder)
+            Dim a = Assert.Single(root.children)
+            Assert.Equal({"B", "D", "E"}, a.children.Select(Function(r) r.rightNameCn))
+        End Using
+    End Sub
 End Class
