@@ -100,6 +100,7 @@ Public Class ClassCrcByteUdp
             End If
             If Not (myTimerValue Is Nothing) Then
 
+                myTimerValue.Interval = reSendTime
                 myTimerValue.Start()
                 Using udp As New UdpClient
                     udp.Send(sendCmdValue, sendCmdValue.Length, IP, Port)
