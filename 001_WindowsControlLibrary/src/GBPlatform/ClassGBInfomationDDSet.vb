@@ -30,6 +30,8 @@ Public Class ClassGBInfomationDDSet								'信息点播菜单,类型:0x0301
                 Dim ddSubItem As New ClassGBInfomationDDSubItem
                 If ddSubItem.FromBytes(body, i) Then
                     informationList.Add(ddSubItem)
+                Else
+                    Return False
                 End If
             End While
             Return True
