@@ -20,10 +20,9 @@ Partial Public Class ClassGBTerminalMsgManager
             cacheSend = sendCacheManager.GetHeadCache(mc.SimCard)
             If cacheSend IsNot Nothing Then
                 SendBytes = cacheSend.SendBytes
-                mc.TITCP.Send(SendBytes)
                 ' Raised only after Send returns; if Send throws, it is logged below and not
                 ' rethrown.
-                RaiseEvent SendDataToTerminalEvent(Me, SendBytes, mc.TITCP.RemoteIp, mc.TITCP.RemotePort, EnumTerminalLoginMode.tcp, mc.SimCard)
+                SendCacheHead(mc, SendBytes)
             End If
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "终端命令缓存发送")
@@ -48,8 +47,7 @@ Partial Public Class ClassGBTerminalMsgManager
             cacheSend = sendCacheManager.GetHeadCache(mc.SimCard)
             If cacheSend IsNot Nothing Then
                 SendBytes = cacheSend.SendBytes
-                mc.TITCP.Send(SendBytes)
-                RaiseEvent SendDataToTerminalEvent(Me, SendBytes, mc.TITCP.RemoteIp, mc.TITCP.RemotePort, EnumTerminalLoginMode.tcp, mc.SimCard)
+                SendCacheHead(mc, SendBytes)
             End If
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "终端通用应答_处理")
@@ -58,6 +56,21 @@ Partial Public Class ClassGBTerminalMsgManager
 
     End Sub
 
+    ''' <summary>
+    ''' Sends over mc's TITCP, or with no TITCP over the UdpClientStateObject in mc.Tag.
+    ''' </summary>
+    Private Sub SendCacheHead(mc As ClassGBMsgContent, SendBytes() As Byte)
+        If mc.TITCP IsNot Nothing Then
+            mc.TITCP.Send(SendBytes)
+            RaiseEvent SendDataToTerminalEvent(Me, SendBytes, mc.TITCP.RemoteIp, mc.TITCP.RemotePort, EnumTerminalLoginMode.tcp, mc.SimCard)
+        Else
+            Dim usco As UdpClientStateObject = mc.Tag
+            If usco IsNot Nothing Then
+                usco.Send(SendBytes)
+                RaiseEvent SendDataToTerminalEvent(Me, SendBytes, usco.RemoteIp, usco.RemotePort, EnumTerminalLoginMode.udp, mc.SimCard)
+            End If
+        End If
+    End Sub
 
 End Class
 
