@@ -353,4 +353,29 @@ Public Class GBTerminalMsgManagerTests
             Assert.Equal(0, m.sendCacheManager.GetCacheCount(Sim))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub RouteSet_ToAUdpTerminal_SendsEachPacketAfterTheAnswerToTheLast()
+        Using terminal As New Net.Sockets.UdpClient(New Net.IPEndPoint(Net.IPAddress.Loopback, 0))
+            terminal.Client.ReceiveTimeout = 3000
+            Dim m = NewManager()
+            Dim from As New NetLibrary.UdpClientStateObject With {.REP = CType(terminal.Client.LocalEndPoint, Net.IPEndPoint)}
+            from.SetProperty()
+            Dim road As New ClassRoad
+            road.Add(5, New Date(2025, 12, 14, 8, 0, 0), New Date(2025, 12, 14, 18, 0, 0), New ClassRegionRoadProperty)
+            For k As Integer = 1 To 60   ' 20 + 60 × 18 bytes: two packets
+                road.AddSubItem(k, k, 31.2F + k / 1000.0F, 121.5F, 20, 0, 0, 0, 0, New ClassSubRoadProperty)
+            Next
+            m.CmdBatchRoadSet(road, Sim, Nothing, New ClassUdpServer, "127.0.0.1", from.REP.Port)
+
+            Dim first = Jt808.Frames(terminal.Receive(Nothing)).Single
+            Assert.Equal(&H8606, first.MsgId)
+            Assert.Equal(1, first.Index)
+            m.BatchRecData(Frame(&H1, Sim, 31, Cat(W(first.Serial), W(&H8606), {0})), Nothing, from, Nothing, False)
+            Dim second = Jt808.Frames(terminal.Receive(Nothing)).Single
+            Assert.Equal(&H8606, second.MsgId)
+            Assert.Equal(2, second.Index)
+            Assert.Equal(road.ToBytes, Cat(first.Body, second.Body))
+        End Using
+    End Sub
 End Class

@@ -21,4 +21,13 @@ Public Class PlzTests
         m.Delete("T1", z1b)
         Assert.Equal(ClassZoneAlertSet.EnumChangeType.删除, m.GetMap("T1", EnumMapxObjectType.Region, "场区").ChangeType)
     End Sub
+
+    <Fact>
+    Public Sub ZoneAlertSet_ReadBackFromItsLine_KeepsTheSetName()
+        Dim z As New ClassZoneAlertSet With {.Name = "场区", .Type = EnumMapxObjectType.Region, .PtSn = 3, .AlertSN = 7, .zoneAlertSetName = "夜班"}
+        Dim back As New ClassZoneAlertSet
+        Assert.True(back.FromStr(z.ToString.Split(","c), 0))
+        Assert.Equal("夜班", back.zoneAlertSetName)
+        Assert.Equal(7, back.AlertSN)
+    End Sub
 End Class
