@@ -68,7 +68,7 @@ Partial Public Class ClassGBUPFLinkManager
     ''' </summary>
     ''' <param name="mc"></param>
     ''' <param name="verifyCode"></param>
-    Public Function Batch_Rec_UP_CONNECT_RSP(mc As MsgContentPlatform, ByRef verifyCode As Integer) As EnumGBUpPlatformLinkConnectStatus
+    Public Function Batch_Rec_UP_CONNECT_RSP(mc As MsgContentPlatform, ByRef verifyCode As UInt32) As EnumGBUpPlatformLinkConnectStatus
         Try
             ' The body is a result byte followed by a 4-byte verify code at offset 1, so at least
             ' 5 bytes are needed. On failure, the zero status is returned and verifyCode keeps
