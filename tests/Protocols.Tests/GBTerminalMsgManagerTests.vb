@@ -378,4 +378,29 @@ Public Class GBTerminalMsgManagerTests
             Assert.Equal(road.ToBytes, Cat(first.Body, second.Body))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Advertisement_InFiveBlocks_EachAnswerSendsTheNextBlock()
+        Using link As New LoopbackLink
+            Dim m = NewManager()
+            ' AMBE content goes in 600-byte blocks: 2500 bytes make five; block 0 goes out at once
+            m.CmdSendAdvMsgToTerminal(EnumAdvType.AMBE格式, New String("a"c, 2500), Sim, link.Itcp, Nothing, Nothing, 0, "")
+            For k As Byte = 0 To 3
+                m.CmdSendAdvMsgToTerminal(Sim, link.Itcp, Nothing, Nothing, 0, k, EnumACKResult.成功_确认)
+            Next
+            ' body: type, block count, block index, ...
+            Dim blocks = link.ReceiveFrames(5).Select(Function(f) CInt(f.Body(2))).ToArray
+            Assert.Equal({0, 1, 2, 3, 4}, blocks)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SendCache_HeadIsTheOldestCommand()
+        Dim c As New ClassGBsendCacheManager("issue42")
+        For serial As UShort = 1 To 3
+            c.add(Sim, {CByte(serial)}, serial, &H8201)
+            Threading.Thread.Sleep(20)
+        Next
+        Assert.Equal(Of UShort)(1, c.GetHeadCache(Sim).SerialNo)
+    End Sub
 End Class

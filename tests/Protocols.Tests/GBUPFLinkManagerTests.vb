@@ -98,4 +98,17 @@ Public Class GBUPFLinkManagerTests
             Assert.Equal(New Date(2025, 12, 14, 10, 30, 55), got.RecDate)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub SlaveLinkLogin_WithAVerifyCodeAboveInt32Max_IsAccepted()
+        Using main As New LoopbackLink, slave As New LoopbackLink
+            Dim m As New ClassGBUPFLinkManager(CenterId, 0)
+            m.Init(main.Itcp, slave.Itcp, 3000000000UI, Nothing, Nothing, "", "", 0, False)
+            ' DOWN_CONNECT_REQ carries the verify code the lower platform handed out
+            m.BatchRecMsg(Jt809.Frame(&H9001, 4, CenterId, DW(3000000000L)), slave.Itcp, False, "slave")
+            Dim rsp = Jt809.Frames(slave.Receive(27)).Single
+            Assert.Equal(&H9002, rsp.MsgId)
+            Assert.Equal(New Byte() {0}, rsp.Body)   ' 0: success
+        End Using
+    End Sub
 End Class
