@@ -21,8 +21,10 @@ Public Class ClassSogouApi
         Try
             ' A zero or negative longitude or latitude is dropped with no request and no event.
             If lng <= 0 Or lat <= 0 Then Exit Sub
-            requestCache.Enqueue(New KeyValuePair(Of Double, Double)(lng, lat))
-            If checkTimer.Enabled = False Then checkTimer.Enabled = True
+            SyncLock requestCache
+                requestCache.Enqueue(New KeyValuePair(Of Double, Double)(lng, lat))
+                If checkTimer.Enabled = False Then checkTimer.Enabled = True
+            End SyncLock
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "GetSogouAddr")
         End Try
@@ -73,13 +75,15 @@ Public Class ClassSogouApi
         Try
             ' Each tick sends at most one request; an empty queue turns the timer off until the
             ' next point arrives.
-            If requestCache.Count > 0 Then
-                Dim point As KeyValuePair(Of Double, Double) = requestCache.Dequeue
-                BatchGetSogouAddr(point.Key, point.Value)
-            Else
-                checkTimer.Enabled = False
-                Exit Sub
-            End If
+            SyncLock requestCache
+                If requestCache.Count > 0 Then
+                    Dim point As KeyValuePair(Of Double, Double) = requestCache.Dequeue
+                    BatchGetSogouAddr(point.Key, point.Value)
+                Else
+                    checkTimer.Enabled = False
+                    Exit Sub
+                End If
+            End SyncLock
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "checkTimer_Elapsed")
         End Try
