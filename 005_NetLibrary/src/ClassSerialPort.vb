@@ -111,7 +111,7 @@ Public Class ClassSerialPort
         Try
             With serialPortValue
                 Dim buf(4095) As Byte
-                Dim rl As Integer = .Read(buf, 0, .BytesToRead)
+                Dim rl As Integer = .Read(buf, 0, Math.Min(.BytesToRead, buf.Length))
                 If rl > 0 Then
                     ' The buffer is shrunk to the bytes actually read, so each queued chunk
                     ' carries no padding.
