@@ -11,8 +11,8 @@ Public Class ClassWorkDaySet
     Private snValue As Integer
     Public Overrides Function ToString() As String
         ' data is written as hex with the dashes removed, e.g. bytes 0A FF become "0AFF". data
-        ' must be set first, because BitConverter.ToString throws on Nothing.
-        Return Sn & "," & createDate & "," & terminalid & "," & workDay & "," & BitConverter.ToString(data).ToString.Replace("-", "")
+        ' that was never set is written as an empty field.
+        Return Sn & "," & createDate & "," & terminalid & "," & workDay & "," & If(data Is Nothing, "", BitConverter.ToString(data).ToString.Replace("-", ""))
     End Function
     Public Function FromStr(ByVal recStr() As String, ByVal startIndex As Integer) As Boolean
         ' A field that fails its implicit conversion, such as a non-date createDate, lands in the

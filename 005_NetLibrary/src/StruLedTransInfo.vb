@@ -11,7 +11,7 @@ Public Structure StruLedTransInfo
     Public cmdName As String
     Public Overrides Function ToString() As String
         ' data prints as hyphen-separated hex pairs, e.g. {1, 255} gives 01-FF; Nothing data
-        ' throws.
-        Return tid & "," & CStr(vsn) & "," & CStr(CInt(command)) & "," & CStr(CInt(subCmd)) & "," & BitConverter.ToString(data)
+        ' prints as an empty field.
+        Return tid & "," & CStr(vsn) & "," & CStr(CInt(command)) & "," & CStr(CInt(subCmd)) & "," & If(data Is Nothing, "", BitConverter.ToString(data))
     End Function
 End Structure
