@@ -52,7 +52,7 @@ Public Class ClassCellIDLoc
         Try
 
             With req
-                Using sr As New IO.StreamReader(.GetResponse.GetResponseStream)
+                Using sr As New IO.StreamReader(.EndGetResponse(ir).GetResponseStream)
 
                     Dim JsonSet As New JsonSerializerSettings
                     JsonSet.NullValueHandling = NullValueHandling.Ignore

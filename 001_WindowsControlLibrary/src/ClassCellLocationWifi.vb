@@ -34,7 +34,7 @@ Public Class ClassCellLocationWifi
         ' Strict off.
         Dim mac As String = ir.AsyncState(1)
         Try
-            Using sReader As New StreamReader(request.GetResponse.GetResponseStream)
+            Using sReader As New StreamReader(request.EndGetResponse(ir).GetResponseStream)
                 Dim jsetings As New Newtonsoft.Json.JsonSerializerSettings
                 jsetings.NullValueHandling = Newtonsoft.Json.NullValueHandling.Ignore
                 Dim recStr = sReader.ReadToEnd()

@@ -36,7 +36,7 @@ Public Class ClassHighWayBlockInfoManager
     Private Sub BatchGetHighWayInfo(ByVal ir As IAsyncResult)
         Try
             Dim httpReq As Net.HttpWebRequest = CType(ir.AsyncState(0), Net.HttpWebRequest)
-            Using sr As New IO.StreamReader(httpReq.GetResponse.GetResponseStream(), True)
+            Using sr As New IO.StreamReader(httpReq.EndGetResponse(ir).GetResponseStream(), True)
                 Dim html As String = sr.ReadToEnd
                 ' The lazy match runs from the first "[{" to the nearest "}]", which strips the
                 ' callback wrapper around the JSON. Singleline lets it span line breaks.
@@ -162,7 +162,7 @@ Public Class ClassHighWayBlockInfoManager
     Private Sub BatchGetHighWayDetailInfo(ByVal ir As IAsyncResult)
         Try
             Dim httpReq As Net.HttpWebRequest = CType(ir.AsyncState(0), Net.HttpWebRequest)
-            Using sr As New IO.StreamReader(httpReq.GetResponse.GetResponseStream(), True)
+            Using sr As New IO.StreamReader(httpReq.EndGetResponse(ir).GetResponseStream(), True)
                 Dim html As String = sr.ReadToEnd
 
                 Dim pat As String = "(\[\{.*?\}\])"

@@ -54,7 +54,7 @@ Public Class ClassCellLocationLoc
         Dim lac = CStr(ir.AsyncState(1))
         Dim cell = CStr(ir.AsyncState(2))
         Try
-            Using sr As StreamReader = New StreamReader(req.GetResponse.GetResponseStream) '这里把Stream转为StreamReader流对象 
+            Using sr As StreamReader = New StreamReader(req.EndGetResponse(ir).GetResponseStream) '这里把Stream转为StreamReader流对象 
                 Dim jss As New JsonSerializerSettings
                 ' JSON nulls keep the property defaults, so mac and address stay "" instead of
                 ' Nothing.

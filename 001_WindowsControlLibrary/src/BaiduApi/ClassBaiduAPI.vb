@@ -147,7 +147,7 @@ Namespace BaiduApi
                 Dim steamRq As HttpWebRequest = CType(ir.AsyncState(0), HttpWebRequest)
                 Dim ip As String = CType(ir.AsyncState(1), String)
                 Dim tcp As NetLibrary.TITCP = CType(ir.AsyncState(2), NetLibrary.TITCP)
-                Using steamRsp As StreamReader = New StreamReader(steamRq.GetResponse.GetResponseStream)
+                Using steamRsp As StreamReader = New StreamReader(steamRq.EndGetResponse(ir).GetResponseStream)
                     Dim jsonRsp As JObject = JsonConvert.DeserializeObject(steamRsp.ReadToEnd)
                     If CInt(jsonRsp("status")) = 0 Then
                         Dim content As JObject = jsonRsp("content")
@@ -201,7 +201,7 @@ Namespace BaiduApi
             Try
                 Dim steamRq As HttpWebRequest = CType(ir.AsyncState(0), HttpWebRequest)
                 Dim row As System.Windows.Forms.DataGridViewRow = CType(ir.AsyncState(1), System.Windows.Forms.DataGridViewRow)
-                Using steamRsp As StreamReader = New StreamReader(steamRq.GetResponse.GetResponseStream)
+                Using steamRsp As StreamReader = New StreamReader(steamRq.EndGetResponse(ir).GetResponseStream)
 
                     Dim xSerializer As New XmlSerializer(GetType(ClassBaiduGeocoderSearchResponse))
                     Dim addr As ClassBaiduGeocoderSearchResponse = xSerializer.Deserialize(steamRsp)
@@ -234,7 +234,7 @@ Namespace BaiduApi
                 Dim steamRq As HttpWebRequest = CType(ir.AsyncState(0), HttpWebRequest)
                 Dim lng As Double = CType(ir.AsyncState(1), Double)
                 Dim lat As Double = CType(ir.AsyncState(2), Double)
-                Using steamRsp As StreamReader = New StreamReader(steamRq.GetResponse.GetResponseStream)
+                Using steamRsp As StreamReader = New StreamReader(steamRq.EndGetResponse(ir).GetResponseStream)
                     Dim xSerializer As New XmlSerializer(GetType(ClassBaiduGeocoderSearchResponse))
                     Dim addr As ClassBaiduGeocoderSearchResponse = xSerializer.Deserialize(steamRsp)
                     RaiseEvent recBaiduAddr(ir, addr, lng, lat)
@@ -262,7 +262,7 @@ Namespace BaiduApi
             Try
                 Dim steamRq As HttpWebRequest = CType(ir.AsyncState(0), HttpWebRequest)
                 Dim addr As String = CType(ir.AsyncState(1), String)
-                Using steamRsp As StreamReader = New StreamReader(steamRq.GetResponse.GetResponseStream)
+                Using steamRsp As StreamReader = New StreamReader(steamRq.EndGetResponse(ir).GetResponseStream)
                     Dim addrRsp As ClassBaiduGeocoderJsonResponse = JsonConvert.DeserializeObject(Of ClassBaiduGeocoderJsonResponse)(steamRsp.ReadToEnd)
                     RaiseEvent recBaiduJsonAddr(ir, addrRsp, addr)
                 End Using

@@ -120,7 +120,7 @@ Public Class ClassSoltetixSmsAsync
         Try
             Dim hr As HttpWebRequest = ir.AsyncState(0)
             Dim o As Object = ir.AsyncState(1)
-            Using sr As New StreamReader(hr.GetResponse.GetResponseStream)
+            Using sr As New StreamReader(hr.EndGetResponse(ir).GetResponseStream)
                 Dim aa As New XmlSerializer(GetType(ClassSoltetixReturnsms))
                 RaiseEvent sendOver(Me, DirectCast(aa.Deserialize(sr), ClassSoltetixReturnsms), o)
             End Using

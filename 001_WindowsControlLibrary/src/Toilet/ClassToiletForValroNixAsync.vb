@@ -96,7 +96,7 @@ Namespace Toilet
             ' and an empty reply.
             Try
                 With request
-                    Using reader = New StreamReader(.GetResponse.GetResponseStream())
+                    Using reader = New StreamReader(.EndGetResponse(ir).GetResponseStream())
                         Dim serializerSettings As New JsonSerializerSettings
                         serializerSettings.NullValueHandling = NullValueHandling.Ignore
                         Dim recStr = reader.ReadToEnd

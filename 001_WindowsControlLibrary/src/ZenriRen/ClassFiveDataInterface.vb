@@ -42,7 +42,7 @@ Public Class ClassFiveDataInterface
             DocNum = ir.AsyncState(1)
             isInterval = ir.AsyncState(2)
             With httpReq
-                Using reader As New StreamReader(.GetResponse.GetResponseStream)
+                Using reader As New StreamReader(.EndGetResponse(ir).GetResponseStream)
                     Dim Setting As New JsonSerializerSettings
                     ' Null JSON values are skipped, so the properties keep their defaults.
                     Setting.NullValueHandling = NullValueHandling.Ignore
