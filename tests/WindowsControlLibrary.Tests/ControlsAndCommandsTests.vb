@@ -25,6 +25,17 @@ Public Class ControlsAndCommandsTests
     End Sub
 
     <Fact>
+    Public Sub DateTimePicker_RecentWeekCoversSevenDaysWithToday()
+        Using f As New Form, p As New UserControlDateTimePicker
+            f.Controls.Add(p)
+            f.Show()
+            Find(Of ComboBox)(p, "ComboBoxList").SelectedItem = "最近一周"
+            Assert.Equal(Date.Today.AddDays(-6).AddSeconds(1), p.StartTime)
+            Assert.Equal(Date.Today.AddHours(23).AddMinutes(59).AddSeconds(59), p.EndTime)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DateTimePicker_EndBeforeStartMovesTheEndThreeDaysOn()
         Using f As New Form, p As New UserControlDateTimePicker
             f.Controls.Add(p)

@@ -79,4 +79,26 @@ Public Class GateSettingsTests
             Assert.Equal("10.0.0.9", c.AppDbAddr)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub GateGB_KeepsTheTypedDatabasePort_AndSpacesInsideThePassword()
+        Using f As New Form, c As New UserControlGateGB
+            f.Controls.Add(c)
+            f.Show()
+            ' Five digits fill the mask: Mono's MaskedTextBox shows prompt characters to
+            ' TextChanged while a shorter port is being set.
+            Find(Of MaskedTextBox)(c, "MaskedTextBoxDatabaseServerPort").Text = "13306"
+            Assert.Equal(13306, c.AppDatabaseServerPort)
+            Dim pass = Find(Of TextBox)(c, "TextBoxDatabasePass")
+            Dim saved = pass.Text
+            pass.Text = "ab"
+            For Each ch In " cd"
+                pass.SelectionStart = pass.TextLength
+                pass.SelectedText = ch
+            Next
+            Assert.Equal("ab cd", pass.Text)
+            Assert.Equal("ab cd", c.AppDatabaseServerPass)
+            pass.Text = saved
+        End Using
+    End Sub
 End Class

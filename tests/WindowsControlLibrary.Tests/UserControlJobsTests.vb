@@ -133,6 +133,20 @@ Public Class UserControlJobsTests
     End Sub
 
     <Fact>
+    Public Sub WorkSheet_KeepsItsOwnCopyOfADayFromTheTerminal()
+        Dim b = Enumerable.Repeat(CByte(&HFF), 360).ToArray()
+        Array.Copy(New Byte() {&H8, &H7, &H20, 0, 120}, b, 5)
+        Dim ws As New ClassTerminalWorkSheet
+        Assert.True(ws.FromBytesString(b))
+        Dim day = ws.ToBytesString()
+        ' The caller reuses its buffer, then hands on a wrong-sized one.
+        b(1) = &H9
+        Assert.Equal(day, ws.ToBytesString())
+        Assert.False(ws.FromBytesString(New Byte(361) {}))
+        Assert.Equal(day, ws.ToBytesString())
+    End Sub
+
+    <Fact>
     Public Sub ComList_BuildsThePortWithThePickedSettings_AndReportsAFailedOpen()
         Using f As New Form, c As New UserControlComList
             f.Controls.Add(c)
