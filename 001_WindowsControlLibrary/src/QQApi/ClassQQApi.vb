@@ -33,12 +33,14 @@ Namespace QQApi
             Try
                 ' Coordinates with either value zero or negative are dropped without being queued.
                 If lng <= 0 Or lat <= 0 Then Exit Sub
-                requestCache.Enqueue(New KeyValuePair(Of Double, Double)(lng, lat))
-                ' The timer is started only when stopped, and it stops itself once the queue is
-                ' empty.
-                If Not checkTimer.Enabled Then
-                    checkTimer.Enabled = True
-                End If
+                SyncLock requestCache
+                    requestCache.Enqueue(New KeyValuePair(Of Double, Double)(lng, lat))
+                    ' The timer is started only when stopped, and it stops itself once the queue is
+                    ' empty.
+                    If Not checkTimer.Enabled Then
+                        checkTimer.Enabled = True
+                    End If
+                End SyncLock
             Catch ex As Exception
                 ClassMyLog.WriteException(ex, Diagnostics.TraceEventType.Critical, "GetQQAddr")
             End Try
@@ -102,12 +104,14 @@ Namespace QQApi
 
         Private Sub checkTimer_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles checkTimer.Elapsed
             Try
-                If requestCache.Count > 0 Then
-                    Dim item As KeyValuePair(Of Double, Double) = requestCache.Dequeue
-                    BatchGetQQAddr(item.Key, item.Value)
-                Else
-                    checkTimer.Enabled = False
-                End If
+                SyncLock requestCache
+                    If requestCache.Count > 0 Then
+                        Dim item As KeyValuePair(Of Double, Double) = requestCache.Dequeue
+                        BatchGetQQAddr(item.Key, item.Value)
+                    Else
+                        checkTimer.Enabled = False
+                    End If
+                End SyncLock
             Catch ex As Exception
                 ClassMyLog.WriteException(ex, Diagnostics.TraceEventType.Critical, "checkTimer_Elapsed")
             End Try
