@@ -292,7 +292,7 @@ Public Class pointsAlertSetManager
     ''' </summary>
     Public Function CmdGetPointAlertSetByVsnPtSnOld(ByVal sqlCon As IDbConnection, ByVal vsn As Integer, ByVal ptSn As Integer) As List(Of ClassZoneAlertSet)
         Dim cmdText As String
-        cmdText = "Select * FROM  pointsAlertSet WHERE  vsn = " & vsn & " AND ptsn = " & ptSn
+        cmdText = "SELECT pointsAlertSet.*, points.ptName  FROM  pointsAlertSet INNER JOIN  points ON pointsAlertSet.ptsn = points.ptsn WHERE  pointsAlertSet.vsn = " & vsn & " AND pointsAlertSet.ptsn = " & ptSn
         Return GetPointAlertSetListBasic(sqlCon, cmdText, False)
     End Function
 
