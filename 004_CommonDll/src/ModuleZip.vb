@@ -58,7 +58,7 @@ Public Module ModuleZip
                     Dim backArr((maxLen) - 1) As Byte
                     Using zs = New DeflateStream(ms, CompressionMode.Decompress)
 
-                        zs.Read(backArr, 0, backArr.Length)
+                        ReadAll(zs, backArr, backArr.Length)
                     End Using
 
                     Return Text.Encoding.UTF8.GetString(backArr)
@@ -115,7 +115,7 @@ Public Module ModuleZip
                     Dim backArr((maxLen) - 1) As Byte
                     Using zs = New DeflateStream(ms, CompressionMode.Decompress)
 
-                        zs.Read(backArr, 0, backArr.Length)
+                        ReadAll(zs, backArr, backArr.Length)
                     End Using
 
                     Return Text.Encoding.Unicode.GetString(backArr)
@@ -205,7 +205,7 @@ Public Module ModuleZip
                     ' there.
                     Dim backArr((maxLen)) As Byte
                     Using zs = New GZipStream(ms, CompressionMode.Decompress)
-                        zs.Read(backArr, 0, maxLen)
+                        ReadAll(zs, backArr, maxLen)
                     End Using
                     Dim zerotIndex As Integer = GetZeroIndex(backArr)
                     If zerotIndex < 0 Then
@@ -453,4 +453,15 @@ Public Module ModuleZip
 
 #End Region
 
+    ''' <summary>
+    ''' One Read may give fewer bytes than asked, so it is repeated until count bytes or the end.
+    ''' </summary>
+    Private Sub ReadAll(source As Stream, data As Byte(), count As Integer)
+        Dim total As Integer = 0
+        Do While total < count
+            Dim n As Integer = source.Read(data, total, count - total)
+            If n = 0 Then Exit Do
+            total += n
+        Loop
+    End Sub
 End Module
