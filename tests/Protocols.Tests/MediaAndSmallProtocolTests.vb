@@ -57,6 +57,36 @@ Public Class MediaAndSmallProtocolTests
     End Sub
 
     <Fact>
+    Public Sub Rtp_PacketCutRightAfterItsFirst15Bytes_IsParsedWhenTheRestArrives()
+        Dim manager As New ClassRTPGBManager
+        Dim got As New List(Of ClassRTPGB)
+        AddHandler manager.recEntireRtp, Sub(s, rtp, itcp) got.Add(rtp)
+        Dim p = RtpPacket(7, "013912345678", 1, 0, 0, {&H65, 7, 7})
+        Using link As New LoopbackLink
+            Dim state As New NetLibrary.TcpClientConnState With {.Itcp = link.Itcp}
+            manager.BatchRecVideoServerData(state, p.Take(15).ToArray)
+            manager.BatchRecVideoServerData(state, p.Skip(15).ToArray)
+        End Using
+        Assert.Equal(7, CInt(got.Single().packetSeq))
+    End Sub
+
+    <Fact>
+    Public Sub RtpCache_ABatchAcrossTheSequenceWrap_KeepsTheStreamOrder()
+        Dim cache As New ClassRtpCacheManager
+        Dim frames As Queue(Of ClassRTPGB) = Nothing
+        Dim done As New ManualResetEventSlim
+        AddHandler cache.recRtpEvent, Sub(s, q, sim, channel, flag)
+                                          frames = q
+                                          done.Set()
+                                      End Sub
+        For Each seq In {65534, 65535, 0, 1}
+            cache.Add(New ClassRTPGB With {.packetSeq = CUShort(seq), .simCard = "013912345678", .logicalChannelID = 1})
+        Next
+        Assert.True(done.Wait(5000))
+        Assert.Equal(New Integer() {65534, 65535, 0, 1}, frames.Select(Function(r) CInt(r.packetSeq)).ToArray)
+    End Sub
+
+    <Fact>
     Public Sub RtpDecodeH264_SingleNalUnit_GetsTheStartCode()
         Dim rtp As New ClassRTPGB With {.dataBody = {&H65, &H88, &H84, 0}}
         Dim nal As Byte() = Nothing

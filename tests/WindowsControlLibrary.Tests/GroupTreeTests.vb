@@ -33,4 +33,24 @@ Public Class GroupTreeTests
             Assert.Equal("全部(0/3)", root.Text)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub GroupTree_OnlineCountsEveryGroupUpToTheRoot_EvenWithBracketsInAName()
+        Dim groups As New List(Of ClassGroup) From {
+            New ClassGroup With {.groupID = 1, .GroupName = "车队(北)", .belongto = -1},
+            New ClassGroup With {.groupID = 2, .GroupName = "一组", .belongto = 1}}
+        Dim vehicles As New List(Of ClassVehicleInfo) From {
+            New ClassVehicleInfo With {.TerminalID = "T1", .VehicleNO = "浙A1", .groupName = "一组", .GroupID = 2}}
+        Using tv As New TreeView
+            Dim root = tv.Nodes.Add("全部(0/1)")
+            root.Tag = "group"
+            ModuleGroupTree.CreateGroupInTree(root, groups, groups, 0, vehicles)
+            Dim fleet = root.Nodes(0)
+            Dim sub1 = fleet.Nodes(0)
+            ModuleGroupTree.UpdateGroupTreeCountAndColor(root, "T1", EnumIsVehicleOnline.在线)
+            Assert.Equal("一组(1/1)", sub1.Text)
+            Assert.Equal("车队(北)(1/1)", fleet.Text)
+            Assert.Equal("全部(1/1)", root.Text)
+        End Using
+    End Sub
 End Class

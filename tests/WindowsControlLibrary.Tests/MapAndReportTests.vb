@@ -61,6 +61,16 @@ Public Class MapAndReportTests
     End Sub
 
     <Fact>
+    Public Sub MMLine_DistanceToADiagonalLine_IsZeroOnlyOnTheLine()
+        Dim road As New MMLine
+        road.AddPt(New MMapPoint(120, 30))
+        road.AddPt(New MMapPoint(121, 31))
+        Assert.Equal(0.0, road.GetPointToLineDistance(New MMapPoint(120.5F, 30.5F)))
+        ' Inside the line's bounding box, but some 60 km off the line.
+        Assert.InRange(road.GetPointToLineDistance(New MMapPoint(120.9F, 30.1F)), 30.0, 100.0)
+    End Sub
+
+    <Fact>
     Public Sub GetAddr_NamesTheZoneThatHoldsEachEnd()
         Dim ld As New ClassTransLogDetails With {.lng = 120.5D, .lat = 30.5D, .endLng = 125D, .endLat = 35D}
         ModulePublicFunction.GetAddr(ld, Nothing, "", New List(Of MMLine) From {Square()}, False)
