@@ -246,8 +246,8 @@ Public Class ClassUserRightManager
 
                 ' Any other jump, back to a shallower column or more than one column deeper,
                 ' attaches the row under the most recent node one column to its left. If there is
-                ' no such node, it goes under the root. The new node is then passed as the parent
-                ' for the next row.
+                ' no such node, it goes under the root. The node it was attached to is then passed
+                ' as the parent for the next row.
                 Case Else
 
                     Dim ur As New ClassUserRight With {
@@ -263,12 +263,12 @@ Public Class ClassUserRightManager
                         rowIndex += 1
                         colIndex = valueColIdx
                         tmpur.children.Add(ur)
-                        GetCellValue(ws, rowIndex, colIndex, centerSn, ur, maxCol, maxRow, isNextLevel, rootUr, sb)
+                        GetCellValue(ws, rowIndex, colIndex, centerSn, tmpur, maxCol, maxRow, isNextLevel, rootUr, sb)
                     Else
                         rowIndex += 1
                         colIndex = valueColIdx
                         rootUr.children.Add(ur)
-                        GetCellValue(ws, rowIndex, colIndex, centerSn, ur, maxCol, maxRow, isNextLevel, rootUr, sb)
+                        GetCellValue(ws, rowIndex, colIndex, centerSn, rootUr, maxCol, maxRow, isNextLevel, rootUr, sb)
                     End If
             End Select
         Catch ex As Exception
@@ -358,8 +358,10 @@ Public Class ClassUserRightManager
                     BatchExcelDisplayUR(root, rowIndex, esheet, 1)
                 End If
 
-                esheet.RangeUsed.Style.Border.OutsideBorder = XLBorderStyleValues.Thick
-                esheet.RangeUsed.Style.Border.InsideBorder = XLBorderStyleValues.Thin
+                If esheet.RangeUsed IsNot Nothing Then
+                    esheet.RangeUsed.Style.Border.OutsideBorder = XLBorderStyleValues.Thick
+                    esheet.RangeUsed.Style.Border.InsideBorder = XLBorderStyleValues.Thin
+                End If
 
                 Dim fullName = dirSaveTo & "\" & fileName
                 .SaveAs(fullName)
@@ -526,7 +528,7 @@ Public Class ClassUserRightManager
         ' rightID is left to the database. createDate is always the current time, which GetLast
         ' relies on to find the row just inserted.
         Dim sqlStr = String.Format("INSERT INTO userRight  (rightNameCn, rightNameEn, createDate,belongTo) " & vbCrLf _
-                                   & "VALUES('{0}' ,'{1}' ,'{2}',{3} ) ", EscapeSql(Trim(t.rightNameCn)), EscapeSql(Trim(t.rightNameEn)), Now, t.belongTo)
+                                   & "VALUES('{0}' ,'{1}' ,'{2}',{3} ) ", EscapeSql(Trim(t.rightNameCn)), EscapeSql(Trim(t.rightNameEn)), Now.ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture), t.belongTo)
 
         Return SqlExecuteNonQuery(sqlCon, sqlStr)
     End Function
@@ -534,7 +536,7 @@ Public Class ClassUserRightManager
     Public Function Update(sqlCon As IDbConnection, t As ClassUserRight) As Integer Implements InterfaceSqlCommonNew(Of ClassUserRight).Update
         ' Update also resets createDate to the current time.
         Dim sqlStr = String.Format("UPDATE    userRight  SET  rightNameCn ='{0}', " & vbCrLf _
-                                   & "rightNameEn ='{1}', createDate ='{2}',belongTo={3} where rightID={4}", EscapeSql(Trim(t.rightNameCn)), EscapeSql(Trim(t.rightNameEn)), Now, t.belongTo, t.rightID)
+                                   & "rightNameEn ='{1}', createDate ='{2}',belongTo={3} where rightID={4}", EscapeSql(Trim(t.rightNameCn)), EscapeSql(Trim(t.rightNameEn)), Now.ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture), t.belongTo, t.rightID)
 
         Return SqlExecuteNonQuery(sqlCon, sqlStr)
     End Function

@@ -353,4 +353,54 @@ Public Class GBTerminalMsgManagerTests
             Assert.Equal(0, m.sendCacheManager.GetCacheCount(Sim))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub RouteSet_ToAUdpTerminal_SendsEachPacketAfterTheAnswerToTheLast()
+        Using terminal As New Net.Sockets.UdpClient(New Net.IPEndPoint(Net.IPAddress.Loopback, 0))
+            terminal.Client.ReceiveTimeout = 3000
+            Dim m = NewManager()
+            Dim from As New NetLibrary.UdpClientStateObject With {.REP = CType(terminal.Client.LocalEndPoint, Net.IPEndPoint)}
+            from.SetProperty()
+            Dim road As New ClassRoad
+            road.Add(5, New Date(2025, 12, 14, 8, 0, 0), New Date(2025, 12, 14, 18, 0, 0), New ClassRegionRoadProperty)
+            For k As Integer = 1 To 60   ' 20 + 60 × 18 bytes: two packets
+                road.AddSubItem(k, k, 31.2F + k / 1000.0F, 121.5F, 20, 0, 0, 0, 0, New ClassSubRoadProperty)
+            Next
+            m.CmdBatchRoadSet(road, Sim, Nothing, New ClassUdpServer, "127.0.0.1", from.REP.Port)
+
+            Dim first = Jt808.Frames(terminal.Receive(Nothing)).Single
+            Assert.Equal(&H8606, first.MsgId)
+            Assert.Equal(1, first.Index)
+            m.BatchRecData(Frame(&H1, Sim, 31, Cat(W(first.Serial), W(&H8606), {0})), Nothing, from, Nothing, False)
+            Dim second = Jt808.Frames(terminal.Receive(Nothing)).Single
+            Assert.Equal(&H8606, second.MsgId)
+            Assert.Equal(2, second.Index)
+            Assert.Equal(road.ToBytes, Cat(first.Body, second.Body))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Advertisement_InFiveBlocks_EachAnswerSendsTheNextBlock()
+        Using link As New LoopbackLink
+            Dim m = NewManager()
+            ' AMBE content goes in 600-byte blocks: 2500 bytes make five; block 0 goes out at once
+            m.CmdSendAdvMsgToTerminal(EnumAdvType.AMBE格式, New String("a"c, 2500), Sim, link.Itcp, Nothing, Nothing, 0, "")
+            For k As Byte = 0 To 3
+                m.CmdSendAdvMsgToTerminal(Sim, link.Itcp, Nothing, Nothing, 0, k, EnumACKResult.成功_确认)
+            Next
+            ' body: type, block count, block index, ...
+            Dim blocks = link.ReceiveFrames(5).Select(Function(f) CInt(f.Body(2))).ToArray
+            Assert.Equal({0, 1, 2, 3, 4}, blocks)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SendCache_HeadIsTheOldestCommand()
+        Dim c As New ClassGBsendCacheManager("issue42")
+        For serial As UShort = 1 To 3
+            c.add(Sim, {CByte(serial)}, serial, &H8201)
+            Threading.Thread.Sleep(20)
+        Next
+        Assert.Equal(Of UShort)(1, c.GetHeadCache(Sim).SerialNo)
+    End Sub
 End Class
