@@ -172,16 +172,7 @@ Partial Public Class ClassGBTerminalMsgManager
                     sendCacheManager.add(simCard, sendPacket, serialNo, msgId)
                     If i = 1 Then
                         ClassMyLog.WriteEntry(String.Format("发送第一包：simcard:{0},msgID:{1},sendPacket:{2},index:{3}", simCard, msgId, BitConverter.ToString(sendPacket), i))
-                        If itcp IsNot Nothing Then
-                            itcp.Send(sendPacket)
-                            RaiseEvent SendDataToTerminalEvent(Me, sendPacket, itcp.RemoteIp, itcp.RemotePort, EnumTerminalLoginMode.tcp, simCard)
-                        Else
-                            Dim usco As UdpClientStateObject = mc.Tag
-                            If usco IsNot Nothing Then
-                                usco.Send(sendPacket)
-                                RaiseEvent SendDataToTerminalEvent(Me, sendPacket, usco.RemoteIp, usco.RemotePort, EnumTerminalLoginMode.udp, simCard)
-                            End If
-                        End If
+                        SendCacheHead(mc, sendPacket)
                     End If
                     Dim s As String = String.Format("向Cache中添加：simCard{0}, sendPacket{1}, serialNo{2}, msgId{3},index:{4}", simCard, BitConverter.ToString(sendPacket), serialNo, msgId, i)
                     ClassMyLog.WriteEntry(s)
