@@ -361,7 +361,7 @@ Public Class ClassAndroidUdpClientCallMsg
         Dim myList = CType(DriverListSendedToHash(callIndex), List(Of String))
 
         If myList Is Nothing Then
-            DriverListSendedToHash.Add(callIndex, tidList)
+            DriverListSendedToHash(callIndex) = tidList
         Else
             DriverListSendedToHash(callIndex) = tidList
         End If
