@@ -71,20 +71,24 @@ Public Class ClassTaxiCallUserinfoManager
             End If
         End If
 
-        ' GetClassByPhone looks in both hashes before the database, so with isForce a cached entry
-        ' is still returned rather than a fresh row.
+        ' GetClassByPhone looks in both hashes before the database, so with isForce the cached
+        ' entry is removed first and a fresh row is read.
+        If isForce Then
+            driverPhoneHash.Remove(phone)
+            disableDriverPhoneHash.Remove(phone)
+        End If
         retInfo = GetClassByPhone(dbStr, phone)
         If retInfo Is Nothing Then
             Return Nothing
         End If
 
-        ' Only approved, enabled drivers go into driverPhoneHash alone; any other driver goes into
-        ' both hashes. Passengers are never cached, so every lookup for them reaches the database.
+        ' Only approved, enabled drivers go into driverPhoneHash; any other driver goes into
+        ' disableDriverPhoneHash alone. Passengers are never cached, so every lookup for them reaches the database.
         If retInfo.userType = EnumTaxiUserType.司机 AndAlso retInfo.reviewStatus = EnumReviewStatus.审核通过 AndAlso retInfo.isEnable Then
             driverPhoneHash.Add(phone, retInfo, 0)
         Else
             If retInfo.userType = EnumTaxiUserType.司机 Then
-                driverPhoneHash.Add(phone, retInfo, 0)
+                driverPhoneHash.Remove(phone)
                 disableDriverPhoneHash.Add(phone, retInfo, 0)
             End If
         End If
