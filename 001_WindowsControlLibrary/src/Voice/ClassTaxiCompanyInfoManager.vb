@@ -61,7 +61,7 @@ Namespace Voice
 						' throw on a key already present, so existing companies are overwritten
 						' through the indexer instead.
 						If companyInfoHash(tci.companyID) Is Nothing Then
-							companyInfoHash.Add(tci.companyID, tci)
+							companyInfoHash(tci.companyID) = tci
 						Else
 							companyInfoHash(tci.companyID) = tci
 						End If
@@ -109,7 +109,7 @@ Namespace Voice
 			Else
 				tci = GetClassByCompanyID(dbStr, companyID)
 				If Not tci Is Nothing Then
-					companyInfoHash.Add(tci.companyID, tci)
+					companyInfoHash(tci.companyID) = tci
 				End If
 				Return tci
 			End If
@@ -122,7 +122,7 @@ Namespace Voice
 			Else
 				tci = GetClassByCompanyID(sqlCon, companyID)
 				If Not tci Is Nothing Then
-					companyInfoHash.Add(tci.companyID, tci)
+					companyInfoHash(tci.companyID) = tci
 				End If
 				Return tci
 			End If
@@ -134,10 +134,12 @@ Namespace Voice
 		''' </summary>
 		Public Function GetCompanyInfoList() As List(Of ClassTaxiCompanyInfo)
 			Dim list As List(Of ClassTaxiCompanyInfo) = New List(Of ClassTaxiCompanyInfo)
-			Dim it As IEnumerator = companyInfoHash.Values.GetEnumerator
-			While it.MoveNext
-				list.Add(CType(it.Current, ClassTaxiCompanyInfo))
-			End While
+			SyncLock companyInfoHash.SyncRoot
+				Dim it As IEnumerator = companyInfoHash.Values.GetEnumerator
+				While it.MoveNext
+					list.Add(CType(it.Current, ClassTaxiCompanyInfo))
+				End While
+			End SyncLock
 			Return list
 		End Function
 
