@@ -67,6 +67,7 @@ Namespace Voice
         Private _userLocationNum As EnumUserLocationNum = EnumUserLocationNum.普通用户
         Private _gaoDeKey As String = ""
         Private _serialNo As Integer = 0
+        Private ReadOnly _serialNoLock As New Object
         Private _tableStoreType As EnumTableStoreType
         Public Sub New(ByVal writeFile As Boolean, ByVal dbStr As String, ByVal gaoDeKey As String, ByVal userLocationNum As EnumUserLocationNum, ByVal tableStoreType As EnumTableStoreType)
             writeLog = writeFile
@@ -77,12 +78,14 @@ Namespace Voice
         End Sub
 
         Public Function GetSerialNo() As UInt16
-            If _serialNo > 65530 Then
-                _serialNo = 0
-            Else
-                Threading.Interlocked.Add(_serialNo, 1)
-            End If
-            GetSerialNo = _serialNo
+            SyncLock _serialNoLock
+                If _serialNo > 65530 Then
+                    _serialNo = 0
+                Else
+                    Threading.Interlocked.Add(_serialNo, 1)
+                End If
+                GetSerialNo = _serialNo
+            End SyncLock
         End Function
 
         Public Sub BatchRec(ByVal recBytes() As Byte, ByVal ar As UdpClientStateObject)
@@ -460,7 +463,7 @@ Namespace Voice
                                 addrString = zipCodeManager.CompactAddrXian(addrString)
                                 RaiseEvent RecDriverAckOrder(Me, sm, callIndex, EnumTaxiCallAckResult.已应答_成功确认, ackVno, ach, deviceType, addrString, dri, taxiCompanyInfo)
                             Else
-                                Dim ackBytes As Byte() = GetQiangDanDriverAckBytes(ach.isAcked, callIndex, serialNo, "", 0, 0, "")
+                                Dim ackBytes As Byte() = GetQiangDanDriverAckBytes(oriResult, callIndex, serialNo, "", 0, 0, "")
                                 SendCommandAckToTer(EnumAppUdpCmd.司机抢单应答, ip, port, tidImei, deviceType, cuserType,
                                                     ackBytes, serialNo)
                             End If
@@ -564,7 +567,11 @@ Namespace Voice
                                     Dim nightEndDate As Date = New Date(Now.Year, Now.Month, Now.Day, nightEndHour,
                                                                         nightEndMin,
                                                                         0)
-                                    nightEndDate = DateAdd(DateInterval.Day, 1, nightEndDate)
+                                    If Now < nightEndDate Then
+                                        nightStartDate = DateAdd(DateInterval.Day, -1, nightStartDate)
+                                    Else
+                                        nightEndDate = DateAdd(DateInterval.Day, 1, nightEndDate)
+                                    End If
                                     Dim distanceOn As Decimal = IIf(distance > tf.startDistance,
                                                                   distance - tf.startDistance, 0)
                                     Select Case Me._userLocationNum
@@ -1292,8 +1299,8 @@ Namespace Voice
                         .roadName = auccm.companyID & "-" & callIndex & "-" & auccm.callPhone
                         .roadPoints = roadPoints1
                         .startDate = auccm.startTime
-                        .terminalid = auccm.ackVno
-                        .vehicleno = auccm.ackTid
+                        .terminalid = auccm.ackTid
+                        .vehicleno = auccm.ackVno
                         .send_Company = auccm.companyID
                         .distanceInPrice = CType(auccm.navDistance, Double)
                         .set_Price = fee
