@@ -45,6 +45,7 @@ Namespace Voice
         Public Function ForceSpeak(forceSpeakTid As String, emptyData() As Byte,
                                    writeFile As Boolean, targetTerminal As String) As EnumVoiceCmdResult
             Try
+                SyncLock Me
                 If IsForceSpeak Then
                     Return EnumVoiceCmdResult.失败_当前有人在强插
                 End If
@@ -64,6 +65,7 @@ Namespace Voice
                 ' speaker.
                 Me.forceManValue = forceSpeakTid
                 Me.isForceSpeakValue = True
+                ReDim Preserve Me.speakData(-1)
                 Me.SpeakBeginTime = Now
                 Me.lastSpeakingDateValue = Now
                 With Me.chkIsSpeakingTimer
@@ -71,6 +73,7 @@ Namespace Voice
                     .Start()
                 End With
                 Return EnumVoiceCmdResult.成功
+                End SyncLock
             Catch ex As Exception
                 ClassMyLog.WriteException(ex, System.Diagnostics.TraceEventType.Critical, "ForceSpeak")
             End Try
@@ -79,6 +82,7 @@ Namespace Voice
 
         Public Function EndForceSpeak(forceSpeakTid As String) As EnumVoiceCmdResult
             Try
+                SyncLock Me
                 If Not Me.IsForceSpeak Then
                     Return EnumVoiceCmdResult.失败_您未在通话无法结束
                 End If
@@ -95,6 +99,7 @@ Namespace Voice
                     Me.forceManValue = ""
                     Return EnumVoiceCmdResult.成功
                 End If
+                End SyncLock
             Catch ex As Exception
                 ClassMyLog.WriteException(ex, System.Diagnostics.TraceEventType.Critical, "EndForceSpeak")
             End Try
@@ -635,6 +640,7 @@ Namespace Voice
         End Property
 
         Public Function ReqSpeaking(terminal As String) As EnumVoiceCmdResult
+            SyncLock Me
             ' A force speak blocks every normal floor request until it ends.
             If Me.IsForceSpeak Then
                 Return EnumVoiceCmdResult.失败_当前有人在强插
@@ -682,9 +688,11 @@ Namespace Voice
                     Return EnumVoiceCmdResult.成功
                 End If
             End If
+            End SyncLock
         End Function
 
         Public Function EndSpeaking(terminal As String) As EnumVoiceCmdResult
+            SyncLock Me
             If Me.IsSpeaking Then
                 If Me.SpeakingTerminal = terminal Then
                     ' Raised while IsSpeaking and SpeakingTerminal still hold the ending speaker.
@@ -698,6 +706,7 @@ Namespace Voice
             Else
                 Return EnumVoiceCmdResult.失败_您未在通话无法结束
             End If
+            End SyncLock
 
         End Function
 
@@ -745,11 +754,12 @@ Namespace Voice
         End Function
 
         ''' <summary>
-        ''' Elapsed fires on a thread-pool thread, so this runs alongside the send and floor methods
-        ''' that change the same fields.
+        ''' Elapsed fires on a thread-pool thread, so this and the floor methods lock the channel;
+        ''' the send methods still run alongside it.
         ''' </summary>
         Private Sub chkIsSpeakingTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkIsSpeakingTimer.Elapsed
             Try
+                SyncLock Me
                 If Me.IsSpeaking Then
                     ' This is checked once a second, and the floor ends only when more than 3
                     ' whole seconds have passed since the last accepted voice, so it ends a little
@@ -769,6 +779,7 @@ Namespace Voice
                         Me.forceManValue = ""
                     End If
                 End If
+                End SyncLock
             Catch ex As Exception
                 ClassMyLog.WriteException(ex, System.Diagnostics.TraceEventType.Critical, "chkIsSpeakingTimer_Tick")
             End Try
