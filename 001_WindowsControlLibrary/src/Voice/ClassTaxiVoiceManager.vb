@@ -460,7 +460,7 @@ Public Class ClassTaxiVoiceManager
                         '发送确认
                         ModuleFunction.SendAckCmd(EnumVoiceCmd.结束通话确认, result, emptyData, itcp, writeFile, tid)
                     Else
-                        ModuleFunction.SendAckCmd(EnumVoiceCmd.申请通话确认, EnumVoiceCmdResult.失败_用户不存在, emptyData, itcp, writeFile, tid)
+                        ModuleFunction.SendAckCmd(EnumVoiceCmd.结束通话确认, EnumVoiceCmdResult.失败_用户不存在, emptyData, itcp, writeFile, tid)
                     End If
                 Case EnumVoiceCmd.通话
                     Dim userId2 As ClassTaxiVoiceUserID = Me.voiceHash.GetValue(userID)
@@ -1748,7 +1748,7 @@ Public Class ClassTaxiVoiceManager
                         String.Format("去查地址准备发送短信到{0},lng:{1},lat:{2}", cvc.callPhoneNum, lng, lat))
                 End If
 
-                If ggadd.info.ToLower = "ok" Then
+                If ggadd IsNot Nothing AndAlso ggadd.info IsNot Nothing AndAlso ggadd.info.ToLower = "ok" Then
                     Dim gaoDeAddr As WindowsControlLibrary.GaoDe.GaoDeAddrRegeoCode = ggadd.regeocode
                     callAddr = gaoDeAddr.formatted_address
                     If gaoDeAddr.roads.Length > 0 Then
