@@ -130,6 +130,7 @@ Public Class ClassTaxiVoiceUserID
     ''' </summary>
     Private WithEvents delaySendTimer As New Timers.Timer(3000)
     Private sendQueue As New Queue(Of ClassDelaySendPara)
+    Private ReadOnly sendQueueLock As New Object
     ''' <summary>
     ''' Queues a finished call request for broadcast. It returns True only when the queue was empty
     ''' and the request now heads it. Every other path returns False, including a duplicate phone, a
@@ -166,6 +167,7 @@ Public Class ClassTaxiVoiceUserID
             End If
             ' An empty queue means nothing is being broadcast, so the request is queued with its
             ' construction time as sendDate.
+            SyncLock sendQueueLock
             If sendQueue.Count = 0 Then
                 sendQueue.Enqueue(cdsp)
                 If writeFile Then
@@ -193,7 +195,7 @@ Public Class ClassTaxiVoiceUserID
                     If tmpArr.Length > 0 Then
                         Dim lastTmp As ClassDelaySendPara = tmpArr(tmpArr.Length - 1)
                         Dim cvc As ClassTaxiCallVoiceChannel = GetCallVoice(lastTmp.srcIndex)
-                        Select Case cvc.CallSrc
+                        Select Case lastTmp.callSrc
                             Case EnumAccessDeviceType.微信, EnumAccessDeviceType.IOS, EnumAccessDeviceType.安卓, EnumAccessDeviceType.网页
                                 If cvc IsNot Nothing Then
                                     cdsp.sendDate = DateAdd(DateInterval.Second, cvc.CallVoiceData.Count \ 8 + 5, lastTmp.sendDate)
@@ -221,6 +223,7 @@ Public Class ClassTaxiVoiceUserID
                 End If
                 Return False
             End If
+            End SyncLock
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, $"BatchEndUpLoadVoice,srcIndex:{srcIndex}, tid:{tid}, channelID:{channelID}, voiceData:{BitConverter.ToString(voiceData)}, phoneNum:{phoneNum}, callSrc:{callSrc}, callChannel:{callChannel},stackTrace:{ex.StackTrace}")
         End Try
@@ -236,22 +239,24 @@ Public Class ClassTaxiVoiceUserID
         Return Nothing
     End Function
     ''' <summary>
-    ''' The head stays in the queue until its play window has passed since its sendDate. The window
+    ''' A broadcast head stays in the queue until its play window has passed since its sendDate; a
+    ''' voice head without its call voice leaves at once, and an unsent app head is broadcast. The window
     ''' is fragment count * 3 + 5 seconds for the voice sources and 60 seconds for the app sources.
     ''' The head is then removed, and the next request is broadcast through BatchFirstVoice. The
     ''' timer stops on the first tick that finds the queue empty.
     ''' </summary>
     Private Sub delaySendTimer_Elapsed(sender As Object, e As Timers.ElapsedEventArgs) Handles delaySendTimer.Elapsed
         Try
+            SyncLock sendQueueLock
             If sendQueue.Count > 0 Then
                 Dim sdp As ClassDelaySendPara = sendQueue.Peek
                 Select Case sdp.callSrc
                     Case EnumAccessDeviceType.人工发送_语音, EnumAccessDeviceType.转接器自动发送_语音, EnumAccessDeviceType.电话拼车
                         Dim cvc As ClassTaxiCallVoiceChannel = GetCallVoice(sdp.srcIndex)
-                        If cvc IsNot Nothing Then
                             ' For example, a head with 4 fragments leaves the queue once more than
-                            ' 17 seconds have passed since its sendDate.
-                            If DateDiff(Microsoft.VisualBasic.DateInterval.Second, sdp.sendDate, Now) > cvc.CallVoiceData.Count * 3 + 5 Then
+                            ' 17 seconds have passed since its sendDate. A head whose call voice
+                            ' no longer exists leaves at once.
+                            If cvc Is Nothing OrElse DateDiff(Microsoft.VisualBasic.DateInterval.Second, sdp.sendDate, Now) > cvc.CallVoiceData.Count * 3 + 5 Then
                                 sendQueue.Dequeue()
                                 If sendQueue.Count > 0 Then
                                     sdp = sendQueue.Peek
@@ -266,9 +271,15 @@ Public Class ClassTaxiVoiceUserID
                                     End If
                                 End If
                             End If
-                        End If
                     Case EnumAccessDeviceType.微信, EnumAccessDeviceType.IOS, EnumAccessDeviceType.安卓, EnumAccessDeviceType.网页
-                        If DateDiff(Microsoft.VisualBasic.DateInterval.Second, sdp.sendDate, Now) > 60 Then
+                        Dim acvc As ClassTaxiCallVoiceChannel = GetCallVoice(sdp.srcIndex)
+                        If acvc IsNot Nothing AndAlso acvc.IsSendOver = False Then
+                            ' An app request that reaches the head unsent is broadcast now, and
+                            ' BatchFirstVoice removes it from the queue.
+                            With sdp
+                                BatchFirstVoice(.writeFile, .srcIndex, .tid, .channelID, .data, .isSingleTest, .emptyData, .itcp, .gbSendCache, .phoneNum, .callSrc, .callChannel, .dbsn, .depLng, .depLat, .companyInfoManager)
+                            End With
+                        ElseIf DateDiff(Microsoft.VisualBasic.DateInterval.Second, sdp.sendDate, Now) > 60 Then
                             sendQueue.Dequeue()
                             If sendQueue.Count > 0 Then
                                 sdp = sendQueue.Peek
@@ -286,6 +297,7 @@ Public Class ClassTaxiVoiceUserID
             Else
                 delaySendTimer.Stop()
             End If
+            End SyncLock
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "delaySendTimer_Elapsed " & ex.StackTrace)
         End Try
@@ -309,6 +321,7 @@ Public Class ClassTaxiVoiceUserID
     Public Sub BatchSendQueueOnAckTimer()
         Try
             ackQueueTimer.Stop()
+            SyncLock sendQueueLock
             If sendQueue.Count > 0 Then
                 Dim sdp As ClassDelaySendPara = sendQueue.Peek
                 Dim cvc = GetCallVoice(sdp.srcIndex)
@@ -330,6 +343,7 @@ Public Class ClassTaxiVoiceUserID
             Else
                 delaySendTimer.Stop()
             End If
+            End SyncLock
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "BatchSendQueueOnAck " & ex.StackTrace)
         End Try
@@ -432,10 +446,12 @@ Public Class ClassTaxiVoiceUserID
                         ' Queue.Peek throws InvalidOperationException on an empty queue. By this
                         ' point the broadcast and the event have already happened, so only the
                         ' dequeue is skipped. The head is removed only if it is this call.
+                        SyncLock sendQueueLock
                         Dim tmp = sendQueue.Peek
                         If tmp IsNot Nothing AndAlso tmp.srcIndex = srcIndex Then
                             sendQueue.Dequeue()
                         End If
+                        End SyncLock
                     Case Else
                         ClassMyLog.WriteEntry($"收到未解析数据:{BitConverter.ToString(srcData)}")
                 End Select
@@ -630,6 +646,9 @@ Public Class ClassTaxiVoiceUserID
             Dim tmpVehicleList As SortedList(Of String, ClassCallAckVehicle) = callAckVehicleTmpHash(callIndex)
 
             If tmpVehicleList IsNot Nothing Then
+                SyncLock tmpVehicleList
+                    tmpVehicleList = New SortedList(Of String, ClassCallAckVehicle)(tmpVehicleList)
+                End SyncLock
                 ClassMyLog.WriteEntry($"存在这个单{callIndex},抢单车辆数量:{tmpVehicleList.Count}")
                 Dim needAckList As New List(Of ClassCallAckVehicle)
                 ' Drivers with no entry in driverAckRecordHash come first; BatchDoCallDelaySub has
@@ -690,14 +709,14 @@ Public Class ClassTaxiVoiceUserID
             If ackVno.Length = 0 Then
                 ClassMyLog.WriteEntry($"车牌号长度为0，1111，tid:{tid}, flag:{flag}, ackVno:{ackVno}, subFunction:{subFunction}")
             End If
-            Dim tmpCallVoice As ClassTaxiCallVoiceChannel = GetCallVoice(callIndex)
+            Dim tmpCallVoice As ClassTaxiCallVoiceChannel = GetCallVoice(cav.callIndex)
             If tmpCallVoice IsNot Nothing Then
                 tmpCallVoice.IsAcked = True
                 tmpCallVoice.AckTid = tid
                 tmpCallVoice.AckDate = Now
                 tmpCallVoice.AckVno = ackVno
                 tmpCallVoice.CallVoiceData.Clear()
-                callVoiceHash(callIndex) = tmpCallVoice
+                callVoiceHash(CUShort(cav.callIndex)) = tmpCallVoice
                 SetCallSuccess(cav.callPhoneNum, ackVno)
                 Select Case flag
                     Case 1
@@ -706,7 +725,7 @@ Public Class ClassTaxiVoiceUserID
                         RaiseEvent SendQiangDanSuccessAckToDriverNoneVoice(tag, cav)
                 End Select
             Else
-                ClassMyLog.WriteEntry($"单号{callIndex}的叫车语音不存在")
+                ClassMyLog.WriteEntry($"单号{cav.callIndex}的叫车语音不存在")
             End If
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "BatchDoCallDelaySubForceAck" & subFunction & ex.StackTrace)
@@ -725,6 +744,7 @@ Public Class ClassTaxiVoiceUserID
             If ackVno.Length = 0 Then
                 ClassMyLog.WriteEntry($"车牌号长度为0，2222,tid:{tid}, ackVno:{ackVno}, subFunction:{subFunction}")
             End If
+            Dim callIndex As UInt16 = CUShort(tidList(tid).callIndex)
             Dim tmpCallVoice As ClassTaxiCallVoiceChannel = GetCallVoice(callIndex)
             If tmpCallVoice IsNot Nothing Then
                 If tmpCallVoice.IsAcked = False Then
@@ -777,9 +797,9 @@ Public Class ClassTaxiVoiceUserID
                 callAckVehicleTmpHash.Remove(callIndex)
 
                 ' Queued broadcasts for this call are dropped, and the rest keep their order. The
-                ' lock is taken on the queue object that the block then replaces, so later
-                ' SyncLock blocks lock the new queue.
-                SyncLock sendQueue
+                ' lock is the shared queue lock, so the replacement does not race other queue
+                ' users.
+                SyncLock sendQueueLock
                     If GetSendQueueByCallIndex(callIndex) IsNot Nothing Then
                         Dim tmpQueue As New Queue(Of ClassDelaySendPara)
                         Dim sdpArr As ClassDelaySendPara() = sendQueue.ToArray
@@ -880,7 +900,9 @@ Public Class ClassTaxiVoiceUserID
                         cav.driverPhoneNum = driverPhone
                         cav.callPhoneNum = callPhoneNum
                         cav.driverName = driverName
-                        ackVehicleSubTmpHash.Add(tid, cav)
+                        SyncLock ackVehicleSubTmpHash
+                            ackVehicleSubTmpHash.Add(tid, cav)
+                        End SyncLock
                         If isForceAck = True Then
                             BatchDoCallDelaySubForceAck(tid, sendObj, flag, ackVno, "SetCallVoiceAcked123", cav)
                         End If
@@ -1184,10 +1206,19 @@ Public Class ClassTaxiVoiceUserID
                 If chm.TargetChannel = targetChannel Then
                     Return EnumVoiceCmdResult.失败_您已在通话中
                 Else
+                    If chm.TargetChannel = 0 Then
+                        For Each tc As ClassTaxiVoiceChannel In ChannelHash.GetList()
+                            If tc IsNot Nothing Then
+                                tc.EndForceSpeak(forceTerminalID)
+                            End If
+                        Next
+                        RemoveForceSpeakMan(Me, forceTerminalID, chm.TargetChannel)
+                    Else
                     Dim vc As ClassTaxiVoiceChannel = ChannelHash.GetValue(chm.TargetChannel)
                     If vc IsNot Nothing Then
                         vc.EndForceSpeak(forceTerminalID)
                         RemoveForceSpeakMan(vc, forceTerminalID, chm.TargetChannel)
+                    End If
                     End If
                 End If
             End If
@@ -1330,7 +1361,7 @@ Public Class ClassTaxiVoiceUserID
                 ' Listeners with target 0 get every relayed packet; the rest get only packets from
                 ' their target channel. Delivery always goes through channel 0.
                 If chairManListenHash IsNot Nothing Then
-                    For Each kv In chairManListenHash
+                    For Each kv In DirectCast(chairManListenHash.Clone(), Hashtable)
                         If kv IsNot Nothing Then
                             Dim de As DictionaryEntry = kv
                             Dim tc As ClassTaxiChairman = de.Value
