@@ -50,14 +50,14 @@ Namespace Voice
                 Dim CmdText As String = String.Empty
                 ' A channelID of 0 means every channel for the user.
                 If channelID = 0 Then
-                    ' Both BETWEEN bounds are inclusive. A clip matches only if its start or its
-                    ' end falls in the range. With a 10:00-10:05 range, a 09:58-10:07 clip is not
+                    ' Both bounds are inclusive. A clip matches if any part of it lies in the
+                    ' range. With a 10:00-10:05 range, a 09:58-10:07 clip is also
                     ' returned.
-                    CmdText = "select * from " & tableName & " where userid=@userID and ((startTime between @startTime and @endTime ) or (endTime between @startTime and @endTime))"
+                    CmdText = "select * from " & tableName & " where userid=@userID and (startTime <= @endTime and endTime >= @startTime)"
                 Else
 
                     ' channelID is an Integer, so only its decimal digits are put into the text.
-                    CmdText = "select * from " & tableName & " where userid=@userID and channelId=" & channelID & " and  ((startTime between @startTime and @endTime ) or (endTime between @startTime and @endTime))"
+                    CmdText = "select * from " & tableName & " where userid=@userID and channelId=" & channelID & " and  (startTime <= @endTime and endTime >= @startTime)"
 
                 End If
                 Using cmd As New SqlCommand(CmdText, sqlConn)
@@ -98,7 +98,7 @@ Namespace Voice
         Function GetVoiceListByTerminalIDTime(sqlConn As SqlClient.SqlConnection, tid As String, startTime As DateTime, endTime As DateTime) As List(Of ClassVoice)
             Try
                 Dim tableName As String = NetLibrary.ModulePublicFunction.GetTableName(Now, EnumTableName.voice)
-                Dim CmdText As String = "select * from " & tableName & " where tid=@tid and ((startTime between @startTime and @endTime ) or (endTime between @startTime and @endTime))"
+                Dim CmdText As String = "select * from " & tableName & " where tid=@tid and (startTime <= @endTime and endTime >= @startTime)"
                 Using cmd As New SqlCommand(CmdText, sqlConn)
                     cmd.Parameters.AddWithValue("@tid", If(tid, String.Empty))
                     cmd.Parameters.AddWithValue("@startTime", startTime)
