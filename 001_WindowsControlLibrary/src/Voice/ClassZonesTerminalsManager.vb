@@ -153,9 +153,9 @@ Public Class ClassZonesTerminalsManager
                 '判断车是否在区域内
                 Dim infoNameArr As String() = currMMLine.infoName.Split("-")
                 If infoNameArr.Length < 3 Then
-                    ' This stops the whole pass, so the zones after this one are not checked for
+                    ' This skips only this zone; the zones after it are still checked for
                     ' this message.
-                    Exit Sub
+                    Continue While
                 End If
                 ' A non-numeric first part throws here, and the pass ends in the catch. The key is
                 ' an Integer, which must match the Integer keys used by the lookups.
