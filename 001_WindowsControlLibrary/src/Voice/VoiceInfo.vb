@@ -132,9 +132,11 @@ End Class
 
     Public Overrides Function ToString() As String
         Dim sb As StringBuilder = New StringBuilder()
-        For Each cache As ClassTaxiVoiceSendCacheBase In sendCache.Values
-            sb.Append(cache.ToString())
-        Next
+        SyncLock sendCache.SyncRoot
+            For Each cache As ClassTaxiVoiceSendCacheBase In sendCache.Values
+                sb.Append(cache.ToString())
+            Next
+        End SyncLock
         Return sb.ToString()
     End Function
 
@@ -202,8 +204,8 @@ End Class
         If sendCache.ContainsKey(key) Then
             Dim cache As ClassTaxiVoiceSendCacheBase = sendCache(key)
             sendCache.Remove(key)
-            ' Only this path stops the timer. Entries expired by checkTimer_Elapsed leave it
-            ' running over an empty cache.
+            ' checkTimer_Elapsed also stops the timer when expiring entries empties the
+            ' cache.
             If sendCache.Count = 0 Then
                 checkTimer.Stop()
                 If isWriteLog Then
@@ -270,6 +272,9 @@ End Class
                     ' under.
                     sendCache.Remove(New KeyValuePair(Of String, Byte)(cacheBase.Tid, cacheBase.MsgID))
                 Next
+                If sendCache.Count = 0 Then
+                    checkTimer.Stop()
+                End If
             End SyncLock
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassGbSendBytes_checkTimer_Elapsed")
