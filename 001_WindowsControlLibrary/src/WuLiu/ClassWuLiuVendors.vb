@@ -188,10 +188,10 @@ Namespace WuLiu
             Try
                 With t
                     ' sn and t.createDate are not written. createDate is stamped from Now,
-                    ' converted to text in the current culture's date format. Text fields are
+                    ' converted to text as yyyy-MM-dd HH:mm:ss in the invariant culture. Text fields are
                     ' trimmed before escaping.
                     Dim sqlstr As String = "INSERT INTO wuLiuVendors  (vendorId, vendorName, vendorTel, other, createDate) " & _
-                   " VALUES ('" & EscapeSqlText(Trim(.vendorId)) & "','" & EscapeSqlText(Trim(.vendorName)) & "','" & EscapeSqlText(Trim(.vendorTel)) & "','" & EscapeSqlText(Trim(.other)) & "','" & Now & "')"
+                   " VALUES ('" & EscapeSqlText(Trim(.vendorId)) & "','" & EscapeSqlText(Trim(.vendorName)) & "','" & EscapeSqlText(Trim(.vendorTel)) & "','" & EscapeSqlText(Trim(.other)) & "','" & Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "')"
                     Return SqlExecuteNonQuery(sqlCon, sqlstr)
                 End With
             Catch e As Exception
