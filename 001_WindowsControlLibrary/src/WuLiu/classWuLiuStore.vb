@@ -18,6 +18,7 @@ Namespace WuLiu
             Catch ex As Exception
                 ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassWuLiuStoreManager_Delete")
             End Try
+            Return -1
         End Function
 
         Public Function Delete(ByVal sqlCon As IDbConnection, ByVal t As ClassWuLiuStore) As Integer Implements InterfaceSqlCommon(Of ClassWuLiuStore).Delete
@@ -43,6 +44,7 @@ Namespace WuLiu
             Catch ex As Exception
                 ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassWuLiuStoreManager_DeleteByFlag")
             End Try
+            Return -1
         End Function
 
         Public Function DeleteByFlag(ByVal sqlCon As IDbConnection, ByVal sn As Integer) As Integer Implements InterfaceSqlCommon(Of ClassWuLiuStore).DeleteByFlag
