@@ -11,6 +11,18 @@ Public Class ClassXmlUtil
         Me.xmlFilePath = fp
         Me.xmlRootName = rootName
     End Sub
+    Private Shared ReadOnly rootSerializers As New Dictionary(Of Tuple(Of Type, String), XmlSerializer)
+    Private Shared Function GetRootSerializer(type As Type, rootName As String) As XmlSerializer
+        Dim key = Tuple.Create(type, rootName)
+        SyncLock rootSerializers
+            Dim xs As XmlSerializer = Nothing
+            If Not rootSerializers.TryGetValue(key, xs) Then
+                xs = New XmlSerializer(type, New XmlRootAttribute(rootName))
+                rootSerializers.Add(key, xs)
+            End If
+            Return xs
+        End SyncLock
+    End Function
     Public Sub SerializeToXml(srcObject As Object)
         Try
             If Not FileIO.FileSystem.FileExists(xmlFilePath) Then
@@ -22,7 +34,7 @@ Public Class ClassXmlUtil
                     If String.IsNullOrEmpty(xmlRootName) Then
                         xs = New XmlSerializer(srcObject.GetType)
                     Else
-                        xs = New XmlSerializer(srcObject.GetType, (New XmlRootAttribute(xmlRootName)))
+                        xs = GetRootSerializer(srcObject.GetType, xmlRootName)
                     End If
 
                     xs.Serialize(sw, srcObject)
@@ -94,7 +106,7 @@ Public Class ClassXmlUtil
         If File.Exists(xmlFilePath) Then
             Using sw As StreamReader = New StreamReader(xmlFilePath)
 
-                Dim xs As XmlSerializer = New XmlSerializer(type, New XmlRootAttribute(xmlRootName))
+                Dim xs As XmlSerializer = GetRootSerializer(type, xmlRootName)
                 ret = xs.Deserialize(sw)
             End Using
         End If
@@ -108,7 +120,7 @@ Public Class ClassXmlUtil
         Dim ret As Object = Nothing
 
         Using sw As StreamReader = New StreamReader(ioStream)
-            Dim xs As XmlSerializer = New XmlSerializer(type, New XmlRootAttribute(xmlRootName))
+            Dim xs As XmlSerializer = GetRootSerializer(type, xmlRootName)
             ret = xs.Deserialize(sw)
         End Using
         Return ret
@@ -123,7 +135,7 @@ Public Class ClassXmlUtil
                 ' Deserialize start at the first byte.
                 ms.Read(buf, 0, buf.Length)
                 ms.Position = 0
-                Dim xs As XmlSerializer = New XmlSerializer(type, New XmlRootAttribute(xmlRootName))
+                Dim xs As XmlSerializer = GetRootSerializer(type, xmlRootName)
                 Return xs.Deserialize(ms)
             End Using
         Catch ex As Exception
@@ -192,23 +204,30 @@ Public Class ClassXMLOpr
             Using reader As XmlReader = XmlReader.Create(fn)
                 Dim tmplist As New List(Of ClassXmlCmd)
                 Dim main_cmd As EnumXMLCommand
+                Dim main_ok As Boolean = False
                 ' Parse the file. 
                 reader.MoveToElement()
                 Do While reader.Read()
                     ' First handle all of the element nodes. 
                     If reader.NodeType = XmlNodeType.Element Then
                         Using sub_reader As XmlReader = reader.ReadSubtree
-                            Do While sub_reader.Read
+                            Dim positioned As Boolean = False
+                            Do While positioned OrElse sub_reader.Read
+                                positioned = False
                                 If sub_reader.NodeType = XmlNodeType.Element Then
                                     Try
                                         Select Case sub_reader.Depth
                                             Case 1
+                                                main_ok = False
                                                 main_cmd = [Enum].Parse(GetType(EnumXMLCommand), sub_reader.Name)
+                                                main_ok = True
                                             Case 2
+                                                If Not main_ok Then Exit Select
                                                 Dim sub_cmd As EnumXMLSubCommand = [Enum].Parse(GetType(EnumXMLSubCommand), sub_reader.Name)
-                                                ' ReadInnerXml returns markup, so a value written as
-                                                ' "a&b" comes back as "a&amp;b".
-                                                Dim sub_cmd_value = sub_reader.ReadInnerXml
+                                                ' ReadElementContentAsString returns the unescaped text and
+                                                ' leaves the reader on the node after the end tag.
+                                                Dim sub_cmd_value = sub_reader.ReadElementContentAsString
+                                                positioned = True
                                                 Dim xxc As New ClassXmlCmd(main_cmd, sub_cmd, sub_cmd_value)
                                                 Dim index = GetCmdIndex(main_cmd, tmplist)
                                                 If (index = -1) Then
