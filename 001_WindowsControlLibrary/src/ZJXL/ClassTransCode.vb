@@ -105,9 +105,14 @@ Public Class ClassTransCode
                     Dim fromEncrypt() As Byte = New Byte(Data.Length) {}
                     ' Read the decrypted data out of the crypto stream
                     ' and place it into the temporary buffer.
-                    csDecrypt.Read(fromEncrypt, 0, fromEncrypt.Length)
+                    Dim total As Integer = 0
+                    Dim n As Integer
+                    Do
+                        n = csDecrypt.Read(fromEncrypt, total, fromEncrypt.Length - total)
+                        total += n
+                    Loop While n > 0 AndAlso total < fromEncrypt.Length
                     ' Convert the buffer into a string and return it.
-                    Return System.Text.Encoding.UTF8.GetString(fromEncrypt)
+                    Return System.Text.Encoding.UTF8.GetString(fromEncrypt, 0, total)
                 End Using
             End Using
         Catch ex As System.Security.Cryptography.CryptographicException
