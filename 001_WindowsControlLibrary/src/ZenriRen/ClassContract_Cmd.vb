@@ -44,12 +44,12 @@ Public Class ClassZenriRenMonthReport
     '本项目截止月末实际按整机发货台数，按发货、到货比例折算后取最小数，即木桶效应
     Public ReadOnly Property totalSendQty As Integer
         Get
-            ' Adds this month's planned figures, not the actual ones, to the totals shipped before
+            ' Adds this month's actual figures to the totals shipped before
             ' this month. The blade sum is divided by 3 and rounded as above.
-            Return ModulePublicFunction.Min(New Integer() {turbinBefCurMth + turbinPlanInCurMth,
-                    rotorBefCurMth + rotorPlanInCurMth,
-                    motorBefCurMth + motorPlanInCurMth,
-                    CInt((bladeBefCurMth + bladePlanInCurMth) / 3)})
+            Return ModulePublicFunction.Min(New Integer() {turbinBefCurMth + turbinInCurMth,
+                    rotorBefCurMth + rotorInCurMth,
+                    motorBefCurMth + motorInCurMth,
+                    CInt((bladeBefCurMth + bladeInCurMth) / 3)})
         End Get
     End Property
     '本项目月末实际按整机到货台数，按发货、到货比例折算后取最小数，即木桶效应
@@ -271,7 +271,7 @@ Public Class ClassZenriRenMonthReport
     Public Overrides Function FromStr(ByVal mystr() As String, ByRef i As Integer) As Boolean
         Try
             With Me
-                MyBase.FromStr(mystr, i)
+                If Not MyBase.FromStr(mystr, i) Then Return False
                 i += 1
                 .MonthSn = mystr(i)
                 i += 1
