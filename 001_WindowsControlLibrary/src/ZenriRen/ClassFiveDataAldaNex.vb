@@ -7,6 +7,10 @@ Public Class ClassFiveDataAldaNex
     Public Property five_sheet As New ClassFiveData
 
     Private five_sheets_detailsValue As New List(Of ClassFiveDetailData)
+
+    Public Sub New()
+        five_sheet.FiveDetailDataList = five_sheets_detailsValue
+    End Sub
     ''' <summary>
     ''' '五大件信息表详情
     ''' </summary>
