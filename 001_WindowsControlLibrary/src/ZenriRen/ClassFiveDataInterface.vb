@@ -26,6 +26,9 @@ Public Class ClassFiveDataInterface
             httpReq.BeginGetResponse(AddressOf GetFiveDataAsync, arg)
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "GetFiveData")
+            Dim fdf As New ClassFiveDataAldaNex
+            fdf.success = False
+            RaiseEvent recFiveData(Nothing, fdf, "")
         End Try
     End Sub
 
