@@ -11,6 +11,9 @@ Public Class ClassFiveDataInterfaceManager
     Dim sp As New AutoResetEvent(False)
     Public Function GetFiveData(ByVal DocNum As String, ByVal isInterval As Boolean, ByVal isTest As Boolean) As ClassFiveDataAldaNex
         Try
+            Me.hasRecResult = False
+            Me.fdf = New ClassFiveDataAldaNex
+            sp.Reset()
             fdfInterface.GetFiveData(DocNum, isInterval, isTest)
             ' Waits at most 10000 ms. On timeout without any result, fdf is returned with success
             ' False.
