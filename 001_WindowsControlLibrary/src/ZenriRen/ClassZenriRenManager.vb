@@ -466,10 +466,12 @@ Public Class ClassZenriRenManager
     ''' the result with For Each throw on Nothing, and their own Catch then turns the error into
     ''' Nothing.
     ''' </summary>
-    Private Function GetFiveDataByCmdTxt(ByVal sqlConn As SqlClient.SqlConnection, ByVal cmdTxt As String) As List(Of ClassFiveData)
+    Private Function GetFiveDataByCmdTxt(ByVal sqlConn As SqlClient.SqlConnection, ByVal cmdTxt As String, Optional ByVal p0 As String = Nothing) As List(Of ClassFiveData)
         Try
             Dim fiveDataList As New List(Of ClassFiveData)
-            Using r As SqlDataReader = SqlGetReader(sqlConn, cmdTxt, "GetFiveDataByCmdTxt")
+            Dim cmd As New SqlCommand(cmdTxt, sqlConn)
+            If p0 IsNot Nothing Then cmd.Parameters.AddWithValue("@p0", p0)
+            Using r As SqlDataReader = cmd.ExecuteReader()
                 While r.Read
                     Dim fd As ClassFiveData = GetFiveDataFromReader(r)
                     If fd IsNot Nothing Then
@@ -501,10 +503,11 @@ Public Class ClassZenriRenManager
             ' Apart from quotes, the search text is not escaped, so % and _ typed by the user act
             ' as LIKE wildcards.
             Dim cmdTxt As String = "select * from FiveData  where Doc_Number like '%" & SqlText(Trim(Doc_Number)) & "%'"
-            ' Only Arrive_Site_Name and projName replace the query. Every other search type keeps
-            ' the Doc_Number match built above.
+            ' Only Car_Card_Number, Arrive_Site_Name and projName replace the query. Every other
+            ' search type keeps the Doc_Number match built above.
             Select Case searchType
                 Case EnumZenriRenSearchType.Car_Card_Number
+                    cmdTxt = "select * from FiveData  where Car_Card_Number like @p0"
 
                 Case EnumZenriRenSearchType.Doc_Number
 
@@ -516,7 +519,7 @@ Public Class ClassZenriRenManager
 
             End Select
 
-            Dim fdList As List(Of ClassFiveData) = GetFiveDataByCmdTxt(sqlConn, cmdTxt)
+            Dim fdList As List(Of ClassFiveData) = GetFiveDataByCmdTxt(sqlConn, cmdTxt, If(searchType = EnumZenriRenSearchType.Car_Card_Number, "%" & Trim(Doc_Number) & "%", Nothing))
             For Each fd As ClassFiveData In fdList
                 Dim fddList As List(Of ClassFiveDetailData) = GetFiveDetailDataByDocNumber(fd.Doc_Number, sqlConn)
                 If fddList IsNot Nothing Then
@@ -771,7 +774,7 @@ Public Class ClassZenriRenManager
                        & "Send_Address ='" & SqlText(Trim(.Send_Address)) & "', " _
                        & "Receive_Type ='" & SqlText(Trim(.Receive_Type)) & "', " _
                        & "Rcv_Name ='" & SqlText(Trim(.Rcv_Name)) & "', " _
-                       & "Rcv_Site_Name = '" & SqlText(Trim(.Rcv_Site_Name)) & " ', " _
+                       & "Rcv_Site_Name = '" & SqlText(Trim(.Rcv_Site_Name)) & "', " _
                        & "Rcv_Address ='" & SqlText(Trim(.Rcv_Address)) & "', " _
                        & "Req_Pick_Time ='" & CStr(.Req_Pick_Time) & "', " _
                        & "Req_Inway_Day =" & CStr(.Req_Inway_Day) & ", " _
