@@ -33,6 +33,7 @@ Namespace ZenriRen
                 ' sorted by code. If there are no rows or the query fails, categoryList becomes
                 ' Nothing.
                 categoryList = GetListByCategory_code(sqlConn, "")
+                Return Not categoryList Is Nothing
             Catch ex As Exception
                 My.Application.Log.WriteException(ex, TraceEventType.Critical, "InitCategory")
             End Try
@@ -68,7 +69,7 @@ Namespace ZenriRen
                     "' ,goods_id='" & SqlText(sc.goods_id) & _
                     "', goods_code='" & SqlText(sc.goods_code) & _
                     "', goods_description='" & SqlText(sc.goods_description) & _
-                    "', createDate='" & Now & _
+                    "', createDate='" & Now.ToString("yyyy-MM-dd\THH:mm:ss.fff", System.Globalization.CultureInfo.InvariantCulture) & _
                     "' where category_id =" & sc.category_id
                 Return SqlExecuteNonQuery(sqlConn, cmdText)
             Catch ex As Exception
