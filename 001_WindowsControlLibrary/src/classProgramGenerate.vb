@@ -14,7 +14,7 @@ Public Class ClassProgramGenerate
                 endTime = New Date(playDate.Year, playDate.Month, playDate.Day, 23, 59, 59)
             End If
             ' Keeps the messages whose validity overlaps the period, with both ends inclusive.
-            Dim pmList As List(Of ClassProgramModel) = programList.Select(Function(pm) pm).Where(Function(pm) CDate(pm.endDate) >= beginTime And CDate(pm.beginDate) <= endTime).ToList()
+            Dim pmList As List(Of ClassProgramModel) = programList.Select(Function(pm) pm).Where(Function(pm) CDate(pm.endDate) >= beginTime.Date And CDate(pm.beginDate) <= endTime).Select(Function(pm) CType(DeepCopyByReflect(pm, ""), ClassProgramModel)).ToList()
             For Each pm As ClassProgramModel In pmList
                 ' Every kept message is stretched to the whole period. All of them then share the
                 ' same begin and end, so the boundary list below holds only those two times.
@@ -81,7 +81,7 @@ Public Class ClassProgramGenerate
                             End While
                         End If
                     End If
-                Else
+                ElseIf nowTime > lastTime Then
                     result.Add(New ClassProgramPlay(lastTime, nowTime, pmp.sn, pmp.Priority))
                 End If
                 ' The next slot starts at this boundary, not where the last played entry ended.
