@@ -40,6 +40,9 @@ Public Class ClassTaxiDriverAckTmpInterfaceManager
     Public Function GetResult(ByVal callID As Integer, callPhone As String) As ClassTaxiDriverAckInfo
 
         Try
+            hasRecDataResult = False
+            taxiDriverAckInfo = New ClassTaxiDriverAckInfo
+            sp.Reset()
             ' These fields must be set before waiting, because the change handler compares every
             ' incoming record against them.
             _callId = callID
