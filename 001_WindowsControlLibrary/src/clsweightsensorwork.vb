@@ -193,9 +193,9 @@ Public Class ClassHBTQWeightSensorManager
             Dim maxS As String = max.ToString("X4")
             sb.AppendFormat("{0}{1}", minS, maxS)
         Next
-        ' This is "0" followed by a one-digit count, so 2 pairs gives "02" plus 16 hex chars; ten
-        ' or more pairs make the count two digits.
-        Return GetSendBytes(EnumHBTQWeightSensorCmd.载重值标定, sensorId, $"{"0"}{oilOm.OilOmList.Count.ToString("D1")}{sb.ToString()}")
+        ' This is a two-digit count, so 2 pairs gives "02" plus 16 hex chars and ten pairs gives
+        ' "10".
+        Return GetSendBytes(EnumHBTQWeightSensorCmd.载重值标定, sensorId, $"{oilOm.OilOmList.Count.ToString("D2")}{sb.ToString()}")
     End Function
     Public Function EscapeSTZZHead(ByVal weightBytes() As Byte, ByVal sensorType As EnumSensorType) As Byte()
         Dim sensorTypeB As Byte = sensorType
