@@ -68,7 +68,7 @@ Public Class DistanceTips
         Try
             ' Input that is too short returns False without logging. A field that fails to parse
             ' is logged as Critical and also returns False.
-            If myStr.Length < 12 + i Then Return False
+            If myStr.Length < 13 + i Then Return False
             basicDate = GetDateFromUtcMs(CLng(myStr(i)))
             i += 1
             basicDistance = CDbl(myStr(i))
