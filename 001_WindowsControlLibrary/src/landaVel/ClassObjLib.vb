@@ -177,6 +177,43 @@ Public Class ClassObjLib
     Public Property ObjLatinName As String
     Public Property LocalLevel As Integer
 
+    Friend Shared Function QuoteField(ByVal value As String) As String
+        If value IsNot Nothing AndAlso (value.Contains(",") OrElse value.StartsWith("""", StringComparison.Ordinal)) Then
+            Return """" & value.Replace("""", """""") & """"
+        End If
+        Return value
+    End Function
+
+    Friend Shared Function SplitFields(ByVal str As String) As String()
+        Dim parts As New List(Of String)
+        Dim sb As New System.Text.StringBuilder
+        Dim quoted As Boolean = False
+        Dim i As Integer = 0
+        While i < str.Length
+            Dim c As Char = str(i)
+            If quoted Then
+                If c = """"c Then
+                    If i + 1 < str.Length AndAlso str(i + 1) = """"c Then
+                        sb.Append(c) : i += 1
+                    Else
+                        quoted = False
+                    End If
+                Else
+                    sb.Append(c)
+                End If
+            ElseIf c = ","c Then
+                parts.Add(sb.ToString) : sb.Length = 0
+            ElseIf c = """"c AndAlso sb.Length = 0 Then
+                quoted = True
+            Else
+                sb.Append(c)
+            End If
+            i += 1
+        End While
+        parts.Add(sb.ToString)
+        Return parts.ToArray
+    End Function
+
     Public Overrides Function ToString() As String
         With Me
             ' Seventeen slots, 0 to 16: values in even slots and commas in odd ones give nine
@@ -186,19 +223,19 @@ Public Class ClassObjLib
             ' current culture, so the text must be read back under the same culture.
             str(0) = .CreateDate.ToString
             str(1) = ","
-            str(2) = .Memo
+            str(2) = QuoteField(.Memo)
             str(3) = ","
             str(4) = .Sn
             str(5) = ","
             str(6) = .Types
             str(7) = ","
-            str(8) = .ObjName
+            str(8) = QuoteField(.ObjName)
             str(9) = ","
             str(10) = .LocalLevel
             str(11) = ","
-            str(12) = .ObjCode
+            str(12) = QuoteField(.ObjCode)
             str(13) = ","
-            str(14) = .ObjLatinName
+            str(14) = QuoteField(.ObjLatinName)
             str(15) = ","
             str(16) = .UpLevelId
             Return String.Concat(str)
@@ -210,7 +247,7 @@ Public Class ClassObjLib
             With Me
                 ' Fields are read in exactly the order ToString writes them, so reordering either
                 ' method breaks the round trip.
-                Dim r() As String = str.Split(","c)
+                Dim r() As String = SplitFields(str)
                 ' ToString writes nine values joined by eight commas, so fewer than nine parts
                 ' cannot be a full record; any extra parts are ignored.
                 If r.Length < 9 Then
@@ -392,13 +429,13 @@ Public Class ClassTypeCode
             Dim str(10) As String
             str(0) = .CreateDate.ToString
             str(1) = ","
-            str(2) = .Memo
+            str(2) = ClassObjLib.QuoteField(.Memo)
             str(3) = ","
             str(4) = .Sn
             str(5) = ","
             str(6) = .TypeCode
             str(7) = ","
-            str(8) = .TypeName
+            str(8) = ClassObjLib.QuoteField(.TypeName)
             str(9) = ","
             str(10) = .UpLevel
             Return String.Concat(str)
@@ -408,7 +445,7 @@ Public Class ClassTypeCode
     Public Function FromStr(ByVal str As String) As Boolean
         Try
             With Me
-                Dim r() As String = str.Split(","c)
+                Dim r() As String = ClassObjLib.SplitFields(str)
                 ' ToString writes six values, so fewer than six parts cannot be a full record.
                 If r.Length < 6 Then
                     Return False
