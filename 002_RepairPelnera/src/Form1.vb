@@ -18,19 +18,15 @@ Public Class Form1
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Try
-            Dim dic As String = My.Computer.FileSystem.SpecialDirectories.Temp
-            ' Drops the last four characters of the temp path, assuming it ends in "Temp", so
-            ' "...\Local Settings\Temp" becomes "...\Local Settings\Application Data". A path
-            ' shorter than four characters throws here.
-            dic = dic.Remove(dic.Length - 4, 4)
-            dic += "Application Data"
+            ' The per-user local application data folder, e.g. "...\Local Settings\Application Data".
+            Dim dic As String = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData)
 
             If MsgBox("确认是否执行！", MsgBoxStyle.OkCancel) <> MsgBoxResult.Ok Then Exit Sub
 
             Dim dirExists As Boolean = My.Computer.FileSystem.DirectoryExists(dic)
             With My.Computer.FileSystem
                 ' A missing folder throws, which the outer Catch logs, ending the run.
-                For Each dicName As String In .GetDirectories(dic, FileIO.SearchOption.SearchAllSubDirectories)
+                For Each dicName As String In ListDirectories(dic)
 
                     If dicName.ToLower.Contains("pelnera.exe") Then
                         For Each fileName As String In .GetFiles(dicName, FileIO.SearchOption.SearchAllSubDirectories, "*")
@@ -41,8 +37,10 @@ Public Class Form1
                                     ' exception. The inner Catch logs it so the remaining files
                                     ' are still processed.
                                     .DeleteFile(fileName, FileIO.UIOption.AllDialogs, FileIO.RecycleOption.SendToRecycleBin, FileIO.UICancelOption.ThrowException)
-                                Catch ex As Exception
+                                Catch ex As OperationCanceledException
                                     WriteLog("用户已取消删除" & fileName)
+                                Catch ex As Exception
+                                    WriteLog(ex.Message)
                                 End Try
                             End If
 
@@ -59,4 +57,21 @@ Public Class Form1
 
 
     End Sub
+
+    Private Function ListDirectories(ByVal root As String) As List(Of String)
+        Dim result As New List(Of String)
+        Dim pending As New Stack(Of String)
+        pending.Push(root)
+        While pending.Count > 0
+            Dim current As String = pending.Pop()
+            Try
+                For Each d As String In Directory.GetDirectories(current)
+                    result.Add(d)
+                    pending.Push(d)
+                Next
+            Catch ex As UnauthorizedAccessException
+            End Try
+        End While
+        Return result
+    End Function
 End Class
