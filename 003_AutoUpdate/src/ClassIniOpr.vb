@@ -23,14 +23,14 @@ Public Class ClassIniOpr
                   ByVal lpFileName As String) As Int32
 
     'Makeallstrings
-    Private Declare Ansi Function GetPrivateProfileStringW Lib "kernel32" _
+    Private Declare Unicode Function GetPrivateProfileStringW Lib "kernel32" _
      (ByVal lpApplicationName As String, _
           ByVal lpKeyName As String, _
           ByVal lpDefault As String, _
           ByVal lpReturnedString As String, _
           ByVal nSize As Int32, _
           ByVal lpFileName As String) As Int32
-    Private Declare Ansi Function WritePrivateProfileStringW Lib "kernel32" Alias "WritePrivateProfileStringW" _
+    Private Declare Unicode Function WritePrivateProfileStringW Lib "kernel32" Alias "WritePrivateProfileStringW" _
                   (ByVal lpApplicationName As String, _
                   ByVal lpKeyName As String, _
                   ByVal lpString As String, _
@@ -131,7 +131,7 @@ Public Class ClassIniOpr
     Public Function ReadINIW(ByVal Section As String) As String
         Dim lpApplicationName As String = ProgramName
         Dim strINIFileName = ProgramName & ".ini"
-        Dim encoding As System.Text.Encoding = System.Text.Encoding.Default
+        Dim encoding As System.Text.Encoding = System.Text.Encoding.Unicode
         'allcharacters()containsthevaluesbydefault
         Dim chars() As Char = New Char(2048) {}
         ' chars() is converted to a Byte array(ss), then converted back into a .NET String( s ) using the unicode encoding.
@@ -139,8 +139,8 @@ Public Class ClassIniOpr
         Dim byteArray() As Byte
         Dim sAns As String = New String(chars)
         Dim sDefault As String = ""
-        GetPrivateProfileStringW(Section, lpApplicationName, sDefault, sAns, Len(sAns), strINIFileName)
-        byteArray = System.Text.Encoding.Default.GetBytes(sAns.ToCharArray)
+        GetPrivateProfileStringW(Section, lpApplicationName, sDefault, sAns, Len(sAns), My.Application.Info.DirectoryPath & "\" & strINIFileName)
+        byteArray = encoding.GetBytes(sAns.ToCharArray)
         sAns = New String(encoding.GetChars(byteArray))
         Return Left(sAns, InStr(sAns, Chr(0)) - 1)
     End Function
@@ -151,7 +151,7 @@ Public Class ClassIniOpr
         Dim lpApplicationName As String = ProgramName
         Dim strINIFileName = ProgramName & ".ini"
         Dim r As Long
-        r = WritePrivateProfileStringW(Section, lpApplicationName, lpDefault, strINIFileName)
+        r = WritePrivateProfileStringW(Section, lpApplicationName, lpDefault, My.Application.Info.DirectoryPath & "\" & strINIFileName)
         Return r
     End Function
 #End Region
