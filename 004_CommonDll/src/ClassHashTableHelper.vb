@@ -162,8 +162,9 @@ Public Class ClassHashtableHelper(Of T)
             Return Nothing
         End If
         If ht IsNot Nothing Then
-            If (ht.ContainsKey(key)) Then
-                Return ht(key)
+            Dim v As T
+            If (ht.TryGetValue(key, v)) Then
+                Return v
             Else
                 Return Nothing
             End If
@@ -369,8 +370,9 @@ Public Class ClassHashtableHelperWithTimer(Of T)
             Return Nothing
         End If
         If ht IsNot Nothing Then
-            If (ht.ContainsKey(key)) Then
-                Return ht(key)
+            Dim v As T
+            If (ht.TryGetValue(key, v)) Then
+                Return v
             Else
                 Return Nothing
             End If
@@ -510,7 +512,7 @@ Public Class ClassHashTableHelperHash(Of T)
     End Function
 
     Public Function GetIe() As IEnumerator(Of T)
-        Return ht.GetEnumerator()
+        Return ht.Values.Cast(Of T)().GetEnumerator()
     End Function
 
     Public Function Add(key As String, t As T, Optional maxLen As Integer = 0) As Boolean Implements InterfaceHashtableManager(Of T).Add
@@ -551,7 +553,7 @@ Public Class ClassHashTableHelperHash(Of T)
         SyncLock ht.SyncRoot
             ' An entry whose value is Nothing reads like a missing one: it is kept and False is
             ' returned.
-            Dim ot As T = ht.Item(key)
+            Dim ot As Object = ht.Item(key)
             If ot IsNot Nothing Then
                 ht.Remove(key)
                 Return True
