@@ -8,9 +8,10 @@ Public Class ClassIniManager(Of T)
         iniOpr = New ClassIniOpr(pName)
         iniOpr.InitIniFile(GetType(T), iniDir)
 
-        ' This always watches pName.ini in the running directory, even when iniDir points
-        ' somewhere else.
-        Me.iniFileMonitor = New ClassFileWatch(GetCurrentRunningDir, $"{pName}.ini")
+        ' This watches the file that iniDir names, or pName.ini in the running directory when
+        ' iniDir is empty.
+        Dim iniFile = IO.Path.GetFullPath(If(String.IsNullOrEmpty(iniDir), GetCurrentRunningDir() & $"{pName}.ini", iniDir))
+        Me.iniFileMonitor = New ClassFileWatch(IO.Path.GetDirectoryName(iniFile) & IO.Path.DirectorySeparatorChar, IO.Path.GetFileName(iniFile))
 
         With Me.checkTimer
             .Interval = 200
@@ -24,18 +25,22 @@ Public Class ClassIniManager(Of T)
     Private WithEvents checkTimer As New Timers.Timer
 
     Dim fileChangeHash As New ClassHashtableHelper(Of KvObject)
+    Private ReadOnly fileChangeLock As New Object
 
     Private Sub iniFileMonitor_fileChange(sender As Object, e As System.IO.FileSystemEventArgs) Handles iniFileMonitor.fileChange
+        SyncLock fileChangeLock
         checkTimer.Start()
 
         ' Each change is recorded with its time. checkTimer reports it later, once the file has
         ' stayed quiet.
         fileChangeHash.Add(e.Name, New KvObject With {.k = Now, .v = e}, 0)
+        End SyncLock
     End Sub
     Private Sub checkTimer_Elapsed(sender As Object, e As Timers.ElapsedEventArgs) Handles checkTimer.Elapsed
         Try
             checkTimer.Stop()
 
+            SyncLock fileChangeLock
             Dim st_keys = fileChangeHash.GetKeys()
             Dim remove_keys As New List(Of String)
             For Each k In st_keys
@@ -63,6 +68,7 @@ Public Class ClassIniManager(Of T)
             Else
                 checkTimer.Start()
             End If
+            End SyncLock
 
         Catch ex As Exception
             ClassMyLog.WriteException(ex, "checkTimer_Elapsed")
