@@ -22,6 +22,7 @@ Public Class ClassJSONHelper
                 Return HttpUtility.UrlEncode(zipped)
             End Using
         Catch ex As Exception
+            ClassMyLog.WriteException(ex, System.Diagnostics.TraceEventType.Critical, "JsonSerializerZip")
         End Try
         Return String.Empty
     End Function
@@ -42,6 +43,7 @@ Public Class ClassJSONHelper
                 Return CType(deseralizer.ReadObject(ms), T)
             End Using
         Catch ex As Exception
+            ClassMyLog.WriteException(ex, System.Diagnostics.TraceEventType.Critical, "JsonDeserializerUzip")
         End Try
         ' Any failure returns the default of T, so a value type comes back as zero rather than
         ' Nothing.
