@@ -38,8 +38,8 @@ Public Module ModuleLog
             Next
             File.WriteAllText(toFile, sb.ToString(), Encoding.UTF8)
         Catch ex As Exception
-            ' Any failure is swallowed, and toFile is not written.
-            Console.WriteLine("")
+            ' Any failure is passed on to the caller, and toFile is not written.
+            Throw
         End Try
     End Sub
 End Module
