@@ -435,7 +435,7 @@ Public Module ModuleMem
             Dim propertyInfoes As PropertyInfo() = src.GetType.GetProperties()
             For Each propertyInfo As PropertyInfo In propertyInfoes
                 If propertyInfo.Name.ToLower = pName.ToLower Then
-                    Return Convert.ChangeType(propertyInfo.GetValue(src), TypeCode.Object)
+                    Return propertyInfo.GetValue(src)
                 End If
             Next
         Catch ex As Exception
@@ -448,7 +448,7 @@ Public Module ModuleMem
             Dim propertyInfoes As PropertyInfo() = src.GetType.GetProperties()
             For Each propertyInfo As PropertyInfo In propertyInfoes
                 If propertyInfo.Name.ToLower = pName.ToLower Then
-                    Return Convert.ChangeType(propertyInfo.GetValue(src), TypeCode.Object)
+                    Return propertyInfo.GetValue(src)
                 End If
             Next
         Catch ex As Exception
@@ -462,7 +462,7 @@ Public Module ModuleMem
             For Each propertyInfo As PropertyInfo In propertyInfoes
                 If propertyInfo.Name.ToLower = pName.ToLower Then
                     pinfo = propertyInfo
-                    Return Convert.ChangeType(propertyInfo.GetValue(src), TypeCode.Object)
+                    Return propertyInfo.GetValue(src)
                 End If
             Next
         Catch ex As Exception
@@ -499,11 +499,16 @@ Public Module ModuleMem
     End Function
     Public Sub SetPropertyValue(Of T)(ByRef toB As T, propertyName As String, propertyValue As String)
         Dim pis As PropertyInfo() = toB.GetType.GetProperties()
+        ' A structure is set on one box and copied back at the end. The box is passed typed as
+        ' ValueType, because VB passes a copy of a boxed structure held in an Object.
+        Dim boxed As Object = toB
         For Each pi As PropertyInfo In pis
             If pi.Name.ToLower = propertyName.ToLower Then
                 Try
-                    If pi.CanWrite Then
-                        pi.SetValue(toB, ChangeType(propertyValue, pi.PropertyType), Nothing)
+                    If pi.CanWrite AndAlso TypeOf boxed Is ValueType Then
+                        pi.SetValue(DirectCast(boxed, ValueType), ChangeType(propertyValue, pi.PropertyType), Nothing)
+                    ElseIf pi.CanWrite Then
+                        pi.SetValue(boxed, ChangeType(propertyValue, pi.PropertyType), Nothing)
                     End If
 
                 Catch ex As Exception
@@ -511,6 +516,7 @@ Public Module ModuleMem
                 End Try
             End If
         Next
+        toB = DirectCast(boxed, T)
     End Sub
 
 End Module
