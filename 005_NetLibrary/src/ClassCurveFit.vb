@@ -10,8 +10,8 @@ Public Class ClassCurveFit
     ''' <param name="N">拟合次数 1-2</param>
     ''' <remarks></remarks>
     Public Sub New(xarray() As Double, yarray() As Double, N As Integer)
-        ' PointCount is two less than the shorter array length, and points are read from index 1.
-        ' With ten-element arrays only X(1) to X(8) enter the fit.
+        ' PointCount is one less than the shorter array length, and points are read from index 1.
+        ' With ten-element arrays X(1) to X(9) enter the fit.
         X = xarray
         Y = yarray
         ' Npower must stay between 1 and 19, because Aarray is fixed at 21 by 21 and uses rows and
@@ -48,7 +48,7 @@ Public Class ClassCurveFit
     Public ReadOnly Property PointCount As Integer
         Get
             '数组长度同为Y;长度为X-Y中较小的值
-            Return Math.Min(UBound(X, 1), UBound(Y, 1)) - 1
+            Return Math.Min(UBound(X, 1), UBound(Y, 1))
         End Get
     End Property
     ''' <summary>
