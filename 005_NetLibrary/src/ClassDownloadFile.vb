@@ -38,7 +38,13 @@ Public Class ClassDownloadFile
     End Sub
 
     Private Sub webClient_UploadFileCompleted(sender As Object, e As Net.UploadFileCompletedEventArgs) Handles webClient.UploadFileCompleted
-        ClassMyLog.WriteEntry($"{e.UserState},上传完成")
+        Dim msg = ""
+        If e.Error IsNot Nothing Then
+            msg = e.Error.Message
+        ElseIf e.Cancelled Then
+            msg = "Cancelled"
+        End If
+        ClassMyLog.WriteEntry($"{e.UserState},{msg}上传完成")
         RaiseEvent oprOver(CStr(e.UserState))
     End Sub
 
@@ -72,7 +78,7 @@ Public Class ClassDownloadFile
         Catch ex As Exception
             ClassMyLog.WriteException(ex, NameOf(DownloadFile))
             isErr = True
-            errMsg = ex.StackTrace
+            errMsg = ex.Message
         End Try
     End Sub
     Public Sub UpLoadFIle(url As String, mode As String, fileName As String)
@@ -86,6 +92,7 @@ Public Class ClassDownloadFile
             End With
         Catch ex As Exception
             ClassMyLog.WriteException(ex, NameOf(UpLoadFIle))
+            RaiseEvent oprOver(fileName)
         End Try
     End Sub
 
