@@ -35,7 +35,7 @@ Public Class ClassExcelHelper
     Public Function ImportFromExcel(Of T)(ByVal sr As MemoryStream, cols() As String, ByRef err As String) As List(Of T)
         Try
             Dim strErr As New System.Text.StringBuilder
-            Dim workBook As XLWorkbook = New XLWorkbook(sr)
+            Using workBook As XLWorkbook = New XLWorkbook(sr)
             Dim list As List(Of T) = New List(Of T)()
 
             ' Rows from all worksheets are appended to one list in sheet order.
@@ -122,9 +122,9 @@ Public Class ClassExcelHelper
                                     End If
                                 Catch ex As Exception
                                     ClassMyLog.WriteException(ex, TraceEventType.Critical, String.Format("{0} ImportFromExcel", tag))
-                                    ' The column number reported is j - 2. For the third column (j
-                                    ' = 3), the message says column 1.
-                                    strErr.Append(String.Format("第{0}列,{1} {2}", j - 2, ex.Message, ex.StackTrace))
+                                    ' The column number reported is j. For the third column (j
+                                    ' = 3), the message says column 3.
+                                    strErr.Append(String.Format("第{0}列,{1} {2}", j, ex.Message, ex.StackTrace))
 
                                 End Try
                                 j += 1
@@ -142,13 +142,14 @@ Public Class ClassExcelHelper
 
                     End If
 
-                    i += 1
 continueOuter:
+                    i += 1
                 Next
             Next
 
             err = strErr.ToString()
             Return list
+            End Using
         Catch ex As Exception
             ClassMyLog.WriteException(ex, String.Format("{0} ImportFromExcel {1}", tag, ex.StackTrace))
             err = ex.Message
@@ -160,7 +161,7 @@ continueOuter:
         Try
 
             Dim now As Date = Date.Now
-            Dim wb As XLWorkbook = New XLWorkbook()
+            Using wb As XLWorkbook = New XLWorkbook()
             Dim ws = wb.Worksheets.Add(pageHeader)
             ws.Name = pageHeader
 
@@ -282,6 +283,7 @@ continueOuter:
             wb.SaveAs(saveFile)
 
             Return saveFile
+            End Using
         Catch ex As Exception
             ClassMyLog.WriteException(ex, String.Format("{0} ExportToExcel {1} ", tag, ex.StackTrace))
             err = ex.StackTrace
@@ -319,7 +321,7 @@ continueOuter:
         Try
 
             Dim now As Date = Date.Now
-            Dim wb As XLWorkbook = New XLWorkbook()
+            Using wb As XLWorkbook = New XLWorkbook()
             Dim ws = wb.Worksheets.Add(pageHeader)
             ws.Name = pageHeader
 
@@ -414,6 +416,7 @@ continueOuter:
             wb.SaveAs(saveFile)
 
             Return saveFile
+            End Using
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, String.Format("{0} ExportToExcel {1} ", tag, ex.StackTrace))
         End Try
