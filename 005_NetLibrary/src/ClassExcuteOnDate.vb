@@ -19,7 +19,7 @@ Public Class ClassExcuteOnMonth
         _checkDay = d
         checkTimer = New ClassExcuteOnDate(h, m, s, tagObj)
     End Sub
-    Private Sub checkTimer_Elapsed(ByVal sender As System.Object, ByVal e As System.Timers.ElapsedEventArgs) Handles checkTimer.TimeArrial
+    Private Sub checkTimer_Elapsed(ByVal sender As System.Object, ByVal e As Object) Handles checkTimer.TimeArrial
         ' The day is read when the timer fires, not when the object is built.
         If Now.Day = _checkDay Then
             RaiseEvent TimeArrial(sender, tag)
