@@ -98,7 +98,10 @@ Public Class ClassMQTTNetClient
         Try
             Dim msgStr As String = e.ApplicationMessage.ConvertPayloadToString
             '兼容依序列化的字符串
-            If msgStr.StartsWith("""") Then msgStr = jsHelper.JsDeserialize(Of String)(msgStr)
+            If msgStr.StartsWith("""") Then
+                msgStr = jsHelper.JsDeserialize(Of String)(msgStr)
+                e.ApplicationMessage.Payload = Encoding.UTF8.GetBytes(msgStr)
+            End If
             RaiseEvent OnMessageArr(Me, e.ApplicationMessage.Topic, e)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, $"{_src} ApplicationMessageReceivedHandler")
@@ -229,7 +232,7 @@ Public Class ClassMQTTNetClient
     '定时器检查连接
     Private Async Sub checkTimer_Elapsed(sender As Object, e As ElapsedEventArgs) Handles checkTimer.Elapsed
         Try
-            If mqttClient.IsConnected Then Return
+            If IsConnected Then Return
             Await InitMqtt()
         Catch ex As Exception
             ClassMyLog.WriteException(ex, $"{_src} checkTimer_Elapsed")
