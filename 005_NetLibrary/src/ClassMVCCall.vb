@@ -37,9 +37,10 @@ Public Class ClassMVCCall(Of T)
     Public Function GetMvcCallData(url As String, tList As List(Of KeyValuePair(Of String, String)),
                                    ByRef isSuccess As Boolean, ByRef recStr As String) As T
         Try
+            ResetReply()
             mvcCallInterface.BatchMvcCall(url, tList)
             ' 180000 ms is three minutes. A timeout throws nothing: the call returns whatever the
-            ' fields hold, which on a fresh instance is False, "" and the default of T.
+            ' fields hold, which after ResetReply is False, "" and the default of T.
             mes.WaitOne(180000)
             If hasRecDataResult Then
                 recStr = _recStr
@@ -62,6 +63,7 @@ Public Class ClassMVCCall(Of T)
     Public Function GetMvcCallData(Of P)(url As String, tList As List(Of KeyValuePair(Of String, String)),
                                    ByRef isSuccess As Boolean, ByRef recStr As String) As T
         Try
+            ResetReply()
             mvcCallInterface.BatchMvcCall(url, tList)
             mes.WaitOne(180000)
             If hasRecDataResult Then
@@ -86,6 +88,7 @@ Public Class ClassMVCCall(Of T)
     Public Function GetMvcCallData(url As String, t As String, ByRef isSuccess As Boolean,
                                    ByRef recStr As String) As T
         Try
+            ResetReply()
             mvcCallInterface.BatchMvcCall(url, t)
             mes.WaitOne(180000)
             If hasRecDataResult Then
@@ -110,6 +113,7 @@ Public Class ClassMVCCall(Of T)
     Public Function GetMvcCallData(Of P)(url As String, t As P, paraName As String,
                                          ByRef isSuccess As Boolean, ByRef recStr As String) As T
         Try
+            ResetReply()
             mvcCallInterface.BatchMvcCall(Of P)(url, t, paraName)
             mes.WaitOne(180000)
             If hasRecDataResult Then
@@ -134,6 +138,7 @@ Public Class ClassMVCCall(Of T)
     Public Function GetMvcCallDataManualSerial(Of P)(url As String, t As P, paraName As String,
                                          ByRef isSuccess As Boolean, ByRef recStr As String) As T
         Try
+            ResetReply()
             mvcCallInterface.BatchMvcCallManualSerial(Of P)(url, t, paraName)
             mes.WaitOne(180000)
             If hasRecDataResult Then
@@ -158,6 +163,7 @@ Public Class ClassMVCCall(Of T)
     Public Function GetMvcCallDataNoList(Of P)(url As String, t As P, ByRef isSuccess As Boolean,
                                                ByRef recStr As String) As T
         Try
+            ResetReply()
             mvcCallInterface.BatchMvcCall(Of P)(url, t)
             mes.WaitOne(180000)
             If hasRecDataResult Then
@@ -179,6 +185,7 @@ Public Class ClassMVCCall(Of T)
     Public Function GetMvcCallDataNoList(url As String, t As String, ByRef isSuccess As Boolean,
                                          ByRef recStr As String) As T
         Try
+            ResetReply()
             mvcCallInterface.BatchMvcCall(url, t)
             mes.WaitOne(180000)
             If hasRecDataResult Then
@@ -203,6 +210,7 @@ Public Class ClassMVCCall(Of T)
     Public Function GetMvcCallData(url As String, sendContent As Byte(), ByRef isSuccess As Boolean,
                                    ByRef recStr As String) As T
         Try
+            ResetReply()
             mvcCallInterface.BatchMvcCall(url, sendContent)
             mes.WaitOne(180000)
             If hasRecDataResult Then
@@ -224,6 +232,7 @@ Public Class ClassMVCCall(Of T)
     Public Function GetMvcCallData(Of P)(url As String, sendContent As Byte(), ByRef isSuccess As Boolean,
                                          ByRef recStr As String) As T
         Try
+            ResetReply()
             mvcCallInterface.BatchMvcCall(url, sendContent)
             mes.WaitOne(180000)
             If hasRecDataResult Then
@@ -241,6 +250,14 @@ Public Class ClassMVCCall(Of T)
         recStr = _recStr
         Return Nothing
     End Function
+
+    Private Sub ResetReply()
+        hasRecDataResult = False
+        _isSuccess = False
+        _recStr = ""
+        tResult = Nothing
+        mes.Reset()
+    End Sub
 
     ''' <summary>
     ''' Error replies force _isSuccess to False whatever isSuccess says, and leave tResult as it
