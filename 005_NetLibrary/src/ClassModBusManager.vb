@@ -343,11 +343,12 @@ Public Class ClassModBusManager
                 c += data.Length
         End Select
 
-        ' The frame is always 8 bytes and the CRC covers the first 6. It is written at c, which is
+        ' The frame is c + 2 bytes and the CRC covers the first c. It is written at c, which is
         ' index 6 for the read codes and for write codes given two data bytes.
-        Dim p1(ret.Length - 2 - 1) As Byte
+        Dim p1(c - 1) As Byte
         Array.Copy(ret, 0, p1, 0, p1.Length)
         Dim crc As Byte() = CRCModbus(p1)
+        Array.Resize(ret, c + 2)
         Array.Copy(crc, 0, ret, c, crc.Length)
         Return ret
     End Function
@@ -386,9 +387,10 @@ Public Class ClassModBusManager
                 c += data.Length
         End Select
 
-        Dim p1(ret.Length - 2 - 1) As Byte
+        Dim p1(c - 1) As Byte
         Array.Copy(ret, 0, p1, 0, p1.Length)
         Dim crc As Byte() = CRCModbusShared(p1)
+        Array.Resize(ret, c + 2)
         Array.Copy(crc, 0, ret, c, crc.Length)
         Return ret
     End Function
