@@ -192,9 +192,9 @@ Public Class ClassModBusTcpManager
                 Dim runIndicateor As Integer = 0
                 runIndicateor = data(index)
                 index += 1
-                ' byteCount below 3 is rejected so the additional-data array size below cannot go
-                ' negative. The additional data is byteCount - 3 bytes.
-                If byteCount < 3 OrElse Not HasBytes(index, byteCount - 3, frameEnd) Then
+                ' byteCount below 2 is rejected so the additional-data array size below cannot go
+                ' negative. The additional data is byteCount - 2 bytes.
+                If byteCount < 2 OrElse Not HasBytes(index, byteCount - 2, frameEnd) Then
                     Return Nothing
                 End If
 

@@ -69,4 +69,59 @@ Public Class DeviceProtocolTests
         Assert.Equal({"串口 0 192.168.165.174 192.168.165.1 255.255.255.0 5200 42410",
                       "网络 99 10.0.0.5 10.0.0.1 255.0.0.0 5200 7"}, got)
     End Sub
+
+    <Fact>
+    Public Sub ModbusTcpSlaveIdReplyKeepsItsAdditionalData()
+        Dim m As New ClassModBusTcpManager
+        Dim extra As New List(Of Byte())
+        AddHandler m.RecReadSlaveIdResult, Sub(s, rec, sensor, func, count, slaveId, run, additional, itcp) extra.Add(additional)
+        Dim trans, pro As UShort, unit As Byte, code As EnumModbusFuncCode
+        ' The byte count covers the slave id and the run indicator: 2 is a reply with no
+        ' additional data, 4 one with two bytes of it.
+        Assert.NotNull(m.GetDatabody(New Byte() {0, 1, 0, 0, 0, 5, 1, &H11, 2, 7, &HFF}, trans, pro, unit, code, Nothing, Nothing))
+        Assert.NotNull(m.GetDatabody(New Byte() {0, 2, 0, 0, 0, 7, 1, &H11, 4, 7, &HFF, &HA, &HB}, trans, pro, unit, code, Nothing, Nothing))
+        Assert.Equal({New Byte() {}, New Byte() {&HA, &HB}}, extra)
+    End Sub
+
+    <Fact>
+    Public Sub LedTextWindowGoesOutAndComesBack()
+        ' 12-hour clock, 2-digit year, one line: only bit 1 is set.
+        Dim tyl As New StruLedTimeYearLine(True)
+        tyl.timeFormat = EnumCPower5200TimeFormat.显示12小时制
+        tyl.yearFormat = EnumCPower5200YearFormat.显示2位
+        Assert.Equal(CByte(2), tyl.ToByte())
+
+        ' A plain text body read back gives the same text and attach code, also with its top bit set.
+        Dim txt As New StruSendTxtToWindowContent With {.userAttchCode = &H80000001UI, .progNo = 2, .winNo = 1, .stayTime = 10, .speed = 5}
+        txt.ControlProperty.txtType = EnumLedMsgType.普通文本
+        txt.dataStr = "欢迎光临"
+        Dim back As New StruSendTxtToWindowContent
+        Assert.True(back.FromBytes(DirectCast(txt.ToBytes(), Byte())))
+        Assert.Equal("欢迎光临", back.dataStr)
+        Assert.Equal(&H80000001UI, back.userAttchCode)
+
+        Dim ret As New StruSendTxtToProgWindowRet
+        Assert.True(ret.FromBytes(New Byte() {&HFF, &HFF, &HFF, &HFE, 2, 1, 0}))
+        Assert.Equal(&HFFFFFFFEUI, ret.userAttachCode)
+    End Sub
+
+    <Fact>
+    Public Sub CommandsDoNotReturnTheLastReplyAgain()
+        Using cmd As New ClassSendCmdSync("13800000000", "1", Nothing, 200)
+            Dim timeOuts As Integer = 0
+            AddHandler cmd.TimeOut, Sub(sender, g, d, sensor, remove, tag) timeOuts += 1
+            cmd.RecSensorData("1", "13800000000", "开门成功", False)
+            Assert.Equal("粤A12345 开门成功", cmd.SendCmd("13800000000", "1", "粤A12345"))
+            ' No reply comes to the second command, so it times out.
+            Assert.Equal("粤A12345 发送失败", cmd.SendCmd("13800000000", "1", "粤A12345"))
+            Assert.Equal(1, timeOuts)
+        End Using
+        Using cmd As New ClassSendCmdASync(60000)
+            cmd.SendCmd("13800000000", "1", "粤A12345")
+            cmd.RecSensorData("1", "13800000000", "开门成功", False)
+            Assert.True(cmd.hasRecResult)
+            Assert.Equal("粤A12345 发送失败", cmd.SendCmd("13800000000", "1", "粤A12345"))
+            Assert.False(cmd.hasRecResult)
+        End Using
+    End Sub
 End Class

@@ -89,6 +89,27 @@ Public Class TransportTests
     End Sub
 
     <Fact>
+    Public Sub ServerListensThroughListenBindAndStaysClosedAfterClose()
+        Dim other As New ClassTcpServer
+        Dim otherPort As Integer = TestServers.FreePort()
+        Dim accepted As New ManualResetEventSlim
+        AddHandler other.ConnectedState, Sub(sender, st) If st.SocketConnState = EnumConnectState.已连接 Then accepted.Set()
+        other.ListenBind(otherPort)
+        Using raw As New TcpClient("127.0.0.1", otherPort)
+            Assert.True(accepted.Wait(5000), "not accepted")
+        End Using
+        other.Close()
+
+        ' Closed with an accept pending, the server does not listen on its port again.
+        server.Close()
+        Thread.Sleep(500)
+        Assert.Throws(Of SocketException)(Sub()
+                                              Using raw As New TcpClient("127.0.0.1", port)
+                                              End Using
+                                          End Sub)
+    End Sub
+
+    <Fact>
     Public Sub UdpStateObjectSendsToItsRemoteEndPoint()
         Using listener As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0))
             Dim u As New UdpClientStateObject With {.REP = CType(listener.Client.LocalEndPoint, IPEndPoint)}
