@@ -85,7 +85,7 @@ VALUES   ('{0}','{1}','{2}','{3}','{4}')", SqlText(r.name), SqlText(r.interfaceU
             Dim r = t
 
             Dim cmdTxt = String.Format("UPDATE  MqttInterface
-SET         name ='{0}', interfaceUrl ='{1}', maker ='{2}', createDate ='{3}', tag ='{4}' where id={5}", SqlText(r.name), SqlText(r.interfaceUrl), SqlText(r.maker), Now, SqlText(r.tag), r.id)
+SET         name ='{0}', interfaceUrl ='{1}', maker ='{2}', tag ='{3}' where id={4}", SqlText(r.name), SqlText(r.interfaceUrl), SqlText(r.maker), SqlText(r.tag), r.id)
             Return ModuleSql.SqlExecuteNonQuery(sqlCon, cmdTxt)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassMqttInterfaceManager_ Update")
