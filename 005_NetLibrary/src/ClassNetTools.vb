@@ -19,7 +19,7 @@ Public Class ClassNetTools
     ''' </summary>
     Public Sub RunCmdInCommandLine(cmdList As List(Of String))
         Try
-            Dim cmdProc As New System.Diagnostics.Process()
+            Using cmdProc As New System.Diagnostics.Process()
             With cmdProc
                 With .StartInfo
                     .FileName = "cmd.exe"
@@ -33,7 +33,9 @@ Public Class ClassNetTools
                 For Each c In cmdList
                     .StandardInput.WriteLine(c)
                 Next
+                .StandardInput.Close()
             End With
+            End Using
 
         Catch ex As Exception
             ClassMyLog.WriteException(ex, System.Diagnostics.TraceEventType.Critical, "RunCmdInCommandLine")
@@ -46,10 +48,11 @@ Public Class ClassNetTools
     ''' </summary>
     Public Function GetRemoteDesktopPort() As Integer
         Try
-            Dim regkey As Microsoft.Win32.RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Control\Terminal Server\Wds\rdpwd\Tds\tcp", False)
+            Using regkey As Microsoft.Win32.RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Control\Terminal Server\Wds\rdpwd\Tds\tcp", False)
             If Not regkey Is Nothing Then
                 Return regkey.GetValue("PortNumber")
             End If
+            End Using
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "GetRemoteDesktopPort")
         End Try
@@ -62,14 +65,16 @@ Public Class ClassNetTools
     ''' </summary>
     Public Function SetRemoteDesktopPort(ByVal tcpPort As Integer) As Boolean
         Try
-            Dim regkey As Microsoft.Win32.RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Control\Terminal Server\Wds\rdpwd\Tds\tcp", True)
+            Using regkey As Microsoft.Win32.RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Control\Terminal Server\Wds\rdpwd\Tds\tcp", True)
             If Not regkey Is Nothing Then
                 regkey.SetValue("PortNumber", tcpPort)
             End If
-            regkey = My.Computer.Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Control\Terminal Server\WinStations\RDP-Tcp", True)
+            End Using
+            Using regkey As Microsoft.Win32.RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Control\Terminal Server\WinStations\RDP-Tcp", True)
             If Not regkey Is Nothing Then
                 regkey.SetValue("PortNumber", tcpPort)
             End If
+            End Using
             Return True
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "SetRemoteDesktopPort")
@@ -96,9 +101,9 @@ Public Class ClassNetTools
             End With
 
             For Each appl As NetFwTypeLib.INetFwOpenPort In NetFwMgr.LocalPolicy.CurrentProfile.GloballyOpenPorts
-                ' Only the port number is compared, so an existing entry with another protocol or
+                ' The port number and protocol are compared, so an existing entry with another
                 ' name still counts as present.
-                If openPort.Port = appl.Port Then
+                If openPort.Port = appl.Port AndAlso openPort.Protocol = appl.Protocol Then
                     Return True
                 End If
             Next
