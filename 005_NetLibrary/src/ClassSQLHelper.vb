@@ -258,16 +258,16 @@ END", tableName)
 			Dim sqlstr As String
 			sqlstr = String.Format("CREATE TABLE {0} (
 	 SN int   NOT NULL,
-	 msgSender varchar (50) NOT NULL DEFAULT (''''),
-	 sendDeviceNum varchar (50) NOT NULL DEFAULT (''''),
-	 msgContent text NOT NULL DEFAULT (''''),
-	 rcvDeviceNum varchar (50) NOT NULL DEFAULT (''''),
-	 msgReceiver varchar (50) NOT NULL DEFAULT (''''),
+	 msgSender varchar (50) NOT NULL DEFAULT (''),
+	 sendDeviceNum varchar (50) NOT NULL DEFAULT (''),
+	 msgContent text NOT NULL DEFAULT (''),
+	 rcvDeviceNum varchar (50) NOT NULL DEFAULT (''),
+	 msgReceiver varchar (50) NOT NULL DEFAULT (''),
 	 msgType int  NOT NULL default 0,
-	 msgReceiverName varchar (50) NOT NULL DEFAULT (''''),
+	 msgReceiverName varchar (50) NOT NULL DEFAULT (''),
 	 createDate datetime  NOT NULL DEFAULT (getdate()),
 	 subMsgType int  NOT NULL default 0,
-	 tag varchar (500) NOT NULL DEFAULT ('''')
+	 tag varchar (500) NOT NULL DEFAULT ('')
  )", tableName)
 
 			' As with the daily position table, a failure in the index step leaves this table in
