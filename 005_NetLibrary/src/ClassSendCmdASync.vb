@@ -98,6 +98,8 @@ Public Class ClassSendCmdASync
     Public Function SendCmd(ByVal deviceId As String, ByVal sensorID As String, ByVal vehicleNo As String) As String
         Try
 
+            hasRecResultValue = False
+            _result = "发送失败"
             _deviceId = deviceId
             _sensorID = sensorID
             With waitTimer
@@ -117,6 +119,7 @@ Public Class ClassSendCmdASync
         ' AutoReset defaults to True, so without this Stop the event would repeat every
         ' interval. Elapsed runs on a thread-pool thread, so TimeOut handlers do too.
         waitTimer.Stop()
+        If hasRecResultValue OrElse disposedValue Then Return
         RaiseEvent TimeOut(Me, _guid, _deviceId, _sensorID, _isTimeOutRemove, _tag)
     End Sub
 
@@ -125,7 +128,8 @@ Public Class ClassSendCmdASync
     Protected Overridable Sub Dispose(disposing As Boolean)
         If Not Me.disposedValue Then
             If disposing Then
-
+                waitTimer.Stop()
+                waitTimer.Dispose()
             End If
 
             Me.disposedValue = True
