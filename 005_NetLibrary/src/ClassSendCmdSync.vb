@@ -80,7 +80,10 @@ Public Class ClassSendCmdSync
             ' _waitSecond is passed as milliseconds, so the default 30000 waits 30 seconds.
             sp.WaitOne(_waitSecond)
             If hasRecResult Then
-                Return String.Format("{0} {1}", vehicleNo, _result)
+                Dim recResult As String = _result
+                hasRecResultValue = False
+                _result = "发送失败"
+                Return String.Format("{0} {1}", vehicleNo, recResult)
             End If
             ' Raised after a timeout or after ContinueRun. The returned text still carries the
             ' initial _result.
@@ -110,6 +113,7 @@ Public Class ClassSendCmdSync
         If Not Me.disposedValue Then
             If disposing Then
                 ' 释放托管状态(托管对象)
+                sp.Close()
             End If
             Me.disposedValue = True
         End If
