@@ -51,6 +51,7 @@ Public Class ClassTEnumsManager
                                 ' without the other shifts every field.
                                 .label = Trim(row.Cell(icount).Value)
                                 If .label.Length = 0 Then
+                                    i = i + 1
                                     Continue For
                                 End If
 
@@ -63,6 +64,7 @@ Public Class ClassTEnumsManager
                                 ' includes the two note rows the export writes below the data,
                                 ' because only their first column is filled.
                                 If .name.Length = 0 Then
+                                    i = i + 1
                                     Continue For
                                 End If
 
@@ -100,7 +102,7 @@ Public Class ClassTEnumsManager
                     ' A blank index cell becomes -1 and means "add". Insert does not write sn,
                     ' so the new row gets an index from the database, not from the sheet.
                     If t.sn = -1 Then
-                        Insert(sqlCon, t)
+                        If Insert(sqlCon, t) = -1 Then sbErr.AppendFormat("{0},保存失败;", t.label)
                     Else
                         ' Rows with an index only update a row that already exists and belongs
                         ' to the importing center. An index that is not found, or that belongs
@@ -108,14 +110,14 @@ Public Class ClassTEnumsManager
                         Dim tDest As ClassTEnums = Me.GetClassBySn(sqlCon, t.sn)
                         If Not tDest Is Nothing Then
                             If tDest.centersn = centersn Then
-                                Update(sqlCon, t)
+                                If Update(sqlCon, t) = -1 Then sbErr.AppendFormat("{0},保存失败;", t.label)
                             End If
                         End If
                     End If
                 Next
             End If
-            ' Only rows that failed to parse are reported. The results of Insert and Update
-            ' are not checked, so an empty string does not prove that the rows were written.
+            ' Rows that failed to parse, and rows whose Insert or Update returned -1, are
+            ' reported.
             Dim stotal As String = sbErr.ToString
             If stotal.Length > 0 Then stotal = "存在错误：" & stotal
             Return stotal
@@ -139,7 +141,7 @@ Public Class ClassTEnumsManager
     Public Function ExportToExcel(sqlCon As IDbConnection, pageHeader As String, dirSaveTo As String, fileName As String, centersn As Integer, enumType As TenumsType) As String
         Try
             Dim dNow As Date = Now()
-            Dim MyBook As New ClosedXML.Excel.XLWorkbook  '新建WorkBook
+            Using MyBook As New ClosedXML.Excel.XLWorkbook  '新建WorkBook
 
             Dim ws As IXLWorksheet = MyBook.Worksheets.Add(pageHeader) '新建ws 表 新建时表名为 pageHeader
             Dim iRow As Integer = 0
@@ -177,9 +179,12 @@ Public Class ClassTEnumsManager
             jc = jc + 1
 
             iRow = iRow + 1
-            ' This list is not filtered by centersn, so rows from every center are exported.
+            ' This list is filtered by centersn; -1 means all centers.
             ' On import, only rows of the importing center are updated.
             Dim enumList As List(Of ClassTEnums) = Me.GetListByEnumType(sqlCon, enumType)
+            If Not enumList Is Nothing AndAlso centersn <> -1 Then
+                enumList = enumList.FindAll(Function(x) x.centersn = centersn)
+            End If
             If Not enumList Is Nothing Then
                 For Each t As ClassTEnums In enumList
                     icol = 0
@@ -245,6 +250,7 @@ Public Class ClassTEnumsManager
             Dim FilePath As String = dirSaveTo & "\" & fileName
             MyBook.SaveAs(FilePath)
             Return FilePath
+            End Using
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassTEnumsManager_ ExportToExcel")
         End Try
