@@ -145,15 +145,16 @@ Public Class ClassTcpClientAsync
         Try
             If Not IsValideAddr(ip) Then
                 ' A host name is replaced by the resolved address. Reconnects pass settingIP
-                ' back in, so they use this stored address.
-                ip = GetHostIPaddr(ip)
+                ' back in, so they use this stored address. A name that does not resolve is
+                ' kept, so the reconnect resolves it again.
+                Dim hostIp As String = GetHostIPaddr(ip)
+                If hostIp.Length > 0 Then ip = hostIp
                 SetDnsHost(ip)
             End If
             settingIP = ip
             settingPort = port
-            ' A settingIP that IPAddress.Parse rejects throws outside ConnectDo's
-            ' SocketException handler. It reaches the handler here and is only logged, with no
-            ' state change.
+            ' A settingIP that IPAddress.Parse rejects is caught in ConnectDo, which logs it and
+            ' sets 无法连接, so the reconnect timer tries again.
             ConnectDo()
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "Connect")
@@ -185,7 +186,9 @@ Public Class ClassTcpClientAsync
             ' A new TITCP is created for every attempt. Assigning through the Client property
             ' also sets the WithEvents field, so the clientDispose handler follows the new
             ' instance.
+            Dim oldClient As TITCP = Client
             Client = New TITCP("ConnectDo")
+            If oldClient IsNot Nothing Then oldClient.Dispose()
             With Client
                 .NoDelay = True
                 ' The state is set to connecting before BeginConnect, so a timer tick that
@@ -199,16 +202,20 @@ Public Class ClassTcpClientAsync
             ' also start the reconnect timer.
             RaiseEvent DataError(Me, ex1, "Connect Do2")
             SetConnectState(EnumConnectState.无法连接)
+        Catch ex As Exception
+            ClassMyLog.WriteException(ex, TraceEventType.Critical, "ConnectDo")
+            SetConnectState(EnumConnectState.无法连接)
         End Try
     End Sub
     Public Sub ConnectCallBack(ByVal ar As System.IAsyncResult)
         Try ''BEGIN TRY
             Dim tcpClient As TITCP = CType(ar.AsyncState, TITCP)
             Dim ns As NetworkStream = tcpClient.GetStream
-            ' Recover resizes the buffer to 8192 bytes and resets the state to 已断开. If
-            ' EndConnect then throws, the handlers below report a failed or broken link, not a
-            ' pending one.
+            ' Recover resizes the buffer to 8192 bytes and resets the state to 已断开, so the
+            ' pending state is put back until EndConnect completes. If EndConnect then throws,
+            ' the handlers below report a failed or broken link, not a pending one.
             Me.recState.Recover()
+            Me.recState.SocketConnState = EnumConnectState.正在连接
 
             tcpClient.EndConnect(ar)
             ns.BeginRead(recState.RealBuffer, 0, Me.recState.BufSizeReadOnly, AddressOf ReadCallBack, ns)
