@@ -9,6 +9,7 @@ Public Class ClassTcpServer
 
     Private sendByteCountValue As ULong
     Private readByteCountValue As ULong
+    Private ReadOnly readByteCountLock As New Object()
 
     Public Property sendByteCount As ULong
         Get
@@ -93,7 +94,6 @@ Public Class ClassTcpServer
             With _TcpLisenter
                 ' ExclusiveAddressUse must be set before the socket is bound.
                 .ExclusiveAddressUse = True
-                .Server.Bind(New IPEndPoint(IPAddress.Any, port))
                 If maxClient > 0 Then
                     .Start(maxClient)
                 Else
@@ -168,11 +168,12 @@ Public Class ClassTcpServer
     End Function
 
     Private Sub acceptCallback(ByVal ar As IAsyncResult)
+        Dim acceptedClient As TcpClient = Nothing
         Try
             Try
                 Dim listener As ClassTcpListener = TryCast(ar.AsyncState, ClassTcpListener)
                 If listener Is Nothing Then Return
-                Dim acceptedClient As TcpClient = listener.EndAcceptTcpClient(ar)
+                acceptedClient = listener.EndAcceptTcpClient(ar)
                 acceptedClient.NoDelay = True
 
                 acceptedClient.Client.IOControl(IOControlCode.KeepAliveValues, GetOptions(), Nothing)
@@ -212,9 +213,12 @@ Public Class ClassTcpServer
                 End Try
             Catch ex As ObjectDisposedException
                 ClassMyLog.WriteException(ex, TraceEventType.Critical, "acceptCallback000222")
+                If acceptedClient IsNot Nothing Then acceptedClient.Close()
             Catch ex As Sockets.SocketException
                 ClassMyLog.WriteException(ex, TraceEventType.Critical, "acceptCallback000333")
+                If acceptedClient IsNot Nothing Then acceptedClient.Close()
             Catch ex As Exception
+                If acceptedClient IsNot Nothing Then acceptedClient.Close()
                 Try
                     ClassMyLog.WriteException(ex, TraceEventType.Critical, String.Format("acceptCallback000:,ex.Source:{0}, ex.StackTrace:{1}, ex.Message:{2}", ex.Source, ex.StackTrace, ex.Message))
                 Catch ez As Exception
@@ -222,9 +226,13 @@ Public Class ClassTcpServer
                 End Try
             End Try
         Finally
-            ' Runs after every accept, failed or not, so a new accept is always posted and one bad
-            ' client does not stop the server from accepting.
-            ListenThread(_TcpLisenter)
+            ' Runs after every accept, failed or not, so while this callback's listener is active a
+            ' new accept is always posted and one bad client does not stop the server from
+            ' accepting. A listener stopped by Close posts none.
+            Dim currentListener As ClassTcpListener = TryCast(ar.AsyncState, ClassTcpListener)
+            If currentListener IsNot Nothing AndAlso currentListener.IsActive Then
+                ListenThread(currentListener)
+            End If
         End Try
     End Sub
 
@@ -285,7 +293,9 @@ Public Class ClassTcpServer
                             Array.Copy(.RealBuffer, 0, data, 0, bytesRead) '复制缓冲区的数据到一定大小的数组中
                             .BufferSize = bytesRead '记录接收的数据长度
                         End With
-                        readByteCount = readByteCount + data.Length
+                        SyncLock readByteCountLock
+                            readByteCount = readByteCount + data.Length
+                        End SyncLock
                         RaiseEvent DataArrival(Nothing, clientState, data) '触发读到数据事件
                         clientState.Itcp.HandleDataArrival(clientState, data)
                         bytesRead = Nothing : data = Nothing
@@ -298,6 +308,7 @@ Public Class ClassTcpServer
                 Catch ex As Exception
                     ' EndRead failed, which usually means the connection was reset, so the stream
                     ' is dropped along with the client.
+                    ClassMyLog.WriteException(ex, TraceEventType.Critical, "tcpServer_ ReadCallback")
                     If netStream IsNot Nothing Then netStream.Dispose()
                     RemoveClient(clientState)
                 End Try
