@@ -64,7 +64,9 @@ Public Class ClassWebApiCallSync(Of T)
                 ' rejects changes to it once the stream is open.
                 .ContentLength = buf.Length
             End With
-            postRequest.GetRequestStream().Write(buf, 0, buf.Length)
+            Using reqStream As Stream = postRequest.GetRequestStream()
+                reqStream.Write(buf, 0, buf.Length)
+            End Using
 
             Using sr As New StreamReader(postRequest.GetResponse().GetResponseStream)
                 Dim objJavaScript As JavaScriptSerializer = New JavaScriptSerializer()
@@ -90,7 +92,7 @@ Public Class ClassWebApiCallSync(Of T)
                     End Try
                 End With
             End Using
-            isSuccess = True
+            isSuccess = False
 
         Catch exp As Exception
             ' The error text carries the stack trace and the src tag. Any failure, including a
@@ -400,9 +402,8 @@ Public Class ClassWebApiCallSync(Of T)
                             string_recive = Left(string_recive, string_recive.Length - 1)
                         End If
                         string_recive = string_recive.Replace("\""", """")
-                        ' The search text here contains a backslash before the closing quote,
-                        ' "isZip\":0.
-                        If string_recive.Contains("""isZip\"":0") Then
+                        ' The search text here is "isZip":0, as in GetWebApiCallDataDo.
+                        If string_recive.Contains("""isZip"":0") Then
                             string_recive = string_recive.Replace("\\""", "\""")
                         End If
                         If _isWriteLog Then
