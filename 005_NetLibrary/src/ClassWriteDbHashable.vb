@@ -77,12 +77,14 @@ Public Class ClassWriteDbHashable(Of T)
             Else
                 ' Records with the same mainKey accumulate in one list, and that list is later
                 ' written or failed as a unit.
-                Dim slist As List(Of T) = mainCache.GetValue(mainKey)
-                If slist Is Nothing Then
-                    slist = New List(Of T)
-                End If
-                slist.Add(sm)
-                mainCache.Add(mainKey, slist, 0)
+                SyncLock mainCache
+                    Dim slist As List(Of T) = mainCache.GetValue(mainKey)
+                    If slist Is Nothing Then
+                        slist = New List(Of T)
+                    End If
+                    slist.Add(sm)
+                    mainCache.Add(mainKey, slist, 0)
+                End SyncLock
             End If
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, String.Format("ClassWriteDbHashable_Add,{0},{1}", mainCache.GetCount, ex.StackTrace))
@@ -106,22 +108,26 @@ Public Class ClassWriteDbHashable(Of T)
             ' write go to the next tick.
             SyncLock mainCache
                 writeCacheTmp = ModulePublic.DeepCopyByReflect(Of ClassHashtableHelper(Of List(Of T)))(mainCache, "ClassWriteDbHashable1")
+                If writeCacheTmp IsNot Nothing Then
+                    ClassMyLog.WriteEntry($"当前缓存数量：{mainCache.GetCount()}")
+                    mainCache.Clear()
+                End If
             End SyncLock
             If writeCacheTmp Is Nothing Then
                 ' mainCache is not cleared on this path, so its records are retried on the next
                 ' tick.
                 Exit Sub
             End If
-            ClassMyLog.WriteEntry($"当前缓存数量：{mainCache.GetCount()}")
-            mainCache.Clear()
             If writeCacheTmp.GetCount = 0 Then
                 Exit Sub
             End If
             Dim ie As IEnumerator = writeCacheTmp.GetIe
             Dim dt As DataTable = GetInitTable()
             If dt Is Nothing Then
-                ' The snapshot is dropped here: mainCache is already cleared, and nothing goes to
-                ' failCache or the fail file.
+                ' mainCache is already cleared, so the snapshot is appended to the fail file here.
+                SyncLock failCache
+                    ModuleMem.SaveMemFileFromHashtable(GetFailFile(), writeCacheTmp, "ClassWriteDbHashable_ addfail ", FileMode.Append)
+                End SyncLock
                 writeCacheTmp = Nothing
                 '如果是数据表结构不存在的问题无法修复，防止无限死循环
                 ClassMyLog.WriteEntry("ClassWriteDbHashable_ add出错，退出")
@@ -130,13 +136,15 @@ Public Class ClassWriteDbHashable(Of T)
 
             BatchWriteData(ie, dt, writeCacheTmp, "-writeCache-")
 
-            If failCache.GetCount > 0 Then
-                ' Failed batches are appended to the day's file, then failCache is cleared so they
-                ' are not saved twice.
-                ModuleMem.SaveMemFileFromHashtable(GetFailFile(), failCache, "ClassWriteDbHashable_ addfail ", FileMode.Append)
-                ClassMyLog.WriteEntry("failCache:" & failCache.GetCount)
-                failCache.Clear()
-            End If
+            SyncLock failCache
+                If failCache.GetCount > 0 Then
+                    ' Failed batches are appended to the day's file, then failCache is cleared so they
+                    ' are not saved twice.
+                    ModuleMem.SaveMemFileFromHashtable(GetFailFile(), failCache, "ClassWriteDbHashable_ addfail ", FileMode.Append)
+                    ClassMyLog.WriteEntry("failCache:" & failCache.GetCount)
+                    failCache.Clear()
+                End If
+            End SyncLock
             writeCacheTmp.Clear()
             writeCacheTmp = Nothing
             dt = Nothing
@@ -171,10 +179,12 @@ Public Class ClassWriteDbHashable(Of T)
                     ' BeginWrite has consumed the enumerator, so it is rewound before the keys are
                     ' read again.
                     ie.Reset()
-                    While ie.MoveNext
-                        Dim de As KeyValuePair(Of String, List(Of T)) = ie.Current
-                        failCache.Add(de.Key, de.Value, 0)
-                    End While
+                    SyncLock failCache
+                        While ie.MoveNext
+                            Dim de As KeyValuePair(Of String, List(Of T)) = ie.Current
+                            failCache.Add(de.Key, de.Value, 0)
+                        End While
+                    End SyncLock
                     Exit Sub
                 End If
                 Dim ctmp1 As New ClassHashtableHelper(Of List(Of T))
