@@ -39,7 +39,7 @@ Public Class ClassXmlOprHelper
                         dt.Day = 1 Then
                         obj = ""
                     Else
-                        obj = dt.ToString("yyyy/MM/dd HH:mm:ss")
+                        obj = dt.ToString("yyyy/MM/dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)
                     End If
 
                 End If
