@@ -131,7 +131,7 @@ Namespace GarroRel
                     Return Nothing
                 End If
             Else
-                If result.code = EnumYktBalanceResult.请求失败 Then
+                If result IsNot Nothing AndAlso result.code = EnumYktBalanceResult.请求失败 Then
                 End If
                 ClassMyLog.WriteEntry($"获取YKT车辆状态数据失败,{errStr}")
                 Return Nothing
