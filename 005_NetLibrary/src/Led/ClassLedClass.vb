@@ -527,7 +527,7 @@ Public Structure StruLedTimeYearLine
         ToByte = ToByte + timeFormat
         ToByte = ToByte + (yearFormat << 1)
         ToByte = ToByte + (lines << 2)
-        Return &HFF
+        Return ToByte
     End Function
     Public Sub FromByte(ByVal b As Byte)
         Dim i As Integer = 0
@@ -724,8 +724,8 @@ Public Structure StruSendTxtToWindowContent 'C52 发文本到节目窗口命令B
             ' branches on txtType when it runs.
             bTmp = Data
             ReDim Preserve bTmp(body.Length - n - 1)
+            Array.Copy(body, n, bTmp, 0, body.Length - n)
             Data = bTmp
-            Array.Copy(body, n, Data, 0, body.Length - n)
             Return True
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "StruSendTxtToWindowContent_FromBytes")
