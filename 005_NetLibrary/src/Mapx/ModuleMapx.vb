@@ -56,12 +56,11 @@ Public Module ModuleMapx
     ''' <remarks></remarks>
     Public Sub convertMC2LL(ByVal x As Double, ByVal y As Double, ByRef lng As Double, ByRef lat As Double)
         ' Band lookup compares the magnitude of y against MCBAND.
-        x = Math.Abs(x)
-        y = Math.Abs(y)
+        Dim absY As Double = Math.Abs(y)
         Dim CE As Double() = Nothing
         Dim h As Integer = MCBAND.Length
-        For i As Integer = 0 To h
-            If y > MCBAND(i) Then
+        For i As Integer = 0 To h - 1
+            If absY >= MCBAND(i) Then
                 CE = MC2LL.GetRow(i)
                 Exit For
             End If
@@ -91,7 +90,7 @@ Public Module ModuleMapx
         Next
         ' Negative latitudes match no row in the loop above, so only they reach this search.
         If CE Is Nothing Then
-            For i As Integer = LLBAND.Length - 1 To 0 Step -1
+            For i As Integer = 0 To LLBAND.Length - 1
                 If lat <= -LLBAND(i) Then
                     CE = LL2MC.GetRow(i)
                     Exit For
@@ -466,8 +465,8 @@ Public Module ModuleMapx
     ''' <remarks></remarks>
     Public Function GetP21(ByVal lng0 As Double, ByVal lat0 As Double, ByVal angle As Double, ByVal distance As Double) As Double()
         ' An angle of 0 points east, because cosine feeds longitude and sine feeds latitude.
-        Dim lng2 As Double = lng0 + Math.Cos(angle) * distance / EARTH_RADIUS
-        Dim lat2 As Double = lat0 + Math.Sin(angle) * distance / EARTH_RADIUS
+        Dim lng2 As Double = lng0 + degrees(Math.Cos(angle) * distance / EARTH_RADIUS)
+        Dim lat2 As Double = lat0 + degrees(Math.Sin(angle) * distance / EARTH_RADIUS)
         Return New Double() {lng2, lat2}
     End Function
 #End Region
