@@ -112,6 +112,8 @@ Public Class ClassMaterial
             belongSiteValue = value
             If value.Length > 0 Then
                 belongSiteListValue = ModuleString.ConvertStringToListInt(value, ModuleEnum.SplitStrType.逗号, StringSplitOptions.RemoveEmptyEntries)
+            Else
+                belongSiteListValue = New List(Of Integer)
             End If
         End Set
         Get
@@ -170,7 +172,7 @@ SET         materialId ='{0}', checkDate ='{1}', checkContent ='{2}',
 checkResult ='{3}', checkPerson ='{4}', createDate ='{5}', cardId ='{6}',
 materialSn ={7},creator='{8}',mtType={9},materialName='{10}' where sn={11}",
 Replace(Trim(.materialId), "'", "''"), Trim(.checkDate),
-Replace(Trim(.checkContent), "'", "''"), Replace(Trim(.checkResult), "'", "''"), Replace(Trim(.checkPerson), "'", "''"), Now, Replace(Trim(.cardId), "'", "''"), .materialSn, Replace(.creator, "'", "''"), _temptype, Replace(Trim(.materialName), "'", "''"), .sn)
+Replace(Trim(.checkContent), "'", "''"), Replace(Trim(.checkResult), "'", "''"), Replace(Trim(.checkPerson), "'", "''"), .createDate, Replace(Trim(.cardId), "'", "''"), .materialSn, Replace(.creator, "'", "''"), _temptype, Replace(Trim(.materialName), "'", "''"), .sn)
 
             Return ModuleSql.SqlExecuteNonQuery(sqlCon, sqlStr)
         End With
@@ -305,7 +307,7 @@ Replace(Trim(.materialId), "'", "''"), Replace(Trim(.materialName), "'", "''"), 
 SET         materialId ='{0}', materialName ='{1}', outCount ={2}, unit ='{3}', 
 [use] ='{4}', returnDate ='{5}', cardId ='{6}', isReturn ='{7}', materialSn ='{8}',
 createDate='{9}',creator='{10}',mtType={11},borrowerId={12},borrower='{13}' where sn={14}",
-Replace(Trim(.materialId), "'", "''"), Replace(Trim(.materialName), "'", "''"), .outCount, Replace(Trim(.unit), "'", "''"), Replace(Trim(.use), "'", "''"), Trim(.returnDate), Replace(Trim(.cardId), "'", "''"), Trim(.isReturn), .materialSn, Now, Replace(Trim(.creator), "'", "''"), _temptype, .borrowerId, Replace(Trim(.borrower), "'", "''"), .sn)
+Replace(Trim(.materialId), "'", "''"), Replace(Trim(.materialName), "'", "''"), .outCount, Replace(Trim(.unit), "'", "''"), Replace(Trim(.use), "'", "''"), Trim(.returnDate), Replace(Trim(.cardId), "'", "''"), Trim(.isReturn), .materialSn, .createDate, Replace(Trim(.creator), "'", "''"), _temptype, .borrowerId, Replace(Trim(.borrower), "'", "''"), .sn)
             Return ModuleSql.SqlExecuteNonQuery(sqlCon, sqlStr)
         End With
     End Function
