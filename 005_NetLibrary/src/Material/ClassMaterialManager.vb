@@ -100,6 +100,13 @@ Public Class ClassMaterialManager
                     If tClass Is Nothing Then
                         ret = Insert(sqlcon, t0)
                     Else
+                        If Array.IndexOf(excelCols, "incount") < 0 Then t0.inCount = tClass.inCount
+                        If Array.IndexOf(excelCols, "remaincount") < 0 Then t0.remainCount = tClass.remainCount
+                        If Array.IndexOf(excelCols, "length") < 0 Then t0.length = tClass.length
+                        If Array.IndexOf(excelCols, "width") < 0 Then t0.width = tClass.width
+                        If Array.IndexOf(excelCols, "height") < 0 Then t0.height = tClass.height
+                        If Array.IndexOf(excelCols, "weight") < 0 Then t0.weight = tClass.weight
+                        If Array.IndexOf(excelCols, "belongsitename") < 0 Then t0.belongSiteName = tClass.belongSiteName
                         ret = Update(sqlcon, t0)
                     End If
 
