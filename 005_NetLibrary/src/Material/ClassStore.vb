@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports System.Globalization
 
 Namespace Material
     Public Class ClassStoreManager
@@ -34,15 +35,15 @@ Namespace Material
                 ' CByte means an EnumStoreType value outside 0 to 255 throws OverflowException
                 ' before any SQL runs.
                 Dim typeInt As Integer = CByte(.type)
-                ' Decimals and Now are written in the current culture's format. With a comma as
-                ' decimal separator, a width like 1.5 becomes "1,5", which shifts the VALUES list.
-                Dim cmdTxt1 As String = String.Format("INSERT INTO materialStore
+                ' Decimals are written in the invariant culture and Now in ISO 8601 form, so a
+                ' width like 1.5 stays "1.5" and the VALUES list keeps its shape on any culture.
+                Dim cmdTxt1 As String = String.Format(CultureInfo.InvariantCulture, "INSERT INTO materialStore
                 (storeName, width, length, height, place, picUrl, manager, phone, region, memo, createDate, creator, sensorId, type, 
                 belongTo)
 VALUES   ('{0}', {1}, {2}, {3}, '{4}', '{5}', '{6}', '{7}',
 {8}, '{9}', '{10}', '{11}', {12}, {13}, {14})",
                                                       SqlText(.storeName), .width, .length, .height, SqlText(.place), SqlText(.picUrl), SqlText(.manager), SqlText(.phone), .region, SqlText(.memo),
-                                                      Now, SqlText(.creator), .sensorId, typeInt, .belongTo)
+                                                      Now.ToString("s", CultureInfo.InvariantCulture), SqlText(.creator), .sensorId, typeInt, .belongTo)
                 Return ModuleSql.SqlExecuteNonQuery(sqlCon, cmdTxt1)
             End With
 
@@ -53,12 +54,12 @@ VALUES   ('{0}', {1}, {2}, {3}, '{4}', '{5}', '{6}', '{7}',
                 Dim typeInt As Integer = CByte(.type)
                 ' createDate is reset to Now on every update, so after an edit it holds the edit
                 ' time, not the insert time.
-                Dim cmdTxt1 As String = String.Format("UPDATE  materialStore
+                Dim cmdTxt1 As String = String.Format(CultureInfo.InvariantCulture, "UPDATE  materialStore
 SET         storeName ='{0}', width ={1}, length ={2}, height ={3}, place ='{4}',
 picUrl ='{5}', manager ='{6}', phone = '{7}', region ={8}, memo ='{9}', createDate ='{10}', 
                 creator ='{11}', sensorId ={12}, type ={13}, belongTo ={14} where sn={15}",
                                                       SqlText(.storeName), .width, .length, .height, SqlText(.place), SqlText(.picUrl), SqlText(.manager), SqlText(.phone), .region, SqlText(.memo),
-                                                      Now, SqlText(.creator), .sensorId, typeInt, .belongTo, .sn)
+                                                      Now.ToString("s", CultureInfo.InvariantCulture), SqlText(.creator), .sensorId, typeInt, .belongTo, .sn)
                 Return ModuleSql.SqlExecuteNonQuery(sqlCon, cmdTxt1)
             End With
         End Function
