@@ -104,9 +104,9 @@ Public Class IListComparer(Of T)
         If result = 0 Then
             Return result
         ElseIf isAsc Then
-            Return -1 * result
-        Else
             Return result
+        Else
+            Return -1 * result
         End If
     End Function
 End Class
