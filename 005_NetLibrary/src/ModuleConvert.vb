@@ -90,9 +90,13 @@ Public Module ModuleConvert
         If Not IsNumeric(s) Then
             Return 0
         Else
-            ' IsNumeric also accepts values that CInt cannot hold, so "3000000000" throws
-            ' OverflowException, and fractions are rounded.
-            Return CInt(s)
+            ' IsNumeric also accepts values that CInt cannot hold, so "3000000000" gives 0,
+            ' and fractions are rounded.
+            Try
+                Return CInt(s)
+            Catch ex As OverflowException
+                Return 0
+            End Try
         End If
 
     End Function
