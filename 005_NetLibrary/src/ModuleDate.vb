@@ -51,7 +51,7 @@ Public Module ModuleDate
         Try
             Dim arr(bcdStr.Length / 2 - 1) As Byte
             For i As Integer = 0 To arr.Length - 1
-                arr(i) = CByte(Mid(bcdStr, i * 2 + 1, 2))
+                arr(i) = Convert.ToByte(Mid(bcdStr, i * 2 + 1, 2), 16)
             Next
             Return ConvertBcdHexToDateFullYear(arr)
         Catch ex As Exception
@@ -63,7 +63,7 @@ Public Module ModuleDate
         Try
             Dim arr(bcdStr.Length / 2 - 1) As Byte
             For i As Integer = 0 To arr.Length - 1
-                arr(i) = CByte(Mid(bcdStr, i * 2 + 1, 2))
+                arr(i) = Convert.ToByte(Mid(bcdStr, i * 2 + 1, 2), 16)
             Next
             Return ConvertBcdHexToDate(arr)
         Catch ex As Exception
@@ -573,7 +573,7 @@ Public Module ModuleDate
             Dim di As New DateInMonth
             ' Pieces are per calendar day, and later ones start at 00:00:01. startTime must not be
             ' after endTime.
-            If (endTime.Day = startTime.Day) And (endTime.Month = startTime.Month) Then
+            If (endTime.Day = startTime.Day) And (endTime.Month = startTime.Month) And (endTime.Year = startTime.Year) Then
                 di.StartDate = startTime
                 di.EndDate = endTime
                 dateInMonth.Add(di)
@@ -746,9 +746,9 @@ Public Module ModuleDate
         Dim t1 As String = t(1).Trim
         st = CDate(String.Format("{0} {1}", dayStr, t0))
         et = CDate(String.Format("{0} {1}", dayStr, t1))
-        '如果开始小时大于结束小时
+        '如果开始时间晚于结束时间
 
-        If st.Hour > et.Hour Then
+        If st > et Then
             et = DateAdd(DateInterval.Day, 1, et)
         End If
     End Sub
