@@ -137,7 +137,7 @@ Public Module ModuleEscape
             If (sindex > searchBytes.Length - flag.Length) Then
                 Return -1
             End If
-            While sindex < searchBytes.Length - flag.Length
+            While sindex <= searchBytes.Length - flag.Length
                 Dim result As Integer = GetFlagIndexInArray(searchBytes, flag, sindex)
                 ' -1 (no first-byte hit at all) and a real index both return. Only -2 moves on one
                 ' position and retries.
