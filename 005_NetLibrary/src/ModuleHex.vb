@@ -32,6 +32,7 @@ Public Module ModuleHex
         For i As Integer = 1 To hexStr.Length - 1 Step 2
             s &= Mid(hexStr, i, 2) & "-"
         Next
+        If s.Length = 0 Then Return Nothing
         s = Strings.Left(s, s.Length - 1)
         Return ConvertHexStringToArray(s)
     End Function
