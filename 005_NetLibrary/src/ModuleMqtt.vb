@@ -104,15 +104,15 @@ Public Module ModuleMqtt
     End Function
 
     ''' <summary>
-    ''' Returns the text between the from-th and to-th "/", where a from of 0 means the start of the
+    ''' Returns the text between the from-th and to-th sign, where a from of 0 means the start of the
     ''' topic. Example: "position/gate/up/data" with from 1 and to 2 gives "gate". Returns "" when
     ''' the topic has too few slashes, so the last segment cannot be reached unless the topic ends
     ''' with "/".
     ''' </summary>
     Public Function GetSignStrBetween(topic As String, sign As String, from As Integer, [to] As Integer) As String
-        Dim index1 As Integer = FindSignByCount(topic, "/", from)
+        Dim index1 As Integer = FindSignByCount(topic, sign, from)
         If index1 = -1 Then Return ""
-        Dim index2 As Integer = FindSignByCount(topic, "/", [to])
+        Dim index2 As Integer = FindSignByCount(topic, sign, [to])
         If index2 = -1 Then Return ""
         ' Mid is 1-based: index1 + 1 is the first character after the from-th slash, and the
         ' length stops just before the to-th slash. If to is not greater than from, the length is
