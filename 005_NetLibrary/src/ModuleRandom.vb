@@ -61,7 +61,7 @@ Public Module ModuleRandom
     ''' </summary>
     ''' <returns></returns>
     Public Function GetRandomHHmmss() As String
-        Return String.Format("{0}{1}{2}", randomGenerator.Next(1, 23).ToString("d2"), randomGenerator.Next(0, 59).ToString("d2"), randomGenerator.Next(0, 59).ToString("d2"))
+        Return String.Format("{0}{1}{2}", randomGenerator.Next(0, 24).ToString("d2"), randomGenerator.Next(0, 60).ToString("d2"), randomGenerator.Next(0, 60).ToString("d2"))
     End Function
 
     Public Function GenerateRandomString(pwdLen As Integer) As String
