@@ -312,6 +312,9 @@ Public Module ModuleSql
     ''' <returns></returns>
     Public Function GetClassFromDataReader(Of T)(r As IDataReader, tag As String) As T
         Try
+            If GetType(T) Is GetType(String) Then
+                Return CType(CObj(If(TypeOf r(0) Is DBNull, "", Trim(CStr(r(0))))), T)
+            End If
             Dim calssItem = Activator.CreateInstance(Of T)
             Dim cnt As Integer = r.FieldCount
             For idx As Integer = 0 To cnt - 1
@@ -359,10 +362,10 @@ Public Module ModuleSql
                                         v = 0
                                     End If
                                 ElseIf pInfo.PropertyType.IsClass Then
-                                    v = Newtonsoft.Json.JsonConvert.DeserializeObject(CStr(v))
+                                    v = Newtonsoft.Json.JsonConvert.DeserializeObject(CStr(v), pInfo.PropertyType)
                                 End If
                         End Select
-                        pInfo.SetValue(calssItem, ChangeType(v, pInfo.PropertyType))
+                        pInfo.SetValue(calssItem, If(pInfo.PropertyType.IsClass, v, ChangeType(v, pInfo.PropertyType)))
                     End If
                 Catch ex As Exception
                     ClassMyLog.WriteException(ex, TraceEventType.Critical, "GetClassFromDataReader:" & tag & ex.StackTrace)
@@ -392,6 +395,9 @@ Public Module ModuleSql
                 End If
                 Dim lst As New List(Of T)
                 Do While r.Read
+                    If TypeOf r(colName) Is DBNull Then
+                        Continue Do
+                    End If
                     Dim item As T = r(colName)
                     If item IsNot Nothing Then
                         lst.Add(item)
@@ -541,7 +547,7 @@ Public Module ModuleSql
         Dim doub = GetType(Double).Name
         For Each f In lst
             Dim v = CommonDll.ModuleMem.GetDataByPropertyByName(src, f)
-            Dim typeName = v.GetType().Name
+            Dim typeName = If(v Is Nothing, str, v.GetType().Name)
             Dim value As String = ""
             Select Case typeName
                 Case int, float, doub
@@ -555,7 +561,7 @@ Public Module ModuleSql
                 Case Else
                     value = String.Format("'{0}'", EscapeSqlText(v))
             End Select
-            If v.GetType().IsEnum Then
+            If v IsNot Nothing AndAlso v.GetType().IsEnum Then
                 Dim enum_i As Integer = [Enum].Parse(v.GetType(), v)
                 value = String.Format("{0}", enum_i)
             End If
@@ -583,7 +589,7 @@ Public Module ModuleSql
         Dim lstUpdate As New List(Of String)
         For Each f In lst
             Dim v = CommonDll.ModuleMem.GetDataByPropertyByName(src, f)
-            If Not IsNumeric(v) Then
+            If Not IsNumeric(v) OrElse TypeOf v Is String Then
                 'not number
                 lstUpdate.Add(String.Format("{0}='{1}'", f, EscapeSqlText(v)))
             Else
@@ -701,8 +707,7 @@ Public Module ModuleSql
         Dim exist = CheckIsTableExist(tn, dbStr)
         If Not exist Then
             '不存在 自动创建表
-            CreateTableDaily(tableDate, dbStr, storeProcName)
-            Return True
+            Return CreateTableDaily(tableDate, dbStr, storeProcName)
         Else
             Return True
         End If
@@ -737,7 +742,7 @@ Public Module ModuleSql
         If rv > 0 Then
             Return True
         End If
-        Return False
+        Return Not CheckIsTableExist(tn, sqlCon)
     End Function
 
 
@@ -797,6 +802,7 @@ Public Module ModuleSql
                         .CommandText = System.Enum.GetName(GetType(ENumStoreProcName), storeName)
                         AddIdbSQLParameter("@cDate", tableDate, cmd)
                         .ExecuteNonQuery()
+                        Return True
                     End With
                 End Using
             End Using
