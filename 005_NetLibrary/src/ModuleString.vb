@@ -419,7 +419,7 @@ Public Module ModuleString
     End Function
 
     Public Function GetStringListInSpliter(src As String, startStr As String, endStr As String, Optional startIndex As Integer = 0) As List(Of String)
-        Dim i As Integer = 0
+        Dim i As Integer = startIndex
         Dim result As New List(Of String)
 
         ' Stops when the cursor turns -1 or reaches the end of src; "[a][b]" yields "a" and "b".
@@ -447,14 +447,14 @@ Public Module ModuleString
             Return src
         End If
 
-        Dim ed As Integer = src.IndexOf(endStr, st)
+        Dim ed As Integer = src.IndexOf(endStr, st + startLen)
         If ed = -1 Then
             Return src
         End If
 
-        ' The first span from startStr through the character at ed is dropped: "ab[cd]ef" with "["
+        ' The first span from startStr through the end marker is dropped: "ab[cd]ef" with "["
         ' and "]" gives "abef".
-        Return String.Format("{0}{1}", Left(src, st), Right(src, src.Length - ed - 1))
+        Return String.Format("{0}{1}", Left(src, st), Right(src, src.Length - ed - endLen))
     End Function
 
     ''' <summary>
@@ -711,21 +711,22 @@ Public Module ModuleString
     <Runtime.CompilerServices.Extension()>
     Public Function ConvertJsonDateToDateStr(jsonString As String) As DateTime
         Dim index = jsonString.IndexOf("(")
-        Dim index2 = jsonString.IndexOf("+")
+        Dim index2 = jsonString.IndexOfAny(New Char() {"+"c, "-"c}, index + 2)
         ' Mid is 1-based, so index + 2 starts right after "(" and the length covers only the
-        ' millisecond digits before "+". Text without "+" gives a negative length and throws.
+        ' millisecond digits before the offset sign. Text without an offset gives a negative length and throws.
         Dim jsDatetime As Int64 = CLng(Mid(jsonString, index + 2, index2 - index - 1))
         Dim dt = GetDateFromUtcMs(jsDatetime)
 
-        index = jsonString.IndexOf("+")
+        index = index2
         index2 = jsonString.IndexOf(")")
         Dim s = Mid(jsonString, index + 2, index2 - index - 1)
-        Dim t = CInt(Mid(s, 1, 2))
-        ' The first two offset digits are added as hours and the next two as seconds, so "+0800"
-        ' adds 8 hours.
+        Dim sign = If(jsonString(index) = "-"c, -1, 1)
+        Dim t = sign * CInt(Mid(s, 1, 2))
+        ' The first two offset digits are added as hours and the next two as minutes, negated for
+        ' a "-" offset, so "+0800" adds 8 hours.
         dt = DateAdd(DateInterval.Hour, t, dt)
-        t = CInt(Mid(s, 3, 2))
-        dt = DateAdd(DateInterval.Second, t, dt)
+        t = sign * CInt(Mid(s, 3, 2))
+        dt = DateAdd(DateInterval.Minute, t, dt)
 
         Return dt
     End Function
@@ -834,7 +835,7 @@ Public Module ModuleString
     Public Function ConvertStringToList(src As String, splitter As ModuleEnum.SplitStrType, sso As StringSplitOptions) As List(Of String)
         Try
             Dim split As String
-            ' Splitter values without a Case here, such as 冒号 or 分号, leave split as "".
+            ' Splitter values without a Case here leave split as "".
             split = ""
 
             Select Case splitter
@@ -848,6 +849,14 @@ Public Module ModuleString
                     split = ","
                 Case ModuleEnum.SplitStrType.点号
                     split = "."
+                Case ModuleEnum.SplitStrType.冒号
+                    split = ":"
+                Case ModuleEnum.SplitStrType.分号
+                    split = ";"
+                Case ModuleEnum.SplitStrType.中横线
+                    split = "-"
+                Case ModuleEnum.SplitStrType.正斜线
+                    split = "/"
             End Select
 
             Dim splitArray As String() = New String() {split}
