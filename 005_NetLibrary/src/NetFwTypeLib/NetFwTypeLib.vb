@@ -20,6 +20,9 @@ Public Interface INetFwOpenPort
     <DispId(1)>
     Property Name() As <MarshalAs(UnmanagedType.BStr)> String
 
+    <DispId(2)>
+    Property IpVersion As Integer
+
     <DispId(3)>
     Property Protocol As NET_FW_IP_PROTOCOL_
 
@@ -29,6 +32,9 @@ Public Interface INetFwOpenPort
     <DispId(5)>
     Property Scope() As NET_FW_SCOPE_
 
+    <DispId(6)>
+    Property RemoteAddresses() As <MarshalAs(UnmanagedType.BStr)> String
+
     <DispId(7)>
     Property Enabled() As Boolean
 
@@ -36,6 +42,9 @@ End Interface
 <ComImport(), Guid("c0e9d7fa-e07e-430a-b19a-090ce82d92e2"), TypeIdentifier()>
 Public Interface INetFwOpenPorts
     Inherits System.Collections.IEnumerable
+
+    <DispId(1)>
+    ReadOnly Property Count As Integer
 
     <DispId(2)>
     Sub Add(<[In](), MarshalAs(UnmanagedType.Interface)> ByVal Port As INetFwOpenPort)
@@ -45,6 +54,9 @@ Public Interface INetFwOpenPorts
     ''' </summary>
     <DispId(3)>
     Sub Remove(<[In]()> ByVal portNumber As Integer, <[In]()> ByVal ipProtocol As NET_FW_IP_PROTOCOL_)
+
+    <DispId(4)>
+    Function Item(<[In]()> ByVal portNumber As Integer, <[In]()> ByVal ipProtocol As NET_FW_IP_PROTOCOL_) As <MarshalAs(UnmanagedType.Interface)> INetFwOpenPort
 
     ''' <summary>
     ''' DispId -4 is the COM new-enum member. The marshaler turns the returned IEnumVARIANT into an
@@ -63,6 +75,21 @@ Public Interface INetFwPolicy
 End Interface
 <ComImport(), Guid("174a0dda-e9f9-449d-993b-21ab667ca456"), TypeIdentifier()>
 Public Interface INetFwProfile
+    <DispId(1)>
+    ReadOnly Property [Type] As Integer
+    <DispId(2)>
+    Property FirewallEnabled As Boolean
+    <DispId(3)>
+    Property ExceptionsNotAllowed As Boolean
+    <DispId(4)>
+    Property NotificationsDisabled As Boolean
+    <DispId(5)>
+    Property UnicastResponsesToMulticastBroadcastDisabled As Boolean
+    <DispId(6)>
+    ReadOnly Property RemoteAdminSettings As <MarshalAs(UnmanagedType.Interface)> Object
+    <DispId(7)>
+    ReadOnly Property IcmpSettings As <MarshalAs(UnmanagedType.Interface)> Object
+
     <DispId(8)>
     ReadOnly Property GloballyOpenPorts() As <MarshalAs(UnmanagedType.Interface)> INetFwOpenPorts
 
