@@ -34,8 +34,8 @@ Imports System.Runtime.InteropServices
     End Sub
 
     Public Overloads Sub Dispose() Implements IDisposable.Dispose
-        ' The flag is set before Dispose(True) runs, so the guarded block there does not run on
-        ' this path.
+        ' The flag guards the close below and is cleared just before Dispose(True), so the guarded
+        ' block there runs on this path.
         If Me._disposing = False Then
             Me._disposing = True
             Try
@@ -46,6 +46,7 @@ Imports System.Runtime.InteropServices
             Catch ex As Exception
                 ClassMyLog.WriteException(ex, TraceEventType.Critical, Me.GetType.Name + "_ " + System.Reflection.MethodInfo.GetCurrentMethod().Name)
             Finally
+                Me._disposing = False
                 Me.Dispose(True)
                 GC.SuppressFinalize(Me)
             End Try
