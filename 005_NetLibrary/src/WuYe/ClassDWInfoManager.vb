@@ -155,7 +155,7 @@ Public Class ClassDWInfoManager
                                SqlEscape(.ZAGLDWBM), SqlEscape(.GAGL_DWFL), SqlEscape(.DWMC), SqlEscape(.SJMC), SqlEscape(.DWLXDM), SqlEscape(.KYRQ), SqlEscape(.TYRQ01), SqlEscape(.JYFWZY), SqlEscape(.JYFWJY), SqlEscape(.SFYYYZZ), SqlEscape(.YYZZH),
                                SqlEscape(.LXDH), SqlEscape(.DWDZ_DZBM), Trim(zxdsbm), SqlEscape(.DWDZ_QHNXXDZ),
                                 SqlEscape(.FDDBR_GMSFHM), SqlEscape(.FDDBR_XM), SqlEscape(.FDDBR_LXDH), SqlEscape(.ZDDWBS),
-                                SqlEscape(.DWGLJB), SqlEscape(.GXSJ), SqlEscape(.sqId), SqlEscape(.ZXSJ), SqlEscape(.ZXSJBZ), SqlEscape(.ZXYY), SqlEscape(.SJLY), SqlEscape(.creator), SqlEscape(.belongTo), SqlEscape(.tag), Guid.NewGuid.ToString,
+                                SqlEscape(.DWGLJB), SqlEscape(.GXSJ), SqlEscape(.sqId), SqlEscape(.ZXSJ), SqlEscape(.ZXSJBZ), SqlEscape(.ZXYY), SqlEscape(.SJLY), SqlEscape(.creator), SqlEscape(.belongTo), SqlEscape(.tag), If(String.IsNullOrEmpty(.guid), Guid.NewGuid.ToString, SqlEscape(.guid)),
                     SqlEscape(.XQ_DZBM), SqlEscape(.SSSJ), SqlEscape(.SSFXJ), SqlEscape(.SSPCS), SqlEscape(.SSZRQ), SqlEscape(.dwjc), SqlEscape(.SCSJ), SqlEscape(.SCBS), SqlEscape(.SQ_DZBM), SqlEscape(.SQ_DZMC))
                 ' Returns the affected row count; -1 means an exception was logged.
                 Return ModuleSql.SqlExecuteNonQuery(sqlCon, cmdText)
