@@ -27,7 +27,8 @@ Namespace WuYe
             End Get
             Set(value As String)
                 membersValue = value
-                If value.Length > 0 Then
+                memberList = New List(Of KvObject)
+                If Not String.IsNullOrEmpty(value) Then
                     Try
                         memberList = ClassJSONHelper.JsDeserializeShared(Of List(Of KvObject))(value)
                     Catch ex As Exception
