@@ -417,7 +417,8 @@ Namespace WuYe
                            affectedRows = Me.Insert(sqlConn, vehicle)
                            flg = "插入"
                        Else
-                           If vehicle.guid.Length = 0 Then vehicle.guid = Guid.NewGuid.ToString
+                           If vehicle.guid.Length = 0 Then vehicle.guid = If(String.IsNullOrEmpty(tExist.guid), Guid.NewGuid.ToString, tExist.guid)
+                           If String.IsNullOrEmpty(vehicle.SQ_GUID) Then vehicle.SQ_GUID = tExist.SQ_GUID
 
 
                            '必须创建人是当前用户的才可以更新
