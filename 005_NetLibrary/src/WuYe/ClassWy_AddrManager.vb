@@ -49,15 +49,21 @@ Namespace WuYe
                     Dim dataList = excelHelper.ImportFromExcel(Of ClassWy_addr)(sr, excelCols, err)
                     If dataList Is Nothing Then Return err
 
+                    For Each addr In dataList
+                        addr.createDate = Now
+                        addr.creator = centersn
+                    Next
+
                     Dim errAppend As New Text.StringBuilder()
                     For Each addr In dataList
 
-                        Dim t2 = Me.GetClassByID(sqlCon, addr.id)
+                        Dim t2 = Me.GetClassByFlag(sqlCon, addr.NODE_CODE)
                         Dim updateRelt As Integer = -1
                         If t2 Is Nothing Then
                             updateRelt = Me.Insert(sqlCon, addr)
                         Else
                             If t2.creator = centersn Then
+                                addr.id = t2.id
                                 updateRelt = Me.Update(sqlCon, addr)
                             End If
                         End If
@@ -120,7 +126,7 @@ Namespace WuYe
                     Dim index = 0
                     For Each addr In dataList
 
-                        Dim t2 = Me.GetClassByID(sqlCon, addr.id)
+                        Dim t2 = Me.GetClassByFlag(sqlCon, addr.NODE_CODE)
                         Dim updateRelt As Integer = -1
                         Dim errMsg = ""
                         If t2 Is Nothing Then
@@ -128,6 +134,7 @@ Namespace WuYe
                             errMsg = "插入"
                         Else
                             If t2.creator = centersn Then
+                                addr.id = t2.id
                                 updateRelt = Me.Update(sqlCon, addr)
                                 errMsg = "更新"
                             End If
