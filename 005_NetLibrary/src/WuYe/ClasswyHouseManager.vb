@@ -67,6 +67,7 @@ Namespace WuYe
                             reason = "插入"
                         Else
                             If cc.creator = centersn Then
+                                house.createDate = cc.createDate
                                 i = Update(sqlConn, house)
                                 reason = "更新"
                             End If
