@@ -73,15 +73,19 @@ Public Class ClassBatchRecRefresh
             ' Swap first so updates arriving during the copy go to the next cycle.
             Dim temp As Hashtable = recHash
             recHash = Hashtable.Synchronized(New Hashtable)
-            Dim en As IEnumerator = temp.GetEnumerator
-            Array.Resize(batchDisplayList, temp.Count)
-            Dim i As Integer = 0
-            Do While en.MoveNext
-                Dim de As DictionaryEntry = en.Current
-                Dim key As String = de.Key, value = de.Value
-                batchDisplayList(i) = New KeyValuePair(Of String, Object)(key, value)
-                i += 1
-            Loop
+            batchDisplayTimer.Stop()
+            sendCount = 0
+            SyncLock temp.SyncRoot
+                Dim en As IEnumerator = temp.GetEnumerator
+                Array.Resize(batchDisplayList, temp.Count)
+                Dim i As Integer = 0
+                Do While en.MoveNext
+                    Dim de As DictionaryEntry = en.Current
+                    Dim key As String = de.Key, value = de.Value
+                    batchDisplayList(i) = New KeyValuePair(Of String, Object)(key, value)
+                    i += 1
+                Loop
+            End SyncLock
             If batchDisplayList.Length Mod splitTime <> 0 Then
                 sendPerNum = (batchDisplayList.Length \ splitTime) + 1
             Else
