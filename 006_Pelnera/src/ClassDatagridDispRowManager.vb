@@ -17,8 +17,10 @@ Public Class ClassDatagridDispRowManager
     Public Sub Remove(tid As String)
         Try
             If rowListTid.ContainsKey(tid) Then
+                If CType(rowListTid(tid), ClassDatagridDispRow).isOnline = WindowsControlLibrary.EnumIsVehicleOnline.在线 Then
+                    onlineCount -= 1
+                End If
                 rowListTid.Remove(tid)
-                onlineCount -= 1
             End If
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "Remove")
@@ -62,7 +64,9 @@ Public Class ClassDatagridDispRowManager
                     Dim DDR As ClassDatagridDispRow = CType(rowListTid(tid), ClassDatagridDispRow)
 
                     rowListTid.Remove(tid)
-                    onlineCount -= 1
+                    If DDR.isOnline = WindowsControlLibrary.EnumIsVehicleOnline.在线 Then
+                        onlineCount -= 1
+                    End If
                     DDR.Dispose()
                     DDR = Nothing
                 End If
@@ -82,7 +86,9 @@ Public Class ClassDatagridDispRowManager
                     Dim DDR As ClassDatagridDispRow = CType(rowListTid(tid), ClassDatagridDispRow)
 
                     rowListTid.Remove(tid)
-                    onlineCount -= 1
+                    If DDR.isOnline = WindowsControlLibrary.EnumIsVehicleOnline.在线 Then
+                        onlineCount -= 1
+                    End If
                     DDR.Dispose()
                     DDR = Nothing
                 End If
