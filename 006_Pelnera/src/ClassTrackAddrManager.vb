@@ -2,6 +2,7 @@ Imports WindowsControlLibrary
 
 Public Class ClassTrackAddrManager
     Private trackList As New List(Of ClassTrackAddr)
+    Private ReadOnly trackLock As New Object
     ''' <summary>
     ''' Coordinates are rounded to three decimals, e.g. 116.39749 * 1000 = 116397.49, CLng gives
     ''' 116397, so 116.397. Points in the same cell share one address request.
@@ -23,12 +24,14 @@ Public Class ClassTrackAddrManager
     ''' fires on a thread-pool thread, so event handlers run off the UI thread.
     ''' </summary>
     Public Sub Start()
-        totalCount = trackList.Count
-        With checkTimer
-            .Interval = 100
-            .Enabled = True
-        End With
-        trackSendCounter = 0
+        SyncLock trackLock
+            totalCount = trackList.Count
+            With checkTimer
+                .Interval = 100
+                .Enabled = True
+            End With
+            trackSendCounter = 0
+        End SyncLock
         GetAddr(New Object)
 
     End Sub
@@ -40,20 +43,24 @@ Public Class ClassTrackAddrManager
         Return trackList
     End Function
     Public Sub Clear()
-        trackList.Clear()
+        SyncLock trackLock
+            trackList.Clear()
+        End SyncLock
     End Sub
 
     Public Function GetIndexList(ByVal lng As Double, ByVal lat As Double) As List(Of KeyValuePair(Of Integer, Integer))
         Try
             lng = CLng(lng * floatCount) / floatCount
             lat = CLng(lat * floatCount) / floatCount
-            Dim index As Integer = IsContainsLngLat(lng, lat)
-            If index <> -1 Then
-                ' Each pair holds the point index and its vType, in the order they were added.
-                Return trackList.Item(index).IndexList
-            Else
-                Return Nothing
-            End If
+            SyncLock trackLock
+                Dim index As Integer = IsContainsLngLat(lng, lat)
+                If index <> -1 Then
+                    ' Each pair holds the point index and its vType, in the order they were added.
+                    Return trackList.Item(index).IndexList
+                Else
+                    Return Nothing
+                End If
+            End SyncLock
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "GetIndexList")
         End Try
@@ -67,19 +74,21 @@ Public Class ClassTrackAddrManager
         Try
             lng = CLng(lng * floatCount) / floatCount
             lat = CLng(lat * floatCount) / floatCount
-            index2 = IsContainsLngLat(lng, lat)
-            kv = New KeyValuePair(Of Integer, Integer)(index, vType)
-            If index2 <> -1 Then
-                trackList.Item(index2).IndexList.Add(kv)
-            Else
-                Dim track As New ClassTrackAddr()
-                With track
-                    .lng = lng
-                    .Lat = lat
-                    .IndexList.Add(kv)
-                End With
-                trackList.Add(track)
-            End If
+            SyncLock trackLock
+                index2 = IsContainsLngLat(lng, lat)
+                kv = New KeyValuePair(Of Integer, Integer)(index, vType)
+                If index2 <> -1 Then
+                    trackList.Item(index2).IndexList.Add(kv)
+                Else
+                    Dim track As New ClassTrackAddr()
+                    With track
+                        .lng = lng
+                        .Lat = lat
+                        .IndexList.Add(kv)
+                    End With
+                    trackList.Add(track)
+                End If
+            End SyncLock
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "GetIndexList_Add")
         End Try
@@ -90,6 +99,7 @@ Public Class ClassTrackAddrManager
         Dim index As Integer
         Dim lat As Double
         Dim lng As Double
+        Dim found As ClassTrackAddr = Nothing
         Try
             ' The timer is paused so a tick cannot resend while this entry is being removed.
             checkTimer.Enabled = False
@@ -98,11 +108,16 @@ Public Class ClassTrackAddrManager
 
             lng = CLng(lng * floatCount) / floatCount
             lat = CLng(lat * floatCount) / floatCount
-            index = IsContainsLngLat(lng, lat)
-            If index >= 0 Then
+            SyncLock trackLock
+                index = IsContainsLngLat(lng, lat)
+                If index >= 0 Then
+                    found = trackList.Item(index)
+                    trackList.RemoveAt(index)  '删除
+                End If
+            End SyncLock
+            If found IsNot Nothing Then
                 '事件
-                RaiseEvent RecAddr(addrRsp, trackList.Item(index))
-                trackList.RemoveAt(index)  '删除
+                RaiseEvent RecAddr(addrRsp, found)
             End If
             GetAddr(New Object)
         Catch ex As Exception
@@ -129,28 +144,40 @@ Public Class ClassTrackAddrManager
     End Function
 
     Public Sub GetAddr(ByVal sender As Object)
+        Dim sendTrack As ClassTrackAddr = Nothing
+        Dim isOver As Boolean = False
+        Dim remaining As Integer
 
         Try
-            If trackList.Count > 0 And trackSendCounter < trackList.Count Then
-                RaiseEvent NeedSendAddr(sender, trackList(trackSendCounter))
-                checkTimer.Enabled = True
-                trackSendCounter += 1
-                ' Wraps to the start, so positions with no answer yet are asked again on later
-                ' ticks until the list is empty.
-                If trackSendCounter >= trackList.Count Then
+            SyncLock trackLock
+                If trackList.Count > 0 And trackSendCounter < trackList.Count Then
+                    sendTrack = trackList(trackSendCounter)
+                    checkTimer.Enabled = True
+                    trackSendCounter += 1
+                    ' Wraps to the start, so positions with no answer yet are asked again on later
+                    ' ticks until the list is empty.
+                    If trackSendCounter >= trackList.Count Then
+                        trackSendCounter = 0
+                    End If
+                ElseIf trackList.Count = 0 Then
+                    isOver = True
+                    checkTimer.Enabled = False
+                ElseIf trackSendCounter >= trackList.Count Then
                     trackSendCounter = 0
+                    checkTimer.Enabled = True
                 End If
-            ElseIf trackList.Count = 0 Then
-                RaiseEvent GetAddrOver(sender)
-                checkTimer.Enabled = False
-            ElseIf trackSendCounter >= trackList.Count Then
-                trackSendCounter = 0
-                checkTimer.Enabled = True
+                remaining = trackList.Count
+            End SyncLock
+            If sendTrack IsNot Nothing Then
+                RaiseEvent NeedSendAddr(sender, sendTrack)
             End If
-            If trackList.Count Mod 10 = 0 Then
+            If isOver Then
+                RaiseEvent GetAddrOver(sender)
+            End If
+            If remaining Mod 10 = 0 Then
                 ' Reported only when the remaining count is a multiple of 10, including zero. For
                 ' example, with totalCount 50 and 20 left: 100 - 40 = 60.
-                RaiseEvent RecProgress(sender, 100 - CLng(trackList.Count / totalCount * 100))
+                RaiseEvent RecProgress(sender, 100 - CLng(remaining / totalCount * 100))
             End If
 
         Catch ex As Exception
