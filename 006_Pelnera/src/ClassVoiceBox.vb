@@ -130,12 +130,13 @@ Public Class ClassVoiceBox
                         End If
 
                     End If
-                    ' A reused entry gets a new number and call index here. Its file name and
-                    ' handle keep the previous call's values until Case 7 replaces them.
+                    ' A reused entry gets a new number and call index here. Its file name,
+                    ' handle and status are cleared until Case 7 sets them again.
                     Dim recordFile As ClassVoiceRecordFile = CType(recordHash(uChannelID), ClassVoiceRecordFile)
                     If recordFile IsNot Nothing Then
                         With recordFile
                             .callPhone = callPhone : .callIndex = GetCallIndex() : .callChannel = uChannelID
+                            .recordFileHandle = 0 : .recordFileName = Nothing : .recordStatus = EnumVoiceRecordStatus.未录音
                         End With
                         recordHash(uChannelID) = recordFile
                     Else
