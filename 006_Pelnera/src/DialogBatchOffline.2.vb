@@ -80,7 +80,6 @@ Public Class DialogBatchOffline
 
     Private Sub OK_Button_Click(sender As Object, e As EventArgs) Handles OK_Button.Click
         Try
-            Me.DialogResult = DialogResult.OK
             '获取离线原因
             Dim whyOffline As String = Trim(ComboBoxSelectCause.SelectedItem)
             ' For "其他", the free-text box replaces the list item, so a blank box counts as a
@@ -109,6 +108,7 @@ Public Class DialogBatchOffline
                 Exit Sub
             End If
 
+            Me.DialogResult = DialogResult.OK
             '操作提交
             Dim vinfo As WindowsControlLibrary.ClassVehicleInfo = WindowsControlLibrary.ModuleOther.GetVehicleInfoByVno(Vno, publicModule.vehiclelist)
             ' If the plate number is not in the vehicle list, nothing is sent, but the dialog
