@@ -6,8 +6,6 @@ Public Class DialogBatchOffline
         Try
             Dim tips, batchDetails, whoBatch As String
 
-            Me.DialogResult = Windows.Forms.DialogResult.OK
-
             ' With nothing selected, Trim returns an empty string, so the length check below
             ' rejects it.
             tips = Trim(ComboBoxSelectCause.SelectedItem)
@@ -64,9 +62,11 @@ Public Class DialogBatchOffline
                         SendMsgToComm(EnumCommCmd.CCS_CMD_MAN_BATCH_ALERT_INFO, objAlert.ConvertToStr(FrmMain.UserInfo.BatchAlert, FrmMain.UserInfo.UserName))
                 End Select
             End If
+            Me.DialogResult = Windows.Forms.DialogResult.OK
         Catch ex As Exception
             ' Exceptions are only logged, and the dialog closes afterwards as usual.
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "OK_Button_Click")
+            Me.DialogResult = Windows.Forms.DialogResult.Cancel
         End Try
         ' Reached after a send or an exception. The validation returns above exit before this
         ' line.
