@@ -78,7 +78,7 @@ Public Class DialogSelectColorWidth
         ' 在 InitializeComponent() 调用之后添加任何初始化。
         UColor = System.Drawing.Color.AliceBlue
         ' UWidth keeps this value until the user commits a pick in ComboBoxWidth.
-        UWidth = 2
+        UWidth = 1
         LineName = String.Empty
     End Sub
 
