@@ -23,6 +23,7 @@ Module ModuleVehicle
     Public Sub GroupItemsRefresh(ByRef groupComboBox As ComboBox, isLocal As Boolean, isContainsAllGroup As Boolean)
         Try
             With groupComboBox
+                .DataSource = Nothing
                 .Sorted = True
                 .DataSource = New List(Of ClassGroup)
                 If isLocal Then
