@@ -31,7 +31,9 @@ Public Class FormAlertBox
         ' Close is reached on the fifth tick (i = 4), about 10 s after Load, so the sound plays
         ' once at Load and then every 2 s.
         If i > 3 Then
+            Timer1.Stop()
             Me.Close()
+            Return
         End If
         FrmGisClientNew.AlertPlaySound(EnumALertSoundType.AlertBox)
         i += 1
