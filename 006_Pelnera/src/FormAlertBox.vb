@@ -39,7 +39,9 @@ Public Class FormAlertBox
     ''' </summary>
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         If i > 3 Then
+            Timer1.Stop()
             Me.Close()
+            Return
         End If
         FrmGisClientNew.AlertPlaySound(EnumALertSoundType.sound2)
          i += 1   
