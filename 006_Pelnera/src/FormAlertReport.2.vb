@@ -135,10 +135,11 @@ Public Class FormAlertReport
     Sub AddPtAlertLogZoneInvoke(ByVal zoneList As List(Of ZoneAlert))
 
         Try
-            ' Same rule as the point list: columns are added only to an empty grid, and their
+            ' Columns are rebuilt whenever the grid lacks the zone columns, and their
             ' order must match the twelve values passed to Rows.Add below.
-            If DataGridViewReport.Columns.Count = 0 Then
+            If Not DataGridViewReport.Columns.Contains("ZoneIn") Then
                 With DataGridViewReport.Columns
+                    .Clear()
                     .Add("vehicleno", "车牌号")
                     .Add("systemtime", "报警时间")
 
