@@ -119,9 +119,11 @@ Partial Public Class FormAlertReport
         Dim hour, minute, second As Integer
         Dim zoneStayTime As String
         Try
-            ' This is the same one-time column build, but with twelve columns. The four extra area
-            ' columns must stay in the same order as the values passed to Rows.Add below.
-            If DataGridViewReport.Columns.Count = 0 Then
+            ' This builds the twelve area columns whenever the grid does not already have them. The
+            ' four extra area columns must stay in the same order as the values passed to Rows.Add
+            ' below.
+            If Not DataGridViewReport.Columns.Contains("ZoneIn") Then
+                DataGridViewReport.Columns.Clear()
                 With DataGridViewReport.Columns
                     .Add("vehicleno", "车牌号")
                     .Add("systemtime", "报警时间")
