@@ -95,6 +95,9 @@ Public Class FormCallPhoneBlack
     Public Sub QueryBlackPhone()
         Try
             Dim list = QueryBlackPhoneList()
+            If list Is Nothing Then
+                Exit Sub
+            End If
             With dgvLogDatatable
                 .Rows.Clear()
                 For Each it In list
