@@ -344,6 +344,8 @@ Public Class FormDriverManager
             End If
 
         Catch ex As Exception
+            ClassMyLog.WriteException(ex, TraceEventType.Critical, "ButtonBindVno_Click")
+            MsgBox("修改失败，请重试")
         End Try
 
     End Sub
