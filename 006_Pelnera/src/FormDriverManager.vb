@@ -16,6 +16,7 @@ Public Class FormDriverManager
     ''' Starts as 无, the enum's first member, so Load leaves the form idle.
     ''' </summary>
     Private currentState As enumCurrentState
+    Private fillingFields As Boolean
     ''' <summary>
     ''' 'load
     ''' </summary>
@@ -194,6 +195,7 @@ Public Class FormDriverManager
 
     Public Sub SetTextBoxFromClassDriver(cd As ClassDriver)
         Try
+            fillingFields = True
             With cd
                 DriverAddressTextBox.Text = .DriverAddress
                 DriverCardTextBox.Text = .DriverICCard
@@ -209,6 +211,8 @@ Public Class FormDriverManager
             End With
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "SetTextBoxFromClassDriver")
+        Finally
+            fillingFields = False
         End Try
     End Sub
     Public Function GetClassDriverFromTextBox() As ClassDriver
@@ -304,6 +308,7 @@ Public Class FormDriverManager
     ''' <remarks></remarks>
     Private Sub ComboBoxDriverName_SelectedIndexChanged(sender As Object, e As System.EventArgs) Handles ComboBoxDriverName.SelectedIndexChanged
         Try
+            If fillingFields Then Return
             Dim cd = CType(ComboBoxDriverName.SelectedItem, ClassDriver)
             SetTextBoxFromClassDriver(cd)
         Catch ex As Exception
@@ -379,7 +384,7 @@ Public Class FormDriverManager
 
             End If
         Catch ex As Exception
-
+            My.Application.Log.WriteException(ex, TraceEventType.Critical, "ButtonBindVno_Click")
         End Try
 
     End Sub
