@@ -115,7 +115,7 @@ Public Class FormExtendReport
                 End With
             Next
             LabelProgress.Text = "所有数据下载完成" & vno
-            ButtonDownLoad.Enabled = True
+            ButtonDownLoad.Enabled = UserInfo.ExtendReport
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "BatchExtendReportAdd")
         End Try
