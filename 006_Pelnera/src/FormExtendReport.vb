@@ -6,16 +6,18 @@ Imports WindowsControlLibrary
 Public Class FormExtendReport
     Public Delegate Sub DelegateBatchExtendReportAddThread(ByVal p As Object)
     Private Delegate Sub DelegateBatchReportMapInvoke()
+    Private _downloadStarted As Boolean = False
+    Private _batchesReceived As Integer = 0
 
     'When window Close Cancel the Window  
     Private Sub FormReport_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         Try
             Select Case e.CloseReason
                 Case CloseReason.UserClosing
-                    ' While the grid holds fewer rows than vehicles checked in FrmPosition, a user
-                    ' close is cancelled so a running download keeps its target window; every
-                    ' other close reason passes through.
-                    If DataGridViewTotal.RowCount < FrmPosition.GetCheckedCount Then
+                    ' While a started download has received fewer vehicle batches than vehicles
+                    ' checked in FrmPosition, a user close is cancelled so a running download keeps
+                    ' its target window; every other close reason passes through.
+                    If _downloadStarted AndAlso _batchesReceived < FrmPosition.GetCheckedCount Then
                         e.Cancel = True
                     End If
 
@@ -46,9 +48,11 @@ Public Class FormExtendReport
         Try
             Dim starttimeString As String = UserControlDateTimePickerExtendReport.StartTimeString
             Dim endTimeString As String = UserControlDateTimePickerExtendReport.EndTimeString
-            ' Clearing first keeps rows from an earlier range out of the new report, and resets
-            ' the row count the close check compares against.
+            ' Clearing first keeps rows from an earlier range out of the new report, and the
+            ' batch count the close check compares against is reset.
             Me.DataGridViewTotal.Rows.Clear()
+            _batchesReceived = 0
+            _downloadStarted = True
             With FrmPosition
                 .Text = "报表数据下载"
                 .CmdType = EnumCommCmd.cmdtrAckvplayback
@@ -89,6 +93,7 @@ Public Class FormExtendReport
 
     Public Sub BatchExtendReportAddThread(ByVal p As Object)
         Try
+            _batchesReceived += 1
             ' Slots follow BatchExtendReportAdd: 0 plate, 1 vehicle list, 2 day reports.
             Dim vno As String = p(0)
             Dim vl As List(Of ClassVehicleInfo) = p(1)

@@ -58,6 +58,8 @@ Partial Public Class FrmMain
     Public Sub BatchDailyReportOk(ByVal vno As String, ByVal total As Integer)
         Try
             Dim index As Integer = IsContainsDailyReport(vno)
+            ' A vehicle with no rows in the period is done too: its empty batch counts as answered.
+            If index = -1 AndAlso total = 0 Then FormExtendReport.BatchExtendReportAdd(vno, ConvertHashtableToList(vehiclelist), New List(Of ClassDayReportBasic))
             If index = -1 Then Exit Sub
             Dim dr As ClassDayreport = dayLyReportList(index)
             If dr.DRBasicList.Count < total Then Exit Sub
