@@ -484,7 +484,7 @@ Public Class FormMutiReport
                         .ToolTip = String.Format("时间{0},油耗{1}升,{2}", "#VALX", "#VAL", "#INDEX")
                     Case EnumReportSrc.停车, EnumReportSrc.行车
                         .YValueType = DataVisualization.Charting.ChartValueType.Int32
-                        .Points.DataBindY(dr.Select)
+                        .Points.DataBind(dr.Select, "开始时间", "总时间", "")
                         .ToolTip = String.Format("时间{0},时长{1},{2}", "#VALX", "#VAL", "#INDEX")
                 End Select
                 .XValueMember = "开始时间"
