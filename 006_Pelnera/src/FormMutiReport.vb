@@ -420,7 +420,7 @@ Public Class FormMutiReport
                         SeriesStartValue.ToolTip = String.Format("时间{0},油耗{1}升,{2}", "#VALX", "#VAL", "#INDEX")
                     Case EnumReportSrc.停车, EnumReportSrc.行车
                         SeriesStartValue.YValueType = DataVisualization.Charting.ChartValueType.Int32
-                        SeriesStartValue.Points.DataBindY(dr.Select())
+                        SeriesStartValue.Points.DataBind(dr.Select(), "开始时间", "总时间", String.Empty)
                         SeriesStartValue.ToolTip = String.Format("时间{0},时长{1},{2}", "#VALX", "#VAL", "#INDEX")
                 End Select
                 SeriesStartValue.XValueMember = "开始时间"
