@@ -183,7 +183,8 @@ Public Class FormPLZManager
                 End If
 
                 ShowMVPPropertyByName(geoName, Me.MyShowType, Me, Me.plzManager, "")
-                Dim vnList As List(Of Integer) = Me.plzManager.GetVehiclesnListByLinesn(pt.LineSn)
+                Dim vnList As New List(Of Integer)
+                If Not pt Is Nothing Then vnList = Me.plzManager.GetVehiclesnListByLinesn(pt.LineSn)
                 ' Colours from any earlier selection are reset before this point's vehicles are
                 ' highlighted.
                 WindowsControlLibrary.ModuleGroupTree.InitTreeNodeColor(Me.TreeViewVehicleList.Nodes)
@@ -248,8 +249,10 @@ Public Class FormPLZManager
     ''' <summary>
     ''' Rebuilds the vehicle's sub-list from the manager. tid is the tree node name.
     ''' </summary>
+    Private shownTidValue As String
     Public Sub OnTreeViewClick(ByVal tid As String)
         Try
+            Me.shownTidValue = tid
             Me.ListViewVehiclePointList.Items.Clear()
             Dim vmap As WindowsControlLibrary.ClassVehicleMoveAlertProperty = Me.plzManager.GetVMAPByTid(tid)
             If Not vmap Is Nothing Then
@@ -457,9 +460,9 @@ Public Class FormPLZManager
     Private Sub ListViewVehiclePointList_ItemSelectionChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.ListViewItemSelectionChangedEventArgs) Handles ListViewVehiclePointList.ItemSelectionChanged
         Try
             If e.IsSelected Then
-                ' The tid comes from the tree's selected node, not from its checked nodes.
-                If Not Me.TreeViewVehicleList.SelectedNode Is Nothing Then
-                    Dim tid As String = Me.TreeViewVehicleList.SelectedNode.Name
+                ' The tid is the one whose sets are currently listed, not from the checked nodes.
+                If Not Me.shownTidValue Is Nothing Then
+                    Dim tid As String = Me.shownTidValue
                     If Not tid Is Nothing Then
                         Dim geoName As String = e.Item.SubItems(0).Text
                         ShowVMVPPropertyByName(geoName, tid, Me.MyShowType, Me, Me.plzManager)
@@ -474,13 +477,15 @@ Public Class FormPLZManager
     Private Sub ButtonDelLast_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonDeleteLast.Click
         Try
             Dim lineCount As Integer = Me.RichTextBoxAlertTime.Lines.Length
-            ' With fewer than two lines the box is cleared. Otherwise every line except the last
-            ' one in Lines is kept.
+            If lineCount > 0 AndAlso Me.RichTextBoxAlertTime.Lines(lineCount - 1).Length = 0 Then lineCount -= 1
+            ' A trailing empty line is not counted. With fewer than two lines the box is cleared.
+            ' Otherwise every line except the last is kept, followed by a line break.
             If lineCount < 2 Then
                 Me.RichTextBoxAlertTime.Clear()
             Else
-                Dim strArr(lineCount - 2) As String
+                Dim strArr(lineCount - 1) As String
                 Array.Copy(Me.RichTextBoxAlertTime.Lines, 0, strArr, 0, lineCount - 1)
+                strArr(lineCount - 1) = String.Empty
                 Me.RichTextBoxAlertTime.Lines = strArr
             End If
         Catch ex As Exception
