@@ -497,6 +497,9 @@ Public Class FormPLZManager
                 End If
 
                 Dim vno As String = Me.TreeViewVehicleList.SelectedNode.Name
+                If Me.TreeViewVehicleList.SelectedNode.Nodes.Count > 0 Then
+                    vno = Me.TreeViewVehicleList.SelectedNode.Nodes(0).Name
+                End If
                 If vno Is Nothing Then
                     Exit Sub
                 End If
@@ -511,16 +514,20 @@ Public Class FormPLZManager
     Private Sub ButtonDelLast_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonDeleteLast.Click
         Try
             Dim linesCount As Integer = Me.RichTextBoxAlertTime.Lines.Length
+            If linesCount > 0 AndAlso Me.RichTextBoxAlertTime.Lines(linesCount - 1).Length = 0 Then
+                linesCount -= 1
+            End If
             ' Zero or one line simply clears the box.
             If linesCount < 2 Then
                 Me.RichTextBoxAlertTime.Clear()
                 Exit Sub
             End If
-            ' A VB array bound is the upper index, so this holds linesCount - 1 entries. For
-            ' example, 3 lines keep the first 2. When the text ends in a line break, the last
-            ' entry of Lines is empty.
-            Dim tempLines(linesCount - 2) As String
+            ' A VB array bound is the upper index, so this holds linesCount entries. For
+            ' example, 3 lines keep the first 2 plus an empty last entry, so the text still ends
+            ' in a line break.
+            Dim tempLines(linesCount - 1) As String
             Array.Copy(Me.RichTextBoxAlertTime.Lines, 0, tempLines, 0, linesCount - 1)
+            tempLines(linesCount - 1) = String.Empty
             RichTextBoxAlertTime.Lines = tempLines
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "ButtonDelLast_Click")
