@@ -1,14 +1,16 @@
 Imports WindowsControlLibrary
 Public Class FormReport
 
+    Private _downloadStarted As Boolean = False
+
     Private Sub FormReport_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         Try
             Select Case e.CloseReason
                 Case CloseReason.UserClosing
-                    ' A user close is cancelled while fewer rows have arrived than vehicles are
-                    ' checked. Other close reasons, such as the owner or the application closing,
-                    ' are never blocked.
-                    If Me.DataGridViewTotal.RowCount < FrmPosition.GetCheckedCount Then
+                    ' Once a download has been started, a user close is cancelled while fewer rows
+                    ' have arrived than vehicles are checked. Other close reasons, such as the owner
+                    ' or the application closing, are never blocked.
+                    If _downloadStarted AndAlso Me.DataGridViewTotal.RowCount < FrmPosition.GetCheckedCount Then
                         e.Cancel = True
                     End If
             End Select
@@ -40,6 +42,7 @@ Public Class FormReport
             ' Clearing first resets the row count, so closing stays blocked until the new download
             ' has filled every checked vehicle.
             Me.DataGridViewTotal.Rows.Clear()
+            _downloadStarted = True
             With FrmPosition
                 .Text = "报表数据下载"
                 .CmdType = EnumCommCmd.CMD_TRACK_TRIP_SUMMARY
