@@ -199,8 +199,15 @@ out0:
     Private Sub 删除ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 删除ToolStripMenuItem.Click
         Try
             With DataGridViewList
+                Dim ii As Integer = .Rows.Count
                 For Each dro As DataGridViewRow In .SelectedRows
+                    ii = Math.Min(ii, dro.Index)
                     .Rows.Remove(dro)
+                Next
+                For Each dr As DataGridViewRow In .Rows
+                    If dr.Index >= ii Then
+                        dr.Cells("xuhao").Value = dr.Index + 1
+                    End If
                 Next
             End With
         Catch ex As Exception
