@@ -380,7 +380,7 @@ Public Class FormTaxiCall
                 ' Unbinding before assigning the same list object back makes the combo rebind and
                 ' show the added items.
                 .DataSource = Nothing
-                bl.Sort(Function(a As GaoDe.ClassGaoDeTip, b As GaoDe.ClassGaoDeTip) a.name < b.name)
+                bl.Sort(Function(a As GaoDe.ClassGaoDeTip, b As GaoDe.ClassGaoDeTip) String.CompareOrdinal(a.name, b.name))
                 .DataSource = bl
                 .DisplayMember = "name"
                 .Refresh()
@@ -420,7 +420,7 @@ Public Class FormTaxiCall
         With SaveFileDialog1
             Select Case .ShowDialog(Me)
                 Case DialogResult.Yes, DialogResult.OK
-                    RichTextBoxLogs.SaveFile(.FileName)
+                    RichTextBoxLogs.SaveFile(.FileName, RichTextBoxStreamType.UnicodePlainText)
             End Select
         End With
     End Sub
@@ -496,6 +496,7 @@ Public Class FormTaxiCall
                             ackTid = obj.TerminalID
                         Else
                             MsgBox("必须选择一个车辆")
+                            Exit Sub
                         End If
                 End Select
                 Dim KeyValueList As New List(Of KeyValuePair(Of String, String))
@@ -786,7 +787,7 @@ Public Class FormTaxiCall
                             WindowsControlLibrary.BriSdkLib.QNV_SetDevCtrl(ch, &H2, 0)
                             '断开线路后，停止开始录音盒
                             Dim voiceRecord = CType(recordHash(ch), ClassVoiceRecordFile)
-                            If voiceRecord IsNot Nothing Then
+                            If voiceRecord IsNot Nothing AndAlso voiceRecord.recordStatus = EnumVoiceRecordStatus.开始录音 Then
                                 ' Stopping uses the handle saved when recording began. The entry
                                 ' stays in recordHash with status 结束录音, and the next call on this
                                 ' channel reuses it.
@@ -846,6 +847,9 @@ Public Class FormTaxiCall
                                 recordHash.Add(ch, voiceRecord)
                             Else
                                 With voiceRecord
+                                    If Not My.Computer.FileSystem.DirectoryExists(GetRecordDir(.callPhone)) Then
+                                        My.Computer.FileSystem.CreateDirectory(GetRecordDir(.callPhone))
+                                    End If
                                     .recordDate = Now
                                     .recordFileName = GetRecordDir(.callPhone) & "\" & String.Format(recordFileNameFormat, .recordDate.ToString("yyyyMMddHHmmss"), .callPhone)
                                     .recordStatus = EnumVoiceRecordStatus.开始录音
