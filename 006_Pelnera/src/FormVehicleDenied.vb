@@ -174,8 +174,8 @@ Public Class FormVehicleDenied
                     .Rows.Add(dr)
                 Next
             End With
-            ' This assignment also runs when vds is Nothing.
-            FormTaxiCall.vehicleDeniedList = vds
+            ' This assignment is skipped when vds is Nothing, so the previous list stays.
+            If vds IsNot Nothing Then FormTaxiCall.vehicleDeniedList = vds
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try
