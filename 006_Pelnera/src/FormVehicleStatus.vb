@@ -117,6 +117,14 @@ Public Class FormVehicleStatus
 
                         ' The offline subgroup is chosen only by whether the vehicle name holds
                         ' the ignition text.
+                        If isNodeBfkeyonExist AndAlso strVehicleName.Contains("点火") Then
+                            RemoveNode(nodeBfkeyon, treeNode2Add)
+                        End If
+
+                        If isNodeAfkeyonExist AndAlso Not strVehicleName.Contains("点火") Then
+                            RemoveNode(nodeAfkeyon, treeNode2Add)
+                        End If
+
                         If Not isNodeBfkeyonExist AndAlso Not strVehicleName.Contains("点火") Then
                             nodeBfkeyon.Nodes.Add(treeNode2Add)
                         End If
