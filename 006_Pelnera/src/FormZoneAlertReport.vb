@@ -21,7 +21,7 @@ Public Class FormZoneAlertReport
     Public Sub Add(ByVal zar As ClassZoneAlertReport, ByVal vno As String)
         Try
             With Me.DataGridViewZoneAlertReport.Rows()
-                If zar.InZoneAlert.ZoneAlertType <> EnumZoneAlertType.EnterZone Then
+                If zar.InZoneAlert.ZoneAlertType = EnumZoneState.入区域 Then
                     ' The argument order must match the six designer columns: plate, zone name,
                     ' entry time, exit time, in-zone stay, out-of-zone stay.
                     .Add(vno, zar.InZoneAlert.ZoneName, zar.InZoneAlert.SystemTime, zar.OutZoneAlert.SystemTime, zar.ZoneInTimeString, zar.ZoneOutTimeString)
