@@ -104,6 +104,7 @@ Partial Class FrmChangePwd
         Me.MaskedTextBoxNewPWD.Name = "MaskedTextBoxNewPWD"
         Me.MaskedTextBoxNewPWD.Size = New System.Drawing.Size(185, 25)
         Me.MaskedTextBoxNewPWD.TabIndex = 3
+        Me.MaskedTextBoxNewPWD.UseSystemPasswordChar = True
         '
         'FrmChangePwd
         '
