@@ -192,7 +192,7 @@ Partial Public Class FrmGisClientNew
                 .AutoSize = False
                 .Size = New Size(lwidth, 20)
                 .Font = New Font("宋体", 10, FontStyle.Underline)
-                .ForeColor = Color.Black
+                .ForeColor = color
                 .Location = New Point(x, y)
                 ' Each call creates its own balloon tooltip, using the same text for the title and
                 ' the body.
