@@ -77,6 +77,10 @@ Public Class FrmGroupManager
 
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ButtonAdd_Click")
+            MsgBox(ex.Message, MsgBoxStyle.Critical, appDisplayTitle)
+            ButtonAdd.Text = "添加"
+            ButtonDelete.Enabled = True
+            ButtonModify.Enabled = True
         End Try
     End Sub
 
@@ -144,6 +148,7 @@ Public Class FrmGroupManager
             End If
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ButtonDelete_Click")
+            MsgBox(ex.Message, MsgBoxStyle.Critical, appDisplayTitle)
         End Try
     End Sub
 
