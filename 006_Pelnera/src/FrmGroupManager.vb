@@ -55,6 +55,7 @@ Public Class FrmGroupManager
                             Dim cmdstr As String = GetGroupCmdStr("cmdgroup", "add", "")
                             FrmMain.SendMsgToComm(cmdstr, group.ToString)
                         Case MsgBoxResult.No
+                            Return
 
                         Case Else
 
@@ -63,8 +64,8 @@ Public Class FrmGroupManager
                     Dim cmdstr As String = GetGroupCmdStr("cmdgroup", "add", "")
                     FrmMain.SendMsgToComm(cmdstr, group.ToString)
                 End If
-                ' This runs even when the shared-group prompt is answered No, so the unsent new
-                ' group is dropped from add mode without notice.
+                ' Answering No to the shared-group prompt keeps add mode, so the option can be
+                ' changed before confirming again.
                 Me.ButtonAdd.Text = "添加"
                 Me.ButtonDelete.Enabled = True
                 Me.ButtonModify.Enabled = True
@@ -150,7 +151,10 @@ Public Class FrmGroupManager
     Private Sub TreeViewGroupList_NodeMouseClick(sender As Object, e As TreeNodeMouseClickEventArgs) Handles TreeViewGroupList.NodeMouseClick
         Try
             ' Node names hold group ids; the looked-up group replaces whatever was bound,
-            ' including an unconfirmed new group.
+            ' except an unconfirmed new group.
+            If Me.ButtonAdd.Text = "确定" Then
+                Return
+            End If
             Me.ClassGroupBindingSource.DataSource = FrmMain.GroupManager.GetGroupByGroupId(CInt(e.Node.Name))
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "TreeViewGroupList_NodeMouseClick")
