@@ -31,7 +31,7 @@ Partial Public Class FrmMain
                 End If
             End With
         Catch ex As Exception
-
+            My.Application.Log.WriteException(ex, TraceEventType.Critical, "ToolStripMenuItemEndServeDate_Click")
         End Try
     End Sub
 
