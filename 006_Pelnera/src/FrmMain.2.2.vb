@@ -262,7 +262,7 @@ Partial Public Class FrmMain
             ' Progress lines are written only while ShowPhotoDetails is on.
             If ShowPhotoDetails Then
                 Dim carinfo = GetVehicleInfoByTId(tid, vehiclelist)
-                Dim showm = String.Format("正在接收{0}摄像头{1}的第{2}包", carinfo.VehicleNO, camera, packet)
+                Dim showm = String.Format("正在接收{0}摄像头{1}的第{2}包", If(carinfo Is Nothing, tid, carinfo.VehicleNO), camera, packet)
 
                 If InvokeRequired Then
                     Me.BeginInvoke(New DelegateShowPhoto(AddressOf WriteLog), New Object() {showm})
