@@ -138,14 +138,14 @@ Partial Public Class FrmMain
         yx = New List(Of KeyValuePair(Of String, String))
         yx.Add(New KeyValuePair(Of String, String)("centerSn", UserInfo.CenterSN))
         yx.Add(New KeyValuePair(Of String, String)("isTidLogin", CStr(False)))
-        list = DoGet(Of List(Of ClassGroup))("groupinfo/GetGroupInfoListTreeByCentersn", yx, "relogin")
+        list = If(DoGet(Of List(Of ClassGroup))("groupinfo/GetGroupInfoListTreeByCentersn", yx, "relogin"), New List(Of ClassGroup))
         GroupManager.GroupList = list
         For Each g In list
             If g.SubVehicleList.Count > 0 Then
                 For Each v As ClassVehicleInfo In g.SubVehicleList
                     ' The list is keyed by terminal ID, so each terminal is held once however many
                     ' groups it is in.
-                    vehiclelist.Add(v.TerminalID, v)
+                    If Not vehiclelist.ContainsKey(v.TerminalID) Then vehiclelist.Add(v.TerminalID, v)
                 Next
             End If
         Next
@@ -376,9 +376,9 @@ Partial Public Class FrmMain
     End Property
 
     Private Sub mnumainsystemmanagerexit_Click(sender As Object, e As EventArgs) Handles mnuMainSystemManagerExit.Click
-        ' Dispose does not raise FormClosing or FormClosed, so on this exit path the log-on dialog
-        ' is not closed, the xml files are not deleted and "closed" is not logged.
-        Me.Dispose()
+        ' Close raises FormClosing and FormClosed, so on this exit path the log-on dialog is
+        ' closed, the xml cleanup runs and "closed" is logged.
+        Me.Close()
 
     End Sub
 
