@@ -348,7 +348,7 @@ Partial Public Class FrmMain
                             myBl = mmLine.FromStrForTrans(mystr, 3)
                             If myBl Then
                                 Dim jizhunStr As String = mmLine.points
-                                For Each item As String In jizhunStr
+                                For Each item As String In jizhunStr.Split("*"c)
                                     Dim myPointStr As String = item
                                     Dim myArr() As String = myPointStr.Split("/"c)
                                     If myArr.Length = 3 Then
