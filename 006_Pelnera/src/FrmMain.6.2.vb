@@ -527,6 +527,7 @@ Partial Public Class FrmMain
             End With
         Catch ex As Exception
 
+            ClassMyLog.WriteException(ex, TraceEventType.Critical, "ToolStripMenuItemEndServeDate_Click")
         End Try
     End Sub
 
