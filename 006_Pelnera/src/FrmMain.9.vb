@@ -91,11 +91,12 @@ Partial Public Class FrmMain
     ''' </summary>
     Private Sub ToolStripMenuItemModiUserName_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItemModiUserName.Click
         Try
-            Dim frm As New FrmChangePwd
+            Using frm As New FrmChangePwd
             frm.Text = "修改用户名"
             frm.LabelChangePWD.Text = "请输入新用户名："
             frm.MaskedTextBoxNewPWD.UseSystemPasswordChar = False
             frm.ShowDialog()
+            End Using
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, NameOf(ToolStripMenuItemModiUserName_Click))
         End Try
