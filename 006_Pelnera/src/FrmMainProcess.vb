@@ -372,7 +372,11 @@ Partial Public Class FrmMain
 
                     With FrmTrack
                         If .IsHandleCreated Then
-                            ModuleMM2GMAP.DrawRegionListOnLyr(.myTempPointLyr, ptlist1)
+                            Dim ptlist2 As New List(Of GMap.NET.WindowsForms.GMapPolygon)
+                            For Each l_ln As MMLine In lns
+                                ptlist2.Add(ModuleMM2GMAP.ConvertMLine2GPolygon(l_ln))
+                            Next
+                            ModuleMM2GMAP.DrawRegionListOnLyr(.myTempPointLyr, ptlist2)
                         End If
 
                     End With
