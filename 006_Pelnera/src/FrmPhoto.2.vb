@@ -96,7 +96,7 @@ Public Class FrmPhoto
                 ' CheckJpg returns Nothing only for null or short input. Any other input yields an
                 ' array, so that case is checked here.
                 myRecBytes = CheckJpg(myRecBytes)
-                If myRecBytes Is Nothing Then
+                If myRecBytes Is Nothing OrElse myRecBytes.Length <= 1 Then
                     _frmGisClientNew.CmdLogWrite(String.Format("{0}图片接收错误", vehicleNO))
                     Exit Sub
                 End If
@@ -272,7 +272,7 @@ Public Class FrmPhoto
             Call Me.InitListViewPhoto()
 
             '目录下文件列表
-            Dim photoFiles As System.Collections.ObjectModel.ReadOnlyCollection(Of String) = My.Computer.FileSystem.GetFiles(tempFile)
+            Dim photoFiles As System.Collections.ObjectModel.ReadOnlyCollection(Of String) = My.Computer.FileSystem.GetFiles(tempFile, Microsoft.VisualBasic.FileIO.SearchOption.SearchAllSubDirectories)
             j = 0
             For i = 0 To photoFiles.Count - 1
                 fn = photoFiles.Item(i)
@@ -423,7 +423,7 @@ Public Class FrmPhoto
                 .para3 = CStr(System.Enum.Parse(GetType(WindowsControlLibrary.EnumCameraNum), CStr(Me.ComboBoxCameraNo.SelectedValue)))
 
                 If .Visible Then
-                    .Show(Me)
+                    .Activate()
                 Else
                     .Show(My.Forms.FrmMain)
                 End If
