@@ -422,6 +422,17 @@ Partial Public Class FrmSystemConfig
 
     End Sub
 
+    Private Sub MaskedTextBoxAutoTakeScreen_TextChanged(sender As Object, e As EventArgs) Handles MaskedTextBoxAutoTakeScreen.TextChanged
+        ' Text that is not a number, empty text too, is never stored, so clearing the box keeps the
+        ' last saved interval.
+        If IsNumeric(MaskedTextBoxAutoTakeScreen.Text) Then
+            With My.Settings
+                .appAutoTakeScreenInterval = MaskedTextBoxAutoTakeScreen.Text
+                .Save()
+            End With
+        End If
+    End Sub
+
     Private Sub CheckBoxIsOpenVoiceBox_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBoxIsOpenVoiceBox.CheckedChanged
         With My.Settings
             .appIsOpenVoiceBox = CheckBoxIsOpenVoiceBox.Checked
