@@ -743,7 +743,7 @@ Partial Class FrmTrack
         'lat
         '
         Me.lat.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.None
-        DataGridViewCellStyle14.Format = "N4"
+        DataGridViewCellStyle14.Format = "N5"
         DataGridViewCellStyle14.NullValue = Nothing
         Me.lat.DefaultCellStyle = DataGridViewCellStyle14
         Me.lat.FillWeight = 70.40311!
