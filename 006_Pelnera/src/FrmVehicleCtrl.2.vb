@@ -44,10 +44,10 @@ Partial Public Class FrmVehicleCtrl
     End Sub
 
     Public Sub TreeViewVehicleCtrlSel(ByVal vno As String)
-        ' Only the first root node and its subtree are searched.
-        If Me.TreeViewVehicleControl.Nodes.Count > 0 Then
-            Me.TreeViewVehicleCtrlSelect(vno, Me.TreeViewVehicleControl.Nodes(0))
-        End If
+        ' Every root node and its subtree are searched.
+        For Each rootNode As TreeNode In Me.TreeViewVehicleControl.Nodes
+            Me.TreeViewVehicleCtrlSelect(vno, rootNode)
+        Next
 
     End Sub
     Public Sub TreeViewVehicleCtrlSelect(ByVal vno As String, ByVal tn As TreeNode)
