@@ -38,14 +38,14 @@ Public Class ClassTaxiVoiceDatabaseManager
             ' table that Insert writes to at the same moment.
             Dim tableName = GetTableName(Now, EnumTableName.Message, EnumTableStoreType.oneMonth)
             Dim txt As String = String.Empty
-            ' Vehicle rows are matched on the last 12 characters of tid. A row is kept when its
-            ' startTime or its endTime falls inside the range, both ends inclusive. The dates are
+            ' Vehicle rows are matched on the last 12 characters of tid. A row is kept when any part
+            ' of it lies inside the range, both ends inclusive. The dates are
             ' written in the local culture's format, so the server has to parse that format.
             txt = " SELECT     voicen.* ,Vehicle.vehicleno FROM  " & tableName & " as voicen INNER JOIN " & _
                 " UserInfo  ON UserInfo.ContactUser = voicen.userID INNER JOIN " & _
                 " Vehicle ON right( voicen.tid,12) = Vehicle.TerminalID " & _
                 " WHERE  (UserInfo.Centersn = " & csn & ") " & _
-                " and ((startTime between '" & startTime & "' and '" & endTime & "' ) or (endTime between '" & startTime & "' and '" & endTime & "'))"
+                " and (startTime <= '" & endTime & "' and endTime >= '" & startTime & "')"
 
             Using reader As System.Data.IDataReader = SqlGetReader(sqlCon, txt, "GetVoiceListByCsnTime")
                 ' sqlCmd is set only after the reader opens, so if the query fails the caller's
@@ -87,7 +87,7 @@ Public Class ClassTaxiVoiceDatabaseManager
             ' the caller's.
             tid = StrDup(tid, 20)
             Dim tableName = GetTableName(Now, EnumTableName.Message, EnumTableStoreType.oneMonth)
-            Dim txt = "select * from " & tableName & " where tid=@tid and ((startTime between '" & startTime & "' and '" & endTime & "' ) or (endTime between '" & startTime & "' and '" & endTime & "'))"
+            Dim txt = "select * from " & tableName & " where tid=@tid and (startTime <= '" & endTime & "' and endTime >= '" & startTime & "')"
             Using sqlCmd As System.Data.IDbCommand = sqlCon.CreateCommand()
                 sqlCmd.CommandText = txt
                 sqlCmd.Connection = sqlCon
