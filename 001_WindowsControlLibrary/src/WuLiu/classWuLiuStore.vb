@@ -170,7 +170,7 @@ Namespace WuLiu
                     ' as text, so any createDate already on t is ignored. Text fields are trimmed,
                     ' and Trim of Nothing gives an empty string.
                     Dim cmdStr As String = "INSERT INTO WuLiuStore ( storeId, storeDesc, lng, lat, createDate, other) " &
-                        " VALUES ('" & Replace(Trim(.storeId), "'", "''") & "','" & Replace(Trim(.storeDesc), "'", "''") & "'," & .lng & "," & .lat & ",'" & Now & "','" & Replace(Trim(.other), "'", "''") & "')"
+                        " VALUES ('" & Replace(Trim(.storeId), "'", "''") & "','" & Replace(Trim(.storeDesc), "'", "''") & "'," & .lng & "," & .lat & ",'" & Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "','" & Replace(Trim(.other), "'", "''") & "')"
 
                     Return NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, cmdStr)
                 End With
