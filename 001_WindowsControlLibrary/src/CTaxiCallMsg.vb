@@ -677,7 +677,7 @@ Public Class ClassTaxiCallPhoneBlackManager
                 ' from this machine's Now as text, not from t.createDate.
                 Dim sqlCmd As String = "INSERT INTO [serverdatanew].[dbo].[TaxiCallPhoneBlack]  " &
                     "([tel]           ,[createDate]           ,[oprUser]           ,[reason])  " &
-                    "VALUES ('" & Replace(Trim(.tel), "'", "''") & "','" & Now & "'," & .oprUser & ",'" & Replace(Trim(.reason), "'", "''") & "'  )"
+                    "VALUES ('" & Replace(Trim(.tel), "'", "''") & "','" & Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'," & .oprUser & ",'" & Replace(Trim(.reason), "'", "''") & "'  )"
                 Return ModuleSql.SqlExecuteNonQuery(sqlCon, sqlCmd)
             End With
         Catch ex As Exception

@@ -530,7 +530,7 @@ Public Class ClassAlertMsgManager
             Dim tableName = NetLibrary.GetTableName(alertTime, EnumTableName.Alert)
             ' batchDate takes the client's clock (Now), while the latest-alert queries compare
             ' against the server's GETDATE().
-            Dim sqlTxt As String = "UPDATE  " & tableName & " SET isBatched ='" & True & "', whoBatch ='" & Replace(Trim(whoBatch), "'", "''") & "', csn =" & csn & ", batchDate ='" & Now() & "', batchDetails ='" & Replace(Trim(batchDetails), "'", "''") & "', whyAlert ='" & Replace(Trim(whyAlert), "'", "''") & "' where TerminalID ='" & Replace(Trim(tid), "'", "''") & "' and  date ='" & alertTime & "'"
+            Dim sqlTxt As String = "UPDATE  " & tableName & " SET isBatched ='" & True & "', whoBatch ='" & Replace(Trim(whoBatch), "'", "''") & "', csn =" & csn & ", batchDate ='" & Now().ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', batchDetails ='" & Replace(Trim(batchDetails), "'", "''") & "', whyAlert ='" & Replace(Trim(whyAlert), "'", "''") & "' where TerminalID ='" & Replace(Trim(tid), "'", "''") & "' and  date ='" & alertTime & "'"
             Return SqlExecuteNonQuery(sqlCon, sqlTxt)
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "UpdateAlertMsgByTidDate")

@@ -234,10 +234,10 @@ Public Class ClassCAR_APPLY_FLOWManager
     Public Function Insert(ByVal sqlCon As IDbConnection, ByVal t As ClassCAR_APPLY_FLOW) As Integer Implements InterfaceSqlCommon(Of ClassCAR_APPLY_FLOW).Insert
         Try
             Dim v As ClassCAR_APPLY_FLOW = t
-            ' CREATE_TIME comes from Now() at insert time, formatted as text by the current
-            ' culture, and t.CREATE_TIME is ignored. LIMIT_DAYS is an Integer, so it is written
+            ' CREATE_TIME comes from Now() at insert time, formatted as yyyy-MM-dd HH:mm:ss
+            ' text, and t.CREATE_TIME is ignored. LIMIT_DAYS is an Integer, so it is written
             ' unquoted.
-            Dim strSql As String = "INSERT INTO CAR_APPLY_FLOW" & " (FLOW_ID, FLOW_NAME, LEADER_ORG_CODE, LEADER_ORG_NAME, LIMIT_DAYS, CREATE_TIME, DESCRIPTION)" & "VALUES  ('" & EscapeSql(Trim(v.FLOW_ID)) & "','" & EscapeSql(Trim(v.FLOW_NAME)) & "','" & EscapeSql(Trim(v.LEADER_ORG_CODE)) & "','" & EscapeSql(Trim(v.LEADER_ORG_NAME)) & "'," & v.LIMIT_DAYS & ",'" & Now() & "','" & EscapeSql(Trim(v.DESCRIPTION)) & "')"
+            Dim strSql As String = "INSERT INTO CAR_APPLY_FLOW" & " (FLOW_ID, FLOW_NAME, LEADER_ORG_CODE, LEADER_ORG_NAME, LIMIT_DAYS, CREATE_TIME, DESCRIPTION)" & "VALUES  ('" & EscapeSql(Trim(v.FLOW_ID)) & "','" & EscapeSql(Trim(v.FLOW_NAME)) & "','" & EscapeSql(Trim(v.LEADER_ORG_CODE)) & "','" & EscapeSql(Trim(v.LEADER_ORG_NAME)) & "'," & v.LIMIT_DAYS & ",'" & Now().ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "','" & EscapeSql(Trim(v.DESCRIPTION)) & "')"
             Return ModuleSql.SqlExecuteNonQuery(sqlCon, strSql)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassCAR_APPLY_FLOWManager_Insert")

@@ -352,10 +352,10 @@ Public Class ClassVirtualDeviceManager
             With t
                 ' sn is left out of the column list, so the table has to generate it. The two
                 ' values are not trimmed here, unlike in Update. createDate is written as Now
-                ' converted to text by the current culture.
+                ' converted to yyyy-MM-dd HH:mm:ss text.
                 Dim SQL As String = "INSERT INTO virtualDevice " _
                              & " (vehicleNo, terminalid, createDate) " _
-                             & " VALUES('" & Replace(.vehicleNo, "'", "''") & "','" & Replace(.terminalid, "'", "''") & "' ,'" & Now & "') "
+                             & " VALUES('" & Replace(.vehicleNo, "'", "''") & "','" & Replace(.terminalid, "'", "''") & "' ,'" & Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "') "
                 Return ModuleSql.SqlExecuteNonQuery(sqlCon, SQL)
             End With
         Catch ex As Exception
@@ -384,7 +384,7 @@ Public Class ClassVirtualDeviceManager
                 Dim SQL As String = "UPDATE    virtualDevice  SET " _
                     & " vehicleNo ='" & Replace(Trim(.vehicleNo), "'", "''") & "'," _
                     & " terminalid ='" & Replace(Trim(.terminalid), "'", "''") & "'," _
-                    & " createDate ='" & Now & "'" _
+                    & " createDate ='" & Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'" _
                     & " where sn=" & t.sn
                 Return ModuleSql.SqlExecuteNonQuery(sqlCon, SQL)
             End With

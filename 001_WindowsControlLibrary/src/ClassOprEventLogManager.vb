@@ -153,7 +153,7 @@ Public Class ClassOprEventLogManager
             ' the database server's. isLogin is written into IsOnLine as the text of the Boolean.
             ' Single quotes in userName and clientIP are doubled so that apostrophes are stored
             ' literally.
-            Dim sqlstr As String = "INSERT INTO ClientEvent (centersn,ClientUserName, ClientIP, ClientPort, LoginTime, LogoutTime, IsOnLine) " & "  VALUES (" & csn & ",'" & Replace(userName, "'", "''") & "','" & Replace(clientIP, "'", "''") & "'," & clientPort & ",'" & Now & "','" & Now & "','" & isLogin & "')"
+            Dim sqlstr As String = "INSERT INTO ClientEvent (centersn,ClientUserName, ClientIP, ClientPort, LoginTime, LogoutTime, IsOnLine) " & "  VALUES (" & csn & ",'" & Replace(userName, "'", "''") & "','" & Replace(clientIP, "'", "''") & "'," & clientPort & ",'" & Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "','" & Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "','" & isLogin & "')"
 
             ' Returns True only when at least one row was inserted.
             If NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, sqlstr) > 0 Then
@@ -179,9 +179,9 @@ Public Class ClassOprEventLogManager
     End Function
     Public Function InsertOprLog(ByVal csn As Integer, oprLog As String, ByVal sqlCon As IDbConnection) As Boolean
         Try
-            ' oprDate takes this machine's clock and its current-culture date format. Quotes in
+            ' oprDate takes this machine's clock as yyyy-MM-dd HH:mm:ss text. Quotes in
             ' oprLog are doubled as in InsertEventLog.
-            Dim sqlstr As String = "INSERT INTO oprLog (centersn, oprlog,oprDate) " & " VALUES (" & csn & ",'" & Replace(oprLog, "'", "''") & "','" & Now & "')"
+            Dim sqlstr As String = "INSERT INTO oprLog (centersn, oprlog,oprDate) " & " VALUES (" & csn & ",'" & Replace(oprLog, "'", "''") & "','" & Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "')"
 
             If NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, sqlstr) > 0 Then
                 Return True

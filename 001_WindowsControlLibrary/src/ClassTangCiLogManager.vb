@@ -410,9 +410,9 @@ Public Class ClassTangCiLogManager
                 Dim tcstate = CByte(.tcState)
                 ' createDate is always set to Now and never taken from t. logSn is not written.
                 ' zoneName is stored untrimmed, while OrderName and tcName are trimmed. Numbers
-                ' and the date become text under the current culture, so a culture with a comma
+                ' become text under the current culture, so a culture with a comma
                 ' decimal separator changes the statement text.
-                Dim mysqlstring As String = "INSERT INTO TangCiLog  (vehiclesn, createDate, zoneName, zoneState, zoneSn, mile, oil, temp, voltage,orderName, orderSn,  tcName, lng, lat, isValid, tcState)  VALUES   (" & .vehiclesn & ",'" & Now & "','" & Replace(.zoneName, "'", "''") & "'," & zonestate & "," & .zoneSn & "," & .mile & "," & .oil & "," & .temp & "," & .voltage & ",'" & Replace(Trim(.OrderName), "'", "''") & "'," & .orderSn & ",'" & Replace(Trim(.tcName), "'", "''") & "'," & .lng & "," & .lat & "," & .isValid & ", " & tcstate & ") "
+                Dim mysqlstring As String = "INSERT INTO TangCiLog  (vehiclesn, createDate, zoneName, zoneState, zoneSn, mile, oil, temp, voltage,orderName, orderSn,  tcName, lng, lat, isValid, tcState)  VALUES   (" & .vehiclesn & ",'" & Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "','" & Replace(.zoneName, "'", "''") & "'," & zonestate & "," & .zoneSn & "," & .mile & "," & .oil & "," & .temp & "," & .voltage & ",'" & Replace(Trim(.OrderName), "'", "''") & "'," & .orderSn & ",'" & Replace(Trim(.tcName), "'", "''") & "'," & .lng & "," & .lat & "," & .isValid & ", " & tcstate & ") "
                 Return SqlExecuteNonQuery(sqlCon, mysqlstring)
             End With
         Catch ex As Exception
@@ -438,7 +438,7 @@ Public Class ClassTangCiLogManager
                 ' Every column except logSn is overwritten, and createDate is reset to Now on each
                 ' update, so the original time is lost. tcState is written as it stands, without
                 ' the Byte conversion Insert uses. If no row has this logSn, nothing changes.
-                Dim mysqlstring As String = "UPDATE    TangCiLog  SET   vehiclesn =" & .vehiclesn & ", createDate ='" & Now & "', zoneName ='" & Replace(.zoneName, "'", "''") & "', zoneState =" & zonestate & ", zoneSn =" & .zoneSn & ", mile =" & .mile & ", oil =" & .oil & ", temp =" & .temp & ", voltage =" & .voltage & ", orderName='" & Replace(Trim(.OrderName), "'", "''") & "', orderSn= " & .orderSn & ",isValid= " & .isValid & " ,tcName= '" & Replace(Trim(.tcName), "'", "''") & "', lng= " & .lng & ", lat= " & .lat & " ,tcState= " & .tcState & " where logSn=" & .logSn
+                Dim mysqlstring As String = "UPDATE    TangCiLog  SET   vehiclesn =" & .vehiclesn & ", createDate ='" & Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', zoneName ='" & Replace(.zoneName, "'", "''") & "', zoneState =" & zonestate & ", zoneSn =" & .zoneSn & ", mile =" & .mile & ", oil =" & .oil & ", temp =" & .temp & ", voltage =" & .voltage & ", orderName='" & Replace(Trim(.OrderName), "'", "''") & "', orderSn= " & .orderSn & ",isValid= " & .isValid & " ,tcName= '" & Replace(Trim(.tcName), "'", "''") & "', lng= " & .lng & ", lat= " & .lat & " ,tcState= " & .tcState & " where logSn=" & .logSn
                 Return SqlExecuteNonQuery(sqlCon, mysqlstring)
             End With
         Catch ex As Exception

@@ -558,12 +558,11 @@ Public Class ClassTangCiSetManager
             ' as the literal 'a''b' and stored as a'b.
             Dim model As ClassTangCiSet = t
             ' tcSN is not in the column list, so the database has to supply it, and the new tcSN
-            ' is not passed back. Now is written in the local culture's date format, so the
-            ' server's date settings must be able to parse that format.
+            ' is not passed back. Now is written as yyyy-MM-dd HH:mm:ss text.
             Dim sqlstr As String = "INSERT INTO TangCiSet " &
             "    (vsn, orderSn, createDate, centersn, tcState, isAlwaysEnable, tcName) " &
             " VALUES " &
-            "    (" & model.vsn & "," & model.orderSn & ",'" & Now & "'," & model.centersn & ", " & CByte(model.tcState) & ", '" & model.isAlwaysEnable & "','" & Replace(Trim(model.tcName), "'", "''") & "')"
+            "    (" & model.vsn & "," & model.orderSn & ",'" & Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'," & model.centersn & ", " & CByte(model.tcState) & ", '" & model.isAlwaysEnable & "','" & Replace(Trim(model.tcName), "'", "''") & "')"
             Return SqlExecuteNonQuery(sqlCon, sqlstr)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassTangCiSetManager_ Insert")
@@ -593,7 +592,7 @@ Public Class ClassTangCiSetManager
             ' changes nothing.
             Dim sqlstr As String = "UPDATE    " &
             " TangCiSet " &
-            " SET vsn =" & model.vsn & ", orderSn =" & model.orderSn & ", createDate ='" & Now & "', centersn =" & model.centersn & ", " &
+            " SET vsn =" & model.vsn & ", orderSn =" & model.orderSn & ", createDate ='" & Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', centersn =" & model.centersn & ", " &
             "tcState=" & CByte(model.tcState) & ", " &
             "isAlwaysEnable='" & CType(model.isAlwaysEnable, Boolean) & "'," &
             "tcName='" & Replace(Trim(model.tcName), "'", "''") & "' " &

@@ -402,7 +402,7 @@ Public Class ClassTaxiCallAckSmsManager
 			With t
 				' sn, oprState and t.createDate are not written. createDate is stored as Now at
 				' the moment of insertion.
-				Dim sql As String = "INSERT INTO TaxiCallAckSms (callPhone, ackTid, ackVno, ackDriverPhone, ackAddr, companyName, result, callId, companyID, createDate, sendSms, callSrc) " & " VALUES ('" & SqlStr(.callPhone) & "','" & SqlStr(.ackTid) & "','" & SqlStr(.ackVno) & "','" & SqlStr(.ackDriverPhone) & "','" & SqlStr(.ackAddr) & "','" & SqlStr(.companyName) & "','" & .result & "','" & .callId & "','" & SqlStr(.companyID) & "','" & Now & "','" & SqlStr(.sendSms) & "'," & .callSrc & ")"
+				Dim sql As String = "INSERT INTO TaxiCallAckSms (callPhone, ackTid, ackVno, ackDriverPhone, ackAddr, companyName, result, callId, companyID, createDate, sendSms, callSrc) " & " VALUES ('" & SqlStr(.callPhone) & "','" & SqlStr(.ackTid) & "','" & SqlStr(.ackVno) & "','" & SqlStr(.ackDriverPhone) & "','" & SqlStr(.ackAddr) & "','" & SqlStr(.companyName) & "','" & .result & "','" & .callId & "','" & SqlStr(.companyID) & "','" & Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "','" & SqlStr(.sendSms) & "'," & .callSrc & ")"
 				Return NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, sql)
 			End With
 		Catch ex As System.Exception

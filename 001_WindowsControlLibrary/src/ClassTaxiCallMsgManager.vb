@@ -779,7 +779,7 @@ err:
         Try
             ' createDate is reset to the local time of this machine. A row changed here moves into
             ' a different createDate range for the time-range queries.
-            Dim strSql As String = "UPDATE    taxiCallMsg  SET callID=" & callID & ",depAddr=@depAddr,createDate='" & Now() & "' where  sn=" & sn
+            Dim strSql As String = "UPDATE    taxiCallMsg  SET callID=" & callID & ",depAddr=@depAddr,createDate='" & Now().ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' where  sn=" & sn
 
             Using cmd As IDbCommand = GetParamCommand(sqlCon, strSql, "@depAddr", Trim(depAddr))
                 n = cmd.ExecuteNonQuery()

@@ -748,7 +748,7 @@ Public Class ClassTaxiDriverAckInfoManager
         Try
             With t
                 Dim strInsert As String = "INSERT INTO TaxiDriverAckInfo (ackTid, ackVno, ackDriverPhone, callId, companyID, createDate, callPhoneNum, callSrc, ackLng, ackLat)" & _
-                                  "VALUES ('" & SqlText(.ackTid) & "','" & SqlText(.ackVno) & "','" & SqlText(.ackDriverPhone) & "'," & .callId & ",'" & SqlText(.companyID) & "','" & Now() & "', '" & SqlText(.callPhoneNum) & "'," & .callSrc & "," & .ackLng & "," & .ackLat & ")"
+                                  "VALUES ('" & SqlText(.ackTid) & "','" & SqlText(.ackVno) & "','" & SqlText(.ackDriverPhone) & "'," & .callId & ",'" & SqlText(.companyID) & "','" & Now().ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', '" & SqlText(.callPhoneNum) & "'," & .callSrc & "," & .ackLng & "," & .ackLat & ")"
                 ' The value returned is whatever SqlExecuteNonQuery returns for this statement.
                 ' Any exception returns -1.
                 Return ModuleSql.SqlExecuteNonQuery(sqlCon, strInsert)

@@ -193,7 +193,7 @@ Public Class ClassTaxiFeeSetManager
             With t
 
                 ' createDate and updateDate both come from Now, not from t. Their text form
-                ' follows the current culture and must be one the database can parse.
+                ' is yyyy-MM-dd HH:mm:ss.
                 Dim sqlstr As String = "INSERT INTO TaxiFeeSet " &
                                        " (terminalid, vehicleNo, feeSetJsonStr, createDate, updateDate, oprMan, isAcked) " &
                                        " VALUES    " &
@@ -201,8 +201,8 @@ Public Class ClassTaxiFeeSetManager
                                        "'" & SqlText(Trim(.terminalid)) & "'," &
                                        "'" & SqlText(Trim(.vehicleNo)) & "'," &
                                        "'" & SqlText(Trim(.feeSetJsonStr)) & "'," &
-                                       "'" & Now & "'," &
-                                       "'" & Now & "'," &
+                                       "'" & Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'," &
+                                       "'" & Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'," &
                                        "'" & SqlText(Trim(.oprMan)) & "'," &
                                        "'" & Trim(.isAcked) & "'" &
                                         ")"
@@ -237,7 +237,7 @@ Public Class ClassTaxiFeeSetManager
                                          "   TaxiFeeSet " &
                                          " SET" &
                                         " feeSetJsonStr ='" & SqlText(Trim(t.feeSetJsonStr)) & "'," &
-                                        " updateDate ='" & Now & "'," &
+                                        " updateDate ='" & Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'," &
                                         " oprMan ='" & SqlText(.oprMan) & "'" &
                                         " where terminalid='" & SqlText(t.terminalid) & "'"
                 Return NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, sqlstr)

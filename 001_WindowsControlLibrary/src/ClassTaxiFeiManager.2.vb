@@ -260,7 +260,7 @@ Partial Public Class ClassTaxiFeiManager
                 ' t.oprDate. ackCount is not written and takes the column's default.
                 Dim sqlStr As String = "INSERT INTO TaxiFei " & _
                 " (TID, companyId, yuE, operateUser, oprDate, oprIp) " & _
-                "  VALUES  ('" & Replace(Trim(.tid), "'", "''") & "','" & Replace(Trim(.companyId), "'", "''") & "'," & .yuE & ",'" & Replace(Trim(.operateUser), "'", "''") & "','" & Now() & "','" & Replace(Trim(.oprIp), "'", "''") & "')"
+                "  VALUES  ('" & Replace(Trim(.tid), "'", "''") & "','" & Replace(Trim(.companyId), "'", "''") & "'," & .yuE & ",'" & Replace(Trim(.operateUser), "'", "''") & "','" & Now().ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "','" & Replace(Trim(.oprIp), "'", "''") & "')"
                 Return SqlExecuteNonQuery(sqlCon, sqlStr)
             End With
         Catch ex As Exception
@@ -311,7 +311,7 @@ Partial Public Class ClassTaxiFeiManager
                 ' ackCount is left alone, so use UpdateAckCount for it. companyId is written
                 ' untrimmed, unlike the other strings.
                 Dim sqlStr As String = "UPDATE    TaxiFei  SET  yuE =" & .yuE & _
-                ", operateUser ='" & Replace(Trim(t.operateUser), "'", "''") & "', oprDate ='" & Now() & "', oprIp ='" & Replace(Trim(.oprIp), "'", "''") & "' ,companyid='" & Replace(t.companyId, "'", "''") & "' where tid='" & Replace(Trim(.tid), "'", "''") & "'"
+                ", operateUser ='" & Replace(Trim(t.operateUser), "'", "''") & "', oprDate ='" & Now().ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', oprIp ='" & Replace(Trim(.oprIp), "'", "''") & "' ,companyid='" & Replace(t.companyId, "'", "''") & "' where tid='" & Replace(Trim(.tid), "'", "''") & "'"
                 Return SqlExecuteNonQuery(sqlCon, sqlStr)
             End With
         Catch ex As Exception

@@ -400,7 +400,7 @@ Public Class ClassTaxiFeiRecordManager
                 Dim sql As String = "INSERT INTO TaxiFeiRecord " _
                                     & " (TID, companyId, yuE, operateUser, oprDate, oprIp, fei, feiType, addr, callID, callPhone) " _
                                     & " VALUES     ('" & Replace(Trim(.tid), "'", "''") & "','" & Replace(Trim(.companyId), "'", "''") & "'," & .yuE & _
-                                     ",'" & Replace(.operateUser, "'", "''") & "','" & Now & "','" & Replace(Trim(.oprIp), "'", "''") & "'," & _
+                                     ",'" & Replace(.operateUser, "'", "''") & "','" & Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "','" & Replace(Trim(.oprIp), "'", "''") & "'," & _
                                      .fei & "," & CByte(.feiType) & ",'" & Replace(.addr, "'", "''") & "'," & .callID & ",'" & Replace(t.callPhone, "'", "''") & "')"
 
                 Return SqlExecuteNonQuery(sqlCon, sql)

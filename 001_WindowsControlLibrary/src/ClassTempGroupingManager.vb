@@ -372,7 +372,7 @@ Public Class ClassTempGroupingManager
                         & "   (GroupID, VehicleSN, CenterSN, AutoReceive, " _
                         & "createDate) " _
                         & " VALUES " _
-                        & "    (" & ci.GroupID & "," & ci.VehicleSN & "," & ci.CenterSN & ",1,'" & Now() & "')"
+                        & "    (" & ci.GroupID & "," & ci.VehicleSN & "," & ci.CenterSN & ",1,'" & Now().ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "')"
             Return NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, sql)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassTempGroupingManager_ Insert")
@@ -406,7 +406,7 @@ Public Class ClassTempGroupingManager
                     & "VehicleSN =" & ci.VehicleSN & ", " _
                     & "CenterSN =" & ci.CenterSN & ", " _
                     & "AutoReceive =1, " _
-                    & "createDate ='" & Now() & "'" _
+                    & "createDate ='" & Now().ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'" _
                     & " where sn=" & t.sn
             Return NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, sql)
         Catch ex As Exception

@@ -169,7 +169,7 @@ Public Class ClassTransPriceManager
                 ' literal; O'Neil is stored from 'O''Neil'. Trim turns Nothing into an empty
                 ' string.
                 sql = "INSERT INTO transPrice  (materialName, materialPrice, materialDensity, fstKmPrice, stepKmPrice, maxKmLimit, centersn, createDate)" & _
-                        "  VALUES     ('" & Trim(t.materialName).Replace("'", "''") & "'," & .materialPrice & "," & .materialDensity & "," & .fstKmPrice & "," & .stepKmPrice & "," & .maxKmLimit & "," & .centersn & ",'" & Now & "') "
+                        "  VALUES     ('" & Trim(t.materialName).Replace("'", "''") & "'," & .materialPrice & "," & .materialDensity & "," & .fstKmPrice & "," & .stepKmPrice & "," & .maxKmLimit & "," & .centersn & ",'" & Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "') "
 
                 Return SqlExecuteNonQuery(sqlCon, sql)
             End With

@@ -193,7 +193,7 @@ Public Class ClassUserAdviseManager
             Dim sqlQuery As String = "INSERT INTO userAdvise " & _
                                      " (userName, advise, createDate, src) " & _
                                      " VALUES('" & Replace(Trim(myt.userName), "'", "''") & "','" & Replace(Trim(myt.advise), "'", "''") & "' ," & _
-                                     "'" & Now & "' ," & myt.src & " ) "
+                                     "'" & Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' ," & myt.src & " ) "
             Return SqlExecuteNonQuery(sqlCon, sqlQuery)
         Catch ex As Exception
             WriteException(ex, TraceEventType.Critical, "ClassUserAdviseManager _ Insert")

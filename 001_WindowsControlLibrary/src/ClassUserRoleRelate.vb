@@ -261,10 +261,10 @@ Public Class ClassUserRoleRelateManager
         Dim cmdTxt As String
 
         ' Trim turns each Integer into text (roleID 5 becomes "5"), and the quotes leave the
-        ' conversion back to a number to the database. Now() becomes text in the current
-        ' culture's date format, so the database must accept that format.
+        ' conversion back to a number to the database. Now() becomes yyyy-MM-dd HH:mm:ss
+        ' text.
         cmdTxt = "INSERT INTO UserRoleRelate  (roleID, centerSn, createDate)  VALUES('" & Trim(t.roleID) & "' ,'" & _
-            Trim(t.centerSn) & "' ,'" & Now() & "' ) "
+            Trim(t.centerSn) & "' ,'" & Now().ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' ) "
 
         Return ModuleSql.SqlExecuteNonQuery(sqlCon, cmdTxt)
 
@@ -281,7 +281,7 @@ Public Class ClassUserRoleRelateManager
 
         cmdTxt = "UPDATE    UserRoleRelate  SET  centerSn ='" & Trim(t.centerSn) & "', " & _
                 "roleID ='" & Trim(t.roleID) & "', " & _
-                "createDate ='" & Now() & "'" & _
+                "createDate ='" & Now().ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'" & _
                 " where sn=" & t.sn
 
         Return ModuleSql.SqlExecuteNonQuery(sqlCon, cmdTxt)

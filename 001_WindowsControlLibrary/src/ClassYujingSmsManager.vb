@@ -106,14 +106,13 @@ Public Class ClassYujingSmsManager
         Try
             With t
                 ' createDate is written from Now at insert time, not from t.createDate. Now is
-                ' turned into text by the current culture's date format, so the database must
-                ' parse that format. sn, Rcv_Name, Send_Site_Name and Carrier_Name are not
+                ' turned into yyyy-MM-dd HH:mm:ss text. sn, Rcv_Name, Send_Site_Name and Carrier_Name are not
                 ' written, although GetClassFromReader reads them. userRole goes in unquoted as a
                 ' number.
                 Dim strSql As String = "INSERT INTO ZenrirenYujingSms " & _
                                        " (createDate, doc_Number, yuJingSite, yuJingContent, rcvPhone, userName, userRole) " & _
                                        " VALUES " & _
-                                       " ('" & Now & "','" & SqlText(.Doc_Number) & "','" & SqlText(.yuJingSite) & "','" & SqlText(.yuJingContent) & "','" & SqlText(.rcvPhone) & "','" & SqlText(.userName) & "'," & .userRole & ")"
+                                       " ('" & Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "','" & SqlText(.Doc_Number) & "','" & SqlText(.yuJingSite) & "','" & SqlText(.yuJingContent) & "','" & SqlText(.rcvPhone) & "','" & SqlText(.userName) & "'," & .userRole & ")"
                 Return SqlExecuteNonQuery(sqlCon, strSql)
             End With
         Catch ex As Exception

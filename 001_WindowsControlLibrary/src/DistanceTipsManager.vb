@@ -318,7 +318,7 @@ Public Class DistanceTipsManager
         Try
             Dim sql As String = "INSERT INTO distanceTipsLog " _
                     & " (terminalID, batchTime, displayInfo, basicDistance)  " _
-                    & " VALUES ( '" & SqlText(tid) & "','" & Now() & "' ,'" & SqlText(displayInfo) & "' ," & distance & ")"
+                    & " VALUES ( '" & SqlText(tid) & "','" & Now().ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' ,'" & SqlText(displayInfo) & "' ," & distance & ")"
             Return ModuleSql.SqlExecuteNonQuery(sqlCon, sql)
         Catch ex As Exception
 
@@ -351,7 +351,7 @@ Public Class DistanceTipsManager
             ' Boolean fields are written as quoted 'True' or 'False' text.
             Dim sql As String = "INSERT INTO DistanceTips (terminalID, basicDistance, intervalDistance, batched, displayInfo, batchTime, isPhoneTips, basicDate, intervalTime, batchType, basicTerminalDistance, distanceCorrect) " _
                     & " VALUES('" & SqlText(distanceTips.terminalID) & "', " & distanceTips.basicDistance & ", " & distanceTips.intervalDistance & "," _
-                    & "'" & distanceTips.batched & "' ,'" & SqlText(distanceTips.displayInfo) & "' ,'" & Now() & "' ,'" & distanceTips.isPhoneTips & "' ,'" & distanceTips.basicDate & "' ," & distanceTips.intervalTime & " ," & CByte(distanceTips.batchType) & " ," & distanceTips.basicTerminalDistance & ", " & distanceTips.distanceCorrect & ") "
+                    & "'" & distanceTips.batched & "' ,'" & SqlText(distanceTips.displayInfo) & "' ,'" & Now().ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' ,'" & distanceTips.isPhoneTips & "' ,'" & distanceTips.basicDate & "' ," & distanceTips.intervalTime & " ," & CByte(distanceTips.batchType) & " ," & distanceTips.basicTerminalDistance & ", " & distanceTips.distanceCorrect & ") "
 
             Return ModuleSql.SqlExecuteNonQuery(sqlCon, sql)
         Catch ex As Exception
@@ -444,7 +444,7 @@ Public Class DistanceTipsManager
         Try
 
             Dim sql As String = "Update DistanceTips " _
-             & " SET   batchTime ='" & Now() & "', batched ='" & batched & "'" _
+             & " SET   batchTime ='" & Now().ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', batched ='" & batched & "'" _
              & " WHERE     (terminalID = '" & SqlText(terminalID) & "') "
 
             Return ModuleSql.SqlExecuteNonQuery(sqlCon, sql)

@@ -482,7 +482,7 @@ Public Class ClassRoadOrdersManager
             With t
                 Dim sqlStr As String = "INSERT INTO roadOrders " &
             " (centersn, createDate, orderName, zoneList, createMan, avoidZoneList) " &
-            " VALUES (" & t.centersn & ",'" & Now() & "','" & Trim(.orderName).Replace("'", "''") & "','" & Trim(.zoneList).Replace("'", "''") & "','" & Trim(.createMan).Replace("'", "''") & "','" & Trim(.avoidZoneList).Replace("'", "''") & "')"
+            " VALUES (" & t.centersn & ",'" & Now().ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "','" & Trim(.orderName).Replace("'", "''") & "','" & Trim(.zoneList).Replace("'", "''") & "','" & Trim(.createMan).Replace("'", "''") & "','" & Trim(.avoidZoneList).Replace("'", "''") & "')"
                 Return ModuleSql.SqlExecuteNonQuery(sqlCon, sqlStr)
             End With
         Catch ex As Exception
@@ -507,7 +507,7 @@ Public Class ClassRoadOrdersManager
         Try
             With t
                 Dim sqlStr As String = "UPDATE roadOrders " &
-            " SET centersn =" & .centersn & ", createDate ='" & Now() & "', orderName ='" & Trim(.orderName).Replace("'", "''") & "', zoneList ='" & Trim(.zoneList).Replace("'", "''") & "',avoidZoneList='" & Trim(.avoidZoneList).Replace("'", "''") & "' where ordersn=" & t.orderSn
+            " SET centersn =" & .centersn & ", createDate ='" & Now().ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', orderName ='" & Trim(.orderName).Replace("'", "''") & "', zoneList ='" & Trim(.zoneList).Replace("'", "''") & "',avoidZoneList='" & Trim(.avoidZoneList).Replace("'", "''") & "' where ordersn=" & t.orderSn
                 Return ModuleSql.SqlExecuteNonQuery(sqlCon, sqlStr)
             End With
         Catch ex As Exception

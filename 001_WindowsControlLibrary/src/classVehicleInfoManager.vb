@@ -1339,7 +1339,7 @@ FROM      Vehicle INNER JOIN
                     sqlCon.Open()
                     Dim s As String = "INSERT INTO Vehicle  " & _
                                 " (TerminalId, ProductModel, SimNO, VehicleNO, VehicleType, VehicleModel, Owner, OwnerAddress, OwnerMobileTelephone, OwnerPhone1, OwnerPhone2, GongSi, RegisterTime, EndServerTime, ServerCharge, QueryPWD, EmptyCostOil, HalfCostOil, FullCostOil, VehicleEnableState,vendor) VALUES " & _
-                                " (@p0,@p1,@p2,@p3,1,1,@p4,1,1,'" & 1 & "',1,1,'" & Now & "','" & DateAdd(DateInterval.Year, 1, Now) & "',1,111111,1,1,1,1,@p5)"
+                                " (@p0,@p1,@p2,@p3,1,1,@p4,1,1,'" & 1 & "',1,1,'" & Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "','" & DateAdd(DateInterval.Year, 1, Now).ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "',1,111111,1,1,1,1,@p5)"
                     Dim rint = ExecuteNonQueryWithParameters(sqlCon, s, myTerminalid, terminalModel, simNo, vno, vehicleInfo.Owner, manuId)
                     s = Nothing
                     If rint > 0 Then
@@ -1375,7 +1375,7 @@ FROM      Vehicle INNER JOIN
 
             Dim s As String = "INSERT INTO Vehicle  " & _
                         " (TerminalId, ProductModel, SimNO, VehicleNO, VehicleType, VehicleModel, Owner, OwnerAddress, OwnerMobileTelephone, OwnerPhone1, OwnerPhone2, GongSi, RegisterTime, EndServerTime, ServerCharge, QueryPWD, EmptyCostOil, HalfCostOil, FullCostOil, VehicleEnableState) VALUES " & _
-                        " (@p0,1,@p1,@p2,1,1,1,1,1,1,1,1,'" & Now & "','" & DateAdd(DateInterval.Year, 1, Now) & "',1,111111,1,1,1,1)"
+                        " (@p0,1,@p1,@p2,1,1,1,1,1,1,1,1,'" & Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "','" & DateAdd(DateInterval.Year, 1, Now).ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "',1,111111,1,1,1,1)"
             ExecuteNonQueryWithParameters(sqlCon, s, myTerminalid, simNo, vno)
             s = Nothing
 

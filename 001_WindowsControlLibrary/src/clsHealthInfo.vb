@@ -73,9 +73,9 @@ Public Class ClassHealthInfoManager
         Try
             With t
                 Dim strSql As String
-                ' Single quotes are doubled to keep the literals intact. The stored time is Now in
-                ' current-culture text, and t.createDate and sn are not written.
-                strSql = "INSERT INTO healthinfo " & " (terminalid, healthId, healthInfo, createDate, humanName) " & " VALUES " & " ('" & Replace(Trim(.terminalid), "'", "''") & "'," & CInt(t.healthId) & ",'" & Replace(t.healthInfo, "'", "''") & "','" & Now & "','" & Replace(.humanName, "'", "''") & "')"
+                ' Single quotes are doubled to keep the literals intact. The stored time is Now as
+                ' yyyy-MM-dd HH:mm:ss text, and t.createDate and sn are not written.
+                strSql = "INSERT INTO healthinfo " & " (terminalid, healthId, healthInfo, createDate, humanName) " & " VALUES " & " ('" & Replace(Trim(.terminalid), "'", "''") & "'," & CInt(t.healthId) & ",'" & Replace(t.healthInfo, "'", "''") & "','" & Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "','" & Replace(.humanName, "'", "''") & "')"
                 Return ModuleSql.SqlExecuteNonQuery(sqlCon, strSql)
             End With
         Catch ex As Exception
