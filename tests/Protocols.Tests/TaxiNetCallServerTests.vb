@@ -118,4 +118,22 @@ Public Class TaxiNetCallServerTests
             Assert.Empty(db.Errors.Where(Function(e) Not e.StartsWith("GetGaoDeAddr")))
         End Using
     End Sub
+
+    <Theory>
+    <InlineData(ModuleSql.EnumDatabaseType.postGreSql)>
+    <InlineData(ModuleSql.EnumDatabaseType.mySql)>
+    Public Sub DriverDisabledInTheTable_IsSeenSoOnAForcedLookup(type As ModuleSql.EnumDatabaseType)
+        Using db As New TaxiDatabase(type)
+            db.Execute("DELETE FROM taxiCallUserinfo WHERE phone=@p0", DriverTid)
+            db.Execute("INSERT INTO taxiCallUserinfo (phone, userName, userType, companyID, vno, reviewStatus, isEnable) VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6)",
+                       DriverTid, "李师傅", CInt(EnumTaxiUserType.司机), Company, Vno, CInt(EnumReviewStatus.审核通过), True)
+            Dim users As New ClassTaxiCallUserinfoManager(False)
+            Assert.True(users.GetDriverInfoByPhone(DriverTid, db.DbStr).isEnable)
+
+            db.Execute("UPDATE taxiCallUserinfo SET isEnable=@p0 WHERE phone=@p1", False, DriverTid)
+            Assert.False(users.GetDriverInfoByPhone(DriverTid, db.DbStr, True).isEnable)
+            Assert.False(users.GetDriverInfoByPhone(DriverTid, db.DbStr).isEnable)
+            Assert.Empty(db.Errors)
+        End Using
+    End Sub
 End Class

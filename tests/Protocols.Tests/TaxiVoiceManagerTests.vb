@@ -147,4 +147,14 @@ Public Class TaxiVoiceManagerTests
             Assert.Empty(db.Errors.Where(Function(e) Not e.Contains("CmdGetZoneListOldByCompanyid")))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub EndTalkOfAUserNotOnline_IsAnsweredWithAnEndTalkAck()
+        Using terminal As New LoopbackLink
+            Dim manager As New ClassTaxiVoiceManager(False, "{1},{3},{4},{5}")
+            manager.BatchRec(Pack(EnumVoiceCmd.结束通话, DriverTid, 1, {}), terminal.Itcp, False, False, Nothing, 1, "acc", "pwd", "", "", EnumSmsProvider.皓星通, "")
+            Dim seen As Integer
+            Assert.Equal(EnumVoiceCmdResult.失败_用户不存在, Await(terminal, seen, EnumVoiceCmd.结束通话确认).Item1)
+        End Using
+    End Sub
 End Class

@@ -49,4 +49,50 @@ Public Class TaxiVoiceChannelTests
             Assert.Equal(EnumVoiceCmdResult.成功, ch.ReqSpeaking("00000000013900000002"))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ForceSpeakAfterAFloor_RecordsOnlyTheForceSpeakersVoice()
+        Using a As New LoopbackLink
+            Dim ch As New ClassTaxiVoiceChannel(3, "00000000013900000001", a.Itcp, False)
+            Dim recorded As Byte() = Nothing
+            AddHandler ch.SpeakOverEvent, Sub(o, tid, channelId, startTime, endTime, data) recorded = data
+
+            Assert.Equal(EnumVoiceCmdResult.成功, ch.ReqSpeaking("00000000013900000001"))
+            ' header length 0, two bytes, then the voice that is recorded
+            ch.SendVoice({}, "00000000013900000001", False, False, {0, 0, 0, 1, 2, 3}, "", 3, 3)
+            Assert.Equal(EnumVoiceCmdResult.成功, ch.EndSpeaking("00000000013900000001"))
+            Assert.Equal(New Byte() {1, 2, 3}, recorded)
+
+            Assert.Equal(EnumVoiceCmdResult.成功, ch.ForceSpeak("00000000013900000009", {}, False, ""))
+            Assert.Equal(EnumVoiceCmdResult.成功, ch.EndForceSpeak("00000000013900000009"))
+            Assert.Empty(recorded)
+        End Using
+    End Sub
+End Class
+
+''' <summary>
+''' One user's call dispatch (ClassTaxiVoiceUserID): drivers answer calls by call index; a forced
+''' answer takes the call at once, a plain one is awarded after the 3 s of grabbing.
+''' </summary>
+Public Class TaxiVoiceUserIDTests
+    <Fact>
+    Public Sub DriverAnswers_TakeTheCallTheyAnswer_NotTheLatestCall()
+        Using link As New LoopbackLink
+            Dim user As New ClassTaxiVoiceUserID("0000012345", "00000000013900000001", 1, link.Itcp, False)
+            Dim src = EnumAccessDeviceType.转接器自动发送_语音
+            Dim first = user.AddCallVoice("13800000001", src, 255, "0000012345", 0)
+            Dim second = user.AddCallVoice("13800000002", src, 255, "0000012345", 0)
+            Dim latest = user.AddCallVoice("13800000003", src, 255, "0000012345", 0)
+
+            user.SetCallVoiceAcked(first, "00000000013900000001", "浙A00001", Nothing, 0, 0, 0, link.Itcp, {}, "13800000001", "13900000001", "0000012345", True, "A")
+            user.SetCallVoiceAcked(second, "00000000013900000002", "浙A00002", Nothing, 0, 0, 0, link.Itcp, {}, "13800000002", "13900000002", "0000012345", False, "B")
+            Threading.Thread.Sleep(4500)
+
+            Assert.True(user.GetCallVoice(first).IsAcked)
+            Assert.Equal("浙A00001", user.GetCallVoice(first).AckVno)
+            Assert.True(user.GetCallVoice(second).IsAcked)
+            Assert.Equal("浙A00002", user.GetCallVoice(second).AckVno)
+            Assert.False(user.GetCallVoice(latest).IsAcked)
+        End Using
+    End Sub
 End Class
