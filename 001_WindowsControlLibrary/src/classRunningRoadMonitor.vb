@@ -287,6 +287,7 @@ Public Class ClassRunningRoadMonitor
     Else
       roadTaskList.Remove(r)
       roadTaskList.Add(tsk)
+      roadTaskHash.Remove(r.terminalId)
     End If
 
   End Sub
@@ -304,7 +305,7 @@ Public Class ClassRunningRoadMonitor
     Dim r As ClassRunningRoadTask = GetRoadTaskByTaskNo(tsk.taskNo)
     If r IsNot Nothing Then
       roadTaskList.Remove(r)
-
+      roadTaskHash.Remove(r.terminalId)
     End If
   End Sub
 
