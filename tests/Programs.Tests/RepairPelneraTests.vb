@@ -1,17 +1,15 @@
 Imports RepairPelnera
 
 ''' <summary>
-''' Form1's button, clicked as a user would, with its question answered. The form looks in the folder that is %TEMP%
-''' less its last four characters ("Temp") plus "Application Data"; the test plants user.config files there.
+''' Form1's button, clicked as a user would, with its question answered. The form looks in the per-user local
+''' application data folder, where user.config files live; the test plants them there and removes them after.
 ''' </summary>
 Public Class RepairPelneraTests
     Private Shared Function Click(answer As DialogResult, ParamArray files As String()) As List(Of String)
         Dim saved = Environment.CurrentDirectory
         Environment.CurrentDirectory = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "repair-" & Guid.NewGuid().ToString("N"))).FullName
+        Dim company = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "Company" & Guid.NewGuid().ToString("N"))
         Try
-            Dim temp = My.Computer.FileSystem.SpecialDirectories.Temp
-            Dim appData = Path.GetFullPath(temp.Remove(temp.Length - 4) & "Application Data")
-            Dim company = Path.Combine(appData, "Company" & Guid.NewGuid().ToString("N"))
             For i = 0 To files.Length - 1
                 files(i) = Path.Combine(company, files(i))
                 Directory.CreateDirectory(Path.GetDirectoryName(files(i)))
@@ -30,6 +28,7 @@ Public Class RepairPelneraTests
             Return files.Where(AddressOf File.Exists).Select(Function(f) f.Substring(company.Length + 1)).ToList()
         Finally
             Environment.CurrentDirectory = saved
+            If Directory.Exists(company) Then Directory.Delete(company, True)
         End Try
     End Function
 
