@@ -112,7 +112,6 @@ Public Class ClassIniOpr
         Try
             Dim lpApplicationName As String = ProgramName ' 段落名
             Dim strFileName As String = My.Application.Info.DirectoryPath & "\" & ProgramName & ".ini"
-            Dim ascii As Encoding = Encoding.Default
             Dim cc() As Char = New Char(2048) {}
             Dim result As String
 
@@ -120,8 +119,6 @@ Public Class ClassIniOpr
             ' Here Section is the INI section and ProgramName is the key, the reverse of ReadINI
             ' and WriteINI.
             GetPrivateProfileStringW(Section, lpApplicationName, "", result, Len(result), strFileName)
-            Dim encoded As Byte() = Encoding.Default.GetBytes(result.ToCharArray)
-            result = New String(ascii.GetChars(encoded))
 
             Return Left(result, InStr(result, Chr(0)) - 1)
 
