@@ -18,11 +18,6 @@ Public Class ClassDataExchangeService
     ''' <remarks></remarks>
     Private READ_TIMEOUT As Integer = 120000
     ''' <summary>
-    ''' 超时信号
-    ''' </summary>
-    ''' <remarks></remarks>
-    Private sp As New System.Threading.AutoResetEvent(False)
-    ''' <summary>
     ''' 有问题可以用UserAgent
     ''' </summary>
     ''' <remarks></remarks>
@@ -38,7 +33,6 @@ Public Class ClassDataExchangeService
     Public Function CheckValidationResult(ByVal sender As Object, ByVal certificate As X509Certificate, ByVal chain As X509Chain, ByVal errors As SslPolicyErrors) As Boolean
         Return errors = SslPolicyErrors.None
     End Function
-    Private result As String = ""
     Public Function GetResult(ByVal basUrl As String) As String
         Dim HttpWRQ As HttpWebRequest = HttpWebRequest.Create(basUrl)
         HttpWRQ.Method = "post".ToUpper()
@@ -50,11 +44,18 @@ Public Class ClassDataExchangeService
         HttpWRQ.ReadWriteTimeout = READ_TIMEOUT
         HttpWRQ.ContentLength = 0
 
-        HttpWRQ.BeginGetResponse(AddressOf PostDataExchangeResultAsync, New Object() {HttpWRQ, basUrl})
-        sp.WaitOne(CONNECT_TIMEOUT)
-        Return result
+        ' Each call has its own signal and result: {request, url, signal, text read, error}.
+        Dim state As Object() = {HttpWRQ, basUrl, New System.Threading.ManualResetEvent(False), Nothing, Nothing}
+        HttpWRQ.BeginGetResponse(AddressOf PostDataExchangeResultAsync, state)
+        If Not CType(state(2), System.Threading.ManualResetEvent).WaitOne(CONNECT_TIMEOUT) Then
+            HttpWRQ.Abort()
+            Throw New WebException("Request timed out", WebExceptionStatus.Timeout)
+        End If
+        If state(4) IsNot Nothing Then Throw New WebException(CType(state(4), Exception).Message, CType(state(4), Exception))
+        Return CStr(state(3))
     End Function
     Private Sub PostDataExchangeResultAsync(ByVal ir As IAsyncResult)
+        Dim state As Object() = CType(ir.AsyncState, Object())
         Try
             Dim HttpWRQ As HttpWebRequest = CType(ir.AsyncState(0), HttpWebRequest)
             Dim str As String = CType(ir.AsyncState(1), String)
@@ -62,12 +63,14 @@ Public Class ClassDataExchangeService
                 Using sw As StreamReader = New StreamReader(.EndGetResponse(ir).GetResponseStream())
                     Dim setting As New JsonSerializerSettings
                     setting.NullValueHandling = NullValueHandling.Ignore
-                    result = sw.ReadToEnd()
-                    sp.Set()
+                    state(3) = sw.ReadToEnd()
                 End Using
             End With
         Catch ex As Exception
             ClassMyLog.WriteException(ex, System.Diagnostics.TraceEventType.Critical, "PostDataExchangeResultAsync")
+            state(4) = ex
+        Finally
+            CType(state(2), System.Threading.ManualResetEvent).Set()
         End Try
     End Sub
 End Class
