@@ -120,6 +120,15 @@ Partial Public Class WindowsControlLibraryWebServicesTests
             StandInServer.SignInAccepted = False
         End Try
     End Sub
+
+    <Fact>
+    Public Sub ZJXL_DecodeGivesBackTheTextAndAFailedRequestIsNoAnswer()
+        Dim code As New WindowsControlLibrary.ZJXL.ClassTransCode
+        Assert.Equal("token=t1&vclN=浙B12345", code.Decode(code.Encode("token=t1&vclN=浙B12345")))
+        Dim watch = Diagnostics.Stopwatch.StartNew()
+        Assert.Throws(Of Net.WebException)(Function() New WindowsControlLibrary.ZJXL.ClassDataExchangeService(5000, 5000).GetResult("http://127.0.0.1:1/apis/login/x"))
+        Assert.True(watch.ElapsedMilliseconds < 4000, "waited the whole timeout for a refused connection")
+    End Sub
     <Fact>
     Public Sub CellocationCell_LooksUpTheCell()
         Dim loc As New ClassCellLocationLoc
@@ -180,6 +189,14 @@ Partial Public Class WindowsControlLibraryWebServicesTests
         api.GetFiveData("NONE", False, True)
         Assert.True(done.Wait(15000))
         Assert.False(got.Last().success)
+    End Sub
+
+    <Fact>
+    Public Sub FiveSheet_BlockingFetchLinksTheDetailRowsToTheSheet()
+        Dim sheet = New ZenriRen.ClassFiveDataInterfaceManager().GetFiveData("D2026120001", False, False)
+        Assert.True(sheet.success)
+        Assert.NotEmpty(sheet.five_sheets_details)
+        Assert.Same(sheet.five_sheets_details, sheet.five_sheet.FiveDetailDataList)
     End Sub
 
     <Fact>

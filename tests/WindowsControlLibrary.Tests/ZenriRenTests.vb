@@ -61,7 +61,7 @@ Public Class ZenriRenTests
         m.bladePlanInCurMth = 7
         Assert.Equal(2, m.targetQtyInCurMonth)      ' 7 blades make 2 sets
         Assert.Equal(9, m.ackQtyBefCurMonth)        ' 28 blades before this month: 9 sets
-        Assert.Equal(12, m.totalSendQty)            ' (28 + 7) / 3 rounds to 12, fewer than 15, 14 and 16
+        Assert.Equal(9, m.totalSendQty)             ' shipped, not planned: (28 + 0) / 3 rounds to 9, fewer than 13, 10 and 10
         Assert.Equal(-2, m.turbinVariance)
         Assert.Equal(13, m.turbinTotalSend)
     End Sub
