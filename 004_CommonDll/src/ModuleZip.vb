@@ -437,7 +437,7 @@ Public Module ModuleZip
 
                     Using zs = New DeflateStream(ms, CompressionMode.Decompress)
 
-                        zs.Read(res, 0, res.Length)
+                        ReadAll(zs, res, res.Length)
                     End Using
 
                     Return Text.Encoding.UTF8.GetString(res)
