@@ -100,7 +100,7 @@ Public Class ClassFtpToServer
             Using res As FtpWebResponse = CType(reqftp.GetResponse(), FtpWebResponse)
                 Dim resStream As Stream = res.GetResponseStream()
                 ' Download: 226 Transfer complete.(18030 bytes of data in 0.00 seconds (3.76 Mbytes / s))
-                Dim r As New Regex("\(\d*")
+                Dim r As New Regex("\(\d+")
                 Dim match As Match = r.Match(res.StatusDescription)
                 Dim bytes As Integer = 0
                 If match.Success Then
