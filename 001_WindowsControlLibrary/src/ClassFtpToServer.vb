@@ -58,7 +58,7 @@ Public Class ClassFtpToServer
                 Dim sr As Stream = response.GetResponseStream
                 ' The match is "(" followed by digits; for example, "(2048" becomes 2048 once "("
                 ' is removed. len 0 means the size is unknown, and no progress is raised.
-                Dim reg As New Regex("\(\d*") '254,245 bytes) 正则获取多少bytes
+                Dim reg As New Regex("\(\d+") '254,245 bytes) 正则获取多少bytes
                 Dim mc As Match = reg.Match(response.StatusDescription)
                 Dim len As Integer = 0
                 If mc.Success Then

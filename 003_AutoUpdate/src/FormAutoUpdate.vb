@@ -458,7 +458,7 @@ Public Class FormAutoUpdate
                 Using ftpRp As FtpWebResponse = ftpWebRq.GetResponse
                     Dim ftpStream As Stream = ftpRp.GetResponseStream
 
-                    Dim fileSizeReg = New Regex("\(\d*")
+                    Dim fileSizeReg = New Regex("\(\d+")
                     Dim matchFileSize As Match = fileSizeReg.Match(ftpRp.StatusDescription)
                     Dim fileSizeStr As String
                     Dim fileSize As Integer = 0
@@ -546,7 +546,7 @@ Public Class FormAutoUpdate
             Dim ftpStream As Stream = ftpRp.GetResponseStream()
             Try
                 Dim buff(2047) As Byte
-                Dim fileSizeReg = New Regex("\(\d*")
+                Dim fileSizeReg = New Regex("\(\d+")
                 Dim matchFileSize As Match = fileSizeReg.Match(ftpRp.StatusDescription)
                 Dim fileSizeStr As String
                 Dim fileSize As Integer = 0
