@@ -14,6 +14,10 @@ Public Class MemTests
         Public Property Plate As String
     End Class
 
+    Public Structure SpeedSample
+        Public Property Speed As Integer
+    End Structure
+
     Private Shared Function NewFile() As String
         Return Path.Combine(Path.GetTempPath(), $"mem-{Guid.NewGuid():N}.dat")
     End Function
@@ -68,6 +72,26 @@ Public Class MemTests
         loaded.Load(NewFile())
         Assert.Equal(1, loaded.GetCount())
         Assert.False(loaded.Add("b", Nothing))
+    End Sub
+
+    <Fact>
+    Public Sub HashtableHelperHashEnumeratesValuesAndRemovesOnlyPresentKeys()
+        Dim helper As New ClassHashTableHelperHash(Of Integer)
+        helper.Add("a", 5)
+        Dim ie = helper.GetIe()
+        Assert.True(ie.MoveNext())
+        Assert.Equal(5, ie.Current)
+        Assert.False(helper.Remove("missing"))
+        Assert.True(helper.Remove("a"))
+    End Sub
+
+    <Fact>
+    Public Sub PropertiesOfAnyTypeAreReadAndAStructureIsSet()
+        Dim v As New Vehicle With {.Points = New List(Of Integer) From {1}}
+        Assert.Same(v.Points, GetDataByPropertyByName(v, "points"))
+        Dim sample As New SpeedSample
+        SetPropertyValue(sample, "speed", "7")
+        Assert.Equal(7, sample.Speed)
     End Sub
 
     <Fact>

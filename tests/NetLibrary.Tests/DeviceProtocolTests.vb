@@ -29,6 +29,14 @@ Public Class DeviceProtocolTests
     End Sub
 
     <Fact>
+    Public Sub ModbusRtuRequestWithNoFieldsEndsWithTheCrcOfUnitAndCode()
+        ' Report slave ID for unit 1: 01 11 and the CRC over those two bytes, C0 2C.
+        Dim m As New ClassModBusManager
+        Assert.Equal(New Byte() {1, &H11, &HC0, &H2C}, m.GetSendBytes(1, EnumModbusFuncCode.报告从机标识, 0, 0))
+        Assert.Equal(New Byte() {1, &H11, &HC0, &H2C}, ClassModBusManager.GetSendBytesShared(1, EnumModbusFuncCode.报告从机标识, 0, 0))
+    End Sub
+
+    <Fact>
     Public Sub ModbusTcpRequestAndReply()
         Dim m As New ClassModBusTcpManager
         Assert.Equal(New Byte() {0, 0, 0, 0, 0, 6, 1, 3, 0, &H10, 0, 2}, m.GetSendBytes(0, 1, EnumModbusFuncCode.读取保持寄存器, &H10, 2))

@@ -77,4 +77,28 @@ Public Class ExcelTests
         Assert.Equal(120.5D, back(0).JFJE)
         Assert.Equal(New Date(2024, 3, 1, 9, 30, 0), back(0).JFRQ)
     End Sub
+
+    Private Shared Sub RejectX(colName As String, ByRef colValue As String, ByRef isValide As Boolean)
+        isValide = colValue <> "x"
+    End Sub
+
+    <Fact>
+    Public Sub RejectedRowsAreNamedByTheirOwnRowNumbers()
+        Dim file As String = IO.Path.Combine(dir, "rows.xlsx")
+        Using book As New XLWorkbook()
+            Dim sheet = book.Worksheets.Add("fee")
+            sheet.Cell(1, 1).Value = "业主姓名"
+            sheet.Cell(2, 1).Value = "x"
+            sheet.Cell(3, 1).Value = "x"
+            sheet.Cell(4, 1).Value = "张三"
+            sheet.Cell(5, 1).Value = "李四"
+            book.SaveAs(file)
+        End Using
+        Dim helper As New ClassExcelHelper
+        AddHandler helper.ImportExelNeedColValue, AddressOf RejectX
+        Dim err As String = ""
+        Dim back = helper.ImportFromExcel(Of ClassWyFee)(file, {"YZXM"}, err)
+        Assert.Equal("第2行YZXM不符合要求，舍弃第3行YZXM不符合要求，舍弃", err)
+        Assert.Equal({"张三", "李四"}, back.Select(Function(f) f.YZXM))
+    End Sub
 End Class

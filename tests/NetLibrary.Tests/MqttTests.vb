@@ -47,6 +47,26 @@ Public Class MqttTests
     End Sub
 
     <Fact>
+    Public Sub AJsonStringPayloadReachesTheSubscriberUnwrapped()
+        Dim topic As String = "position/user/test/cmd"
+        Dim connected As New ManualResetEventSlim
+        Dim received As New ManualResetEventSlim
+        Dim gotPayload As String = Nothing
+        Dim client As New ClassMQTTNetClient("127.0.0.1", port, "test", "pwd", New List(Of String) From {topic}, "test")
+        AddHandler client.ConnectState, Sub(s) If s = EnumConnectState.已连接 Then connected.Set()
+        AddHandler client.OnMessageArr, Sub(sender, t, e)
+                                            gotPayload = Text.Encoding.UTF8.GetString(e.ApplicationMessage.Payload)
+                                            received.Set()
+                                        End Sub
+        Assert.True(connected.Wait(10000), "not connected")
+        ' Sent as a JSON string, so the payload on the wire is "{\"a\":1}" in quotes.
+        client.SendToServerBase(Of String)("{""a"":1}", topic, "cmd", "test", False)
+        Assert.True(received.Wait(10000), "nothing received")
+        Assert.Equal("{""a"":1}", gotPayload)
+        client.Stop()
+    End Sub
+
+    <Fact>
     Public Sub BrokerGoneReportsDisconnected()
         Dim connected As New ManualResetEventSlim
         Dim lost As New ManualResetEventSlim
