@@ -116,7 +116,9 @@ Public Class ClassSerialPort
                     ' The buffer is shrunk to the bytes actually read, so each queued chunk
                     ' carries no padding.
                     Array.Resize(buf, rl)
-                    SerialPortDataQueue.Enqueue(buf)
+                    SyncLock SerialPortDataQueue
+                        SerialPortDataQueue.Enqueue(buf)
+                    End SyncLock
                     If _isWriteLog Then
                         ClassMyLog.WriteEntry(String.Format("收到{0}的{1}", _serialPortName, BitConverter.ToString(buf)))
                     End If
@@ -135,10 +137,17 @@ Public Class ClassSerialPort
     Public Sub BatchPortReceived()
         Try
             While (True)
-                If SerialPortDataQueue.Count > 0 Then
-                    Dim d = SerialPortDataQueue.Dequeue
+                Dim d As Byte() = Nothing
+                SyncLock SerialPortDataQueue
+                    If SerialPortDataQueue.Count > 0 Then d = SerialPortDataQueue.Dequeue
+                End SyncLock
+                If d IsNot Nothing Then
                     ' Both byte arguments are the same array, and deviceId is always empty.
-                    RaiseEvent RecSerialPortPacket(Me, New TcpClientConnState, d, d, "")
+                    Try
+                        RaiseEvent RecSerialPortPacket(Me, New TcpClientConnState, d, d, "")
+                    Catch ex As Exception
+                        ClassMyLog.WriteException(ex, String.Format("BatchPortReceived,{0},{1}", _serialPortName, ex.StackTrace))
+                    End Try
 
                 Else
                     System.Threading.Thread.Sleep(10)
