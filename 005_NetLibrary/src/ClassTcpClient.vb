@@ -334,6 +334,8 @@ Public Class ClassTcpClient
     Private Sub reConnectTimer_Elapsed(sender As Object, e As System.Timers.ElapsedEventArgs) Handles reConnectTimer.Elapsed
 
         Try
+            ' The timer stays stopped while this attempt runs; a failed or dropped connection arms it again.
+            reConnectTimer.Enabled = False
             ' After the attempt made at count 10 fails, the wait is 11 * 10000 = 110000 ms. On the
             ' next tick the count resets and the timer stops, but Connect below still runs, so the
             ' next failure restarts the cycle at 10 s.
@@ -352,6 +354,7 @@ Public Class ClassTcpClient
                 Connect(settingIP, settingPort)
             Else
                 CloseConnect(True)
+                reConnectTimer.Enabled = False
                 Connect(settingIP, settingPort, myLocalIP, myBindPort)
             End If
             ' The count rises only after the attempt has been queued, so the interval of the next
