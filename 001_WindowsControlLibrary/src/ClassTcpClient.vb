@@ -13,8 +13,8 @@ Public Class ClassTcpClient
     Public Event DataArrival(ByVal sender As Object, ByVal ar As TcpClientConnState, ByVal data() As Byte)
     Public Event DataSend(ByVal sender As Object, ByVal ar As System.IAsyncResult)
     ''' <summary>
-    ''' A Timers.Timer raises Elapsed on a thread-pool thread. It stays enabled between ticks, so it
-    ''' keeps retrying until a connect succeeds or it is disabled.
+    ''' A Timers.Timer raises Elapsed on a thread-pool thread. It fires once per arming; a failed or
+    ''' dropped connection arms it again, so it keeps retrying until a connect succeeds.
     ''' </summary>
     Dim WithEvents reConnectTimer As New Timers.Timer
     Dim reConnectCount As Integer = 1
@@ -322,6 +322,8 @@ Public Class ClassTcpClient
     End Sub
     Private Sub reConnectTimer_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles reConnectTimer.Elapsed
         Try
+            ' The timer stays stopped while this attempt runs; a failed or dropped connection arms it again.
+            reConnectTimer.Enabled = False
             ' After more than 10 attempts the cycle restarts. The count is reset, the timer is
             ' stopped, and one more attempt is still made below.
             If reConnectCount > 10 Then
@@ -340,8 +342,9 @@ Public Class ClassTcpClient
                 Connect(settingIP, settingPort)
             Else
                 ' Closing first releases the old socket. It also re-arms the timer through the
-                ' disconnected state.
+                ' disconnected state, so the timer is stopped again until this attempt ends.
                 CloseConnect(True)
+                reConnectTimer.Enabled = False
                 Connect(settingIP, settingPort, myLocalIP, myBindPort)
             End If
 
