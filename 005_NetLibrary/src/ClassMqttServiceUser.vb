@@ -84,7 +84,7 @@ VALUES   ('{0}','{1}','{2}','{3}','{4}')", SqlText(r.name), SqlText(r.userName),
             Dim r = t
 
             Dim cmdTxt = String.Format("UPDATE  MqttServiceUser
-SET         name ='{0}', userName ='{1}', pwd ='{2}', createDate ='{3}', tag ='{4}' where id={5}", SqlText(r.name), SqlText(r.userName), SqlText(r.pwd), Now, SqlText(r.tag), r.id)
+SET         name ='{0}', userName ='{1}', pwd ='{2}', tag ='{3}' where id={4}", SqlText(r.name), SqlText(r.userName), SqlText(r.pwd), SqlText(r.tag), r.id)
             Return ModuleSql.SqlExecuteNonQuery(sqlCon, cmdTxt)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassMqttServiceUserManager_ Update")
