@@ -100,10 +100,11 @@ Public Class DeviceProtocolTests
         Assert.Equal(CByte(2), tyl.ToByte())
 
         ' A plain text body read back gives the same text and attach code, also with its top bit set.
-        Dim txt As New StruSendTxtToWindowContent With {.userAttchCode = &H80000001UI, .progNo = 2, .winNo = 1, .stayTime = 10, .speed = 5}
+        Dim txt As New StruSendTxtToWindowContent With {.userAttchCode = &H80000001UI, .progNo = 2, .winNo = 1, .stayTime = 10, .speed = 5,
+                                                        .font = New StruCPower5200LedFont, .align = New StruCPower5200LEDAlign}
         txt.ControlProperty.txtType = EnumLedMsgType.普通文本
         txt.dataStr = "欢迎光临"
-        Dim back As New StruSendTxtToWindowContent
+        Dim back As New StruSendTxtToWindowContent With {.font = New StruCPower5200LedFont, .align = New StruCPower5200LEDAlign}
         Assert.True(back.FromBytes(DirectCast(txt.ToBytes(), Byte())))
         Assert.Equal("欢迎光临", back.dataStr)
         Assert.Equal(&H80000001UI, back.userAttchCode)
