@@ -44,7 +44,7 @@ Public Class ClassObsetSmsAsync
             Dim request As HttpWebRequest = ir.AsyncState(0)
             Dim useObj As Object = ir.AsyncState(1)
             With request
-                Using sr As StreamReader = New StreamReader(.EndGetResponse(ir).GetResponseStream())
+                Using sr As StreamReader = New StreamReader(.EndGetResponse(ir).GetResponseStream(), System.Text.Encoding.GetEncoding("gbk"))
 
                     Dim recBytes() As Byte = sr.CurrentEncoding.GetBytes(sr.ReadToEnd())
                     ClassMyLog.WriteEntry($"EncodingName:{sr.CurrentEncoding.EncodingName},recBytes():{ System.BitConverter.ToString(recBytes)}")
