@@ -423,6 +423,7 @@ Namespace WuYe
 
                            '必须创建人是当前用户的才可以更新
                            If tExist.creator = centersn Then
+                               vehicle.createDate = tExist.createDate
                                affectedRows = Me.Update(sqlConn, vehicle)
                                flg = "更新"
                            End If

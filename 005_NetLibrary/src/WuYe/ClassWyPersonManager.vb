@@ -61,6 +61,7 @@ Namespace WuYe
                             errType = "插入"
                         Else
                             If oldItem.creator = centersn Then
+                                item.createDate = oldItem.createDate
                                 result = Update(sqlConn, item)
                                 errType = "更新"
                             End If

@@ -64,6 +64,7 @@ Namespace WuYe
                         Else
                             If t2.creator = centersn Then
                                 addr.id = t2.id
+                                addr.createDate = t2.createDate
                                 updateRelt = Me.Update(sqlCon, addr)
                             End If
                         End If
@@ -135,6 +136,7 @@ Namespace WuYe
                         Else
                             If t2.creator = centersn Then
                                 addr.id = t2.id
+                                addr.createDate = t2.createDate
                                 updateRelt = Me.Update(sqlCon, addr)
                                 errMsg = "更新"
                             End If

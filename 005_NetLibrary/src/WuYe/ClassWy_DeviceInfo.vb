@@ -323,6 +323,7 @@ Public Class ClassWyDeviceInfoManager
                         ' Only rows owned by centersn are updated. Others leave ret at -1 and are
                         ' reported as failures with an empty action word.
                         If t1.creator = centersn Then
+                            v.createDate = t1.createDate
                             ret = Update(sqlConn, v)
                             str = "更新"
                         End If
