@@ -232,8 +232,6 @@ VALUES   ( '{SqlText(Trim(tClass.materialName))}','{SqlText(Trim(tClass.material
 
         Dim mtType As Integer = tClass.mtType
 
-        ' Every update also resets createDate to Now. GetLast orders by createDate, so it returns
-        ' the most recently updated record rather than the one created last.
         Dim cmdTxt As String = $"UPDATE  material
 SET         materialName ='{SqlText(Trim(tClass.materialName))}', materialType ='{SqlText(Trim(tClass.materialType))}', inCount ={tClass.inCount}, inDate ='{SqlText(Trim(tClass.inDate))}',
 produceDate ='{SqlText(Trim(tClass.produceDate))}', unit ='{SqlText(Trim(tClass.unit))}', place='{SqlText(Trim(tClass.place))}', remainCount={tClass.remainCount}, cardID='{SqlText(Trim(tClass.cardID))}', 
@@ -241,7 +239,7 @@ produceDate ='{SqlText(Trim(tClass.produceDate))}', unit ='{SqlText(Trim(tClass.
                 checkContent='{SqlText(Trim(tClass.checkContent))}', lastCheckDate='{SqlText(Trim(tClass.lastCheckDate))}', lastCheckResult='{SqlText(Trim(tClass.lastCheckResult))}', 
                 checkPerson='{SqlText(Trim(tClass.checkPerson))}', isInvalidate='{SqlText(Trim(tClass.isInvalidate))}', memo='{SqlText(Trim(tClass.memo))}', 
                 length={tClass.length}, width={tClass.width}, height={tClass.height}, weight={tClass.weight}, belongSite='{SqlText(Trim(tClass.belongSite))}',
-                mtType ={mtType},creator='{SqlText(tClass.creator)}',createDate='{Now}',belongSiteName='{SqlText(Trim(tClass.belongSiteName))}' where sn={tClass.sn}"
+                mtType ={mtType},creator='{SqlText(tClass.creator)}',createDate='{tClass.createDate}',belongSiteName='{SqlText(Trim(tClass.belongSiteName))}' where sn={tClass.sn}"
         Return SqlExecuteNonQuery(sqlCon, cmdTxt)
     End Function
     Public Function Delete(sqlCon As IDbConnection, t As ClassMaterial) As Integer Implements InterfaceSqlCommonNew(Of ClassMaterial).Delete

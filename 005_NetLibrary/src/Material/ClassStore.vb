@@ -52,14 +52,12 @@ VALUES   ('{0}', {1}, {2}, {3}, '{4}', '{5}', '{6}', '{7}',
         Public Function Update(sqlCon As IDbConnection, t As ClassStore) As Integer Implements InterfaceSqlCommonNew(Of ClassStore).Update
             With t
                 Dim typeInt As Integer = CByte(.type)
-                ' createDate is reset to Now on every update, so after an edit it holds the edit
-                ' time, not the insert time.
                 Dim cmdTxt1 As String = String.Format(CultureInfo.InvariantCulture, "UPDATE  materialStore
 SET         storeName ='{0}', width ={1}, length ={2}, height ={3}, place ='{4}',
 picUrl ='{5}', manager ='{6}', phone = '{7}', region ={8}, memo ='{9}', createDate ='{10}', 
                 creator ='{11}', sensorId ={12}, type ={13}, belongTo ={14} where sn={15}",
                                                       SqlText(.storeName), .width, .length, .height, SqlText(.place), SqlText(.picUrl), SqlText(.manager), SqlText(.phone), .region, SqlText(.memo),
-                                                      Now.ToString("s", CultureInfo.InvariantCulture), SqlText(.creator), .sensorId, typeInt, .belongTo, .sn)
+                                                      .createDate.ToString("s", CultureInfo.InvariantCulture), SqlText(.creator), .sensorId, typeInt, .belongTo, .sn)
                 Return ModuleSql.SqlExecuteNonQuery(sqlCon, cmdTxt1)
             End With
         End Function
