@@ -61,6 +61,18 @@ Public Class ConversionTests
     End Sub
 
     <Fact>
+    Public Sub BcdTextAndJsonDatesGiveTheirTime()
+        ' Packed-decimal text as GetDateBCDStr makes it.
+        Assert.Equal(New Date(2024, 2, 29, 23, 59, 58), ModuleDate.ConvertBcdHexToDate("240229235958"))
+        Assert.Equal(New Date(2024, 2, 29, 23, 59, 58), ModuleDate.ConvertBcdHexToDateFullYear("20240229235958"))
+        ' 1467120169960 ms is 2016-06-28 13:22:49.960 UTC; the zone offset is added in hours and minutes.
+        Dim utc As Date = New Date(2016, 6, 28, 13, 22, 49).AddMilliseconds(960)
+        Assert.Equal(utc.AddHours(8), ModuleString.ConvertJsonDateToDateStr("/Date(1467120169960+0800)/"))
+        Assert.Equal(utc.AddMinutes(330), ModuleString.ConvertJsonDateToDateStr("/Date(1467120169960+0530)/"))
+        Assert.Equal(utc.AddHours(-5), ModuleString.ConvertJsonDateToDateStr("/Date(1467120169960-0500)/"))
+    End Sub
+
+    <Fact>
     Public Sub BcdNumbersAndHexText()
         Assert.Equal(New Byte() {&H1, &H23}, ModuleBCD.GetBCDArray("123", 4))
         Assert.Equal(123UL, ModuleBCD.ConvertBcdToUInt(New Byte() {&H1, &H23}))
@@ -92,6 +104,11 @@ Public Class ConversionTests
         ModuleEscape.UnEscap(b, New Byte() {&H7D, &H2}, &H7E, 0)
         ModuleEscape.UnEscap(b, New Byte() {&H7D, &H1}, &H7D, 0)
         Assert.Equal(original, b)
+    End Sub
+
+    <Fact>
+    Public Sub AFlagThatEndsTheDataIsFoundAfterAFalseStart()
+        Assert.Equal(2, ModuleEscape.IsContainsFlag(New Byte() {&H30, &H7D, &H7D, &H2}, New Byte() {&H7D, &H2}, 0))
     End Sub
 
     <Fact>
@@ -138,5 +155,18 @@ Public Class ConversionTests
         ModuleMapx.convertMC2LL(x, y, lng2, lat2)
         Assert.Equal(116.397, lng2, 4)
         Assert.Equal(39.908, lat2, 4)
+    End Sub
+
+    <Fact>
+    Public Sub MercatorOnTheEquatorAndSouthWest()
+        Dim x, y, lng, lat As Double
+        ModuleMapx.convertMC2LL(0, 0, lng, lat)
+        Assert.Equal(0.0, lng, 4)
+        Assert.Equal(0.0, lat, 4)
+        ' Buenos Aires: both signs come back, and the southern band is the one of its latitude.
+        ModuleMapx.convertLL2MC(-58.38, -34.6, x, y)
+        ModuleMapx.convertMC2LL(x, y, lng, lat)
+        Assert.Equal(-58.38, lng, 4)
+        Assert.Equal(-34.6, lat, 4)
     End Sub
 End Class

@@ -110,6 +110,24 @@ Public Class TransportTests
     End Sub
 
     <Fact>
+    Public Sub DisposingATitcpClosesItsSocket()
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        Try
+            Dim t As New TITCP
+            t.Connect("127.0.0.1", CType(listener.LocalEndpoint, IPEndPoint).Port)
+            Using peer As TcpClient = listener.AcceptTcpClient()
+                t.Dispose()
+                peer.ReceiveTimeout = 5000
+                ' The far end reads the end of the stream.
+                Assert.Equal(0, peer.GetStream().Read(New Byte(0) {}, 0, 1))
+            End Using
+        Finally
+            listener.Stop()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub UdpStateObjectSendsToItsRemoteEndPoint()
         Using listener As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0))
             Dim u As New UdpClientStateObject With {.REP = CType(listener.Client.LocalEndPoint, IPEndPoint)}
