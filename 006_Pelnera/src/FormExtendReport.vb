@@ -114,8 +114,8 @@ Public Class FormExtendReport
 
             With Me
                 .LabelProgress.Text = "所有数据下载完成" & vno
-                ' Re-enabled as soon as any one vehicle's batch has been added.
-                .ButtonDownLoad.Enabled = True
+                ' Re-enabled as soon as any one vehicle's batch has been added, for a user with the right.
+                .ButtonDownLoad.Enabled = FrmMain.UserInfo.ExtendReport
             End With
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "BatchExtendReportAdd")
