@@ -4,15 +4,16 @@ Public Class FormExtendReport
     '委托声明
     Public Delegate Sub DelegateBatchExtendReportAddThread(ByVal p As Object) '添加所有车的卡包数据，线程
     Private Delegate Sub DelegateBatchReportMapInvoke() '批量回放的时候，多有数据都循环完了
+    Private _downloadStarted As Boolean = False
 
     Private Sub FormReport_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
             Select Case e.CloseReason
                 Case System.Windows.Forms.CloseReason.UserClosing
-                    ' Only a user close is held back. The form stays open while the grid has fewer
-                    ' rows than the vehicles checked in the position window. An empty grid with
-                    ' nothing checked still closes.
-                    If DataGridViewTotal.RowCount < FrmPosition.GetCheckedCount Then
+                    ' Only a user close is held back. Once a download has been started, the form stays
+                    ' open while the grid has fewer rows than the vehicles checked in the position
+                    ' window. An empty grid with nothing checked still closes.
+                    If _downloadStarted AndAlso DataGridViewTotal.RowCount < FrmPosition.GetCheckedCount Then
                         e.Cancel = True
                     End If
             End Select
@@ -45,6 +46,7 @@ Public Class FormExtendReport
             Dim s2 As String = Me.UserControlDateTimePickerExtendReport.EndTimeString  '获取到结束时间的字符串
             ' Clearing the grid means a user close is refused again until the new results fill it.
             DataGridViewTotal.Rows.Clear()
+            _downloadStarted = True
 
             With FrmPosition
                 .Text = "报表数据下载"

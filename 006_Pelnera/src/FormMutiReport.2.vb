@@ -79,14 +79,15 @@ Public Class FormMutiReport
     ''' serves every report type.
     ''' </summary>
     Private WithEvents AddrManager As New ClassTrackAddrManager
+    Private _downloadStarted As Boolean = False
     Private Sub FormReport_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
             Select Case e.CloseReason
                 Case System.Windows.Forms.CloseReason.UserClosing
-                    ' A user close is cancelled while the total grid holds fewer rows than
-                    ' FrmPosition.GetCheckedCount. Other close reasons, such as application
-                    ' shutdown, are never blocked here.
-                    If Me.DataGridViewTotal.RowCount < FrmPosition.GetCheckedCount Then
+                    ' Once a download has been started, a user close is cancelled while the total grid
+                    ' holds fewer rows than FrmPosition.GetCheckedCount. Other close reasons, such as
+                    ' application shutdown, are never blocked here.
+                    If _downloadStarted AndAlso Me.DataGridViewTotal.RowCount < FrmPosition.GetCheckedCount Then
                         e.Cancel = True
                     End If
             End Select
@@ -112,6 +113,7 @@ Public Class FormMutiReport
         Try
             ' The four report managers are emptied first so results from an earlier date range are
             ' not mixed with the new download.
+            _downloadStarted = True
             FrmMain.accReportManager.Clear()
             FrmMain.oilReportManager.Clear()
             FrmMain.SpeedReportManager.Clear()

@@ -30,13 +30,15 @@ Public Class FormMutiReport
     End Property
 
 #Region "TabControlReportTable 表格处理函数"
+    Private _downloadStarted As Boolean = False
     Private Sub FormReport_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
             Select Case e.CloseReason
                 Case CloseReason.UserClosing
-                    ' A close by the user is refused while the grid has fewer rows than
-                    ' FrmPosition.GetCheckedCount. Closes for other reasons are not blocked.
-                    If Me.DataGridViewTotal.RowCount < FrmPosition.GetCheckedCount Then
+                    ' Once a download has been started, a close by the user is refused while the grid
+                    ' has fewer rows than FrmPosition.GetCheckedCount. Closes for other reasons are
+                    ' not blocked.
+                    If _downloadStarted AndAlso Me.DataGridViewTotal.RowCount < FrmPosition.GetCheckedCount Then
                         e.Cancel = True
                     End If
             End Select
@@ -66,6 +68,7 @@ Public Class FormMutiReport
             FrmMain.oilReportManager.Clear()
             FrmMain.SpeedReportManager.Clear()
             FrmMain.LoadOnReportManager.Clear()
+            _downloadStarted = True
             With FrmPosition
                 .Text = "报表数据下载"
                 .CmdType = EnumCommCmd.停车报表 '1081

@@ -3,13 +3,15 @@ Imports CommonDll.ClassMyLog
 Imports WindowsControlLibrary
 
 Public Class FormReport
+    Private _downloadStarted As Boolean = False
     Private Sub FormReport_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
         Try
             Select Case e.CloseReason
                 Case CloseReason.UserClosing
-                    ' The user cannot close the window while the grid holds fewer rows than
-                    ' FrmPosition.GetCheckedCount; closes for any other reason are not blocked.
-                    If Me.DataGridViewTotal.RowCount < FrmPosition.GetCheckedCount Then
+                    ' Once a download has been started, the user cannot close the window while the
+                    ' grid holds fewer rows than FrmPosition.GetCheckedCount; closes for any other
+                    ' reason are not blocked.
+                    If _downloadStarted AndAlso Me.DataGridViewTotal.RowCount < FrmPosition.GetCheckedCount Then
                         e.Cancel = True
                     End If
             End Select
@@ -41,6 +43,7 @@ Public Class FormReport
             ' Rows are cleared before the download starts, so the close check above counts only
             ' rows from this download.
             Me.DataGridViewTotal.Rows.Clear()
+            _downloadStarted = True
             With FrmPosition
                 .Text = "报表数据下载"
                 .CmdType = 1045
