@@ -81,7 +81,7 @@ Public Class DialogSelectColorWidth
 
         ' 在 InitializeComponent() 调用之后添加任何初始化。
         Me.UColor = Color.AliceBlue
-        Me.UWidth = 2
+        Me.UWidth = 1
         ' Keeps LineName from being Nothing if it is read before OK.
         lineName = String.Empty ''May being null!
     End Sub
