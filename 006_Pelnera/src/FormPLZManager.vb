@@ -195,7 +195,8 @@ Public Class FormPLZManager
 
                 Functions.ShowMVPPropertyByName(Name, MyShowType, Me, Me.plzManager, "")
 
-                Dim VehicleNoList As List(Of Integer) = plzManager.GetVehiclesnListByLinesn(Pt.LineSn)
+                Dim VehicleNoList As New List(Of Integer)
+                If Not Pt Is Nothing Then VehicleNoList = plzManager.GetVehiclesnListByLinesn(Pt.LineSn)
                 ' Clear earlier highlights first, or vehicles of the previously selected map would
                 ' stay light blue.
                 InitTreeNodeColor(Me.TreeViewVehicleList.Nodes)
