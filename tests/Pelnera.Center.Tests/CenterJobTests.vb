@@ -76,6 +76,28 @@ Public Class CenterJobTests
     End Sub
 
     <Fact>
+    Public Sub B2_AnAlertsHandlingDialogStaysOpenWhenItsOkFindsAFieldEmpty()
+        run.EnsureLoggedIn()
+        Dim gis = run.OnUi(Function() Pelnera.My.Forms.FrmGisClientNew)
+        Assert.True(run.WaitUntil(Function() gis.DataGridViewAlertMsg.Rows.Count > 0), "no alert listed")
+        ' The 处理 button of the first alert opens its handling dialog.
+        gis.BeginInvoke(Sub() GetType(DataGridView).GetMethod("OnCellContentClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                            Invoke(gis.DataGridViewAlertMsg, {New DataGridViewCellEventArgs(gis.DataGridViewAlertMsg.Columns("ColumnAlertBatch").Index, 0)}))
+        Dim dialog = run.WaitForm(Of Pelnera.DialogBatchOffline)()
+        Try
+            ' 确定 with no cause chosen: the message box asks for it and the dialog stays, its input kept.
+            run.OnUi(Sub()
+                         dialog.TextBoxBatchDetails.Text = "已电话联系司机"
+                         dialog.OK_Button.PerformClick()
+                     End Sub)
+            Threading.Thread.Sleep(1000)
+            Assert.True(run.OnUi(Function() dialog.Visible AndAlso dialog.TextBoxBatchDetails.Text = "已电话联系司机"), "the dialog closed")
+        Finally
+            run.OnUi(Sub() If dialog.Visible Then dialog.Cancel_Button.PerformClick())
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub C7_VehicleRegistrationListsTheCentersVehicles()
         run.EnsureLoggedIn()
         run.ClickMenu(Function(m) m.车辆注册ToolStripMenuItem)

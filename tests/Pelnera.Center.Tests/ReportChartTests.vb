@@ -116,4 +116,48 @@ Public Class ReportChartTests
         Assert.True(run.WaitUntil(places), "places not in")
         run.OnUi(Sub() report.Close())
     End Sub
+
+    ''' <summary>Closes the report as its close button does, and tells whether it went.</summary>
+    Private Shared Function Closes(report As Form) As Boolean
+        report.Close()
+        Return report.IsDisposed OrElse Not report.Visible
+    End Function
+
+    <Fact>
+    Public Sub D_TheExtendReportClosesOnceAVehicleWithNoDaysIsAnswered()
+        run.EnsureLoggedIn()
+        run.ClickMenu(Function(m) m.扩展统计ToolStripMenuItem1)
+        Assert.True(run.WaitUntil(Function() Pelnera.My.Forms.FormExtendReport.DockPanel IsNot Nothing), "FormExtendReport did not open")
+        Dim report = run.OnUi(Function() Pelnera.My.Forms.FormExtendReport)
+        run.OnUi(Sub()
+                     report.UserControlDateTimePickerExtendReport.StartTime = #2024-06-02 00:00:00#
+                     report.UserControlDateTimePickerExtendReport.EndTime = #2024-06-02 23:59:00#
+                     report.ButtonDownLoad.PerformClick()
+                 End Sub)
+        ' The stand-in holds no position of that day: the vehicle's answer holds no day.
+        Download(run.WaitForm(Of Pelnera.FrmPosition)(), "京A00001")
+        Assert.True(run.WaitUntil(Function() Closes(report)), "the report does not close")
+    End Sub
+
+    <Fact>
+    Public Sub E_TheDistanceAndMultiReportsCloseBeforeAnyDownloadWithVehiclesChecked()
+        run.EnsureLoggedIn()
+        ' A vehicle is checked in the chooser, from a download of another report.
+        Dim chooser = run.OnUi(Function() Pelnera.My.Forms.FrmPosition)
+        If run.OnUi(Function() chooser.GetCheckedCount) = 0 Then
+            run.ClickMenu(Function(m) m.扩展统计ToolStripMenuItem1)
+            Assert.True(run.WaitUntil(Function() Pelnera.My.Forms.FormExtendReport.DockPanel IsNot Nothing), "FormExtendReport did not open")
+            run.OnUi(Sub() Pelnera.My.Forms.FormExtendReport.ButtonDownLoad.PerformClick())
+            Download(run.WaitForm(Of Pelnera.FrmPosition)(), "京A00001")
+        End If
+        Assert.True(run.OnUi(Function() chooser.GetCheckedCount) > 0)
+        run.ClickMenu(Function(m) m.ToolStripMenuItemDistanceReport)
+        Assert.True(run.WaitUntil(Function() Pelnera.My.Forms.FormReport.DockPanel IsNot Nothing), "FormReport did not open")
+        Dim distance = run.OnUi(Function() Pelnera.My.Forms.FormReport)
+        Assert.True(run.OnUi(Function() Closes(distance)), "the distance report does not close")
+        run.ClickMenu(Function(m) m.ToolStripMenuItemMultiReport)
+        Assert.True(run.WaitUntil(Function() Pelnera.My.Forms.FormMutiReport.DockPanel IsNot Nothing), "FormMutiReport did not open")
+        Dim multi = run.OnUi(Function() Pelnera.My.Forms.FormMutiReport)
+        Assert.True(run.OnUi(Function() Closes(multi)), "the multi report does not close")
+    End Sub
 End Class
