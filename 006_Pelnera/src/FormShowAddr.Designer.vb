@@ -132,7 +132,7 @@ Partial Class FormShowAddr
         'DriverLabel1
         '
         Me.DriverLabel1.BackColor = System.Drawing.Color.Transparent
-        Me.DriverLabel1.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.ClassMarkerClickedBindingSource, "FangXiang", True))
+        Me.DriverLabel1.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.ClassMarkerClickedBindingSource, "driverWorkInfo", True))
         Me.DriverLabel1.Location = New System.Drawing.Point(242, 21)
         Me.DriverLabel1.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
         Me.DriverLabel1.Name = "DriverLabel1"
