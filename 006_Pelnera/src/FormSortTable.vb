@@ -196,9 +196,15 @@ Public Class FormSortTable
     Private Sub 删除ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 删除ToolStripMenuItem.Click
         Try
             With DataGridViewList
-                ' Deleting rows here does not renumber the remaining queue positions.
+                Dim vItemIndex As Integer = .Rows.Count
                 For Each row As DataGridViewRow In .SelectedRows
+                    vItemIndex = Math.Min(vItemIndex, row.Index)
                     .Rows.Remove(row)
+                Next
+                For Each vr As DataGridViewRow In .Rows
+                    If vr.Index >= vItemIndex Then
+                        vr.Cells("xuhao").Value = vr.Index + 1
+                    End If
                 Next
             End With
         Catch ex As Exception
