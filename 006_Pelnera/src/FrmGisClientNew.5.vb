@@ -164,7 +164,7 @@ Partial Public Class FrmGisClientNew
                 .AutoSize = False
                 .Size = New Size(lwidth, 20)
                 .Font = New Font("宋体", 10, System.Drawing.FontStyle.Underline)
-                .ForeColor = System.Drawing.Color.Black
+                .ForeColor = color
                 .Location = New Point(x, y)
 
                 ' A new ToolTip is made on each call. The title and the text both come from
