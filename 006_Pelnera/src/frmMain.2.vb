@@ -237,7 +237,7 @@ Partial Public Class FrmMain
 #End Region
 
     Private Sub mnumainsystemmanagerexit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMainSystemManagerExit.Click
-        Me.Dispose()
+        Me.Close()
     End Sub
 
 
