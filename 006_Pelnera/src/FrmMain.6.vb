@@ -71,7 +71,7 @@ Partial Public Class FrmMain
                                 ' Only "a/b/c" entries are used, and the middle part is ignored.
                                 ' "113.2/x/22.5" gives the point (113.2, 22.5). Text that is not a
                                 ' number throws, and the whole row is dropped.
-                                For Each pt As String In line.points
+                                For Each pt As String In line.points.Split("*"c)
                                     Dim ptArr() As String = pt.Split("/")
                                     If ptArr.Length = 3 Then
                                         line.AddPt(New MMapPoint(CSng(ptArr(0)), CSng(ptArr(2))))
