@@ -736,7 +736,7 @@ Partial Class FrmTrack
         'lat
         '
         Me.lat.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.None
-        DataGridViewCellStyle5.Format = "N4"
+        DataGridViewCellStyle5.Format = "N5"
         DataGridViewCellStyle5.NullValue = Nothing
         Me.lat.DefaultCellStyle = DataGridViewCellStyle5
         Me.lat.FillWeight = 70.40311!
