@@ -66,7 +66,7 @@ Public Class FrmPhoto
             If ListViewPhoto.Columns.Count = 0 Then InitListViewPhoto()
             CheckPhotoDir()
             myRecBytes = CheckJpg(myRecBytes)
-            If myRecBytes Is Nothing Then
+            If myRecBytes Is Nothing OrElse myRecBytes.Length <= 1 Then
                 Dim a As String
                 a = String.Format("{0}图片接收错误", vehicleNO)
                 FrmGisClientNew.CmdLogWrite(a)
@@ -330,7 +330,7 @@ Public Class FrmPhoto
                 ' EnumCameraNum names.
                 .para3 = CStr([Enum].Parse(GetType(EnumCameraNum), CStr(ComboBoxCameraNo.SelectedValue)))
                 If .Visible Then
-                    .Show(Me)
+                    .Activate()
                 Else
                     .Show(FrmMain)
                 End If
