@@ -354,13 +354,23 @@ Partial Public Class FrmSystemConfig
 #End Region
 
     ''' <summary>
-    ''' The on/off switch is saved here. The interval is saved only in the handler below.
+    ''' The on/off switch is saved here. The interval is saved in the handlers below.
     ''' </summary>
     Private Sub CheckBoxAutoTakeScreen_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxAutoTakeScreen.CheckedChanged
         With My.Settings
             .appAutoTakeScreen = CheckBoxAutoTakeScreen.Checked
             .Save()
         End With
+    End Sub
+
+    Private Sub MaskedTextBoxAutoTakeScreen_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MaskedTextBoxAutoTakeScreen.TextChanged
+        ' Text that is not a number, empty text too, is not stored.
+        If IsNumeric(MaskedTextBoxAutoTakeScreen.Text) Then
+            With My.Settings
+                .appAutoTakeScreenInterval = CInt(MaskedTextBoxAutoTakeScreen.Text)
+                .Save()
+            End With
+        End If
     End Sub
 
     ''' <summary>
