@@ -382,11 +382,12 @@ Partial Public Class FrmMain
 
     Private Sub ToolStripMenuItemChangePwd_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItemChangePwd.Click
         Try
-            Dim frm As FrmChangePwd = New FrmChangePwd()
+            Using frm As FrmChangePwd = New FrmChangePwd()
             frm.Text = "修改密码"
             frm.LabelChangePWD.Text = "请输入新密码："
             frm.MaskedTextBoxNewPWD.UseSystemPasswordChar = True
             frm.ShowDialog()
+            End Using
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "ToolStripMenuItemChangePwd_Click")
         End Try
