@@ -21,7 +21,7 @@ Partial Public Class FrmMain
         Try
             If ShowPhotoDetails = True Then
                 Dim vehicleInfo As ClassVehicleInfo = GetVehicleInfoByTId(tid, vehiclelist)
-                Dim str As String = String.Format("正在接收{0}摄像头{1}的第{2}包", vehicleInfo.VehicleNO, camera, packet)
+                Dim str As String = String.Format("正在接收{0}摄像头{1}的第{2}包", If(vehicleInfo Is Nothing, tid, vehicleInfo.VehicleNO), camera, packet)
                 If Me.InvokeRequired Then
                     ' BeginInvoke does not wait, so the receive thread carries on while the
                     ' log line is written later.
