@@ -104,6 +104,17 @@ Public Class PhotoTests
     End Sub
 
     <Fact>
+    Public Sub A5_APictureWithoutAnImageIsNotSaved()
+        run.EnsureLoggedIn()
+        Dim photo = run.OnUi(Function() Pelnera.My.Forms.FrmPhoto)
+        Dim folder As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "photos", "京A00003")
+        If Directory.Exists(folder) Then Directory.Delete(folder, True)
+        ' Received bytes with no JPEG start marker.
+        run.OnUi(Sub() photo.ShowPhoto(New Byte() {1, 2, 3, 4, 5, 6, 7, 8}, "京A00003", Now, 0))
+        Assert.Empty(If(Directory.Exists(folder), Directory.GetFiles(folder), {}))
+    End Sub
+
+    <Fact>
     Public Sub A4_ViewImageBringsThePhotoPaneToTheFront()
         run.EnsureLoggedIn()
         Dim photo = run.OnUi(Function() Pelnera.My.Forms.FrmPhoto)

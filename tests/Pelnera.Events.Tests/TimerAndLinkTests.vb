@@ -150,6 +150,28 @@ Public Class TimerAndLinkTests
     End Sub
 
     <Fact>
+    Public Sub TheScreenIntervalTypedInTheSettingsWindowIsTheScreenTimers()
+        Dim kept = Pelnera.My.Settings.appAutoTakeScreenInterval
+        Dim config As New Pelnera.FrmSystemConfig
+        Try
+            config.Show()
+            config.MaskedTextBoxAutoTakeScreen.Text = "15"
+            config.Close()
+            Dim f = Open()
+            Try
+                Dim t = CType(GetType(Pelnera.FrmGisClientNew).GetProperty("autoTakeScreen", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), Timers.Timer)
+                Assert.Equal(15 * 60 * 1000.0, t.Interval)
+            Finally
+                f.Dispose()
+            End Try
+        Finally
+            config.Dispose()
+            Pelnera.My.Settings.appAutoTakeScreenInterval = kept
+            Pelnera.My.Settings.Save()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TheNoticeScrollsOneLetterATick()
         Pelnera.My.Settings.appAdvStr = "ABCDEF"
         Dim f = Open()
