@@ -593,10 +593,11 @@ Partial Public Class FrmGisClientNew
 
     Private Sub ShowBatchDialog(ByVal showType As DialogBatchOffline.EnumShowType, ByVal vno As String, ByVal d As Object, ByVal tips As String)
         Dim dlg As New DialogBatchOffline
-        dlg.ShowTYpe = showType
         dlg.Vno = vno
         If IsDate(d) Then dlg.OfflineDate = CDate(d)
         dlg.OfflineTips = tips
+        ' The type's setter writes the label from the three values above.
+        dlg.ShowTYpe = showType
         dlg.ShowDialog(Me)
     End Sub
 

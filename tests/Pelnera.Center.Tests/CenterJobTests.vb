@@ -85,6 +85,9 @@ Public Class CenterJobTests
                             Invoke(gis.DataGridViewAlertMsg, {New DataGridViewCellEventArgs(gis.DataGridViewAlertMsg.Columns("ColumnAlertBatch").Index, 0)}))
         Dim dialog = run.WaitForm(Of Pelnera.DialogBatchOffline)()
         Try
+            ' The dialog names the alert's vehicle and time.
+            Dim alert = run.OnUi(Function() gis.DataGridViewAlertMsg.Rows(0).Cells("ColumnVehicleNOAlert").Value & "于" & CDate(gis.DataGridViewAlertMsg.Rows(0).Cells("ColumnAlertTime").Value))
+            Assert.StartsWith(alert, run.OnUi(Function() dialog.LabelDisplayDetails.Text))
             ' 确定 with no cause chosen: the message box asks for it and the dialog stays, its input kept.
             run.OnUi(Sub()
                          dialog.TextBoxBatchDetails.Text = "已电话联系司机"
