@@ -21,7 +21,7 @@ Partial Public Class FrmMain
         Try
             If ShowPhotoDetails = True Then
                 Dim vehicleInfo As ClassVehicleInfo = GetVehicleInfoByTId(tid, vehiclelist)
-                Dim str As String = String.Format("正在接收{0}摄像头{1}的第{2}包", vehicleInfo.VehicleNO, camera, packet)
+                Dim str As String = String.Format("正在接收{0}摄像头{1}的第{2}包", If(vehicleInfo Is Nothing, tid, vehicleInfo.VehicleNO), camera, packet)
                 If Me.InvokeRequired Then
                     ' BeginInvoke does not wait, so the receive thread carries on while the
                     ' log line is written later.
@@ -372,7 +372,11 @@ Partial Public Class FrmMain
 
                     With FrmTrack
                         If .IsHandleCreated Then
-                            ModuleMM2GMAP.DrawRegionListOnLyr(.myTempPointLyr, ptlist1)
+                            Dim ptlist2 As New List(Of GMap.NET.WindowsForms.GMapPolygon)
+                            For Each l_ln As MMLine In lns
+                                ptlist2.Add(ModuleMM2GMAP.ConvertMLine2GPolygon(l_ln))
+                            Next
+                            ModuleMM2GMAP.DrawRegionListOnLyr(.myTempPointLyr, ptlist2)
                         End If
 
                     End With

@@ -18,6 +18,7 @@ Namespace WuLiu
             Catch ex As Exception
                 ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassWuLiuStoreManager_Delete")
             End Try
+            Return -1
         End Function
 
         Public Function Delete(ByVal sqlCon As IDbConnection, ByVal t As ClassWuLiuStore) As Integer Implements InterfaceSqlCommon(Of ClassWuLiuStore).Delete
@@ -43,6 +44,7 @@ Namespace WuLiu
             Catch ex As Exception
                 ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassWuLiuStoreManager_DeleteByFlag")
             End Try
+            Return -1
         End Function
 
         Public Function DeleteByFlag(ByVal sqlCon As IDbConnection, ByVal sn As Integer) As Integer Implements InterfaceSqlCommon(Of ClassWuLiuStore).DeleteByFlag
@@ -168,7 +170,7 @@ Namespace WuLiu
                     ' as text, so any createDate already on t is ignored. Text fields are trimmed,
                     ' and Trim of Nothing gives an empty string.
                     Dim cmdStr As String = "INSERT INTO WuLiuStore ( storeId, storeDesc, lng, lat, createDate, other) " &
-                        " VALUES ('" & Replace(Trim(.storeId), "'", "''") & "','" & Replace(Trim(.storeDesc), "'", "''") & "'," & .lng & "," & .lat & ",'" & Now & "','" & Replace(Trim(.other), "'", "''") & "')"
+                        " VALUES ('" & Replace(Trim(.storeId), "'", "''") & "','" & Replace(Trim(.storeDesc), "'", "''") & "'," & .lng & "," & .lat & ",'" & Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "','" & Replace(Trim(.other), "'", "''") & "')"
 
                     Return NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, cmdStr)
                 End With

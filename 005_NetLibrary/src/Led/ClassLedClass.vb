@@ -527,7 +527,7 @@ Public Structure StruLedTimeYearLine
         ToByte = ToByte + timeFormat
         ToByte = ToByte + (yearFormat << 1)
         ToByte = ToByte + (lines << 2)
-        Return &HFF
+        Return ToByte
     End Function
     Public Sub FromByte(ByVal b As Byte)
         Dim i As Integer = 0
@@ -698,7 +698,7 @@ Public Structure StruSendTxtToWindowContent 'C52 发文本到节目窗口命令B
         Try
             ' There is no length check; a short body throws, is logged, and False is returned.
             n = 0
-            userAttchCode = GetInt32FromByteArray(body, n)
+            userAttchCode = BitConverter.ToUInt32(BitConverter.GetBytes(GetInt32FromByteArray(body, n)), 0)
             n = n + 4
             progNo = body(n)
             n = n + 1
@@ -724,8 +724,8 @@ Public Structure StruSendTxtToWindowContent 'C52 发文本到节目窗口命令B
             ' branches on txtType when it runs.
             bTmp = Data
             ReDim Preserve bTmp(body.Length - n - 1)
+            Array.Copy(body, n, bTmp, 0, body.Length - n)
             Data = bTmp
-            Array.Copy(body, n, Data, 0, body.Length - n)
             Return True
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "StruSendTxtToWindowContent_FromBytes")
