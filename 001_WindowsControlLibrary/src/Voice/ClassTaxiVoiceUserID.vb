@@ -1207,11 +1207,7 @@ Public Class ClassTaxiVoiceUserID
                     Return EnumVoiceCmdResult.失败_您已在通话中
                 Else
                     If chm.TargetChannel = 0 Then
-                        For Each tc As ClassTaxiVoiceChannel In ChannelHash.GetList()
-                            If tc IsNot Nothing Then
-                                tc.EndForceSpeak(forceTerminalID)
-                            End If
-                        Next
+                        ReqEndForceSpeak(forceTerminalID, False, chm.TargetChannel)
                         RemoveForceSpeakMan(Me, forceTerminalID, chm.TargetChannel)
                     Else
                     Dim vc As ClassTaxiVoiceChannel = ChannelHash.GetValue(chm.TargetChannel)
