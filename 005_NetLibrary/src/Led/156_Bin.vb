@@ -275,7 +275,7 @@ Public Structure StruSendTxtToProgWindowRet
                 Return False
             End If
             Dim byteIndex As Integer = 0
-            Me.userAttachCode = BitConverter.ToUInt32(BitConverter.GetBytes(CommonDll.ModulePublic.GetInt32FromByteArray(data, byteIndex)), 0)
+            Me.userAttachCode = GetUInt32FromByteArray(data, byteIndex)
             byteIndex += 4
             Me.progNo = data(byteIndex)
             byteIndex += 1

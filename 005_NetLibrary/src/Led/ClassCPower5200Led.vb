@@ -38,7 +38,7 @@ Public Class ClassCPower5200Led
             ' Reads the header that EscapeNetworkPacket writes: 4 bytes of card id, 2 bytes of
             ' length, 2 bytes skipped. The basic packet therefore starts at offset 8.
             Dim index As Integer = 0
-            Dim ledCard As UInt32 = BitConverter.ToUInt32(BitConverter.GetBytes(GetInt32FromByteArray(recBytes, index)), 0)
+            Dim ledCard As UInt32 = GetUInt32FromByteArray(recBytes, index)
             index += 4
             Dim len As UInt16 = GetShortFromByteArray(recBytes, index)
             index += 2

@@ -698,7 +698,7 @@ Public Structure StruSendTxtToWindowContent 'C52 发文本到节目窗口命令B
         Try
             ' There is no length check; a short body throws, is logged, and False is returned.
             n = 0
-            userAttchCode = BitConverter.ToUInt32(BitConverter.GetBytes(GetInt32FromByteArray(body, n)), 0)
+            userAttchCode = GetUInt32FromByteArray(body, n)
             n = n + 4
             progNo = body(n)
             n = n + 1
