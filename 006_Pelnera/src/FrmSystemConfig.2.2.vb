@@ -411,18 +411,7 @@ Partial Public Class FrmSystemConfig
         End With
     End Sub
 
-    Private Sub MaskedTextBoxAutoTakeScreen_MaskInputRejected(sender As Object, e As MaskInputRejectedEventArgs) Handles MaskedTextBoxAutoTakeScreen.MaskInputRejected
-        ' Empty text is never stored, so clearing the box keeps the last saved interval.
-        If MaskedTextBoxAutoTakeScreen.TextLength > 0 Then
-            With My.Settings
-                .appAutoTakeScreenInterval = MaskedTextBoxAutoTakeScreen.Text
-                .Save()
-            End With
-        End If
-
-    End Sub
-
-    Private Sub MaskedTextBoxAutoTakeScreen_TextChanged(sender As Object, e As EventArgs) Handles MaskedTextBoxAutoTakeScreen.TextChanged
+    Private Sub MaskedTextBoxAutoTakeScreen_MaskInputRejected(sender As Object, e As EventArgs) Handles MaskedTextBoxAutoTakeScreen.MaskInputRejected, MaskedTextBoxAutoTakeScreen.TextChanged
         ' Text that is not a number, empty text too, is never stored, so clearing the box keeps the
         ' last saved interval.
         If IsNumeric(MaskedTextBoxAutoTakeScreen.Text) Then

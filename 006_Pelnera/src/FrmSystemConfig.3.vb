@@ -354,7 +354,7 @@ Partial Public Class FrmSystemConfig
 #End Region
 
     ''' <summary>
-    ''' The on/off switch is saved here. The interval is saved in the handlers below.
+    ''' The on/off switch is saved here. The interval is saved only in the handler below.
     ''' </summary>
     Private Sub CheckBoxAutoTakeScreen_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxAutoTakeScreen.CheckedChanged
         With My.Settings
@@ -363,24 +363,13 @@ Partial Public Class FrmSystemConfig
         End With
     End Sub
 
-    Private Sub MaskedTextBoxAutoTakeScreen_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MaskedTextBoxAutoTakeScreen.TextChanged
+    ''' <summary>
+    ''' MaskInputRejected fires only when the mask refuses a character, and the box has no mask, so
+    ''' the interval is saved as its text changes.
+    ''' </summary>
+    Private Sub MaskedTextBoxAutoTakeScreen_MaskInputRejected(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MaskedTextBoxAutoTakeScreen.MaskInputRejected, MaskedTextBoxAutoTakeScreen.TextChanged
         ' Text that is not a number, empty text too, is not stored.
         If IsNumeric(MaskedTextBoxAutoTakeScreen.Text) Then
-            With My.Settings
-                .appAutoTakeScreenInterval = CInt(MaskedTextBoxAutoTakeScreen.Text)
-                .Save()
-            End With
-        End If
-    End Sub
-
-    ''' <summary>
-    ''' MaskInputRejected fires only when the mask refuses a character. The interval saved is
-    ''' whatever text stands at that moment, not the text after a valid edit.
-    ''' </summary>
-    Private Sub MaskedTextBoxAutoTakeScreen_MaskInputRejected(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MaskInputRejectedEventArgs) Handles MaskedTextBoxAutoTakeScreen.MaskInputRejected
-        ' An empty box skips saving, so CInt is never called on empty text. Text that is not a
-        ' plain number still makes CInt throw.
-        If MaskedTextBoxAutoTakeScreen.TextLength > 0 Then
             With My.Settings
                 .appAutoTakeScreenInterval = CInt(MaskedTextBoxAutoTakeScreen.Text)
                 .Save()
