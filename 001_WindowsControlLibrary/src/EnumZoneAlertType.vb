@@ -5,6 +5,4 @@ Public Enum EnumZoneAlertType
     未知 = 0
     入区域 = 1
     出区域 = 2
-    ' names 006_Pelnera writes
-    EnterZone = 入区域
 End Enum
