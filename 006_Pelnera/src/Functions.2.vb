@@ -19,6 +19,7 @@ Module Functions
     ''' DrawCar colouring until restart.
     ''' </summary>
     Private isCheckLoadOn As Boolean = My.Settings.appIsCheckLoadOn
+    Private loadedCursors As New HashSet(Of Cursor)
     Public Delegate Sub DelegateInvokeObject(ByVal para As Object)
 #Region "消息框函数"
 
@@ -260,7 +261,7 @@ Module Functions
                 If .Cursor = Cursors.Hand Then
                     Exit Sub
                 End If
-                If (.Zoom >= .MinZoom) Then
+                If (.Zoom > .MinZoom) Then
                     .Zoom -= 1
                 End If
                 LoadCurSor(g, "zoomout")
@@ -291,8 +292,13 @@ Module Functions
             With g
                 Dim str As String = GetStartPath() & "\cursor\" & cursorName.ToLower & ".cur"
                 Dim cur As New Cursor(str)
+                Dim oldCur As Cursor = .Cursor
                 .Cursor = cur
                 .Cursor.Tag = cursorName
+                loadedCursors.Add(cur)
+                If loadedCursors.Remove(oldCur) Then
+                    oldCur.Dispose()
+                End If
             End With
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "LoadCurSor")
@@ -466,15 +472,17 @@ Module Functions
     End Function
 
     ''' <summary>
-    ''' Does nothing when either coordinate is exactly 0. Coordinates go through CorrectLngLat for
-    ''' the current provider before centring, and the zoom is raised to 15 if lower but never
-    ''' lowered. Errors are logged.
+    ''' Does nothing when either coordinate is exactly 0. When isNeedCorrect is True, coordinates go
+    ''' through CorrectLngLat for the current provider before centring. The zoom is raised to 15 if
+    ''' lower but never lowered. Errors are logged.
     ''' </summary>
     Public Sub MapCenter(ByVal longtitude As Double, ByVal latitude As Double, ByVal g As GMapControl, Optional ByVal isNeedCorrect As Boolean = True)
         Dim p As New PointLatLng
         Try
             If (longtitude <> 0 And latitude <> 0) Then
-                CorrectLngLat(IsGoogleMap(g), longtitude, latitude)
+                If isNeedCorrect Then
+                    CorrectLngLat(IsGoogleMap(g), longtitude, latitude)
+                End If
                 With p
                     .Lng = longtitude
                     .Lat = latitude
