@@ -11,6 +11,8 @@ Partial Module Functions
 
     Private isCheckLoadOn As Boolean = My.Settings.appIsCheckLoadOn
 
+    Private loadedCursors As New Dictionary(Of String, Cursor)
+
     ''' <summary>
     ''' 统一展示的消息框
     ''' </summary>
@@ -345,7 +347,11 @@ Partial Module Functions
         Try
             With g
                 Dim cursorPath As String = GetStartPath() & "\cursor\" & cursorName.ToLower & ".cur"
-                Dim ZOOM_CURSOR As New Cursor(cursorPath)
+                Dim ZOOM_CURSOR As Cursor = Nothing
+                If Not loadedCursors.TryGetValue(cursorPath, ZOOM_CURSOR) Then
+                    ZOOM_CURSOR = New Cursor(cursorPath)
+                    loadedCursors(cursorPath) = ZOOM_CURSOR
+                End If
                 .Cursor = ZOOM_CURSOR
                 .Cursor.Tag = cursorName
 
@@ -575,7 +581,6 @@ Partial Module Functions
             Dim pos As PointLatLng
             pos.Lng = longtitude
             pos.Lat = latitude
-            CorrectLngLat(IsGoogleMap(g), pos.Lng, pos.Lat)
 
             With g
                 .Position = pos
