@@ -14,7 +14,7 @@ Namespace My
         Private Sub MyApplication_UnhandledException(sender As Object, e As ApplicationServices.UnhandledExceptionEventArgs) Handles Me.UnhandledException
             ' Without this the application closes after the handler; it keeps running instead.
             e.ExitApplication = False
-            WriteException(e.Exception, TraceEventType.Critical, "MyApplication_UnhandledException:" & e.GetType.FullName)
+            WriteException(e.Exception, TraceEventType.Critical, "MyApplication_UnhandledException:" & e.Exception.GetType.FullName)
         End Sub
     End Class
 End Namespace
