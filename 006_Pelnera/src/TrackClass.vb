@@ -1,6 +1,7 @@
 Public Class ClassTrackAddrManager
     '管理类，不允许有重复的经纬度
     Private trackList As New List(Of ClassTrackAddr)
+    Private ReadOnly listLock As New Object
     ''' <summary>
     ''' Coordinates are rounded to 1/floatCount, so 113.12345 becomes 113.123 and nearby points
     ''' share one lookup.
@@ -61,6 +62,7 @@ Public Class ClassTrackAddrManager
     ''' </summary>
     Public Sub Add(lng As Double, lat As Double, index As Integer, vType As Integer)
         Try
+            SyncLock listLock
             lng = (Math.Round(lng * floatCount) \ 1) / floatCount
             lat = (Math.Round(lat * floatCount) \ 1) / floatCount
             Dim i As Integer = IsContainsLngLat(lng, lat)
@@ -76,6 +78,7 @@ Public Class ClassTrackAddrManager
             Else
                 trackList(i).IndexList.Add(item)
             End If
+            End SyncLock
 
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "GetIndexList_Add")
@@ -87,6 +90,7 @@ Public Class ClassTrackAddrManager
     ''' </summary>
     Public Sub Remove(addrRsp As WindowsControlLibrary.ClassAddrRsp)
         Try
+            SyncLock listLock
             checkTimer.Enabled = False
             Dim lng As Double = addrRsp.Lng
             Dim lat As Double = addrRsp.Lat
@@ -99,6 +103,7 @@ Public Class ClassTrackAddrManager
                 trackList.RemoveAt(i)
             End If
             GetAddr(New Object)
+            End SyncLock
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "GetIndexList_Remove")
         End Try
@@ -126,6 +131,7 @@ Public Class ClassTrackAddrManager
     ''' </summary>
     Public Sub GetAddr(sender As Object)
         Try
+            SyncLock listLock
 
             If trackList.Count > 0 And trackSendCounter < trackList.Count Then
 
@@ -150,6 +156,7 @@ Public Class ClassTrackAddrManager
             If trackList.Count Mod 10 = 0 Then
                 RaiseEvent RecProgress(sender, CInt(100 - Math.Round(trackList.Count / totalCount * 100) \ 1))
             End If
+            End SyncLock
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "checkTimer_Tick")
         End Try
