@@ -863,8 +863,8 @@ Partial Public Class FrmMain
                                 FormOilReport.ProgressBarDownload.Value = (extendInfo.Count - 1) / oilTotal * 100
 
                             End If
-                        ElseIf extendInfo.Count - 1 = oilTotal Then
-                            FormOilReport.ProgressBarDownload.Value = (extendInfo.Count - 1) / oilTotal * 100
+                        ElseIf extendInfo.Count = oilTotal Then
+                            FormOilReport.ProgressBarDownload.Value = extendInfo.Count / oilTotal * 100
                         End If
                     Catch ex As Exception
                         My.Application.Log.WriteException(ex, TraceEventType.Critical, "oil")
