@@ -77,7 +77,7 @@ Partial Public Class FrmMain
                 WriteStatus("网络未连接，请等待...", Color.Red)
             End If
         Catch ex As Exception
-
+            My.Application.Log.WriteException(ex, TraceEventType.Critical, "Relogin")
             WriteStatus(My.Resources.strDisconnectServer, Color.Red)
         End Try
     End Sub
