@@ -16,6 +16,8 @@ Imports WindowsControlLibrary.MyControls
 Partial Public Class FrmVehicleCtrl
     Inherits YWinForm
 
+    Private _paraCmdFailed As Boolean
+
     ''' <summary>
     ''' Picks the command by the selected tab's Name, so each Case string must match a page's Name
     ''' exactly. A name with no Case sends nothing.
@@ -25,6 +27,7 @@ Partial Public Class FrmVehicleCtrl
             ' One shared message for every refused permission. Only cut, modify ID, modify IP,
             ' manual photo and auto photo are checked here.
             Dim stepTitle = "您没有此权限"
+            _paraCmdFailed = False
 
             Select Case TabControlCmdPara.SelectedTab.Name
                 Case "ClassMyTabPageParaQuery"
@@ -40,6 +43,7 @@ Partial Public Class FrmVehicleCtrl
                         Call btnCutOKClick()
                     Else
                         MsgBox(stepTitle)
+                        Exit Sub
                     End If
                 Case "ClassMyTabPageModifyMsg"
                     Call btnModifyMsgOKClick()
@@ -48,12 +52,14 @@ Partial Public Class FrmVehicleCtrl
                         Call ButtonModifyIDClick()
                     Else
                         MsgBox(stepTitle)
+                        Exit Sub
                     End If
                 Case "ClassMyTabPageModifyIP"
                     If .ModifyIP Then
                         Call btnModifyIPOKClick()
                     Else
                         MsgBox(stepTitle)
+                        Exit Sub
                     End If
                 Case "ClassMyTabPageCancelAlert"
                     Call ButtonCancelAlertClick()
@@ -70,6 +76,7 @@ Partial Public Class FrmVehicleCtrl
                         Call ButtonTakePhotoClick()
                     Else
                         MsgBox(stepTitle)
+                        Exit Sub
                     End If
                 Case "ClassMyTabPageReadPhoto"
                     Call ButtonReadPhotoClick()
@@ -94,6 +101,7 @@ Partial Public Class FrmVehicleCtrl
                         Call ButtonAutoTakeOkClick()
                     Else
                         MsgBox(stepTitle)
+                        Exit Sub
                     End If
                 Case "ClassMyTabPageTTS"
                     Call ButtonTTSClick()
@@ -135,11 +143,14 @@ Partial Public Class FrmVehicleCtrl
                     Call ButtonLongTimeWorkModeClick()
                 Case "TabPageLedAlert"
                     Call ButtonLedAlertClick()
+                Case Else
+                    Exit Sub
             End Select
 
             End With
-        ' Runs after every branch, so the dialog always closes with OK. That includes a refused
-        ' permission, a failed check inside a handler, or a tab with no Case.
+        If _paraCmdFailed Then Exit Sub
+        ' Reached when the command was handled. A refused permission, a tab with no Case, or a
+        ' failed check in a handler that sets _paraCmdFailed leaves the dialog open.
         DialogResult = DialogResult.OK
         Close()
     End Sub
@@ -164,6 +175,7 @@ Partial Public Class FrmVehicleCtrl
     End Sub
 
     Private Sub btnintervalClick()
+        _paraCmdFailed = True
         Try
         Dim isBatch = CheckBoxBatch.Checked
         Dim inter3 As Integer
@@ -209,11 +221,11 @@ Partial Public Class FrmVehicleCtrl
                         MsgBox("必须选择一个值！", MsgBoxStyle.Critical)
                         Exit Sub
                     End If
-                    interval1 = CInt(item1)
+                    Dim videoInterval1 = CInt(item1)
                     ' The payload is comma-separated and read by position. Video vehicles get 7
                     ' fields; others get 9.
                     frmMain.SendMsgToComm("cmdinterval",
-                        vid & "," & interval1 & "," & interval2 & "," & interval4 & "," & Trim(mynote.NodeText) & "," & inter3 & "," & accWorkTempControl)
+                        vid & "," & videoInterval1 & "," & interval2 & "," & interval4 & "," & Trim(mynote.NodeText) & "," & inter3 & "," & accWorkTempControl)
                 Case Else
                     If isBatch Then
                             frmMain.SendMsgToComm("cmdinterval",
@@ -231,6 +243,7 @@ Partial Public Class FrmVehicleCtrl
                 Threading.Thread.Sleep(delayTime)
                 Application.DoEvents()
             Next
+            _paraCmdFailed = False
             Me.Close()
         Catch ex As Exception
             MsgBox(ex.Message & "SetTime", MsgBoxStyle.Critical, appDisplayTitle)
@@ -284,10 +297,10 @@ Partial Public Class FrmVehicleCtrl
     End Sub
 
     Private Sub btnOverSpeedOKClick()
+        _paraCmdFailed = True
         Try
             ' Accepts 0..255 inclusive. CDbl allows decimals such as 80.5, which are sent as typed
-            ' after trimming. Non-numeric text throws and is only logged, with no message to the
-            ' user.
+            ' after trimming. Non-numeric text throws, is logged and is shown to the user.
             If CDbl(TextBoxOverSpeed.Text) >= 0 And CDbl(TextBoxOverSpeed.Text) <= 255 Then
             Else
                 MsgBox("超速值设置错误", MsgBoxStyle.Critical, appDisplayTitle)
@@ -308,8 +321,10 @@ Partial Public Class FrmVehicleCtrl
                 Threading.Thread.Sleep(delayTime)
                 Application.DoEvents()
             Next
+            _paraCmdFailed = False
             Me.Close()
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, appDisplayTitle)
             WriteException(ex, TraceEventType.Critical, "btnOverSpeedOK_Click")
 
         End Try
@@ -322,6 +337,7 @@ Partial Public Class FrmVehicleCtrl
     End Sub
 
     Private Sub btnSendMsgOKClick()
+        _paraCmdFailed = True
         Try
             ' Only empty text is refused. Spaces alone pass and are sent as an empty message after
             ' Trim.
@@ -344,6 +360,7 @@ Partial Public Class FrmVehicleCtrl
                 Threading.Thread.Sleep(delayTime)
                 Application.DoEvents()
             Next
+            _paraCmdFailed = False
             Me.Close()
         Catch ex As Exception
             WriteException(ex, TraceEventType.Critical, "btnSendMsgOK_Click")
