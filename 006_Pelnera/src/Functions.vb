@@ -320,7 +320,7 @@ Partial Module Functions
         Try
             With g
                 If .Cursor Is Cursors.Hand Then Exit Sub
-                If .Zoom >= .MinZoom Then
+                If .Zoom > .MinZoom Then
                     .Zoom -= 1
                 End If
                 LoadCurSor(g, "zoomout")
