@@ -547,13 +547,15 @@ Partial Module Functions
     ''' <param name="latitude"></param>
     ''' <remarks></remarks>
     Public Sub MapCenter(ByVal longtitude As Double, ByVal latitude As Double, ByVal g As GMapControl, Optional ByVal isNeedCorrect As Boolean = True)
-        ' Centres on the position after correction for the current provider. A zero longitude or
-        ' latitude counts as no position and leaves the view alone. Zoom is raised to at least 15
-        ' but never lowered.
+        ' Centres on the position, corrected for the current provider when isNeedCorrect is True.
+        ' A zero longitude or latitude counts as no position and leaves the view alone. Zoom is
+        ' raised to at least 15 but never lowered.
         Try
             If longtitude <> 0 And latitude <> 0 Then
                 Dim pos As PointLatLng
-                CorrectLngLat(IsGoogleMap(g), longtitude, latitude)
+                If isNeedCorrect Then
+                    CorrectLngLat(IsGoogleMap(g), longtitude, latitude)
+                End If
                 pos.Lng = longtitude
                 pos.Lat = latitude
 
