@@ -127,4 +127,25 @@ Public Class MonitorWindowTests
         Assert.True(run.WaitUntil(Function() inTree() <> first AndAlso inTree() = inGrid(), 60), first & " " & run.OnUi(inTree))
         run.OnUi(Sub() status.Close())
     End Sub
+
+    ''' <summary>Empty where the map's centre is on the vehicle's marker (to about 1 m; the provider's correction moves a position some 500 m), else both.</summary>
+    Private Function CentredOnMarker(vno As String) As String
+        Dim car = gis.GMapMain.Overlays.SelectMany(Function(o) o.Markers).First(Function(m) CStr(m.Tag) = vno).Position
+        Dim centre = gis.GMapMain.Position
+        If Math.Abs(centre.Lat - car.Lat) < 0.00001 AndAlso Math.Abs(centre.Lng - car.Lng) < 0.00001 Then Return String.Empty
+        Return String.Format("centre {0}, marker {1}", centre, car)
+    End Function
+
+    <Fact>
+    Public Sub A7_AClickOnAVehiclesRowCentresTheMapOnItsMarker()
+        Assert.True(run.WaitUntil(Function() gis.GMapMain.Overlays.SelectMany(Function(o) o.Markers).Any(Function(m) CStr(m.Tag) = "京A00002")), "no marker of 京A00002")
+        ' The click and the look at the map in one go: the next replayed position moves the marker.
+        Assert.Equal(String.Empty, run.OnUi(Function()
+                                                 gis.GMapMain.Position = New GMap.NET.PointLatLng(39.5, 116.0)
+                                                 Dim row = gis.DataGridViewDisp.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("colVehicleName").Value) = "京A00002")
+                                                 Raise(gis.DataGridViewDisp, "OnCellClick", New DataGridViewCellEventArgs(1, row.Index))
+                                                 Return CentredOnMarker("京A00002")
+                                             End Function))
+    End Sub
+
 End Class
