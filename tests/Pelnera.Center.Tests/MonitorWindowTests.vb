@@ -148,4 +148,21 @@ Public Class MonitorWindowTests
                                              End Function))
     End Sub
 
+    <Fact>
+    Public Sub A8_TheAlertBoxsCurrentPositionCentresTheMapOnTheVehiclesMarker()
+        Assert.True(run.WaitUntil(Function() gis.GMapMain.Overlays.SelectMany(Function(o) o.Markers).Any(Function(m) CStr(m.Tag) = "京A00001")), "no marker of 京A00001")
+        Dim box = run.OnUi(Function()
+                               Dim tid = CStr(gis.DataGridViewDisp.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("colVehicleName").Value) = "京A00001").Cells("ColumnTerminalID").Value)
+                               Dim b As New Pelnera.FormAlertBox("京A00001", tid)
+                               b.Show(run.Main)
+                               Return b
+                           End Function)
+        Assert.Equal(String.Empty, run.OnUi(Function()
+                                                 gis.GMapMain.Position = New GMap.NET.PointLatLng(39.5, 116.0)
+                                                 box.YnButtonCurrentPos.PerformClick()
+                                                 Return CentredOnMarker("京A00001")
+                                             End Function))
+        Assert.True(run.OnUi(Function() gis.GMapMain.Zoom) >= 15)
+        run.OnUi(Sub() box.Close())
+    End Sub
 End Class
