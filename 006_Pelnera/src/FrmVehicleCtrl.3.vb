@@ -2,10 +2,14 @@ Imports WindowsControlLibrary
 Partial Public Class FrmVehicleCtrl
     Inherits WindowsControlLibrary.MyControls.YWinForm
 
+    ''' <summary>Set by a page's sender that sent nothing (a refused or unreadable value): the dialog then stays open.</summary>
+    Private _paraCmdFailed As Boolean
+
     Private Sub Buttonparaquery_Click(sender As System.Object, e As System.EventArgs) Handles ButtonParaQuery.Click
 
         Dim ui As ClassUserInfo = FrmMain.UserInfo
         Dim tips As String = "您没有此权限"
+        _paraCmdFailed = False
 
         ' Pages are matched by the tab's Name string, so renaming a tab page in the designer sends
         ' it to Case Else without an error and nothing is sent.
@@ -25,6 +29,7 @@ Partial Public Class FrmVehicleCtrl
                     btnCutOKClick()
                 Else
                     MsgBox(tips)
+                    Exit Sub
                 End If
             Case "ClassMyTabPageModifyMsg"  '6，消息修改
                 btnModifyMsgOKClick()
@@ -33,12 +38,14 @@ Partial Public Class FrmVehicleCtrl
                     ButtonModifyIDClick()
                 Else
                     MsgBox(tips)
+                    Exit Sub
                 End If
             Case "ClassMyTabPageModifyIP"  '8,IP修改
                 If ui.ModifyIP Then
                     btnModifyIPOKClick()
                 Else
                     MsgBox(tips)
+                    Exit Sub
                 End If
             Case "ClassMyTabPageCancelAlert"  '9,解除报警
                 ButtonCancelAlertClick()
@@ -55,6 +62,7 @@ Partial Public Class FrmVehicleCtrl
                     ButtonTakePhotoClick()
                 Else
                     MsgBox(tips)
+                    Exit Sub
                 End If
             Case "ClassMyTabPageReadPhoto"  '15,读图片
                 ButtonReadPhotoClick()
@@ -79,6 +87,7 @@ Partial Public Class FrmVehicleCtrl
                     ButtonAutoTakeOkClick()
                 Else
                     MsgBox(tips)
+                    Exit Sub
                 End If
             Case "ClassMyTabPageTTS"  '25,TTS播讲
                 ButtonTTSClick()
@@ -121,11 +130,11 @@ Partial Public Class FrmVehicleCtrl
             Case "TabPageLedAlert"  '可视电台报警
                 ButtonLedAlertClick()
             Case Else
-
+                Exit Sub
         End Select
 
-        ' This runs for every page, including after a permission refusal or a failed range check,
-        ' so the dialog closes with OK either way.
+        ' A permission refusal, a page with no Case or a sender that sent nothing leaves the dialog open.
+        If _paraCmdFailed Then Exit Sub
         DialogResult = DialogResult.OK
         Me.Close()
     End Sub
@@ -155,6 +164,7 @@ Partial Public Class FrmVehicleCtrl
     End Sub
 
     Private Sub btnintervalClick()
+        _paraCmdFailed = True
         Try
             Dim batEnable As Boolean = CheckBoxBatch.Checked
             Dim BatCount As Integer
@@ -227,6 +237,7 @@ Partial Public Class FrmVehicleCtrl
                 System.Threading.Thread.Sleep(delayTime)
                 Application.DoEvents()
             Next
+            _paraCmdFailed = False
             Me.Close()
         Catch ex As Exception
             MsgBox(ex.Message & "SetTime", MsgBoxStyle.Critical, GetDisplayTitle())
@@ -272,6 +283,7 @@ Partial Public Class FrmVehicleCtrl
     End Sub
 
     Private Sub btnOverSpeedOKClick()
+        _paraCmdFailed = True
         Try
             ' Both comparisons convert the masked text to a number. Text that does not parse
             ' throws and is only logged, and the dialog stays open. Accepted values are 0 to 255.
@@ -290,6 +302,7 @@ Partial Public Class FrmVehicleCtrl
                     System.Threading.Thread.Sleep(delayTime)
                     Application.DoEvents()
                 Next
+                _paraCmdFailed = False
                 Me.Close()
             Else
                 MsgBox("超速值设置错误", MsgBoxStyle.Critical, GetDisplayTitle())
@@ -305,6 +318,7 @@ Partial Public Class FrmVehicleCtrl
         End If
     End Sub
     Private Sub btnSendMsgOKClick()
+        _paraCmdFailed = True
         Try
             Dim len As Integer = Me.TextBoxSendMsg.Text.Length
             ' Only an empty box is rejected. Text made only of spaces passes here and is sent
@@ -329,6 +343,7 @@ Partial Public Class FrmVehicleCtrl
             Next
             ' The dialog closes only after every ticked vehicle has been sent the message. An
             ' exception part way through is logged and the dialog stays open.
+            _paraCmdFailed = False
             Me.Close()
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "btnSendMsgOK_Click")

@@ -22,7 +22,7 @@ Partial Public Class FrmVehicleCtrl
     ''' <summary>
     ''' Sends to each checked vehicle the command that build makes of the center's number, the terminal
     ''' id and the plate. A builder of ModuleTerminalCommand gives Nothing for values it refuses: then
-    ''' the user is told and nothing more is sent.
+    ''' the user is told, nothing more is sent and the dialog stays open, as for a value that throws.
     ''' </summary>
     Private Sub SendToCheckedVehicles(ByVal build As Func(Of Integer, String, String, String), ByVal logText As String)
         Try
@@ -30,6 +30,7 @@ Partial Public Class FrmVehicleCtrl
                 Dim cmdStr As String = build(FrmMain.UserInfo.CenterSN, node.NodeName, Trim(node.NodeText))
                 If cmdStr Is Nothing Then
                     MsgBox(logText & "参数错误", MsgBoxStyle.Critical, GetDisplayTitle())
+                    _paraCmdFailed = True
                     Exit For
                 End If
                 FrmMain.SendMsgToComm(cmdStr)
@@ -38,6 +39,8 @@ Partial Public Class FrmVehicleCtrl
                 Application.DoEvents()
             Next
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, GetDisplayTitle())
+            _paraCmdFailed = True
             My.Application.Log.WriteException(ex, TraceEventType.Critical, logText)
         End Try
     End Sub
