@@ -205,8 +205,8 @@ Partial Public Class FrmVehicleCtrl
                 Dim deviceId = node.NodeName
                 Dim infoType As EnumCarTypeCn = GetNodeTypeFromToolTipText(node)
                 Select Case infoType
-                    ' This device type takes its ignition interval from the combo box and
-                    ' overrides the validated GPRS text value. It also sends 7 fields, without the
+                    ' This device type takes its ignition interval from the combo box instead of the
+                    ' validated GPRS text value. It also sends 7 fields, without the
                     ' not-logged-in and emergency intervals.
                     Case EnumCarTypeCn.手机定位 '一点通
                         Dim obj
@@ -218,8 +218,7 @@ Partial Public Class FrmVehicleCtrl
                             ' stays open.
                             Exit Sub
                         End If
-                        gprs = CInt(obj)
-                        FrmMain.SendMsgToComm("cmdinterval", deviceId & "," & CStr(gprs) & "," & CStr(gsm) & "," & CStr(ip) & "," & Trim(node.NodeText) & "," & CStr(BatCount) & "," & CStr(enableTemp))
+                        FrmMain.SendMsgToComm("cmdinterval", deviceId & "," & CStr(CInt(obj)) & "," & CStr(gsm) & "," & CStr(ip) & "," & Trim(node.NodeText) & "," & CStr(BatCount) & "," & CStr(enableTemp))
                     Case Else
                         If batEnable Then
                             ' Field order is id, ignition, engine-off/sleep, heartbeat, name,
