@@ -285,7 +285,7 @@ Partial Public Class FrmVehicleCtrl
         _paraCmdFailed = True
         Try
             ' Both comparisons convert the masked text to a number. Text that does not parse
-            ' throws and is only logged, and the dialog stays open. Accepted values are 0 to 255.
+            ' throws, is shown and logged, and the dialog stays open. Accepted values are 0 to 255.
             If (TextBoxOverSpeed.Text >= 0) And (TextBoxOverSpeed.Text <= 255) Then
                 Dim lis As List(Of ClassCheckedNode) = GetCheckedTreeNode(TreeViewVehicleControl, EnumCheckedNodeType.Vehicle)
                 Dim continueTime As Integer = MaskedTextBoxContinueTime.Text
@@ -307,6 +307,7 @@ Partial Public Class FrmVehicleCtrl
                 MsgBox("超速值设置错误", MsgBoxStyle.Critical, GetDisplayTitle())
             End If
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, GetDisplayTitle())
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "btnOverSpeedOK_Click")
         End Try
     End Sub

@@ -23,6 +23,48 @@ Public Class VehicleCommandTests
             Pelnera.My.Forms.FrmGisClientNew.Dispose()
         End Try
     End Sub
+
+    ''' <summary>
+    ''' An over-speed value that can't be read (the box cleared) is told to the user, nothing is sent and the window
+    ''' stays open: the corrected value is then sent and the window closes.
+    ''' </summary>
+    <Fact>
+    Public Sub AnUnreadableOverSpeedIsToldAndTheWindowStaysOpenForTheCorrection()
+        Dim ctrl As Pelnera.FrmVehicleCtrl = Pelnera.My.Forms.FrmVehicleCtrl
+        ' The user answers each message box with OK.
+        Dim told As New HashSet(Of Form)
+        Dim answer As New Timer With {.Interval = 200}
+        AddHandler answer.Tick,
+            Sub()
+                For Each box In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType().DeclaringType Is GetType(MessageBox) AndAlso f.Visible).ToList()
+                    If told.Add(box) Then box.BeginInvoke(Sub() box.DialogResult = DialogResult.OK)
+                Next
+            End Sub
+        Try
+            answer.Start()
+            ctrl.Show()
+            Application.DoEvents()
+            ctrl.RadioButtonOverSpeed.Checked = True
+            Assert.Equal("ClassMyTabPageOverSpeed", ctrl.TabControlCmdPara.SelectedTab.Name)
+            Dim node As New TreeNode("粤A12345") With {.Name = "T10001", .Checked = True, .Tag = "vehicle"}
+            ctrl.TreeViewVehicleControl.Nodes.Add(New TreeNode("组") With {.Name = "g1"})
+            ctrl.TreeViewVehicleControl.Nodes(0).Nodes.Add(node)
+            Pelnera.My.Forms.FrmMain.sendCmdSyn.Clear()
+            ctrl.TextBoxOverSpeed.Text = ""
+            ctrl.ButtonParaQuery.PerformClick()
+            Assert.Single(told)
+            Assert.True(ctrl.Visible)
+            Assert.DoesNotContain(Pelnera.My.Forms.FrmMain.sendCmdSyn, Function(s) s.StartsWith("cmdoverspeed,"))
+            ctrl.TextBoxOverSpeed.Text = "80"
+            ctrl.ButtonParaQuery.PerformClick()
+            Assert.Contains(Pelnera.My.Forms.FrmMain.sendCmdSyn, Function(s) s.StartsWith("cmdoverspeed,") AndAlso s.EndsWith(",T10001,80,180;"))
+            Assert.False(ctrl.Visible)
+        Finally
+            answer.Dispose()
+            ctrl.Dispose()
+            Pelnera.My.Forms.FrmGisClientNew.Dispose()
+        End Try
+    End Sub
 End Class
 
 ''' <summary>
