@@ -11,6 +11,8 @@ Partial Module Functions
 
     Private isCheckLoadOn As Boolean = My.Settings.appIsCheckLoadOn
 
+    Private loadedCursors As New Dictionary(Of String, Cursor)
+
     ''' <summary>
     ''' 统一展示的消息框
     ''' </summary>
@@ -318,7 +320,7 @@ Partial Module Functions
         Try
             With g
                 If .Cursor Is Cursors.Hand Then Exit Sub
-                If .Zoom >= .MinZoom Then
+                If .Zoom > .MinZoom Then
                     .Zoom -= 1
                 End If
                 LoadCurSor(g, "zoomout")
@@ -345,7 +347,11 @@ Partial Module Functions
         Try
             With g
                 Dim cursorPath As String = GetStartPath() & "\cursor\" & cursorName.ToLower & ".cur"
-                Dim ZOOM_CURSOR As New Cursor(cursorPath)
+                Dim ZOOM_CURSOR As Cursor = Nothing
+                If Not loadedCursors.TryGetValue(cursorPath, ZOOM_CURSOR) Then
+                    ZOOM_CURSOR = New Cursor(cursorPath)
+                    loadedCursors(cursorPath) = ZOOM_CURSOR
+                End If
                 .Cursor = ZOOM_CURSOR
                 .Cursor.Tag = cursorName
 
@@ -541,13 +547,15 @@ Partial Module Functions
     ''' <param name="latitude"></param>
     ''' <remarks></remarks>
     Public Sub MapCenter(ByVal longtitude As Double, ByVal latitude As Double, ByVal g As GMapControl, Optional ByVal isNeedCorrect As Boolean = True)
-        ' Centres on the position after correction for the current provider. A zero longitude or
-        ' latitude counts as no position and leaves the view alone. Zoom is raised to at least 15
-        ' but never lowered.
+        ' Centres on the position, corrected for the current provider when isNeedCorrect is True.
+        ' A zero longitude or latitude counts as no position and leaves the view alone. Zoom is
+        ' raised to at least 15 but never lowered.
         Try
             If longtitude <> 0 And latitude <> 0 Then
                 Dim pos As PointLatLng
-                CorrectLngLat(IsGoogleMap(g), longtitude, latitude)
+                If isNeedCorrect Then
+                    CorrectLngLat(IsGoogleMap(g), longtitude, latitude)
+                End If
                 pos.Lng = longtitude
                 pos.Lat = latitude
 
@@ -575,7 +583,6 @@ Partial Module Functions
             Dim pos As PointLatLng
             pos.Lng = longtitude
             pos.Lat = latitude
-            CorrectLngLat(IsGoogleMap(g), pos.Lng, pos.Lat)
 
             With g
                 .Position = pos
