@@ -1,4 +1,0 @@
-Partial Class FrmMain
-    Inherits WeifenLuo.WinFormsUI.Docking.DockContent
-
-End Class
