@@ -1,9 +1,0 @@
-Imports CommonDll.HJT212.Enum_2
-Imports WindowsControlLibrary.GBPlatform
-Imports WindowsControlLibrary.JT808Server
-Imports WindowsControlLibrary.Mapx
-Imports WindowsControlLibrary.RTCP
-Imports WindowsControlLibrary.RTP
-
-Namespace GBPlatform
-End Namespace
