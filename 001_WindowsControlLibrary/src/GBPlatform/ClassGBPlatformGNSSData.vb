@@ -155,7 +155,7 @@ Public Class ClassGBPlatformGNSSData
             Dim y As Short = data(i)
             i += 1
             ' The year is big-endian: (high << 8) + low.
-            y = CType(y << 8, Int16) + data(i)
+            y = (y << 8) + data(i)
             i += 1
             Dim hour As Short = data(i)
             i += 1

@@ -70,7 +70,7 @@ Public Class ClassGBTerminalParameter
             End If
             Dim id As Int32 = GetDWordFromByte(body, i)
             i += 4
-            Dim parameterLengthValue As Byte = CType(body(i), [Byte])
+            Dim parameterLengthValue As Byte = body(i)
             i += 1
 
             ' A zero length gives an empty value array.

@@ -46,9 +46,9 @@ Public Class ClassSendMsgToUpPlatForm
         Try
             ' The header is marked unencrypted but still carries EncryptKey. A Nothing msgBody
             ' throws here, and the exception is logged below.
-            Dim headArray() As Byte = CType(ModuleUpPlatform.BatchMsgHeadCombinUpPlatForm( _
-                               msgId, sendSerialNo, CenterID, EnumGBIsEncrypt.无加密, EncryptKey, 0, 0, msgBody.Length), Byte())
-            Dim sendArr() As Byte = CType(ModuleUpPlatform.GetEscapeBasicPacketUpPlatform(headArray, msgBody), Byte())
+            Dim headArray() As Byte = ModuleUpPlatform.BatchMsgHeadCombinUpPlatForm( _
+                               msgId, sendSerialNo, CenterID, EnumGBIsEncrypt.无加密, EncryptKey, 0, 0, msgBody.Length)
+            Dim sendArr() As Byte = ModuleUpPlatform.GetEscapeBasicPacketUpPlatform(headArray, msgBody)
             itcp.Send(sendArr)
             ' Values run 0..65536. 65535 becomes 65536, and 65536 wraps to 0. If the send throws,
             ' the number is not advanced and is reused.
