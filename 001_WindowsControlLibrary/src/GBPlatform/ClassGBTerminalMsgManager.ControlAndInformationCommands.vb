@@ -330,7 +330,7 @@ Partial Public Class ClassGBTerminalMsgManager
 		Try
 			Dim eda(0) As Byte
 			' The body is a single zero byte.
-			eda(0) = 0
+			eda(0) = EnumGBEventSetType.删除终端所有现有事件
 			BatchSendMsg(EnumGBMsgDefine.事件设置, terminalID, eda, itcp, EnumGBIsNeedAck.需要确认, udpServer, ip, port)
 		Catch ex As Exception
 			ClassMyLog.WriteException(ex, TraceEventType.Critical, "CmdEventDeleteAllEvent")
@@ -341,7 +341,7 @@ Partial Public Class ClassGBTerminalMsgManager
 	Public Sub CmdEventDeleteAllEvent(terminalID As String, tm As ClassTerminalManager, crcList As ClassCrcSendByte)
 		Try
 			Dim eda(0) As Byte
-			eda(0) = 0
+			eda(0) = EnumGBEventSetType.删除终端所有现有事件
 			tm.SendMsgToTerminal(EnumGBMsgDefine.事件设置, terminalID, eda, crcList)
 
 		Catch ex As Exception

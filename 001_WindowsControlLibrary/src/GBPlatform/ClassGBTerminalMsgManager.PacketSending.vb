@@ -214,7 +214,7 @@ Partial Public Class ClassGBTerminalMsgManager
     Public Sub SendCorrectDateToTerminal(ByVal mc As ClassGBMsgContent, ByVal terminalSerialNo As UInt16, ByVal terminalCmdID As EnumGBMsgDefine, ByVal result As EnumACKResult)
         Try
             ' The body is Now converted to BCD, which is the server's local time.
-            BatchSendMsg(EnumGBMsgDefine.终端相关时间信息下发, ModuleDate.ConvertDateToBcd(Now), mc, CType(0, EnumGBIsNeedAck))
+            BatchSendMsg(EnumGBMsgDefine.终端相关时间信息下发, ModuleDate.ConvertDateToBcd(Now), mc, EnumGBIsNeedAck.不用确认)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "SendCorrectDateToTerminal")
         End Try
@@ -242,7 +242,7 @@ Partial Public Class ClassGBTerminalMsgManager
             msgBody(startPos) = ((terminalCmdID) And &HFF)
             startPos += 1
             msgBody(startPos) = result
-            Me.BatchSendMsg(EnumGBMsgDefine.通用应答, msgBody, mc, CType(0, EnumGBIsNeedAck))
+            Me.BatchSendMsg(EnumGBMsgDefine.通用应答, msgBody, mc, EnumGBIsNeedAck.不用确认)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "SendNormalACKToTerminal")
         End Try

@@ -249,7 +249,7 @@ Partial Public Class ClassGBTerminalMsgManager
             Dim i As Integer = 0
             ' Each pass-through call in this region starts with its own fixed byte, which must
             ' stay distinct from the others.
-            data(i) = 129
+            data(i) = EnumVoiceSubCmd.获取终端对讲信息
             BatchSendMsg(EnumGBMsgDefine.DTF透传协议, terminalID, data, itcp, EnumGBIsNeedAck.需要确认, udpServer, ip, port)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "CmdSendTerminalVoiceParaQuery")
@@ -269,7 +269,7 @@ Partial Public Class ClassGBTerminalMsgManager
             ' Two bytes: the fixed leading byte, then the raw value of oc.
             Dim data(1) As Byte
             Dim i As Integer = 0
-            data(i) = 136
+            data(i) = EnumVoiceSubCmd.关闭_开启对讲功能
             i += 1
             data(i) = oc
             BatchSendMsg(EnumGBMsgDefine.DTF透传协议, terminalID, data, itcp, EnumGBIsNeedAck.需要确认, udpServer, ip, port)
@@ -293,7 +293,7 @@ Partial Public Class ClassGBTerminalMsgManager
             Dim data(0) As Byte
             ReDim Preserve data(1)
             Dim i As Integer = 0
-            data(i) = 130
+            data(i) = EnumVoiceSubCmd.修改终端对讲频道
             i += 1
             data(i) = channelId
             BatchSendMsg(EnumGBMsgDefine.DTF透传协议, terminalID, data, itcp, EnumGBIsNeedAck.需要确认, udpServer, ip, port)
@@ -323,7 +323,7 @@ Partial Public Class ClassGBTerminalMsgManager
             Dim dataIndex As Integer = 2 + voiceIp.Length + 2
             ReDim Preserve data(dataIndex - 1)
             dataIndex = 0
-            data(dataIndex) = 131
+            data(dataIndex) = EnumVoiceSubCmd.修改对讲服务器地址
             dataIndex += 1
             ' The length must fit in one byte, so only addresses of up to 255 characters can be
             ' encoded.
@@ -358,7 +358,7 @@ Partial Public Class ClassGBTerminalMsgManager
             Dim data(0) As Byte
             ReDim Preserve data(1)
             Dim i As Integer = 0
-            data(i) = 132
+            data(i) = EnumVoiceSubCmd.修改终端频道锁定状态
             i += 1
             data(i) = IIf(isLockIt, 1, 0)
             BatchSendMsg(EnumGBMsgDefine.DTF透传协议, terminalID, data, itcp, EnumGBIsNeedAck.需要确认, udpServer, ip, port)
@@ -382,7 +382,7 @@ Partial Public Class ClassGBTerminalMsgManager
             Dim data(0) As Byte
             ReDim Preserve data(1)
             Dim i As Integer = 0
-            data(i) = 133
+            data(i) = EnumVoiceSubCmd.修改终端监听频道
             i += 1
             data(i) = channelId
             BatchSendMsg(EnumGBMsgDefine.DTF透传协议, terminalID, data, itcp, EnumGBIsNeedAck.需要确认, udpServer, ip, port)

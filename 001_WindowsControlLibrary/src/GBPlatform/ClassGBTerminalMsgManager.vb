@@ -39,8 +39,8 @@ Namespace GBPlatform
         ''' 0x7E marks the ends of a frame and 0x7D is the escape byte. Both are handed to
         ''' GetEscapeBasicPacket when a packet is built.
         ''' </summary>
-        Private headFlag As Byte = &H7E
-        Private replaceFlag As Byte = &H7D
+        Private headFlag As Byte = EnumNormalHeadFlag.TerminalHeadFlag
+        Private replaceFlag As Byte = EnumNormalHeadFlag.TerminalReplaceFlag
         Private isWriteLog As Boolean = False
 
         Private _gbProtocolType As EnumGbProtocolType

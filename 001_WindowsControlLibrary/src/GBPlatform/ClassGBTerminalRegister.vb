@@ -174,7 +174,7 @@ Public Class ClassGBTerminalRegisterAck
     Public Function ToBytes() As Byte()
         Try
             Dim myIndex As Integer = 0
-            If CByte(Result) = 0 Then
+            If Result = EnumTerminalRegisterACKResult.成功 Then
                 Dim pwdBytes As Byte() = ModuleString.ConvertStringToArray(Me.Pwd)
                 Dim tmpByte(3 + (pwdBytes.Length - 1)) As Byte
 

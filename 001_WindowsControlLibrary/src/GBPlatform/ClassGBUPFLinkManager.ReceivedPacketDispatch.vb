@@ -17,9 +17,9 @@ Partial Public Class ClassGBUPFLinkManager
             Select Case mc.MsgID
                 Case GBUpPlatFormDataType.DOWN_CONNECT_REQ 'Batch
                     Dim status = Batch_Slave_Rec_Down_Connect_Req(mc, _upPlatFormLinkVerifyCode, mc.TITCP)
-                    ' The slave link is remembered only when the login check returns 0. Other
+                    ' The slave link is remembered only when the login check returns 成功. Other
                     ' statuses are still raised to handlers.
-                    If status = 0 Then slaveLinkTITCP = mc.TITCP
+                    If status = EnumGBDownPlatformConnectRsp.成功 Then slaveLinkTITCP = mc.TITCP
                     CommonDll.ClassMyLog.WriteEntry("收到上级平台登陆本平台的消息 " & status)
                     RaiseEvent RecDOWN_CONNECT_REQ(sender, mc, status)
                 Case GBUpPlatFormDataType.DOWN_DISCONNECT_Req 'Batch

@@ -67,9 +67,8 @@ Namespace GBPlatform
                 pack(s) = result
                 s = s + 1
 
-                ' The message type is a raw value cast to the enum. The serial number comes from
-                ' SendUpSerialNo.
-                BatchSendMsg(CType(&H1A00, GBUpPlatFormDataType), pack, mainLinkTITCP, SendUpSerialNo)
+                ' The serial number comes from SendUpSerialNo.
+                BatchSendMsg(GBUpPlatFormDataType.Up_Playback_Msg_video, pack, mainLinkTITCP, SendUpSerialNo)
 
             Catch ex As Exception
                 CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "BatchSendUpPlayBackMsgStartupAck")
@@ -230,7 +229,7 @@ Namespace GBPlatform
                 pack(s) = vehicleColor
                 s = s + 1
 
-                temp = NetLibrary.ModulePacket.ConvertShortToArray(6401)
+                temp = NetLibrary.ModulePacket.ConvertShortToArray(GBUpPlatformSubDataType.Up_FileList_Msg_video)
                 Array.Copy(temp, 0, pack, s, temp.Length)
                 s = s + temp.Length
 

@@ -115,7 +115,7 @@ Public Class ClassMultiMediaManager
                     Case EnumGBMsgDefine.多媒体数据上传
 
                         Select Case ot.MultiMediaType
-                            Case 0
+                            Case EnumMultiMediaType.图像
                                 RaiseEvent recPhotoDataPacket(body, p1, mc, ot.GpsData, ot)
                         End Select
 
