@@ -24,8 +24,7 @@ Public Class ClassGBInformationDB
     ''' <returns></returns>
     Public Function ToBytes() As Byte()
         Try
-            Dim body = New Byte(1) {InformationType, CByte(Flag)}
-            Return body
+            Return New Byte(1) {InformationType, CByte(Flag)}
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassInformationDB_ToBytes")
         End Try

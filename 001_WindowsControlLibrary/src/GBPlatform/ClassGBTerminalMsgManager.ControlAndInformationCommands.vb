@@ -110,8 +110,7 @@ Partial Public Class ClassGBTerminalMsgManager
 
 	Private Sub CmdTerminalControlNormal(terminalID As String, cmd As EnumGBTerminalControlCmd, itcp As TITCP, udpServer As ClassUdpServer, ip As String, port As Integer, isNeedAck As EnumGBIsNeedAck)
 		Try
-			Dim b As Byte() = CmdNormal(cmd)
-			BatchSendMsg(EnumGBMsgDefine.终端控制, terminalID, b, itcp, isNeedAck, udpServer, ip, port)
+			BatchSendMsg(EnumGBMsgDefine.终端控制, terminalID, CmdNormal(cmd), itcp, isNeedAck, udpServer, ip, port)
 		Catch ex As Exception
 			ClassMyLog.WriteException(ex, TraceEventType.Critical, "CmdTerminalReset")
 		End Try

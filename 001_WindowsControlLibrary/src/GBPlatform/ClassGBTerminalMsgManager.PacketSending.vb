@@ -62,8 +62,7 @@ Partial Public Class ClassGBTerminalMsgManager
                             RaiseEvent SendDataToTerminalEvent(Me, sendPacket, ip, port, EnumTerminalLoginMode.udp, simCard)
                         End If
                     End If
-                    Dim s As String = String.Format("向Cache中添加：simCard{0}, sendPacket{1}, serialNo{2}, msgId{3},index:{4}", simCard, BitConverter.ToString(sendPacket), serialNo, msgId, i)
-                    ClassMyLog.WriteEntry(s)
+                    ClassMyLog.WriteEntry(String.Format("向Cache中添加：simCard{0}, sendPacket{1}, serialNo{2}, msgId{3},index:{4}", simCard, BitConverter.ToString(sendPacket), serialNo, msgId, i))
                 End If
                 If isWriteLog Then
                     ClassMyLog.WriteEntry("send ack:" & BitConverter.ToString(sendPacket))
@@ -174,8 +173,7 @@ Partial Public Class ClassGBTerminalMsgManager
                         ClassMyLog.WriteEntry(String.Format("发送第一包：simcard:{0},msgID:{1},sendPacket:{2},index:{3}", simCard, msgId, BitConverter.ToString(sendPacket), i))
                         SendCacheHead(mc, sendPacket)
                     End If
-                    Dim s As String = String.Format("向Cache中添加：simCard{0}, sendPacket{1}, serialNo{2}, msgId{3},index:{4}", simCard, BitConverter.ToString(sendPacket), serialNo, msgId, i)
-                    ClassMyLog.WriteEntry(s)
+                    ClassMyLog.WriteEntry(String.Format("向Cache中添加：simCard{0}, sendPacket{1}, serialNo{2}, msgId{3},index:{4}", simCard, BitConverter.ToString(sendPacket), serialNo, msgId, i))
                 End If
                 If isWriteLog Then
                     ClassMyLog.WriteEntry("tcp send need ack:" & BitConverter.ToString(sendPacket))

@@ -23,8 +23,7 @@ Partial Public Class ClassGBTerminalMsgManager
     ''' </summary>
     Public Sub CmdSendTerminalVideoResourceListQuery(ByVal terminalID As String, ByVal itcp As TITCP, ByVal udpServer As ClassUdpServer, ByVal ip As String, ByVal port As Integer, ByVal resourceListBasic As ClassGBVideoResourcesListFormatReq)
         Try
-            Dim data() As Byte = resourceListBasic.ToBytes
-            BatchSendMsg(EnumGBMsgDefine.视频监控资源列表查询, terminalID, data, itcp, EnumGBIsNeedAck.不用确认, udpServer, ip, port)
+            BatchSendMsg(EnumGBMsgDefine.视频监控资源列表查询, terminalID, resourceListBasic.ToBytes, itcp, EnumGBIsNeedAck.不用确认, udpServer, ip, port)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "CmdSendTerminalVideoResourceListQuery")
         End Try

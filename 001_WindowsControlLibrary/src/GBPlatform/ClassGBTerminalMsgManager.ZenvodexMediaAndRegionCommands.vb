@@ -48,13 +48,11 @@ Partial Public Class ClassGBTerminalMsgManager
         BatchZENVODEXTerminalControlSet(terminalId, EnumZenvodexControlSubMsgId.终端每日自动通断电执行, sendBuffer, itcp, udpServer, ip, port)
     End Sub
     Public Sub BatchZENVODEXTerminalControlSet_Cut(terminalId As String, interval As UInt32, itcp As TITCP, udpServer As ClassUdpServer, ip As String, port As Integer)
-        Dim sendBuffer() As Byte = ConvertInt32ToArray(interval)
-        BatchZENVODEXTerminalControlSet(terminalId, EnumZenvodexControlSubMsgId.终端断电时间待执行值, sendBuffer, itcp, udpServer, ip, port)
+        BatchZENVODEXTerminalControlSet(terminalId, EnumZenvodexControlSubMsgId.终端断电时间待执行值, ConvertInt32ToArray(interval), itcp, udpServer, ip, port)
 
     End Sub
     Public Sub BatchZENVODEXTerminalControlSet_NotCut(terminalId As String, interval As UInt32, itcp As TITCP, udpServer As ClassUdpServer, ip As String, port As Integer)
-        Dim sendBuffer() As Byte = ConvertInt32ToArray(interval)
-        BatchZENVODEXTerminalControlSet(terminalId, EnumZenvodexControlSubMsgId.终端通电时间待执行值, sendBuffer, itcp, udpServer, ip, port)
+        BatchZENVODEXTerminalControlSet(terminalId, EnumZenvodexControlSubMsgId.终端通电时间待执行值, ConvertInt32ToArray(interval), itcp, udpServer, ip, port)
     End Sub
     Public Sub BatchZENVODEXTerminalControlSet_Stop(terminalId As String, stopType As EnumZenvodexStopType, itcp As TITCP, udpServer As ClassUdpServer, ip As String, port As Integer)
         Dim sendBuffer(0) As Byte

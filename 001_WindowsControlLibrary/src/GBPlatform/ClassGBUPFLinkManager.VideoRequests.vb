@@ -221,8 +221,7 @@ Namespace GBPlatform
                     Case GBUpPlatFormDataType.Up_Download_Msg_video
                     Case GBUpPlatFormDataType.Down_Authorize_Msg_video
                     Case Else
-                        Dim s = "收到未解析：" & System.Enum.GetName(GetType(GBUpPlatFormDataType), mc.MsgID)
-                        ClassMyLog.WriteEntry(s)
+                        ClassMyLog.WriteEntry("收到未解析：" & System.Enum.GetName(GetType(GBUpPlatFormDataType), mc.MsgID))
                 End Select
             Catch ex As Exception
                 ClassMyLog.WriteException(ex, TraceEventType.Critical, "BatchOtherPlatformDataType")
