@@ -85,16 +85,16 @@ Partial Public Class ClassGBTerminalMsgManager
 		Try
 			' The 6-byte payload holds the interval in bytes 0-1 and continueTime in bytes 2-5.
 			' Array.Copy throws if either converter returns fewer bytes than that.
-			Dim checkResultTobeSend(5) As Byte
+			Dim trackBody(5) As Byte
 			Dim intervalTemp(1) As Byte
 			intervalTemp = ModulePacket.ConvertShortToArray(interval)
 			Dim contTemp(3) As Byte
 			contTemp = CommonDll.ModulePublic.ConvertInt32ToArray(continueTime)
 
-			Array.Copy(intervalTemp, 0, checkResultTobeSend, 0, 2)
-			Array.Copy(contTemp, 0, checkResultTobeSend, 2, 4)
+			Array.Copy(intervalTemp, 0, trackBody, 0, 2)
+			Array.Copy(contTemp, 0, trackBody, 2, 4)
 
-			BatchSendMsg(EnumGBMsgDefine.位置跟踪, tid, checkResultTobeSend, itcp, EnumGBIsNeedAck.需要确认, udpServer, ip, port)
+			BatchSendMsg(EnumGBMsgDefine.位置跟踪, tid, trackBody, itcp, EnumGBIsNeedAck.需要确认, udpServer, ip, port)
 		Catch ex As Exception
 			ClassMyLog.WriteException(ex, TraceEventType.Critical, "CmdPositionTrack")
 		End Try
@@ -388,16 +388,16 @@ Partial Public Class ClassGBTerminalMsgManager
 		If voiceAdvMsgHashTTS.Count > 0 Then
 			Select Case result
 				Case EnumACKResult.成功_确认
-					Dim shuiyan As KeyValuePair(Of String, Byte())
-					shuiyan = GetKVFromHashTTS(terminalID)
-					If shuiyan.Value Is Nothing Then Exit Sub
+					Dim kvTts As KeyValuePair(Of String, Byte())
+					kvTts = GetKVFromHashTTS(terminalID)
+					If kvTts.Value Is Nothing Then Exit Sub
 					' Remove matches by value equality. For the Byte() field this means reference
 					' equality, so it drops exactly the entry just found. The following lookup
 					' then yields the next queued packet for this terminal.
-					voiceAdvMsgHashTTS.Remove(shuiyan)
-					shuiyan = GetKVFromHashTTS(terminalID)
-					If shuiyan.Value Is Nothing Then Exit Sub
-					BatchSendMsg(EnumGBMsgDefine.数据下行透传指令, terminalID, shuiyan.Value, itcp, EnumGBIsNeedAck.需要确认, udpServer, ip, port)
+					voiceAdvMsgHashTTS.Remove(kvTts)
+					kvTts = GetKVFromHashTTS(terminalID)
+					If kvTts.Value Is Nothing Then Exit Sub
+					BatchSendMsg(EnumGBMsgDefine.数据下行透传指令, terminalID, kvTts.Value, itcp, EnumGBIsNeedAck.需要确认, udpServer, ip, port)
 					ClassMyLog.WriteEntry(String.Format("终端{0}的确认{1}，发送下一包{2}", terminalID, ackIndex - 1, ackIndex))
 
 

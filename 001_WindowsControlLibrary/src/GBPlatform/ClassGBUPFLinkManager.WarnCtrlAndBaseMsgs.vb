@@ -10,7 +10,7 @@ Partial Public Class ClassGBUPFLinkManager
 #Region "发送、接收消息"
 
 #Region "上级平台 发送、接收 报警信息"
-    Public Sub Batch_Rec_Up_Warn_Msg(ByVal vno As String, ByVal carColor As EnumPlateColor, ByVal subDataType As GBUpPlatformSubDataType, ByVal subDATA() As Byte, ByVal itcp As TITCP)
+    Public Sub Batch_Send_Up_Warn_Msg(ByVal vno As String, ByVal carColor As EnumPlateColor, ByVal subDataType As GBUpPlatformSubDataType, ByVal subDATA() As Byte, ByVal itcp As TITCP)
         ' The frame is a 21-byte plate, a 1-byte color, a 2-byte sub-type and a 4-byte data
         ' length, then subDATA, which is where the 28 in the buffer size comes from. A 5-byte ACK
         ' body gives a 33-byte frame. The sizing holds only while ConvertStringToArray(vno, 21)
@@ -50,7 +50,7 @@ Partial Public Class ClassGBUPFLinkManager
             ' nothing was sent.
             Me.BatchSendMsg(GBUpPlatFormDataType.UP_WARN_MSG_INFO, arr, itcp, Me.SendUpSerialNo)
         Catch ex As Exception
-            ClassMyLog.WriteException(ex, TraceEventType.Critical, "Batch_Rec_Up_Warn_Msg")
+            ClassMyLog.WriteException(ex, TraceEventType.Critical, "Batch_Send_Up_Warn_Msg")
         End Try
 
     End Sub
@@ -84,7 +84,7 @@ Partial Public Class ClassGBUPFLinkManager
 
             arr(idx) = result
 
-            Me.Batch_Rec_Up_Warn_Msg(vno, carColor, GBUpPlatformSubDataType.UP_WARN_MSG_URGE_TODO_ACK, arr, itcp)
+            Me.Batch_Send_Up_Warn_Msg(vno, carColor, GBUpPlatformSubDataType.UP_WARN_MSG_URGE_TODO_ACK, arr, itcp)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "Batch_Send_Up_Warn_Msg_Urge_Todo_ACK")
         End Try
@@ -150,7 +150,7 @@ Partial Public Class ClassGBUPFLinkManager
             idx += tarr.Length
 
 
-            Me.Batch_Rec_Up_Warn_Msg(vno, carColor, GBUpPlatformSubDataType.UP_WARN_MSG_ADPT_INFO, arr, itcp)
+            Me.Batch_Send_Up_Warn_Msg(vno, carColor, GBUpPlatformSubDataType.UP_WARN_MSG_ADPT_INFO, arr, itcp)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "Batch_Send_Up_Warn_Msg_ADPT_INFO")
         End Try
@@ -185,7 +185,7 @@ Partial Public Class ClassGBUPFLinkManager
 
             arr(idx) = result
 
-            Me.Batch_Rec_Up_Warn_Msg(vno, carColor, GBUpPlatformSubDataType.UP_WARN_MSG_ADPT_TODO_INFO, arr, itcp)
+            Me.Batch_Send_Up_Warn_Msg(vno, carColor, GBUpPlatformSubDataType.UP_WARN_MSG_ADPT_TODO_INFO, arr, itcp)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "Batch_Send_Up_Warn_Msg_ADPT_Todo_INFO")
         End Try
@@ -195,7 +195,7 @@ Partial Public Class ClassGBUPFLinkManager
 
 #Region "上级平台 发送、接收 控制信息"
     Public Sub Batch_Send_Up_Ctrl_Msg(ByVal vno As String, ByVal carColor As EnumPlateColor, ByVal subDataType As GBUpPlatformSubDataType, ByVal subDATA() As Byte, ByVal itcp As TITCP)
-        ' The written layout matches Batch_Rec_Up_Warn_Msg (plate, color, sub-type, length, data);
+        ' The written layout matches Batch_Send_Up_Warn_Msg (plate, color, sub-type, length, data);
         ' only the outer data type UP_CTRL_MSG differs.
         Try
             '     '  9.1.5 车辆监听（上级平台 → 下级平台）  5376 0x1500
