@@ -34,7 +34,7 @@ Namespace GBPlatform
                     Dim bit As Byte = CType([Enum].Parse(GetType(EnumGBVideoAlert), p.Name), Byte)
                     ' Masking with &H1 leaves only the addressed bit, so each property is set to 0
                     ' or 1.
-                    Dim state As Byte = ((CType(result, Int32)) >> bit) And &H1
+                    Dim state As Byte = (result >> bit) And &H1
                     p.SetValue(Me, CType(state, EnumGBIsBitAlert), Nothing)
                 End If
             Next
@@ -228,7 +228,7 @@ Namespace GBPlatform
                     Dim bit As Byte = CType([Enum].Parse(GetType(EnumGBVideoOSDCascadeLabelSet), p.Name), Byte)
                     ' The final And &H1 keeps only the addressed bit, so each label is set to 0 or
                     ' 1.
-                    Dim state As Byte = ((CType(result, Int16)) >> bit And &HF) And &H1
+                    Dim state As Byte = (result >> bit And &HF) And &H1
                     p.SetValue(Me, CType(state, EnumGBIsBitAlert), Nothing)
                 End If
             Next
