@@ -1,3 +1,0 @@
-Namespace JT808Server
-   
-End Namespace

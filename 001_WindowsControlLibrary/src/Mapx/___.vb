@@ -1,4 +1,0 @@
-Namespace Mapx
-
-
-End Namespace

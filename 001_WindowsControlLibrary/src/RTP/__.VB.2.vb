@@ -1,4 +1,0 @@
-Namespace RTP
-
-
-End Namespace

@@ -1,4 +1,0 @@
-Namespace TerminalWorkSheet
-
-
-End Namespace

@@ -1,5 +1,0 @@
-Namespace TordaTor
-
-
-
-End Namespace
