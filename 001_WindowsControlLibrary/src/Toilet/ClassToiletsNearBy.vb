@@ -1,3 +1,4 @@
+Namespace Toilet
 ''' <summary>附近的公厕（表 toiletsNearBy 的一行），ClassToiletsNearByManager 读写</summary>
 Public Class ClassToiletsNearBy
     Public Property sn As Integer
@@ -17,3 +18,4 @@ Public Class ClassToiletsNearBy
     Public Property lat As Decimal
     Public Property createDate As Date = Now
 End Class
+End Namespace
