@@ -229,8 +229,7 @@ Public Class ClassAddrManager
     End Function
     Public Function GetAddrFromReader(r As IDataReader) As ClassAddr
         ' Expects columns addr, lng and lat; a failed conversion throws to the caller.
-        Dim ca As ClassAddr = New ClassAddr With {.Addr = r("addr"), .X = (r("lng")), .Y = (r("lat")), .STime = isDateDbNull(r, "createdate")}
-        Return ca
+        Return New ClassAddr With {.Addr = r("addr"), .X = (r("lng")), .Y = (r("lat")), .STime = isDateDbNull(r, "createdate")}
     End Function
     ''' <summary>
     ''' Loads the whole location table; when several rows truncate to the same key, the first one

@@ -111,8 +111,7 @@ Public Class ClassCAR_APPLY_FLOWManager
             Dim sql As String = "select * from  CAR_APPLY_FLOW where FLOW_ID='" & EscapeSql(Trim(FLOW_ID)) & "'"
             Using r As IDataReader = ModuleSql.SqlGetReader(sqlCon, sql, "GetClassByFLOW_ID")
                 While r.Read
-                    Dim rtnV As ClassCAR_APPLY_FLOW = GetClassFromReader(r)
-                    Return rtnV
+                    Return GetClassFromReader(r)
                 End While
             End Using
         Catch ex As Exception

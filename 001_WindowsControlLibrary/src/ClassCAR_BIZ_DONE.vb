@@ -10,8 +10,7 @@ Public Class ClassCAR_BIZ_DONEManager
             ' so callers pass one that is already open and can run several calls on it.
             Using sqlCon As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
                 sqlCon.Open()
-                Dim returnValue As Integer = Delete(sqlCon, t)
-                Return returnValue
+                Return Delete(sqlCon, t)
             End Using
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassCAR_BIZ_DONEManager_ Delete")
@@ -26,8 +25,7 @@ Public Class ClassCAR_BIZ_DONEManager
     Public Function Delete(ByVal sqlCon As IDbConnection, ByVal t As ClassCAR_BIZ_DONE) As Integer Implements InterfaceSqlCommon(Of ClassCAR_BIZ_DONE).Delete
         Try
             Dim strSqlCode As String = "delete from CAR_BIZ_DONE where id=" & t.ID
-            Dim returnValue As Integer = ModuleSql.SqlExecuteNonQuery(sqlCon, strSqlCode)
-            Return returnValue
+            Return ModuleSql.SqlExecuteNonQuery(sqlCon, strSqlCode)
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassCAR_BIZ_DONEManager_ Delete")
         End Try
@@ -40,8 +38,7 @@ Public Class ClassCAR_BIZ_DONEManager
         Try
             Using sqlCon As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
                 sqlCon.Open()
-                Dim returnValue As Integer = DeleteByID(sqlCon, id)
-                Return returnValue
+                Return DeleteByID(sqlCon, id)
             End Using
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassCAR_BIZ_DONEManager_ DeleteByID")
@@ -51,8 +48,7 @@ Public Class ClassCAR_BIZ_DONEManager
     Public Function DeleteByID(ByVal sqlCon As IDbConnection, ByVal id As Integer) As Integer
         Try
             Dim strSqlCode As String = "delete from CAR_BIZ_DONE where id=" & id
-            Dim returnValue As Integer = ModuleSql.SqlExecuteNonQuery(sqlCon, strSqlCode)
-            Return returnValue
+            Return ModuleSql.SqlExecuteNonQuery(sqlCon, strSqlCode)
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassCAR_BIZ_DONEManager_ DeleteByID")
         End Try
@@ -75,8 +71,7 @@ Public Class ClassCAR_BIZ_DONEManager
         Try
             Using sqlCon As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
                 sqlCon.Open()
-                Dim returnValue As ClassCAR_BIZ_DONE = GetClassByID(sqlCon, id)
-                Return returnValue
+                Return GetClassByID(sqlCon, id)
             End Using
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassCAR_BIZ_DONEManager_ Delete")
@@ -117,8 +112,7 @@ Public Class ClassCAR_BIZ_DONEManager
         Try
             Using sqlCon As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
                 sqlCon.Open()
-                Dim returnValue As ClassCAR_BIZ_DONE = GetClassByBizIDFlowNodeID(sqlCon, bizID, flowNodeId)
-                Return returnValue
+                Return GetClassByBizIDFlowNodeID(sqlCon, bizID, flowNodeId)
             End Using
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassCAR_BIZ_DONEManager_ GetClassByBizIDFlowNodeID")
@@ -152,8 +146,7 @@ Public Class ClassCAR_BIZ_DONEManager
         Try
             Using sqlCon As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
                 sqlCon.Open()
-                Dim returnValue As ClassCAR_BIZ_DONE = GetClassByFlag(sqlCon, flag)
-                Return returnValue
+                Return GetClassByFlag(sqlCon, flag)
             End Using
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassCAR_BIZ_DONEManager_ Delete")
@@ -341,8 +334,7 @@ Public Class ClassCAR_BIZ_DONEManager
         Try
             Using sqlCon As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
                 sqlCon.Open()
-                Dim returnValue As Integer = Insert(sqlCon, t)
-                Return returnValue
+                Return Insert(sqlCon, t)
             End Using
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassCAR_BIZ_DONEManager_ Insert")
@@ -357,8 +349,7 @@ Public Class ClassCAR_BIZ_DONEManager
                 ' FINISH_TIME are only quote-doubled and are written as given. STATE is written as
                 ' its byte value in quotes, and NODE_LEVEL unquoted.
                 Dim strSqlCode As String = "INSERT INTO CAR_BIZ_DONE (BIZ_ID, APPLY_SUBJECT, FLOW_NODE_ID, FLOW_NODE_NAME, USER_CODE, USER_NAME, ORG_CODE, ORG_NAME, RECEIVE_TIME, FINISH_TIME, STATE, OPINION, NODE_LEVEL) VALUES ('" & Replace(Trim(.BIZ_ID), "'", "''") & "','" & Replace(Trim(.APPLY_SUBJECT), "'", "''") & "','" & Replace(Trim(.FLOW_NODE_ID), "'", "''") & "','" & Replace(Trim(.FLOW_NODE_NAME), "'", "''") & "','" & Replace(Trim(.USER_CODE), "'", "''") & "','" & Replace(Trim(.USER_NAME), "'", "''") & "','" & Replace(Trim(.ORG_CODE), "'", "''") & "','" & Replace(Trim(.ORG_NAME), "'", "''") & "','" & Replace(.RECEIVE_TIME, "'", "''") & "','" & Replace(.FINISH_TIME, "'", "''") & "','" & CByte(.STATE) & "','" & Replace(Trim(.OPINION), "'", "''") & "'," & .NODE_LEVEL & ")"
-                Dim returnValue As Integer = ModuleSql.SqlExecuteNonQuery(sqlCon, strSqlCode)
-                Return returnValue
+                Return ModuleSql.SqlExecuteNonQuery(sqlCon, strSqlCode)
             End With
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassCAR_BIZ_DONEManager_ Insert")
@@ -369,8 +360,7 @@ Public Class ClassCAR_BIZ_DONEManager
         Try
             Using sqlCon As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
                 sqlCon.Open()
-                Dim returnValue As Integer = Update(sqlCon, t)
-                Return returnValue
+                Return Update(sqlCon, t)
             End Using
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassCAR_BIZ_DONEManager_ Update")
@@ -384,8 +374,7 @@ Public Class ClassCAR_BIZ_DONEManager
                 ' record must therefore be fully loaded, for example through GetClassByID, before
                 ' changing one field, or the other columns are replaced with whatever t holds.
                 Dim strSqlCode As String = "UPDATE CAR_BIZ_DONE SET BIZ_ID ='" & Replace(Trim(.BIZ_ID), "'", "''") & "', APPLY_SUBJECT ='" & Replace(Trim(.APPLY_SUBJECT), "'", "''") & "', FLOW_NODE_ID ='" & Replace(Trim(.FLOW_NODE_ID), "'", "''") & "', FLOW_NODE_NAME ='" & Replace(Trim(.FLOW_NODE_NAME), "'", "''") & "', USER_CODE ='" & Replace(Trim(.USER_CODE), "'", "''") & "', USER_NAME ='" & Replace(Trim(.USER_NAME), "'", "''") & "', ORG_CODE ='" & Replace(Trim(.ORG_CODE), "'", "''") & "', ORG_NAME ='" & Replace(Trim(.ORG_NAME), "'", "''") & "', RECEIVE_TIME ='" & Replace(.RECEIVE_TIME, "'", "''") & "',  FINISH_TIME ='" & Replace(.FINISH_TIME, "'", "''") & "', STATE ='" & CByte(.STATE) & "', OPINION = '" & Replace(Trim(.OPINION), "'", "''") & "', NODE_LEVEL=" & .NODE_LEVEL & " where id=" & .ID
-                Dim returnValue As Integer = ModuleSql.SqlExecuteNonQuery(sqlCon, strSqlCode)
-                Return returnValue
+                Return ModuleSql.SqlExecuteNonQuery(sqlCon, strSqlCode)
             End With
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassCAR_BIZ_DONEManager_ Update")

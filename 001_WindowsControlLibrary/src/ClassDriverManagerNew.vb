@@ -44,9 +44,7 @@ t.CenterSN, EscapeSqlText(Trim(.DriverName)), EscapeSqlText(Trim(.DriverAddress)
 EscapeSqlText(Trim(.DriverICCard)), EscapeSqlText(Trim(.DriverZhengShu)), EscapeSqlText(Trim(.DriverCardId)),
 EscapeSqlText(Trim(.Other)), EscapeSqlText(Trim(.zhengShuOrg)), Trim(.endDate), Now, status, EscapeSqlText(Trim(.reviewSuggestion)), EscapeSqlText(Trim(.reviewPerson)), .reviewDate, EscapeSqlText(.VehicleNo), .Vehiclesn)
 
-                Dim intRecordAffected = SqlExecuteNonQuery(sqlCon, strSql)
-
-                Return intRecordAffected
+                Return SqlExecuteNonQuery(sqlCon, strSql)
             End With
         Catch ex As Exception
             ClassMyLog.WriteException(ex, "ClassdriverManager_ Insert")
@@ -70,9 +68,7 @@ Trim(t.CenterSN), EscapeSqlText(Trim(.DriverName)), EscapeSqlText(Trim(.DriverAd
 EscapeSqlText(Trim(.DriverICCard)), EscapeSqlText(Trim(.DriverZhengShu)), EscapeSqlText(Trim(.DriverCardId)),
 EscapeSqlText(Trim(.Other)), EscapeSqlText(Trim(.zhengShuOrg)), Trim(.endDate), Now, status, EscapeSqlText(Trim(.reviewSuggestion)), EscapeSqlText(Trim(.reviewPerson)), .reviewDate, .Vehiclesn, EscapeSqlText(.VehicleNo), .DriverID)
 
-                Dim intRecordAffected = SqlExecuteNonQuery(sqlCon, strSql)
-
-                Return intRecordAffected
+                Return SqlExecuteNonQuery(sqlCon, strSql)
             End With
         Catch ex As Exception
             ClassMyLog.WriteException(ex, "ClassdriverManager_ Update")
@@ -85,9 +81,7 @@ EscapeSqlText(Trim(.Other)), EscapeSqlText(Trim(.zhengShuOrg)), Trim(.endDate), 
             Dim strSql = String.Format(
                 "UPDATE  driver SET {0} ='{1}'  where driverId={2}", QuoteSqlIdentifier(colName), EscapeSqlText(Trim(colVal)), driverId)
 
-            Dim intRecordAffected = SqlExecuteNonQuery(sqlCon, strSql)
-
-            Return intRecordAffected
+            Return SqlExecuteNonQuery(sqlCon, strSql)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, "ClassdriverManager_ UpdateByColumn")
         End Try
@@ -101,9 +95,7 @@ EscapeSqlText(Trim(.Other)), EscapeSqlText(Trim(.zhengShuOrg)), Trim(.endDate), 
 
             Dim strSql = String.Format("delete from driver where driverId={0}", t.DriverID)
 
-            Dim intRecordAffected = SqlExecuteNonQuery(sqlCon, strSql)
-
-            Return intRecordAffected
+            Return SqlExecuteNonQuery(sqlCon, strSql)
 
         Catch ex As Exception
             ClassMyLog.WriteException(ex, "ClassdriverManager_ Delete")

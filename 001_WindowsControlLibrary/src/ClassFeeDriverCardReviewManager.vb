@@ -322,8 +322,7 @@ otherFee, reviewPhoto, memo, createDate, createMan,
                 AddParameter(cmd, "@createDate", Now)
                 AddParameter(cmd, "@createMan", tt.createMan)
                 AddParameter(cmd, "@batchMan", Trim(tt.batchMan))
-                Dim n = cmd.ExecuteNonQuery()
-                Return n
+                Return cmd.ExecuteNonQuery()
             End Using
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassFeeDriverCardReviewManager_ Insert")
@@ -371,8 +370,7 @@ batchMan =@batchMan where sn=@sn"
                 AddParameter(cmd, "@createMan", tt.createMan)
                 AddParameter(cmd, "@batchMan", Trim(tt.batchMan))
                 AddParameter(cmd, "@sn", tt.sn)
-                Dim n = cmd.ExecuteNonQuery()
-                Return n
+                Return cmd.ExecuteNonQuery()
             End Using
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassFeeDriverCardReviewManager_ Update")
@@ -415,8 +413,7 @@ batchMan =@batchMan where sn=@sn"
         ' failure.
         Try
             Dim cmdstr As String = String.Format("delete from feeDriverCardReview where sn ={0}", t.sn)
-            Dim n = ModuleSql.SqlExecuteNonQuery(sqlCon, cmdstr)
-            Return n
+            Return ModuleSql.SqlExecuteNonQuery(sqlCon, cmdstr)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassFeeDriverCardReviewManager_ Update")
         End Try
@@ -460,8 +457,7 @@ batchMan =@batchMan where sn=@sn"
     Function DeleteBydriverID(sqlCon As IDbConnection, driverID As Integer) As Integer
         Try
             Dim cmdstr As String = String.Format("delete from feeDriverCardReview where driverID ={0}", driverID)
-            Dim n = ModuleSql.SqlExecuteNonQuery(sqlCon, cmdstr)
-            Return n
+            Return ModuleSql.SqlExecuteNonQuery(sqlCon, cmdstr)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassFeeDriverCardReviewManager_ DeleteBydriverID")
         End Try

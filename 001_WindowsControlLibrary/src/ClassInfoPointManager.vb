@@ -186,21 +186,18 @@ Public Class ClassInfoPointManager
         Try
             If isForceDb = False Then
                 If infoPointList.ContainsKey(Trim(tid)) Then
-                    Dim p As ClassInfoPoint = infoPointList.Item(Trim(tid))
-                    Return p
+                    Return infoPointList.Item(Trim(tid))
                 Else
                     If SelectInfoPointByTid(tid, dbStr) Then
                         ' The Hashtable indexer returns Nothing for a missing key rather than
                         ' throwing.
-                        Dim p As ClassInfoPoint = infoPointList.Item(Trim(tid))
-                        Return p
+                        Return infoPointList.Item(Trim(tid))
                     Else
                         Return Nothing
                     End If
                 End If
             ElseIf SelectInfoPointByTid(tid, dbStr) Then
-                Dim p As ClassInfoPoint = infoPointList.Item(Trim(tid))
-                Return p
+                Return infoPointList.Item(Trim(tid))
             Else
                 Return Nothing
             End If
@@ -221,19 +218,16 @@ Public Class ClassInfoPointManager
         Try
             If isForceDb = False Then
                 If infoPointList.ContainsKey(Trim(tid)) Then
-                    Dim p As ClassInfoPoint = infoPointList.Item(Trim(tid))
-                    Return p
+                    Return infoPointList.Item(Trim(tid))
                 Else
                     If SelectInfoPointByTid(tid, sqlCon) Then
-                        Dim p As ClassInfoPoint = infoPointList.Item(Trim(tid))
-                        Return p
+                        Return infoPointList.Item(Trim(tid))
                     Else
                         Return Nothing
                     End If
                 End If
             ElseIf SelectInfoPointByTid(tid, sqlCon) Then
-                Dim p As ClassInfoPoint = infoPointList.Item(Trim(tid))
-                Return p
+                Return infoPointList.Item(Trim(tid))
             Else
                 Return Nothing
             End If

@@ -66,9 +66,7 @@ Public Class ClassRunningRoadCacheManager
             Dim cmdtxt As String = String.Format("INSERT INTO RunningRoadCache
                 (logisticsCode, vehicleNum, status, creator, createDate, memo,dstCentersnStr,dstUserNameStr)
 VALUES   ('{0}',{1},{2},'{3}','{4}','{5}','{6}','{7}')", Trim(tmpCache.logisticsCode).Replace("'", "''"), tmpCache.vehicleNum, tempstatus, Trim(tmpCache.creator).Replace("'", "''"), Now, Trim(tmpCache.memo).Replace("'", "''"), Trim(tmpCache.dstCentersnStr).Replace("'", "''"), Trim(tmpCache.dstUserNameStr).Replace("'", "''"))
-            Dim cnt As Integer = NetLibrary.SqlExecuteNonQuery(sqlCon, cmdtxt)
-
-            Return cnt
+            Return NetLibrary.SqlExecuteNonQuery(sqlCon, cmdtxt)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, "ClassRunningRoadCacheManager_ Insert")
         End Try
@@ -93,9 +91,7 @@ VALUES   ('{0}',{1},{2},'{3}','{4}','{5}','{6}','{7}')", Trim(tmpCache.logistics
             Dim cmdtxt As String = String.Format("UPDATE  runningRoadCache
 SET         logisticsCode ='{0}', vehicleNum ={1}, status ={2}, creator ='{3}', 
 createDate ='{4}', memo ='{5}',dstCentersnStr='{6}',dstUserNameStr='{7}'  where sn={8}", Trim(tmpCache.logisticsCode).Replace("'", "''"), tmpCache.vehicleNum, tempstatus, Trim(tmpCache.creator).Replace("'", "''"), Now, Trim(tmpCache.memo).Replace("'", "''"), Trim(tmpCache.dstCentersnStr).Replace("'", "''"), Trim(tmpCache.dstUserNameStr).Replace("'", "''"), tmpCache.sn)
-            Dim cnt As Integer = NetLibrary.SqlExecuteNonQuery(sqlCon, cmdtxt)
-
-            Return cnt
+            Return NetLibrary.SqlExecuteNonQuery(sqlCon, cmdtxt)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, "ClassRunningRoadCacheManager_ Update")
         End Try
@@ -114,9 +110,7 @@ createDate ='{4}', memo ='{5}',dstCentersnStr='{6}',dstUserNameStr='{7}'  where 
     Public Function UpdateByColumn(sqlCon As System.Data.IDbConnection, colName As String, colVal As String, sn As Integer) As Integer
         Try
             Dim commandTxt As String = String.Format("UPDATE  RunningRoadCache SET [{0}] ='{1}'  where sn={2}", colName.Replace("]", "]]"), Trim(colVal).Replace("'", "''"), sn)
-            Dim cnt As Integer = NetLibrary.SqlExecuteNonQuery(sqlCon, commandTxt)
-
-            Return cnt
+            Return NetLibrary.SqlExecuteNonQuery(sqlCon, commandTxt)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, "ClassRunningRoadCacheManager_ UpdateByColumn")
         End Try
@@ -128,9 +122,7 @@ createDate ='{4}', memo ='{5}',dstCentersnStr='{6}',dstUserNameStr='{7}'  where 
 
         Try
             Dim cmdTxt As String = String.Format("delete from RunningRoadCache where sn={0}", t.sn)
-            Dim cnt As Integer = NetLibrary.SqlExecuteNonQuery(sqlCon, cmdTxt)
-
-            Return cnt
+            Return NetLibrary.SqlExecuteNonQuery(sqlCon, cmdTxt)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, "ClassRunningRoadCacheManager_ Delete")
         End Try

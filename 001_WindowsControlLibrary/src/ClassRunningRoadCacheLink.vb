@@ -58,9 +58,7 @@ Public Class ClassRunningRoadCacheLinkManager
             Dim cmdtxt As String = String.Format("INSERT INTO runningRoadCacheLink
                 ( cacheSn, receiver, subCacheSn)
 VALUES   ({0}, {1}, {2})", tmpCacheLink.cacheSn, tmpCacheLink.receiver, tmpCacheLink.subCacheSn)
-            Dim cnt As Integer = NetLibrary.SqlExecuteNonQuery(sqlCon, cmdtxt)
-
-            Return cnt
+            Return NetLibrary.SqlExecuteNonQuery(sqlCon, cmdtxt)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, "ClassRunningRoadCacheLinkManager_ Insert")
         End Try
@@ -82,9 +80,7 @@ VALUES   ({0}, {1}, {2})", tmpCacheLink.cacheSn, tmpCacheLink.receiver, tmpCache
             ' overwrites the stored value with 0.
             Dim cmdtxt As String = String.Format("UPDATE  runningRoadCacheLink
 SET         cacheSn ={0}, receiver ={1}, subCacheSn ={2}  where sn={3}", tmpCacheLink.cacheSn, tmpCacheLink.receiver, tmpCacheLink.subCacheSn, tmpCacheLink.sn)
-            Dim cnt As Integer = NetLibrary.SqlExecuteNonQuery(sqlCon, cmdtxt)
-
-            Return cnt
+            Return NetLibrary.SqlExecuteNonQuery(sqlCon, cmdtxt)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, "ClassRunningRoadCacheLinkManager_ Update")
         End Try
@@ -107,9 +103,7 @@ SET         cacheSn ={0}, receiver ={1}, subCacheSn ={2}  where sn={3}", tmpCach
             ' SQL Server must convert it to the column's type. A failed conversion raises an error
             ' that is logged and turned into -1.
             Dim commandTxt As String = String.Format("UPDATE  RunningRoadCacheLink SET [{0}] ='{1}'  where sn={2}", colName.Replace("]", "]]"), Trim(colVal).Replace("'", "''"), sn)
-            Dim cnt As Integer = NetLibrary.SqlExecuteNonQuery(sqlCon, commandTxt)
-
-            Return cnt
+            Return NetLibrary.SqlExecuteNonQuery(sqlCon, commandTxt)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, "ClassRunningRoadCacheLinkManager_ UpdateByColumn")
         End Try
@@ -121,9 +115,7 @@ SET         cacheSn ={0}, receiver ={1}, subCacheSn ={2}  where sn={3}", tmpCach
 
         Try
             Dim cmdTxt As String = String.Format("delete from RunningRoadCacheLink where sn={0}", t.sn)
-            Dim cnt As Integer = NetLibrary.SqlExecuteNonQuery(sqlCon, cmdTxt)
-
-            Return cnt
+            Return NetLibrary.SqlExecuteNonQuery(sqlCon, cmdTxt)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, "ClassRunningRoadCacheLinkManager_ Delete")
         End Try
@@ -151,9 +143,7 @@ SET         cacheSn ={0}, receiver ={1}, subCacheSn ={2}  where sn={3}", tmpCach
     ''' </summary>
     Public Function DeleteByFlag(sqlCon As System.Data.IDbConnection, sn As Integer) As Integer Implements NetLibrary.InterfaceSqlCommonNew(Of ClassRunningRoadCacheLink).DeleteByFlag
         Dim cmdTxt As String = String.Format("delete from RunningRoadCacheLink where sn={0}", sn)
-        Dim cnt As Integer = NetLibrary.SqlExecuteNonQuery(sqlCon, cmdTxt)
-
-        Return cnt
+        Return NetLibrary.SqlExecuteNonQuery(sqlCon, cmdTxt)
     End Function
 
     ''' <summary>
@@ -162,9 +152,7 @@ SET         cacheSn ={0}, receiver ={1}, subCacheSn ={2}  where sn={3}", tmpCach
     ''' </summary>
     Public Function DeleteBy(sqlCon As System.Data.IDbConnection, cacheSn As Integer, dstCentersn As Integer) As Integer
         Dim cmdTxt As String = String.Format("delete from RunningRoadCacheLink where cacheSn={0} and receiver={1}", cacheSn, dstCentersn)
-        Dim cnt As Integer = NetLibrary.SqlExecuteNonQuery(sqlCon, cmdTxt)
-
-        Return cnt
+        Return NetLibrary.SqlExecuteNonQuery(sqlCon, cmdTxt)
     End Function
 
     Public Function GetListByFlag(sqlCon As System.Data.IDbConnection, flag As Integer) As List(Of ClassRunningRoadCacheLink) Implements NetLibrary.InterfaceSqlCommonNew(Of ClassRunningRoadCacheLink).GetListByFlag

@@ -399,8 +399,7 @@ Public Class ClassTangCiSetManager
             Using r As IDataReader = SqlGetReader(sqlCon, sqlstr, "GetLast")
 
                 While (r.Read())
-                    Dim model As ClassTangCiSet = GetClassFromReader(r)
-                    Return model
+                    Return GetClassFromReader(r)
                 End While
             End Using
         Catch ex As Exception

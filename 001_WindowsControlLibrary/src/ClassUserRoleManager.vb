@@ -16,8 +16,7 @@ Public Class ClassUserRoleManager
             Using sqlcon = NetLibrary.ModuleSql.GetIDbConntion(dbStr)
                 sqlcon.Open()
 
-                Dim u = Me.GetUserRoleByCentersn(sqlcon, centersn)
-                Return u
+                Return Me.GetUserRoleByCentersn(sqlcon, centersn)
             End Using
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassUserRoleManager_ GetUserRoleByCentersn")
@@ -34,8 +33,7 @@ Public Class ClassUserRoleManager
                      " FROM         userRole INNER JOIN    userRoleRelate ON userRole.roleID = userRoleRelate.roleID " &
                      " WHERE     (userRoleRelate.Centersn = " & centersn & ")"
 
-        Dim roles As ClassUserRole = NetLibrary.ModuleSql.GetClassFromDataReader(Of ClassUserRole)(sqlCon, cmdtxt, "ClassUserRoleManager_ GetUserRoleByCentersn")
-        Return roles
+        Return NetLibrary.ModuleSql.GetClassFromDataReader(Of ClassUserRole)(sqlCon, cmdtxt, "ClassUserRoleManager_ GetUserRoleByCentersn")
 
     End Function
 
@@ -44,8 +42,7 @@ Public Class ClassUserRoleManager
             Using sqlcon = NetLibrary.ModuleSql.GetIDbConntion(dbStr)
                 sqlcon.Open()
 
-                Dim u = Me.GetUserRoleListByCentersnList(sqlcon, centersnList)
-                Return u
+                Return Me.GetUserRoleListByCentersnList(sqlcon, centersnList)
             End Using
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassUserRoleManager_ GetUserRoleListByCentersnList")
@@ -72,8 +69,7 @@ Public Class ClassUserRoleManager
         Try
             Using sqlcon = GetIDbConntion(dbStr)
                 sqlcon.Open()
-                Dim id = Delete(sqlcon, t)
-                Return id
+                Return Delete(sqlcon, t)
             End Using
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassUserRoleManager_ Delete")
@@ -87,8 +83,7 @@ Public Class ClassUserRoleManager
         Try
             Using sqlcon = GetIDbConntion(dbStr)
                 sqlcon.Open()
-                Dim id = DeleteByFlag(sqlcon, RoleID)
-                Return id
+                Return DeleteByFlag(sqlcon, RoleID)
             End Using
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassUserRoleManager_ DeleteByRoleID")
@@ -108,8 +103,7 @@ Public Class ClassUserRoleManager
     End Function
     Public Function GetClassByRoleID(sqlCon As IDbConnection, roleID As Integer) As ClassUserRole
         Dim cmdstr As String = "select * from userRole where roleID=" & roleID
-        Dim r As ClassUserRole = NetLibrary.ModuleSql.GetClassFromDataReader(Of ClassUserRole)(sqlCon, cmdstr, "ClassUserRoleManager_ GetClassByRoleID")
-        Return r
+        Return NetLibrary.ModuleSql.GetClassFromDataReader(Of ClassUserRole)(sqlCon, cmdstr, "ClassUserRoleManager_ GetClassByRoleID")
     End Function
 
     Public Function GetClassByCentersn(dbStr As String, centersn As Integer) As ClassUserRole
@@ -130,8 +124,7 @@ Public Class ClassUserRoleManager
         Dim cmdstr As String = "SELECT  userRole.* " &
                                " FROM  userRole INNER JOIN  userRoleRelate ON userRole.roleID = userRoleRelate.roleID " &
                                " where userRoleRelate.centerSn = " & centersn
-        Dim r As ClassUserRole = NetLibrary.ModuleSql.GetClassFromDataReader(Of ClassUserRole)(sqlCon, cmdstr, "ClassUserRoleManager_ GetClassByCentersn")
-        Return r
+        Return NetLibrary.ModuleSql.GetClassFromDataReader(Of ClassUserRole)(sqlCon, cmdstr, "ClassUserRoleManager_ GetClassByCentersn")
     End Function
 
     Public Function GetClassByRoleNameEn(dbStr As String, roleNameEn As String) As ClassUserRole
@@ -150,8 +143,7 @@ Public Class ClassUserRoleManager
         ' The name is trimmed and its single quotes doubled so it stays inside the SQL literal;
         ' a'b becomes 'a''b'.
         Dim cmdstr As String = "select * from userRole where roleNameEn='" & Trim(roleNameEn).Replace("'", "''") & "'"
-        Dim r As ClassUserRole = NetLibrary.ModuleSql.GetClassFromDataReader(Of ClassUserRole)(sqlCon, cmdstr, "ClassUserRoleManager_ GetClassByRoleNameEn")
-        Return r
+        Return NetLibrary.ModuleSql.GetClassFromDataReader(Of ClassUserRole)(sqlCon, cmdstr, "ClassUserRoleManager_ GetClassByRoleNameEn")
 
     End Function
 
@@ -213,8 +205,7 @@ Public Class ClassUserRoleManager
         Try
             Using sqlcon = GetIDbConntion(dbStr)
                 sqlcon.Open()
-                Dim id = Insert(sqlcon, t)
-                Return id
+                Return Insert(sqlcon, t)
             End Using
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassUserRoleManager_ Insert")
@@ -225,8 +216,7 @@ Public Class ClassUserRoleManager
         Try
             Using sqlcon = GetIDbConntion(dbStr)
                 sqlcon.Open()
-                Dim id = Update(sqlcon, t)
-                Return id
+                Return Update(sqlcon, t)
             End Using
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassUserRoleManager_ Update")
@@ -257,8 +247,7 @@ Public Class ClassUserRoleManager
         Dim cmdTxt As String = String.Format("INSERT INTO userRole " & vbCrLf &
                                              "                       (roleNameCn, roleNameEn, roleType, createDate,roleTypeListStr) " & vbCrLf &
                                              "             VALUES('{0}' ,'{1}' ,0,'{2}','{3}' ) ", Trim(t.roleNameCn).Replace("'", "''"), Trim(t.roleNameEn).Replace("'", "''"), Now.ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture), t.roleTypeListStr)
-        Dim val As Integer = NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, cmdTxt)
-        Return val
+        Return NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, cmdTxt)
     End Function
 
     Public Function Update(sqlCon As IDbConnection, t As ClassUserRole) As Integer Implements InterfaceSqlCommonNew(Of ClassUserRole).Update
@@ -268,21 +257,18 @@ Public Class ClassUserRoleManager
                                              "                 SET  roleNameCn ='{0}', roleNameEn ='{1}', roleTypeListStr ='{2}', createDate ='{3}' where roleID={4}", Trim(t.roleNameCn).Replace("'", "''"), Trim(t.roleNameEn).Replace("'", "''"), t.roleTypeListStr, Now.ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture), t.roleID)
 
 
-        Dim val As Integer = NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, cmdTxt)
-        Return val
+        Return NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, cmdTxt)
     End Function
 
     Public Function Delete(sqlCon As IDbConnection, t As ClassUserRole) As Integer Implements InterfaceSqlCommonNew(Of ClassUserRole).Delete
         ' Only t.roleID is used; the other fields of t play no part.
         Dim cmdTxt As String = "delete from userRole where roleID=" & t.roleID
-        Dim val As Integer = NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, cmdTxt)
-        Return val
+        Return NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, cmdTxt)
     End Function
 
     Public Function DeleteByFlag(sqlCon As IDbConnection, RoleID As Integer) As Integer Implements InterfaceSqlCommonNew(Of ClassUserRole).DeleteByFlag
         Dim cmdTxt As String = "delete from userRole where roleID=" & RoleID
-        Dim val As Integer = NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, cmdTxt)
-        Return val
+        Return NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, cmdTxt)
     End Function
 
     ''' <summary>

@@ -570,8 +570,7 @@ Public Module ModuleTerminalCommand
             ' member exactly (for example the lowercased text from GetCmdSingleValueAlertSet)
             ' throws and ends in the empty result below.
             Dim cmdName As EnumTerminalCmdChinese = [Enum].Parse(GetType(EnumTerminalCmdEnglish), s(0))
-            Dim cmdNameString As String = [Enum].GetName(GetType(EnumTerminalCmdChinese), cmdName)
-            Return cmdNameString
+            Return [Enum].GetName(GetType(EnumTerminalCmdChinese), cmdName)
         Catch ex As Exception
             ' Any failure, such as an unknown or differently cased name or an out-of-range value,
             ' is logged as Critical. The caller only sees "", the same as for empty input.

@@ -104,13 +104,11 @@ Public Class UserControlWorkSheet
     ''' </summary>
     Function ConvertStartTimeToDG(s As String) As String
         ' Assumes exactly four digits, since a three-digit "800" would show as "80:0".
-        Dim ret As String = Mid(s, 1, 2) & ":" & Mid(s, 3, 2)
-        Return ret
+        Return Mid(s, 1, 2) & ":" & Mid(s, 3, 2)
     End Function
 
     Function ConvertStartTimeToClass(s As String) As String
-        Dim ret As String = s.Replace(":", "")
-        Return ret
+        Return s.Replace(":", "")
     End Function
 
     Private Sub ButtonUpdateData_Click(sender As Object, e As EventArgs) Handles ButtonUpdateData.Click

@@ -2224,8 +2224,7 @@ WHERE   (UserInfo.orgCode = @p0) "
 
             Using sqlCon As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
                 sqlCon.Open()
-                Dim rint As Integer = DeleteByFlag(sqlCon, vsn)
-                Return rint
+                Return DeleteByFlag(sqlCon, vsn)
             End Using
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "DeleteVehicleByVsn")

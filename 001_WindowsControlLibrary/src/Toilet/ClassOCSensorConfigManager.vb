@@ -234,8 +234,7 @@ Public Class ClassOCSensorConfigManager
             ' Only the first row is read; any further rows with the same key are ignored.
             Using r As IDataReader = SqlGetReader(sqlCon, sql, "GetClassBySn")
                 While r.Read
-                    Dim p As ClassOCSensorConfig = GetClassFromReader(r)
-                    Return p
+                    Return GetClassFromReader(r)
                 End While
             End Using
         Catch ex As Exception
@@ -265,8 +264,7 @@ Public Class ClassOCSensorConfigManager
             Dim sql As String = "select * FROM OcSensorConfig where sensorID=" & sensorID & " and terminalid='" & Replace(Trim(tid), "'", "''") & "' and sensorType=" & etype
             Using r As IDataReader = SqlGetReader(sqlCon, sql, "GetClassByTidSensorID")
                 While r.Read
-                    Dim p As ClassOCSensorConfig = GetClassFromReader(r)
-                    Return p
+                    Return GetClassFromReader(r)
                 End While
             End Using
         Catch ex As Exception

@@ -93,8 +93,7 @@ Namespace Voice
 		''' Never touches the database, so it returns Nothing for any company not yet loaded.
 		''' </summary>
 		Public Function GetCompanyInfoByCompanyIDOnlyCache(ByVal companyID As String) As ClassTaxiCompanyInfo
-			Dim tci As ClassTaxiCompanyInfo = companyInfoHash(companyID)
-			Return tci
+			Return companyInfoHash(companyID)
 		End Function
 
 		''' <summary>
@@ -260,8 +259,7 @@ Namespace Voice
 
 				Using reader As IDataReader = NetLibrary.ModuleSql.SqlGetReader(sqlCon, sqlStr, "ClassTaxiCompanyInfoManager_GetClassByCompanyID")
 					Do While reader.Read()
-						Dim c As ClassTaxiCompanyInfo = Me.GetClassFromReader(reader)
-						Return c
+						Return Me.GetClassFromReader(reader)
 					Loop
 				End Using
 			Catch ex As Exception
@@ -293,8 +291,7 @@ Namespace Voice
 
 				Using reader As IDataReader = NetLibrary.ModuleSql.SqlGetReader(sqlCon, sqlStr, "ClassTaxiCompanyInfoManager_ GetClassByAddr")
 					Do While reader.Read()
-						Dim c As ClassTaxiCompanyInfo = Me.GetClassFromReader(reader)
-						Return c
+						Return Me.GetClassFromReader(reader)
 					Loop
 				End Using
 			Catch ex As Exception
@@ -313,8 +310,7 @@ Namespace Voice
 
 				Using reader As IDataReader = NetLibrary.ModuleSql.SqlGetReader(sqlCon, sqlStr, "taxiCompanyInfo_ GetClassByCentersn")
 					Do While reader.Read()
-						Dim c As ClassTaxiCompanyInfo = Me.GetClassFromReader(reader)
-						Return c
+						Return Me.GetClassFromReader(reader)
 					Loop
 				End Using
 			Catch ex As Exception

@@ -1896,8 +1896,7 @@ Public Class ClassZenriRenManager
                 ' Only the first matching row is returned. If project_no is duplicated, SQL Server
                 ' does not fix which row comes first without an ORDER BY.
                 While r.Read
-                    Dim proj As ClassZenriRenProject = GetProjectFromReader(r)
-                    Return proj
+                    Return GetProjectFromReader(r)
                 End While
             End Using
         Catch ex As Exception
@@ -1983,8 +1982,7 @@ Public Class ClassZenriRenManager
                 ' Only the first row with this account name is returned, in no guaranteed order if
                 ' the name is duplicated.
                 While r.Read
-                    Dim proj As ClassZenriRenUser = GetUserFromReader(r)
-                    Return proj
+                    Return GetUserFromReader(r)
                 End While
             End Using
         Catch ex As Exception
