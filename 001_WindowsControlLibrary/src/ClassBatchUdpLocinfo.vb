@@ -54,7 +54,7 @@ Public Class ClassBatchUdpLocinfo
             i += 2
             Dim fbs As Byte() = New Byte(2 + allLength - 1) {}
             Array.Copy(recBytes, 0, fbs, 0, fbs.Length)
-            i = CType(i + allLength, Integer)
+            i = i + allLength
             BatchEntirePacket(fbs, ip, port)
             Dim lbs As Byte() = New Byte(recBytes.Length - fbs.Length - 1) {}
             Array.Copy(recBytes, fbs.Length, lbs, 0, lbs.Length)

@@ -59,7 +59,7 @@ Public Class ClassComOil
     ''' booleans written as bytes. FromStr reads the same order, so change both together.
     ''' </summary>
     Public Overrides Function ToString() As String
-        Return CStr(CStr(Me.Vsn) & "," & CStr(ConvertBooleanToByte(Me.isEnable)) & "," & CStr(ConvertBooleanToByte(Me.isRoll)) & "," & CStr(Me.fullOil) & "," & CStr(Me.oilBoxHeight) & "," & CStr(Me.oilSensorLen) & "," & CStr(Me.ComType))
+        Return CStr(Me.Vsn) & "," & CStr(ConvertBooleanToByte(Me.isEnable)) & "," & CStr(ConvertBooleanToByte(Me.isRoll)) & "," & CStr(Me.fullOil) & "," & CStr(Me.oilBoxHeight) & "," & CStr(Me.oilSensorLen) & "," & CStr(Me.ComType)
     End Function
 
     ''' <summary>

@@ -35,7 +35,7 @@ Public Class ClassComOilManager
     Function InsertComOil(ByVal sqlCon As System.Data.IDbConnection, ByVal cco As ClassComOil) As Integer
         Try
 
-            Dim scc As ClassComOil = CType(cco, ClassComOil)
+            Dim scc As ClassComOil = cco
             ' The INSERT column order differs from the ToString field order. The booleans go in as
             ' the quoted text CStr gives, "True" or "False".
             Dim sqlTxt As String = "INSERT INTO ComOil (vsn, comType, fullOil, oilBoxHeight, oilSensorLen, isRoll,isenable) VALUES (" & CStr(scc.Vsn) & "," & CStr(scc.ComType) & "," & CStr(scc.fullOil) & "," & CStr(scc.oilBoxHeight) & "," & CStr(scc.oilSensorLen) & ",'" & CStr(scc.isRoll) & "','" & CStr(scc.isEnable) & "')"
@@ -72,7 +72,7 @@ Public Class ClassComOilManager
     ''' <returns>更新Sensor</returns>
     Function UpdateComOilByVsn(ByVal sqlCon As System.Data.IDbConnection, ByVal cco As ClassComOil) As Integer
         Try
-            Dim scc As ClassComOil = CType(cco, ClassComOil)
+            Dim scc As ClassComOil = cco
             ' Only the row whose vsn matches is changed, and vsn itself is never updated.
             Dim sqlTxt As String = "UPDATE ComOil SET  comType =" & CStr(scc.ComType) & ", fullOil =" & CStr(scc.fullOil) & ", oilBoxHeight =" & CStr(scc.oilBoxHeight) & ", oilSensorLen =" & CStr(scc.oilSensorLen) & ", isRoll='" & CStr(scc.isRoll) & "' ,isenable='" & CStr(scc.isEnable) & "' WHERE  vsn = " & CStr(scc.Vsn)
 

@@ -417,7 +417,7 @@ Public Class ClassDriveReportManager
                 .avgSpeed = CShort(avgSpeed)
                 .driverName = sm1.driverWorkInfo
                 .endBasic = SM2
-                .maxSpeed = CShort(maxspeed)
+                .maxSpeed = maxspeed
                 If driveDistance = 0 Then
                     .oilPerMile = 0
                 Else

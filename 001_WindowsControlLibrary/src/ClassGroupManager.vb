@@ -632,9 +632,9 @@ FROM      GroupInfo INNER JOIN
             ' and unshared groups alike.
             Select Case isShare
                 Case EnumYesNoAll.否
-                    str += " and isShare='" & CBool(False) & "'"
+                    str += " and isShare='" & False & "'"
                 Case EnumYesNoAll.是
-                    str += " and isShare='" & CBool(True) & "'"
+                    str += " and isShare='" & True & "'"
             End Select
             Using r = ModuleSql.SqlGetReader(sqlCon, str, "GetGroupInfoByGroupName")
                 Dim mylist = New List(Of ClassGroup)

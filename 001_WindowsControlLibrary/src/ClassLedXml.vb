@@ -81,9 +81,9 @@ Public Class ClassLedXml
             nv.Key = "Value"
             If isOnline Then
                 ' Value 1 means online and 0 means offline.
-                nv.Value = CType(1, Int32)
+                nv.Value = 1
             Else
-                nv.Value = CType(0, Int32)
+                nv.Value = 0
             End If
             nvList.Add(nv)
             Return CreateXmlStr(EnumLedCommand.CHANGEOFSTATE_INFO, GetSN(), nvList)
@@ -108,9 +108,9 @@ Public Class ClassLedXml
             nvList.Add(nv)
             nv.Key = "Value"
             If isOnline Then
-                nv.Value = CType(1, Int32)
+                nv.Value = 1
             Else
-                nv.Value = CType(0, Int32)
+                nv.Value = 0
             End If
             nvList.Add(nv)
             Return CreateXmlStr(EnumLedCommand.CHANGEOFSTATE_INFO, GetSN(), nvList)
@@ -263,9 +263,9 @@ Public Class ClassLedXml
             If isLogin Then
                 ' Result 0 means success and 1 means failure. Description is "error" only on
                 ' failure.
-                nv.Value = CType(0, Int32)
+                nv.Value = 0
             Else
-                nv.Value = CType(1, Int32)
+                nv.Value = 1
             End If
             nvList.Add(nv)
             nv.Key = "Description"

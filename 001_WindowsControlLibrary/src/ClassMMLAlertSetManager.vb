@@ -215,7 +215,7 @@ Public Class ClassMMLAlertSetManager
                         ' Only the temp-table read passes True. The oprState column is read only
                         ' when the caller asks for it.
                         If isContainsOprState Then
-                            CType(m, ClassZoneAlertSet).OprState = r("oprState")
+                            m.OprState = r("oprState")
                         End If
                         aList.Add(m)
                     End If

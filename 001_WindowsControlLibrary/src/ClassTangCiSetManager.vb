@@ -593,7 +593,7 @@ Public Class ClassTangCiSetManager
             " TangCiSet " &
             " SET vsn =" & model.vsn & ", orderSn =" & model.orderSn & ", createDate ='" & Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', centersn =" & model.centersn & ", " &
             "tcState=" & CByte(model.tcState) & ", " &
-            "isAlwaysEnable='" & CType(model.isAlwaysEnable, Boolean) & "'," &
+            "isAlwaysEnable='" & model.isAlwaysEnable & "'," &
             "tcName='" & Replace(Trim(model.tcName), "'", "''") & "' " &
             " where tcSN=" & model.tcSN
             Return SqlExecuteNonQuery(sqlCon, sqlstr)

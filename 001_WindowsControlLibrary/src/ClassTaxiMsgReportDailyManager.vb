@@ -130,7 +130,7 @@ Public Class ClassTaxiMsgReportDailyManager
                     ReportModel.ackVno = CType(sdr("VehicleNO"), String)
                     ' Every row is stamped with endDate, so the stored reportDate is the end of
                     ' the window. sn is set to 0 here, but Insert does not write it.
-                    ReportModel.reportDate = CType(endDate, DateTime)
+                    ReportModel.reportDate = endDate
                     ReportModel.sn = 0
                     ReportModelList.Add(ReportModel)
                 End While

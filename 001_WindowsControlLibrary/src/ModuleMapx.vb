@@ -48,8 +48,8 @@ Public Module ModuleMapx
                 If lastGps Is Nothing Then
                     lastGps = trackList(i)
                 Else
-                    fSum = fSum + NetLibrary.Mapx.GetDistance(CDbl(lastGps.MyRecLongtitude), CDbl(lastGps.MyRecLatitude), _
-                                                 CDbl(trackList.Item(i).MyRecLongtitude), CDbl(trackList.Item(i).MyRecLatitude))
+                    fSum = fSum + NetLibrary.Mapx.GetDistance(lastGps.MyRecLongtitude, lastGps.MyRecLatitude, _
+                                                 trackList.Item(i).MyRecLongtitude, trackList.Item(i).MyRecLatitude)
                     lastGps = trackList(i)
                 End If
             End If

@@ -418,7 +418,7 @@ WHERE   (OcSensorConfig.terminalID LIKE '%{0}%' and Vehicle.VehicleEnableState='
 
     Public Function Insert(ByVal sqlCon As IDbConnection, t As ClassOCSensorConfig) As Integer Implements InterfaceSqlCommon(Of ClassOCSensorConfig).Insert
         Try
-            With CType(t, ClassOCSensorConfig)
+            With t
                 Dim sql As String = "INSERT INTO OcSensorConfig " & _
                                     " (sensorID, terminalID, displayName, installPos, createDate, sensorType, tag) " & _
                                     " VALUES(" & .sensorID & ",'" & Replace(Trim(.terminalid), "'", "''") & "' ,'" & Replace(Trim(.displayName), "'", "''") & "' ,'" & Replace(Trim(.installPos), "'", "''") & "' ,'" & .createDate.ToString("yyyy-MM-ddTHH:mm:ss.fff", Globalization.CultureInfo.InvariantCulture) & "'," & CByte(.sensorType) & ",'" & Replace(Trim(.tag), "'", "''") & "')"
@@ -444,7 +444,7 @@ WHERE   (OcSensorConfig.terminalID LIKE '%{0}%' and Vehicle.VehicleEnableState='
 
     Public Function Update(ByVal sqlCon As IDbConnection, t As ClassOCSensorConfig) As Integer Implements InterfaceSqlCommon(Of ClassOCSensorConfig).Update
         Try
-            With CType(t, ClassOCSensorConfig)
+            With t
                 Dim sql As String = "UPDATE    OcSensorConfig " & _
                                     " SET sensorID =" & .sensorID & ", terminalID ='" & Replace(Trim(.terminalid), "'", "''") & "', displayName ='" & Replace(Trim(.displayName), "'", "''") & "', installPos ='" & Replace(Trim(.installPos), "'", "''") & "', createDate ='" & Now.ToString("yyyy-MM-ddTHH:mm:ss.fff", Globalization.CultureInfo.InvariantCulture) & "',sensorType=" & CByte(.sensorType) & ",tag='" & Replace(Trim(.tag), "'", "''") & "' where sn=" & t.sn
                 Return SqlExecuteNonQuery(sqlCon, sql)
