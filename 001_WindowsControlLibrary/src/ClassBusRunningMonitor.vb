@@ -371,7 +371,7 @@ err:
                 Exit Sub
             End If
             sm.Vno = vi.VehicleNO
-            If sm.IsValideGpsInfo <> 1 Then
+            If sm.IsValideGpsInfo <> EnumIsValideGps.有效 Then
                 ClassMyLog.WriteEntry($"公交 {sm.MyTerminalID}的定位不好")
                 Exit Sub
             End If

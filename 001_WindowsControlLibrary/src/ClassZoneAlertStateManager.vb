@@ -1363,8 +1363,8 @@ Public Class ClassBatchTangCi
                     ' Invalid-GPS records are dropped only when they make up under 10% of the
                     ' list. Example: 5 of 100 are removed, but with 20 of 100 all records are
                     ' kept.
-                    If (From sm In smList Select sm Where sm.IsValideGpsInfo <> 1).Count / smList.Count < 0.1 Then
-                        smList = (From sm In smList Select sm Where sm.IsValideGpsInfo = 1).ToList()
+                    If (From sm In smList Select sm Where sm.IsValideGpsInfo <> EnumIsValideGps.有效).Count / smList.Count < 0.1 Then
+                        smList = (From sm In smList Select sm Where sm.IsValideGpsInfo = EnumIsValideGps.有效).ToList()
                     End If
 
                     Try

@@ -504,7 +504,7 @@ Public Class ClassTaxiVoiceUserID
             sb.AppendLine($"处理距离，定位缓存数量：{positionHash.Count},起点经：{depLng.ToString("f6")},起点纬:{depLat.ToString("f6")}，计算距离:{distance}")
             For Each sm As ClassSendMsg In tmpHash.Values
                 ' Only positions flagged 1 are measured. Others are logged and never counted.
-                If sm.IsValideGpsInfo = 1 Then
+                If sm.IsValideGpsInfo = EnumIsValideGps.有效 Then
                     Dim dis As Double = NetLibrary.Mapx.ModuleMapx.GetDistance(depLng, depLat, sm.MyRecLongtitude, sm.MyRecLatitude)
                     If dis <= distance Then
                         vehicleList.Add(sm.MyTerminalID)
