@@ -129,9 +129,7 @@ Public Class ClassGpsPointTC
 
 
     Public Overrides Function ToString() As String
-        Dim tmpStr As String
-        tmpStr = Me.VehicleSN & "," & Me.TerminalID & "," & Me.VehicleNo & "," & Me.StartPtName & "," & Me.StartLng & "," & Me.StartLat & "," & Me.EndPtName & "," & Me.EndLng & "," & Me.EndLat & "," & Me.TimeLimite & "," & Me.radius & "," & NetLibrary.ModuleDate.ConvertDateToUtc(Me.startTime) & "," & NetLibrary.ModuleDate.ConvertDateToUtc(Me.endTime)
-        Return tmpStr
+        Return Me.VehicleSN & "," & Me.TerminalID & "," & Me.VehicleNo & "," & Me.StartPtName & "," & Me.StartLng & "," & Me.StartLat & "," & Me.EndPtName & "," & Me.EndLng & "," & Me.EndLat & "," & Me.TimeLimite & "," & Me.radius & "," & NetLibrary.ModuleDate.ConvertDateToUtc(Me.startTime) & "," & NetLibrary.ModuleDate.ConvertDateToUtc(Me.endTime)
     End Function
     Public Function ToStringUtc() As String
         Dim tmpStr As String

@@ -77,9 +77,7 @@ Public Class ClassProgramModelManager
         Try
             Dim sqlStr As String
             sqlStr = String.Format("truncate table programModelTmp")
-            Dim count As Integer
-            count = NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, sqlStr)
-            Return count
+            Return NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, sqlStr)
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassProgramModelManager_ TruncateTmp")
         End Try
@@ -161,9 +159,7 @@ Public Class ClassProgramModelManager
                             " VALUES " & _
                             "  ({0},'{1}','{2}','{3}','{4}','{5}','{6}',{7},{8},'{9}',{10},{11},'{12}')", _
                             m.centersn, Trim(m.createDate), EscapeSql(Trim(m.beginDate)), EscapeSql(Trim(m.endDate)), EscapeSql(Trim(m.beginTime)), EscapeSql(Trim(m.endTime)), EscapeSql(Trim(m.displayContent)), m.stayTime, displayType, EscapeSql(Trim(m.msgName)), msgType, Priority, EscapeSql(Trim(m.memo)))
-            Dim count As Integer
-            count = NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, sqlStr)
-            Return count
+            Return NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, sqlStr)
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassProgramModelManager_ Insert")
         End Try
@@ -207,9 +203,7 @@ Public Class ClassProgramModelManager
                                     "msgName ='{9}'," & vbCrLf & _
                                     "msgType ={10}, Priority ={11}, memo ='{12}' where sn={13}", _
                                     m.centersn, Now, EscapeSql(Trim(m.beginDate)), EscapeSql(Trim(m.endDate)), EscapeSql(Trim(m.beginTime)), EscapeSql(Trim(m.endTime)), EscapeSql(Trim(m.displayContent)), m.stayTime, displayType, EscapeSql(Trim(m.msgName)), msgType, Priority, EscapeSql(Trim(m.memo)), m.sn)
-            Dim count As Integer
-            count = NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, sqlStr)
-            Return count
+            Return NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, sqlStr)
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassProgramModelManager_ Update")
         End Try
@@ -237,9 +231,7 @@ Public Class ClassProgramModelManager
         Try
             Dim sqlStr As String
             sqlStr = String.Format("DELETE FROM programModel where sn={0}", t.sn)
-            Dim count As Integer
-            count = NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, sqlStr)
-            Return count
+            Return NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, sqlStr)
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassProgramModelManager_ Delete")
         End Try
@@ -279,9 +271,7 @@ Public Class ClassProgramModelManager
         Try
             Dim sqlStr As String
             sqlStr = String.Format("DELETE FROM programModel where sn={0}", sn)
-            Dim count As Integer
-            count = NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, sqlStr)
-            Return count
+            Return NetLibrary.ModuleSql.SqlExecuteNonQuery(sqlCon, sqlStr)
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, TraceEventType.Critical, "ClassProgramModelManager_ DeleteBySn")
         End Try

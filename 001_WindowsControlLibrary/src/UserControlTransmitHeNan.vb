@@ -12,9 +12,7 @@ Public Class UserControlTransmitHeNan
     Public Event valueChanged As valueChangedEventHandler
 
     Function Md5(ByVal s As String) As String
-        Dim bb As String
-        bb = MD5_Calc(s)
-        Return bb
+        Return MD5_Calc(s)
     End Function
 
     Private Sub TextBoxDBPass_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxDBPass.TextChanged
