@@ -219,7 +219,7 @@ Partial Public Class FrmMain
                         If mySplit.Length >= 3 Then
                             With DialogRecMsg
                                 .UiInfoID = CInt(mySplit(1))
-                                .UiInfo = CStr(mySplit(2))
+                                .UiInfo = mySplit(2)
                                 ' ShowDialog does not return until the dialog closes, and calling
                                 ' it on a form already shown throws. While the dialog is open, a
                                 ' new postquery only replaces the ID and text on it.

@@ -126,7 +126,7 @@ Partial Public Class FrmMain
     Public Sub SendMsgToComm(ByVal sendCmd As String, ByVal myTid As String, param1 As String, param2 As Integer, camera As Integer)
         Dim sendCmdStr As String
         Try
-            sendCmdStr = sendCmd + "," + CStr(UserInfo.CenterSN) + "," + CStr(myTid) + "," + CStr(param1) + "," + CStr(param2) + "," + CStr(camera) + ";"
+            sendCmdStr = sendCmd + "," + CStr(UserInfo.CenterSN) + "," + myTid + "," + param1 + "," + CStr(param2) + "," + CStr(camera) + ";"
             sendCmdSyn.Add(sendCmdStr)
             TimerSendCmdSyn.Enabled = True
         Catch ex As Exception
@@ -137,7 +137,7 @@ Partial Public Class FrmMain
         Dim sendCmdStr As String
 
         Try
-            sendCmdStr = sendCmd + "," + CStr(UserInfo.CenterSN) + "," + CStr(myTid) + "," + CStr(param1) + "," + CStr(param2) + "," + (param3) + ";"
+            sendCmdStr = sendCmd + "," + CStr(UserInfo.CenterSN) + "," + myTid + "," + CStr(param1) + "," + CStr(param2) + "," + (param3) + ";"
             sendCmdSyn.Add(sendCmdStr)
             TimerSendCmdSyn.Enabled = True
         Catch ex As Exception
