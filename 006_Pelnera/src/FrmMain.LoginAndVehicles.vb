@@ -216,8 +216,7 @@ Partial Public Class FrmMain
                         Dim vehicle As New ClassVehicleInfo
                         ' Vehicle fields start at index 4. Rows that fail to parse, or whose TId
                         ' is already known, are dropped and do not raise the count.
-                        Dim vok As Boolean = vehicle.FromStr(mystr, 4)
-                        If vok = False Then
+                        If vehicle.FromStr(mystr, 4) = False Then
                         Else
                             If vehiclelist.ContainsKey(vehicle.TId) Then
                             Else
@@ -321,8 +320,7 @@ Partial Public Class FrmMain
                     Select Case cmd3
                         Case "exist"
                             Dim vehicleinfo1 As New ClassVehicleInfo
-                            Dim vok1 As Boolean = vehicleinfo1.FromStr(myStr, 4)
-                            If vok1 Then
+                            If vehicleinfo1.FromStr(myStr, 4) Then
                                 FrmRegVehicle.VerifyTerminalId(vehicleinfo1)
                             End If
 
@@ -361,8 +359,7 @@ Partial Public Class FrmMain
                 ' exist are not refreshed.
                 Case "redownload" '定时重新下载
                     Dim vehicleinfo As New ClassVehicleInfo
-                    Dim vok1 As Boolean = vehicleinfo.FromStr(myStr, 4)
-                    If vok1 Then
+                    If vehicleinfo.FromStr(myStr, 4) Then
                         If vehiclelist.ContainsKey(vehicleinfo.TId) Then
 
                         Else
@@ -438,8 +435,7 @@ Partial Public Class FrmMain
                     End Select
                 Case "delete"
                     Dim vehicle As New ClassVehicleInfo
-                    Dim vok As Boolean = vehicle.FromStr(myStr, 4)
-                    If vok = False Then
+                    If vehicle.FromStr(myStr, 4) = False Then
                         Exit Sub
                     End If
 
@@ -469,8 +465,7 @@ Partial Public Class FrmMain
                 ' Handled the same way as "delete".
                 Case "deletedb"
                     Dim vehicle As New ClassVehicleInfo
-                    Dim vok As Boolean = vehicle.FromStr(myStr, 4)
-                    If vok = False Then
+                    If vehicle.FromStr(myStr, 4) = False Then
                         Exit Sub
                     End If
                     Select Case cmd3
@@ -523,8 +518,7 @@ Partial Public Class FrmMain
                     ' lost to the catch below.
                     Dim idx As Integer = myStr(3)
                     Dim info As New ClassSendMsg
-                    Dim bok As Boolean = info.FromStr(myStr, 4)
-                    If bok Then
+                    If info.FromStr(myStr, 4) Then
                         ' The vehicle number from myStr(2) overrides whatever FromStr set.
                         info.Vno = vno
                         multiDetailsReportList.Add(info)

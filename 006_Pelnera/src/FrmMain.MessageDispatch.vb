@@ -282,8 +282,7 @@ Partial Public Class FrmMain
                             Dim myuserid As Integer = CInt(mySplit(2))
 
                             Dim myvehicleinfo As New ClassVehicleInfo
-                            Dim ret As Boolean = myvehicleinfo.FromStr(mySplit, 4)
-                            If Not ret Then
+                            If Not myvehicleinfo.FromStr(mySplit, 4) Then
                                 Console.WriteLine("vehicle is false")
                                 Exit Sub
                             End If
@@ -593,8 +592,7 @@ Partial Public Class FrmMain
                     Select Case trAckFlagIn
                         Case "track"
                             Dim mymsg As New ClassSendMsg
-                            Dim myRet As Boolean = mymsg.FromStr(mySplit, 1)
-                            If Not myRet Then
+                            If Not mymsg.FromStr(mySplit, 1) Then
                                 Return
                             End If
                             mymsg.SystemTime = mymsg.MyRecDate
@@ -672,8 +670,7 @@ Partial Public Class FrmMain
                             Dim offlineMsg As New ClassSendMsg
                             ' Car records start at field 4 and are keyed by MyRemotePort; a
                             ' repeated port keeps the first record.
-                            Dim offlineRet As Boolean = offlineMsg.FromStr(mySplit, 4)
-                            If offlineRet Then
+                            If offlineMsg.FromStr(mySplit, 4) Then
                                 If Not offlineCarList.ContainsKey(offlineMsg.MyRemotePort) Then
                                     offlineCarList.Add(offlineMsg.MyRemotePort, offlineMsg)
                                 End If
@@ -789,8 +786,7 @@ Partial Public Class FrmMain
                                     NetLibrary.Mapx.ModuleMapx.CorrectLngLat(NetLibrary.Mapx.EnumIsGoogleMap.GoogleMap, myLng, myLat)
 
                                     Using myMsg As New ClassSendMsg
-                                        Dim myRet As Boolean = myMsg.FromStr(mySplit, 6)
-                                        If Not myRet Then
+                                        If Not myMsg.FromStr(mySplit, 6) Then
                                             Exit Sub
                                         End If
                                         Dim mytmpVehicleInfo As ClassVehicleInfo = WindowsControlLibrary.ModuleOther.GetVehicleInfoByVno(myVno, vehiclelist)
@@ -1088,8 +1084,7 @@ Partial Public Class FrmMain
                     Exit Sub
                 Case "144"
                     Using msg As New ClassSendMsg
-                        Dim ret As Boolean = msg.FromStr(mySplit)
-                        If Not ret Then
+                        If Not msg.FromStr(mySplit) Then
                             Exit Sub
                         End If
                         ' The COM control type comes from the message's interval value; CByte
@@ -1100,8 +1095,7 @@ Partial Public Class FrmMain
                     Exit Sub
                 Case "142"
                     Using msg As New ClassSendMsg
-                        Dim ret As Boolean = msg.FromStr(mySplit)
-                        If Not ret Then
+                        If Not msg.FromStr(mySplit) Then
                             Exit Sub
                         End If
                         Dim tVehicle As ClassVehicleInfo = WindowsControlLibrary.ModuleOther.GetVehicleInfoByTId(msg.MyTerminalID, vehiclelist)
@@ -1130,8 +1124,7 @@ Partial Public Class FrmMain
                             Select Case myResult
                                 Case EnumACKResult.acksuccess
                                     Dim myDWorK As New ClassDriverWorkLog
-                                    Dim myRet As Boolean = myDWorK.FromString(mySplit, 4)
-                                    If Not myRet Then
+                                    If Not myDWorK.FromString(mySplit, 4) Then
                                         ' A record that fails to parse adds no row, but the raw
                                         ' message is still written to the log below.
                                         Exit Select
@@ -1279,8 +1272,7 @@ Partial Public Class FrmMain
                     FrmGisClientNew.CmdLogWrite("车辆" & myVno & "修改车台ID命令已发送")
                     Exit Sub
                 Case "cmdmodifyipok"
-                    Dim tid As String = mySplit(1)
-                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(tid, vehiclelist)
+                    Dim myVno As String = WindowsControlLibrary.ModuleOther.GetVNoByTid(mySplit(1), vehiclelist)
                     If myVno Is Nothing Then
                         Exit Sub
                     End If
@@ -1419,8 +1411,7 @@ Partial Public Class FrmMain
                     Exit Sub
                 Case "150"
                     Dim msg As New ClassSendMsg
-                    Dim ret As Boolean = msg.FromStr(mySplit)
-                    If Not ret Then
+                    If Not msg.FromStr(mySplit) Then
                         Exit Sub
                     End If
                     ' "150" takes the terminal ID from the parsed message rather than from field

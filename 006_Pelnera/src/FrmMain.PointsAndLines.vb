@@ -40,8 +40,7 @@ Partial Public Class FrmMain
                         Case EnumACKResult.Success '保存点成功
                             FrmGisClientNew.SystemLogWrite("点保存成功" & infoName)
                             Dim pMapPoint As New MMapPoint
-                            Dim postoke As Boolean = pMapPoint.FromStr(myStr, 3)
-                            If postoke Then
+                            If pMapPoint.FromStr(myStr, 3) Then
                                 mySavedPnts(pMapPoint.LineSn) = pMapPoint
                                 plzManager.SavePointToXmlFile(pMapPoint)
                             End If
@@ -81,8 +80,7 @@ Partial Public Class FrmMain
                             Dim pMapPoint As New MMapPoint
                             ' Download rows carry point fields from index 4, save replies from
                             ' index 3.
-                            Dim postoke As Boolean = pMapPoint.FromStr(myStr, 4)
-                            If postoke Then
+                            If pMapPoint.FromStr(myStr, 4) Then
                                 ' A repeated LineSn overwrites the earlier point, so the last
                                 ' reply wins.
                                 If Not mySavedPnts.ContainsKey(pMapPoint.LineSn) Then
@@ -99,8 +97,7 @@ Partial Public Class FrmMain
                         Case EnumACKResult.Success
 
                             Dim myMMPoint As New MMapPoint
-                            Dim postoke As Boolean = myMMPoint.FromStr(myStr, 3)
-                            If postoke Then
+                            If myMMPoint.FromStr(myStr, 3) Then
                                 If mySavedPnts.ContainsKey(myMMPoint.LineSn) Then
                                     mySavedPnts(myMMPoint.LineSn) = myMMPoint
                                 Else
@@ -163,8 +160,7 @@ Partial Public Class FrmMain
                             FrmGisClientNew.SystemLogWrite("线保存成功" & infoName)
 
                             Dim pMapLine As New MMLine
-                            Dim isok As Boolean = pMapLine.FromStrForTrans(mystr, 3)
-                            If isok Then
+                            If pMapLine.FromStrForTrans(mystr, 3) Then
                                 mySavedLns(pMapLine.sn) = pMapLine
                                 plzManager.SaveLineToXmlFile(pMapLine, infoName, EnumMapxObjectType.Line)
                             End If
@@ -268,8 +264,7 @@ Partial Public Class FrmMain
                                 Dim pMapLine As New MMLine
                                 ' The line's attribute fields follow the name and total, so
                                 ' parsing starts at index 5.
-                                Dim isok As Boolean = pMapLine.FromStrForTrans(mystr, 5)
-                                If isok Then
+                                If pMapLine.FromStrForTrans(mystr, 5) Then
                                     Dim iend As Integer = content.LastIndexOf("*")
                                     ' Keeps only the text before the last "*": for "a*b*"
                                     ' LastIndexOf gives 3 and Mid(content, 1, 3) yields "a*b".
@@ -324,8 +319,7 @@ Partial Public Class FrmMain
                     Select Case myReply
                         Case EnumACKResult.Success
                             Dim myMmLine As New MMLine
-                            Dim isok As Boolean = myMmLine.FromStrForTrans(mystr, 3)
-                            If isok Then
+                            If myMmLine.FromStrForTrans(mystr, 3) Then
                                 If mySavedLns.ContainsKey(myMmLine.sn) Then
                                     mySavedLns(myMmLine.sn) = myMmLine
                                 Else

@@ -38,8 +38,7 @@ Partial Public Class FrmMain
                             vehicleRegInfolist.Clear()
                         Case "list"
                             Dim vinfo As New ClassVehicleInfo
-                            Dim isOk As Boolean = vinfo.FromStr(myStr, 4)
-                            If isOk Then
+                            If vinfo.FromStr(myStr, 4) Then
                                 If vehicleRegInfolist.ContainsKey(vinfo.Vsn) = False Then
                                     vehicleRegInfolist.Add(vinfo.Vsn, vinfo)
                                 End If
@@ -105,8 +104,7 @@ Partial Public Class FrmMain
                     End Select
                 Case "update" 'field
                     Dim vinfo As New ClassVehicleInfo
-                    Dim isOk As Boolean = vinfo.FromStr(myStr, 4)
-                    If isOk = False Then
+                    If vinfo.FromStr(myStr, 4) = False Then
                         Exit Sub
                     End If
                     Select Case subCmd
@@ -127,8 +125,7 @@ Partial Public Class FrmMain
                     End Select
                 Case "delete" 'field
                     Dim vinfo As New ClassVehicleInfo
-                    Dim isOk As Boolean = vinfo.FromStr(myStr, 4)
-                    If isOk = False Then
+                    If vinfo.FromStr(myStr, 4) = False Then
                         Exit Sub
                     End If
                     Select Case subCmd
@@ -189,8 +186,7 @@ Partial Public Class FrmMain
                                 Exit Sub
                             End If
 
-                            Dim isOk As Boolean = alertMsg.FromStr(myStr, UserInfo.BatchAlert, vehicleVNO, 3)
-                            If isOk Then
+                            If alertMsg.FromStr(myStr, UserInfo.BatchAlert, vehicleVNO, 3) Then
                                 If alertMsg IsNot Nothing Then
                                     alertMsgList.Add(alertMsg)
                                 End If

@@ -146,14 +146,11 @@ Partial Public Module publicModule
                     ' isZip selects how the GResult string is decoded before it is turned into T.
                     Select Case br.isZip
                         Case NetLibrary.ModuleEnum.EnumIsZip.GZip
-                            Dim result As T = ClassJSONHelper.JsDeserializeGZipShared(Of T)(CStr(br.GResult))
-                            Return result
+                            Return ClassJSONHelper.JsDeserializeGZipShared(Of T)(CStr(br.GResult))
                         Case NetLibrary.ModuleEnum.EnumIsZip.Zip
-                            Dim result As T = ClassJSONHelper.JsDeserializeZipShare(Of T)(CStr(br.GResult))
-                            Return result
+                            Return ClassJSONHelper.JsDeserializeZipShare(Of T)(CStr(br.GResult))
                         Case NetLibrary.ModuleEnum.EnumIsZip.None
-                            Dim result As T = ClassJSONHelper.JsDeserializeShared(Of T)(CStr(br.GResult))
-                            Return result
+                            Return ClassJSONHelper.JsDeserializeShared(Of T)(CStr(br.GResult))
                     End Select
 
                 Case Else
@@ -193,14 +190,11 @@ Partial Public Module publicModule
                 Case EnumWsResult.ok
                     Select Case br.isZip
                         Case NetLibrary.ModuleEnum.EnumIsZip.GZip
-                            Dim result As T = ClassJSONHelper.JsDeserializeGZipShared(Of T)(CStr(br.GResult))
-                            Return result
+                            Return ClassJSONHelper.JsDeserializeGZipShared(Of T)(CStr(br.GResult))
                         Case NetLibrary.ModuleEnum.EnumIsZip.Zip
-                            Dim result As T = ClassJSONHelper.JsDeserializeZipShare(Of T)(CStr(br.GResult))
-                            Return result
+                            Return ClassJSONHelper.JsDeserializeZipShare(Of T)(CStr(br.GResult))
                         Case NetLibrary.ModuleEnum.EnumIsZip.None
-                            Dim result As T = ClassJSONHelper.JsDeserializeShared(Of T)(CStr(br.GResult))
-                            Return result
+                            Return ClassJSONHelper.JsDeserializeShared(Of T)(CStr(br.GResult))
                     End Select
 
                 Case Else
