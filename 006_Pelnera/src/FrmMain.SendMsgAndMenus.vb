@@ -403,7 +403,7 @@ Partial Public Class FrmMain
         End If
     End Sub
 
-    Private Sub AAAToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TakePhotoToolStripMenuItem.Click
+    Private Sub TakePhotoToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TakePhotoToolStripMenuItem.Click
         With FrmVehicleCtrl
             .ShowTabForMenu("ClassMyTabPageCameraCmd")
             .ShowTab("ClassMyTabPageTakePhoto")

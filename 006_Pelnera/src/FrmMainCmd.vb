@@ -11,7 +11,7 @@ Partial Public Class FrmMain
     ''' Runs on a thread-pool thread for each received command (dataManager_RecNormalCmd) and
     ''' hands it to DoRecStr on the form's thread.
     ''' </summary>
-    Public Sub ap(ByVal myRecStr As Object)
+    Public Sub DoRecStrThread(ByVal myRecStr As Object)
         Try
             DoRecStrInvoke(CStr(myRecStr))
         Catch ex As Exception

@@ -58,7 +58,7 @@ Partial Public Class FrmMain
     End Sub
 
 
-    Private Sub ToolStripMenuItem5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemMultiReport.Click
+    Private Sub ToolStripMenuItemMultiReport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemMultiReport.Click
         Try
             With FormMutiReport
                 ' These controls are made visible before the handle check, so the setting
@@ -177,8 +177,8 @@ Partial Public Class FrmMain
         Try
             ' Each command is handled on a thread-pool thread, so the receive thread is not
             ' held up. Commands can therefore be processed at the same time and finish in any
-            ' order, and ap must not touch controls directly.
-            ThreadPool.QueueUserWorkItem(AddressOf ap, myRecStr)
+            ' order, and DoRecStrThread must not touch controls directly.
+            ThreadPool.QueueUserWorkItem(AddressOf DoRecStrThread, myRecStr)
 
 
         Catch ex As Exception
