@@ -1,7 +1,7 @@
 Imports WindowsControlLibrary
 
 ''' <summary>
-''' The reply handlers and helpers that DoRecStr (frmMain.7.vb) calls and that no other piece
+''' The reply handlers and helpers that DoRecStr (FrmMain.MessageDispatch.vb) calls and that no other piece
 ''' holds. Most replies come as "&lt;cmd&gt;,begin|list|end,...": begin empties what the last download
 ''' left, each list row is kept, end hands the rows to the window that asked for them.
 ''' </summary>
