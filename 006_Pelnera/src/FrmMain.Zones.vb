@@ -29,27 +29,27 @@ Partial Public Class FrmMain
             Select Case subCmd
                 Case EnumSubCmdType._4
                     Select Case ack
-                        Case EnumACKResult._0
+                        Case EnumACKResult.Success
                             FrmGisClientNew.SystemLogWrite("区域保存成功" + url)
                             Dim linesaved As New MMLine
                             If linesaved.FromStrForTrans(mystr, 3) Then
                                 mySavedZones(linesaved.sn) = linesaved
                                 plzManager.SaveLineToXmlFile(linesaved, "", EnumMapxObjectType.miMapxZone)
                             End If
-                        Case EnumACKResult._1
+                        Case EnumACKResult.Fail
                             MsgBox("区域保存失败" + url, MsgBoxStyle.Critical, GetDisplayTitle)
-                        Case EnumACKResult._5
+                        Case EnumACKResult.Exist
                             MsgBox("区域已存在，在服务器保存失败！" + url, MsgBoxStyle.Critical, GetDisplayTitle)
                     End Select
                 Case EnumSubCmdType._1
                     Select Case ack
-                        Case EnumACKResult._6 'cmdzonesqlstart()
-                            ' A download runs as start (_6), one row per zone (_0), then done
-                            ' (_7). Clearing here keeps zones deleted on the server from surviving
+                        Case EnumACKResult.Select_Start 'cmdzonesqlstart()
+                            ' A download runs as start (Select_Start), one row per zone (Success), then done
+                            ' (Select_End). Clearing here keeps zones deleted on the server from surviving
                             ' a new download.
                             mySavedZones.Clear()
                             Debug.WriteLine("下载区域信息开始....")
-                        Case EnumACKResult._7 'cmdzonesqlok
+                        Case EnumACKResult.Select_End 'cmdzonesqlok
                             Try
                                 Dim tmpSavedZones As New Generic.List(Of MMLine)
                                 For Each i As KeyValuePair(Of Integer, MMLine) In mySavedZones
@@ -65,7 +65,7 @@ Partial Public Class FrmMain
                             Catch ex As Exception
                                 My.Application.Log.WriteException(ex, TraceEventType.Critical, "cmdzonesqlok")
                             End Try
-                        Case EnumACKResult._0 'cmdzonesql(url,lnglat1,lnglat2...)
+                        Case EnumACKResult.Success 'cmdzonesql(url,lnglat1,lnglat2...)
                             Dim line As New MMLine
                             If line.FromStrForTrans(mystr, 3) Then
                                 ' Only "a/b/c" entries are used, and the middle part is ignored.
@@ -87,7 +87,7 @@ Partial Public Class FrmMain
                     End Select
                 Case EnumSubCmdType._5
                     Select Case ack
-                        Case EnumACKResult._0
+                        Case EnumACKResult.Success
                             Dim line As New MMLine
                             If line.FromStrForTrans(mystr, 3) Then
                                 If mySavedZones.ContainsKey(line.sn) Then
@@ -102,18 +102,18 @@ Partial Public Class FrmMain
                                 tmpSavedZones.Add(i.Value)
                             Next
                             Threading.ThreadPool.QueueUserWorkItem(New Threading.WaitCallback(AddressOf SaveZoneToXmlFileInvoke), {tmpSavedZones, EnumMapxObjectType.miMapxZone})
-                        Case EnumACKResult._1
+                        Case EnumACKResult.Fail
                             MsgBox("更新区域失败")
                     End Select
                 ' These subcommands are accepted but ignored.
                 Case EnumSubCmdType._2, EnumSubCmdType._3
                 Case EnumSubCmdType._6
                     Select Case ack
-                        Case EnumACKResult._0
+                        Case EnumACKResult.Success
                             FrmGisClientNew.SystemLogWrite("区域删除成功" + url)
                             plzManager.Delete(url, EnumMapxObjectType.miMapxZone)
                             MsgBox("区域删除成功" + url)
-                        Case EnumACKResult._1
+                        Case EnumACKResult.Fail
                             MsgBox("区域删除失败" + url, MsgBoxStyle.Critical, GetDisplayTitle)
                     End Select
             End Select
