@@ -342,13 +342,13 @@ Partial Public Class FrmMain
                     Dim myFlag As String = mySplit(1)
                     Dim myResult As String = mySplit(2)
                     Dim myVno As String
-                    Dim myNuiId As Integer
+                    Dim myVsn As Integer
                     Select Case myFlag
                         Case "save"
-                            myNuiId = CInt(mySplit(3))
+                            myVsn = CInt(mySplit(3))
                             ' For save, field 3 is the vehicle serial; an unknown serial shows no
                             ' message.
-                            myVno = WindowsControlLibrary.ModuleOther.GetVNoByVsn(myNuiId, vehiclelist)
+                            myVno = WindowsControlLibrary.ModuleOther.GetVNoByVsn(myVsn, vehiclelist)
                             If myVno Is Nothing Then
                                 Exit Sub
                             End If
