@@ -1,6 +1,0 @@
-Imports WindowsControlLibrary
-
-Partial Class FrmGisClientNew
-    Inherits WeifenLuo.WinFormsUI.Docking.DockContent
-
-End Class

@@ -1,4 +1,0 @@
-Partial Class FrmGisClientNew
-    Inherits WeifenLuo.WinFormsUI.Docking.DockContent
-
-End Class

@@ -1,4 +1,0 @@
-Partial Class FrmSystemConfig
-    Inherits WindowsControlLibrary.MyControls.YWinForm
-
-End Class

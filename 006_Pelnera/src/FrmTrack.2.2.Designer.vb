@@ -1,4 +1,0 @@
-Partial Class FrmTrack
-    Inherits WeifenLuo.WinFormsUI.Docking.DockContent
-
-End Class
