@@ -321,17 +321,17 @@ Partial Public Class FrmSystemConfig
         My.Settings.Save()
     End Sub
 
-    Private Sub CheckBoxOffline_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxOfflinePop.CheckedChanged
+    Private Sub CheckBoxOfflinePop_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxOfflinePop.CheckedChanged
         My.Settings.appChkOfflinePop = CheckBoxOfflinePop.Checked
         My.Settings.Save()
     End Sub
 
-    Private Sub CheckBoxAlert_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxAlertPop.CheckedChanged
+    Private Sub CheckBoxAlertPop_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxAlertPop.CheckedChanged
         My.Settings.appChkAlertPop = CheckBoxAlertPop.Checked
         My.Settings.Save()
     End Sub
 
-    Private Sub CheckBoxMsg_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxMsgPop.CheckedChanged
+    Private Sub CheckBoxMsgPop_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxMsgPop.CheckedChanged
         My.Settings.appChkRecMsgPop = CheckBoxMsgPop.Checked
         My.Settings.Save()
     End Sub
@@ -390,17 +390,17 @@ Partial Public Class FrmSystemConfig
     ''' The trimmed text is saved while the box keeps what was typed. Typing "A " saves "A". This
     ''' handler saves on every keystroke.
     ''' </summary>
-    Private Sub TextBoxCfgHeader_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxLoadOnHeader.TextChanged
+    Private Sub TextBoxLoadOnHeader_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxLoadOnHeader.TextChanged
         My.Settings.appLoadOnHeader = Trim(Me.TextBoxLoadOnHeader.Text)
         My.Settings.Save()
     End Sub
 
-    Private Sub TextBoxCfgTrue_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxLoadOnTrue.TextChanged
+    Private Sub TextBoxLoadOnTrue_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxLoadOnTrue.TextChanged
         My.Settings.appLoadOnTrue = Trim(Me.TextBoxLoadOnTrue.Text)
         My.Settings.Save()
     End Sub
 
-    Private Sub TextBoxCfgFalse_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxLoadOnFalse.TextChanged
+    Private Sub TextBoxLoadOnFalse_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxLoadOnFalse.TextChanged
         My.Settings.appLoadOnFalse = Trim(Me.TextBoxLoadOnFalse.Text)
         My.Settings.Save()
     End Sub

@@ -221,21 +221,21 @@ Partial Public Class FrmSystemConfig
     ''' A radio button raises CheckedChanged both when it turns on and when it turns off. Each of
     ''' these three handlers therefore keeps its own flag current.
     ''' </summary>
-    Private Sub RadioButtonDisable_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioButtonIntervalDisable.CheckedChanged
+    Private Sub RadioButtonIntervalDisable_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioButtonIntervalDisable.CheckedChanged
         With My.Settings
             .appIntervalDisable = RadioButtonIntervalDisable.Checked
             .Save()
         End With
     End Sub
 
-    Private Sub RadioButtonDisplayOri_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioButtonIntervalDisplayOri.CheckedChanged
+    Private Sub RadioButtonIntervalDisplayOri_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioButtonIntervalDisplayOri.CheckedChanged
         With My.Settings
             .appIntervalOri = RadioButtonIntervalDisplayOri.Checked
             .Save()
         End With
     End Sub
 
-    Private Sub RadioButtonDisplayBoolean_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioButtonIntervalDisplayBoolean.CheckedChanged
+    Private Sub RadioButtonIntervalDisplayBoolean_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioButtonIntervalDisplayBoolean.CheckedChanged
         With My.Settings
             .appIntervalBoolean = RadioButtonIntervalDisplayBoolean.Checked
             .Save()
