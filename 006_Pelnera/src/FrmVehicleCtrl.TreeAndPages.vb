@@ -225,46 +225,46 @@ Partial Public Class FrmVehicleCtrl
         Dim md As String = ""
         If CheckBoxGprs.Checked Then
             md = "车台，查询GPRS间隔"
-            Me.QuerySend(1, md)
+            Me.QuerySend(EnumQueryCommand.GPRS定位间隔, md)
         End If
         If CheckBoxGsm.Checked Then
             md = "车台，查询GSM间隔"
-            Me.QuerySend(2, md)
+            Me.QuerySend(EnumQueryCommand.GSM间隔, md)
         End If
         If CheckBoxNetTest.Checked Then
             md = "车台，查询网络测试间隔"
-            Me.QuerySend(3, md)
+            Me.QuerySend(EnumQueryCommand.心跳间隔, md)
         End If
         If CheckBoxLightStatus.Checked Then
             md = "车台，查询当前指示灯状态"
-            Me.QuerySend(4, md)
+            Me.QuerySend(EnumQueryCommand.指示灯状态, md)
         End If
         If CheckBoxCurrentIP.Checked Then
             md = "车台，查询当前IP"
-            Me.QuerySend(5, md)
+            Me.QuerySend(EnumQueryCommand.当前IP, md)
         End If
         If CheckBoxCurrentPort.Checked Then
             md = "车台，查询联网端口"
-            Me.QuerySend(6, md)
+            Me.QuerySend(EnumQueryCommand.端口号, md)
         End If
         If CheckBoxAPN.Checked Then
             md = "车台，查询APN参数"
-            Me.QuerySend(7, md)
+            Me.QuerySend(EnumQueryCommand.APN参数, md)
 
         End If
         If CheckBoxOverSpeed.Checked Then
             md = "车台，查询超速值"
-            Me.QuerySend(8, md)
+            Me.QuerySend(EnumQueryCommand.超速报警值, md)
 
         End If
         If CheckBoxGSMCenter.Checked Then
             md = "车台，查询GSM控制中心"
-            Me.QuerySend(9, md)
+            Me.QuerySend(EnumQueryCommand.GSM控制中心, md)
 
         End If
         If CheckBoxIsPressed.Checked Then
             md = "车台，查询压缩方式"
-            Me.QuerySend(10, md)
+            Me.QuerySend(EnumQueryCommand.是否压缩, md)
 
         End If
 
