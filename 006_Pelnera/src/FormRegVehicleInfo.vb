@@ -94,8 +94,7 @@ Partial Public Class FormRegVehicleInfo
         Try
 
             Dim iType = "delete"
-            Dim Confirm As MsgBoxResult = MsgBox("确认要删除吗？", MsgBoxStyle.YesNo, My.Resources.strAppTitle)
-            If Confirm = MsgBoxResult.No Then Exit Sub
+            If MsgBox("确认要删除吗？", MsgBoxStyle.YesNo, My.Resources.strAppTitle) = MsgBoxResult.No Then Exit Sub
             Dim strTemp As String = String.Empty
             ' The whole formatted record is sent with the delete command, not just the plate.
             Dim vi As ClassVehicleInfo = GetVehicleInfoByVno(txtVehicleNO.Text, FrmMain.vehicleRegInfolist)
@@ -117,8 +116,7 @@ Partial Public Class FormRegVehicleInfo
 #End Region
 #Region "导出"
     Private Sub ButtonExport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonExport.Click
-        Dim reportName = ExportDataGridViewToTxtFile(DataGridViewList, "车辆信息")
-        ShowReportTxt(reportName, "车辆信息")
+        ShowReportTxt(ExportDataGridViewToTxtFile(DataGridViewList, "车辆信息"), "车辆信息")
     End Sub
 #End Region
     Private Sub DataGridViewList_RowsAdded(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsAddedEventArgs) Handles DataGridViewList.RowsAdded
@@ -134,10 +132,9 @@ Partial Public Class FormRegVehicleInfo
     Public Sub DataGridViewListAdd(ByVal v As ClassVehicleInfo)
         Try
             If (DataGridViewList.InvokeRequired) Then
-                Dim d As New DelegateDataGridViewListAdd(AddressOf DataGridViewListAddInvoke)
                 ' BeginInvoke queues the add on the UI thread and returns at once. The row may not
                 ' exist yet when this method returns.
-                DataGridViewList.BeginInvoke(d, New Object() {(v)})
+                DataGridViewList.BeginInvoke(New DelegateDataGridViewListAdd(AddressOf DataGridViewListAddInvoke), New Object() {(v)})
             Else
                 DataGridViewListAddInvoke(v)
 

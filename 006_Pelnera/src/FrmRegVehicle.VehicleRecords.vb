@@ -99,8 +99,7 @@ Partial Public Class FrmRegVehicle
         End Try
     End Sub
     Private Sub ButtonExport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonExport.Click
-        Dim strFilePath As String = ExportDataGridViewToTxtFile(DataGridViewList, "车辆信息")
-        ShowReportTxt(strFilePath, "车辆信息")
+        ShowReportTxt(ExportDataGridViewToTxtFile(DataGridViewList, "车辆信息"), "车辆信息")
     End Sub
     Private Sub DataGridViewList_RowsAdded(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsAddedEventArgs) Handles DataGridViewList.RowsAdded
         ' The header is redrawn after both adding and sorting, because both change row order and

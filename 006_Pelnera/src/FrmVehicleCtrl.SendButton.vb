@@ -148,8 +148,7 @@ Partial Public Class FrmVehicleCtrl
         Try
             ' If no vehicle is ticked, the loop does nothing and no command or log line is
             ' produced.
-            Dim li = GetCheckedTreeNode(TreeViewVehicleControl, EnumCheckedNodeType.Vehicle)
-            For Each node In li
+            For Each node In GetCheckedTreeNode(TreeViewVehicleControl, EnumCheckedNodeType.Vehicle)
                 Dim deviceId = node.NodeName
                 ' subCmd goes as the payload and deviceId as a separate argument. queryStr is used
                 ' only in the log text.
@@ -200,8 +199,7 @@ Partial Public Class FrmVehicleCtrl
             If Not ok Then Exit Sub
             ok = IsIntervalOk(emergencyInterval, "紧急报警")
             If Not ok Then Exit Sub
-            Dim li = GetCheckedTreeNode(TreeViewVehicleControl, EnumCheckedNodeType.Vehicle)
-            For Each node In li
+            For Each node In GetCheckedTreeNode(TreeViewVehicleControl, EnumCheckedNodeType.Vehicle)
                 Dim deviceId = node.NodeName
                 Dim infoType As EnumCarTypeCn = GetNodeTypeFromToolTipText(node)
                 Select Case infoType
@@ -320,15 +318,13 @@ Partial Public Class FrmVehicleCtrl
     Private Sub btnSendMsgOKClick()
         _paraCmdFailed = True
         Try
-            Dim len As Integer = Me.TextBoxSendMsg.Text.Length
             ' Only an empty box is rejected. Text made only of spaces passes here and is sent
             ' trimmed.
-            If len = 0 Then
+            If Me.TextBoxSendMsg.Text.Length = 0 Then
                 MsgBox("信息长度错误", MsgBoxStyle.Critical, GetDisplayTitle())
                 Exit Sub
             End If
-            Dim lis As List(Of ClassCheckedNode) = GetCheckedTreeNode(TreeViewVehicleControl, EnumCheckedNodeType.Vehicle)
-            For Each node In lis
+            For Each node In GetCheckedTreeNode(TreeViewVehicleControl, EnumCheckedNodeType.Vehicle)
                 Dim deviceId = node.NodeName
                 Dim str As String = TextBoxSendMsg.Text
                 ' The payload is comma separated (id, text, flag), so a comma or semicolon in the
