@@ -3,7 +3,7 @@ Imports WindowsControlLibrary
 Partial Public Class FormRegVehicleInfo
     Inherits WindowsControlLibrary.MyControls.YWinForm
 
-    Private Sub FrmRegVehicle_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub FormRegVehicleInfo_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
 
         Catch ex As Exception
@@ -20,7 +20,7 @@ Partial Public Class FormRegVehicleInfo
 
     End Sub
 
-    Private Sub FrmRegVehicle_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub FormRegVehicleInfo_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             FillEnumNameLists(ComboBoxCarColor, ComboBoxCarModel, ComboBoxVehicleType, ComboBoxSex)
             InitBtnState()

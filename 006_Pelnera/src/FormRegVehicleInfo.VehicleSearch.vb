@@ -26,13 +26,13 @@ Partial Public Class FormRegVehicleInfo
                     Dim text As String = Trim(.Text)
                     Dim searchType As PublicClass.ComboxDisplayTypeCn = LabelVehicleName.Tag
 
-                    Dim newVehHashtable As List(Of ClassVehicleInfo) = GetComboxVehicleRefresh(ConvertHashtableToList(FrmMain.vehicleRegInfolist), text, LabelVehicleName)
+                    Dim matchedVehicles As List(Of ClassVehicleInfo) = GetComboxVehicleRefresh(ConvertHashtableToList(FrmMain.vehicleRegInfolist), text, LabelVehicleName)
 
-                    If newVehHashtable IsNot Nothing AndAlso newVehHashtable.Count > 0 Then
+                    If matchedVehicles IsNot Nothing AndAlso matchedVehicles.Count > 0 Then
 
                         ' Only the first match is used. If no grid row has that number, nothing is
                         ' selected.
-                        Dim gridRow As DataGridViewRow = GetDataGridViewRowByVehicleNo(newVehHashtable(0).VehicleNO)
+                        Dim gridRow As DataGridViewRow = GetDataGridViewRowByVehicleNo(matchedVehicles(0).VehicleNO)
 
                         If gridRow IsNot Nothing Then
                             ' The row must be visible before it is scrolled to, because the grid

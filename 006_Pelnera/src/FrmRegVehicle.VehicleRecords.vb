@@ -74,7 +74,7 @@ Partial Public Class FrmRegVehicle
     Private Sub btnDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelete.Click
         Try
             ' 彻底删除 removes the vehicle from the center's database as well.
-            Dim tcp As String = If(CheckBoxDeleteFromDB.Checked, "deletedb", "delete")
+            Dim deleteCmd As String = If(CheckBoxDeleteFromDB.Checked, "deletedb", "delete")
 
             If MsgBox("确认要删除吗？", MsgBoxStyle.YesNo, My.Resources.strAppTitle) = MsgBoxResult.No Then
                 Exit Sub
@@ -89,7 +89,7 @@ Partial Public Class FrmRegVehicle
             If Not vinfo Is Nothing Then
                 ' The whole formatted record is sent, not just the plate.
                 strInfo = FormatVehicleInfoToStr(vinfo)
-                FrmMain.SendMsgToComm("cmdvehicle," & tcp, strInfo)
+                FrmMain.SendMsgToComm("cmdvehicle," & deleteCmd, strInfo)
                 FrmGisClientNew.SystemLogWrite("删除车辆" & txtVehicleNO.Text)
             Else
                 MsgBox("删除失败")

@@ -21,18 +21,18 @@ Partial Public Class FrmVehicleCtrl
 
             ' Fills the bend-angle list with 5, 10, ..., 85 in steps of 5, which gives 17 values.
             ' The loop stops before 90.
-            Dim iii As Integer = 5
-            Dim byteA(0) As Byte
+            Dim angle As Integer = 5
+            Dim angles(0) As Byte
             ' Shrinks the one-element array to an empty one so the first value added lands at
             ' index 0.
-            ReDim Preserve byteA(-1)
-            While iii < 90
+            ReDim Preserve angles(-1)
+            While angle < 90
                 ' Grows the array by one slot on each pass, keeping the existing values.
-                ReDim Preserve byteA(byteA.Length)
-                byteA(byteA.Length - 1) = CByte(iii)
-                iii = iii + 5
+                ReDim Preserve angles(angles.Length)
+                angles(angles.Length - 1) = CByte(angle)
+                angle = angle + 5
             End While
-            ComboBoxGuaiDian.DataSource = byteA
+            ComboBoxGuaiDian.DataSource = angles
             ComboBoxCorrect.DataSource = [Enum].GetNames(GetType(WindowsControlLibrary.EnumCmdCorrectTimeMode0))
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "FrmVehicleCtrl_Load")
