@@ -60,9 +60,9 @@ Public Class ClassCorrectPiaoYI
                     If Math.Abs(DateDiff(DateInterval.Second, pl.Item(I).SystemTime, pl.Item(I + 1).SystemTime)) < 5 _
                     And Math.Abs(DateDiff(DateInterval.Second, pl.Item(I + 1).SystemTime, pl.Item(I + 2).SystemTime)) < 5 _
                     And Math.Abs(DateDiff(DateInterval.Second, pl.Item(I).SystemTime, pl.Item(I + 2).SystemTime)) < 5 _
-                    And Math.Abs(CShort(pl.Item(I).MyRecAngel - pl.Item(I + 1).MyRecAngel)) < 50 _
-                    And Math.Abs(CShort(pl.Item(I + 1).MyRecAngel - pl.Item(I + 2).MyRecAngel)) < 50 _
-                    And Math.Abs(CShort(pl.Item(I).MyRecAngel - pl.Item(I + 2).MyRecAngel)) < 50 _
+                    And Math.Abs(pl.Item(I).MyRecAngel - pl.Item(I + 1).MyRecAngel) < 50 _
+                    And Math.Abs(pl.Item(I + 1).MyRecAngel - pl.Item(I + 2).MyRecAngel) < 50 _
+                    And Math.Abs(pl.Item(I).MyRecAngel - pl.Item(I + 2).MyRecAngel) < 50 _
                     Then
                         pl.Item(I + 1).MyRecLongtitude = (pl.Item(I).MyRecLongtitude + pl.Item(I + 2).MyRecLongtitude) / 2
                         pl.Item(I + 1).MyRecLatitude = (pl.Item(I).MyRecLatitude + pl.Item(I + 2).MyRecLatitude) / 2

@@ -344,7 +344,7 @@ Partial Public Class FormOilReport
             Dim rlist As Single() = CType(result, Single())
             ' The implicit Integer conversion rounds half to even. A span from 10.5 to 56.0 is
             ' 45.5 and gives 46, while a span from 10.5 to 55.0 is 44.5 and gives 44.
-            Dim newDisValue As Integer = CSng(rlist(1) - rlist(0))
+            Dim newDisValue As Integer = rlist(1) - rlist(0)
             Dim carea As DataVisualization.Charting.ChartArea
             With Me.ChartReport
                 ' Clearing also removes the designer's ChartArea1, Series1 and Legend1, as well as

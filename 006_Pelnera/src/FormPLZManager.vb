@@ -65,7 +65,7 @@ Public Class FormPLZManager
                     .Columns.Add("名称")
                     .CheckBoxes = True
                     For Each pt0 In value
-                        pt = CType(pt0, MMapPoint)
+                        pt = pt0
                         .Items.Add(pt.PtName)
                     Next
                 End With

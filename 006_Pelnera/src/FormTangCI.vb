@@ -21,7 +21,7 @@ Public Class FormTangCI
             ' Assigning through the property fills the zone list.
             Pts = FrmMain.ZoneManager.Pts
 
-            GroupTreeNewHash(TreeViewVehicleList, CType(Me, Form), FrmMain.GroupManager.GroupList, FrmMain.vehiclelist)
+            GroupTreeNewHash(TreeViewVehicleList, Me, FrmMain.GroupManager.GroupList, FrmMain.vehiclelist)
 
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "FormTangCI_Load")

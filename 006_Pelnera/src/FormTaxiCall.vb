@@ -230,7 +230,7 @@ Public Class FormTaxiCall
             '同时初始车辆列表
             With CheckedListBoxSendList
                 .Items.Clear()
-                .Items.AddRange(nearbyVehicleList.Select(Function(v) CType(v, WindowsControlLibrary.ClassSendMsg).Vno).Distinct.ToArray)
+                .Items.AddRange(nearbyVehicleList.Select(Function(v) v.Vno).Distinct.ToArray)
                 For index = 0 To .Items.Count - 1
                     .SetItemChecked(index, True)
                 Next

@@ -719,11 +719,11 @@ Partial Module Functions
             ' Line breaks are appended to speed, time and trackNo so the tooltip spans several
             ' lines. Power and load states show as their enum member names.
             Dim strTrackInfo As String = String.Format("车牌号:{0};速度:{1}时间:{2}点火状态:{3};加载状态:{4};顺序点:{5}油量:{6};里程:{7};温度:{8};高度:{9}",
-                                                       vno, CStr(.MyRecSpeed & vbNewLine),
-                                                       CStr(.MyRecDate & vbNewLine),
+                                                       vno, .MyRecSpeed & vbNewLine,
+                                                       .MyRecDate & vbNewLine,
                                                        [Enum].GetName(GetType(EnumIsPowerOn), .IsPowerOn),
                                                        [Enum].GetName(GetType(EnumLoadOnState), .IsLoadOn),
-                                                       CStr(trackNo & vbNewLine),
+                                                       trackNo & vbNewLine,
                                                        .Oil,
                                                        .Distance,
                                                        .temp,
@@ -1058,9 +1058,9 @@ Partial Module Functions
         Dim hours As Int32
         Dim seconds As Int32
 
-        hours = CInt(myTimeSpanMinutes \ 3600)
-        minutes = CInt(myTimeSpanMinutes \ 60 - hours * 60)
-        seconds = CInt(myTimeSpanMinutes - hours * 3600 - minutes * 60)
+        hours = myTimeSpanMinutes \ 3600
+        minutes = myTimeSpanMinutes \ 60 - hours * 60
+        seconds = myTimeSpanMinutes - hours * 3600 - minutes * 60
 
         Dim str As String = String.Format("停车时长：{0}小时{1}分钟{2}秒{5}停车时段：{3}--{4}", hours, minutes, seconds, stopStartDate.ToString("HH时mm分ss秒"), stopEndDate.ToString("HH时mm分ss秒"), vbNewLine)
         Return str
@@ -1926,7 +1926,7 @@ Partial Module Functions
 
             dt.Rows.Clear()
             For i As Integer = 0 To extend.Count - 1
-                Dim sm As ClassSendMsg = CType(extend.Item(i), ClassSendMsg)
+                Dim sm As ClassSendMsg = extend.Item(i)
                 Dim dr As DataRow = dt.NewRow()
                 dr.Item("vehicleNo") = sm.Vno
                 dr.Item("ColumnOil") = sm.Oil.ToString("f2")
@@ -2004,7 +2004,7 @@ Partial Module Functions
         Try
             dt.Rows.Clear()
             For i As Integer = 0 To extend.Count - 1
-                Dim sm As ClassSendMsg = CType(extend.Item(i), ClassSendMsg)
+                Dim sm As ClassSendMsg = extend.Item(i)
                 Dim dr As DataRow = dt.NewRow()
                 dr.Item("vehicleNo") = sm.Vno
                 dr.Item("ColumnOil") = sm.Oil.ToString("f2")
