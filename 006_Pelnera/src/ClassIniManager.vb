@@ -18,8 +18,7 @@ Public Class ClassIniManager
         Me.iniOpr.InitIniFile(GetType(EnumINI))
     End Sub
     Public Function ReadIniValue(ByVal inisec As EnumINI) As String
-        Dim iniSecStr As String = Me.GetIniSectionName(inisec)
-        Return Me.iniOpr.ReadINI(iniSecStr, Nothing)
+        Return Me.iniOpr.ReadINI(Me.GetIniSectionName(inisec), Nothing)
     End Function
     Public Function WriteIni(ByVal inisec As EnumINI, ByVal pvalue As String) As Long
         Return Me.iniOpr.WriteINI(Me.GetIniSectionName(inisec), pvalue)

@@ -49,8 +49,7 @@ Partial Public Class FormOilReport
     ''' </summary>
     Sub InitDgvForOilReport(ByVal dgv As DataGridView)
         Try
-            Dim dgvTmp As DataGridView = dgv
-            With dgvTmp
+            With dgv
                 .Dock = DockStyle.Fill
                 .ContextMenuStrip = Me.ContextMenuStripSaveDgv
                 .SelectionMode = DataGridViewSelectionMode.FullRowSelect
@@ -340,8 +339,7 @@ Partial Public Class FormOilReport
     ''' </summary>
     Sub BatchOilRunComplete(ByVal o As Object)
         Try
-            Dim result As Object = CType(o, Object)
-            Dim rlist As Single() = CType(result, Single())
+            Dim rlist As Single() = CType(o, Single())
             ' The implicit Integer conversion rounds half to even. A span from 10.5 to 56.0 is
             ' 45.5 and gives 46, while a span from 10.5 to 55.0 is 44.5 and gives 44.
             Dim newDisValue As Integer = rlist(1) - rlist(0)

@@ -182,8 +182,7 @@ Public Class FrmPhoto
            (s, FileMode.Open, FileAccess.Read, FileShare.Read)
                 Dim buffer(fs.Length - 1) As Byte
                 fs.Read(buffer, 0, fs.Length)
-                Dim imgPhoto As Image = Image.FromStream(fs)
-                Return imgPhoto
+                Return Image.FromStream(fs)
             End Using
         Catch ex As Exception
             Console.WriteLine(ex.Message)

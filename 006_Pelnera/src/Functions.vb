@@ -1042,8 +1042,7 @@ Partial Module Functions
     ''' <remarks></remarks>
     Public Function IsContainsPoint(ByVal g As GMapControl, ByVal lat As Single, ByVal lng As Single) As Boolean
         ' Latitude comes first, then longitude, the order ViewArea.Contains takes.
-        Dim isV As Boolean = g.ViewArea.Contains(lat, lng)
-        Return isV
+        Return g.ViewArea.Contains(lat, lng)
     End Function
 
     ''' <summary>
@@ -1062,8 +1061,7 @@ Partial Module Functions
         minutes = myTimeSpanMinutes \ 60 - hours * 60
         seconds = myTimeSpanMinutes - hours * 3600 - minutes * 60
 
-        Dim str As String = String.Format("停车时长：{0}小时{1}分钟{2}秒{5}停车时段：{3}--{4}", hours, minutes, seconds, stopStartDate.ToString("HH时mm分ss秒"), stopEndDate.ToString("HH时mm分ss秒"), vbNewLine)
-        Return str
+        Return String.Format("停车时长：{0}小时{1}分钟{2}秒{5}停车时段：{3}--{4}", hours, minutes, seconds, stopStartDate.ToString("HH时mm分ss秒"), stopEndDate.ToString("HH时mm分ss秒"), vbNewLine)
     End Function
 
     ''' <summary>
