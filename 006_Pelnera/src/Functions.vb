@@ -621,10 +621,10 @@ Partial Module Functions
             ' is blue, and only a stopped one is coloured by its load and power state.
             If alert Then
                 Dim alerColor As System.Drawing.Color = Color.Red
-                ' Only the flashing colour depends on the alarm type: 171 flashes blue,
-                ' OtherAlarmMove flashes black, and every other alarm flashes red.
+                ' Only the flashing colour depends on the alarm type: 超时停车 flashes blue,
+                ' 车辆移动报警 flashes black, and every other alarm flashes red.
                 Select Case alertType
-                    Case 171
+                    Case EnumGBAlarm.超时停车
                         alerColor = Color.Blue
                     Case EnumGBAlarm.车辆移动报警
                         alerColor = Color.Black
