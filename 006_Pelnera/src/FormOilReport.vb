@@ -692,10 +692,10 @@ Partial Public Class FormOilReport
                     ' distance until the next refuel starts, with Distance/100000 as the unit. For
                     ' example, 50 over 400000 gives 12.50. With no later refuel the cell is 0.
                     If oilList.Item(i).OilState = EnumOilState.addOil And oilList.Item(i).TotalOil > 0 Then
-                        Dim soei As ClassExtendInfoReport = Me.GetNextAddOil(i, oilList)
-                        If (Not soei Is Nothing) Then
+                        Dim nextAddOil As ClassExtendInfoReport = Me.GetNextAddOil(i, oilList)
+                        If (Not nextAddOil Is Nothing) Then
                             Dim tag100km As Double
-                            tag100km = Math.Abs(oilList.Item(i).TotalOil / ((soei.PreExtendInfo.Distance - oilList.Item(i).PreExtendInfo.Distance) / 100000))
+                            tag100km = Math.Abs(oilList.Item(i).TotalOil / ((nextAddOil.PreExtendInfo.Distance - oilList.Item(i).PreExtendInfo.Distance) / 100000))
                             .Cells("oilPercent").Value = tag100km.ToString("f2")
                         Else
                             .Cells("oilPercent").Value = 0

@@ -234,11 +234,11 @@ Public Class FrmPassHere
     Private Sub addrManager_RecAddr(sender As Object, tr As ClassTrackAddr) Handles addrManager.RecAddr
         Try
             ' The sender must be the response, which carries the address text.
-            Dim addrRsq = DirectCast(sender, ClassAddrRsp)
+            Dim addrRsp = DirectCast(sender, ClassAddrRsp)
             ' One reply fills every row listed for the point.
             For Each kvp In tr.IndexList
                 With DataGridViewPassHere
-                    .Rows(kvp.Key).Cells("所在地").Value = addrRsq.Addr
+                    .Rows(kvp.Key).Cells("所在地").Value = addrRsp.Addr
                 End With
             Next
         Catch ex As Exception

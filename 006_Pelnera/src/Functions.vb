@@ -97,9 +97,9 @@ Partial Module Functions
     ''' <remarks></remarks>
     Public Function GetCopyRight() As String
 
-        Dim __myini As New ClassIniManager("pelnera")
+        Dim myIni As New ClassIniManager("pelnera")
         ' Reads the INI file on every call; nothing is cached here.
-        Return __myini.ReadIniValue(ClassIniManager.EnumINI.appCopyRight)
+        Return myIni.ReadIniValue(ClassIniManager.EnumINI.appCopyRight)
     End Function
 
     ''' <summary>
@@ -108,8 +108,8 @@ Partial Module Functions
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function GetDisplayTitle() As String
-        Dim __myini As New ClassIniManager("pelnera")
-        Return __myini.ReadIniValue(ClassIniManager.EnumINI.appDisplayTitle)
+        Dim myIni As New ClassIniManager("pelnera")
+        Return myIni.ReadIniValue(ClassIniManager.EnumINI.appDisplayTitle)
     End Function
 
     Public Function GetValideStr(ByVal isValide As EnumIsValideGps) As String
@@ -2418,11 +2418,11 @@ Partial Module Functions
             ' Opens a new tabbed document per call, even for the same file. A Nothing file shows
             ' nothing.
             If f IsNot Nothing Then
-                Dim __ReportTxt As New FormReportTxt
-                __ReportTxt.fileStr = f
-                __ReportTxt.TabText = title & "报表"
-                __ReportTxt.Text = title & "报表"
-                With __ReportTxt
+                Dim reportTxtForm As New FormReportTxt
+                reportTxtForm.fileStr = f
+                reportTxtForm.TabText = title & "报表"
+                reportTxtForm.Text = title & "报表"
+                With reportTxtForm
                     .ShowHint = WeifenLuo.WinFormsUI.Docking.DockState.Document
                     .Show(FrmMain.DockPanelMain)
                 End With
