@@ -1052,14 +1052,14 @@ Partial Module Functions
     ''' </summary>
     Public Function GetStopTimeStr(ByVal stopStartDate As Date, ByVal stopEndDate As Date)
         ' Total span in whole seconds.
-        Dim myTimeSpanMinutes As Int32 = DateDiff(DateInterval.Second, stopStartDate, stopEndDate)
+        Dim totalSeconds As Int32 = DateDiff(DateInterval.Second, stopStartDate, stopEndDate)
         Dim minutes As Int32
         Dim hours As Int32
         Dim seconds As Int32
 
-        hours = myTimeSpanMinutes \ 3600
-        minutes = myTimeSpanMinutes \ 60 - hours * 60
-        seconds = myTimeSpanMinutes - hours * 3600 - minutes * 60
+        hours = totalSeconds \ 3600
+        minutes = totalSeconds \ 60 - hours * 60
+        seconds = totalSeconds - hours * 3600 - minutes * 60
 
         Return String.Format("停车时长：{0}小时{1}分钟{2}秒{5}停车时段：{3}--{4}", hours, minutes, seconds, stopStartDate.ToString("HH时mm分ss秒"), stopEndDate.ToString("HH时mm分ss秒"), vbNewLine)
     End Function
