@@ -145,11 +145,9 @@ Public Class FormCallPhoneBlack
                 MsgBox("查询失败" & j.GResult, MsgBoxStyle.Critical)
                 Return Nothing
             End If
-            Dim list = New List(Of ClassTaxiCallPhoneBlack)
             ' On success GResult holds compressed JSON; on failure it holds the text appended to
             ' the error message.
-            list = jsHelper.JsonDeserializerUzip(Of List(Of ClassTaxiCallPhoneBlack))(j.GResult)
-            Return list
+            Return jsHelper.JsonDeserializerUzip(Of List(Of ClassTaxiCallPhoneBlack))(j.GResult)
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical)
