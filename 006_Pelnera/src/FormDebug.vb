@@ -62,7 +62,7 @@ Public Class FormDebug
             srcBytes = NetLibrary.ModuleHex.ConvertHexStringToArray1(srcHex)
             ' Each line is the time, then the bytes as dashed hex, then the same bytes as
             ' default-code-page text, with no separator. Bytes 41 42 give "41-42AB".
-            .AppendText(String.Format("{0}---{1}{2}{3}", Now.ToString("yyyy-MM-dd HH:mm:ss"), BitConverter.ToString(srcBytes), System.Text.Encoding.Default.GetString(srcBytes), Chr(13) + Chr(10)))
+            .AppendText(String.Format("{0}---{1}{2}{3}", Now.ToString("yyyy-MM-dd HH:mm:ss"), BitConverter.ToString(srcBytes), System.Text.Encoding.Default.GetString(srcBytes), vbCrLf))
             .ScrollToCaret()
         End With
     End Sub
@@ -71,7 +71,7 @@ Public Class FormDebug
     Sub BatchSend(ByVal sendStr As String)
         If sendStr.Length = 0 Then Exit Sub
         With RichTextBoxRec
-            .AppendText(String.Format("{0}---{1}{2}", Now.ToString("yyyy-MM-dd HH:mm:ss"), sendStr, Chr(13) + Chr(10)))
+            .AppendText(String.Format("{0}---{1}{2}", Now.ToString("yyyy-MM-dd HH:mm:ss"), sendStr, vbCrLf))
             '移动插入符号到末尾。ScrollToCaret方法是将光标移动到当前插入点位置。  
             .ScrollToCaret()
         End With
