@@ -128,8 +128,7 @@ Public Class ClassHashtableHelper(Of T)
         Try
             If key Is Nothing Then Return False
             Dim o As T
-            Dim flag As Boolean = ht.TryRemove(key, o)
-            Return flag
+            Return ht.TryRemove(key, o)
 
         Catch ex As Exception
             ClassMyLog.WriteException(ex, "hashtable Remove")
@@ -341,8 +340,7 @@ Public Class ClassHashtableHelperWithTimer(Of T)
                 checkTimer.Start()
             End If
             Dim o As T
-            Dim flag As Boolean = ht.TryRemove(key, o)
-            Return flag
+            Return ht.TryRemove(key, o)
 
         Catch ex As Exception
             ClassMyLog.WriteException(ex, "hashtable Remove")

@@ -103,8 +103,7 @@ Public Class ClassIniOpr
                 iniDirName = GetCurrentRunningDir() + ProgramName & ".ini"
             End If
             Dim readValue As IniData = iniOpr.ReadFile(iniDirName, System.Text.Encoding.UTF8)
-            Dim vl = readValue.Sections(iniSec)(Section)
-            Return vl
+            Return readValue.Sections(iniSec)(Section)
 
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "ReadINIW:" & Section)

@@ -121,8 +121,7 @@ Public Class ClassJSONHelper
             Using msObj As New MemoryStream()
                 ser.WriteObject(msObj, t1)
                 Dim str As String = System.Text.Encoding.UTF8.GetString(msObj.ToArray())
-                Dim zipped As String = ZipNs(str, Base64FormattingOptions.None)
-                Return zipped
+                Return ZipNs(str, Base64FormattingOptions.None)
             End Using
         Catch ex As Exception
         End Try
@@ -266,8 +265,7 @@ Public Class ClassJSONHelper
         ' Dates become "yyyy-MM-dd HH:mm:ss" local text, which Json.NET then parses into DateTime
         ' properties.
         jsStr = reg.Replace(jsStr, m)
-        Dim d = JsonConvert.DeserializeObject(Of t)(jsStr)
-        Return d
+        Return JsonConvert.DeserializeObject(Of t)(jsStr)
     End Function
 
 
@@ -277,8 +275,7 @@ Public Class ClassJSONHelper
         Dim reg As New Regex(patternJS_Date)
         Dim m As New MatchEvaluator(AddressOf ConvertDateStringToJsonDateJS)
         jsStr = reg.Replace(jsStr, m)
-        Dim d = JsonConvert.DeserializeObject(Of t)(jsStr)
-        Return d
+        Return JsonConvert.DeserializeObject(Of t)(jsStr)
     End Function
 
 #End Region

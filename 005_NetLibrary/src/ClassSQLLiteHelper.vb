@@ -200,8 +200,7 @@ Public Class ClassSQLLiteHelper
                     '创建表命令
                     sqlCmd.CommandText = $"CREATE TABLE if not exists {tableName}({String.Join(",", strArr)})"
 
-                    Dim effNum As Integer = sqlCmd.ExecuteNonQuery()
-                    Return effNum
+                    Return sqlCmd.ExecuteNonQuery()
                 End Using
             End Using
         Catch ex As Exception
@@ -221,8 +220,7 @@ Public Class ClassSQLLiteHelper
                     ' Both names go in unquoted, so each must be a valid SQLite identifier. A
                     ' missing table or a name already taken throws and returns -1.
                     sqlCmd.CommandText = $"ALTER TABLE {oldTableName} RENAME TO {newTableName}"
-                    Dim effNum As Integer = sqlCmd.ExecuteNonQuery()
-                    Return effNum
+                    Return sqlCmd.ExecuteNonQuery()
                 End Using
             End Using
         Catch ex As Exception

@@ -136,8 +136,7 @@ Public Class ClassWebApiCallSync(Of T)
             ' The open response is returned to the caller, who must close or dispose it. On
             ' failure the result is Nothing and the message is appended to sb, so sb must not be
             ' Nothing.
-            Dim response As HttpWebResponse = DirectCast(request.GetResponse(), HttpWebResponse)
-            Return response
+            Return DirectCast(request.GetResponse(), HttpWebResponse)
         Catch exp As Exception
             sb.Append("CreatePostHttpResponse" + exp.Message + exp.StackTrace + String.Format(" callSrc:{0},url:{1}", _src, url))
         End Try
@@ -174,8 +173,7 @@ Public Class ClassWebApiCallSync(Of T)
                 Using stream As Stream = request.GetRequestStream()
                     stream.Write(data, 0, data.Length)
                 End Using
-                Dim response As HttpWebResponse = DirectCast(request.GetResponse(), HttpWebResponse)
-                Return response
+                Return DirectCast(request.GetResponse(), HttpWebResponse)
             End If
         Catch exp As Exception
             sb.Append("CreatePostHttpResponse" + exp.Message + exp.StackTrace + String.Format(" callSrc:{0},url:{1}", _src, url))

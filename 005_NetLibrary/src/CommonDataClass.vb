@@ -449,8 +449,7 @@ Public Class ClassMVCCallSync(Of T)
                     ' This is set before deserializing, so a parse failure still leaves it True
                     ' and the method returns Nothing.
                     isSuccess = True
-                    Dim Result = jj.Deserialize(Of T)(sCharSet)
-                    Return Result
+                    Return jj.Deserialize(Of T)(sCharSet)
 
                 End Using
             End Using

@@ -172,8 +172,7 @@ Public Module ModuleConvert
             Array.Reverse(temp)
         End If
 
-        Dim f As Single = BitConverter.ToSingle(temp, 0)
-        Return f
+        Return BitConverter.ToSingle(temp, 0)
     End Function
 
 End Module

@@ -13,8 +13,7 @@ Public Module ModuleDate
             ' Hex turns a packed-decimal byte into its digit text, and String + Integer adds
             ' numerically, so 0x15 reads as 15 and the year becomes 2015. Failures return Now and
             ' are not logged.
-            Dim t As Date = New Date(Hex(bcd(0)) + 2000, Hex(bcd(1)), Hex(bcd(2)), Hex(bcd(3)), Hex(bcd(4)), Hex(bcd(5)))
-            Return t
+            Return New Date(Hex(bcd(0)) + 2000, Hex(bcd(1)), Hex(bcd(2)), Hex(bcd(3)), Hex(bcd(4)), Hex(bcd(5)))
         Catch ex As Exception
         End Try
         Return Now
@@ -29,8 +28,7 @@ Public Module ModuleDate
             ' Hex of the two-digit decimal text gives back the byte's hex digits, and String +
             ' String concatenates, so bytes 0x20 and 0x15 become "20" & "15", year 2015. Any
             ' exception, including a short array, returns Now without logging.
-            Dim t As Date = New Date(Hex(bcd(0).ToString("d2")) + Hex(bcd(1).ToString("d2")), Hex(bcd(2)), Hex(bcd(3)), Hex(bcd(4)), Hex(bcd(5)), Hex(bcd(6)))
-            Return t
+            Return New Date(Hex(bcd(0).ToString("d2")) + Hex(bcd(1).ToString("d2")), Hex(bcd(2)), Hex(bcd(3)), Hex(bcd(4)), Hex(bcd(5)), Hex(bcd(6)))
         Catch ex As Exception
         End Try
         Return Now
@@ -44,8 +42,7 @@ Public Module ModuleDate
         ' Seven bytes from startIndex. There is no Try, so a short array or invalid field throws.
         Array.Copy(recBytes, startIndex, arrBcd, 0, arrBcd.Length)
 
-        Dim dt As Date = New DateTime(Hex(arrBcd(0).ToString("d2")) + Hex(arrBcd(1).ToString("d2")), Hex(arrBcd(2)), Hex(arrBcd(3)), Hex(arrBcd(4)), Hex(arrBcd(5)), Hex(arrBcd(6)))
-        Return dt
+        Return New DateTime(Hex(arrBcd(0).ToString("d2")) + Hex(arrBcd(1).ToString("d2")), Hex(arrBcd(2)), Hex(arrBcd(3)), Hex(arrBcd(4)), Hex(arrBcd(5)), Hex(arrBcd(6)))
     End Function
     Public Function ConvertBcdHexToDateFullYear(bcdStr As String) As Date
         Try
@@ -104,8 +101,7 @@ Public Module ModuleDate
     ''' </summary>
     Public Function ConvertBcdToDate(bcd() As Byte) As Date
         Try
-            Dim t As Date = New Date(bcd(0) + 2000, bcd(1), bcd(2), bcd(3), bcd(4), bcd(5))
-            Return t
+            Return New Date(bcd(0) + 2000, bcd(1), bcd(2), bcd(3), bcd(4), bcd(5))
         Catch ex As Exception
         End Try
         Return Now
@@ -114,15 +110,13 @@ Public Module ModuleDate
     Public Function ConvertBcdToDateFullYear(bcd() As Byte) As Date
         ' These bytes hold plain binary values. Each is padded to two digits and the strings
         ' concatenate, so 20 and 5 give "2005". There is no Try, so an out-of-range field throws.
-        Dim t As Date = New Date(bcd(0).ToString("d2") + bcd(1).ToString("d2"), bcd(2), bcd(3), bcd(4), bcd(5), bcd(6))
-        Return t
+        Return New Date(bcd(0).ToString("d2") + bcd(1).ToString("d2"), bcd(2), bcd(3), bcd(4), bcd(5), bcd(6))
     End Function
     Public Function ConvertBcdToDateFullYear(recBytes() As Byte, startIndex As Integer) As Date
         Dim arrBcd(6) As Byte
         Array.Copy(recBytes, startIndex, arrBcd, 0, arrBcd.Length)
 
-        Dim dt As Date = New DateTime(arrBcd(0).ToString("d2") + arrBcd(1).ToString("d2"), arrBcd(2), arrBcd(3), arrBcd(4), arrBcd(5), arrBcd(6))
-        Return dt
+        Return New DateTime(arrBcd(0).ToString("d2") + arrBcd(1).ToString("d2"), arrBcd(2), arrBcd(3), arrBcd(4), arrBcd(5), arrBcd(6))
     End Function
     Public Function ConvertBcdToDateFullYear(bcdStr As String) As Date
         Try
@@ -186,12 +180,10 @@ Public Module ModuleDate
 
     Public Function ConvertDateToBcd(d As Date) As Byte()
         ' "yy" keeps only the last two year digits; the readers add 2000 back.
-        Dim ba As Byte() = ModuleBCD.GetBCDArray(d.ToString("yyMMddHHmmss"), 12, "")
-        Return ba
+        Return ModuleBCD.GetBCDArray(d.ToString("yyMMddHHmmss"), 12, "")
     End Function
     Public Function ConvertDateToBcdFullYear(d As Date) As Byte()
-        Dim ba As Byte() = ModuleBCD.GetBCDArray(d.ToString("yyyyMMddHHmmss"), 14, "")
-        Return ba
+        Return ModuleBCD.GetBCDArray(d.ToString("yyyyMMddHHmmss"), 14, "")
     End Function
 
     Public Function GetDateFromBytes(recBytes() As Byte, startIndex As Integer) As Date
@@ -259,14 +251,12 @@ Public Module ModuleDate
         ' Unspecified.
         Dim dt As New DateTime(1970, 1, 1, 0, 0, 0)
 
-        Dim d As Date = DateAdd(DateInterval.Second, t, dt)
-        Return d
+        Return DateAdd(DateInterval.Second, t, dt)
     End Function
 
     Public Function GetDateFromUtc(t As Long) As Date
         Dim dt As New DateTime(1970, 1, 1, 0, 0, 0)
-        Dim d As Date = DateAdd(DateInterval.Second, t, dt)
-        Return d
+        Return DateAdd(DateInterval.Second, t, dt)
     End Function
     Public Function GetDateFromUtcLocalTime(ByVal t As Long) As Date
         Dim dt As New DateTime(1970, 1, 1)
@@ -275,8 +265,7 @@ Public Module ModuleDate
         ' at the epoch, not at the target time.
         Dim localdt As DateTime = TimeZone.CurrentTimeZone.ToLocalTime(dt)
 
-        Dim d As Date = DateAdd(DateInterval.Second, t, localdt)
-        Return d
+        Return DateAdd(DateInterval.Second, t, localdt)
     End Function
     Public Function ConvertDateToUtcLocalTime(ByVal d As Date) As Long
         Dim dt As New DateTime(1970, 1, 1)
@@ -285,16 +274,14 @@ Public Module ModuleDate
 
         ' Inverse of GetDateFromUtcLocalTime. d is taken as local wall time, so at UTC+8, 08:00 on
         ' the epoch day gives 0.
-        Dim t As Long = DateDiff(DateInterval.Second, localdt, d)
-        Return t
+        Return DateDiff(DateInterval.Second, localdt, d)
     End Function
     Public Function ConvertDateToUtc(d As Date) As Long
         Dim dt As New DateTime(1970, 1, 1, 0, 0, 0)
 
         ' d's Kind is ignored. The count runs from an unshifted epoch, so it is Unix seconds only
         ' if d already holds UTC wall time.
-        Dim t As Long = DateDiff(DateInterval.Second, dt, d)
-        Return t
+        Return DateDiff(DateInterval.Second, dt, d)
     End Function
     Public Function ConvertDateToUtcBytes(ByVal d As Date) As Byte()
         Dim dt As New DateTime(1970, 1, 1, 0, 0, 0)
@@ -791,8 +778,7 @@ Public Module ModuleDate
 
         ' Works on raw ticks, so Kind is ignored and sub-millisecond precision is kept. The result
         ' is positive when d2 is later.
-        Dim d0 As Double = t2.TotalMilliseconds - t1.TotalMilliseconds
-        Return d0
+        Return t2.TotalMilliseconds - t1.TotalMilliseconds
     End Function
 
 End Module

@@ -117,8 +117,7 @@ Public Module ModuleMqtt
         ' Mid is 1-based: index1 + 1 is the first character after the from-th slash, and the
         ' length stops just before the to-th slash. If to is not greater than from, the length is
         ' negative, which Mid rejects.
-        Dim ret As String = Mid(topic, index1 + 1, index2 - index1 - 1)
-        Return ret
+        Return Mid(topic, index1 + 1, index2 - index1 - 1)
     End Function
 
     '系统内部调用发送数据，有JSONIgnore标记的不会被发送
@@ -139,8 +138,7 @@ Public Module ModuleMqtt
                 .WithAtMostOnceQoS()
                 ' cmdType travels in the message's content-type property, not inside the payload.
                 .WithContentType(cmdType)
-                Dim pubResult = Await mc.PublishAsync(.Build(), cancellationToken)
-                Return pubResult
+                Return Await mc.PublishAsync(.Build(), cancellationToken)
             End With
         Catch ex As Exception
             ClassMyLog.WriteEntry(ex.Message)
@@ -163,8 +161,7 @@ Public Module ModuleMqtt
                 .WithPayload(sendStr)
                 .WithAtMostOnceQoS()
                 .WithContentType(cmdType)
-                Dim pubResult = Await mc.PublishAsync(.Build(), cancellationToken)
-                Return pubResult
+                Return Await mc.PublishAsync(.Build(), cancellationToken)
             End With
         Catch ex As Exception
             ClassMyLog.WriteEntry(ex.Message)
@@ -186,8 +183,7 @@ Public Module ModuleMqtt
                 .WithPayload(p)
                 .WithAtMostOnceQoS()
                 .WithContentType(cmdType)
-                Dim pubResult = Await mc.PublishAsync(.Build(), cancellationToken)
-                Return pubResult
+                Return Await mc.PublishAsync(.Build(), cancellationToken)
             End With
         Catch ex As Exception
             ClassMyLog.WriteEntry(ex.Message)

@@ -71,14 +71,12 @@ Public Module ModulePublicFunction
 
 
     Public Function FormatLng(d As Double) As Double
-        Dim d2 = CType(d * 1000000, Int64) / 1000000
-        Return d2
+        Return CType(d * 1000000, Int64) / 1000000
     End Function
 
     Public Function GetSystemRunningInfo() As String
         Using CurrentProcess = Process.GetCurrentProcess()
-            Dim s = String.Format("当前进程：{0},分页内存占用量:{1},无分页内存占用量：{2}，专用内存占用量：{3}，线程数量：{4},句柄数量：{5},启动时间：{6}，记录时间{7}", CurrentProcess.ProcessName, CurrentProcess.PagedMemorySize64, CurrentProcess.NonpagedSystemMemorySize64, CurrentProcess.PrivateMemorySize64, CurrentProcess.Threads.Count, CurrentProcess.HandleCount, CurrentProcess.StartTime, Now)
-            Return s
+            Return String.Format("当前进程：{0},分页内存占用量:{1},无分页内存占用量：{2}，专用内存占用量：{3}，线程数量：{4},句柄数量：{5},启动时间：{6}，记录时间{7}", CurrentProcess.ProcessName, CurrentProcess.PagedMemorySize64, CurrentProcess.NonpagedSystemMemorySize64, CurrentProcess.PrivateMemorySize64, CurrentProcess.Threads.Count, CurrentProcess.HandleCount, CurrentProcess.StartTime, Now)
         End Using
     End Function
 
@@ -239,8 +237,7 @@ Public Module ModulePublicFunction
             Dim tailBeginIndex = content.IndexOf("<", headerEndIndex)
             Dim header = Mid(content, 1, headerEndIndex + 1)
             Dim trailer = Mid(content, tailBeginIndex + 1)
-            Dim s = String.Format("{0}{1}{2}", header, replaceContent, trailer)
-            Return s
+            Return String.Format("{0}{1}{2}", header, replaceContent, trailer)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, Diagnostics.TraceEventType.Critical, "SetHtmlElement")
         End Try
@@ -250,8 +247,7 @@ Public Module ModulePublicFunction
     Public Function SetHtmlElementWithOuter(he As EnumHtmlElement, srcContent As String, replaceContent As String, startIndex As Integer) As String
         Try
             Dim content = GetHtmlElementOutSide(he, srcContent, startIndex)
-            Dim s = String.Format("{0}{1}{2}", content(0), replaceContent, content(1))
-            Return s
+            Return String.Format("{0}{1}{2}", content(0), replaceContent, content(1))
         Catch ex As Exception
             ClassMyLog.WriteException(ex, Diagnostics.TraceEventType.Critical, "SetHtmlElementWithOuter")
         End Try
@@ -259,8 +255,7 @@ Public Module ModulePublicFunction
     End Function
 
     Public Function FormatLngLat(d As Decimal) As Decimal
-        Dim d2 = CType(d * 1000, Int64) / 1000
-        Return d2
+        Return CType(d * 1000, Int64) / 1000
     End Function
 
 

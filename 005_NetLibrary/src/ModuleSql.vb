@@ -226,8 +226,7 @@ Public Module ModuleSql
     ''' <param name="dbStr"></param>
     ''' <returns></returns>
     Public Function OpenSQLServerConnection(dbStr As String) As SqlConnection
-        Dim cmd = New SqlConnection(dbStr)
-        Return cmd
+        Return New SqlConnection(dbStr)
     End Function
 
     ''' <summary>
@@ -236,8 +235,7 @@ Public Module ModuleSql
     ''' <param name="dbStr"></param>
     ''' <returns></returns>
     Public Function OpenMySqlServerConnnection(dbStr As String) As MySqlConnection
-        Dim cmd = New MySqlConnection(dbStr)
-        Return cmd
+        Return New MySqlConnection(dbStr)
     End Function
 
     ''' <summary>
@@ -246,8 +244,7 @@ Public Module ModuleSql
     ''' <param name="dbStr"></param>
     ''' <returns></returns>
     Public Function OpenPostGreSqlConnection(dbStr As String) As NpgsqlConnection
-        Dim cmd = New NpgsqlConnection(dbStr)
-        Return cmd
+        Return New NpgsqlConnection(dbStr)
     End Function
 
     ''' <summary>
@@ -256,8 +253,7 @@ Public Module ModuleSql
     ''' <param name="dbStr"></param>
     ''' <returns></returns>
     Public Function OpenSqlitConnection(dbStr As String) As SQLiteConnection
-        Dim cmd = New SQLiteConnection(dbStr)
-        Return cmd
+        Return New SQLiteConnection(dbStr)
     End Function
 
     ''' <summary>
@@ -567,8 +563,7 @@ Public Module ModuleSql
             End If
             lstValue.Add(value)
         Next
-        Dim cmdStr As String = String.Format("INSERT INTO {0} ({1}) VALUES ({2})", tableName, String.Join(",", lst), String.Join(",", lstValue))
-        Return cmdStr
+        Return String.Format("INSERT INTO {0} ({1}) VALUES ({2})", tableName, String.Join(",", lst), String.Join(",", lstValue))
     End Function
 
     ''' <summary>

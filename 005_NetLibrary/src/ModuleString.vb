@@ -256,8 +256,7 @@ Public Module ModuleString
     Public Function ConvertStringToArray2312(s As String) As Byte()
         If s Is Nothing Then
             ' Nothing encodes to an empty array instead of throwing.
-            Dim resultBytes As Byte() = New Byte(-1) {}
-            Return resultBytes
+            Return New Byte(-1) {}
         End If
         Return System.Text.Encoding.GetEncoding("GB2312").GetBytes(s)
     End Function
@@ -270,8 +269,7 @@ Public Module ModuleString
     <Runtime.CompilerServices.Extension()>
     Public Function ConvertStringToArray(s As String) As Byte()
         If s Is Nothing Then
-            Dim resultBytes As Byte() = New Byte(-1) {}
-            Return resultBytes
+            Return New Byte(-1) {}
         End If
         Return System.Text.Encoding.GetEncoding("GBK").GetBytes(s)
     End Function
@@ -341,8 +339,7 @@ Public Module ModuleString
         ' "中" with 2 gives "0中", three bytes.
         s = StrDup(s, l)
 
-        Dim bytes As Byte() = System.Text.Encoding.GetEncoding("GBK").GetBytes(s)
-        Return bytes
+        Return System.Text.Encoding.GetEncoding("GBK").GetBytes(s)
     End Function
 
     <Runtime.CompilerServices.Extension()>

@@ -146,8 +146,7 @@ Namespace GarroRel
                 ls.Add(pare)
                 Dim api = New ClassWebApiCallSync(Of T)("ClassYktBalanceManager_ GetAccessResult", _isWriteLog, ls)
 
-                Dim result = api.GetWebApiCallData(url, "", isSuccess, errStr)
-                Return result
+                Return api.GetWebApiCallData(url, "", isSuccess, errStr)
             Catch ex As Exception
                 ' On an exception the function returns Nothing. isSuccess keeps whatever value it
                 ' had before the failure.

@@ -21,8 +21,7 @@ Namespace Material
             Return res
         End Function
         Public Function GetClassFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As ClassStore Implements InterfaceSqlCommonNew(Of ClassStore).GetClassFromReader
-            Dim res As ClassStore = ModuleSql.GetClassFromDataReader(Of ClassStore)(sqlConn, cmdTxt, tag)
-            Return res
+            Return ModuleSql.GetClassFromDataReader(Of ClassStore)(sqlConn, cmdTxt, tag)
         End Function
         Public Function GetClassFromReader(r As IDataReader) As ClassStore Implements InterfaceSqlCommonNew(Of ClassStore).GetClassFromReader
             Dim res As ClassStore =

@@ -123,8 +123,7 @@ Public Class ClassDWInfoManager
     End Function
 
     Function GetClassFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As ClassDwInfo Implements InterfaceSqlCommonNew(Of ClassDwInfo).GetClassFromReader
-        Dim result As ClassDwInfo = ModuleSql.GetClassFromDataReader(Of ClassDwInfo)(sqlConn, cmdTxt, tag)
-        Return result
+        Return ModuleSql.GetClassFromDataReader(Of ClassDwInfo)(sqlConn, cmdTxt, tag)
     End Function
 
     Function GetClassFromReader(r As IDataReader) As ClassDwInfo Implements InterfaceSqlCommonNew(Of ClassDwInfo).GetClassFromReader

@@ -129,13 +129,11 @@ Partial Public Class ClasswyFeeManager
 
 
     Public Function GetListFromReader(ByVal sqlConn As IDbConnection, ByVal cmdTxt As String, ByVal tag As String) As List(Of ClassWyFee) Implements InterfaceSqlCommonNew(Of ClassWyFee).GetListFromReader
-        Dim allList = ModuleSql.GetListFromDataReader(Of ClassWyFee)(sqlConn, cmdTxt, tag)
-        Return allList
+        Return ModuleSql.GetListFromDataReader(Of ClassWyFee)(sqlConn, cmdTxt, tag)
     End Function
 
     Public Function GetClassFromReader(ByVal sqlConn As IDbConnection, ByVal cmdTxt As String, ByVal tag As String) As ClassWyFee Implements InterfaceSqlCommonNew(Of ClassWyFee).GetClassFromReader
-        Dim allList = ModuleSql.GetClassFromDataReader(Of ClassWyFee)(sqlConn, cmdTxt, tag)
-        Return allList
+        Return ModuleSql.GetClassFromDataReader(Of ClassWyFee)(sqlConn, cmdTxt, tag)
     End Function
 
     Public Function GetClassFromReader(ByVal r As IDataReader) As ClassWyFee Implements InterfaceSqlCommonNew(Of ClassWyFee).GetClassFromReader
@@ -264,8 +262,7 @@ EndHere:
 
     Public Function GetClassByID(sqlCon As IDbConnection, id As Integer) As ClassWyFee Implements InterfaceSqlCommonNew(Of ClassWyFee).GetClassByFlag
         Dim cmdFetchOne = String.Format("select  * from wy_fee where id={0}", id)
-        Dim cls As ClassWyFee = GetClassFromReader(sqlCon, cmdFetchOne, String.Format("{0} GetClassByID", tag))
-        Return cls
+        Return GetClassFromReader(sqlCon, cmdFetchOne, String.Format("{0} GetClassByID", tag))
     End Function
     Public Function GetLast(sqlCon As IDbConnection, centersn As Integer) As ClassWyFee Implements InterfaceSqlCommonNew(Of ClassWyFee).GetLast
         ' Picks this creator's row with the highest id.

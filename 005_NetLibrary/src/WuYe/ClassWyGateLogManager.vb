@@ -26,14 +26,12 @@ Public Class ClassWyGateLogManager
     ''' </summary>
     Public Function GetListFromReader(ByVal sqlConn As IDbConnection, cmdTxt As String,
                                        ByVal tag As String) As List(Of ClassGateLog) Implements InterfaceSqlCommonNew(Of ClassGateLog).GetListFromReader
-        Dim list = ModuleSql.GetListFromDataReader(Of ClassGateLog)(sqlConn, cmdTxt, tag)
-        Return list
+        Return ModuleSql.GetListFromDataReader(Of ClassGateLog)(sqlConn, cmdTxt, tag)
     End Function
 
     Public Function GetClassFromReader(ByVal sqlConn As IDbConnection, cmdTxt As String,
                                        ByVal tag As String) As ClassGateLog Implements InterfaceSqlCommonNew(Of ClassGateLog).GetClassFromReader
-        Dim s = ModuleSql.GetClassFromDataReader(Of ClassGateLog)(sqlConn, cmdTxt, tag)
-        Return s
+        Return ModuleSql.GetClassFromDataReader(Of ClassGateLog)(sqlConn, cmdTxt, tag)
     End Function
 
     Public Function GetClassFromReader(r As IDataReader) As ClassGateLog Implements InterfaceSqlCommonNew(Of ClassGateLog).GetClassFromReader

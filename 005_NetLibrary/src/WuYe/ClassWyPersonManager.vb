@@ -89,13 +89,11 @@ Namespace WuYe
 
         End Function
         Public Function GetListFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As List(Of ClassWyPerson) Implements InterfaceSqlCommonNew(Of ClassWyPerson).GetListFromReader
-            Dim list = ModuleSql.GetListFromDataReader(Of ClassWyPerson)(sqlConn, cmdTxt, tag)
-            Return list
+            Return ModuleSql.GetListFromDataReader(Of ClassWyPerson)(sqlConn, cmdTxt, tag)
         End Function
 
         Public Function GetClassFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As ClassWyPerson Implements InterfaceSqlCommonNew(Of ClassWyPerson).GetClassFromReader
-            Dim item = ModuleSql.GetClassFromDataReader(Of ClassWyPerson)(sqlConn, cmdTxt, tag)
-            Return item
+            Return ModuleSql.GetClassFromDataReader(Of ClassWyPerson)(sqlConn, cmdTxt, tag)
         End Function
 
         Public Function GetClassFromReader(r As IDataReader) As ClassWyPerson Implements InterfaceSqlCommonNew(Of ClassWyPerson).GetClassFromReader
@@ -183,8 +181,7 @@ where wy_person.gxsj>='{DateAdd(DateInterval.Minute, lastMinutes, Now)}'"
             Try
                 Dim item = t
                 Dim sqlstr = $"delete from wy_Person where id={t.id}"
-                Dim r = ModuleSql.SqlExecuteNonQuery(sqlCon, sqlstr)
-                Return r
+                Return ModuleSql.SqlExecuteNonQuery(sqlCon, sqlstr)
             Catch ex As Exception
                 ClassMyLog.WriteException(ex, $"{tag} Delete")
                 Return -1
@@ -193,8 +190,7 @@ where wy_person.gxsj>='{DateAdd(DateInterval.Minute, lastMinutes, Now)}'"
         Public Function DeleteByFlag(sqlCon As IDbConnection, id As Integer) As Integer Implements InterfaceSqlCommonNew(Of ClassWyPerson).DeleteByFlag
             Try
                 Dim sqlstr = $"delete from wy_Person where id={id}"
-                Dim r = ModuleSql.SqlExecuteNonQuery(sqlCon, sqlstr)
-                Return r
+                Return ModuleSql.SqlExecuteNonQuery(sqlCon, sqlstr)
             Catch ex As Exception
                 ClassMyLog.WriteException(ex, $"{tag} DeleteByID")
                 Return -1
@@ -240,8 +236,7 @@ where wy_person.gxsj>='{DateAdd(DateInterval.Minute, lastMinutes, Now)}'"
 
         Public Function UpdateDelete(sqlCon As IDbConnection, id As Integer) As Integer
             Dim sqlstr = $"update wy_Person set scbs='Y',scsj='{Now}',gxsj='{Now}' where id={id}"
-            Dim r = ModuleSql.SqlExecuteNonQuery(sqlCon, sqlstr)
-            Return r
+            Return ModuleSql.SqlExecuteNonQuery(sqlCon, sqlstr)
 
 
         End Function

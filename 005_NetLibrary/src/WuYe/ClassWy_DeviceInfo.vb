@@ -366,13 +366,11 @@ Public Class ClassWyDeviceInfoManager
 
     End Sub
     Public Function GetListFromReader(sqlConn As IDbConnection, ByVal cmdTxt As String, ByVal tag As String) As List(Of ClassWyDeviceInfo) Implements InterfaceSqlCommonNew(Of ClassWyDeviceInfo).GetListFromReader
-        Dim datas = ModuleSql.GetListFromDataReader(Of ClassWyDeviceInfo)(sqlConn, cmdTxt, tag)
-        Return datas
+        Return ModuleSql.GetListFromDataReader(Of ClassWyDeviceInfo)(sqlConn, cmdTxt, tag)
 
     End Function
     Public Function GetClassFromReader(sqlConn As IDbConnection, ByVal cmdTxt As String, ByVal tag As String) As ClassWyDeviceInfo Implements InterfaceSqlCommonNew(Of ClassWyDeviceInfo).GetClassFromReader
-        Dim data = ModuleSql.GetClassFromDataReader(Of ClassWyDeviceInfo)(sqlConn, cmdTxt, tag)
-        Return data
+        Return ModuleSql.GetClassFromDataReader(Of ClassWyDeviceInfo)(sqlConn, cmdTxt, tag)
     End Function
 
     Public Function GetClassFromReader(r As IDataReader) As ClassWyDeviceInfo Implements InterfaceSqlCommonNew(Of ClassWyDeviceInfo).GetClassFromReader

@@ -108,12 +108,10 @@ Namespace WuYe
             Return l
         End Function
         Public Function GetClassFromReader(sqlConn As IDbConnection, cmdTxt As String, tag As String) As ClassWyHouse Implements InterfaceSqlCommonNew(Of ClassWyHouse).GetClassFromReader
-            Dim a As ClassWyHouse = GetClassFromDataReader(Of ClassWyHouse)(sqlConn, cmdTxt, tag)
-            Return a
+            Return GetClassFromDataReader(Of ClassWyHouse)(sqlConn, cmdTxt, tag)
         End Function
         Public Function GetClassFromReader(r As IDataReader) As ClassWyHouse Implements InterfaceSqlCommonNew(Of ClassWyHouse).GetClassFromReader
-            Dim a As ClassWyHouse = GetClassFromDataReader(Of ClassWyHouse)(r, $"{tag} GetClassFromReader")
-            Return a
+            Return GetClassFromDataReader(Of ClassWyHouse)(r, $"{tag} GetClassFromReader")
         End Function
         '文本值去空格并转义单引号
         Private Shared Function SqlText(value As String) As String
