@@ -201,17 +201,17 @@ Public Module ModuleDate
         Dim index As Integer = 0
         ' Year must be 2000 to 2255, or the narrowing to Byte throws OverflowException. Fields are
         ' stored as plain binary, not packed decimal.
-        dateB(index) = CInt(d.Year - 2000)
+        dateB(index) = d.Year - 2000
         index += 1
-        dateB(index) = CInt(d.Month)
+        dateB(index) = d.Month
         index += 1
-        dateB(index) = CInt(d.Day)
+        dateB(index) = d.Day
         index += 1
-        dateB(index) = CInt(d.Hour)
+        dateB(index) = d.Hour
         index += 1
-        dateB(index) = CInt(d.Minute)
+        dateB(index) = d.Minute
         index += 1
-        dateB(index) = CInt(d.Second)
+        dateB(index) = d.Second
         Return dateB
     End Function
 

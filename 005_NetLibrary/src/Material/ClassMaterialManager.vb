@@ -213,7 +213,7 @@ Public Class ClassMaterialManager
     End Function
 
     Public Function Insert(sqlCon As IDbConnection, t As ClassMaterial) As Integer Implements InterfaceSqlCommonNew(Of ClassMaterial).Insert
-        Dim tClass As ClassMaterial = DirectCast(t, ClassMaterial)
+        Dim tClass As ClassMaterial = t
         Dim mtType As Integer = tClass.mtType
         ' The column list leaves out sn, so the database assigns it. createDate is always Now, so
         ' any value read from an imported sheet is discarded.
@@ -228,7 +228,7 @@ VALUES   ( '{SqlText(Trim(tClass.materialName))}','{SqlText(Trim(tClass.material
         Return SqlExecuteNonQuery(sqlCon, cmdTxt)
     End Function
     Public Function Update(sqlCon As IDbConnection, t As ClassMaterial) As Integer Implements InterfaceSqlCommonNew(Of ClassMaterial).Update
-        Dim tClass As ClassMaterial = DirectCast(t, ClassMaterial)
+        Dim tClass As ClassMaterial = t
 
         Dim mtType As Integer = tClass.mtType
 
