@@ -396,7 +396,7 @@ Public Class GBTerminalMsgManagerTests
 
     <Fact>
     Public Sub SendCache_HeadIsTheOldestCommand()
-        Dim c As New ClassGBsendCacheManager("issue42")
+        Dim c As New ClassGBsendCacheManager("sendcachehead")
         For serial As UShort = 1 To 3
             c.add(Sim, {CByte(serial)}, serial, &H8201)
             Threading.Thread.Sleep(20)
