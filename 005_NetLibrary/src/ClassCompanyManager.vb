@@ -188,7 +188,7 @@ owner_org_code='{33}', belongTo={34}  where sn={35}",
 FROM      company where  org_Type={0}", orgType)
         ' An orgType of 99 drops the filter, so every company is returned whatever its org
         ' type.
-        If orgType = 99 Then
+        If orgType = EnumOrgType.所有 Then
             cmdTxt = "SELECT   company.* FROM      company "
         End If
         Return GetListFromReader(sqlCon, cmdTxt, "ClassCompanyManager_ GetListByOrgType")

@@ -366,7 +366,7 @@ Public Class ClassTEnumsManager
 
         Dim sqlTxt As String = String.Format("SELECT * FROM tenums where enumType={0}", enumsBUM)
         ' 9999 is read as "every enum type" and removes the type filter.
-        If enumType = 9999 Then
+        If enumType = TenumsType.所有 Then
             sqlTxt = "SELECT * FROM tenums "
         End If
         Return GetListFromReader(sqlCon, sqlTxt, "ClassTEnumsManager_ GetListByEnumType")
