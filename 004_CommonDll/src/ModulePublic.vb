@@ -176,10 +176,10 @@ Public Module ModulePublic
     ''' Returns the index of the first zero byte, or -1 if there is none or tmp is empty.
     ''' </summary>
     Public Function GetZeroIndex(tmp As Byte()) As Integer
-        Dim deefNumi As Integer = 0
+        Dim index As Integer = 0
         For Each itm As Byte In tmp
-            If itm = 0 Then Return deefNumi
-            deefNumi += 1
+            If itm = 0 Then Return index
+            index += 1
         Next
 
         Return -1

@@ -207,12 +207,12 @@ Public Module ModuleZip
                     Using zs = New GZipStream(ms, CompressionMode.Decompress)
                         ReadAll(zs, backArr, maxLen)
                     End Using
-                    Dim zerotIndex As Integer = GetZeroIndex(backArr)
-                    If zerotIndex < 0 Then
+                    Dim zeroIndex As Integer = GetZeroIndex(backArr)
+                    If zeroIndex < 0 Then
                         Return Text.Encoding.UTF8.GetString(backArr)
 
                     Else
-                        Dim arr2((zerotIndex - 1)) As Byte
+                        Dim arr2((zeroIndex - 1)) As Byte
                         Array.Copy(backArr, 0, arr2, 0, arr2.Length)
 
                         Return Text.Encoding.UTF8.GetString(arr2)

@@ -228,8 +228,8 @@ Public Class ClassWriteDbHashable(Of T)
         Try
             While ie.MoveNext
                 Dim de As KeyValuePair(Of String, List(Of T)) = ie.Current
-                Dim scar As List(Of T) = de.Value
-                For Each sm As T In scar
+                Dim itemList As List(Of T) = de.Value
+                For Each sm As T In itemList
                     SetValue(sm, dt)
                 Next
             End While

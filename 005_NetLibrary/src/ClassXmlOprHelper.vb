@@ -24,11 +24,11 @@ Public Class ClassXmlOprHelper
         For Each itm In personList
             Dim node2 = CreateSubNode(doc, rootNode, "Row")
             For Each col In outPutCols
-                Dim outp2orName = col
+                Dim propertyName = col
                 ' An "id" column in any letter case is read from the guid property, but its
                 ' element is still named "id".
-                If col.ToLower = "id" Then outp2orName = "guid"
-                Dim obj = GetDataByPropertyByName(outp2orName, itm)
+                If col.ToLower = "id" Then propertyName = "guid"
+                Dim obj = GetDataByPropertyByName(propertyName, itm)
                 If TypeOf (obj) Is DateTime Then
                     Dim dt As DateTime = obj
                     ' A date on 1970-01-01 at any time of day is written as an empty element. Any

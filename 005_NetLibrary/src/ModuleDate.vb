@@ -631,13 +631,13 @@ Public Module ModuleDate
                 Dim weekNumber = cultureInfo.Calendar.GetWeekOfYear(d, cultureInfo.DateTimeFormat.CalendarWeekRule, cultureInfo.DateTimeFormat.FirstDayOfWeek)
                 Dim currentWeekNumber = cultureInfo.Calendar.GetWeekOfYear(Now, cultureInfo.DateTimeFormat.CalendarWeekRule, cultureInfo.DateTimeFormat.FirstDayOfWeek)
                 Dim dow = cultureInfo.Calendar.GetDayOfWeek(d)
-                Dim weedDay As Integer = dow
+                Dim dayInWeek As Integer = dow
                 If dow = DayOfWeek.Sunday Then
-                    weedDay = 7
+                    dayInWeek = 7
                 End If
                 ' Weeks run Monday to Sunday whatever the culture's FirstDayOfWeek. Sunday counts
                 ' as day 7, so a Wednesday (3) steps back 2 days.
-                sd = DateAdd(DateInterval.Day, -weedDay + 1, d)
+                sd = DateAdd(DateInterval.Day, -dayInWeek + 1, d)
 
                 sd = New DateTime(sd.Year, sd.Month, sd.Day)
                 ed = New DateTime(sd.Year, sd.Month, sd.Day, 23, 59, 59)

@@ -188,12 +188,12 @@ Public Module ModuleSql
     End Function
 
     Public Function ChangeType(obj As Object, conversionType As Type, provider As IFormatProvider) As Object
-        Dim nultType As Type = Nullable.GetUnderlyingType(conversionType)
-        If nultType IsNot Nothing Then
+        Dim underlyingType As Type = Nullable.GetUnderlyingType(conversionType)
+        If underlyingType IsNot Nothing Then
             If obj Is Nothing Then
                 Return Nothing
             End If
-            Return Convert.ChangeType(obj, nultType, provider)
+            Return Convert.ChangeType(obj, underlyingType, provider)
         End If
         If GetType(System.Enum).IsAssignableFrom(conversionType) Then
             Return [Enum].Parse(conversionType, obj.ToString)

@@ -50,7 +50,7 @@ Namespace WuYe
                         item.creator = centersn
                         item.createDate = Now
                     Next
-                    Dim rowInex = 0
+                    Dim rowIndex = 0
                     Dim sb As New StringBuilder
                     For Each item In List
                         Dim oldItem = GetClassByID(sqlConn, item.id)
@@ -69,9 +69,9 @@ Namespace WuYe
 
                         If result > 0 Then
                         Else
-                            sb.Append($" 第{rowInex}行导入时{errType}失败; ")
+                            sb.Append($" 第{rowIndex}行导入时{errType}失败; ")
                         End If
-                        rowInex += 1
+                        rowIndex += 1
                     Next
                     If sb.ToString.Length > 0 Then
                         err = $"{err} {sb.ToString}"
