@@ -362,9 +362,8 @@ Public Class ClassTEnumsManager
     End Function
 
     Public Function GetListByEnumType(sqlCon As IDbConnection, enumType As Integer) As List(Of ClassTEnums)
-        Dim enumsBUM As Integer = enumType
 
-        Dim sqlTxt As String = String.Format("SELECT * FROM tenums where enumType={0}", enumsBUM)
+        Dim sqlTxt As String = String.Format("SELECT * FROM tenums where enumType={0}", enumType)
         ' 9999 is read as "every enum type" and removes the type filter.
         If enumType = TenumsType.所有 Then
             sqlTxt = "SELECT * FROM tenums "
