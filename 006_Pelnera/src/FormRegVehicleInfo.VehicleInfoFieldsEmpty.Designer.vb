@@ -1,5 +1,0 @@
-Partial Class FormRegVehicleInfo
-    Inherits WindowsControlLibrary.MyControls.YWinForm
-
-
-End Class

@@ -1,4 +1,0 @@
-Partial Class FrmVehicleCtrl
-    Inherits WindowsControlLibrary.MyControls.YWinForm
-
-End Class
