@@ -1,0 +1,3 @@
+Namespace JT808Server
+   
+End Namespace
