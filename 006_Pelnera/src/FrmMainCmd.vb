@@ -15,7 +15,7 @@ Partial Public Class FrmMain
         Try
             DoRecStrInvoke(CStr(myRecStr))
         Catch ex As Exception
-            My.Application.Log.WriteException(ex, TraceEventType.Critical, "ap")
+            My.Application.Log.WriteException(ex, TraceEventType.Critical, "DoRecStrThread")
         End Try
     End Sub
 

@@ -71,7 +71,7 @@ Partial Public Class FrmMain
                 End If
             End With
         Catch ex As Exception
-            My.Application.Log.WriteException(ex, TraceEventType.Critical, "ToolStripMenuItem5_Click")
+            My.Application.Log.WriteException(ex, TraceEventType.Critical, "ToolStripMenuItemMultiReport_Click")
         End Try
     End Sub
 
