@@ -399,8 +399,7 @@ Public Class ClassTangCiSetManager
             Using r As IDataReader = SqlGetReader(sqlCon, sqlstr, "GetLast")
 
                 While (r.Read())
-                    Dim model As ClassTangCiSet = GetClassFromReader(r)
-                    Return model
+                    Return GetClassFromReader(r)
                 End While
             End Using
         Catch ex As Exception
@@ -594,7 +593,7 @@ Public Class ClassTangCiSetManager
             " TangCiSet " &
             " SET vsn =" & model.vsn & ", orderSn =" & model.orderSn & ", createDate ='" & Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "', centersn =" & model.centersn & ", " &
             "tcState=" & CByte(model.tcState) & ", " &
-            "isAlwaysEnable='" & CType(model.isAlwaysEnable, Boolean) & "'," &
+            "isAlwaysEnable='" & model.isAlwaysEnable & "'," &
             "tcName='" & Replace(Trim(model.tcName), "'", "''") & "' " &
             " where tcSN=" & model.tcSN
             Return SqlExecuteNonQuery(sqlCon, sqlstr)

@@ -188,12 +188,12 @@ Public Module ModuleSql
     End Function
 
     Public Function ChangeType(obj As Object, conversionType As Type, provider As IFormatProvider) As Object
-        Dim nultType As Type = Nullable.GetUnderlyingType(conversionType)
-        If nultType IsNot Nothing Then
+        Dim underlyingType As Type = Nullable.GetUnderlyingType(conversionType)
+        If underlyingType IsNot Nothing Then
             If obj Is Nothing Then
                 Return Nothing
             End If
-            Return Convert.ChangeType(obj, nultType, provider)
+            Return Convert.ChangeType(obj, underlyingType, provider)
         End If
         If GetType(System.Enum).IsAssignableFrom(conversionType) Then
             Return [Enum].Parse(conversionType, obj.ToString)
@@ -226,8 +226,7 @@ Public Module ModuleSql
     ''' <param name="dbStr"></param>
     ''' <returns></returns>
     Public Function OpenSQLServerConnection(dbStr As String) As SqlConnection
-        Dim cmd = New SqlConnection(dbStr)
-        Return cmd
+        Return New SqlConnection(dbStr)
     End Function
 
     ''' <summary>
@@ -236,8 +235,7 @@ Public Module ModuleSql
     ''' <param name="dbStr"></param>
     ''' <returns></returns>
     Public Function OpenMySqlServerConnnection(dbStr As String) As MySqlConnection
-        Dim cmd = New MySqlConnection(dbStr)
-        Return cmd
+        Return New MySqlConnection(dbStr)
     End Function
 
     ''' <summary>
@@ -246,8 +244,7 @@ Public Module ModuleSql
     ''' <param name="dbStr"></param>
     ''' <returns></returns>
     Public Function OpenPostGreSqlConnection(dbStr As String) As NpgsqlConnection
-        Dim cmd = New NpgsqlConnection(dbStr)
-        Return cmd
+        Return New NpgsqlConnection(dbStr)
     End Function
 
     ''' <summary>
@@ -256,8 +253,7 @@ Public Module ModuleSql
     ''' <param name="dbStr"></param>
     ''' <returns></returns>
     Public Function OpenSqlitConnection(dbStr As String) As SQLiteConnection
-        Dim cmd = New SQLiteConnection(dbStr)
-        Return cmd
+        Return New SQLiteConnection(dbStr)
     End Function
 
     ''' <summary>
@@ -567,8 +563,7 @@ Public Module ModuleSql
             End If
             lstValue.Add(value)
         Next
-        Dim cmdStr As String = String.Format("INSERT INTO {0} ({1}) VALUES ({2})", tableName, String.Join(",", lst), String.Join(",", lstValue))
-        Return cmdStr
+        Return String.Format("INSERT INTO {0} ({1}) VALUES ({2})", tableName, String.Join(",", lst), String.Join(",", lstValue))
     End Function
 
     ''' <summary>

@@ -49,8 +49,7 @@ Partial Public Class FormOilReport
     ''' </summary>
     Sub InitDgvForOilReport(ByVal dgv As DataGridView)
         Try
-            Dim dgvTmp As DataGridView = dgv
-            With dgvTmp
+            With dgv
                 .Dock = DockStyle.Fill
                 .ContextMenuStrip = Me.ContextMenuStripSaveDgv
                 .SelectionMode = DataGridViewSelectionMode.FullRowSelect
@@ -340,11 +339,10 @@ Partial Public Class FormOilReport
     ''' </summary>
     Sub BatchOilRunComplete(ByVal o As Object)
         Try
-            Dim result As Object = CType(o, Object)
-            Dim rlist As Single() = CType(result, Single())
+            Dim rlist As Single() = CType(o, Single())
             ' The implicit Integer conversion rounds half to even. A span from 10.5 to 56.0 is
             ' 45.5 and gives 46, while a span from 10.5 to 55.0 is 44.5 and gives 44.
-            Dim newDisValue As Integer = CSng(rlist(1) - rlist(0))
+            Dim newDisValue As Integer = rlist(1) - rlist(0)
             Dim carea As DataVisualization.Charting.ChartArea
             With Me.ChartReport
                 ' Clearing also removes the designer's ChartArea1, Series1 and Legend1, as well as
@@ -694,10 +692,10 @@ Partial Public Class FormOilReport
                     ' distance until the next refuel starts, with Distance/100000 as the unit. For
                     ' example, 50 over 400000 gives 12.50. With no later refuel the cell is 0.
                     If oilList.Item(i).OilState = EnumOilState.addOil And oilList.Item(i).TotalOil > 0 Then
-                        Dim soei As ClassExtendInfoReport = Me.GetNextAddOil(i, oilList)
-                        If (Not soei Is Nothing) Then
+                        Dim nextAddOil As ClassExtendInfoReport = Me.GetNextAddOil(i, oilList)
+                        If (Not nextAddOil Is Nothing) Then
                             Dim tag100km As Double
-                            tag100km = Math.Abs(oilList.Item(i).TotalOil / ((soei.PreExtendInfo.Distance - oilList.Item(i).PreExtendInfo.Distance) / 100000))
+                            tag100km = Math.Abs(oilList.Item(i).TotalOil / ((nextAddOil.PreExtendInfo.Distance - oilList.Item(i).PreExtendInfo.Distance) / 100000))
                             .Cells("oilPercent").Value = tag100km.ToString("f2")
                         Else
                             .Cells("oilPercent").Value = 0

@@ -1,7 +1,7 @@
 Imports WindowsControlLibrary
 
 ''' <summary>
-''' The reply handlers and helpers that DoRecStr (frmMain.7.vb) calls and that no other piece
+''' The reply handlers and helpers that DoRecStr (FrmMain.MessageDispatch.vb) calls and that no other piece
 ''' holds. Most replies come as "&lt;cmd&gt;,begin|list|end,...": begin empties what the last download
 ''' left, each list row is kept, end hands the rows to the window that asked for them.
 ''' </summary>
@@ -11,11 +11,11 @@ Partial Public Class FrmMain
     ''' Runs on a thread-pool thread for each received command (dataManager_RecNormalCmd) and
     ''' hands it to DoRecStr on the form's thread.
     ''' </summary>
-    Public Sub ap(ByVal myRecStr As Object)
+    Public Sub DoRecStrThread(ByVal myRecStr As Object)
         Try
             DoRecStrInvoke(CStr(myRecStr))
         Catch ex As Exception
-            My.Application.Log.WriteException(ex, TraceEventType.Critical, "ap")
+            My.Application.Log.WriteException(ex, TraceEventType.Critical, "DoRecStrThread")
         End Try
     End Sub
 

@@ -97,9 +97,9 @@ Partial Module Functions
     ''' <remarks></remarks>
     Public Function GetCopyRight() As String
 
-        Dim __myini As New ClassIniManager("pelnera")
+        Dim myIni As New ClassIniManager("pelnera")
         ' Reads the INI file on every call; nothing is cached here.
-        Return __myini.ReadIniValue(ClassIniManager.EnumINI.appCopyRight)
+        Return myIni.ReadIniValue(ClassIniManager.EnumINI.appCopyRight)
     End Function
 
     ''' <summary>
@@ -108,8 +108,8 @@ Partial Module Functions
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function GetDisplayTitle() As String
-        Dim __myini As New ClassIniManager("pelnera")
-        Return __myini.ReadIniValue(ClassIniManager.EnumINI.appDisplayTitle)
+        Dim myIni As New ClassIniManager("pelnera")
+        Return myIni.ReadIniValue(ClassIniManager.EnumINI.appDisplayTitle)
     End Function
 
     Public Function GetValideStr(ByVal isValide As EnumIsValideGps) As String
@@ -621,10 +621,10 @@ Partial Module Functions
             ' is blue, and only a stopped one is coloured by its load and power state.
             If alert Then
                 Dim alerColor As System.Drawing.Color = Color.Red
-                ' Only the flashing colour depends on the alarm type: 171 flashes blue,
-                ' OtherAlarmMove flashes black, and every other alarm flashes red.
+                ' Only the flashing colour depends on the alarm type: 超时停车 flashes blue,
+                ' 车辆移动报警 flashes black, and every other alarm flashes red.
                 Select Case alertType
-                    Case 171
+                    Case EnumGBAlarm.超时停车
                         alerColor = Color.Blue
                     Case EnumGBAlarm.车辆移动报警
                         alerColor = Color.Black
@@ -719,11 +719,11 @@ Partial Module Functions
             ' Line breaks are appended to speed, time and trackNo so the tooltip spans several
             ' lines. Power and load states show as their enum member names.
             Dim strTrackInfo As String = String.Format("车牌号:{0};速度:{1}时间:{2}点火状态:{3};加载状态:{4};顺序点:{5}油量:{6};里程:{7};温度:{8};高度:{9}",
-                                                       vno, CStr(.MyRecSpeed & vbNewLine),
-                                                       CStr(.MyRecDate & vbNewLine),
+                                                       vno, .MyRecSpeed & vbNewLine,
+                                                       .MyRecDate & vbNewLine,
                                                        [Enum].GetName(GetType(EnumIsPowerOn), .IsPowerOn),
                                                        [Enum].GetName(GetType(EnumLoadOnState), .IsLoadOn),
-                                                       CStr(trackNo & vbNewLine),
+                                                       trackNo & vbNewLine,
                                                        .Oil,
                                                        .Distance,
                                                        .temp,
@@ -1042,8 +1042,7 @@ Partial Module Functions
     ''' <remarks></remarks>
     Public Function IsContainsPoint(ByVal g As GMapControl, ByVal lat As Single, ByVal lng As Single) As Boolean
         ' Latitude comes first, then longitude, the order ViewArea.Contains takes.
-        Dim isV As Boolean = g.ViewArea.Contains(lat, lng)
-        Return isV
+        Return g.ViewArea.Contains(lat, lng)
     End Function
 
     ''' <summary>
@@ -1053,17 +1052,16 @@ Partial Module Functions
     ''' </summary>
     Public Function GetStopTimeStr(ByVal stopStartDate As Date, ByVal stopEndDate As Date)
         ' Total span in whole seconds.
-        Dim myTimeSpanMinutes As Int32 = DateDiff(DateInterval.Second, stopStartDate, stopEndDate)
+        Dim totalSeconds As Int32 = DateDiff(DateInterval.Second, stopStartDate, stopEndDate)
         Dim minutes As Int32
         Dim hours As Int32
         Dim seconds As Int32
 
-        hours = CInt(myTimeSpanMinutes \ 3600)
-        minutes = CInt(myTimeSpanMinutes \ 60 - hours * 60)
-        seconds = CInt(myTimeSpanMinutes - hours * 3600 - minutes * 60)
+        hours = totalSeconds \ 3600
+        minutes = totalSeconds \ 60 - hours * 60
+        seconds = totalSeconds - hours * 3600 - minutes * 60
 
-        Dim str As String = String.Format("停车时长：{0}小时{1}分钟{2}秒{5}停车时段：{3}--{4}", hours, minutes, seconds, stopStartDate.ToString("HH时mm分ss秒"), stopEndDate.ToString("HH时mm分ss秒"), vbNewLine)
-        Return str
+        Return String.Format("停车时长：{0}小时{1}分钟{2}秒{5}停车时段：{3}--{4}", hours, minutes, seconds, stopStartDate.ToString("HH时mm分ss秒"), stopEndDate.ToString("HH时mm分ss秒"), vbNewLine)
     End Function
 
     ''' <summary>
@@ -1926,7 +1924,7 @@ Partial Module Functions
 
             dt.Rows.Clear()
             For i As Integer = 0 To extend.Count - 1
-                Dim sm As ClassSendMsg = CType(extend.Item(i), ClassSendMsg)
+                Dim sm As ClassSendMsg = extend.Item(i)
                 Dim dr As DataRow = dt.NewRow()
                 dr.Item("vehicleNo") = sm.Vno
                 dr.Item("ColumnOil") = sm.Oil.ToString("f2")
@@ -2004,7 +2002,7 @@ Partial Module Functions
         Try
             dt.Rows.Clear()
             For i As Integer = 0 To extend.Count - 1
-                Dim sm As ClassSendMsg = CType(extend.Item(i), ClassSendMsg)
+                Dim sm As ClassSendMsg = extend.Item(i)
                 Dim dr As DataRow = dt.NewRow()
                 dr.Item("vehicleNo") = sm.Vno
                 dr.Item("ColumnOil") = sm.Oil.ToString("f2")
@@ -2420,11 +2418,11 @@ Partial Module Functions
             ' Opens a new tabbed document per call, even for the same file. A Nothing file shows
             ' nothing.
             If f IsNot Nothing Then
-                Dim __ReportTxt As New FormReportTxt
-                __ReportTxt.fileStr = f
-                __ReportTxt.TabText = title & "报表"
-                __ReportTxt.Text = title & "报表"
-                With __ReportTxt
+                Dim reportTxtForm As New FormReportTxt
+                reportTxtForm.fileStr = f
+                reportTxtForm.TabText = title & "报表"
+                reportTxtForm.Text = title & "报表"
+                With reportTxtForm
                     .ShowHint = WeifenLuo.WinFormsUI.Docking.DockState.Document
                     .Show(FrmMain.DockPanelMain)
                 End With

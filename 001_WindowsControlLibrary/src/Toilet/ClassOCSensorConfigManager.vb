@@ -234,8 +234,7 @@ Public Class ClassOCSensorConfigManager
             ' Only the first row is read; any further rows with the same key are ignored.
             Using r As IDataReader = SqlGetReader(sqlCon, sql, "GetClassBySn")
                 While r.Read
-                    Dim p As ClassOCSensorConfig = GetClassFromReader(r)
-                    Return p
+                    Return GetClassFromReader(r)
                 End While
             End Using
         Catch ex As Exception
@@ -265,8 +264,7 @@ Public Class ClassOCSensorConfigManager
             Dim sql As String = "select * FROM OcSensorConfig where sensorID=" & sensorID & " and terminalid='" & Replace(Trim(tid), "'", "''") & "' and sensorType=" & etype
             Using r As IDataReader = SqlGetReader(sqlCon, sql, "GetClassByTidSensorID")
                 While r.Read
-                    Dim p As ClassOCSensorConfig = GetClassFromReader(r)
-                    Return p
+                    Return GetClassFromReader(r)
                 End While
             End Using
         Catch ex As Exception
@@ -420,7 +418,7 @@ WHERE   (OcSensorConfig.terminalID LIKE '%{0}%' and Vehicle.VehicleEnableState='
 
     Public Function Insert(ByVal sqlCon As IDbConnection, t As ClassOCSensorConfig) As Integer Implements InterfaceSqlCommon(Of ClassOCSensorConfig).Insert
         Try
-            With CType(t, ClassOCSensorConfig)
+            With t
                 Dim sql As String = "INSERT INTO OcSensorConfig " & _
                                     " (sensorID, terminalID, displayName, installPos, createDate, sensorType, tag) " & _
                                     " VALUES(" & .sensorID & ",'" & Replace(Trim(.terminalid), "'", "''") & "' ,'" & Replace(Trim(.displayName), "'", "''") & "' ,'" & Replace(Trim(.installPos), "'", "''") & "' ,'" & .createDate.ToString("yyyy-MM-ddTHH:mm:ss.fff", Globalization.CultureInfo.InvariantCulture) & "'," & CByte(.sensorType) & ",'" & Replace(Trim(.tag), "'", "''") & "')"
@@ -446,7 +444,7 @@ WHERE   (OcSensorConfig.terminalID LIKE '%{0}%' and Vehicle.VehicleEnableState='
 
     Public Function Update(ByVal sqlCon As IDbConnection, t As ClassOCSensorConfig) As Integer Implements InterfaceSqlCommon(Of ClassOCSensorConfig).Update
         Try
-            With CType(t, ClassOCSensorConfig)
+            With t
                 Dim sql As String = "UPDATE    OcSensorConfig " & _
                                     " SET sensorID =" & .sensorID & ", terminalID ='" & Replace(Trim(.terminalid), "'", "''") & "', displayName ='" & Replace(Trim(.displayName), "'", "''") & "', installPos ='" & Replace(Trim(.installPos), "'", "''") & "', createDate ='" & Now.ToString("yyyy-MM-ddTHH:mm:ss.fff", Globalization.CultureInfo.InvariantCulture) & "',sensorType=" & CByte(.sensorType) & ",tag='" & Replace(Trim(.tag), "'", "''") & "' where sn=" & t.sn
                 Return SqlExecuteNonQuery(sqlCon, sql)
