@@ -329,6 +329,18 @@ Public Class GBTerminalMsgManagerTests
     End Sub
 
     <Fact>
+    Public Sub FtpUploadRequest_GoesOutAsTheUploadCommand9206()
+        Using link As New LoopbackLink
+            Dim m = NewManager()
+            Dim upload As New ClassGBAVFtpUpload With {.ip = "127.0.0.1", .port = 21}
+            m.CmdSendTerminalVideoFtpFileReq(Sim, link.Itcp, Nothing, Nothing, 0, upload, 0)
+            Dim f = link.ReceiveFrames(1).Last
+            Assert.Equal(&H9206, f.MsgId)
+            Assert.Equal(upload.ToBytes(), f.Body)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SendCache_ResendsUntilTheGeneralAnswer_ThenDropsTheCommand()
         Using link As New LoopbackLink
             Dim m = NewManager()

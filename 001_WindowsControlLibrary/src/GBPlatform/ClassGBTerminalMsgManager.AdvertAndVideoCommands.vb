@@ -645,7 +645,7 @@ Partial Public Class ClassGBTerminalMsgManager
             ' The serial number returned by BatchSendMsg is handed back ByRef so a later upload
             ' control can refer to it. If an exception occurs, the caller's value is left
             ' unchanged.
-            serialNo = BatchSendMsg(EnumGBMsgDefine.文件上传完成通知, terminalID, ftpUpload.ToBytes(), itcp, EnumGBIsNeedAck.需要确认, udpServer, ip, port)
+            serialNo = BatchSendMsg(EnumGBMsgDefine.文件上传指令, terminalID, ftpUpload.ToBytes(), itcp, EnumGBIsNeedAck.需要确认, udpServer, ip, port)
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "CmdSendTerminalVideoFtpFileReq")
         End Try
