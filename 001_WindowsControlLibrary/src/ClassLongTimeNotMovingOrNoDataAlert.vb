@@ -100,10 +100,10 @@ Public Class ClassLongTimeNotMovingOrNoDataAlert
             Else
                 Dim lastSm As ClassSendMsg = Me.firstStopSmHash(sm.MyTerminalID)
 
-                '当设置0,1分钟时,距离小于1米时我们认为他没有移动
-                Dim tmpDistanceTip As Double = 1
-                If lastSm.IsValideGpsInfo = EnumIsValideGps.基站定位 Then   '当状态为2时我们设置2分钟
-                    tmpDistanceTip = 2
+                '距离小于设置的不动距离(米)时我们认为他没有移动,GetDistance 以公里计
+                Dim tmpDistanceTip As Double = _notMovingDistance / 1000
+                If lastSm.IsValideGpsInfo = EnumIsValideGps.基站定位 Then   '基站定位时距离加倍
+                    tmpDistanceTip *= 2
                 End If
                 '新信息与已存在的最后一个位置信息比较
                 If NetLibrary.Mapx.ModuleMapx.GetDistance(Convert.ToDouble(lastSm.MyRecLongtitude), Convert.ToDouble(lastSm.MyRecLatitude), _

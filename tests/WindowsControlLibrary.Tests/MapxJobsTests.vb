@@ -1,7 +1,7 @@
 Imports NetLibrary.Mapx
 Imports WindowsControlLibrary
 
-''' <summary>001's ModuleMapx (track distance, the China box) and ClassTriangulation (a position from cell signal levels).</summary>
+''' <summary>001's ModuleMapx (track distance, the China box), ClassTriangulation (a position from cell signal levels) and the not-moving alert.</summary>
 Public Class MapxJobsTests
 
     <Fact>
@@ -31,5 +31,21 @@ Public Class MapxJobsTests
         t2.add(New MMapPoint(116.0F, 30.0F), -60)
         t2.add(New MMapPoint(116.2F, 30.0F), -80)
         Assert.Equal(116.0 + 0.2 / 11, CDbl(t2.location().X), 3)
+    End Sub
+
+    <Fact>
+    Public Sub NotMovingAlert_TakesItsDistanceSettingInMetres()
+        Dim alert As New ClassLongTimeNotMovingOrNoDataAlert(1, 100)
+        Dim raised As Integer
+        AddHandler alert.LongTimeNotMovingAlert, Sub(o, first, last) raised += 1
+        Dim fix = Function(lat As Double, hour As Integer) New ClassSendMsg With {.MyTerminalID = "T1", .MyRecLongtitude = 120, .MyRecLatitude = lat,
+            .MyRecDate = New Date(2024, 5, 6, hour, 0, 0), .IsValideGpsInfo = CommonDll.EnumIsValideGps.VALUE_GPS}
+        alert.Add(fix(30, 10))
+        ' about 550 m on, three hours later: moved more than the 100 m set, so no alert
+        alert.Add(fix(30.005, 13))
+        Assert.Equal(0, raised)
+        ' about 20 m on, two hours later: still within 100 m past the one hour set
+        alert.Add(fix(30.0052, 15))
+        Assert.Equal(1, raised)
     End Sub
 End Class
