@@ -68,6 +68,16 @@ Partial Public Class WindowsControlLibraryWebServicesTests
     End Sub
 
     <Fact>
+    Public Sub AliSms_TwoSendsAtOnceEachGetTheirOwnAnswer()
+        Dim m As New Ali.ClassAliSmsManager()
+        For i = 1 To 5
+            Dim other = Threading.Tasks.Task.Run(Function() m.SendSms("车队", "SMS_100", "12345", "4712", Nothing))
+            Assert.Equal("OK", m.SendSms("车队", "SMS_100", "13900000001", "4713", Nothing).code)
+            Assert.Equal("isv.MOBILE_NUMBER_ILLEGAL", other.Result.code)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub SoltetixSms_BothGatewaysCountTheNumbersAndRefuseMissingLogin()
         Dim m As New SoltetixSms.ClassSoltetixSmsManager
         Dim r = m.SendSms("1", "acc", "pwd", "13900000002,13900000003", "出车通知", Nothing)
