@@ -15,9 +15,9 @@ Public Class ClassGroup
     Public Property CreateDate As Date = Now
 
     Overrides Function ToString() As String
-        ' Fields are joined with commas and nothing is escaped, so a comma inside a name, manager,
-        ' address or phone shifts every later field when read back.
-        Return groupID & "," & Trim(GroupName) & ", " & Trim(GroupManager) & ", " & Trim(GroupAddress) & ", " & Trim(GroupPhone) & "," &
+        ' Fields are joined with commas; a comma inside a name, manager, address or phone is written
+        ' as the full-width "，" so it does not shift the later fields when read back.
+        Return groupID & "," & Trim(GroupName).Replace(",", "，") & ", " & Trim(GroupManager).Replace(",", "，") & ", " & Trim(GroupAddress).Replace(",", "，") & ", " & Trim(GroupPhone).Replace(",", "，") & "," &
             belongto & "," & Centersn & "," & ConvertBooleanToByte(IsShare) & "," & ConvertDateToUtc(CreateDate)
     End Function
 

@@ -53,4 +53,15 @@ Public Class GroupTreeTests
             Assert.Equal("全部(1/1)", root.Text)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Group_ACommaInANameKeepsTheLaterFieldsInPlace()
+        Dim sent As New ClassGroup With {.groupID = 5, .GroupName = "一队,北", .GroupAddress = "示范路1号", .belongto = 3, .Centersn = 2}
+        Dim got As New ClassGroup
+        Assert.True(got.FromStr(sent.ToString()))
+        Assert.Equal("一队，北", got.GroupName)
+        Assert.Equal("示范路1号", got.GroupAddress)
+        Assert.Equal(3, got.belongto)
+        Assert.Equal(2, got.Centersn)
+    End Sub
 End Class
