@@ -361,11 +361,10 @@ Public Class ClassToolsSiteManager
                         ' A null storeDate or serviceInYear fails the conversion, and the catch
                         ' below then returns Nothing for the whole cabinet, not just that row.
                         Dim storeDate As DateTime = r("storeDate")           '入库时间
-                        ' The service period is added as days despite the column name. With
-                        ' serviceInYear 30 and a storeDate 40 days back, the due date is 10 days
-                        ' past, so the slot is marked 过期. A due date equal to Now also counts as
-                        ' expired.
-                        If DateTime.Compare(DateAdd(DateInterval.Day, serviceInYear, storeDate), Now) <= 0 Then
+                        ' The service period is added in years. With serviceInYear 1 and a
+                        ' storeDate 2 years back, the due date is a year past, so the slot is
+                        ' marked 过期. A due date equal to Now also counts as expired.
+                        If DateTime.Compare(DateAdd(DateInterval.Year, serviceInYear, storeDate), Now) <= 0 Then
                             t.toolsStatus = EnumToolsSiteToolsStatus.过期
                         End If
 
