@@ -262,12 +262,11 @@ Public Class ClassTaxiFeiRecordManager
                     Dim tSelects As List(Of ClassTaxiFeiRecord) = lst.Select(Function(ctfr) ctfr).Where(Function(ctfr) ctfr.tid = tid).OrderByDescending(Function(ctfr) ctfr.ackCount).ToList
                     If tSelects IsNot Nothing Then
                         If tSelects.Count > 1 Then
-                            ' The count for a terminal is the largest ackCount minus the smallest,
-                            ' plus one. For example, values 12, 10 and 9 give 12 - 9 + 1 = 4. The
-                            ' result is written into the record with the largest ackCount, and
+                            ' The count for a terminal is the number of its records, one for each
+                            ' completed order. The result is written into the first record, and
                             ' that record is returned.
-                            Dim number As Integer = tSelects(0).ackCount - tSelects(tSelects.Count - 1).ackCount + 1
-                            '最大的减去最小的加一
+                            Dim number As Integer = tSelects.Count
+                            '记录条数即完成工单次数
                             tSelects(0).ackCount = number
                             sLst.Add(tSelects(0))
                         Else
