@@ -153,9 +153,9 @@ Public Class ClassTaxiRunningInfoManager
                                    Return b.beginDate.CompareTo(a.beginDate)
                                End Function)
                 If (listInfos.Count > 0) Then
-                    ' The sort puts the newest trip first, so index 1 is the second-newest. With
-                    ' trips at 10:00, 11:00 and 12:00, only the 11:00 trip is returned.
-                    listInfos = listInfos.GetRange(1, 1)
+                    ' The sort puts the newest trip first, so index 0 is the newest. With trips
+                    ' at 10:00, 11:00 and 12:00, only the 12:00 trip is returned.
+                    listInfos = listInfos.GetRange(0, 1)
                 End If
             End If
             Return listInfos
