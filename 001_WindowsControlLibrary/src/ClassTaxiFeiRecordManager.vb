@@ -156,9 +156,9 @@ Public Class ClassTaxiFeiRecordManager
                     " WHERE     (_Grouping.CenterSN = " & centersn & ") and (oprDate>='" & startTime & "' and oprDate<='" & endTime & "')"
             Dim feiTypeByte As Byte = ft
             Select Case ft
-                ' Any type up to and including 在线评价 filters on that one type. 所有, and any value
-                ' above 在线评价, adds no type filter, so every type in the period is returned.
-                Case Is <= EnumTaxiFeiType.在线评价
+                ' 充值, 扣费 and 在线评价 each filter on that one type. 所有, and any value above
+                ' 在线评价, adds no type filter, so every type in the period is returned.
+                Case EnumTaxiFeiType.充值, EnumTaxiFeiType.扣费, EnumTaxiFeiType.在线评价
                     sql = sql & " and TaxiFeiRecord.feiType=" & feiTypeByte
                 Case EnumTaxiFeiType.所有
 
