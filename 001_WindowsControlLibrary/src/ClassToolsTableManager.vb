@@ -616,11 +616,11 @@ Public Class ClassToolsTableManager
         Try
             orgCode = Trim(orgCode)
 
-            ' DATEADD adds serviceInYear as days to storeDate. A tool stored on day D with
-            ' serviceInYear 365 is listed once D + 365 is on or before overDate. overDate is
+            ' DATEADD adds serviceInYear as years to storeDate. A tool stored on day D with
+            ' serviceInYear 1 is listed once D + 1 year is on or before overDate. overDate is
             ' inserted as its current-culture text, which the server must be able to parse. An
             ' empty orgCode matches only rows whose orgCode is empty, unlike in GetListBy.
-            Dim sqlStr = String.Format("select * from toolsTable  where DATEADD(day,serviceInYear,storeDate)<='{0}' and orgCode='{1}'", overDate, EscapeSqlText(orgCode))
+            Dim sqlStr = String.Format("select * from toolsTable  where DATEADD(year,serviceInYear,storeDate)<='{0}' and orgCode='{1}'", overDate, EscapeSqlText(orgCode))
             Dim _data As New List(Of ClassToolsTable)
             Using sr = SqlGetReader(sqlCon, sqlStr, "ClassToolsTableManager_ GetListByOverDate")
 
