@@ -330,7 +330,8 @@ Public Class ClassRunningRoadMonitorWithCache
                             If org IsNot Nothing Then
                                 orgCode = org.OrgCode
                             End If
-                            ' taskNo is the creation time to the second, giving a 14-digit string.
+                            ' taskNo is the creation time to the second followed by the terminal ID,
+                            ' so terminals starting in the same second get numbers of their own.
                             ' It is the key used to read the row back below and to store the task
                             ' in roadTaskList.
                             tsk = New ClassRunningRoadTask With {.createDate = DateAndTime.Now,
@@ -345,7 +346,7 @@ Public Class ClassRunningRoadMonitorWithCache
                                                .roadName = cacheTmp.order.routeName,
                                                .roadSn = cacheTmp.order.runningRoadSn,
                                                .runningStatus = EnumRunningRoadStatus.未知,
-                                               .taskNo = Now.ToString("yyyyMMddHHmmss"),
+                                               .taskNo = Now.ToString("yyyyMMddHHmmss") & cacheTmp.vehicleInfo.TerminalID,
                                                .terminalId = cacheTmp.vehicleInfo.TerminalID,
                                                .vehicleNo = cacheTmp.vehicleInfo.VehicleNO,
                                                .vehicleSn = cacheTmp.vehicleInfo.vehiclesn,

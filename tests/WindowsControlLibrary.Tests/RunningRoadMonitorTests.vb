@@ -163,6 +163,32 @@ Public Class RunningRoadMonitorTests
         Assert.True(errors.Count = 0, String.Join(vbLf, errors))
     End Sub
 
+    <Fact>
+    Public Sub BatchRec_TwoVehiclesOfThePoolDepartingInTheSameSecond_GetATaskEach()
+        Dim dbStr As String = TableManagerTests.OpenDatabase(ModuleSql.EnumDatabaseType.mySql)
+        Using con As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
+            con.Open()
+            Try
+                Dim m = NewMonitor(dbStr, WritePool(con))
+                m.BatchCacheInit(Code, EnumRunningRoadCacheStatus.运行)
+                Dim tasks As New Dictionary(Of String, ClassRunningRoadTask)
+                AddHandler m.vehicleRunningEvent, Sub(s, sm, st, mml, t, pre) tasks(sm.MyTerminalID) = t
+                Do While Now.Millisecond > 100   ' both reports early in one second
+                    Thread.Sleep(10)
+                Loop
+                For Each tid In {"13" & key & "1", "13" & key & "2"}
+                    m.BatchRec(New ClassSendMsg With {.MyTerminalID = tid, .MyRecLongtitude = 120, .MyRecLatitude = 30, .MyRecSpeed = 10,
+                               .IsValideGpsInfo = CommonDll.EnumIsValideGps.VALUE_GPS, .MyRecDate = Now})
+                    Assert.Equal(tid, tasks(tid).terminalId)
+                Next
+                Assert.NotEqual(tasks("13" & key & "1").taskNo, tasks("13" & key & "2").taskNo)
+            Finally
+                DeletePool(con)
+            End Try
+        End Using
+        Assert.True(errors.Count = 0, String.Join(vbLf, errors))
+    End Sub
+
     <Theory>
     <InlineData(ModuleSql.EnumDatabaseType.postGreSql)>
     <InlineData(ModuleSql.EnumDatabaseType.mySql)>
