@@ -6,8 +6,9 @@ Imports System.Runtime.Serialization.Formatters.Binary
 #Disable Warning BC42358 ' 由于该调用不会等待，因此在调用“Register”完成前将会继续执行当前方法。
 ''' <summary>
 ''' Watches each pending-change table through its own ClassSubMonitorTableChange. Each handler reads
-''' the pending rows, raises a typed event with them, then clears that table. Event handlers run
-''' synchronously inside RaiseEvent, so a table is cleared only after every subscriber has returned.
+''' the pending rows, raises a typed event with them, then clears that table (the program model and
+''' program vehicle handlers delete only the rows they read). Event handlers run synchronously inside
+''' RaiseEvent, so a table is cleared only after every subscriber has returned.
 ''' If a subscriber throws, the Catch logs the exception, the clear is skipped, and the rows stay in
 ''' the table.
 ''' </summary>
@@ -168,12 +169,12 @@ Public Class ClassMonitorTableDbChange
 
     ''' <summary>
     ''' Raises one event per record, chosen by its oprState. A record with any other state raises
-    ''' nothing, but it is still logged and still removed by TruncateTmp.
+    ''' nothing, but it is still logged and still deleted with the other rows read.
     ''' </summary>
     Private Sub programModelTableChange_TableChangeEvent(ByVal sender As Object, ByVal e As SqlNotificationEventArgs, ByVal sqlCon As SqlConnection) Handles programModelTableChange.TableChangeEvent
         Try
             ' The connection supplied by the watcher is used both to read the pending rows and to
-            ' truncate them.
+            ' delete them.
             Dim croList As List(Of ClassProgramModel) = programModelManager.GetListFromTmp(sqlCon)
             Dim i As Integer = 0
             If Not croList Is Nothing Then
@@ -192,9 +193,17 @@ Public Class ClassMonitorTableDbChange
                         ' Written for every record whether or not isWriteLog is set.
                         WriteEntry($"sn:{cro.sn},state:{[Enum].GetName(GetType(EnumDatabaseOprState), cro.oprState)},msgName:{cro.msgName},cro:{ModuleMem.ConvertClassToString(Of ClassProgramModel)(cro)}")
                     Next
-                    i = programModelManager.TruncateTmp(sqlCon)
+                    ' Only the rows read are deleted, so a row staged while the events ran stays for
+                    ' the next notification.
+                    For Each cro In croList
+                        Using cmd As New SqlCommand("delete from programModelTmp where sn=@sn and oprState=@oprState", sqlCon)
+                            cmd.Parameters.AddWithValue("@sn", cro.sn)
+                            cmd.Parameters.AddWithValue("@oprState", CInt(cro.oprState))
+                            i += cmd.ExecuteNonQuery()
+                        End Using
+                    Next
                 End If
-                ' Logs the number returned by TruncateTmp beside the number of records read, so a
+                ' Logs the number of rows deleted beside the number of records read, so a
                 ' mismatch shows up in the log.
                 WriteEntry($"programModelTableChange_ TableChangeEvent TruncateTmp:{i},croList.Count:{croList.Count}")
             Else
@@ -207,7 +216,7 @@ Public Class ClassMonitorTableDbChange
 
     ''' <summary>
     ''' Works the same way as the program model handler. One event is raised per record according to
-    ''' oprState, and unmatched states are logged and truncated without raising anything.
+    ''' oprState, and unmatched states are logged and deleted without raising anything.
     ''' </summary>
     Private Sub programVehicleTableChange_TableChangeEvent(ByVal sender As Object, ByVal e As SqlNotificationEventArgs, ByVal sqlCon As SqlConnection) Handles programVehicleTableChange.TableChangeEvent
         Try
@@ -227,7 +236,13 @@ Public Class ClassMonitorTableDbChange
                         ' Written for every record whether or not isWriteLog is set.
                         WriteEntry($"{ModuleMem.ConvertClassToString(Of ClassProgramVehicle)(cro)},state:{[Enum].GetName(GetType(EnumDatabaseOprState), cro.oprState)}")
                     Next
-                    i = programVehicleManager.TruncateTmp(sqlCon)
+                    For Each cro In croList
+                        Using cmd As New SqlCommand("delete from programVehicleTmp where sn=@sn and oprState=@oprState", sqlCon)
+                            cmd.Parameters.AddWithValue("@sn", cro.sn)
+                            cmd.Parameters.AddWithValue("@oprState", CInt(cro.oprState))
+                            i += cmd.ExecuteNonQuery()
+                        End Using
+                    Next
                 End If
                 WriteEntry($"programVehicleTableChange_ TableChangeEvent TruncateTmp:{i},croList.Count:{croList.Count}")
             Else
