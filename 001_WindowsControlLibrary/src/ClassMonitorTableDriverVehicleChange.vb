@@ -63,11 +63,19 @@ Public Class ClassMonitorTableDriverVehicleChange
         Try
             Dim tmpDvList As List(Of ClassDriverVehicle) = driverManager.GetDriverVehicleListFromTmp(sqlCon)
             Dim Result As Integer = 0
-            ' Listeners get the rows before the table is emptied. If a listener throws, truncation
-            ' is skipped and the rows remain for the next notification.
+            ' Listeners get the rows before the rows read are deleted. If a listener throws, the
+            ' delete is skipped and the rows remain for the next notification; a row staged
+            ' meanwhile is not among those deleted, so it remains too.
             If Not tmpDvList Is Nothing AndAlso tmpDvList.Count > 0 Then
                 RaiseEvent driverVehicleTableChanged(sender, e, tmpDvList)
-                Result = driverManager.TruncateDriverVehicleTmp(sqlCon)
+                For Each dv In tmpDvList
+                    Using cmd As New SqlCommand("delete from driverVehicleTmp where DriverID=@DriverID and VehicleSN=@VehicleSN and oprState=@oprState", sqlCon)
+                        cmd.Parameters.AddWithValue("@DriverID", dv.DriverID)
+                        cmd.Parameters.AddWithValue("@VehicleSN", dv.vehiclesn)
+                        cmd.Parameters.AddWithValue("@oprState", CInt(dv.OprState))
+                        Result += cmd.ExecuteNonQuery()
+                    End Using
+                Next
             End If
             ' Result stays 0 when no rows were read.
             If (isWriteLog) Then
