@@ -3,8 +3,8 @@ Imports CommonDll
 Imports NetLibrary
 ''' <summary>
 ''' Turns rows staged in six dbo.*Tmp/Temp tables into add, update or delete events, then clears
-''' each staging table. The six watchers are created at field initialisation, before the
-''' constructor registers their queries.
+''' each staging table; from TangCiSetTmp only the rows read are deleted. The six watchers are
+''' created at field initialisation, before the constructor registers their queries.
 ''' </summary>
 Public Class ClassMonitorTablePLZChange : Implements IDisposable
     'TO detect redundant call
@@ -166,7 +166,7 @@ Public Class ClassMonitorTablePLZChange : Implements IDisposable
                 For Each item In tangCiSetList
 
                     ' A row whose oprState is not 更新, 删除 or 添加 raises no event, but it is
-                    ' still logged and then truncated with the rest.
+                    ' still logged and then deleted with the rest.
                     Select Case item.oprState
                         Case EnumDatabaseOprState.更新
                             RaiseEvent tangCiSetTableModifyEvent(sender, e, item)
@@ -179,9 +179,15 @@ Public Class ClassMonitorTablePLZChange : Implements IDisposable
                     ClassMyLog.WriteEntry($"tangCiSetChange,{item.ToString()},{ [Enum].GetName(GetType(EnumDatabaseOprState), item.oprState)}")
 
                 Next
-                ' Truncate runs after every row has been raised. Moving it before the loop
-                ' would discard rows that no subscriber has handled.
-                deleteCount = Me.tangCiSetManager.TruncateTmp(sqlCon)
+                ' The rows read are deleted after every row has been raised, and only they, so a
+                ' row staged meanwhile stays for the next notification.
+                For Each item In tangCiSetList
+                    Using cmd As New SqlCommand("delete from TangCiSetTmp where tcSN=@tcSN and oprState=@oprState", sqlCon)
+                        cmd.Parameters.AddWithValue("@tcSN", item.tcSN)
+                        cmd.Parameters.AddWithValue("@oprState", CInt(item.oprState))
+                        deleteCount += cmd.ExecuteNonQuery()
+                    End Using
+                Next
             End If
             If isWriteLog Then
                 ClassMyLog.WriteEntry($" tangCiSetTableChange_TableChanged Delete ZoneAlertSetTmp:{deleteCount},tangCiSetList.Count:{tangCiSetList?.Count}")
