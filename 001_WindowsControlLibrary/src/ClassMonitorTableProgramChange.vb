@@ -3,7 +3,7 @@ Imports CommonDll
 Imports CommonDll.ClassMyLog
 ''' <summary>
 ''' Watches the programModelTmp and programVehicleTmp staging tables and turns each staged row into
-''' an add, update or delete event, then empties the table.
+''' an add, update or delete event, then deletes the rows it read.
 ''' </summary>
 Public Class ClassMonitorTableProgramChange
     Implements IDisposable
@@ -90,7 +90,7 @@ Public Class ClassMonitorTableProgramChange
             If croList IsNot Nothing AndAlso croList.Count > 0 Then
                 For Each programModel As ClassProgramModel In croList
                     ' A row with any other oprState raises no event but is still logged and
-                    ' removed by the truncate below.
+                    ' deleted below.
                     Select Case programModel.oprState
                         Case EnumDatabaseOprState.更新
                             RaiseEvent programModelTableUpdateEvent(sender, e, programModel)
@@ -102,9 +102,16 @@ Public Class ClassMonitorTableProgramChange
 
                     WriteEntry(String.Format("sn:{0},state:{1},msgName:{2},cro:{3}", programModel.sn, [Enum].GetName(GetType(EnumDatabaseOprState), programModel.oprState), programModel.msgName, ConvertClassToString(Of ClassProgramModel)(programModel)))
                 Next
-                ' Truncates only after every row has raised its event; if a handler throws, the
-                ' catch skips this and the rows stay staged for the next notification.
-                deleteNumber = programModelManager.TruncateTmp(sqlCon)
+                ' Deletes only after every row has raised its event; if a handler throws, the
+                ' catch skips this and the rows stay staged for the next notification. Only the
+                ' rows read are deleted, so a row staged meanwhile stays for the next one too.
+                For Each programModel As ClassProgramModel In croList
+                    Using cmd As New SqlCommand("delete from programModelTmp where sn=@sn and oprState=@oprState", sqlCon)
+                        cmd.Parameters.AddWithValue("@sn", programModel.sn)
+                        cmd.Parameters.AddWithValue("@oprState", CInt(programModel.oprState))
+                        deleteNumber += cmd.ExecuteNonQuery()
+                    End Using
+                Next
             End If
 
             If isWriteLog = True Then
@@ -120,8 +127,8 @@ Public Class ClassMonitorTableProgramChange
             Dim croList As List(Of ClassProgramVehicle) = programVehicleManager.GetListFromTmp(sqlCon)
             Dim deleteNumber As Integer = 0
 
-            ' Same rules as the model handler: events first, then truncate, and other states are
-            ' logged but raise nothing.
+            ' Same rules as the model handler: events first, then delete the rows read, and other
+            ' states are logged but raise nothing.
             If croList IsNot Nothing AndAlso croList.Count > 0 Then
                 For Each programVehicle As ClassProgramVehicle In croList
                     Select Case programVehicle.oprState
@@ -135,7 +142,13 @@ Public Class ClassMonitorTableProgramChange
 
                     WriteEntry(String.Format("{0},state:{1}", ConvertClassToString(Of ClassProgramVehicle)(programVehicle), [Enum].GetName(GetType(EnumDatabaseOprState), programVehicle.oprState)))
                 Next
-                deleteNumber = programVehicleManager.TruncateTmp(sqlCon)
+                For Each programVehicle As ClassProgramVehicle In croList
+                    Using cmd As New SqlCommand("delete from programVehicleTmp where sn=@sn and oprState=@oprState", sqlCon)
+                        cmd.Parameters.AddWithValue("@sn", programVehicle.sn)
+                        cmd.Parameters.AddWithValue("@oprState", CInt(programVehicle.oprState))
+                        deleteNumber += cmd.ExecuteNonQuery()
+                    End Using
+                Next
             End If
 
             If isWriteLog = True Then
