@@ -30,7 +30,7 @@ Public Class FrmChangePwd
                     param.Add(New KeyValuePair(Of String, String)("pass", UserInfo.UserPwd))
                     param.Add(New KeyValuePair(Of String, String)("newPwd", strChangeNewPWD))
                     Dim packet = DoGet("userinfo/ChangeUserPwd", param, "changeTile")
-                    If packet.ErrorCode = EnumWsResult.wesSUCCESS Then
+                    If packet IsNot Nothing AndAlso packet.ErrorCode = EnumWsResult.wesSUCCESS Then
                         ' Update the stored password only on success, because the next change
                         ' sends it as the old password.
                         UserInfo.UserPwd = strChangeNewPWD
