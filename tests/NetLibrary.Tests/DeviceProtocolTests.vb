@@ -79,6 +79,16 @@ Public Class DeviceProtocolTests
     End Sub
 
     <Fact>
+    Public Sub LedSerialReplyKeepsAnAaByteBeforeA0EOr05Byte()
+        ' 170 14 and 170 5 are AA 0E and AA 05, escaped as AA 0A 0E and AA 0A 05.
+        Dim led As New ClassCPower5200Led
+        Dim got As String = Nothing
+        AddHandler led.cpQueryNetCfg, Sub(o, r, src, itcp, ledId, ip, gate, mask, port, netId) got = $"{ip} {gate}"
+        led.BatchRecComm(led.SetNetworkCft(1, "192.168.170.14", "192.168.170.5", "255.255.255.0", 5200, 7, True))
+        Assert.Equal("192.168.170.14 192.168.170.5", got)
+    End Sub
+
+    <Fact>
     Public Sub ModbusTcpSlaveIdReplyKeepsItsAdditionalData()
         Dim m As New ClassModBusTcpManager
         Dim extra As New List(Of Byte())

@@ -201,15 +201,16 @@ Public Class ClassCPower5200Led
     Private Sub batchRecCommPacket_RecEntirePacket(sender As Object, entirePakcet As Array) Handles batchRecCommPacket.RecEntirePacket
         Try
             ' Reverses the three escape sequences written by EscapeCommPacket before the packet is
-            ' parsed.
-            Dim flag As Byte = &HAA
-            Dim pre() As Byte = {&HAA, &HA}
-            UnEscap(entirePakcet, pre, flag, 0)
-            flag = &HAE
-            pre = {&HAA, &HE}
+            ' parsed. 0xAA is restored last, so a restored 0xAA is not read again as the start of
+            ' another sequence.
+            Dim flag As Byte = &HAE
+            Dim pre() As Byte = {&HAA, &HE}
             UnEscap(entirePakcet, pre, flag, 0)
             flag = &HA5
             pre = {&HAA, &H5}
+            UnEscap(entirePakcet, pre, flag, 0)
+            flag = &HAA
+            pre = {&HAA, &HA}
             UnEscap(entirePakcet, pre, flag, 0)
             BatchEntirePacket(entirePakcet, EnumLedDataSrcType.串口, 0, Nothing)
         Catch ex As Exception
