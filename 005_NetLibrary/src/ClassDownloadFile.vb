@@ -14,19 +14,20 @@ Public Class ClassDownloadFile
     ''' NotSupportedException.
     ''' </summary>
     Private WithEvents webClient As Net.WebClient = New Net.WebClient
-    Public Event oprOver(fileName As String)
+    Public Event oprOver(fileName As String, isErr As Boolean, errMsg As String)
     Public Event oprProgress(fileName As String, p As Integer)
     ''' <summary>
-    ''' Raised on success, failure and cancel alike; the error text is only logged, and oprOver
-    ''' fires every time.
+    ''' Raised on success, failure and cancel alike; oprOver fires every time and tells which.
     ''' </summary>
     Private Sub webClient_DownloadFileCompleted(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs) Handles webClient.DownloadFileCompleted
         Dim msg = ""
         If e.Error IsNot Nothing Then
             msg = e.Error.Message
+        ElseIf e.Cancelled Then
+            msg = "Cancelled"
         End If
         ClassMyLog.WriteEntry($"{e.UserState},{msg}下载完成")
-        RaiseEvent oprOver(CStr(e.UserState))
+        RaiseEvent oprOver(CStr(e.UserState), msg.Length > 0, msg)
     End Sub
     Private Sub webClient_DownloadDataCompleted(sender As Object, e As Net.DownloadDataCompletedEventArgs) Handles webClient.DownloadDataCompleted
     End Sub
@@ -45,7 +46,7 @@ Public Class ClassDownloadFile
             msg = "Cancelled"
         End If
         ClassMyLog.WriteEntry($"{e.UserState},{msg}上传完成")
-        RaiseEvent oprOver(CStr(e.UserState))
+        RaiseEvent oprOver(CStr(e.UserState), msg.Length > 0, msg)
     End Sub
 
     Private Sub webClient_UploadProgressChanged(sender As Object, e As Net.UploadProgressChangedEventArgs) Handles webClient.UploadProgressChanged
@@ -92,7 +93,7 @@ Public Class ClassDownloadFile
             End With
         Catch ex As Exception
             ClassMyLog.WriteException(ex, NameOf(UpLoadFIle))
-            RaiseEvent oprOver(fileName)
+            RaiseEvent oprOver(fileName, True, ex.Message)
         End Try
     End Sub
 

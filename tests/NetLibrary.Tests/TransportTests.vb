@@ -128,6 +128,23 @@ Public Class TransportTests
     End Sub
 
     <Fact>
+    Public Sub DownloadThatFailsIsReportedAsFailed()
+        ' Nothing listens on the port, so the download fails.
+        Dim dl As New ClassDownloadFile
+        Dim over As New ManualResetEventSlim
+        Dim failed As Boolean
+        AddHandler dl.oprOver, Sub(name, isErr, errMsg)
+                                   failed = isErr
+                                   over.Set()
+                               End Sub
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "dl52")
+        dl.DownloadFile($"http://127.0.0.1:{TestServers.FreePort()}/a.txt", dir, False, "")
+        Assert.True(over.Wait(10000), "no completion")
+        Assert.True(failed)
+        IO.Directory.Delete(dir, True)
+    End Sub
+
+    <Fact>
     Public Sub UdpStateObjectSendsToItsRemoteEndPoint()
         Using listener As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0))
             Dim u As New UdpClientStateObject With {.REP = CType(listener.Client.LocalEndPoint, IPEndPoint)}
