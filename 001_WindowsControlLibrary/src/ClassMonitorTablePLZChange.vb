@@ -3,8 +3,8 @@ Imports CommonDll
 Imports NetLibrary
 ''' <summary>
 ''' Turns rows staged in six dbo.*Tmp/Temp tables into add, update or delete events, then clears
-''' each staging table; from TangCiSetTmp only the rows read are deleted. The six watchers are
-''' created at field initialisation, before the constructor registers their queries.
+''' each staging table; from TangCiSetTmp and roadOrdersTmp only the rows read are deleted. The six
+''' watchers are created at field initialisation, before the constructor registers their queries.
 ''' </summary>
 Public Class ClassMonitorTablePLZChange : Implements IDisposable
     'TO detect redundant call
@@ -261,7 +261,7 @@ Public Class ClassMonitorTablePLZChange : Implements IDisposable
                 For Each item In croList
 
                     ' Same dispatch as the per-vehicle settings: 更新 goes to Update, 删除 to
-                    ' Delete, 添加 to Add, and any other state is skipped but still truncated.
+                    ' Delete, 添加 to Add, and any other state is skipped but still deleted.
                     Select Case item.oprState
                         Case EnumDatabaseOprState.更新
                             RaiseEvent roadOrdersTableUpdateEvent(sender, e, item)
@@ -274,9 +274,16 @@ Public Class ClassMonitorTablePLZChange : Implements IDisposable
                     ClassMyLog.WriteEntry($"{item.orderName},{ [Enum].GetName(GetType(EnumDatabaseOprState), item.oprState)}")
 
                 Next
-                ' Truncate only after every row has been dispatched. A subscriber exception
+                ' Delete only after every row has been dispatched, and only the rows read, so a
+                ' row staged meanwhile stays for the next notification. A subscriber exception
                 ' jumps to Catch and leaves the staged rows in place.
-                deleteCount = roadOrdersManager.TruncateTmp(sqlCon)
+                For Each item In croList
+                    Using cmd As New SqlCommand("delete from roadOrdersTmp where orderSn=@orderSn and oprState=@oprState", sqlCon)
+                        cmd.Parameters.AddWithValue("@orderSn", item.orderSn)
+                        cmd.Parameters.AddWithValue("@oprState", CInt(item.oprState))
+                        deleteCount += cmd.ExecuteNonQuery()
+                    End Using
+                Next
             End If
             If isWriteLog Then
                 ClassMyLog.WriteEntry($"roadOrdersTableChange_TableChangeEvent TruncateTmp:{deleteCount},croList.Count:{croList?.Count}")
