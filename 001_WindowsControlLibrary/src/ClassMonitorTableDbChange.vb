@@ -6,9 +6,9 @@ Imports System.Runtime.Serialization.Formatters.Binary
 #Disable Warning BC42358 ' 由于该调用不会等待，因此在调用“Register”完成前将会继续执行当前方法。
 ''' <summary>
 ''' Watches each pending-change table through its own ClassSubMonitorTableChange. Each handler reads
-''' the pending rows, raises a typed event with them, then clears that table (the program model and
-''' program vehicle handlers delete only the rows they read). Event handlers run synchronously inside
-''' RaiseEvent, so a table is cleared only after every subscriber has returned.
+''' the pending rows, raises a typed event with them, then deletes the rows it read from that table
+''' (the distance tips log and operation log handlers clear the whole table). Event handlers run
+''' synchronously inside RaiseEvent, so a table is cleared only after every subscriber has returned.
 ''' If a subscriber throws, the Catch logs the exception, the clear is skipped, and the rows stay in
 ''' the table.
 ''' </summary>
@@ -262,8 +262,16 @@ Public Class ClassMonitorTableDbChange
                     ' Subscribers get the whole batch in one event, not one event per row.
                     RaiseEvent OilOmTableChanged(sender, e, oilOmTmpList)
                     ' Runs only after all subscribers have returned. An exception from a
-                    ' subscriber skips it, leaving the rows in place.
-                    i = oilOmManager.DeleteOilOmFromDBTmp(sqlCon)
+                    ' subscriber skips it, leaving the rows in place. Only the rows read are
+                    ' deleted, so a row staged meanwhile stays for the next notification.
+                    For Each om In oilOmTmpList
+                        Using cmd As New SqlCommand("delete from OilOmTmp where vsn=@vsn and sensorType=@sensorType and oprState=@oprState", sqlCon)
+                            cmd.Parameters.AddWithValue("@vsn", om.Vsn)
+                            cmd.Parameters.AddWithValue("@sensorType", CInt(om.sensorType))
+                            cmd.Parameters.AddWithValue("@oprState", CInt(om.DBOprState))
+                            i += cmd.ExecuteNonQuery()
+                        End Using
+                    Next
                 End If
             End If
 
@@ -277,14 +285,20 @@ Public Class ClassMonitorTableDbChange
 
     Private Sub ComOilTableChange_TableChanged(sender As Object, e As SqlNotificationEventArgs, ByVal sqlCon As SqlConnection) Handles ComOilTableChange.TableChangeEvent
         Try
-            ' Subscribers get the whole batch in one event, and the table is cleared after they
-            ' return.
+            ' Subscribers get the whole batch in one event, and the rows read are deleted after
+            ' they return.
             Dim comOilList As List(Of ClassComOil) = comOilManager.GetComOilTmpList(sqlCon)
             Dim i As Integer = 0
             If Not comOilList Is Nothing Then
                 If comOilList.Count > 0 Then
                     RaiseEvent ComOilTableChanged(sender, e, comOilList)
-                    i = comOilManager.DeleteComOilTmp(sqlCon)
+                    For Each co In comOilList
+                        Using cmd As New SqlCommand("delete from ComOilTmp where vsn=@vsn and oprState=@oprState", sqlCon)
+                            cmd.Parameters.AddWithValue("@vsn", co.Vsn)
+                            cmd.Parameters.AddWithValue("@oprState", CInt(co.DbOprState))
+                            i += cmd.ExecuteNonQuery()
+                        End Using
+                    Next
                 End If
                 If isWriteLog Then
                     WriteEntry($"DeleteComOilTmp:{i},comOilList.Count:{comOilList.Count}")
@@ -304,15 +318,21 @@ Public Class ClassMonitorTableDbChange
         '更新车辆信息
 
         Try
-            ' Subscribers get the whole batch in one event, and the table is cleared after they
-            ' return.
+            ' Subscribers get the whole batch in one event, and the rows read are deleted after
+            ' they return.
             Dim vehicleList As List(Of ClassVehicleInfo) = viManager.GetVehicleInfoTmpListFromDB(sqlCon)
 
             Dim i As Integer = 0
             If Not vehicleList Is Nothing Then
                 If vehicleList.Count > 0 Then
                     RaiseEvent vehicleTableChanged(sender, e, vehicleList)
-                    i = viManager.DeleteVehicleInfoTmp(sqlCon)
+                    For Each vi In vehicleList
+                        Using cmd As New SqlCommand("delete from VehicleTmp where VehicleSN=@VehicleSN and oprState=@oprState", sqlCon)
+                            cmd.Parameters.AddWithValue("@VehicleSN", vi.vehiclesn)
+                            cmd.Parameters.AddWithValue("@oprState", CInt(vi.OprState))
+                            i += cmd.ExecuteNonQuery()
+                        End Using
+                    Next
                 End If
             End If
             If isWriteLog Then
@@ -325,14 +345,20 @@ Public Class ClassMonitorTableDbChange
     End Sub
     Private Sub webCommandsTableChange_TableChanged(sender As Object, e As SqlNotificationEventArgs, ByVal sqlCon As SqlConnection) Handles webCommandsTableChange.TableChangeEvent
         Try
-            ' Subscribers get the whole batch in one event, and the table is cleared after they
-            ' return.
+            ' Subscribers get the whole batch in one event, and the rows read are deleted after
+            ' they return.
             Dim webCmdList As List(Of ClassWebCommands) = webCommandsManager.GetWebCommandsTmpList(sqlCon)
             Dim i As Integer = 0
             If Not webCmdList Is Nothing Then
                 If webCmdList.Count > 0 Then
                     RaiseEvent webCommandsTableChanged(sender, e, webCmdList)
-                    i = webCommandsManager.DeleteWebCommandsTmp(sqlCon)
+                    For Each wc In webCmdList
+                        Using cmd As New SqlCommand("delete from WebCommandsTmp where sn=@sn and oprState=@oprState", sqlCon)
+                            cmd.Parameters.AddWithValue("@sn", wc.sn)
+                            cmd.Parameters.AddWithValue("@oprState", CInt(wc.oprState))
+                            i += cmd.ExecuteNonQuery()
+                        End Using
+                    Next
                 End If
 
             End If
@@ -345,14 +371,20 @@ Public Class ClassMonitorTableDbChange
     End Sub
     Private Sub accAlertSetTableChange_TableChanged(sender As Object, e As SqlNotificationEventArgs, ByVal sqlCon As SqlConnection) Handles accAlertSetTableChange.TableChangeEvent
         Try
-            ' Subscribers get the whole batch in one event, and the table is cleared after they
-            ' return.
+            ' Subscribers get the whole batch in one event, and the rows read are deleted after
+            ' they return.
             Dim accAlertList As List(Of ClassAccAlert) = accAlertManager.GetAccAlertSetFromTmp(sqlCon)
             Dim i As Integer = 0
             If Not accAlertList Is Nothing Then
                 If accAlertList.Count > 0 Then
                     RaiseEvent AccAlertSetTableChanged(sender, e, accAlertList)
-                    i = accAlertManager.DeleteAccAlertSetTmp(sqlCon)
+                    For Each aa In accAlertList
+                        Using cmd As New SqlCommand("delete from AccAlertSetTmp where sn=@sn and oprState=@oprState", sqlCon)
+                            cmd.Parameters.AddWithValue("@sn", aa.Sn)
+                            cmd.Parameters.AddWithValue("@oprState", CInt(aa.OprState))
+                            i += cmd.ExecuteNonQuery()
+                        End Using
+                    Next
                 End If
 
             End If
@@ -390,13 +422,19 @@ Public Class ClassMonitorTableDbChange
     Private Sub distanceTipsTableChange_TableChanged(sender As Object, e As SqlNotificationEventArgs, ByVal sqlCon As SqlConnection) Handles distanceTipsTableChange.TableChangeEvent
         Try
             Dim i As Integer = 0
-            ' Subscribers get the whole batch in one event, and the table is cleared after they
-            ' return.
+            ' Subscribers get the whole batch in one event, and the rows read are deleted after
+            ' they return.
             Dim dtList As List(Of DistanceTips) = distanceTipsManager.GetDistanceTipsFromTmp(sqlCon)
             If Not dtList Is Nothing Then
                 If dtList.Count > 0 Then
                     RaiseEvent DistanceTipsTableChanged(sender, e, dtList)
-                    i = distanceTipsManager.DeleteDistanceTipsTmp(sqlCon)
+                    For Each dt In dtList
+                        Using cmd As New SqlCommand("delete from DistanceTipsTmp where sn=@sn and oprState=@oprState", sqlCon)
+                            cmd.Parameters.AddWithValue("@sn", dt.sn)
+                            cmd.Parameters.AddWithValue("@oprState", CInt(dt.oprState))
+                            i += cmd.ExecuteNonQuery()
+                        End Using
+                    Next
                 End If
 
             End If
