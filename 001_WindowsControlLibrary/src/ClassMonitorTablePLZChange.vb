@@ -2,9 +2,9 @@ Imports System.Data.SqlClient
 Imports CommonDll
 Imports NetLibrary
 ''' <summary>
-''' Turns rows staged in six dbo.*Tmp/Temp tables into add, update or delete events, then clears
-''' each staging table; from TangCiSetTmp and roadOrdersTmp only the rows read are deleted. The six
-''' watchers are created at field initialisation, before the constructor registers their queries.
+''' Turns rows staged in six dbo.*Tmp/Temp tables into add, update or delete events, then deletes
+''' from each staging table only the rows read. The six watchers are created at field
+''' initialisation, before the constructor registers their queries.
 ''' </summary>
 Public Class ClassMonitorTablePLZChange : Implements IDisposable
     'TO detect redundant call
@@ -139,10 +139,17 @@ Public Class ClassMonitorTablePLZChange : Implements IDisposable
             Dim deleteCount As Integer = 0
             If vehicleList IsNot Nothing AndAlso vehicleList.Count > 0 Then
                 RaiseEvent vehicleTableChanged(sender, e, vehicleList)
-                ' The staging table is cleared only after subscribers have run and only when
-                ' rows were read, so an empty read leaves it untouched. If a subscriber
-                ' throws, the clear is skipped and the rows stay staged.
-                deleteCount = viManager.DeleteVehicleInfoTmp(sqlCon)
+                ' The rows read are deleted only after subscribers have run and only when
+                ' rows were read, so an empty read leaves the table untouched and a row staged
+                ' meanwhile stays for the next notification. If a subscriber throws, the
+                ' delete is skipped and the rows stay staged.
+                For Each vi In vehicleList
+                    Using cmd As New SqlCommand("delete from VehicleTmp where VehicleSN=@VehicleSN and oprState=@oprState", sqlCon)
+                        cmd.Parameters.AddWithValue("@VehicleSN", vi.vehiclesn)
+                        cmd.Parameters.AddWithValue("@oprState", CInt(vi.OprState))
+                        deleteCount += cmd.ExecuteNonQuery()
+                    End Using
+                Next
 
             End If
             If isWriteLog Then
@@ -213,8 +220,14 @@ Public Class ClassMonitorTablePLZChange : Implements IDisposable
 
                 Next
                 ' Same order as the other tables: raise every row first, then delete the
-                ' staging rows. Nothing is deleted when the list is empty.
-                deleteCount = Me.zoneAlertSetManager.DeleteZoneAlertSetTmp(sqlCon)
+                ' staging rows read. Nothing is deleted when the list is empty.
+                For Each item In zoneAlertSetList
+                    Using cmd As New SqlCommand("delete from ZoneAlertSetTmp where alertSn=@alertSn and oprState=@oprState", sqlCon)
+                        cmd.Parameters.AddWithValue("@alertSn", item.AlertSN)
+                        cmd.Parameters.AddWithValue("@oprState", CInt(item.OprState))
+                        deleteCount += cmd.ExecuteNonQuery()
+                    End Using
+                Next
             End If
             If isWriteLog Then
                 ClassMyLog.WriteEntry($" zoneAlertSetTableChange_TableInsertEvent Delete ZoneAlertSetTmp:{deleteCount},zoneAlertSetList.Count:{zoneAlertSetList?.Count}")
@@ -239,9 +252,15 @@ Public Class ClassMonitorTablePLZChange : Implements IDisposable
                     ClassMyLog.WriteEntry($"4zoneTableChange{item.infoName},{ [Enum].GetName(GetType(EnumDatabaseOprState), item.DbOprState)}")
 
                 Next
-                ' Clearing happens through the zone manager after all events are raised.
-                ' Nothing is cleared when the read returns no rows.
-                deleteCount = Me.zoneManager.CmdDeleteZoneListOldFromZoneTmp(sqlCon)
+                ' The rows read are deleted after all events are raised. Nothing is deleted
+                ' when the read returns no rows.
+                For Each item In zoneList
+                    Using cmd As New SqlCommand("delete from ZoneTmp where ZoneSN=@ZoneSN and oprState=@oprState", sqlCon)
+                        cmd.Parameters.AddWithValue("@ZoneSN", item.sn)
+                        cmd.Parameters.AddWithValue("@oprState", CInt(item.DbOprState))
+                        deleteCount += cmd.ExecuteNonQuery()
+                    End Using
+                Next
             End If
             If isWriteLog Then
                 ClassMyLog.WriteEntry($"TableInsertEvent CmdDeleteZoneListOldFromZoneTmp:{deleteCount},zoneList.Count:{zoneList?.Count}")
@@ -311,9 +330,15 @@ Public Class ClassMonitorTablePLZChange : Implements IDisposable
                     ClassMyLog.WriteEntry($"{item.orderNo},{ [Enum].GetName(GetType(EnumDatabaseOprState), item.oprState)}")
 
                 Next
-                ' Cleared only when rows were read and all events returned without an
-                ' exception.
-                deleteCount = transOrdersManager.TruncateTmp(sqlCon)
+                ' The rows read are deleted only when rows were read and all events
+                ' returned without an exception.
+                For Each item In transOrdersList
+                    Using cmd As New SqlCommand("delete from transOrdersTemp where sn=@sn and oprState=@oprState", sqlCon)
+                        cmd.Parameters.AddWithValue("@sn", item.sn)
+                        cmd.Parameters.AddWithValue("@oprState", CInt(item.oprState))
+                        deleteCount += cmd.ExecuteNonQuery()
+                    End Using
+                Next
             End If
             If isWriteLog Then
                 ClassMyLog.WriteEntry($"transOrdersTableChange_TableChangeEvent TruncateTmp:{deleteCount},croList.Count:{transOrdersList?.Count}")
