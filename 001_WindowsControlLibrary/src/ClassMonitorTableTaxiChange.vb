@@ -93,10 +93,16 @@ Public Class ClassMonitorTableTaxiChange : Implements IDisposable
             ' An empty staging read raises nothing and leaves the table untouched.
             If tcmList IsNot Nothing AndAlso tcmList.Count > 0 Then
                 RaiseEvent taxiCallMsgTmpTableChange(sender, tcmList)
-                ' The table is cleared only after every subscriber has returned. If a handler
-                ' throws, the clearing is skipped and the same rows come back on the next
-                ' notification.
-                taxiCallMsgManager.TruncateTmpTable(sqlCon)
+                ' The rows read are deleted only after every subscriber has returned, so a row
+                ' staged meanwhile stays for the next notification. If a handler throws, the
+                ' delete is skipped and the same rows come back on the next notification.
+                For Each tcm In tcmList
+                    Using cmd As New SqlCommand("delete from taxiCallMsgTmp where sn=@sn and oprState=@oprState", sqlCon)
+                        cmd.Parameters.AddWithValue("@sn", tcm.sn)
+                        cmd.Parameters.AddWithValue("@oprState", CInt(tcm.oprState))
+                        cmd.ExecuteNonQuery()
+                    End Using
+                Next
                 ClassMyLog.WriteEntry(String.Format("删除TaxiCallMsgTableTmp,count:{0}", tcmList.Count))
             End If
         Catch ex As Exception
@@ -130,9 +136,15 @@ Public Class ClassMonitorTableTaxiChange : Implements IDisposable
                                                         [Enum].GetName(GetType(EnumDatabaseOprState), zone.DbOprState)))
                 Next
 
-                ' The staging rows are deleted only after all events have been raised. If a
-                ' handler throws, no rows are deleted.
-                deleteRecordCount = zoneManager.CmdDeleteZoneListOldFromZoneTmp(sqlCon)
+                ' The staging rows read are deleted only after all events have been raised, so
+                ' a row staged meanwhile stays. If a handler throws, no rows are deleted.
+                For Each zone In zoneList
+                    Using cmd As New SqlCommand("delete from ZoneTmp where ZoneSN=@ZoneSN and oprState=@oprState", sqlCon)
+                        cmd.Parameters.AddWithValue("@ZoneSN", zone.sn)
+                        cmd.Parameters.AddWithValue("@oprState", CInt(zone.DbOprState))
+                        deleteRecordCount += cmd.ExecuteNonQuery()
+                    End Using
+                Next
             End If
             If isWriteLog Then
                 ClassMyLog.WriteEntry(String.Format("TableInsertEvent CmdDeleteZoneListOldFromZoneTmp:{0},zoneList.Count:{1}", deleteRecordCount, If(zoneList Is Nothing, 0, zoneList.Count)))
