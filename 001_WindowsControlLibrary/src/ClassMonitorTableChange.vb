@@ -89,8 +89,8 @@ Public Class ClassMonitorTableChange
 
 #Region "空对象"
     ''' <summary>
-    ''' Each manager loads rows from its staging table and deletes them again, all on the connection
-    ''' supplied with the notification.
+    ''' Each manager loads rows from its staging table (and empties the distance tips log one), all on
+    ''' the connection supplied with the notification.
     ''' </summary>
     Private oilOmManager As New ClassOilOmManager
     Private comOilManager As New ClassComOilManager
@@ -187,13 +187,22 @@ Public Class ClassMonitorTableChange
     Private Sub oilOmTableChange_TableChanged(ByVal sender As Object, ByVal e As SqlNotificationEventArgs, ByVal sqlConn As SqlConnection) Handles oilOmTableChange.TableChanged
         Try
             Dim oilOmList As List(Of ClassOilOm) = oilOmManager.GetOilOmFromDBTmp(sqlConn)
-            ' Rows are read and handed to subscribers before the staging table is cleared. If a
-            ' subscriber throws, the catch below skips the delete, so the same rows stay and are
-            ' delivered again on the next notification.
+            ' Rows are read and handed to subscribers before the rows read are deleted from the
+            ' staging table. If a subscriber throws, the catch below skips the delete, so the same
+            ' rows stay and are delivered again on the next notification; a row staged meanwhile
+            ' is not among those deleted, so it stays too.
             RaiseEvent OilOmTableChanged(sender, e, oilOmList)
 
             ' The count of deleted rows is kept only for the log line below.
-            Dim i As Integer = oilOmManager.DeleteOilOmFromDBTmp(sqlConn)
+            Dim i As Integer = 0
+            For Each om In oilOmList
+                Using cmd As New SqlCommand("delete from OilOmTmp where vsn=@vsn and sensorType=@sensorType and oprState=@oprState", sqlConn)
+                    cmd.Parameters.AddWithValue("@vsn", om.Vsn)
+                    cmd.Parameters.AddWithValue("@sensorType", CInt(om.sensorType))
+                    cmd.Parameters.AddWithValue("@oprState", CInt(om.DBOprState))
+                    i += cmd.ExecuteNonQuery()
+                End Using
+            Next
             If IsWriteLog Then My.Application.Log.WriteEntry(String.Format("DeleteOilOmFromDBTmp:{0},oilOmTmpList.Count:{1}", i, oilOmList.Count))
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "oilOmTableChange_TableChanged")
@@ -204,7 +213,14 @@ Public Class ClassMonitorTableChange
             Dim comOilList As List(Of ClassComOil) = comOilManager.GetComOilTmpList(sqlConn)
             RaiseEvent ComOilTableChanged(sender, e, comOilList)
 
-            Dim i As Integer = comOilManager.DeleteComOilTmp(sqlConn)
+            Dim i As Integer = 0
+            For Each co In comOilList
+                Using cmd As New SqlCommand("delete from ComOilTmp where vsn=@vsn and oprState=@oprState", sqlConn)
+                    cmd.Parameters.AddWithValue("@vsn", co.Vsn)
+                    cmd.Parameters.AddWithValue("@oprState", CInt(co.DbOprState))
+                    i += cmd.ExecuteNonQuery()
+                End Using
+            Next
             If IsWriteLog Then My.Application.Log.WriteEntry(String.Format("DeleteComOilTmp:{0},comOilList.Count:{1}", i, comOilList.Count))
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "ComOilTableChange_TableChanged")
@@ -215,7 +231,14 @@ Public Class ClassMonitorTableChange
             Dim mmlList As List(Of MMLine) = mapxManager.CmdGetPtListOldFromPointTmp(sqlConn)
             RaiseEvent PointsTableChanged(sender, e, mmlList)
 
-            Dim i As Integer = mapxManager.CmdDeletePtListOldFromPointTmp(sqlConn)
+            Dim i As Integer = 0
+            For Each pt In mmlList
+                Using cmd As New SqlCommand("delete from pointsTmp where ptsn=@ptsn and oprState=@oprState", sqlConn)
+                    cmd.Parameters.AddWithValue("@ptsn", pt.sn)
+                    cmd.Parameters.AddWithValue("@oprState", CInt(pt.DbOprState))
+                    i += cmd.ExecuteNonQuery()
+                End Using
+            Next
             If IsWriteLog Then My.Application.Log.WriteEntry(String.Format("CmdDeletePtListOldFromPointTmp:{0},mmlList.Count:{1}", i, mmlList.Count))
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "infoPointsTableChange_TableChanged")
@@ -226,7 +249,14 @@ Public Class ClassMonitorTableChange
             Dim mmlAlertSetList As List(Of ClassZoneAlertSet) = mapxManager.CmdGetPointAlertSetTmpOld(sqlConn)
             RaiseEvent PointsAlertSetTableChanged(sender, e, mmlAlertSetList)
 
-            Dim i As Integer = mapxManager.DeletePointAlertSetTmp(sqlConn)
+            Dim i As Integer = 0
+            For Each pas In mmlAlertSetList
+                Using cmd As New SqlCommand("delete from pointsAlertSetTmp where alertSn=@alertSn and oprState=@oprState", sqlConn)
+                    cmd.Parameters.AddWithValue("@alertSn", pas.AlertSN)
+                    cmd.Parameters.AddWithValue("@oprState", CInt(pas.OprState))
+                    i += cmd.ExecuteNonQuery()
+                End Using
+            Next
             If IsWriteLog Then My.Application.Log.WriteEntry(String.Format("DeletePointAlertSetTmp:{0},mmlAlertSetList.Count:{1}", i, mmlAlertSetList.Count))
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "infoPointsAlertSetTableChange_TableChanged")
@@ -237,7 +267,14 @@ Public Class ClassMonitorTableChange
             Dim roadList As List(Of MMLine) = mapxManager.CmdGetLnListOldFromRoadTmp(sqlConn)
             RaiseEvent roadTableChanged(sender, e, roadList)
 
-            Dim i As Integer = mapxManager.CmdDeleteLnListOldFromRoadTmp(sqlConn)
+            Dim i As Integer = 0
+            For Each rd In roadList
+                Using cmd As New SqlCommand("delete from ROADTmp where RoadSn=@RoadSn and oprState=@oprState", sqlConn)
+                    cmd.Parameters.AddWithValue("@RoadSn", rd.sn)
+                    cmd.Parameters.AddWithValue("@oprState", CInt(rd.DbOprState))
+                    i += cmd.ExecuteNonQuery()
+                End Using
+            Next
             If IsWriteLog Then My.Application.Log.WriteEntry(String.Format("DeleteRoadAlertSetTmp:{0},roadList.Count:{1}", i, roadList.Count))
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "roadTableChange_TableChanged")
@@ -248,7 +285,14 @@ Public Class ClassMonitorTableChange
             Dim roadAlertSetList As List(Of ClassZoneAlertSet) = mapxManager.GetRoadAlertSetTmpListOld(sqlConn)
             RaiseEvent roadAlertSetTableChanged(sender, e, roadAlertSetList)
 
-            Dim i As Integer = mapxManager.DeleteRoadAlertSetTmp(sqlConn)
+            Dim i As Integer = 0
+            For Each ras In roadAlertSetList
+                Using cmd As New SqlCommand("delete from RoadAlertSetTmp where alertSn=@alertSn and oprState=@oprState", sqlConn)
+                    cmd.Parameters.AddWithValue("@alertSn", ras.AlertSN)
+                    cmd.Parameters.AddWithValue("@oprState", CInt(ras.OprState))
+                    i += cmd.ExecuteNonQuery()
+                End Using
+            Next
             If IsWriteLog Then My.Application.Log.WriteEntry(String.Format("DeleteRoadAlertSetTmp:{0},roadAlertSetList.Count:{1}", i, roadAlertSetList.Count))
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "roadAlertSetTableChange_TableChanged")
@@ -259,7 +303,14 @@ Public Class ClassMonitorTableChange
             Dim vehicleList As List(Of ClassVehicleInfo) = viManager.GetVehicleInfoTmpListFromDB(sqlConn)
             RaiseEvent vehicleTableChanged(sender, e, vehicleList)
 
-            Dim i As Integer = viManager.DeleteVehicleInfoTmp(sqlConn)
+            Dim i As Integer = 0
+            For Each vi In vehicleList
+                Using cmd As New SqlCommand("delete from VehicleTmp where VehicleSN=@VehicleSN and oprState=@oprState", sqlConn)
+                    cmd.Parameters.AddWithValue("@VehicleSN", vi.vehiclesn)
+                    cmd.Parameters.AddWithValue("@oprState", CInt(vi.OprState))
+                    i += cmd.ExecuteNonQuery()
+                End Using
+            Next
             If IsWriteLog Then My.Application.Log.WriteEntry(String.Format("DeleteVehicleInfoTmp:{0},vehicleList.Count:{1}", i, vehicleList.Count))
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "vehicleTableChange_TableChanged")
@@ -270,7 +321,14 @@ Public Class ClassMonitorTableChange
             Dim webCmdList As List(Of ClassWebCommands) = webCommandsManager.GetWebCommandsTmpList(sqlConn)
             RaiseEvent webCommandsTableChanged(sender, e, webCmdList)
 
-            Dim i As Integer = webCommandsManager.DeleteWebCommandsTmp(sqlConn)
+            Dim i As Integer = 0
+            For Each wc In webCmdList
+                Using cmd As New SqlCommand("delete from WebCommandsTmp where sn=@sn and oprState=@oprState", sqlConn)
+                    cmd.Parameters.AddWithValue("@sn", wc.sn)
+                    cmd.Parameters.AddWithValue("@oprState", CInt(wc.oprState))
+                    i += cmd.ExecuteNonQuery()
+                End Using
+            Next
             If IsWriteLog Then My.Application.Log.WriteEntry(String.Format("DeleteWebCommandsTmp:{0},webCmdList.Count:{1}", i, webCmdList.Count))
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "webCommandsTableChange_TableChanged")
@@ -283,7 +341,14 @@ Public Class ClassMonitorTableChange
             RaiseEvent zoneAlertSetTableChanged(sender, e, zoneAlertSetList)
 
 
-            Dim i As Integer = mapxManager.DeleteZoneAlertSetTmp(sqlConn)
+            Dim i As Integer = 0
+            For Each zas In zoneAlertSetList
+                Using cmd As New SqlCommand("delete from ZoneAlertSetTmp where alertSn=@alertSn and oprState=@oprState", sqlConn)
+                    cmd.Parameters.AddWithValue("@alertSn", zas.AlertSN)
+                    cmd.Parameters.AddWithValue("@oprState", CInt(zas.OprState))
+                    i += cmd.ExecuteNonQuery()
+                End Using
+            Next
             If IsWriteLog Then My.Application.Log.WriteEntry(String.Format("DeleteZoneAlertSetTmp:{0},zoneAlertSetList.Count:{1}", i, zoneAlertSetList.Count))
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "zoneAlertSetTableChange_TableChanged")
@@ -295,7 +360,14 @@ Public Class ClassMonitorTableChange
             RaiseEvent zoneTableChanged(sender, e, zoneList)
 
 
-            Dim i As Integer = mapxManager.CmdDeleteZoneListOldFromZoneTmp(sqlConn)
+            Dim i As Integer = 0
+            For Each zn In zoneList
+                Using cmd As New SqlCommand("delete from ZoneTmp where ZoneSN=@ZoneSN and oprState=@oprState", sqlConn)
+                    cmd.Parameters.AddWithValue("@ZoneSN", zn.sn)
+                    cmd.Parameters.AddWithValue("@oprState", CInt(zn.DbOprState))
+                    i += cmd.ExecuteNonQuery()
+                End Using
+            Next
             If IsWriteLog Then My.Application.Log.WriteEntry(String.Format("CmdDeleteZoneListOldFromZoneTmp:{0},zoneList.Count:{1}", i, zoneList.Count))
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "zoneTableChange_TableChanged")
@@ -307,7 +379,14 @@ Public Class ClassMonitorTableChange
             Dim accAlertList As List(Of ClassAccAlert) = accAlertManager.GetAccAlertSetFromTmp(sqlConn)
             RaiseEvent AccAlertSetTableChanged(sender, e, accAlertList)
 
-            Dim i As Integer = accAlertManager.DeleteAccAlertSetTmp(sqlConn)
+            Dim i As Integer = 0
+            For Each aa In accAlertList
+                Using cmd As New SqlCommand("delete from AccAlertSetTmp where sn=@sn and oprState=@oprState", sqlConn)
+                    cmd.Parameters.AddWithValue("@sn", aa.Sn)
+                    cmd.Parameters.AddWithValue("@oprState", CInt(aa.OprState))
+                    i += cmd.ExecuteNonQuery()
+                End Using
+            Next
             If IsWriteLog Then My.Application.Log.WriteEntry(String.Format("DeleteAccAlertSetTmp:{0},accAlertList.Count:{1}", i, accAlertList.Count))
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "AccAlertSetTableChange_TableChanged")
@@ -331,7 +410,14 @@ Public Class ClassMonitorTableChange
             Dim dtList As List(Of DistanceTips) = distanceTipsManager.GetDistanceTipsFromTmp(sqlConn)
             RaiseEvent DistanceTipsTableChanged(sender, e, dtList)
 
-            Dim i As Integer = distanceTipsManager.DeleteDistanceTipsTmp(sqlConn)
+            Dim i As Integer = 0
+            For Each dt In dtList
+                Using cmd As New SqlCommand("delete from DistanceTipsTmp where sn=@sn and oprState=@oprState", sqlConn)
+                    cmd.Parameters.AddWithValue("@sn", dt.sn)
+                    cmd.Parameters.AddWithValue("@oprState", CInt(dt.oprState))
+                    i += cmd.ExecuteNonQuery()
+                End Using
+            Next
             If IsWriteLog Then My.Application.Log.WriteEntry(String.Format("DeleteDistanceTipsTmp:{0},dtList.Count:{1}", i, dtList.Count))
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Critical, "distanceTipsTableChange_TableChanged")
