@@ -3,7 +3,7 @@ Imports System.Xml.Serialization
 Imports CommonDll
 
 ''' <summary>
-''' Watches dbo.OcSensorConfigTmp, passes its rows to listeners, then empties the table.
+''' Watches dbo.OcSensorConfigTmp, passes its rows to listeners, then deletes the rows read.
 ''' </summary>
 Public Class ClassMonitorOcSensorConfigTmpChange
     Implements IDisposable
@@ -70,9 +70,16 @@ Public Class ClassMonitorOcSensorConfigTmpChange
             If Not (tcaList Is Nothing) Then
                 If tcaList.Count > 0 Then
                     RaiseEvent OCSensorConfigChangeEvent(sender, e, tcaList)
-                    ' The table is emptied only after listeners return. If a listener throws, the
-                    ' rows stay in the table and are read again on the next notification.
-                    recCount = OCSensorConfigManager.truncateTmp(sqlCon)
+                    ' The rows read are deleted only after listeners return, so a row staged
+                    ' meanwhile stays for the next notification. If a listener throws, the rows
+                    ' stay in the table and are read again on the next notification.
+                    For Each oc In tcaList
+                        Using cmd As New SqlCommand("delete from OcSensorConfigTmp where sn=@sn and oprState=@oprState", sqlCon)
+                            cmd.Parameters.AddWithValue("@sn", oc.sn)
+                            cmd.Parameters.AddWithValue("@oprState", CInt(oc.oprState))
+                            recCount += cmd.ExecuteNonQuery()
+                        End Using
+                    Next
                 End If
             End If
             If Me.isWriteLog Then
