@@ -27,6 +27,8 @@ Public Class ClassDataTransitManager
     Private tidSocketHash As Hashtable = Hashtable.Synchronized(New Hashtable())
     '转发tid的集合
     Private transitTidList As New SortedSet(Of String)
+    ' The TCP clients opened by the last Init, closed when a reload replaces them.
+    Private talkList As New List(Of ClassTcpClientAsync)
     Public Sub New()
         ' These are the hours given to the sync timer, at which the channel list reloads, here
         ' 11 and 15.
@@ -51,8 +53,8 @@ Public Class ClassDataTransitManager
     Private WithEvents syncTimer As ClassExcuteOnHours
     Private _DbStr As String
     ''' <summary>
-    ''' Reloads the channel list. Init replaces the routing tables, so tids bind to sockets
-    ''' again only as CONNECTED events arrive.
+    ''' Reloads the channel list. Init closes the earlier clients and replaces the routing
+    ''' tables, so tids bind to sockets again only as CONNECTED events arrive.
     ''' </summary>
     Private Sub syncTimer_TimeArrial(o As Object, tag As Object) Handles syncTimer.TimeArrial
         Init(_DbStr, True)
@@ -91,8 +93,14 @@ Public Class ClassDataTransitManager
             If l Is Nothing Then Exit Sub
             ' The three hashtables are replaced only after the query has returned a list, so a
             ' failed query leaves the previous routing in place. transitTidList is rebuilt
-            ' from the loaded channels and replaced once they have all been read.
+            ' from the loaded channels and replaced once they have all been read. The clients
+            ' of the previous load are closed, as each enabled channel opens a new one below.
             Dim newTidList As New SortedSet(Of String)
+            For Each oldTalk In talkList
+                RemoveHandler oldTalk.ConnectedState, AddressOf TcpClientConnectedState
+                oldTalk.CloseConnect(False)
+            Next
+            talkList.Clear()
             DataTransitHash = Hashtable.Synchronized(New Hashtable())
             tidSocketHash = Hashtable.Synchronized(New Hashtable())
             ipPortHash = Hashtable.Synchronized(New Hashtable())
@@ -146,6 +154,7 @@ Public Class ClassDataTransitManager
                                         Dim talk As New ClassTcpClientAsync(5)
                                         RemoveHandler talk.ConnectedState, AddressOf TcpClientConnectedState
                                         AddHandler talk.ConnectedState, AddressOf TcpClientConnectedState
+                                        talkList.Add(talk)
                                         Dim v = New KeyValuePair(Of String, Integer)(.ip, .port)
                                         If Not ipPortHash.ContainsKey(v) Then
                                             .tidListArr = tl

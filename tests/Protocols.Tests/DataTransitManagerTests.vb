@@ -74,4 +74,23 @@ Public Class DataTransitManagerTests
             Assert.Equal(1, manager.sendQueqe.Where(Function(kv) kv.Key = "R40").Count())
         End Using
     End Sub
+
+    <Theory>
+    <InlineData(ModuleSql.EnumDatabaseType.postGreSql)>
+    Public Sub AReload_ClosesTheConnectionsOfTheLoadBefore(type As ModuleSql.EnumDatabaseType)
+        Using db As New TaxiDatabase(type)
+            Dim gate = Gateway()
+            db.Execute("DELETE FROM dataTransit WHERE centersn=@p0", Center + 2)
+            db.Execute("INSERT INTO dataTransit (userName, ip, port, tidList, isEnable, protocolType, centersn) VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6)",
+                       "reload", "127.0.0.1", CType(gate.LocalEndpoint, IPEndPoint).Port, "R50", True, CInt(EnumDataTransitProtocolType.平台标准协议), Center + 2)
+
+            Dim manager As New ClassDataTransitManager
+            manager.Init(db.DbStr, False)
+            Dim first As Socket = gate.AcceptSocket()
+            manager.Init(db.DbStr, False)           ' the timed reload at the configured hours
+            gate.AcceptSocket()                     ' the channel's new connection
+            first.ReceiveTimeout = 5000
+            Assert.Equal(0, first.Receive(New Byte(0) {}))     ' the earlier connection is closed
+        End Using
+    End Sub
 End Class
