@@ -311,12 +311,14 @@ Public Class ClassLedXml
         Try
             ' The buffer is read as gb2312 text so its declaration can be rewritten. The replace
             ' is case-sensitive, so a lower-case utf-8 declaration, as this class writes, stays
-            ' unchanged.
+            ' unchanged, and then the buffer is parsed as the UTF-8 bytes it holds.
             Dim s As String = System.Text.Encoding.GetEncoding("gb2312").GetString(buf)
             '旧的版本有UTF-8 类型 需要修改编码
-            s = s.Replace("UTF-8", "gb2312")
-            ' Re-encoded as gb2312 so the bytes match the encoding the declaration now names.
-            buf = System.Text.Encoding.GetEncoding("gb2312").GetBytes(s)
+            If s.Contains("UTF-8") Then
+                s = s.Replace("UTF-8", "gb2312")
+                ' Re-encoded as gb2312 so the bytes match the encoding the declaration now names.
+                buf = System.Text.Encoding.GetEncoding("gb2312").GetBytes(s)
+            End If
 
             Using ms As New IO.MemoryStream(buf)
                 Using xmlRead As System.Xml.XmlReader = System.Xml.XmlReader.Create(ms)

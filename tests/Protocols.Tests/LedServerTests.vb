@@ -20,6 +20,15 @@ Public Class LedServerTests
     End Sub
 
     <Fact>
+    Public Sub LoginRequest_WithAChineseUserName_IsReadBack()
+        Dim xml As New ClassLedXml
+        Dim name As String = Nothing, pass As String = Nothing
+        xml.GetLoginInfo(xml.CreateLoginReqStr("司机张", "p@ss"), name, pass)
+        Assert.Equal("司机张", name)
+        Assert.Equal("p@ss", pass)
+    End Sub
+
+    <Fact>
     Public Sub TerminalData_GoesToTheLedServerThatCarriesTheTerminal_OverLoopback()
         Using link As New LoopbackLink
             Dim xml As New ClassLedXml
