@@ -92,6 +92,16 @@ Partial Public Class WindowsControlLibraryWebServicesTests
     End Sub
 
     <Fact>
+    Public Sub SoltetixSms_AFailedSend_AnswersWithTheError()
+        Dim settingsType = GetType(ClassCellIDLoc).Assembly.GetTypes().First(Function(t) t.FullName.EndsWith(".My.MySettings"))
+        CType(settingsType.GetProperty("Default").GetValue(Nothing), Configuration.ApplicationSettingsBase)("appSoltetixSmsAddr2") = Base & "/gone"
+        Dim started = Now
+        Dim r = New SoltetixSms.ClassSoltetixSmsManager().SendSms("1", "acc", "pwd", "13900000010", "x", Nothing)
+        Assert.Contains("404", r.message)
+        Assert.True((Now - started).TotalSeconds < 60)
+    End Sub
+
+    <Fact>
     Public Sub ObsetSms_SendsTheGb2312Message()
         Dim answer = New ObsetSms.ClassObsetSmsManager().SendSms("corp01", "acc", "pwd", "13900000006", "车辆离线提醒", Nothing)
         Assert.Equal("1", answer)

@@ -126,6 +126,7 @@ Public Class ClassSoltetixSmsAsync
             End Using
         Catch ex As Exception
             ClassMyLog.WriteException(ex, System.Diagnostics.TraceEventType.Critical, "BatchGetSms")
+            RaiseEvent sendOver(Me, New ClassSoltetixReturnsms With {.message = ex.Message}, ir.AsyncState(1))
         End Try
     End Sub
 
