@@ -23,17 +23,17 @@ Partial Public Class FrmSystemConfig
                     .appCloseTipsBaloon = CheckBoxCloseTipBaloon.Checked
 
                     '监控刷新设置
-                    .appSingleRefreshTime = CInt(MaskedTextBoxSingleDisplayTime.Text)
-                    .appTotalRefreshTime = CInt(MaskedTextBoxTotalRefreshTime.Text)
+                    If IsNumeric(MaskedTextBoxSingleDisplayTime.Text) Then .appSingleRefreshTime = CInt(MaskedTextBoxSingleDisplayTime.Text)
+                    If IsNumeric(MaskedTextBoxTotalRefreshTime.Text) Then .appTotalRefreshTime = CInt(MaskedTextBoxTotalRefreshTime.Text)
 
                     '报警设置
                     .appIsPopupPhoto = CheckBoxIsPopupPhoto.Checked '弹出图像
                     .appIsPopupEmergencyAlert = CheckBoxIsPopupEmergyAlert.Checked   '弹出紧急报警界面
                     .app3GCall = Trim(TextBox3GCall.Text) '3G 呼叫
                     .autoSaveAlertImage = CheckBoxAutoSaveAlertImage.Checked '自动保存图片
-                    ' This CInt has the same rule: an empty filter count stops the remaining
-                    ' sections of this block.
-                    .appFilterCount = CInt(MaskedTextBoxFilterCount.Text)
+                    ' As with the refresh times, a count that is empty or not a number keeps its
+                    ' saved value, so the remaining sections of this block are still saved.
+                    If IsNumeric(MaskedTextBoxFilterCount.Text) Then .appFilterCount = CInt(MaskedTextBoxFilterCount.Text)
                     ' The masked text is stored as is, without Trim, unlike the neighbouring text
                     ' settings.
                     .appEmergencyPhone = MaskedTextBoxEmergencyPhone.Text

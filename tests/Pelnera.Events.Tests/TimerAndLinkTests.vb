@@ -172,6 +172,23 @@ Public Class TimerAndLinkTests
     End Sub
 
     <Fact>
+    Public Sub AnEmptyFilterCountStillLetsTheSettingsWindowSaveTheLaterSettings()
+        Dim kept = Pelnera.My.Settings.appUserConfigVoltageHeader
+        Dim config As New Pelnera.FrmSystemConfig
+        Try
+            config.Show()
+            config.MaskedTextBoxFilterCount.Text = ""
+            config.UserControlUserConfigVoltage.UserConfigHeader = "电池电压"
+            config.ButtonSaveConfig.PerformClick()
+            Assert.Equal("电池电压", Pelnera.My.Settings.appUserConfigVoltageHeader)
+        Finally
+            config.Dispose()
+            Pelnera.My.Settings.appUserConfigVoltageHeader = kept
+            Pelnera.My.Settings.Save()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TheNoticeScrollsOneLetterATick()
         Pelnera.My.Settings.appAdvStr = "ABCDEF"
         Dim f = Open()
