@@ -128,6 +128,18 @@ Public Class GisClientTests
     End Sub
 
     <Fact>
+    Public Sub APositionOfAVehicleWithNoRowInTheGridYetGivesItOneRow()
+        Dim f = Open()
+        Try
+            f.DoRecStrByThread({"17", "T100", "2026-12-15 08:00:10", "116.4", "39.9", "30", "90", "1"})
+            f.DoRecStrByThread({"17", "T100", "2026-12-15 08:00:20", "116.4", "39.9", "40", "90", "1"})
+            Assert.Equal({"A100 40"}, f.DataGridViewDisp.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("colVehicleName").Value & " " & r.Cells("colVehicleSpeed").Value))
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TheManualSearchCentresTheMapOnThePositionAndMarksIt()
         Dim f = Open()
         Try
