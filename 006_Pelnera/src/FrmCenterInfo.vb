@@ -7,9 +7,12 @@ Public Class FrmCenterInfo
     Private Sub ButtonOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOk.Click
         Dim mystr As String
         With Me
-            ' Field order must match ViewCenterInfo's indexes 1 to 8; commas typed into a field
-            ' are sent unescaped.
-            mystr = .txtCenterName.Text & "," & .txtCenterAddress.Text & "," & .txtCenterTelephone.Text & "," & .txtCenterPhone1.Text & "," & .txtCenterPhone2.Text & "," & .txtLinkMan.Text & "," & .txtLinkManPhone.Text & "," & .txtLinkManMail.Text
+            ' Field order must match ViewCenterInfo's indexes 1 to 8; a comma or semicolon typed into a
+            ' field is sent as the full-width "，" or "；", so it neither splits the field nor ends the command.
+            mystr = .txtCenterName.Text.Replace(",", "，").Replace(";", "；") & "," & .txtCenterAddress.Text.Replace(",", "，").Replace(";", "；") & "," &
+                .txtCenterTelephone.Text.Replace(",", "，").Replace(";", "；") & "," & .txtCenterPhone1.Text.Replace(",", "，").Replace(";", "；") & "," &
+                .txtCenterPhone2.Text.Replace(",", "，").Replace(";", "；") & "," & .txtLinkMan.Text.Replace(",", "，").Replace(";", "；") & "," &
+                .txtLinkManPhone.Text.Replace(",", "，").Replace(";", "；") & "," & .txtLinkManMail.Text.Replace(",", "，").Replace(";", "；")
         End With
         FrmMain.SendMsgToComm("cmdupdatecenterinfo", mystr)
         Me.Close()

@@ -140,6 +140,18 @@ Public Class GisClientTests
     End Sub
 
     <Fact>
+    Public Sub TheCenterInfoSendsACommaOrSemicolonTypedInAFieldInsideThatField()
+        Dim main = Client.LoggedIn()
+        Dim f As New Pelnera.FrmCenterInfo
+        f.Show()
+        f.ViewCenterInfo({"cmdviewcenterinfo", "示范监控中心", "示范路1号,2号楼;东门", "010-00000000", "010-00000001", "010-00000002", "张三", "13800000000", "center@example.com"})
+        f.ButtonOk.PerformClick()
+        ' The center reads the fields after the command and center number, one per comma, up to the ";".
+        Dim fields = main.sendCmdSyn.Single(Function(c) c.StartsWith("cmdupdatecenterinfo,")).Split(";"c)(0).Split(","c)
+        Assert.Equal({"示范监控中心", "示范路1号，2号楼；东门", "010-00000000", "010-00000001", "010-00000002", "张三", "13800000000", "center@example.com"}, fields.Skip(2))
+    End Sub
+
+    <Fact>
     Public Sub TheManualSearchCentresTheMapOnThePositionAndMarksIt()
         Dim f = Open()
         Try
