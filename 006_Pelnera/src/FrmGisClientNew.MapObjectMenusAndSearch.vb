@@ -374,6 +374,8 @@ Partial Public Class FrmGisClientNew
                 Me.lyrMyLayer.Clear()
                 For Each myMonitor As WindowsControlLibrary.ClassMonitor In nearVehicleList
                     Dim vehicleInfo As ClassVehicleInfo = ModuleOther.GetVehicleInfoByVno(myMonitor.Vno, vehiclelist)
+                    ' A vehicle no longer in the vehicle list (deleted since its last position) gets no marker.
+                    If vehicleInfo Is Nothing Then Continue For
                     Functions.DrawCar(myMonitor, myMonitor.Vno, lyrMyLayer, False, GMapMain, "", True, vehicleInfo.VehicleType, EnumGBAlarm.AllandAngleAlarm)
                 Next
                 With FormTaxiCall

@@ -115,4 +115,25 @@ Public Class TaxiCallTipsTests
         Assert.True(run.WaitUntil(Function() TipNames(box).SequenceEqual({"天安门"})), String.Join("|", run.OnUi(Function() TipNames(box))))
         Assert.True(run.WaitUntil(Function() SearchPin().StartsWith("地址：天安门-北京市东城区 39.9087,116.3975")), SearchPin())
     End Sub
+
+    <Fact>
+    Public Sub A4_AVehicleGoneFromTheVehicleListDoesNotStopTheSearchNearATip()
+        run.EnsureLoggedIn()
+        Dim taxi = run.OnUi(Function() Pelnera.My.Forms.FormTaxiCall)
+        Assert.True(run.WaitUntil(Function() taxi.YnButtonSearch.CanSelect), "the taxi-call window is not out")
+        Pelnera.My.Settings.appSearchRadiusMax = "20000"
+        ' 京A00001 leaves the vehicle list as the center's answer to its deletion takes it out; its last position stays.
+        Dim gone = run.OnUi(Function() run.Main.vehiclelist.Cast(Of Collections.DictionaryEntry).First(Function(e) CType(e.Value, WindowsControlLibrary.ClassVehicleInfo).VehicleNO = "京A00001"))
+        run.OnUi(Sub() run.Main.vehiclelist.Remove(gone.Key))
+        Try
+            run.OnUi(Sub()
+                         taxi.ComboBoxAddr.Text = "北京西站"
+                         taxi.YnButtonSearch.PerformClick()
+                     End Sub)
+            Assert.True(run.WaitUntil(Function() SearchPin().StartsWith("地址：北京西站-")), SearchPin())
+            Assert.Contains("京A00002", run.OnUi(Function() taxi.CheckedListBoxSendList.Items.Cast(Of String).ToList()))
+        Finally
+            run.OnUi(Sub() run.Main.vehiclelist(gone.Key) = gone.Value)
+        End Try
+    End Sub
 End Class
