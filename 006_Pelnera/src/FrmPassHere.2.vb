@@ -218,6 +218,7 @@ Public Class FrmPassHere
                     .SocketID = -1
                     .VehicleNo = String.Empty
                 End With
+                _frmGisClientNew.SendAddr(ClientNewReq.ToBytes)
             End Using
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "SendAddrInvoke")
