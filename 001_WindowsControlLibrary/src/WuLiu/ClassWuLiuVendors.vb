@@ -258,10 +258,11 @@ Namespace WuLiu
         Public Property sn As Integer
         ''' <summary>
         ''' Field order here must match FromStr: createDate as UTC milliseconds, other, sn,
-        ''' vendorId, vendorTel, vendorName.
+        ''' vendorId, vendorTel, vendorName. A comma inside a text field is written as the
+        ''' full-width "，" so it does not shift the later fields when read back.
         ''' </summary>
         Public Overrides Function ToString() As String
-            Return ConvertDateToUtcMs(Me.createDate) & "," & Me.other & "," & Me.sn & "," & Me.vendorId & "," & Me.vendorTel & "," & vendorName
+            Return ConvertDateToUtcMs(Me.createDate) & "," & Me.other.Replace(",", "，") & "," & Me.sn & "," & Me.vendorId.Replace(",", "，") & "," & Me.vendorTel.Replace(",", "，") & "," & vendorName.Replace(",", "，")
         End Function
         ''' <summary>
         ''' At least six entries are required, and any beyond the sixth are ignored. On a conversion

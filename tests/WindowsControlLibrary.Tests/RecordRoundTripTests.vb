@@ -1,0 +1,18 @@
+Imports WindowsControlLibrary
+Imports WindowsControlLibrary.WuLiu
+
+''' <summary>
+''' 001's records written out as text or as a workbook and read back by their own readers.
+''' </summary>
+Public Class RecordRoundTripTests
+
+    <Fact>
+    Public Sub WuLiuVendor_ACommaInATextFieldKeepsTheLaterFieldsInPlace()
+        Dim sent As New ClassWuLiuVendors With {.other = "冷链,加急", .sn = 12, .vendorId = "V-1", .vendorTel = "0571-1,0571-2", .vendorName = "顺达"}
+        Dim got As New ClassWuLiuVendors
+        Assert.True(got.FromStr(sent.ToString().Split(","c)))
+        Assert.Equal(12, got.sn)
+        Assert.Equal("V-1", got.vendorId)
+        Assert.Equal("顺达", got.vendorName)
+    End Sub
+End Class
