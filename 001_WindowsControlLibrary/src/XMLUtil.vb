@@ -347,9 +347,9 @@ Public Class ClassXmlCmd
         Return cmd
     End Function
     ''' <summary>
-    ''' Each non-empty "#" piece containing "~" sets Cmd from its first field, so the last such
-    ''' piece wins. Parsed sub-commands are appended to the existing list. Returns False when a
-    ''' leading field is not a number or recStr is Nothing.
+    ''' The first "#" piece sets Cmd from its first field, and each code and value pair after it
+    ''' is a sub-command. Parsed sub-commands are appended to the existing list. Returns False
+    ''' when the command is not a number or recStr is Nothing.
     ''' </summary>
     Public Function FromStr(recStr As String) As Boolean
         Try
@@ -362,17 +362,20 @@ Public Class ClassXmlCmd
                     Dim scls() = cs.Split("~")
                     If scls.Length > 1 Then
                         Dim sti = 0
-
-                        Me.Cmd = CInt(scls(sti))
-                        sti += 1
-                        While (sti < scls.Length)
+                        ' Only the first piece starts with the command ("3~1~A"); each later
+                        ' piece is one sub-command code and its value ("2~B").
+                        If cs Is scl(0) Then
+                            Me.Cmd = CInt(scls(sti))
+                            sti += 1
+                        End If
+                        While (sti + 1 < scls.Length)
                             If scls(sti).Length > 0 Then
                                 Dim sxc As New ClassXmlSubCmd
-                                If sxc.FromStr(scls(sti)) Then
+                                If sxc.FromStr(scls(sti) & "~" & scls(sti + 1)) Then
                                     Me.SubCmdList.Add(sxc)
                                 End If
                             End If
-                            sti += 1
+                            sti += 2
                         End While
                     End If
                 End If

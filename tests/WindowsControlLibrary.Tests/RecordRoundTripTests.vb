@@ -15,4 +15,15 @@ Public Class RecordRoundTripTests
         Assert.Equal("V-1", got.vendorId)
         Assert.Equal("顺达", got.vendorName)
     End Sub
+
+    <Fact>
+    Public Sub XmlCmd_ACommandWithTwoSubCommandsComesBackWhole()
+        Dim sent As New ClassXmlCmd(EnumXMLCommand.Pho, EnumXMLSubCommand.添加, "A")
+        sent.SubCmdList.Add(New ClassXmlSubCmd(EnumXMLSubCommand.删除, "B"))
+        Dim got As New ClassXmlCmd(EnumXMLCommand.Vhl, EnumXMLSubCommand.无, "")
+        got.SubCmdList.Clear()
+        Assert.True(got.FromStr(sent.ToString()))
+        Assert.Equal(EnumXMLCommand.Pho, got.Cmd)
+        Assert.Equal({"添加 A", "删除 B"}, got.SubCmdList.Select(Function(s) s.SubCmd.ToString & " " & s.CmdValue))
+    End Sub
 End Class
