@@ -163,6 +163,16 @@ Public Class ZenriRenTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub Project_ANewProjectOrAnUnknownStatusGivesTheNewProjectStatus()
+        Dim p As New ClassZenriRenProject
+        Assert.Equal(EnumZenriRenProjectStatus.最新项目, p.ProjectStatus())
+        p.status = "在建项目"
+        Assert.Equal(EnumZenriRenProjectStatus.在建项目, p.ProjectStatus())
+        p.status = "暂停"
+        Assert.Equal(EnumZenriRenProjectStatus.最新项目, p.ProjectStatus())
+    End Sub
+
     <Theory>
     <InlineData(ModuleSql.EnumDatabaseType.postGreSql)>
     <InlineData(ModuleSql.EnumDatabaseType.mySql)>

@@ -7,9 +7,11 @@ Public Class ClassZenriRenProject
     Property status() As String
 
     Function ProjectStatus() As EnumZenriRenProjectStatus
-        ' Enum.Parse is case-sensitive and throws ArgumentException on an unknown name or an empty
-        ' string, which is what the constructor leaves in status.
-        Return CType([Enum].Parse(GetType(EnumZenriRenProjectStatus), status), EnumZenriRenProjectStatus)
+        ' Enum.TryParse is case-sensitive. An unknown name or an empty string, which is what the
+        ' constructor leaves in status, gives the default first member (0), a new project.
+        Dim ret As EnumZenriRenProjectStatus
+        [Enum].TryParse(status, ret)
+        Return ret
     End Function
   
     Property person_cn_charge_account As String
