@@ -333,6 +333,8 @@ Public Class ClassTransTaskManager
             cIndex += 1
             ExcelMergeESheet(per, rIndex, cIndex, rIndex, cIndex, "申请人", 10, True, "")
             cIndex += 1
+            ExcelMergeESheet(per, rIndex, cIndex, rIndex, cIndex, "申请人姓名", 10, True, "")
+            cIndex += 1
             ExcelMergeESheet(per, rIndex, cIndex, rIndex, cIndex, "申请时间", 10, True, "")
             cIndex += 1
             ExcelMergeESheet(per, rIndex, cIndex, rIndex, cIndex, "申请人单位", 10, True, "")
@@ -411,7 +413,7 @@ Public Class ClassTransTaskManager
 
             cIndex += 1
 
-            ' Widths are set for columns 1 to 36; the last three header columns keep the default
+            ' Widths are set for columns 1 to 36; the last four header columns keep the default
             ' width.
             Dim iIndex = 1
             per.Columns(iIndex, iIndex).Width = 20
@@ -500,6 +502,8 @@ Public Class ClassTransTaskManager
                     per.Cell(rIndex, cIndex).Value = "'" & Trim(m.contractNo)
                     cIndex += 1
                     per.Cell(rIndex, cIndex).Value = "'" & Trim(m.taskName)
+                    cIndex += 1
+                    per.Cell(rIndex, cIndex).Value = "'" & m.requisitioner
                     cIndex += 1
                     per.Cell(rIndex, cIndex).Value = Trim(m.requisitionerName)
                     cIndex += 1

@@ -26,4 +26,24 @@ Public Class RecordRoundTripTests
         Assert.Equal(EnumXMLCommand.Pho, got.Cmd)
         Assert.Equal({"添加 A", "删除 B"}, got.SubCmdList.Select(Function(s) s.SubCmd.ToString & " " & s.CmdValue))
     End Sub
+
+    <Fact>
+    Public Sub TransTask_ImportReadsTheRequisitionerFromTheColumnTheExportNamesSo()
+        Dim m As New ClassTransTaskManager
+        Dim file = m.ExportToExcel(CType(Nothing, IDbConnection), "任务", IO.Path.GetTempPath, "tt" & Guid.NewGuid.ToString("N") & ".xlsx", -1, Now, Now, "", "", "", "", "", "", "",
+                                   EnumTransTaskWorkStatus.所有状态, "", EnumApproveStatus.所有状态, "", "", -1)
+        Dim sr As New IO.MemoryStream
+        Using wb As New ClosedXML.Excel.XLWorkbook(file)
+            ' a row typed under the headers, each cell holding its own header's text
+            Dim ws = wb.Worksheet(1)
+            For Each cell In ws.Row(1).CellsUsed
+                ws.Cell(2, cell.Address.ColumnNumber).Value = cell.GetString
+            Next
+            ws.Cell(2, 1).Value = "'20240301000001"
+            wb.SaveAs(sr)
+        End Using
+        IO.File.Delete(file)
+        sr.Position = 0
+        Assert.Equal("存在错误：第2行,申请人姓名不存在", m.ImportFromExcel(sr, Nothing, 1))
+    End Sub
 End Class
