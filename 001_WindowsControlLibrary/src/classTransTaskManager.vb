@@ -147,7 +147,8 @@ Public Class ClassTransTaskManager
                                 .approveMemo = Trim(r.Cell(c).Value)
                                 'V 审批状态
                                 c += 1
-                                .approveStatus = Trim(r.Cell(c).Value)
+                                ' The export writes the status name; a number is read as well.
+                                .approveStatus = [Enum].Parse(GetType(EnumApproveStatus), Trim(r.Cell(c).Value))
                                 'w 派车人
                                 c += 1
                                 .dispatcherName = Trim(r.Cell(c).Value)
