@@ -530,8 +530,7 @@ Public Class ClassTransTaskManager
                     cIndex += 1
                     per.Cell(rIndex, cIndex).Value = "'" & Trim(m.contactPhone)
                     cIndex += 1
-                    ' The expected-travel-time column gets only the apostrophe and no value.
-                    per.Cell(rIndex, cIndex).Value = "'"
+                    per.Cell(rIndex, cIndex).Value = "'" & m.expectedOnlineHour
                     cIndex += 1
                     ' Statuses are written as enum names. A value with no name gives an empty
                     ' name.
