@@ -147,7 +147,8 @@ Public Class ClassTransTaskManager
                                 .approveMemo = Trim(r.Cell(c).Value)
                                 'V 审批状态
                                 c += 1
-                                .approveStatus = Trim(r.Cell(c).Value)
+                                ' The export writes the status name; a number is read as well.
+                                .approveStatus = [Enum].Parse(GetType(EnumApproveStatus), Trim(r.Cell(c).Value))
                                 'w 派车人
                                 c += 1
                                 .dispatcherName = Trim(r.Cell(c).Value)
@@ -333,6 +334,8 @@ Public Class ClassTransTaskManager
             cIndex += 1
             ExcelMergeESheet(per, rIndex, cIndex, rIndex, cIndex, "申请人", 10, True, "")
             cIndex += 1
+            ExcelMergeESheet(per, rIndex, cIndex, rIndex, cIndex, "申请人姓名", 10, True, "")
+            cIndex += 1
             ExcelMergeESheet(per, rIndex, cIndex, rIndex, cIndex, "申请时间", 10, True, "")
             cIndex += 1
             ExcelMergeESheet(per, rIndex, cIndex, rIndex, cIndex, "申请人单位", 10, True, "")
@@ -411,7 +414,7 @@ Public Class ClassTransTaskManager
 
             cIndex += 1
 
-            ' Widths are set for columns 1 to 36; the last three header columns keep the default
+            ' Widths are set for columns 1 to 36; the last four header columns keep the default
             ' width.
             Dim iIndex = 1
             per.Columns(iIndex, iIndex).Width = 20
@@ -501,6 +504,8 @@ Public Class ClassTransTaskManager
                     cIndex += 1
                     per.Cell(rIndex, cIndex).Value = "'" & Trim(m.taskName)
                     cIndex += 1
+                    per.Cell(rIndex, cIndex).Value = "'" & m.requisitioner
+                    cIndex += 1
                     per.Cell(rIndex, cIndex).Value = Trim(m.requisitionerName)
                     cIndex += 1
                     per.Cell(rIndex, cIndex).Value = Trim(m.requestDate)
@@ -525,8 +530,7 @@ Public Class ClassTransTaskManager
                     cIndex += 1
                     per.Cell(rIndex, cIndex).Value = "'" & Trim(m.contactPhone)
                     cIndex += 1
-                    ' The expected-travel-time column gets only the apostrophe and no value.
-                    per.Cell(rIndex, cIndex).Value = "'"
+                    per.Cell(rIndex, cIndex).Value = "'" & m.expectedOnlineHour
                     cIndex += 1
                     ' Statuses are written as enum names. A value with no name gives an empty
                     ' name.

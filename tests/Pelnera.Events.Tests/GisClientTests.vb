@@ -128,6 +128,30 @@ Public Class GisClientTests
     End Sub
 
     <Fact>
+    Public Sub APositionOfAVehicleWithNoRowInTheGridYetGivesItOneRow()
+        Dim f = Open()
+        Try
+            f.DoRecStrByThread({"17", "T100", "2026-12-15 08:00:10", "116.4", "39.9", "30", "90", "1"})
+            f.DoRecStrByThread({"17", "T100", "2026-12-15 08:00:20", "116.4", "39.9", "40", "90", "1"})
+            Assert.Equal({"A100 40"}, f.DataGridViewDisp.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("colVehicleName").Value & " " & r.Cells("colVehicleSpeed").Value))
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheCenterInfoSendsACommaOrSemicolonTypedInAFieldInsideThatField()
+        Dim main = Client.LoggedIn()
+        Dim f As New Pelnera.FrmCenterInfo
+        f.Show()
+        f.ViewCenterInfo({"cmdviewcenterinfo", "示范监控中心", "示范路1号,2号楼;东门", "010-00000000", "010-00000001", "010-00000002", "张三", "13800000000", "center@example.com"})
+        f.ButtonOk.PerformClick()
+        ' The center reads the fields after the command and center number, one per comma, up to the ";".
+        Dim fields = main.sendCmdSyn.Single(Function(c) c.StartsWith("cmdupdatecenterinfo,")).Split(";"c)(0).Split(","c)
+        Assert.Equal({"示范监控中心", "示范路1号，2号楼；东门", "010-00000000", "010-00000001", "010-00000002", "张三", "13800000000", "center@example.com"}, fields.Skip(2))
+    End Sub
+
+    <Fact>
     Public Sub TheManualSearchCentresTheMapOnThePositionAndMarksIt()
         Dim f = Open()
         Try
