@@ -200,10 +200,10 @@ Partial Public Class FrmGisClientNew
                 End If
 
             Else
-                ' No row yet: the vehicle gets a new row, recorded under its terminal ID for the next lookups.
-                r = dgv.Rows.Add
-                SetRowValues(dgv.Rows(r), True, vi.groupName, vi.VehicleNO, sm.MyRecSpeed, sm.MyRecLongtitude, sm.MyRecLatitude, fangxiang, vNo, intervalstr, sm.MyRecDate, validestr, isonlinestr, amperestr, powerstr, "", sm.weight, vi.TerminalID, Nothing)
-                dataGridDispManager.Add(dgv.Rows(r), r)
+                ' No row yet: AddVehicleToDisp gives the vehicle its row, which then takes this position.
+                AddVehicleToDisp(vi)
+                r = dataGridDispManager.GetRowNum(vi.TerminalID)
+                SetRowValues(dgv.Rows(r), True, vi.groupName, vi.VehicleNO, sm.MyRecSpeed, sm.MyRecLongtitude, sm.MyRecLatitude, fangxiang, vNo, intervalstr, sm.MyRecDate, validestr, isonlinestr, amperestr, powerstr, "", sm.weight, Nothing, Nothing)
             End If
             fangxiang = Nothing
             validestr = Nothing
