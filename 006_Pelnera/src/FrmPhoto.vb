@@ -486,6 +486,7 @@ Public Class FrmPhoto
 
     Private Sub 顺时针旋转ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 顺时针旋转ToolStripMenuItem.Click
         With PictureBox
+            If .Image Is Nothing Then Exit Sub
             ' Rotates only the image in memory; the file on disk keeps its orientation.
             .Image.RotateFlip(RotateFlipType.Rotate90FlipNone)
             .Refresh()

@@ -115,6 +115,17 @@ Public Class PhotoTests
     End Sub
 
     <Fact>
+    Public Sub A6_RotateBeforeAnyImageIsShownDoesNothing()
+        run.EnsureLoggedIn()
+        run.OnUi(Sub()
+                     Using photo As New Pelnera.FrmPhoto
+                         photo.顺时针旋转ToolStripMenuItem.PerformClick()
+                         Assert.Null(photo.PictureBox.Image)
+                     End Using
+                 End Sub)
+    End Sub
+
+    <Fact>
     Public Sub A4_ViewImageBringsThePhotoPaneToTheFront()
         run.EnsureLoggedIn()
         Dim photo = run.OnUi(Function() Pelnera.My.Forms.FrmPhoto)
