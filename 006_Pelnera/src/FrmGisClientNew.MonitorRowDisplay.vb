@@ -84,8 +84,8 @@ Partial Public Class FrmGisClientNew
             sShow = sShow & String.Format("上次{0}{1}秒", IIf(sm.IsPowerOn = EnumIsPowerOn.点火, EnumIsPowerOn.熄火, EnumIsPowerOn.点火), ConvertSecondToHourStr(sm.LastAccStateTime)) + vbCrLf
             sShow = sShow & String.Format("本次{0}{1}秒", sm.IsPowerOn, ConvertSecondToHourStr(sm.CurAccStateTime)) + vbCrLf
             sShow = sShow & appLoadOnHeader & ":" + vbCrLf
-            sShow = sShow & String.Format("上次{0}{1}秒", sm.LastLoadOnState, ConvertSecondToHourStr(sm.LastAccStateTime)) + vbCrLf
-            sShow = sShow & String.Format("本次{0}{1}秒", sm.IsLoadOn, ConvertSecondToHourStr(sm.CurAccStateTime)) + vbCrLf
+            sShow = sShow & String.Format("上次{0}{1}秒", sm.LastLoadOnState, ConvertSecondToHourStr(sm.LastLoadOnTime)) + vbCrLf
+            sShow = sShow & String.Format("本次{0}{1}秒", sm.IsLoadOn, ConvertSecondToHourStr(sm.CurLoadOnTime)) + vbCrLf
             ' Data usage is divided by 1024 with one decimal: 2048 gives 2.0K.
             sShow = sShow & String.Format("本月流量：{0}K", (sm.DataUsage / 1024).ToString("f1"))
             Return sShow

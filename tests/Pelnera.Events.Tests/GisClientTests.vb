@@ -140,6 +140,19 @@ Public Class GisClientTests
     End Sub
 
     <Fact>
+    Public Sub TheExtendedDisplayShowsTheLoadOnStateDurationsUnderTheLoadOnHeader()
+        Dim f = Open()
+        Try
+            Dim sm As New ClassSendMsg With {.LastAccStateTime = 60, .CurAccStateTime = 120, .LastLoadOnTime = 3600, .CurLoadOnTime = 7200}
+            Dim s = f.GetExtendDisplay(sm, True, Client.Vehicle())
+            Assert.Contains("01:00:00秒", s)
+            Assert.Contains("02:00:00秒", s)
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TheCenterInfoSendsACommaOrSemicolonTypedInAFieldInsideThatField()
         Dim main = Client.LoggedIn()
         Dim f As New Pelnera.FrmCenterInfo
