@@ -5,15 +5,16 @@ Public Class FormExtendReport
     Public Delegate Sub DelegateBatchExtendReportAddThread(ByVal p As Object) '添加所有车的卡包数据，线程
     Private Delegate Sub DelegateBatchReportMapInvoke() '批量回放的时候，多有数据都循环完了
     Private _downloadStarted As Boolean = False
+    Private _batchesReceived As Integer = 0
 
     Private Sub FormReport_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
             Select Case e.CloseReason
                 Case System.Windows.Forms.CloseReason.UserClosing
                     ' Only a user close is held back. Once a download has been started, the form stays
-                    ' open while the grid has fewer rows than the vehicles checked in the position
-                    ' window. An empty grid with nothing checked still closes.
-                    If _downloadStarted AndAlso DataGridViewTotal.RowCount < FrmPosition.GetCheckedCount Then
+                    ' open while fewer vehicle batches have come back than vehicles checked in the
+                    ' position window; a vehicle with no records comes back as an empty batch.
+                    If _downloadStarted AndAlso _batchesReceived < FrmPosition.GetCheckedCount Then
                         e.Cancel = True
                     End If
             End Select
@@ -44,8 +45,10 @@ Public Class FormExtendReport
         Try
             Dim s1 As String = Me.UserControlDateTimePickerExtendReport.StartTimeString  '获取到开始时间的字符串
             Dim s2 As String = Me.UserControlDateTimePickerExtendReport.EndTimeString  '获取到结束时间的字符串
-            ' Clearing the grid means a user close is refused again until the new results fill it.
+            ' Clearing the grid and the batch count means a user close is refused again until every
+            ' checked vehicle's batch of the new download has come back.
             DataGridViewTotal.Rows.Clear()
+            _batchesReceived = 0
             _downloadStarted = True
 
             With FrmPosition
@@ -101,6 +104,7 @@ Public Class FormExtendReport
     ''' <remarks></remarks>
     Public Sub BatchExtendReportAddThread(ByVal p As Object)
         Try
+            _batchesReceived += 1
             Dim vno As String = CStr(p(0))
             Dim vl As List(Of ClassVehicleInfo) = CType(p(1), List(Of ClassVehicleInfo))
             Dim drBasicList As List(Of ClassDayReportBasic) = CType(p(2), List(Of ClassDayReportBasic))
