@@ -102,6 +102,16 @@ Partial Public Class WindowsControlLibraryWebServicesTests
     End Sub
 
     <Fact>
+    Public Sub SoltetixSms_TwoSendsAtOnceEachGetTheirOwnAnswer()
+        Dim m As New SoltetixSms.ClassSoltetixSmsManager
+        For i = 1 To 5
+            Dim other = Threading.Tasks.Task.Run(Function() m.SendSms("1", "acc", "pwd", "12345", "x", Nothing))
+            Assert.Equal("Success", m.SendSms("1", "acc", "pwd", "13900000011", "出车通知", Nothing).returnstatus)
+            Assert.Equal("Faild", other.Result.returnstatus)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub ObsetSms_SendsTheGb2312Message()
         Dim answer = New ObsetSms.ClassObsetSmsManager().SendSms("corp01", "acc", "pwd", "13900000006", "车辆离线提醒", Nothing)
         Assert.Equal("1", answer)

@@ -33,19 +33,31 @@ Public Class ClassSoltetixSmsManager
     Public Function SendSms1(ByVal userID As String, ByVal account As String, _
                              ByVal password As String, ByVal mobileList As String, _
                              ByVal content As String, ByVal o As Object) As ClassSoltetixReturnsms
-        smsAsync.Send1(userID, account, password, mobileList, content, o)
-        sp.WaitOne(180000)
+        ' One send at a time, each on a sender of its own, so a late reply of an earlier send is
+        ' not heard; on timeout the caller gets the message "timeout".
+        SyncLock sp
+            smsAsync = New ClassSoltetixSmsAsync
+            lr = New ClassSoltetixReturnsms With {.message = "timeout"}
+            sp.Reset()
+            smsAsync.Send1(userID, account, password, mobileList, content, o)
+            sp.WaitOne(180000)
 
-        Return lr
+            Return lr
+        End SyncLock
     End Function
 
     Public Function SendSms(ByVal userID As String, ByVal account As String, _
                               ByVal password As String, ByVal mobileList As String, _
                               ByVal content As String, ByVal o As Object) As ClassSoltetixReturnsms
-        smsAsync.Send(userID, account, password, mobileList, content, o)
-        sp.WaitOne(180000)
+        SyncLock sp
+            smsAsync = New ClassSoltetixSmsAsync
+            lr = New ClassSoltetixReturnsms With {.message = "timeout"}
+            sp.Reset()
+            smsAsync.Send(userID, account, password, mobileList, content, o)
+            sp.WaitOne(180000)
 
-        Return lr
+            Return lr
+        End SyncLock
     End Function
 
     Private Sub smsAsync_sendOver(ByVal sender As Object, ByVal sendResult As ClassSoltetixReturnsms, ByVal sendObj As Object) Handles smsAsync.sendOver
