@@ -26,10 +26,13 @@ Public Class ClassExliveDBManager
     ''' reloads report new and changed entries.
     ''' </summary>
     Public Sub Init()
-        isInitOk = False
-        InitDriver()
-        InitVehicleInfo()
-        isInitOk = True
+        ' Init and the timer's reload take turns on the lists and isInitOk.
+        SyncLock vehicleList
+            isInitOk = False
+            InitDriver()
+            InitVehicleInfo()
+            isInitOk = True
+        End SyncLock
     End Sub
 
 #Region "终端号为键值的终端信息表"
@@ -273,7 +276,9 @@ Public Class ClassExliveDBManager
     ''' </summary>
     Private Sub checkTimer_Elapsed(sender As Object, e As ElapsedEventArgs) Handles checkTimer.Elapsed
         Try
-            InitVehicleInfo()
+            SyncLock vehicleList
+                InitVehicleInfo()
+            End SyncLock
         Catch ex As Exception
             CommonDll.ClassMyLog.WriteException(ex, System.Diagnostics.TraceEventType.Critical, "checkTimer_Elapsed")
         End Try
