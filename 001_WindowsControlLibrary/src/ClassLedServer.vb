@@ -22,34 +22,38 @@ Public Class ClassLedServerManager
     ''' that CenterSN.
     ''' </summary>
     Public Sub RemoveVehicleByCentersn(ByVal csn As Integer, ByVal v As ClassVehicleInfo)
-        Try
-            Dim lsi As Integer = GetLedServerByCenterSN(csn)
-            If lsi = -1 Then Exit Sub
-            Dim ti As Integer = IsContainsTerminal(ledServerList(lsi).TerminalList, v)
-            If ti <> -1 Then
-                ledServerList(lsi).TerminalList.Remove(ledServerList(lsi).TerminalList(ti))
-            End If
-        Catch ex As Exception
-            ClassMyLog.WriteException(ex, TraceEventType.Critical, "RemoveVehicleByCentersn")
-        End Try
+        SyncLock Me.ledServerList
+            Try
+                Dim lsi As Integer = GetLedServerByCenterSN(csn)
+                If lsi = -1 Then Exit Sub
+                Dim ti As Integer = IsContainsTerminal(ledServerList(lsi).TerminalList, v)
+                If ti <> -1 Then
+                    ledServerList(lsi).TerminalList.Remove(ledServerList(lsi).TerminalList(ti))
+                End If
+            Catch ex As Exception
+                ClassMyLog.WriteException(ex, TraceEventType.Critical, "RemoveVehicleByCentersn")
+            End Try
+        End SyncLock
     End Sub
     ''' <summary>
     ''' Adds the vehicle, or replaces the entry with the same TerminalID, so each server holds at
     ''' most one entry per terminal. Only the first server with that CenterSN is changed.
     ''' </summary>
     Public Sub AddVehicleByCentersn(ByVal csn As Integer, ByVal v As ClassVehicleInfo)
-        Try
-            Dim lsi As Integer = GetLedServerByCenterSN(csn)
-            If lsi = -1 Then Exit Sub
-            Dim ti As Integer = IsContainsTerminal(ledServerList(lsi).TerminalList, v)
-            If ti = -1 Then
-                ledServerList(lsi).TerminalList.Add(v)
-            Else
-                ledServerList(lsi).TerminalList(ti) = v
-            End If
-        Catch ex As Exception
-            ClassMyLog.WriteException(ex, TraceEventType.Critical, "AddVehicleByCentersn")
-        End Try
+        SyncLock Me.ledServerList
+            Try
+                Dim lsi As Integer = GetLedServerByCenterSN(csn)
+                If lsi = -1 Then Exit Sub
+                Dim ti As Integer = IsContainsTerminal(ledServerList(lsi).TerminalList, v)
+                If ti = -1 Then
+                    ledServerList(lsi).TerminalList.Add(v)
+                Else
+                    ledServerList(lsi).TerminalList(ti) = v
+                End If
+            Catch ex As Exception
+                ClassMyLog.WriteException(ex, TraceEventType.Critical, "AddVehicleByCentersn")
+            End Try
+        End SyncLock
     End Sub
     ''' <summary>
     ''' Returns the position of the first entry with the same TerminalID. Returns -1 when there is
@@ -71,149 +75,170 @@ Public Class ClassLedServerManager
         Return -1
     End Function
     ''' <summary>
-    ''' Elapsed fires on a thread-pool thread every 60 s, alongside any other calls that touch
-    ''' ledServerList.
+    ''' Elapsed fires on a thread-pool thread every 60 s; it and the other calls that touch
+    ''' ledServerList take turns under a lock on the list.
     ''' </summary>
     Private Sub TimerForLedServerLogin_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimerForLedServerLogin.Elapsed
 
-        Try
-            Dim removeLedlist As New List(Of ClassLedServer)
-            ' Removal is deferred to a second loop because removing from a list inside its own For
-            ' Each throws.
-            For Each LED As ClassLedServer In Me.ledServerList
-                Try
-                    ' Uses a strict "> 5" check, so a server idle for exactly five minutes stays.
-                    ' With a one-minute tick, removal can lag by up to one more minute.
-                    If DateDiff(DateInterval.Minute, LED.LastEventTime, Now) > 5 Then
-                        ' If Close throws, the server is never added to removeLedlist and stays in
-                        ' the list.
-                        LED.ItcpLed.Close()
-                        removeLedlist.Add(LED)
-                    End If
-                Catch ex As Exception
-                    ClassMyLog.WriteException(ex, TraceEventType.Critical, "TimerForLedServerLogin_Tick")
-                End Try
-            Next
-            For Each Led As ClassLedServer In removeLedlist
-                Me.ledServerList.Remove(Led)
-            Next
-        Catch ex As Exception
-            ClassMyLog.WriteException(ex, TraceEventType.Critical, "TimerForLedServerLogin_Tick")
-        End Try
+        SyncLock Me.ledServerList
+            Try
+                Dim removeLedlist As New List(Of ClassLedServer)
+                ' Removal is deferred to a second loop because removing from a list inside its own For
+                ' Each throws.
+                For Each LED As ClassLedServer In Me.ledServerList
+                    Try
+                        ' Uses a strict "> 5" check, so a server idle for exactly five minutes stays.
+                        ' With a one-minute tick, removal can lag by up to one more minute.
+                        If DateDiff(DateInterval.Minute, LED.LastEventTime, Now) > 5 Then
+                            ' If Close throws, the server is never added to removeLedlist and stays in
+                            ' the list.
+                            LED.ItcpLed.Close()
+                            removeLedlist.Add(LED)
+                        End If
+                    Catch ex As Exception
+                        ClassMyLog.WriteException(ex, TraceEventType.Critical, "TimerForLedServerLogin_Tick")
+                    End Try
+                Next
+                For Each Led As ClassLedServer In removeLedlist
+                    Me.ledServerList.Remove(Led)
+                Next
+            Catch ex As Exception
+                ClassMyLog.WriteException(ex, TraceEventType.Critical, "TimerForLedServerLogin_Tick")
+            End Try
+        End SyncLock
     End Sub
     Public Sub Add(ByVal ls As ClassLedServer)
-        Me.ledServerList.Add(ls)
+        SyncLock Me.ledServerList
+            Me.ledServerList.Add(ls)
+        End SyncLock
     End Sub
     ''' <summary>
     ''' lsIndex must be in range; this method does not catch the out-of-range exception. An index
-    ''' read earlier points to a different entry once the timer removes an entry before it.
+    ''' read earlier points to a different entry once the timer removes an entry before it, unless
+    ''' the caller holds SyncLock on GetLEDServerList() from reading the index to this call.
     ''' </summary>
     Public Sub Update(ByVal lsIndex As Integer, ByVal ls As ClassLedServer)
-        Me.ledServerList.Item(lsIndex) = ls
+        SyncLock Me.ledServerList
+            Me.ledServerList.Item(lsIndex) = ls
+        End SyncLock
     End Sub
     Public Sub UpdateLastTime(ByVal lsIndex As Integer, ByVal lastTime As Date)
-        Me.ledServerList.Item(lsIndex).LastEventTime = lastTime
+        SyncLock Me.ledServerList
+            Me.ledServerList.Item(lsIndex).LastEventTime = lastTime
+        End SyncLock
     End Sub
     ''' <summary>
     ''' Servers are matched by socket handle. Returns Nothing when no server matches or when the
     ''' scan throws.
     ''' </summary>
     Public Function GetLedServer(ByVal itcp As TITCP) As ClassLedServer
-        Try
-            Dim i As Integer = 0
-            While i < Me.ledServerList.Count
-                If Me.ledServerList.Item(i).ItcpLed.socketHandle = itcp.socketHandle Then
-                    Return Me.ledServerList.Item(i)
-                End If
-                i += 1
-            End While
-        Catch ex As Exception
-            ClassMyLog.WriteException(ex, TraceEventType.Critical, "GetLedServer")
-        End Try
-        Return Nothing
+        SyncLock Me.ledServerList
+            Try
+                Dim i As Integer = 0
+                While i < Me.ledServerList.Count
+                    If Me.ledServerList.Item(i).ItcpLed.socketHandle = itcp.socketHandle Then
+                        Return Me.ledServerList.Item(i)
+                    End If
+                    i += 1
+                End While
+            Catch ex As Exception
+                ClassMyLog.WriteException(ex, TraceEventType.Critical, "GetLedServer")
+            End Try
+            Return Nothing
+        End SyncLock
     End Function
     Public Function GetLedServerIndex(ByVal itcp As TITCP) As Integer
-        Try
-            Dim i As Integer = 0
-            While i < Me.ledServerList.Count
-                If Me.ledServerList.Item(i).ItcpLed.socketHandle = itcp.socketHandle Then
-                    Return i
-                End If
-                i += 1
-            End While
-        Catch ex As Exception
-            ClassMyLog.WriteException(ex, TraceEventType.Critical, "GetLedServerIndex")
-        End Try
-        Return -1
+        SyncLock Me.ledServerList
+            Try
+                Dim i As Integer = 0
+                While i < Me.ledServerList.Count
+                    If Me.ledServerList.Item(i).ItcpLed.socketHandle = itcp.socketHandle Then
+                        Return i
+                    End If
+                    i += 1
+                End While
+            Catch ex As Exception
+                ClassMyLog.WriteException(ex, TraceEventType.Critical, "GetLedServerIndex")
+            End Try
+            Return -1
+        End SyncLock
     End Function
     ''' <summary>
     ''' Returns the index of the first server whose CenterSN matches, or -1.
     ''' </summary>
     Public Function GetLedServerByCenterSN(ByVal csn As Integer) As Integer
-        Try
-            Dim i As Integer = 0
-            While i < Me.ledServerList.Count
-                If ledServerList(i).UserInfo.CenterSN = csn Then
-                    Return i
-                End If
-                i += 1
-            End While
-        Catch ex As Exception
-            ClassMyLog.WriteException(ex, TraceEventType.Critical, "GetLedServerByCenterSN")
-        End Try
-        Return -1
+        SyncLock Me.ledServerList
+            Try
+                Dim i As Integer = 0
+                While i < Me.ledServerList.Count
+                    If ledServerList(i).UserInfo.CenterSN = csn Then
+                        Return i
+                    End If
+                    i += 1
+                End While
+            Catch ex As Exception
+                ClassMyLog.WriteException(ex, TraceEventType.Critical, "GetLedServerByCenterSN")
+            End Try
+            Return -1
+        End SyncLock
     End Function
     ''' <summary>
     ''' The user name and the password must both match, compared case-insensitively; the first match
     ''' wins.
     ''' </summary>
     Public Function GetLedServerIndex(ByVal ls As ClassLedServer) As Integer
-        Try
-            Dim i As Integer = 0
-            While i < Me.ledServerList.Count
+        SyncLock Me.ledServerList
+            Try
+                Dim i As Integer = 0
+                While i < Me.ledServerList.Count
 
-                Dim lst As ClassLedServer = Me.ledServerList.Item(i)
-                If (lst.UserInfo.UserName.ToLower = ls.UserInfo.UserName.ToLower And lst.UserInfo.UserPwd.ToLower = ls.UserInfo.UserPwd.ToLower) Then
-                    Return i
-                End If
-                lst = Nothing
-                i = i + 1
-            End While
-        Catch ex As Exception
-            ClassMyLog.WriteException(ex, TraceEventType.Critical, "GetLedServerIndex")
-        End Try
-        Return -1
+                    Dim lst As ClassLedServer = Me.ledServerList.Item(i)
+                    If (lst.UserInfo.UserName.ToLower = ls.UserInfo.UserName.ToLower And lst.UserInfo.UserPwd.ToLower = ls.UserInfo.UserPwd.ToLower) Then
+                        Return i
+                    End If
+                    lst = Nothing
+                    i = i + 1
+                End While
+            Catch ex As Exception
+                ClassMyLog.WriteException(ex, TraceEventType.Critical, "GetLedServerIndex")
+            End Try
+            Return -1
+        End SyncLock
     End Function
     Public Function IsLedServerLogin(ByVal itcp As TITCP) As Integer
-        Try
-            Dim i As Integer
-            For i = 0 To Me.ledServerList.Count - 1
-                If Me.ledServerList.Item(i).ItcpLed.socketHandle = itcp.socketHandle Then
-                    Return i
-                End If
-            Next i
-        Catch ex As Exception
-            ClassMyLog.WriteException(ex, TraceEventType.Critical, "IsLedServerLogin")
-        End Try
-        Return -1
+        SyncLock Me.ledServerList
+            Try
+                Dim i As Integer
+                For i = 0 To Me.ledServerList.Count - 1
+                    If Me.ledServerList.Item(i).ItcpLed.socketHandle = itcp.socketHandle Then
+                        Return i
+                    End If
+                Next i
+            Catch ex As Exception
+                ClassMyLog.WriteException(ex, TraceEventType.Critical, "IsLedServerLogin")
+            End Try
+            Return -1
+        End SyncLock
     End Function
     ''' <summary>
     ''' lsIndex must be valid, otherwise the result is Nothing rather than an empty list. Returns
     ''' only the entries whose terminalID the server currently lists.
     ''' </summary>
     Public Function GetOnlineTerminalListByItcp(ByVal lsIndex As Integer, ByVal tList As List(Of ClassTerminalLoginInfo)) As List(Of ClassTerminalLoginInfo)
-        Try
-            Dim re As New List(Of ClassTerminalLoginInfo)
-            For Each t As ClassTerminalLoginInfo In tList
-                If Me.ledServerList.Item(lsIndex).GetTerminalByTid(t.terminalID) IsNot Nothing Then
-                    re.Add(t)
-                End If
-            Next
-            Return re
-        Catch ex As Exception
-            ClassMyLog.WriteException(ex, TraceEventType.Critical, "GetOnlineTerminalListByItcp")
-        End Try
-        Return Nothing
+        SyncLock Me.ledServerList
+            Try
+                Dim re As New List(Of ClassTerminalLoginInfo)
+                For Each t As ClassTerminalLoginInfo In tList
+                    If Me.ledServerList.Item(lsIndex).GetTerminalByTid(t.terminalID) IsNot Nothing Then
+                        re.Add(t)
+                    End If
+                Next
+                Return re
+            Catch ex As Exception
+                ClassMyLog.WriteException(ex, TraceEventType.Critical, "GetOnlineTerminalListByItcp")
+            End Try
+            Return Nothing
+        End SyncLock
     End Function
 
     ''' <summary>
@@ -221,58 +246,66 @@ Public Class ClassLedServerManager
     ''' nothing about ACC state.
     ''' </summary>
     Public Function GetAccOnTerminalListByItcp(ByVal lsIndex As Integer, ByVal tList As List(Of ClassTerminalLoginInfo)) As List(Of ClassTerminalLoginInfo)
-        Try
-            Dim re As New List(Of ClassTerminalLoginInfo)
-            For Each t As ClassTerminalLoginInfo In tList
-                If Me.ledServerList.Item(lsIndex).GetTerminalByTid(t.terminalID) IsNot Nothing Then
-                    re.Add(t)
-                End If
-            Next
-            Return re
-        Catch ex As Exception
-            ClassMyLog.WriteException(ex, TraceEventType.Critical, "GetAccOnTerminalListByItcp")
-        End Try
-        Return Nothing
+        SyncLock Me.ledServerList
+            Try
+                Dim re As New List(Of ClassTerminalLoginInfo)
+                For Each t As ClassTerminalLoginInfo In tList
+                    If Me.ledServerList.Item(lsIndex).GetTerminalByTid(t.terminalID) IsNot Nothing Then
+                        re.Add(t)
+                    End If
+                Next
+                Return re
+            Catch ex As Exception
+                ClassMyLog.WriteException(ex, TraceEventType.Critical, "GetAccOnTerminalListByItcp")
+            End Try
+            Return Nothing
+        End SyncLock
     End Function
     Public Sub SendVehicleChangeStateToLedServer(ByVal ledXmlManager As ClassLedXml, ByVal writeFile As Boolean, ByVal tid As String, ByVal isOnLine As Boolean, ByVal trackTid As String)
-        Try
-            For Each ls As ClassLedServer In Me.ledServerList
-                Dim v As ClassVehicleInfo = ls.GetTerminalByTid(tid)
-                If Not v Is Nothing Then
-                    SendBytesToLedServer(Me.ledServerList, ledXmlManager.CreateCHANGEOFSTATE_INFO(v.TerminalID, isOnLine), writeFile, tid, trackTid)
-                    Exit For
-                End If
-            Next
-        Catch ex As Exception
-            ClassMyLog.WriteException(ex, TraceEventType.Critical, "SendVehicleChangeStateToLedServer")
-        End Try
+        SyncLock Me.ledServerList
+            Try
+                For Each ls As ClassLedServer In Me.ledServerList
+                    Dim v As ClassVehicleInfo = ls.GetTerminalByTid(tid)
+                    If Not v Is Nothing Then
+                        SendBytesToLedServer(Me.ledServerList, ledXmlManager.CreateCHANGEOFSTATE_INFO(v.TerminalID, isOnLine), writeFile, tid, trackTid)
+                        Exit For
+                    End If
+                Next
+            Catch ex As Exception
+                ClassMyLog.WriteException(ex, TraceEventType.Critical, "SendVehicleChangeStateToLedServer")
+            End Try
+        End SyncLock
     End Sub
     Public Sub SendVehicleChangeStateExToLedServer(ByVal ledXmlManager As ClassLedXml, ByVal writeFile As Boolean, ByVal tid As String, ByVal isOnLine As Boolean, ByVal trackTid As String)
-        Try
-            For Each ls As ClassLedServer In Me.ledServerList
-                Dim v As ClassVehicleInfo = ls.GetTerminalByTid(tid)
-                If Not v Is Nothing Then
-                    SendBytesToLedServer(Me.ledServerList, ledXmlManager.CreateCHANGEOFSTATE_INFOEx(v, isOnLine), writeFile, tid, trackTid)
-                    Exit For
-                End If
-            Next
-        Catch ex As Exception
-            ClassMyLog.WriteException(ex, TraceEventType.Critical, "SendVehicleChangeStateExToLedServer")
-        End Try
+        SyncLock Me.ledServerList
+            Try
+                For Each ls As ClassLedServer In Me.ledServerList
+                    Dim v As ClassVehicleInfo = ls.GetTerminalByTid(tid)
+                    If Not v Is Nothing Then
+                        SendBytesToLedServer(Me.ledServerList, ledXmlManager.CreateCHANGEOFSTATE_INFOEx(v, isOnLine), writeFile, tid, trackTid)
+                        Exit For
+                    End If
+                Next
+            Catch ex As Exception
+                ClassMyLog.WriteException(ex, TraceEventType.Critical, "SendVehicleChangeStateExToLedServer")
+            End Try
+        End SyncLock
     End Sub
     Public Sub SendDownLoadDataToLedServer(ByVal ledXmlManager As ClassLedXml, ByVal tid As String, ByVal writeFile As Boolean, ByVal b() As Byte, ByVal trackTid As String)
 
-        Try
-            For Each ls As ClassLedServer In Me.ledServerList
-                Dim v As ClassVehicleInfo = ls.GetTerminalByTid(tid)
-                If Not v Is Nothing Then
-                    SendBytesToLedServer(Me.ledServerList, ledXmlManager.CreateLedDownLoadDataToLedServer(v.TerminalID, b), writeFile, tid, trackTid)
-                    Exit For
-                End If
-            Next
-        Catch ex As Exception
-            ClassMyLog.WriteException(ex, TraceEventType.Critical, "SendDownLoadDataToLedServer")
-        End Try
+        SyncLock Me.ledServerList
+            Try
+                For Each ls As ClassLedServer In Me.ledServerList
+                    Dim v As ClassVehicleInfo = ls.GetTerminalByTid(tid)
+                    If Not v Is Nothing Then
+                        SendBytesToLedServer(Me.ledServerList, ledXmlManager.CreateLedDownLoadDataToLedServer(v.TerminalID, b), writeFile, tid, trackTid)
+                        Exit For
+                    End If
+                Next
+            Catch ex As Exception
+                ClassMyLog.WriteException(ex, TraceEventType.Critical, "SendDownLoadDataToLedServer")
+            End Try
+        End SyncLock
     End Sub
     ''' <summary>
     ''' The "prepare" entry is logged once per server in the list, but bytes are sent only to
@@ -280,24 +313,26 @@ Public Class ClassLedServerManager
     ''' </summary>
     Public Sub SendBytesToLedServer(ByVal lslist As List(Of ClassLedServer), ByVal b() As Byte, ByVal writeLog As Boolean, ByVal tid As String, ByVal trackTid As String)
 
-        Try
+        SyncLock Me.ledServerList
+            Try
 
-            For Each lsl As ClassLedServer In lslist
+                For Each lsl As ClassLedServer In lslist
 
-                If writeLog And tid = trackTid Then ClassMyLog.WriteEntry(String.Format("准备{1}send data to LED发布:{0}", BitConverter.ToString(b), tid))
-                If Not lsl.GetTerminalByTid(tid) Is Nothing Then
-                    Try
-                        lsl.ItcpLed.Send(b)
-                        If writeLog And tid = trackTid Then ClassMyLog.WriteEntry(String.Format("{1}send data to LED发布:{0}", BitConverter.ToString(b), tid))
-                    Catch sendEx As Exception
-                        ClassMyLog.WriteException(sendEx, TraceEventType.Critical, "SendBytesToLedServer4")
-                    End Try
-                End If
-            Next
+                    If writeLog And tid = trackTid Then ClassMyLog.WriteEntry(String.Format("准备{1}send data to LED发布:{0}", BitConverter.ToString(b), tid))
+                    If Not lsl.GetTerminalByTid(tid) Is Nothing Then
+                        Try
+                            lsl.ItcpLed.Send(b)
+                            If writeLog And tid = trackTid Then ClassMyLog.WriteEntry(String.Format("{1}send data to LED发布:{0}", BitConverter.ToString(b), tid))
+                        Catch sendEx As Exception
+                            ClassMyLog.WriteException(sendEx, TraceEventType.Critical, "SendBytesToLedServer4")
+                        End Try
+                    End If
+                Next
 
-        Catch ex As Exception
-            ClassMyLog.WriteException(ex, TraceEventType.Critical, "SendBytesToLedServer4")
-        End Try
+            Catch ex As Exception
+                ClassMyLog.WriteException(ex, TraceEventType.Critical, "SendBytesToLedServer4")
+            End Try
+        End SyncLock
     End Sub
 
     ''' <summary>
