@@ -121,14 +121,15 @@ Public Class RtpDecode2H264
 
                         Dim indexDest As Int32 = 0
 
-                        index = 0
+                        index = 1 ' the sizes start after the STAP-A NAL header
                         Dim hasLen As Int32 = p.dataBody.Length - 1
                         Dim dataLen As Int32 = 0
                         While hasLen > 0
-                            dataLen = ModulePacket.GetShortFromByteArrayL(p.dataBody, index)
+                            dataLen = ModulePacket.GetShortFromByteArray(p.dataBody, index)
                             index += 2
                             hasLen -= 2
 
+                            ReDim Preserve outPut(indexDest + frameHead.Length + dataLen - 1)
                             Array.Copy(frameHead, 0, outPut, indexDest, frameHead.Length)
                             indexDest += 3
                             Array.Copy(p.dataBody, index, outPut, indexDest, dataLen)
