@@ -141,7 +141,6 @@ Public Class RtpDecode2H264
                     Catch ex As Exception
                         ClassMyLog.WriteException(ex, TraceEventType.Critical, "RtpDecode2H264_ batchRec24")
                     End Try
-                    outPut = p.dataBody
                     ' The \n in these texts stays as a backslash followed by n, because VB strings
                     ' have no escape sequences.
                     Return "已解析，当前包为STAP-A\n"

@@ -108,6 +108,14 @@ Public Class MediaAndSmallProtocolTests
     End Sub
 
     <Fact>
+    Public Sub RtpDecodeH264_StapA_GivesEachNalUnitWithAStartCode()
+        ' STAP-A header 78 (NRI 3, type 24), then per unit a 16-bit size, high byte first, and the unit
+        Dim nal As Byte() = Nothing
+        Call New RtpDecode2H264().BatchRec(New ClassRTPGB With {.dataBody = {&H78, 0, 2, &H67, &H42, 0, 1, &H68}}, nal)
+        Assert.Equal(New Byte() {0, 0, 1, &H67, &H42, 0, 0, 1, &H68}, nal)
+    End Sub
+
+    <Fact>
     Public Sub Rtcp_SenderAndReceiverReports_AreParsed()
         ' SR: V=2, RC=1, PT=200, length 12 words: SSRC, NTP (8), RTP timestamp, packet count, octet count, one report block
         Dim block = Cat(DW(&H11223344), {5}, {0, 1, 2}, DW(1000), DW(7), DW(8), DW(9))
