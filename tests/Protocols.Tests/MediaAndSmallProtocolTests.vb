@@ -139,6 +139,18 @@ Public Class MediaAndSmallProtocolTests
     End Sub
 
     <Fact>
+    Public Sub RtcpHeader_CalledAgainWithTheAdvancedIndex_ReadsTheNextPacket()
+        Dim buf = Cat({&H80, 201}, W(1), DW(&H22222222), {&H81, 203}, W(1), DW(&H33333333))
+        Dim header As New ClassRtcpCommonHeader
+        Dim index = 0
+        Assert.True(header.FromBytes(buf, index))
+        Assert.Equal(8, index)
+        Assert.True(header.FromBytes(buf, index))
+        Assert.Equal(EnumRTCPType.BYE, header.pt)
+        Assert.Equal(16, index)
+    End Sub
+
+    <Fact>
     Public Sub JT606_Command_IsFramedWithLengthAndSumChecksum()
         Dim jt As New JT606.ClassJT606 With {.ID = 1}
         ' "@" ID(2) command length(2 hex) content, then the sum of every byte after "@" (2 hex), "#"

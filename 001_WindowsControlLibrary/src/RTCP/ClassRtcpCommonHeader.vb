@@ -150,12 +150,12 @@ Namespace RTCP
         ''' <remarks>从流恢复信息</remarks>
         Public Function FromBytes(ByVal recBytes() As Byte, ByRef srcIndex As Integer) As Boolean
             Try
-                ' Parsing always starts at element 0 of recBytes, whatever srcIndex holds.
-                ' srcIndex is only increased by the bytes consumed: 4 plus the body length.
-                Dim tmpIndex As Integer = 0
+                ' Parsing starts at srcIndex, which moves on by the bytes consumed: 4 plus the
+                ' body length.
+                Dim tmpIndex As Integer = srcIndex
                 ' This check covers only the 4-byte header. If the body is shorter than the length
                 ' field says, Array.Copy throws, which is logged and returns False.
-                If recBytes.Length < 4 Then
+                If recBytes.Length - srcIndex < 4 Then
                     Return False
                 End If
 
@@ -178,7 +178,7 @@ Namespace RTCP
                 Array.Copy(recBytes, tmpIndex, Me.recData, 0, Me.recData.Length)
                 tmpIndex += dataLen
                 ' srcIndex is written last, so it stays unchanged whenever parsing fails.
-                srcIndex += tmpIndex
+                srcIndex = tmpIndex
                 Return True
             Catch ex As Exception
                 ClassMyLog.WriteException(ex, System.Diagnostics.TraceEventType.Critical, "ClassRtcpBasic_FromBytes")
