@@ -193,7 +193,9 @@ Public Class ClassGpsPointTcManager
 
 
                 '判断TCB中的TC是否是这个消息的TC（是否一样）
-                If tcb.CurrentTc.TerminalID <> sm.MyTerminalID Then
+                ' A terminal with several routes takes the route whose start circle holds the fix
+                ' again, unless a trip is under way, so it can switch to another route.
+                If tcb.CurrentTc.TerminalID <> sm.MyTerminalID OrElse (tcb.GpsPointTcList.Count > 1 AndAlso tcb.CurrentStatus <> EnumIsPointInRadius.从起点到终点 AndAlso GetCurrentTcInTcList(tcb, sm) <> -1) Then
                     '不一样
                     '如果只有一个 那么直接判断就行了
                     If tcb.GpsPointTcList.Count = 1 Then

@@ -94,4 +94,21 @@ Public Class GpsRecordTests
         Assert.Equal("admin", b.WhoBatch)
         Assert.Equal("速度，90", b.MsgContent)
     End Sub
+
+    <Fact>
+    Public Sub GpsPointTc_TerminalWithTwoRoutes_TakesTheSecondRouteAfterTheFirst()
+        Dim m As New ClassGpsPointTcManager
+        m.GetGpsPointTcList().Add(New ClassGpsPointTC With {.Sn = 1, .TerminalID = "013800001111", .VehicleNo = "浙A1", .radius = 500,
+                                  .StartPtName = "A", .StartLng = 120.0F, .StartLat = 30.0F, .EndPtName = "B", .EndLng = 120.1F, .EndLat = 30.1F})
+        m.GetGpsPointTcList().Add(New ClassGpsPointTC With {.Sn = 2, .TerminalID = "013800001111", .VehicleNo = "浙A1", .radius = 500,
+                                  .StartPtName = "C", .StartLng = 121.0F, .StartLat = 31.0F, .EndPtName = "D", .EndLng = 121.1F, .EndLat = 31.1F})
+        m.InitGpsPointTcForBatch(True)
+        Dim arrived As New List(Of String)
+        AddHandler m.arrivalGpsPoint, Sub(o, vno, t, pointName, total, isTimeOut, tid) arrived.Add(pointName)
+        For Each p In {({120.0, 30.0}), ({120.05, 30.05}), ({120.1, 30.1}), ({121.0, 31.0}), ({121.05, 31.05}), ({121.1, 31.1})}
+            m.BatchTc(New ClassSendMsg With {.MyTerminalID = "013800001111", .MyRecLongtitude = p(0), .MyRecLatitude = p(1),
+                                             .IsValideGpsInfo = CommonDll.EnumIsValideGps.IsValide}, "")
+        Next
+        Assert.Equal({"B", "D"}, arrived)
+    End Sub
 End Class
