@@ -71,8 +71,17 @@ Public Class ClassGpsPointTcForBatch
         Return Me.Tid & "|" & _
             Me.CurrentTc.ToString & "|" & _
             tmpStatus & "|" & _
-            Me.StartSm.ToString & "|" & _
-            Me.EndSm.ToString
+            SendMsgToStr(Me.StartSm) & "|" & _
+            SendMsgToStr(Me.EndSm)
+    End Function
+
+    ''' <summary>
+    ''' The first seven fields that ClassSendMsg.FromStr reads from index 0: terminal ID, time,
+    ''' longitude, latitude, speed, direction and fix validity, the last as its numeric value.
+    ''' </summary>
+    Private Shared Function SendMsgToStr(ByVal sm As ClassSendMsg) As String
+        Dim tmpValide As Byte = sm.IsValideGpsInfo
+        Return sm.MyTerminalID & "," & sm.MyRecDate & "," & sm.MyRecLongtitude & "," & sm.MyRecLatitude & "," & sm.MyRecSpeed & "," & sm.MyRecAngel & "," & tmpValide
     End Function
 
 
@@ -94,6 +103,9 @@ Public Class ClassGpsPointTcForBatch
             mysn += 1
             Me.CurrentStatus = CByte(myStr(mysn))
             mysn += 1
+            Me.StartSm.FromStr(myStr(mysn).Split(","c), 0)
+            mysn += 1
+            Me.EndSm.FromStr(myStr(mysn).Split(","c), 0)
         Catch ex As Exception
             ' On a parse failure Tid is left empty, so callers can tell a failed parse from a good
             ' one by checking Tid.

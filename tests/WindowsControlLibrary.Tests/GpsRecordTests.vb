@@ -111,4 +111,17 @@ Public Class GpsRecordTests
         Next
         Assert.Equal({"B", "D"}, arrived)
     End Sub
+
+    <Fact>
+    Public Sub GpsPointTcForBatch_ToStringAndFromStr_KeepTheStartAndEndMessages()
+        Dim a As New ClassGpsPointTcForBatch With {.Tid = "013800001111", .CurrentStatus = EnumIsPointInRadius.从起点到终点,
+            .StartSm = New ClassSendMsg With {.MyTerminalID = "013800001111", .MyRecDate = New Date(2024, 5, 6, 8, 0, 0), .MyRecLongtitude = 120.5, .MyRecLatitude = 30.25},
+            .EndSm = New ClassSendMsg With {.MyTerminalID = "013800001111", .MyRecDate = New Date(2024, 5, 6, 8, 30, 0)}}
+        Dim b As New ClassGpsPointTcForBatch
+        b.FromStr(a.ToString())
+        Assert.Equal(New Date(2024, 5, 6, 8, 0, 0), b.StartSm.MyRecDate)
+        Assert.Equal(120.5, b.StartSm.MyRecLongtitude)
+        Assert.Equal(30.25, b.StartSm.MyRecLatitude)
+        Assert.Equal(New Date(2024, 5, 6, 8, 30, 0), b.EndSm.MyRecDate)
+    End Sub
 End Class
