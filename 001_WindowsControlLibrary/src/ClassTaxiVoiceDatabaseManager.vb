@@ -34,9 +34,9 @@ Public Class ClassTaxiVoiceDatabaseManager
 
     Public Function GetVoiceListByCsnTime(ByVal sqlCon As System.Data.IDbConnection, csn As Integer, ByVal startTime As Date, ByVal endTime As Date, ByRef sqlCmd As String) As List(Of Voice.ClassTaxiVoice)
         Try
-            ' The table name is taken from Now with a one-month store type, so this reads the same
-            ' table that Insert writes to at the same moment.
-            Dim tableName = GetTableName(Now, EnumTableName.Message, EnumTableStoreType.oneMonth)
+            ' The table is the month of startTime, the one-month table that Insert wrote to in
+            ' that month.
+            Dim tableName = GetTableName(startTime, EnumTableName.Message, EnumTableStoreType.oneMonth)
             Dim txt As String = String.Empty
             ' Vehicle rows are matched on the last 12 characters of tid. A row is kept when any part
             ' of it lies inside the range, both ends inclusive. The dates are
@@ -86,7 +86,7 @@ Public Class ClassTaxiVoiceDatabaseManager
             ' tid is replaced here before it is bound, so the query uses this value rather than
             ' the caller's.
             tid = StrDup(tid, 20)
-            Dim tableName = GetTableName(Now, EnumTableName.Message, EnumTableStoreType.oneMonth)
+            Dim tableName = GetTableName(startTime, EnumTableName.Message, EnumTableStoreType.oneMonth)
             Dim txt = "select * from " & tableName & " where tid=@tid and (startTime <= '" & endTime & "' and endTime >= '" & startTime & "')"
             Using sqlCmd As System.Data.IDbCommand = sqlCon.CreateCommand()
                 sqlCmd.CommandText = txt

@@ -157,4 +157,22 @@ Public Class TaxiVoiceManagerTests
             Assert.Equal(EnumVoiceCmdResult.失败_用户不存在, Await(terminal, seen, EnumVoiceCmd.结束通话确认).Item1)
         End Using
     End Sub
+
+    <Theory>
+    <InlineData(ModuleSql.EnumDatabaseType.postGreSql)>
+    <InlineData(ModuleSql.EnumDatabaseType.mySql)>
+    Public Sub VoiceDatabase_RecordingsOfLastMonth_AreFoundInLastMonthsTable(type As ModuleSql.EnumDatabaseType)
+        Using db As New TaxiDatabase(type)
+            Dim lastMonth = Date.Today.AddMonths(-1)
+            Dim table = "Message" & lastMonth.Month.ToString("d2")
+            db.Execute("DROP TABLE IF EXISTS " & table)
+            db.Execute("CREATE TABLE " & table & " (Id " & If(type = ModuleSql.EnumDatabaseType.postGreSql, "SERIAL", "INT AUTO_INCREMENT") & " PRIMARY KEY, userID VARCHAR(20), tid VARCHAR(20), " &
+                       "channelId SMALLINT, startTime " & If(type = ModuleSql.EnumDatabaseType.postGreSql, "TIMESTAMP", "DATETIME") & ", endTime " &
+                       If(type = ModuleSql.EnumDatabaseType.postGreSql, "TIMESTAMP", "DATETIME") & ", data " & If(type = ModuleSql.EnumDatabaseType.postGreSql, "BYTEA", "LONGBLOB") & ")")
+            db.Execute("INSERT INTO " & table & " (userID, tid, channelId, startTime, endTime, data) VALUES (@p0, @p1, @p2, @p3, @p4, @p5)",
+                       Company, BoxTid, 255, lastMonth.AddHours(10), lastMonth.AddHours(10).AddSeconds(20), New Byte() {1, 2, 3})
+            Dim found = New ClassTaxiVoiceDatabaseManager().GetVoiceListByTerminalIDTime(db.DbStr, Right(BoxTid, 12), lastMonth, lastMonth.AddDays(1))
+            Assert.Equal({BoxTid}, found?.Select(Function(v) v.Tid))
+        End Using
+    End Sub
 End Class
