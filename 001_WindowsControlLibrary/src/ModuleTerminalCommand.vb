@@ -483,9 +483,18 @@ Public Module ModuleTerminalCommand
     ''' <remarks>2018-06-08</remarks>
     Public Function GetCmdVoiceAdv(ByVal csn As Integer, ByVal tid As String, advType As Byte, advContent As String, advProperty As String) As String
         If IsValidTid(tid) = False Then Return Nothing
-        ' advContent and advProperty are inserted as given, with no delimiter substitution like
-        ' GetCmdSendMsg's.
-        Return String.Format("{0},{1},{2},{3},{4},{5};", [Enum].GetName(GetType(EnumTerminalCmdEnglish), EnumTerminalCmdEnglish.cmdVoiceAdv), csn, tid, advType, advContent, advProperty)
+        ' advContent and advProperty go as Base64, which ClassNormalGate reads back with
+        ' FromBase64NoZip, so a comma or semicolon in them can't shift or end the fields.
+        Return String.Format("{0},{1},{2},{3},{4},{5};", [Enum].GetName(GetType(EnumTerminalCmdEnglish), EnumTerminalCmdEnglish.cmdVoiceAdv), csn, tid, advType, ToBase64NoZip(advContent), ToBase64NoZip(advProperty))
+    End Function
+
+    ''' <summary>
+    ''' The form ModuleZip.FromBase64NoZip reads: the UTF-8 byte count in 4 bytes, then the UTF-8
+    ''' bytes, all as Base64.
+    ''' </summary>
+    Private Function ToBase64NoZip(ByVal s As String) As String
+        Dim arr As Byte() = System.Text.Encoding.UTF8.GetBytes(If(s, String.Empty))
+        Return Convert.ToBase64String(BitConverter.GetBytes(arr.Length).Concat(arr).ToArray())
     End Function
 
     ''' <summary>

@@ -72,4 +72,17 @@ Public Class ControlsAndCommandsTests
         Assert.Equal("cmdmodifyip,3,013800001111,127.0.0.1,浙A1,7001;", ModuleTerminalCommand.GetCmdModifyIp(3, "013800001111", "127.0.0.1", "浙A1", 7001))
         Assert.Null(ModuleTerminalCommand.GetCmdModifyIp(3, "013800001111", "127.0.0.1", "浙A1", 0))
     End Sub
+
+    <Fact>
+    Public Sub VoiceAdvCommand_TextWithCommaAndSemicolon_ReachesTheGateWhole()
+        Dim gate As New ClassNormalGate
+        Dim content As String = Nothing, prop As String = Nothing
+        AddHandler gate.RecVoiceAdv, Sub(o, ti, advType, c, p)
+                                         content = c
+                                         prop = p
+                                     End Sub
+        gate.BatchCommStr(ModuleTerminalCommand.GetCmdVoiceAdv(3, "013800001111", 2, "欢迎乘车,请系好安全带;谢谢", "30,5"), 12, True, Nothing)
+        Assert.Equal("欢迎乘车,请系好安全带;谢谢", content)
+        Assert.Equal("30,5", prop)
+    End Sub
 End Class
