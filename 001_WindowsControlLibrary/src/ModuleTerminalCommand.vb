@@ -537,8 +537,9 @@ Public Module ModuleTerminalCommand
     ''' <remarks>2018-07-23</remarks>
     Public Function GetCmdTaxiFeeSet(ByVal csn As Integer, ByVal tid As String, ByVal feeSetJson As String) As String
         If IsValidTid(tid) = False Then Return Nothing
-        ' feeSetJson is inserted as given, after tid.
-        Return String.Format("{0},{1},{2},{3};", [Enum].GetName(GetType(EnumTerminalCmdEnglish), EnumTerminalCmdEnglish.cmdTaxiFeeSet), csn, tid, feeSetJson)
+        ' feeSetJson goes URL-encoded after tid, as ClassNormalGate reads it back, so the commas of
+        ' the JSON stay in its field.
+        Return String.Format("{0},{1},{2},{3};", [Enum].GetName(GetType(EnumTerminalCmdEnglish), EnumTerminalCmdEnglish.cmdTaxiFeeSet), csn, tid, Web.HttpUtility.UrlEncode(feeSetJson))
     End Function
 
     ''' <summary>

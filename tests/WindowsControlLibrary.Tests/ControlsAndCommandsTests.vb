@@ -85,4 +85,13 @@ Public Class ControlsAndCommandsTests
         Assert.Equal("欢迎乘车,请系好安全带;谢谢", content)
         Assert.Equal("30,5", prop)
     End Sub
+
+    <Fact>
+    Public Sub TaxiFeeSetCommand_JsonWithSeveralMembers_ReachesTheGateWhole()
+        Dim gate As New ClassNormalGate
+        Dim feeSet As ClassTaxiFeeSet = Nothing
+        AddHandler gate.RecCmdTaxiFeeSet, Sub(o, ti, f) feeSet = f
+        gate.BatchCommStr(ModuleTerminalCommand.GetCmdTaxiFeeSet(3, "013800001111", "{""dayPrice"":2.5,""nightPrice"":3.2}"), 12, True, Nothing)
+        Assert.Equal(3.2D, feeSet.nightPrice)
+    End Sub
 End Class
