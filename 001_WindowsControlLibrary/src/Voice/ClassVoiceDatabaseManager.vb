@@ -45,8 +45,8 @@ Namespace Voice
 
         Function GetVoiceListByUserIDTime(sqlConn As SqlClient.SqlConnection, userID As String, channelID As Integer, startTime As DateTime, endTime As DateTime) As List(Of ClassVoice)
             Try
-                ' The table is chosen from the current time, not from startTime or endTime.
-                Dim tableName As String = NetLibrary.ModulePublicFunction.GetTableName(Now, EnumTableName.voice)
+                ' The table is chosen from startTime, the table Insert wrote to at that time.
+                Dim tableName As String = NetLibrary.ModulePublicFunction.GetTableName(startTime, EnumTableName.voice)
                 Dim CmdText As String = String.Empty
                 ' A channelID of 0 means every channel for the user.
                 If channelID = 0 Then
@@ -97,7 +97,7 @@ Namespace Voice
         ''' </summary>
         Function GetVoiceListByTerminalIDTime(sqlConn As SqlClient.SqlConnection, tid As String, startTime As DateTime, endTime As DateTime) As List(Of ClassVoice)
             Try
-                Dim tableName As String = NetLibrary.ModulePublicFunction.GetTableName(Now, EnumTableName.voice)
+                Dim tableName As String = NetLibrary.ModulePublicFunction.GetTableName(startTime, EnumTableName.voice)
                 Dim CmdText As String = "select * from " & tableName & " where tid=@tid and (startTime <= @endTime and endTime >= @startTime)"
                 Using cmd As New SqlCommand(CmdText, sqlConn)
                     cmd.Parameters.AddWithValue("@tid", If(tid, String.Empty))
@@ -137,8 +137,8 @@ Namespace Voice
         Function Insert(ByVal sqlConn As SqlClient.SqlConnection, t As ClassVoice) As Integer
             Try
                 Using cmd As New SqlCommand()
-                    ' Rows go into the table for the current time, the same table the queries read
-                    ' at that moment.
+                    ' Rows go into the table for the current time, the table the queries read for
+                    ' a range that starts then.
                     Dim tableName As String = NetLibrary.ModulePublicFunction.GetTableName(Now, EnumTableName.voice)
                     cmd.CommandText = "INSERT INTO " & tableName & "(userID, tid, channelId, startTime, endTime, data) VALUES (@userID, @tid, @channelId, @startTime, @endTime, @data)"
                     cmd.Connection = sqlConn
