@@ -317,6 +317,7 @@ Public Class ClassPLZManager
             zoneXmlUit.SerializeToXml(mlList)
         Catch exception As Exception
             ClassMyLog.WriteException(exception, TraceEventType.Critical, "SaveZones")
+            Throw
         End Try
     End Sub
 
@@ -342,6 +343,7 @@ Public Class ClassPLZManager
             lineXmlUit.SerializeToXml(mlList)
         Catch exception As Exception
             ClassMyLog.WriteException(exception, TraceEventType.Critical, "SaveLines")
+            Throw
         End Try
     End Sub
     Public Function ReadLines() As List(Of Mapx.MMLine)
@@ -360,6 +362,7 @@ Public Class ClassPLZManager
             ptXmlUit.SerializeToXml(pList)
         Catch exception As Exception
             ClassMyLog.WriteException(exception, TraceEventType.Critical, "SavePointList")
+            Throw
         End Try
     End Sub
     Public Function ReadPointList() As List(Of MMapPoint)
@@ -619,8 +622,8 @@ Public Class ClassPLZManager
         End Try
     End Sub
     ''' <summary>
-    ''' An empty list skips all file access but still raises savePntListOk, so listeners always hear
-    ''' back.
+    ''' An empty list skips all file access but still raises savePntListOk. A write that fails
+    ''' raises nothing.
     ''' </summary>
     Public Sub SavePointToXmlFile(t As List(Of MMapPoint))
         Try

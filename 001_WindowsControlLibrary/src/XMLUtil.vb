@@ -54,6 +54,7 @@ Public Class ClassXmlUtil
             End If
         Catch ex As Exception
             ClassMyLog.WriteException(ex, TraceEventType.Critical, "SerializeToXml")
+            Throw
         End Try
     End Sub
     ''' <summary>

@@ -30,4 +30,15 @@ Public Class PlzTests
         Assert.Equal("夜班", back.zoneAlertSetName)
         Assert.Equal(7, back.AlertSN)
     End Sub
+
+    <Fact>
+    Public Sub PLZManager_ALineSavedWhileItsFileIsLocked_IsNotReportedAsSaved()
+        Dim m As New ClassPLZManager
+        Dim saved = False
+        AddHandler m.SaveLineToXmlFileOK, Sub(s, t) saved = True
+        Using locked As New IO.FileStream(m.GetxmlFile(EnumMapxObjectType.Line), IO.FileMode.OpenOrCreate, IO.FileAccess.ReadWrite, IO.FileShare.None)
+            m.SaveLineToXmlFile(New MMLine With {.sn = 1, .infoName = "锁定线路"}, "锁定线路", EnumMapxObjectType.Line)
+        End Using
+        Assert.False(saved)
+    End Sub
 End Class
