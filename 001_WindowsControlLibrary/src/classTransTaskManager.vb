@@ -267,6 +267,10 @@ Public Class ClassTransTaskManager
                     ' lookup fails. Either way the row is inserted as a new task. A blank or
                     ' non-numeric AN cell has already become sn -1.
                     If GetClassBySn(sqlCon, m.sn) Is Nothing Then
+                        ' A number already stored, e.g. by an earlier import that day, is skipped.
+                        Do While GetClassByTaskNo(sqlCon, String.Format("{0}{1}", Now.ToString("yyyyMMdd"), indexLst.ToString("d10"))) IsNot Nothing
+                            indexLst += 1
+                        Loop
                         m.taskNo = String.Format("{0}{1}", Now.ToString("yyyyMMdd"), indexLst.ToString("d10"))
                         ' Insert and Update report failure only through their return value; a row
                         ' that fails to save adds a message to the result.
