@@ -38,6 +38,9 @@ Public Class ClassTransTaskManager
                             ' must follow the column letters in the comments, because adding or
                             ' removing one shifts every later field.
                             Dim m = New ClassTransTask
+                            ' A row whose AN cell names a stored task starts from that task, so the
+                            ' fields the sheet does not carry keep their stored values.
+                            If IsNumeric(Trim(r.Cell(40).Value)) Then m = If(GetClassBySn(sqlCon, CInt(Trim(r.Cell(40).Value))), m)
                             With m
                                 'A 任务编号
                                 .taskNo = Trim(r.Cell(c).Value)
@@ -277,9 +280,9 @@ Public Class ClassTransTaskManager
                         If Insert(sqlCon, m) < 0 Then sBuider.AppendFormat("{0},{1}", m.taskNo, "保存失败")
                     Else
                         ' The full update overwrites every column it lists from the imported
-                        ' object. That includes vehicleSn, the coordinates, workStatus and other
-                        ' fields the sheet never fills, which keep whatever a new ClassTransTask
-                        ' starts with.
+                        ' object. vehicleSn, the coordinates, workStatus and other fields the
+                        ' sheet never fills keep the stored task's values, and updateDate is now.
+                        m.updateDate = Now
                         If Update(sqlCon, m, EnumTransTaskUpdateMode.全部更新) < 0 Then sBuider.AppendFormat("{0},{1}", m.taskNo, "保存失败")
                     End If
                     indexLst += 1
