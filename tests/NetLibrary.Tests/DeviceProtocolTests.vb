@@ -125,6 +125,19 @@ Public Class DeviceProtocolTests
     End Sub
 
     <Fact>
+    Public Sub LedVersionReplyGivesEachVersionInItsField()
+        ' Reply payload: result, card type 5, app 1.2, logic 3.4, three spare bytes, BIOS 5.6.
+        Dim basic As New List(Of Byte) From {&H68, &H32, 1, CByte(EnumCPower52CmdType.查询版本信息), 0, 1, 5, &H12, &H34, 0, 0, 0, &H56}
+        Dim sum As Integer = basic.Sum(Function(b) CInt(b))
+        basic.AddRange({CByte(sum And &HFF), CByte(sum >> 8)})
+        Dim led As New ClassCPower5200Led
+        Dim got As String = Nothing
+        AddHandler led.cpQueryLedVer, Sub(o, src, itcp, ledId, cardType, appVer, logicVer, biosVer) got = $"{cardType} {appVer} {logicVer} {biosVer}"
+        led.BatchRecNet(New Byte() {0, 0, 0, 7, 0, CByte(basic.Count), 0, 0}.Concat(basic).ToArray(), Nothing)
+        Assert.Equal("5 1.2 3.4 5.6", got)
+    End Sub
+
+    <Fact>
     Public Sub CommandsDoNotReturnTheLastReplyAgain()
         Using cmd As New ClassSendCmdSync("13800000000", "1", Nothing, 200)
             Dim timeOuts As Integer = 0

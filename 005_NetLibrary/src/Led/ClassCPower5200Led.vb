@@ -666,7 +666,7 @@ Public Class ClassCPower5200Led
                             index += 1
                             index += 1
                             Dim biosVer As String = (.Packet(index) >> 4) & "." & (.Packet(index) And &HF)
-                            RaiseEvent cpQueryLedVer(.Packet, ledSrc, itcp, ledId, type, biosVer, appVer, logicVer)
+                            RaiseEvent cpQueryLedVer(.Packet, ledSrc, itcp, ledId, type, appVer, logicVer, biosVer)
                         Catch ex As Exception
                             myLog.WriteException(ex, TraceEventType.Critical, "查询版本信息")
                         End Try
