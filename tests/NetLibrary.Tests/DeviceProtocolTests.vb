@@ -138,6 +138,19 @@ Public Class DeviceProtocolTests
     End Sub
 
     <Fact>
+    Public Sub LedProgramTemplateGoesOutAsADisplayCommand()
+        Dim led As New ClassCPower5200Led
+        Dim model As New StruProgramTemplateText With {.font = New StruCPower5200LedFont, .align = New StruCPower5200LEDAlign}
+        Dim net = led.SetProgramModel(New StruColorDepth, 64, 32, New List(Of StruWindow) From {New StruWindow}, New StruSetProgramModelProperty, model, 1, False, 3)
+        ' LED id, length and two spare bytes, then 68 32, the card, the display command, and after
+        ' its 5 more header bytes the template subcommand.
+        Assert.Equal(New Byte() {0, 0, 0, 3}, net.Take(4).ToArray())
+        Assert.Equal(net.Length - 8, CInt(ModulePacket.GetShortFromByteArray(net, 4)))
+        Assert.Equal(New Byte() {&H68, &H32, 1, CByte(EnumCPower52CmdType.显示命令)}, net.Skip(8).Take(4).ToArray())
+        Assert.Equal(CByte(EnumCPowerCCSubCommand.设置节目模板), net(17))
+    End Sub
+
+    <Fact>
     Public Sub CommandsDoNotReturnTheLastReplyAgain()
         Using cmd As New ClassSendCmdSync("13800000000", "1", Nothing, 200)
             Dim timeOuts As Integer = 0

@@ -1093,8 +1093,7 @@ Public Class ClassCPower5200Led
             Array.Copy(tmp, 0, body, index, tmp.Length) '节目模板文本
             index += tmp.Length
             Array.Copy(emptyTmp, 0, body, index, emptyTmp.Length) '播放参数表
-            EscapePacketDisplay(EnumCPowerCCSubCommand.设置节目模板, body, cardId, isComm, ledId)
-            Return body
+            Return EscapePacketDisplay(EnumCPowerCCSubCommand.设置节目模板, body, cardId, isComm, ledId)
         Catch ex As Exception
             myLog.WriteException(ex, TraceEventType.Critical, "SetProgramModel")
         End Try
