@@ -151,6 +151,15 @@ Public Class DeviceProtocolTests
     End Sub
 
     <Fact>
+    Public Sub LedPureTextReadsIntoAPlainStructure()
+        Dim txt As New StruPureText With {.speed = 5, .stayTime = 3, .font = New StruCPower5200LedFont, .align = New StruCPower5200LEDAlign, .text = "欢迎光临"}
+        Dim back As StruPureText
+        Assert.True(back.FromBytes(DirectCast(txt.ToBytes(), Byte())))
+        Assert.Equal("欢迎光临", back.text)
+        Assert.Equal(CByte(5), back.speed)
+    End Sub
+
+    <Fact>
     Public Sub CommandsDoNotReturnTheLastReplyAgain()
         Using cmd As New ClassSendCmdSync("13800000000", "1", Nothing, 200)
             Dim timeOuts As Integer = 0

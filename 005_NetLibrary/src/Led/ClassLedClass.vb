@@ -238,12 +238,14 @@ Public Structure StruPureText
             n = 0
             effect = body(n)
             n = n + 1
+            If align Is Nothing Then align = New StruCPower5200LEDAlign
             align.FromByte(body(n))
             n = n + 1
             speed = body(n)
             n = n + 1
             stayTime = GetShortFromByteArray(body, n)
             n = n + 2
+            If font Is Nothing Then font = New StruCPower5200LedFont
             font.FromByte(body(n))
             n = n + 1
             fontColor = Color.FromArgb(body(n), body(n + 1), body(n + 2))
