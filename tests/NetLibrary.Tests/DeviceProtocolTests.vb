@@ -160,6 +160,16 @@ Public Class DeviceProtocolTests
     End Sub
 
     <Fact>
+    Public Sub LedTextBodiesReadIntoPlainStructures()
+        ' Bodies of zero bytes, each long enough for its structure's header.
+        Dim st As StruStaticText, clock As StruLedClockFormat, model As StruProgramTemplateText, txt As StruSendTxtToWindowContent
+        Assert.True(st.FromBytes(New Byte(15) {}))
+        Assert.True(clock.FromBytes(New Byte(9) {}))
+        Assert.True(model.FromBytes(New Byte(15) {}))
+        Assert.True(txt.FromBytes(New Byte(16) {}))
+    End Sub
+
+    <Fact>
     Public Sub CommandsDoNotReturnTheLastReplyAgain()
         Using cmd As New ClassSendCmdSync("13800000000", "1", Nothing, 200)
             Dim timeOuts As Integer = 0

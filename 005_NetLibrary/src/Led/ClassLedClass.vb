@@ -43,6 +43,7 @@ Public Structure StruLedClockFormat
             s = s + 1
             displayFormat.FromByte(body(s))
             s = s + 1
+            If font Is Nothing Then font = New StruCPower5200LedFont
             font.FromByte(body(s))
             s = s + 1
             ' FromArgb with three values gives alpha 255, and alpha is never stored.
@@ -324,6 +325,7 @@ Public Structure StruStaticText
             n = 0
             dataType = body(n)
             n = n + 1
+            If align Is Nothing Then align = New StruCPower5200LEDAlign
             align.FromByte(body(n))
             n = n + 1
             x = GetShortFromByteArray(body, n)
@@ -334,6 +336,7 @@ Public Structure StruStaticText
             n = n + 2
             height = GetShortFromByteArray(body, n)
             n = n + 2
+            If font Is Nothing Then font = New StruCPower5200LedFont
             font.FromByte(body(n))
             n = n + 1
             fontColor = Color.FromArgb(body(n), body(n + 1), body(n + 2))
@@ -404,6 +407,7 @@ Public Structure StruProgramTemplateText
             n = n + 2
             speed = body(n)
             n = n + 1
+            If font Is Nothing Then font = New StruCPower5200LedFont
             font.FromByte(body(n))
             n = n + 1
             fontColor = body(n)
@@ -416,6 +420,7 @@ Public Structure StruProgramTemplateText
             n = n + 1
             displayFormat.FromByte(body(n))
             n = n + 1
+            If align Is Nothing Then align = New StruCPower5200LEDAlign
             align.FromByte(body(n))
             Return True
         Catch ex As Exception
@@ -543,8 +548,8 @@ Public Structure StruLedTimeYearLine
 End Structure
 ''' <summary>
 ''' This is a class despite its Stru prefix. A structure that holds it copies only the reference,
-''' and the structure's field stays Nothing until an instance is assigned, so ToByte or FromByte on
-''' it throws.
+''' and the structure's field stays Nothing until an instance is assigned, so the structure's
+''' ToBytes fails until then. Its FromBytes assigns one first.
 ''' </summary>
 <Serializable>
 Public Class StruCPower5200LedFont
@@ -712,12 +717,14 @@ Public Structure StruSendTxtToWindowContent 'C52 发文本到节目窗口命令B
             n = n + 2
             speed = body(n)
             n = n + 1
+            If font Is Nothing Then font = New StruCPower5200LedFont
             font.FromByte(body(n))
             n = n + 1
             fontColor = body(n)
             n = n + 1
             effect = body(n)
             n = n + 1
+            If align Is Nothing Then align = New StruCPower5200LEDAlign
             align.FromByte(body(n))
             n = n + 1
             ' This skips the reserved byte, matching ToBytes.
