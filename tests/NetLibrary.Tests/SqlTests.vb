@@ -93,4 +93,18 @@ Public Class SqlTests
         End Using
         Assert.Empty(errors)
     End Sub
+
+    <Theory>
+    <InlineData(ModuleSql.EnumDatabaseType.postGreSql)>
+    <InlineData(ModuleSql.EnumDatabaseType.mySql)>
+    Public Sub CommunityKeepsTheGuidItIsInsertedWith(type As ModuleSql.EnumDatabaseType)
+        Dim dbStr As String = OpenDatabase(type)
+        Dim id As String = Guid.NewGuid.ToString
+        Using con As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
+            con.Open()
+            Assert.Equal(1, New WuYe.ClassSQInfoManager().Insert(con, New WuYe.ClassSQInfo With {.guid = id, .Sq_name = "幸福社区", .SCBS = "N"}))
+            Assert.Equal(1L, CLng(ModuleSql.SqlGetExecuteScalar(con, $"select count(*) from wy_sqinfo where guid='{id}'")))
+        End Using
+        Assert.Empty(errors)
+    End Sub
 End Class

@@ -134,7 +134,7 @@ isDeleted, deletor, ZXSJ, GXSJ, ZXSJBZ, ZXYY,guid, SCSJ, SCBS)
 VALUES   ('{SqlQuote(.Sq_name)}','{SqlQuote(.SQ_DZBM)}','{SqlQuote(.SQ_DZMC)}','{SqlQuote(.SSSJ)}','{SqlQuote(.SSFXJ)}',
 '{SqlQuote(.SSPCS)}','{SqlQuote(.SSZRQ)}','{Trim(.DJSJ)}','{Trim(.creator)}',
 '{Trim(.isDeleted)}','{Trim(.deletor)}','{Trim(.ZXSJ)}','{Trim(.GXSJ)}','{SqlQuote(.ZXSJBZ)}',
-'{SqlQuote(.ZXYY)}','{System.Guid.NewGuid().ToString}','{Trim(.SCSJ)}','{SqlQuote(.SCBS)}')"
+'{SqlQuote(.ZXYY)}','{SqlQuote(.guid)}','{Trim(.SCSJ)}','{SqlQuote(.SCBS)}')"
                     Return SqlExecuteNonQuery(sqlCon, cmdTxt)
                 End With
 
