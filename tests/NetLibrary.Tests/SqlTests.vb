@@ -107,4 +107,22 @@ Public Class SqlTests
         End Using
         Assert.Empty(errors)
     End Sub
+
+    <Theory>
+    <InlineData(ModuleSql.EnumDatabaseType.postGreSql)>
+    <InlineData(ModuleSql.EnumDatabaseType.mySql)>
+    Public Sub AddressListHoldsOnlyTheCentersRows(type As ModuleSql.EnumDatabaseType)
+        Dim dbStr As String = OpenDatabase(type)
+        Dim code As String = Guid.NewGuid.ToString("N")
+        Dim m As New WuYe.ClassWy_AddrManager
+        Using con As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
+            con.Open()
+            Assert.Equal(1, m.Insert(con, New WuYe.ClassWy_addr With {.NODE_CODE = code & "a", .NODE_NAME = "1号", .creator = 9001}))
+            Assert.Equal(1, m.Insert(con, New WuYe.ClassWy_addr With {.NODE_CODE = code & "b", .NODE_NAME = "2号", .creator = 9002}))
+            Dim list = m.GetListBy(con, New List(Of ClassQuery), 9001, 0)
+            Assert.Contains(list, Function(a) a.NODE_CODE = code & "a")
+            Assert.All(list, Sub(a) Assert.Equal(9001, a.creator))
+        End Using
+        Assert.Empty(errors)
+    End Sub
 End Class

@@ -242,7 +242,7 @@ Namespace WuYe
 
         Public Function GetListBy(sqlcon As IDbConnection, qList As List(Of ClassQuery), centersn As Integer, count As Integer) As List(Of ClassWy_addr)
 
-            Dim query As String = ModuleSql.GenerateQueryString(Of ClassWy_addr)("Wy_Addr", qList, String.Format("{0}-GetListBy", Me.tag), "", count)
+            Dim query As String = ModuleSql.GenerateQueryString(Of ClassWy_addr)("Wy_Addr", qList, String.Format("{0}-GetListBy", Me.tag), String.Format(" creator={0} ", centersn), count)
 
             Return Me.GetListFromReader(sqlcon, query, Me.tag)
 
