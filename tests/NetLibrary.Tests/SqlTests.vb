@@ -111,6 +111,23 @@ Public Class SqlTests
     <Theory>
     <InlineData(ModuleSql.EnumDatabaseType.postGreSql)>
     <InlineData(ModuleSql.EnumDatabaseType.mySql)>
+    Public Sub CommunityListKeepsItsNameCondition(type As ModuleSql.EnumDatabaseType)
+        Dim dbStr As String = OpenDatabase(type)
+        Dim name As String = "社区" & Guid.NewGuid.ToString("N")
+        Dim m As New WuYe.ClassSQInfoManager
+        Using con As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
+            con.Open()
+            Assert.Equal(1, m.Insert(con, New WuYe.ClassSQInfo With {.guid = Guid.NewGuid.ToString, .Sq_name = name, .SCBS = "N"}))
+            Assert.Equal(1, m.Insert(con, New WuYe.ClassSQInfo With {.guid = Guid.NewGuid.ToString, .Sq_name = name & "二", .SCBS = "N"}))
+            Dim q As New ClassQuery With {.fn = "Sq_name", .fv = name, .qt = EnumQueryType.等于}
+            Assert.Equal({name}, m.GetListBy(con, New List(Of ClassQuery) From {q}, 0).Select(Function(c) c.Sq_name))
+        End Using
+        Assert.Empty(errors)
+    End Sub
+
+    <Theory>
+    <InlineData(ModuleSql.EnumDatabaseType.postGreSql)>
+    <InlineData(ModuleSql.EnumDatabaseType.mySql)>
     Public Sub AddressListHoldsOnlyTheCentersRows(type As ModuleSql.EnumDatabaseType)
         Dim dbStr As String = OpenDatabase(type)
         Dim code As String = Guid.NewGuid.ToString("N")

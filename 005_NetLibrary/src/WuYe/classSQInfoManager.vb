@@ -145,7 +145,7 @@ VALUES   ('{SqlQuote(.Sq_name)}','{SqlQuote(.SQ_DZBM)}','{SqlQuote(.SQ_DZMC)}','
         End Function
 
         Public Function GetListBy(sqlcon As IDbConnection, qList As List(Of ClassQuery), centersn As Integer) As List(Of ClassSQInfo)
-            Dim cmdTxt = GenerateQueryString(Of ClassGateLog)("wy_sqInfo", qList, $"{tag}-GetListBy", " SCBS='N' ", 0)
+            Dim cmdTxt = GenerateQueryString(Of ClassSQInfo)("wy_sqInfo", qList, $"{tag}-GetListBy", " SCBS='N' ", 0)
 
             Return GetListFromReader(sqlcon, cmdTxt, tag)
         End Function
