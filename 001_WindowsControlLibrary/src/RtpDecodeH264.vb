@@ -121,14 +121,15 @@ Public Class RtpDecode2H264
 
                         Dim indexDest As Int32 = 0
 
-                        index = 0
+                        index = 1 ' the sizes start after the STAP-A NAL header
                         Dim hasLen As Int32 = p.dataBody.Length - 1
                         Dim dataLen As Int32 = 0
                         While hasLen > 0
-                            dataLen = ModulePacket.GetShortFromByteArrayL(p.dataBody, index)
+                            dataLen = ModulePacket.GetShortFromByteArray(p.dataBody, index)
                             index += 2
                             hasLen -= 2
 
+                            ReDim Preserve outPut(indexDest + frameHead.Length + dataLen - 1)
                             Array.Copy(frameHead, 0, outPut, indexDest, frameHead.Length)
                             indexDest += 3
                             Array.Copy(p.dataBody, index, outPut, indexDest, dataLen)
@@ -140,7 +141,6 @@ Public Class RtpDecode2H264
                     Catch ex As Exception
                         ClassMyLog.WriteException(ex, TraceEventType.Critical, "RtpDecode2H264_ batchRec24")
                     End Try
-                    outPut = p.dataBody
                     ' The \n in these texts stays as a backslash followed by n, because VB strings
                     ' have no escape sequences.
                     Return "已解析，当前包为STAP-A\n"

@@ -38,6 +38,9 @@ Public Class ClassTransTaskManager
                             ' must follow the column letters in the comments, because adding or
                             ' removing one shifts every later field.
                             Dim m = New ClassTransTask
+                            ' A row whose AN cell names a stored task starts from that task, so the
+                            ' fields the sheet does not carry keep their stored values.
+                            If IsNumeric(Trim(r.Cell(40).Value)) Then m = If(GetClassBySn(sqlCon, CInt(Trim(r.Cell(40).Value))), m)
                             With m
                                 'A 任务编号
                                 .taskNo = Trim(r.Cell(c).Value)
@@ -267,15 +270,19 @@ Public Class ClassTransTaskManager
                     ' lookup fails. Either way the row is inserted as a new task. A blank or
                     ' non-numeric AN cell has already become sn -1.
                     If GetClassBySn(sqlCon, m.sn) Is Nothing Then
+                        ' A number already stored, e.g. by an earlier import that day, is skipped.
+                        Do While GetClassByTaskNo(sqlCon, String.Format("{0}{1}", Now.ToString("yyyyMMdd"), indexLst.ToString("d10"))) IsNot Nothing
+                            indexLst += 1
+                        Loop
                         m.taskNo = String.Format("{0}{1}", Now.ToString("yyyyMMdd"), indexLst.ToString("d10"))
                         ' Insert and Update report failure only through their return value; a row
                         ' that fails to save adds a message to the result.
                         If Insert(sqlCon, m) < 0 Then sBuider.AppendFormat("{0},{1}", m.taskNo, "保存失败")
                     Else
                         ' The full update overwrites every column it lists from the imported
-                        ' object. That includes vehicleSn, the coordinates, workStatus and other
-                        ' fields the sheet never fills, which keep whatever a new ClassTransTask
-                        ' starts with.
+                        ' object. vehicleSn, the coordinates, workStatus and other fields the
+                        ' sheet never fills keep the stored task's values, and updateDate is now.
+                        m.updateDate = Now
                         If Update(sqlCon, m, EnumTransTaskUpdateMode.全部更新) < 0 Then sBuider.AppendFormat("{0},{1}", m.taskNo, "保存失败")
                     End If
                     indexLst += 1

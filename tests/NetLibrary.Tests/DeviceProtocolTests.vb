@@ -125,6 +125,51 @@ Public Class DeviceProtocolTests
     End Sub
 
     <Fact>
+    Public Sub LedVersionReplyGivesEachVersionInItsField()
+        ' Reply payload: result, card type 5, app 1.2, logic 3.4, three spare bytes, BIOS 5.6.
+        Dim basic As New List(Of Byte) From {&H68, &H32, 1, CByte(EnumCPower52CmdType.查询版本信息), 0, 1, 5, &H12, &H34, 0, 0, 0, &H56}
+        Dim sum As Integer = basic.Sum(Function(b) CInt(b))
+        basic.AddRange({CByte(sum And &HFF), CByte(sum >> 8)})
+        Dim led As New ClassCPower5200Led
+        Dim got As String = Nothing
+        AddHandler led.cpQueryLedVer, Sub(o, src, itcp, ledId, cardType, appVer, logicVer, biosVer) got = $"{cardType} {appVer} {logicVer} {biosVer}"
+        led.BatchRecNet(New Byte() {0, 0, 0, 7, 0, CByte(basic.Count), 0, 0}.Concat(basic).ToArray(), Nothing)
+        Assert.Equal("5 1.2 3.4 5.6", got)
+    End Sub
+
+    <Fact>
+    Public Sub LedProgramTemplateGoesOutAsADisplayCommand()
+        Dim led As New ClassCPower5200Led
+        Dim model As New StruProgramTemplateText With {.font = New StruCPower5200LedFont, .align = New StruCPower5200LEDAlign}
+        Dim net = led.SetProgramModel(New StruColorDepth, 64, 32, New List(Of StruWindow) From {New StruWindow}, New StruSetProgramModelProperty, model, 1, False, 3)
+        ' LED id, length and two spare bytes, then 68 32, the card, the display command, and after
+        ' its 5 more header bytes the template subcommand.
+        Assert.Equal(New Byte() {0, 0, 0, 3}, net.Take(4).ToArray())
+        Assert.Equal(net.Length - 8, CInt(ModulePacket.GetShortFromByteArray(net, 4)))
+        Assert.Equal(New Byte() {&H68, &H32, 1, CByte(EnumCPower52CmdType.显示命令)}, net.Skip(8).Take(4).ToArray())
+        Assert.Equal(CByte(EnumCPowerCCSubCommand.设置节目模板), net(17))
+    End Sub
+
+    <Fact>
+    Public Sub LedPureTextReadsIntoAPlainStructure()
+        Dim txt As New StruPureText With {.speed = 5, .stayTime = 3, .font = New StruCPower5200LedFont, .align = New StruCPower5200LEDAlign, .text = "欢迎光临"}
+        Dim back As StruPureText
+        Assert.True(back.FromBytes(DirectCast(txt.ToBytes(), Byte())))
+        Assert.Equal("欢迎光临", back.text)
+        Assert.Equal(CByte(5), back.speed)
+    End Sub
+
+    <Fact>
+    Public Sub LedTextBodiesReadIntoPlainStructures()
+        ' Bodies of zero bytes, each long enough for its structure's header.
+        Dim st As StruStaticText, clock As StruLedClockFormat, model As StruProgramTemplateText, txt As StruSendTxtToWindowContent
+        Assert.True(st.FromBytes(New Byte(15) {}))
+        Assert.True(clock.FromBytes(New Byte(9) {}))
+        Assert.True(model.FromBytes(New Byte(15) {}))
+        Assert.True(txt.FromBytes(New Byte(16) {}))
+    End Sub
+
+    <Fact>
     Public Sub CommandsDoNotReturnTheLastReplyAgain()
         Using cmd As New ClassSendCmdSync("13800000000", "1", Nothing, 200)
             Dim timeOuts As Integer = 0

@@ -93,4 +93,53 @@ Public Class SqlTests
         End Using
         Assert.Empty(errors)
     End Sub
+
+    <Theory>
+    <InlineData(ModuleSql.EnumDatabaseType.postGreSql)>
+    <InlineData(ModuleSql.EnumDatabaseType.mySql)>
+    Public Sub CommunityKeepsTheGuidItIsInsertedWith(type As ModuleSql.EnumDatabaseType)
+        Dim dbStr As String = OpenDatabase(type)
+        Dim id As String = Guid.NewGuid.ToString
+        Using con As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
+            con.Open()
+            Assert.Equal(1, New WuYe.ClassSQInfoManager().Insert(con, New WuYe.ClassSQInfo With {.guid = id, .Sq_name = "幸福社区", .SCBS = "N"}))
+            Assert.Equal(1L, CLng(ModuleSql.SqlGetExecuteScalar(con, $"select count(*) from wy_sqinfo where guid='{id}'")))
+        End Using
+        Assert.Empty(errors)
+    End Sub
+
+    <Theory>
+    <InlineData(ModuleSql.EnumDatabaseType.postGreSql)>
+    <InlineData(ModuleSql.EnumDatabaseType.mySql)>
+    Public Sub CommunityListKeepsItsNameCondition(type As ModuleSql.EnumDatabaseType)
+        Dim dbStr As String = OpenDatabase(type)
+        Dim name As String = "社区" & Guid.NewGuid.ToString("N")
+        Dim m As New WuYe.ClassSQInfoManager
+        Using con As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
+            con.Open()
+            Assert.Equal(1, m.Insert(con, New WuYe.ClassSQInfo With {.guid = Guid.NewGuid.ToString, .Sq_name = name, .SCBS = "N"}))
+            Assert.Equal(1, m.Insert(con, New WuYe.ClassSQInfo With {.guid = Guid.NewGuid.ToString, .Sq_name = name & "二", .SCBS = "N"}))
+            Dim q As New ClassQuery With {.fn = "Sq_name", .fv = name, .qt = EnumQueryType.等于}
+            Assert.Equal({name}, m.GetListBy(con, New List(Of ClassQuery) From {q}, 0).Select(Function(c) c.Sq_name))
+        End Using
+        Assert.Empty(errors)
+    End Sub
+
+    <Theory>
+    <InlineData(ModuleSql.EnumDatabaseType.postGreSql)>
+    <InlineData(ModuleSql.EnumDatabaseType.mySql)>
+    Public Sub AddressListHoldsOnlyTheCentersRows(type As ModuleSql.EnumDatabaseType)
+        Dim dbStr As String = OpenDatabase(type)
+        Dim code As String = Guid.NewGuid.ToString("N")
+        Dim m As New WuYe.ClassWy_AddrManager
+        Using con As IDbConnection = ModuleSql.GetIDbConntion(dbStr)
+            con.Open()
+            Assert.Equal(1, m.Insert(con, New WuYe.ClassWy_addr With {.NODE_CODE = code & "a", .NODE_NAME = "1号", .creator = 9001}))
+            Assert.Equal(1, m.Insert(con, New WuYe.ClassWy_addr With {.NODE_CODE = code & "b", .NODE_NAME = "2号", .creator = 9002}))
+            Dim list = m.GetListBy(con, New List(Of ClassQuery), 9001, 0)
+            Assert.Contains(list, Function(a) a.NODE_CODE = code & "a")
+            Assert.All(list, Sub(a) Assert.Equal(9001, a.creator))
+        End Using
+        Assert.Empty(errors)
+    End Sub
 End Class

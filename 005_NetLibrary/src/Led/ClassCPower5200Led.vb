@@ -666,7 +666,7 @@ Public Class ClassCPower5200Led
                             index += 1
                             index += 1
                             Dim biosVer As String = (.Packet(index) >> 4) & "." & (.Packet(index) And &HF)
-                            RaiseEvent cpQueryLedVer(.Packet, ledSrc, itcp, ledId, type, biosVer, appVer, logicVer)
+                            RaiseEvent cpQueryLedVer(.Packet, ledSrc, itcp, ledId, type, appVer, logicVer, biosVer)
                         Catch ex As Exception
                             myLog.WriteException(ex, TraceEventType.Critical, "查询版本信息")
                         End Try
@@ -1093,8 +1093,7 @@ Public Class ClassCPower5200Led
             Array.Copy(tmp, 0, body, index, tmp.Length) '节目模板文本
             index += tmp.Length
             Array.Copy(emptyTmp, 0, body, index, emptyTmp.Length) '播放参数表
-            EscapePacketDisplay(EnumCPowerCCSubCommand.设置节目模板, body, cardId, isComm, ledId)
-            Return body
+            Return EscapePacketDisplay(EnumCPowerCCSubCommand.设置节目模板, body, cardId, isComm, ledId)
         Catch ex As Exception
             myLog.WriteException(ex, TraceEventType.Critical, "SetProgramModel")
         End Try
