@@ -147,6 +147,7 @@ Public Class FormAutoUpdate
                         CopyFailedFileList = CopyFilesFromTmpToLocal(fileList, dtPath)
                         If Not CopyFailedFileList Is Nothing Then
                             RestoreAllLocalFile(CopyFailedFileList)
+                            Exit Try
                         End If
 
                         WriteLog("升级成功")

@@ -60,6 +60,16 @@ Public Class AutoUpdateTests
                 Return answer.Asked
             End Using
         End Function
+
+        ''' <summary>Runs it as Run does and returns what its window logged.</summary>
+        Public Function RunLog() As String
+            Using answer As New MessageBoxAnswer(DialogResult.Yes)
+                Dim form As New FormAutoUpdate, log = ""
+                AddHandler form.FormClosing, Sub() log = form.Controls.Find("RichTextBoxLog", True)(0).Text
+                Application.Run(form)
+                Return log
+            End Using
+        End Function
     End Class
 
     <Fact>
@@ -136,5 +146,28 @@ Public Class AutoUpdateTests
         Assert.Equal("new a", File.ReadAllText(Path.Combine(work, "a.exe")))
         Assert.Equal("old b", File.ReadAllText(Path.Combine(work, "b.dll")))
         Assert.False(File.Exists(Path.Combine(work, "b.dll.tmp")))
+    End Sub
+
+    <Fact>
+    Public Sub FailedCopyIsNotReportedAsSuccess()
+        Serve("2030-01-01")
+        File.WriteAllText(Path.Combine(served, "b.dll"), "new b")
+        Dim client = Install("2020-01-01")
+        ' A folder where the new file goes: its copy fails.
+        Directory.CreateDirectory(Path.Combine(client, "b.dll"))
+        Dim domain = AppDomain.CreateDomain("client", Nothing, New AppDomainSetup With {.ApplicationBase = client & "/"})
+        Dim saved = Environment.CurrentDirectory
+        Dim log As String
+        Try
+            log = CType(domain.CreateInstanceAndUnwrap(GetType(ClientDomainRun).Assembly.FullName, GetType(ClientDomainRun).FullName), ClientDomainRun).RunLog()
+        Finally
+            AppDomain.Unload(domain)
+            Environment.CurrentDirectory = saved
+        End Try
+        Threading.Thread.Sleep(1000)
+        For Each id In Running(client & "/RepairPelnera.exe") : Process.GetProcessById(id).Kill() : Next
+        Directory.Delete(client, True)
+        Assert.Contains("CopyFilesFromTmpToLocal", log)
+        Assert.DoesNotContain("升级成功", log)
     End Sub
 End Class
