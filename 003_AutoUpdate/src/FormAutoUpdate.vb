@@ -342,6 +342,7 @@ Public Class FormAutoUpdate
                             RenameLocalFailedFileList.Add(str)
                         Catch ex As Exception
                             WriteLog(ex.Message & "RenameAllLocalFileFailed:" & tmpFile)
+                            Return RenameLocalFailedFileList
                         End Try
 
                     End If

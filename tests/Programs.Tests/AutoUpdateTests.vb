@@ -72,6 +72,27 @@ Public Class AutoUpdateTests
         End Function
     End Class
 
+    ''' <summary>
+    ''' Calls single steps of FormAutoUpdate. It works in a domain of its own (see InStepsDomain): once a form is made in
+    ''' xunit's domain, Mono shows no message box of a later client run.
+    ''' </summary>
+    Public Class StepsRun
+        Inherits MarshalByRefObject
+        Public Function Rename(files As List(Of String)) As List(Of String)
+            Return New FormAutoUpdate().RenameAllLocalFile(files)
+        End Function
+    End Class
+
+    ''' <summary>Calls use with a StepsRun made in a domain of its own, which is unloaded after.</summary>
+    Private Shared Sub InStepsDomain(use As Action(Of StepsRun))
+        Dim domain = AppDomain.CreateDomain("steps", Nothing, New AppDomainSetup With {.ApplicationBase = here})
+        Try
+            use(CType(domain.CreateInstanceAndUnwrap(GetType(StepsRun).Assembly.FullName, GetType(StepsRun).FullName), StepsRun))
+        Finally
+            AppDomain.Unload(domain)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub NewerServerDateDownloadsSwapsInAndStartsTheListedPrograms()
         Serve("2030-01-01")
@@ -169,5 +190,24 @@ Public Class AutoUpdateTests
         Directory.Delete(client, True)
         Assert.Contains("CopyFilesFromTmpToLocal", log)
         Assert.DoesNotContain("升级成功", log)
+    End Sub
+
+    <Fact>
+    Public Sub FileThatFailsToRenameStopsTheSwap()
+        Dim work = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "rename-" & Guid.NewGuid().ToString("N"))).FullName
+        File.WriteAllText(Path.Combine(work, "a.exe"), "old a")
+        File.WriteAllText(Path.Combine(work, "b.dll"), "old b")
+        ' Mono locks no file: a folder named b.dll.tmp keeps b.dll from being renamed.
+        Directory.CreateDirectory(Path.Combine(work, "b.dll.tmp"))
+        Dim saved = Environment.CurrentDirectory
+        Environment.CurrentDirectory = work
+        Dim renamed As List(Of String) = Nothing
+        Try
+            InStepsDomain(Sub(steps) renamed = steps.Rename(New List(Of String) From {"a.exe", "b.dll"}))
+        Finally
+            Environment.CurrentDirectory = saved
+        End Try
+        Assert.Equal({"a.exe"}, renamed)
+        Directory.Delete(work, True)
     End Sub
 End Class
