@@ -222,7 +222,7 @@ Public Class FormAutoUpdate
             Return False
         Catch ex As Exception
             WriteLog(ex.Message)
-            Return True
+            Return False
         End Try
     End Function
 
@@ -236,7 +236,7 @@ Public Class FormAutoUpdate
                     Dim p As Process
                     For Each p In Process.GetProcessesByName(tmpFile2)
                         WriteLog("尝试关闭" & tmpFile)
-                        p.CloseMainWindow()
+                        If Not p.CloseMainWindow() OrElse Not p.WaitForExit(5000) Then p.Kill()
                     Next
                 End If
             Next

@@ -81,6 +81,11 @@ Public Class AutoUpdateTests
         Public Function Rename(files As List(Of String)) As List(Of String)
             Return New FormAutoUpdate().RenameAllLocalFile(files)
         End Function
+
+        Public Sub Close(files As List(Of String))
+            Dim form As New FormAutoUpdate
+            form.CloseExeFile(files)
+        End Sub
     End Class
 
     ''' <summary>Calls use with a StepsRun made in a domain of its own, which is unloaded after.</summary>
@@ -209,5 +214,20 @@ Public Class AutoUpdateTests
         End Try
         Assert.Equal({"a.exe"}, renamed)
         Directory.Delete(work, True)
+    End Sub
+
+    <Fact>
+    Public Sub ProgramThatIgnoresTheCloseRequestIsEnded()
+        Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "close-" & Guid.NewGuid().ToString("N"))).FullName
+        File.Copy("/bin/bash", Path.Combine(dir, "stubborn"))
+        Dim start As New ProcessStartInfo(Path.Combine(dir, "stubborn"), "-c ""trap '' TERM; echo ready; while :; do sleep 1; done""") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Using p = Process.Start(start)
+            p.StandardOutput.ReadLine()
+            InStepsDomain(Sub(steps) steps.Close(New List(Of String) From {"stubborn.exe"}))
+            Dim ended = p.WaitForExit(10000)
+            If Not ended Then p.Kill()
+            Assert.True(ended)
+        End Using
+        Directory.Delete(dir, True)
     End Sub
 End Class
