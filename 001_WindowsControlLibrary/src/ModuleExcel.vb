@@ -145,57 +145,62 @@ Public Module ModuleExcel
             Dim myTable As DataGridView = myDataGridView
             Dim colIndex As Integer, rowIndex As Integer
 
-            colIndex = 0
-            esheet.Cell(1, 1).Value = headerName
-            esheet.Cell(2, colIndex + 1).Value = "序号"
-            colIndex += 1
-            ' Only visible columns take a sheet column, so headers stay aligned with the visible
-            ' cells written below. Column 1 holds the row number.
-            For Each col As DataGridViewColumn In myTable.Columns
-                If col.Visible = True Then
-                    If col.HeaderText IsNot Nothing Then
-                        esheet.Cell(2, colIndex + 1).Value = col.HeaderText.ToString()
-                    End If
-                    colIndex += 1
-                End If
-            Next
-            ' colIndex is now 1 plus the number of visible columns. With 5 visible columns, the
-            ' title merges across columns 1 to 6.
-            With esheet.Range(1, 1, 1, colIndex)
-                .Merge()
-                .Style.Alignment.Horizontal = XLAlignmentHorizontalValues.Center
-                .Style.Alignment.Vertical = XLAlignmentVerticalValues.Center
-                .Style.Font.FontSize = 18
-                .Style.Font.FontColor = XLColor.Black
-                .Style.Font.Bold = True
-                .Style.Fill.BackgroundColor = XLColor.LightGray
-            End With
-            rowIndex = 3
-            For Each dr As DataGridViewRow In myTable.Rows
+            ' The grid is read on its own thread, so a sort, edit or reload there cannot change it mid-read;
+            ' the book is still saved on this pool thread.
+            Dim readGrid As MethodInvoker = Sub()
                 colIndex = 0
-
-                ' Column 1 takes the grid's row header value rather than a computed number; it
-                ' stays blank when the header has no value.
-                If dr.HeaderCell.Value IsNot Nothing Then
-                    esheet.Cell(rowIndex, colIndex + 1).Value = dr.HeaderCell.Value
-                End If
+                esheet.Cell(1, 1).Value = headerName
+                esheet.Cell(2, colIndex + 1).Value = "序号"
                 colIndex += 1
-                For Each dc As DataGridViewCell In dr.Cells
-                    If dc.Visible = True Then
-                        If dc.Value IsNot Nothing Then
-                            If IsNumeric(dc.Value) Then
-                                esheet.Cell(rowIndex, colIndex + 1).Value = "'" & dc.Value.ToString
-                            Else
-                                esheet.Cell(rowIndex, colIndex + 1).Value = "'" & dc.Value
-                            End If
+                ' Only visible columns take a sheet column, so headers stay aligned with the visible
+                ' cells written below. Column 1 holds the row number.
+                For Each col As DataGridViewColumn In myTable.Columns
+                    If col.Visible = True Then
+                        If col.HeaderText IsNot Nothing Then
+                            esheet.Cell(2, colIndex + 1).Value = col.HeaderText.ToString()
                         End If
-                        ' The column advances even for Nothing cells, so later values in the row
-                        ' stay under their headers.
                         colIndex += 1
                     End If
                 Next
-                rowIndex += 1
-            Next
+                ' colIndex is now 1 plus the number of visible columns. With 5 visible columns, the
+                ' title merges across columns 1 to 6.
+                With esheet.Range(1, 1, 1, colIndex)
+                    .Merge()
+                    .Style.Alignment.Horizontal = XLAlignmentHorizontalValues.Center
+                    .Style.Alignment.Vertical = XLAlignmentVerticalValues.Center
+                    .Style.Font.FontSize = 18
+                    .Style.Font.FontColor = XLColor.Black
+                    .Style.Font.Bold = True
+                    .Style.Fill.BackgroundColor = XLColor.LightGray
+                End With
+                rowIndex = 3
+                For Each dr As DataGridViewRow In myTable.Rows
+                    colIndex = 0
+
+                    ' Column 1 takes the grid's row header value rather than a computed number; it
+                    ' stays blank when the header has no value.
+                    If dr.HeaderCell.Value IsNot Nothing Then
+                        esheet.Cell(rowIndex, colIndex + 1).Value = dr.HeaderCell.Value
+                    End If
+                    colIndex += 1
+                    For Each dc As DataGridViewCell In dr.Cells
+                        If dc.Visible = True Then
+                            If dc.Value IsNot Nothing Then
+                                If IsNumeric(dc.Value) Then
+                                    esheet.Cell(rowIndex, colIndex + 1).Value = "'" & dc.Value.ToString
+                                Else
+                                    esheet.Cell(rowIndex, colIndex + 1).Value = "'" & dc.Value
+                                End If
+                            End If
+                            ' The column advances even for Nothing cells, so later values in the row
+                            ' stay under their headers.
+                            colIndex += 1
+                        End If
+                    Next
+                    rowIndex += 1
+                Next
+            End Sub
+            If myTable.InvokeRequired Then myTable.Invoke(readGrid) Else readGrid()
 
             ' Borders are applied after all values are written, so the used range covers the title
             ' row through the last data row.

@@ -90,6 +90,56 @@ Public Class ReportJobsTests
         End Using
     End Sub
 
+    Public Class GridRow
+        Public Shared ReadOn As New List(Of Integer)
+        Private ReadOnly v As String
+        Public Sub New(v As String)
+            Me.v = v
+        End Sub
+        Public ReadOnly Property 车牌号 As String
+            Get
+                SyncLock ReadOn
+                    ReadOn.Add(Threading.Thread.CurrentThread.ManagedThreadId)
+                End SyncLock
+                Return v
+            End Get
+        End Property
+    End Class
+
+    <Fact>
+    Public Sub ExcelExport_ReadsTheGridOnItsOwnThreadAndWritesEveryRow()
+        ' the book is saved in the background; the grid is read where the user's sort or reload runs, so neither meets the other
+        Using f As New Windows.Forms.Form, dg As New Windows.Forms.DataGridView With {.AllowUserToAddRows = False}
+            f.Controls.Add(dg)
+            f.Show()
+            dg.DataSource = New List(Of GridRow) From {New GridRow("浙A1"), New GridRow("浙A2")}
+            Dim name = "表格导出" & Guid.NewGuid.ToString("N").Substring(0, 6)
+            SyncLock GridRow.ReadOn
+                GridRow.ReadOn.Clear()
+            End SyncLock
+            ModuleExcel.ExportDataGridViewToExcel(dg, name, "表格导出")
+            Dim file As String = Nothing, until = Now.AddSeconds(30)
+            Do
+                Windows.Forms.Application.DoEvents()
+                Threading.Thread.Sleep(20)
+                file = IO.Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory, name & "*.xlsx").FirstOrDefault()
+                If file IsNot Nothing Then
+                    Try
+                        IO.File.Open(file, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.None).Dispose()
+                        Exit Do
+                    Catch ex As IO.IOException
+                    End Try
+                End If
+            Loop Until Now > until
+            Assert.NotNull(file)
+            Using wb As New ClosedXML.Excel.XLWorkbook(file)
+                Assert.Contains("浙A2", wb.Worksheet(1).Cell(4, 2).GetString())
+            End Using
+            IO.File.Delete(file)
+            Assert.Equal({Threading.Thread.CurrentThread.ManagedThreadId}, GridRow.ReadOn.Distinct())
+        End Using
+    End Sub
+
     <Fact>
     Public Sub WeightReport_FindsTheLoadAndGivesALegWithTheNetWeight()
         Dim speeds As Single() = {0, 0, 0, 0, 40, 40, 40, 40, 40, 40, 40, 40, 0, 0, 0, 0, 0, 0, 40, 40, 40, 40}
