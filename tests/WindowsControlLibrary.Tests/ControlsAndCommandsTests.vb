@@ -94,4 +94,14 @@ Public Class ControlsAndCommandsTests
         gate.BatchCommStr(ModuleTerminalCommand.GetCmdTaxiFeeSet(3, "013800001111", "{""dayPrice"":2.5,""nightPrice"":3.2}"), 12, True, Nothing)
         Assert.Equal(3.2D, feeSet.nightPrice)
     End Sub
+
+    <Fact>
+    Public Sub TencentToiletReport_DropsOnlyTheHsEntry()
+        Dim toilet As New Toilet.ClassToilet
+        toilet.male.kvList.Add(New KeyValuePair(Of String, Integer)("washstand_1", 1))
+        toilet.male.AddExtensionHs(5)
+        toilet.male.InitExtension()
+        Dim body = New Toilet.ClassTencentToiletAsync().BatchJson(New CommonDll.ClassJSONHelper().JsonSerializer(toilet))
+        Assert.Contains("""male"":{""extension"":""{""washstand_1"":""1""}"",""in"":0", body)
+    End Sub
 End Class

@@ -227,7 +227,7 @@ Namespace Toilet
 
         ''' <summary>
         ''' Rewrites serialized JSON by string search. Example: "extensionStr":"abc"} becomes abc}.
-        ''' Then each "hs" entry followed by a comma is removed, escaping is undone, and an empty
+        ''' Then each "hs" entry is removed with one comma beside it, escaping is undone, and an empty
         ''' extension followed by a comma is dropped.
         ''' </summary>
         Public Function BatchJson(fs As String) As String
@@ -264,22 +264,30 @@ Namespace Toilet
 
             idx = 0
             While idx <> -1
-                ' Matches "hs" anywhere, including inside other keys or values.
-                idx = fs.IndexOf("hs", idx)
+                ' Matches the hs key as the serializer escapes it inside extension, not "hs" within
+                ' other keys or values.
+                idx = fs.IndexOf("""hs\"":", idx)
 
                 If idx <> -1 Then
 
                     idx = idx - 1
                     Dim idx1 As Integer = fs.IndexOf(",", idx)
+                    ' The last entry ends at the extension's brace, so the comma before it goes
+                    ' instead, if there is one.
+                    If fs.IndexOf("}", idx) < idx1 Then
+                        idx1 = fs.IndexOf("}", idx) - 1
+                        If fs(idx - 1) = ","c Then idx -= 1
+                    End If
                     If idx1 <> -1 Then
-                        ' Spans from the quote before hs through the next comma, so the pair and
-                        ' its separator go together. An hs entry with no later comma stays.
+                        ' Spans from the backslash before the key through the next comma, so the
+                        ' pair and one separator go together. An hs entry with no later comma stays.
                         findStr = Mid(fs, idx + 1, idx1 - idx + 1)
 
 
                         Dim newStr As String = ""
 
-                        fs = fs.Replace(findStr, newStr)
+                        ' Cuts this place only, as an equal text elsewhere may sit beside other commas.
+                        fs = Left(fs, idx) + newStr + Mid(fs, idx + findStr.Length + 1)
 
                     Else
                         Exit While
