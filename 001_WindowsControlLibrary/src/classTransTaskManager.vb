@@ -884,8 +884,7 @@ where sn={0}",
                             .sn, .distanceBef, .distanceAf, SqlText(.actDepartDate), SqlText(.actArriveDate), .oilBef, .oilAf, .oilAdd, SqlText(.returnDate), SqlText(Trim(.parkAddr)), .parkLng, .parkLat, workStatus, Now)
                         Return SqlExecuteNonQuery(sqlCon, sql)
                     ' Unlike the other modes, updateDate comes from t.updateDate rather than Now.
-                    ' createDate, requesterOrgCode, driverPhone and dispatcherPhone are not among
-                    ' the columns written.
+                    ' createDate is not among the columns written.
                     Case EnumTransTaskUpdateMode.全部更新
                         sql = String.Format("UPDATE  transTask
                     SET         taskNo ='{1}', departAddr ='{2}', dstAddr ='{3}', humanCount ={4}, materialCount ={5}, 
@@ -898,10 +897,11 @@ dispatchDate ='{31}', dispatchMemo ='{32}', driverSn ={33}, driverName ='{34}', 
 driverAckDate ='{36}',  distanceBef ={37}, distanceAf ={38}, actDepartDate ='{39}', actArriveDate ='{40}', 
 departDateReport ='{41}', arriveDateReport ='{42}', oilBef ={43}, oilAf ={44}, oilAdd ={45}, 
 distanceReport ={46}, oilReport ={47}, oilReportPer ={48}, returnDate ='{49}', parkAddr ='{50}',
-parkLng ={51}, parkLat ={52}, taskCancelMan='{53}',updateDate='{54}',taskName='{55}',contractNo='{56}' 
+parkLng ={51}, parkLat ={52}, taskCancelMan='{53}',updateDate='{54}',taskName='{55}',contractNo='{56}',
+requesterOrgCode='{57}',driverPhone='{58}',dispatcherPhone='{59}' 
                     where sn={0}",
                         .sn, SqlText(Trim(.taskNo)), SqlText(Trim(.departAddr)), SqlText(Trim(.dstAddr)), .humanCount, .materialCount, SqlText(.expectedDepartDate), .expectedOnlineHour, SqlText(.mustArrDate), SqlText(Trim(.contactHuman)), SqlText(Trim(.contactPhone)), .departLng, .departLat, .dstLng, .dstLat, SqlText(.departToCustomer),
- SqlText(.arriveToCustomer), workStatus, .approver, SqlText(Trim(.approverName)), .requisitioner, SqlText(Trim(.requisitionerName)), SqlText(.requestDate), SqlText(Trim(.requestMemo)), SqlText(.approveDate), SqlText(Trim(.approveMemo)), approveStatus, .dispatcher, SqlText(Trim(.dispatcherName)), .vehicleSn, SqlText(Trim(.vehicleNo)), SqlText(Trim(.dispatchDate)), SqlText(Trim(.dispatchMemo)), .driverSn, SqlText(Trim(.driverName)), SqlText(.smsToDriver), SqlText(Trim(.driverAckDate)), .distanceBef, .distanceAf, SqlText(.actDepartDate), SqlText(.actArriveDate), SqlText(.departDateReport), SqlText(.arriveDateReport), .oilBef, .oilAf, .oilAdd, .distanceReport, .oilReport, .oilReportPer, SqlText(.returnDate), SqlText(Trim(.parkAddr)), .parkLng, .parkLat, SqlText(Trim(.taskCancelMan)), SqlText(.updateDate), SqlText(Trim(.taskName)), SqlText(Trim(.contractNo)))
+ SqlText(.arriveToCustomer), workStatus, .approver, SqlText(Trim(.approverName)), .requisitioner, SqlText(Trim(.requisitionerName)), SqlText(.requestDate), SqlText(Trim(.requestMemo)), SqlText(.approveDate), SqlText(Trim(.approveMemo)), approveStatus, .dispatcher, SqlText(Trim(.dispatcherName)), .vehicleSn, SqlText(Trim(.vehicleNo)), SqlText(Trim(.dispatchDate)), SqlText(Trim(.dispatchMemo)), .driverSn, SqlText(Trim(.driverName)), SqlText(.smsToDriver), SqlText(Trim(.driverAckDate)), .distanceBef, .distanceAf, SqlText(.actDepartDate), SqlText(.actArriveDate), SqlText(.departDateReport), SqlText(.arriveDateReport), .oilBef, .oilAf, .oilAdd, .distanceReport, .oilReport, .oilReportPer, SqlText(.returnDate), SqlText(Trim(.parkAddr)), .parkLng, .parkLat, SqlText(Trim(.taskCancelMan)), SqlText(.updateDate), SqlText(Trim(.taskName)), SqlText(Trim(.contractNo)), SqlText(Trim(.requesterOrgCode)), SqlText(Trim(.driverPhone)), SqlText(Trim(.dispatcherPhone)))
                         Return SqlExecuteNonQuery(sqlCon, sql)
                 End Select
             End With

@@ -1,3 +1,4 @@
+Imports NetLibrary
 Imports WindowsControlLibrary
 Imports WindowsControlLibrary.WuLiu
 
@@ -45,5 +46,27 @@ Public Class RecordRoundTripTests
         IO.File.Delete(file)
         sr.Position = 0
         Assert.Equal("存在错误：第2行,申请人姓名不存在", m.ImportFromExcel(sr, Nothing, 1))
+    End Sub
+
+    <Fact>
+    Public Sub TransTask_TheFullUpdateWritesTheOrgCodeAndBothPhones()
+        Using con As IDbConnection = ModuleSql.GetIDbConntion(TableManagerTests.OpenDatabase(ModuleSql.EnumDatabaseType.postGreSql))
+            con.Open()
+            ' the table is not in the shipped schema: each column as text takes what the manager writes
+            Dim cols = "taskNo departAddr dstAddr humanCount materialCount expectedDepartDate expectedOnlineHour mustArrDate contactHuman contactPhone " &
+                "departLng departLat dstLng dstLat departToCustomer arriveToCustomer workStatus approver approverName requisitioner requisitionerName " &
+                "requestDate requestMemo approveDate approveMemo approveStatus dispatcher dispatcherName vehicleSn vehicleNo dispatchDate dispatchMemo " &
+                "driverSn driverName smsToDriver driverAckDate distanceBef distanceAf actDepartDate actArriveDate departDateReport arriveDateReport " &
+                "oilBef oilAf oilAdd distanceReport oilReport oilReportPer returnDate parkAddr parkLng parkLat createDate taskCancelMan updateDate " &
+                "requesterOrgCode driverPhone dispatcherPhone taskName contractNo"
+            ModuleSql.SqlExecuteNonQuery(con, "CREATE TEMP TABLE transTask (sn serial, " & String.Join(", ", cols.Split(" "c).Select(Function(c) c & " text")) & ")")
+            Dim m As New ClassTransTaskManager
+            Assert.Equal(1, m.Insert(con, New ClassTransTask With {.taskNo = "20240301000001", .requesterOrgCode = "A01", .driverPhone = "13900000001", .dispatcherPhone = "13900000002"}))
+            Dim t = m.GetClassBySn(con, 1)
+            t.requesterOrgCode = "B02" : t.driverPhone = "13900000003" : t.dispatcherPhone = "13900000004"
+            Assert.Equal(1, m.Update(con, t, EnumTransTaskUpdateMode.全部更新))
+            Dim back = m.GetClassBySn(con, 1)
+            Assert.Equal({"B02", "13900000003", "13900000004"}, {back.requesterOrgCode, back.driverPhone, back.dispatcherPhone})
+        End Using
     End Sub
 End Class
