@@ -60,7 +60,43 @@ Public Class AutoUpdateTests
                 Return answer.Asked
             End Using
         End Function
+
+        ''' <summary>Runs it as Run does and returns what its window logged.</summary>
+        Public Function RunLog() As String
+            Using answer As New MessageBoxAnswer(DialogResult.Yes)
+                Dim form As New FormAutoUpdate, log = ""
+                AddHandler form.FormClosing, Sub() log = form.Controls.Find("RichTextBoxLog", True)(0).Text
+                Application.Run(form)
+                Return log
+            End Using
+        End Function
     End Class
+
+    ''' <summary>
+    ''' Calls single steps of FormAutoUpdate. It works in a domain of its own (see InStepsDomain): once a form is made in
+    ''' xunit's domain, Mono shows no message box of a later client run.
+    ''' </summary>
+    Public Class StepsRun
+        Inherits MarshalByRefObject
+        Public Function Rename(files As List(Of String)) As List(Of String)
+            Return New FormAutoUpdate().RenameAllLocalFile(files)
+        End Function
+
+        Public Sub Close(files As List(Of String))
+            Dim form As New FormAutoUpdate
+            form.CloseExeFile(files)
+        End Sub
+    End Class
+
+    ''' <summary>Calls use with a StepsRun made in a domain of its own, which is unloaded after.</summary>
+    Private Shared Sub InStepsDomain(use As Action(Of StepsRun))
+        Dim domain = AppDomain.CreateDomain("steps", Nothing, New AppDomainSetup With {.ApplicationBase = here})
+        Try
+            use(CType(domain.CreateInstanceAndUnwrap(GetType(StepsRun).Assembly.FullName, GetType(StepsRun).FullName), StepsRun))
+        Finally
+            AppDomain.Unload(domain)
+        End Try
+    End Sub
 
     <Fact>
     Public Sub NewerServerDateDownloadsSwapsInAndStartsTheListedPrograms()
@@ -136,5 +172,62 @@ Public Class AutoUpdateTests
         Assert.Equal("new a", File.ReadAllText(Path.Combine(work, "a.exe")))
         Assert.Equal("old b", File.ReadAllText(Path.Combine(work, "b.dll")))
         Assert.False(File.Exists(Path.Combine(work, "b.dll.tmp")))
+    End Sub
+
+    <Fact>
+    Public Sub FailedCopyIsNotReportedAsSuccess()
+        Serve("2030-01-01")
+        File.WriteAllText(Path.Combine(served, "b.dll"), "new b")
+        Dim client = Install("2020-01-01")
+        ' A folder where the new file goes: its copy fails.
+        Directory.CreateDirectory(Path.Combine(client, "b.dll"))
+        Dim domain = AppDomain.CreateDomain("client", Nothing, New AppDomainSetup With {.ApplicationBase = client & "/"})
+        Dim saved = Environment.CurrentDirectory
+        Dim log As String
+        Try
+            log = CType(domain.CreateInstanceAndUnwrap(GetType(ClientDomainRun).Assembly.FullName, GetType(ClientDomainRun).FullName), ClientDomainRun).RunLog()
+        Finally
+            AppDomain.Unload(domain)
+            Environment.CurrentDirectory = saved
+        End Try
+        Threading.Thread.Sleep(1000)
+        For Each id In Running(client & "/RepairPelnera.exe") : Process.GetProcessById(id).Kill() : Next
+        Directory.Delete(client, True)
+        Assert.Contains("CopyFilesFromTmpToLocal", log)
+        Assert.DoesNotContain("升级成功", log)
+    End Sub
+
+    <Fact>
+    Public Sub FileThatFailsToRenameStopsTheSwap()
+        Dim work = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "rename-" & Guid.NewGuid().ToString("N"))).FullName
+        File.WriteAllText(Path.Combine(work, "a.exe"), "old a")
+        File.WriteAllText(Path.Combine(work, "b.dll"), "old b")
+        ' Mono locks no file: a folder named b.dll.tmp keeps b.dll from being renamed.
+        Directory.CreateDirectory(Path.Combine(work, "b.dll.tmp"))
+        Dim saved = Environment.CurrentDirectory
+        Environment.CurrentDirectory = work
+        Dim renamed As List(Of String) = Nothing
+        Try
+            InStepsDomain(Sub(steps) renamed = steps.Rename(New List(Of String) From {"a.exe", "b.dll"}))
+        Finally
+            Environment.CurrentDirectory = saved
+        End Try
+        Assert.Equal({"a.exe"}, renamed)
+        Directory.Delete(work, True)
+    End Sub
+
+    <Fact>
+    Public Sub ProgramThatIgnoresTheCloseRequestIsEnded()
+        Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "close-" & Guid.NewGuid().ToString("N"))).FullName
+        File.Copy("/bin/bash", Path.Combine(dir, "stubborn"))
+        Dim start As New ProcessStartInfo(Path.Combine(dir, "stubborn"), "-c ""trap '' TERM; echo ready; while :; do sleep 1; done""") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Using p = Process.Start(start)
+            p.StandardOutput.ReadLine()
+            InStepsDomain(Sub(steps) steps.Close(New List(Of String) From {"stubborn.exe"}))
+            Dim ended = p.WaitForExit(10000)
+            If Not ended Then p.Kill()
+            Assert.True(ended)
+        End Using
+        Directory.Delete(dir, True)
     End Sub
 End Class
